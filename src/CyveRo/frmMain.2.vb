@@ -1,0 +1,384 @@
+Imports CyveRo.Constants
+Imports CyveRo.Data
+Imports System.Threading
+Imports System.Data.SQLite
+Imports Divelements.SandRibbon
+Imports Rebex.Mail
+Imports Rebex.Net
+
+
+Namespace CyveRo
+Partial Friend Class frmMain
+    Inherits Divelements.SandRibbon.RibbonForm
+    Implements IMessageFilter
+
+    ''' <summary>
+    ''' Rebuilds tvFilter for the current view (13 mail, 9 tasks, 7 calendar) and restores each
+    ''' saved selection and expanded state.
+    ''' </summary>
+    Private Sub FillTree()
+        Dim s1 As String
+        Dim NodeKey As String
+        Dim i, j As Int16
+        Dim s As String
+        Dim s6 As Object
+        Dim u As Int16
+        Dim strArr() As String, strArr1() As String
+        Dim Node As TreeNode, ChildNode As TreeNode
+        Dim s2, s3 As String
+        Dim sCat As String
+        Dim tUsers As String
+        Dim bind As Boolean
+        Dim iStatus As Integer
+
+        ' Any failing statement is skipped, not raised. A Find(...)(0) with no match throws, so
+        ' the assignment never happens and the variable keeps its previous value.
+        On Error Resume Next
+
+        'Fill Selection Treeview 
+        tvFilter.Nodes.Clear()
+
+        If sStartItem = 13 Then
+            'Mailbox
+            Node = tvFilter.Nodes.Add("MailAllAccounts", Lang.GetString(30920))
+            Node.Tag = "CHECKBOX2"
+            s1 = ReadMailFolderPath(0)
+
+            Do Until ReadRegistry("MailAccount" & j, "Mail", "") = ""
+                If ReadRegistry("MailAccount" & j, "Deleted", "") = "" Then
+                    'Internet-Mail
+                    If Not ReadRegistry("MailAccount" & j, "Type", 0) = 1 Then
+                        NodeKey = "MailServer" & LCase(ReadRegistry("MailAccount" & j, "Mail", ""))
+                        ChildNode = Node.Nodes.Add(NodeKey, ReadRegistry("MailAccount" & j, "From", ""))
+                        If ChildNode.Text = "" Then
+                            ChildNode.Text = LCase(ReadRegistry("MailAccount" & j, "Mail", ""))
+                        Else
+                            ' InStr and InStrRev differ only when this From text occurs more than
+                            ' once in s1. In that case the address is appended to tell the
+                            ' accounts apart.
+                            If InStr(s1, "," & ChildNode.Text & ",") <> InStrRev(s1, "," & ChildNode.Text & ",") Then ChildNode.Text &= " (" & ReadRegistry("MailAccount" & j, "Mail", "") & ")"
+                        End If
+                        ChildNode.Tag = "CHECKBOX"
+                        SetBind(tvFilter.Nodes.Find(NodeKey, True)(0), ReadRegistry("Mail", NodeKey, True), False)
+                        u += 1
+                    End If
+                End If
+                j += 1
+            Loop
+
+            ' u counts the listed accounts. With fewer than two, the All Accounts parent is
+            ' removed.
+            If u > 1 Then
+                If ReadRegistry("Mail", "ExpandAccounts", 1) Then
+                    Node.Expand()
+                End If
+            Else
+                tvFilter.Nodes.RemoveAt(Node.Index)
+            End If
+
+            Node = tvFilter.Nodes.Add("MailFilters", Lang.GetString(30917), "OPTION_1", "OPTION_1")
+            Node.Tag = "OPTION_1"
+
+            i = CShort(ReadRegistry("Mail", "MailFilter", 1))
+            ' Values above 4 fall back to All Mails. A value of 0 or below leaves no option
+            ' marked.
+            If i > 4 Then i = 1
+
+            ChildNode = Node.Nodes.Add("MailAllMails", Lang.GetString(30914), IIf(i = 1, "OPTION_1", "OPTION_0"), IIf(i = 1, "OPTION_1", "OPTION_0"))
+            ChildNode.Tag = "OPTION"
+            ChildNode = Node.Nodes.Add("MailNotRead", Lang.GetString(30915), IIf(i = 2, "OPTION_1", "OPTION_0"), IIf(i = 2, "OPTION_1", "OPTION_0"))
+            ChildNode.Tag = "OPTION"
+            ChildNode = Node.Nodes.Add("MailNotReply", Lang.GetString(30916), IIf(i = 3, "OPTION_1", "OPTION_0"), IIf(i = 3, "OPTION_1", "OPTION_0"))
+            ChildNode.Tag = "OPTION"
+            ChildNode = Node.Nodes.Add("MailHasAttach", Lang.GetString(30918), IIf(i = 4, "OPTION_1", "OPTION_0"), IIf(i = 4, "OPTION_1", "OPTION_0"))
+            ChildNode.Tag = "OPTION"
+
+            If ReadRegistry("Mail", "ExpandFilter", 1) Then Node.Expand()
+        End If
+
+        If sStartItem = 9 Then
+            'Tasks
+            Node = tvFilter.Nodes.Add("TasksRange", Lang.GetString(30904), "OPTION_1", "OPTION_1")
+            ChildNode = Node.Nodes.Add("TasksRange_0", Lang.GetString(30900)) : ChildNode.Tag = "OPTION"
+            ChildNode = Node.Nodes.Add("TasksRange_1", "") : ChildNode.Tag = "OPTION"
+            ChildNode = Node.Nodes.Add("TasksRange_2", "") : ChildNode.Tag = "OPTION"
+            ChildNode = Node.Nodes.Add("TasksRange_3", "") : ChildNode.Tag = "OPTION"
+            ChildNode = Node.Nodes.Add("TasksRange_4", "") : ChildNode.Tag = "OPTION"
+            ' The range texts for 1 to 4 start empty, and SetRange is called only after all five
+            ' range nodes exist.
+            SetRange()
+            ' A stored range with no matching node fails the Find and leaves no range checked.
+            SetBind(tvFilter.Nodes.Find("TasksRange_" & ReadRegistry("Task", "Range", 0), True)(0), True, False)
+            If ReadRegistry("Task", "ExpandRange", 1) Then Node.Expand()
+
+            Node = tvFilter.Nodes.Add("TasksAll", Lang.GetString(30905))
+            Node.Tag = "CHECKBOX2"
+            ' The default 255 sets every bit, so all five states start checked. Bits 0 to 4 map to
+            ' the five children in order.
+            iStatus = CInt(ReadRegistry("Task", "TaskStatusFilter", 255))
+            ChildNode = Node.Nodes.Add("ShowTasks", Lang.GetString(22003), IIf(isBitSet(iStatus, 0), "CHECK_1", "CHECK_0"), IIf(isBitSet(iStatus, 0), "CHECK_1", "CHECK_0"))
+            ChildNode.Tag = "CHECKBOX"
+            ChildNode = Node.Nodes.Add("ShowInProgressTasks", Lang.GetString(22005), IIf(isBitSet(iStatus, 1), "CHECK_1", "CHECK_0"), IIf(isBitSet(iStatus, 1), "CHECK_1", "CHECK_0"))
+            ChildNode.Tag = "CHECKBOX"
+            ChildNode = Node.Nodes.Add("ShowDoneTasks", Lang.GetString(22004), IIf(isBitSet(iStatus, 2), "CHECK_1", "CHECK_0"), IIf(isBitSet(iStatus, 2), "CHECK_1", "CHECK_0"))
+            ChildNode.Tag = "CHECKBOX"
+            ChildNode = Node.Nodes.Add("ShowWaitingTasks", Lang.GetString(22008), IIf(isBitSet(iStatus, 3), "CHECK_1", "CHECK_0"), IIf(isBitSet(iStatus, 3), "CHECK_1", "CHECK_0"))
+            ChildNode.Tag = "CHECKBOX"
+            ChildNode = Node.Nodes.Add("ShowDeferredTasks", Lang.GetString(22009), IIf(isBitSet(iStatus, 4), "CHECK_1", "CHECK_0"), IIf(isBitSet(iStatus, 4), "CHECK_1", "CHECK_0"))
+            ChildNode.Tag = "CHECKBOX"
+            SetStatus(Node)
+            If ReadRegistry("Task", "ExpandState", 1) Then Node.Expand()
+        End If
+
+        'Users
+        If sStartItem <> 13 Then
+            If ibIsNET Then
+                ' Each query is "database" & Tab & "SQL", and queries are separated by vbCr.
+                ' Results are read back by position, so index 2 exists only when the calendar
+                ' query is added for 7.
+                tUsers = iUsersDB & vbTab & "select Name from [users] where Name<>'' and IsGroup='0'"
+                tUsers &= vbCr & iTasksDB & vbTab & "select Name from Categories where Name<>''"
+                If sStartItem = 7 Then
+                    tUsers &= vbCr & iCalendarDB & vbTab & "select Name from Categories where Name<>''"
+                End If
+
+                strArr1 = cCommon.QueryJoin(tUsers)
+                s1 = strArr1(0)
+                s3 = strArr1(1)
+                If sStartItem = 7 Then
+                    s2 = strArr1(2)
+                End If
+            End If
+            ' s1 is never assigned when ibIsNET is False. Nothing compares equal to "", so that
+            ' case falls back to the Exchange scan.
+            If s1 = "" Then
+                strArr = ScanExchangeUser(True, False)
+            Else
+                strArr = Split(s1, Chr(0))
+                Array.Sort(strArr)
+            End If
+            ' At least two users are needed. A single user gets no Users node here.
+            If UBound(strArr) > 0 Then
+                Node = tvFilter.Nodes.Add("UsersAll", Lang.GetString(IIf(sStartItem = 9, 30906S, 50150)), "CHECK_0", "CHECK_0")
+                Node.Tag = "CHECKBOX2"
+                For j = 0 To UBound(strArr)
+                    ChildNode = Node.Nodes.Add("User_" & strArr(j), strArr(j), "CHECK_0", "CHECK_0")
+                    If Not strArr(j) = strUser And sStartItem = 7 Then
+                        ' A custom color is applied only when the stored value differs from the
+                        ' default passed in.
+                        If ReadRegistry("Calendar", "U_" & strArr(j), &H8000000F) <> &H8000000F Then ChildNode.BackColor = System.Drawing.ColorTranslator.FromOle(ReadRegistry("Calendar", "U_" & strArr(j), &H8000000F))
+                        If ReadRegistry("Calendar", "FU_" & strArr(j), &H80000012) <> &H80000012 Then ChildNode.ForeColor = System.Drawing.ColorTranslator.FromOle(ReadRegistry("Calendar", "FU_" & strArr(j), &H80000012))
+                    End If
+                    ChildNode.Tag = "CHECKBOX"
+                Next
+
+                Dim tt As String
+                If sStartItem = 9 Then
+                    tt = cTaskPath.gUser
+                Else
+                    tt = cMailPath.gUser
+                End If
+
+                ' In a single-line If, both statements after Then are conditional, so bind is True
+                ' only when a saved user list exists.
+                If Not tt = "" Then strArr = Split(tt, ",,") : bind = True
+
+                If bind Then
+                    For j = 0 To UBound(strArr)
+                        ChildNode = Nothing
+                        ' ChildNode is set to Nothing first because a failed Find leaves it
+                        ' unassigned. Empty entries from the ",," split then fall through the
+                        ' Nothing check.
+                        ChildNode = tvFilter.Nodes.Find("User_" & strArr(j), True)(0)
+                        If Not ChildNode Is Nothing Then SetBind(ChildNode, True, False)
+                    Next
+                Else
+                    SetBind(Node, True, False)
+                End If
+
+                If ReadRegistry(IIf(sStartItem = 9, "Task", "Calendar"), "ExpandUser", 1) Then Node.Expand()
+            End If
+        End If
+
+        If sStartItem = 7 Then
+            Dim tt As String
+            tt = ReadRegistry("Calendar", "Subscribe", "")
+            ' With no subscriptions, the subscription block is skipped and building continues with
+            ' categories.
+            If tt = "" Then GoTo L0
+
+            ' Subscriptions need a parent. Without a Users node, one is made holding only the
+            ' current user, who is selected when no user list is saved.
+            If tvFilter.Nodes.Find("UsersAll", True).Length = 0 Then
+                Node = tvFilter.Nodes.Add("UsersAll", Lang.GetString(50150), "CHECK_0", "CHECK_0")
+                Node.Tag = "CHECKBOX2"
+
+                ChildNode = Node.Nodes.Add("User_" & strUser, strUser, "CHECK_0", "CHECK_0")
+                ChildNode.Tag = "CHECKBOX"
+                If cMailPath.gUser = "" Then cMailPath.gUser = ",," & strUser & ",,"
+                If InStr(cMailPath.gUser, "," & strUser & ",") Then SetBind(ChildNode, True, False)
+            Else
+                Node = tvFilter.Nodes.Find("UsersAll", True)(0)
+            End If
+
+            ' bind is read once before the loop. With no saved selection, every subscribed
+            ' calendar is appended, giving for example ",,keyA,,keyB,,".
+            bind = (cMailPath.sUser = "")
+            strArr = Split(tt, ",")
+            For j = 0 To UBound(strArr)
+                NodeKey = fURL(strArr(j))
+                strArr1 = Split(ReadRegistry("Calendar", NodeKey, ""), vbTab)
+                ' Each stored entry needs at least three tab-separated fields. A short or unnamed
+                ' entry is widened to five fields, seeded with the URL as both name fields and
+                ' written back.
+                If strArr1.Length < 3 Or strArr1(2) = "" Then
+                    ReDim Preserve strArr1(4)
+                    strArr1(1) = strArr(j)
+                    strArr1(2) = strArr(j)
+                    WriteRegistry("Calendar", NodeKey, Join(strArr1, vbTab))
+                End If
+                ChildNode = Node.Nodes.Add("URL_" & NodeKey, strArr1(1), "CHECK_0", "CHECK_0")
+                ChildNode.Tag = "CHECKBOX"
+                If bind Then
+                    If cMailPath.sUser = "" Then cMailPath.sUser = ",,"
+                    cMailPath.sUser &= NodeKey & ",,"
+                End If
+            Next
+
+            tt = cMailPath.sUser
+            If tt = "" Then GoTo L5
+
+            ' Splitting the ",,"-delimited list on single commas yields empty entries, which are
+            ' skipped.
+            strArr = Split(tt, ",")
+            For j = 0 To UBound(strArr)
+                If strArr(j) = "" Then Continue For
+                ChildNode = Nothing
+                ChildNode = tvFilter.Nodes.Find("URL_" & strArr(j), True)(0)
+                If Not ChildNode Is Nothing Then SetBind(ChildNode, True, False)
+            Next
+L5:
+            If ReadRegistry(IIf(sStartItem = 9, "Task", "Calendar"), "ExpandUser", 1) Then Node.Expand()
+        End If
+L0:
+        If sStartItem = 9 Or sStartItem = 7 Then
+            Node = tvFilter.Nodes.Add("CatAll", Lang.GetString(30907), "CHECK_0", "CHECK_0")
+            Node.Tag = "CHECKBOX2"
+            ChildNode = Node.Nodes.Add("Cat_", Lang.GetString(30703))
+            ChildNode.Tag = "CHECKBOX"
+            Select Case sStartItem
+                Case 7 'Calendar
+                    If s2 = "" Then
+                        strArr = Split(cAppointments.Categories & "," & cTasks.Categories, ",")
+                    Else
+                        ' s2 holds the calendar categories and s3 the task categories, both
+                        ' Chr(0)-separated, so joining them with Chr(0) merges the lists.
+                        strArr = Split(s2.Trim & Chr(0) & s3.Trim, Chr(0))
+                    End If
+                    s6 = cMailPath
+                    s = "Calendar"
+
+                Case 9 'Task
+                    If s3 = "" Then
+                        strArr = Split(cTasks.Categories, ",")
+                    Else
+                        strArr = Split(s3.Trim, Chr(0))
+                    End If
+                    s6 = cTaskPath
+                    s = "Task"
+
+            End Select
+
+            sCat = s6.CatFilter
+            ' With no categories at all, only the All node is checked.
+            If strArr(0) = "" And strArr.Length <= 1 Then
+                SetBind(Node, True, False)
+            Else
+                Array.Sort(strArr)
+                For j = 0 To UBound(strArr)
+                    If Not strArr(j) = "" Then
+                        ' Keys are lowercased, so names differing only in case produce a single
+                        ' node.
+                        If Not Node.Nodes.ContainsKey("Cat_" & strArr(j).ToLower) Then
+                            ChildNode = Node.Nodes.Add("Cat_" & strArr(j).ToLower, strArr(j), "CHECK_0", "CHECK_0")
+                            ChildNode.Tag = "CHECKBOX"
+                        End If
+                    End If
+                Next
+
+                If sStartItem = 9 Then sCat = cTaskPath.CatFilter Else sCat = cMailPath.CatFilter
+                ' A blank filter means all categories. Setting u to 1 keeps the check at L6 from
+                ' clearing it again.
+                If sCat = "" Then u = 1 : SetBind(Node, True, False) : GoTo L6
+                strArr = Split(sCat, ",")
+                For j = 0 To UBound(strArr)
+                    ChildNode = Nothing
+                    If strArr(j) = "" Then Continue For
+                    ChildNode = tvFilter.Nodes.Find("Cat_" & strArr(j).ToLower, True)(0)
+                    If Not ChildNode Is Nothing Then u += 1 : SetBind(ChildNode, True, False)
+                Next
+                ' The uncategorized node is checked only when the filter contains ",,", an empty
+                ' entry. InStr returns a position, and any nonzero position counts as True.
+                SetBind(tvFilter.Nodes.Find("Cat_", True)(0), InStr(sCat, ",,"), False)
+                If InStr(sCat, ",,") Then u += 1
+L6:
+                ' u is still 0 on entry here, because the mail block that counts accounts runs
+                ' only for 13. If none of the saved categories still exist, the filter is cleared
+                ' and All is checked.
+                If u = 0 Then s6.CatFilter = "" : SetBind(Node, True, False)
+            End If
+
+            If ReadRegistry(s, "ExpandCat", 1) Then Node.Expand()
+        End If
+
+
+        If sStartItem = 7 Then
+            Node = tvFilter.Nodes.Add("ShowTasksInCalendar", Lang.GetString(30910))
+            If bNoImg Then
+                Node.ImageKey = "CHECK_0"
+            Else
+                Node.ImageKey = IIf(ReadRegistry("Calendar", "ShowTasksInCalendar", 1), "CHECK_1", "CHECK_0")
+            End If
+            Node.SelectedImageKey = Node.ImageKey
+            Node.Tag = "CHECKBOX"
+
+            ChildNode = Node.Nodes.Add("ShowDoneTasksInCalendar", Lang.GetString(22004), "CHECK_0", "CHECK_0")
+            ChildNode.Tag = "CHECKBOX"
+
+            Dim ig As TreeNode = Node.Nodes.Add("ShowNotDoneTasksInCalendar", Lang.GetString(22010), "CHECK_0", "CHECK_0")
+            ig.Tag = "CHECKBOX"
+            ChildNode = ig.Nodes.Add("ShowInStart", Lang.GetString(30911), "OPTION_0", "CHECK_0")
+            ChildNode.Tag = "OPTION"
+            ChildNode = ig.Nodes.Add("ShowInDue", Lang.GetString(30912), "OPTION_0", "CHECK_0")
+            ChildNode.Tag = "OPTION"
+
+            If ReadRegistry("Calendar", "ExpandNotDoneTasks", 1) Then ig.Expand()
+
+            ' Child settings are restored only while the parent is checked. bNoImg forces the
+            ' parent unchecked.
+            If Node.ImageKey = "CHECK_1" Then
+                SetBind(tvFilter.Nodes.Find("ShowDoneTasksInCalendar", True)(0), ReadRegistry("Calendar", "ShowDoneTasksInCalendar", 1), False)
+                SetBind(tvFilter.Nodes.Find("ShowNotDoneTasksInCalendar", True)(0), ReadRegistry("Calendar", "ShowNotDoneTasksInCalendar", 1), False)
+                If ReadRegistry("Calendar", "ShowInStart", 0) Then
+                    SetBind(tvFilter.Nodes.Find("ShowInStart", True)(0), True, False)
+                Else
+                    SetBind(tvFilter.Nodes.Find("ShowInDue", True)(0), True, False)
+                End If
+
+            End If
+
+            If ReadRegistry("Calendar", "ExpandTask", 1) Then Node.Expand()
+
+            Node = tvFilter.Nodes.Add("ShowDiaryInCalendar", Lang.GetString(30922))
+            If bNoImg Then
+                Node.ImageKey = "CHECK_0"
+            Else
+                Node.ImageKey = IIf(ReadRegistry("Calendar", "ShowDiaryInCalendar", 1), "CHECK_1", "CHECK_0")
+            End If
+            Node.SelectedImageKey = Node.ImageKey
+            Node.Tag = "CHECKBOX"
+        End If
+
+    End Sub
+End Class
+End Namespace

@@ -1,0 +1,65 @@
+Imports VB = Microsoft.VisualBasic
+Namespace CyveRo
+Friend Class frmRegist
+    Inherits System.Windows.Forms.Form
+    Private Sub cmdHelp_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdHelp.Click
+        modGeneral.ShowHelp(Me, 260)
+    End Sub
+
+    Private Sub Command1_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command1.Click
+        Dim temp As String
+
+
+        If VB.Len(Trim(name1.Text)) = 0 Then
+            Exit Sub
+        End If
+        temp = Trim(sn.Text)
+        temp = temp.ToUpper
+        If temp.Length = 0 Then Exit Sub
+
+        temp = VB.Replace(temp, vbCr, "")
+        temp = VB.Replace(temp, vbLf, "")
+        temp = VB.Replace(temp, vbTab, "")
+
+        ' A key whose first character sorts after F carries its own name in its first four
+        ' characters: GXYZ1234 gives NameU GXYZ and SNU 1234, and the typed name is kept only
+        ' under NameX.
+        If StrComp(VB.Left(temp, 1), "F") > 0 Then
+            modGeneral.NameU = VB.Mid(temp, 1, 4)
+            modGeneral.SNU = VB.Mid(temp, 5)
+            SaveSet("CyveRo", "Register6", "NameX", Trim(name1.Text))
+        Else
+            modGeneral.NameU = Trim(name1.Text)
+            modGeneral.NameU = VB.Replace(modGeneral.NameU, vbCr, "")
+            modGeneral.NameU = VB.Replace(modGeneral.NameU, vbLf, "")
+            modGeneral.NameU = VB.Replace(modGeneral.NameU, vbTab, "")
+            modGeneral.SNU = temp
+        End If
+
+        ' Letter O is read as zero, so SO0O is stored as S000.
+        modGeneral.SNU = VB.Replace(modGeneral.SNU, "O", "0", , , CompareMethod.Text)
+
+        ' A key of only tabs or line breaks, or a prefixed key of four characters or fewer, ends
+        ' up empty here and nothing is saved.
+        If modGeneral.NameU = "" Or modGeneral.SNU = "" Then Exit Sub
+
+        SaveSet("CyveRo", "Register6", "Name71", modGeneral.NameU)
+        SaveSet("CyveRo", "Register6", "SN11", UCase(modGeneral.SNU))
+
+        MsgBox(sd(20908), MsgBoxStyle.Information Or MsgBoxStyle.OKOnly)
+        Me.Close()
+    End Sub
+    Private Sub Command2_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command2.Click
+        Me.Close()
+    End Sub
+    Private Sub frmRegist_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
+        common15.ResourceLoadFormStrings(Me)
+        If modGeneral.Language = "chs" Then
+            lblOrder.Visible = True
+        End If
+    End Sub
+    Private Sub lblOrder_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lblOrder.LinkClicked
+        modGeneral.OpenWeb("http://www.order-desk.example/QueryOrder.aspx", AppWinStyle.Hide)
+    End Sub
+End Class
+End Namespace

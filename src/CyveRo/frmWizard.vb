@@ -1,0 +1,301 @@
+#If Not PocketPC Then
+Imports System.IO
+Imports System.Threading
+Namespace CyveRo
+Partial Friend Class frmWizard
+    Inherits System.Windows.Forms.Form
+
+    Public WithEvents chkOne As System.Windows.Forms.CheckBox
+    Public WithEvents txtFileName As System.Windows.Forms.TextBox
+    Public WithEvents pbProgressBar As System.Windows.Forms.ProgressBar
+    Public WithEvents txtTitle As System.Windows.Forms.TextBox
+    Public WithEvents txtBookName As System.Windows.Forms.TextBox
+    Public WithEvents txtBorder As System.Windows.Forms.TextBox
+    Public WithEvents optSelect As System.Windows.Forms.RadioButton
+    Public WithEvents optAll As System.Windows.Forms.RadioButton
+    Friend WithEvents cboStart As CyveRo15.DatePicker
+    Friend WithEvents cboEnd As CyveRo15.DatePicker
+    Public WithEvents WebBrowser1 As System.Windows.Forms.WebBrowser
+    Friend WithEvents lsField As System.Windows.Forms.ListView
+    Friend WithEvents ColumnHeader1 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents lsSourceField As System.Windows.Forms.ListView
+    Friend WithEvents ColumnHeader2 As System.Windows.Forms.ColumnHeader
+    Public WithEvents PanelAction As System.Windows.Forms.Panel
+    Friend WithEvents lstAction As System.Windows.Forms.ListBox
+    Friend WithEvents ColumnHeader3 As System.Windows.Forms.ColumnHeader
+    Public WithEvents ImageList3 As System.Windows.Forms.ImageList
+    Public WithEvents Timer1 As System.Windows.Forms.Timer
+
+    Dim strFileName As String
+    Dim tags() As String
+    Public FileType As Short
+    Dim Firstday As Integer
+    Dim BookmarkOpt As Boolean
+
+    Private Sub _ProduceICS()
+        Dim strcriteria As String
+        ReDim tags(0)
+        Dim int_tag(0) As Integer
+        Dim strtemp As String = txtFileName.Text
+        Call q(strtemp)
+        Dim str_array() As String
+        Dim i_array As Integer
+        Dim i_fields() As String
+        Dim i_num As Short
+        Dim str_result As String
+        Dim int_aa As Int32
+
+        If bool_14 = False Then
+
+            Dim starttime, endtime As Date
+            If Firstday = 9 Or (Firstday = 7 And FrmMain.bool_9) Then
+                starttime = FrmMain.dateTime_0
+                endtime = starttime
+
+            Else
+                If Not FrmMain.bool_8 Then
+                    If Not FrmMain.bool_13 Then
+                        starttime = dbappointment_0.FirstDay
+                        endtime = starttime.AddDays(41)
+                    Else
+                        starttime = common_0.DateInSameMonth(dbappointment_0.DrawMonth, 1)
+                        endtime = common_0.DateInSameMonth(dbappointment_0.DrawMonth, -1)
+                    End If
+                Else
+                    starttime = FrmMain.dateTime_0.AddDays(-Weekday(FrmMain.dateTime_0, IIf(FrmMain.bool_13, short_4, FirstDayOfWeek.Monday)) + 1)
+                    endtime = starttime.AddDays(6)
+
+                End If
+
+            End If
+
+            str_result = dbappointment_0.GetAllList(starttime, endtime)
+            If str_result = "" Then GoTo skip
+            str_array = Split(str_result, ",")
+            Dim criteria As String = ","
+            For i_array = 0 To UBound(str_array)
+                If Val(str_array(i_array)) > 0 Then
+                    If InStr(criteria, "," & Trim(str_array(i_array)) & ",") = 0 Then
+                        criteria &= Trim(str_array(i_array)) & ","
+                        ReDim Preserve tags(UBound(tags) + 1)
+                        ReDim Preserve int_tag(UBound(tags))
+                        tags(UBound(tags)) = strtemp & UBound(tags) & IIf(FileType = 5, ".ics", ".vcs")
+                        int_tag(UBound(int_tag)) = Trim(str_array(i_array))
+                    End If
+                End If
+            Next
+        Else
+
+
+            For int_aa = 0 To FrmFinder.lvReport.Items.Count - 1
+                If (optSelect.Checked And FrmFinder.lvReport.Items(int_aa).Selected) Or optAll.Checked Then
+                    ReDim Preserve tags(UBound(tags) + 1)
+                    ReDim Preserve int_tag(UBound(tags))
+                    tags(UBound(tags)) = strtemp & UBound(tags) & IIf(FileType = 5, ".ics", ".vcs")
+                    int_tag(UBound(int_tag)) = FrmFinder.lvReport.Items(int_aa).Tag
+
+                End If
+            Next
+
+
+        End If
+skip:
+        pbProgressBar.Maximum = UBound(tags) \ 10 + 1
+
+        For i_num = 1 To UBound(tags)
+
+            Call Append(strcriteria, "'" & int_tag(i_num) & "'", ",")
+        Next
+        str_result = dbappointment_0.Query("select Start,End,Subject,Body,ReminderTimeBeforeStart," _
+                                           & "Location,Categories,RecurrenceType,DayOfWeekMask,Interval,PatternEndDate,UID" _
+                                           & " " & "from main where ROWID in (" & strcriteria & ")")
+        str_array = Split(str_result, Chr(0))
+        For i_num = 1 To UBound(tags)
+
+            If chkOne.CheckState Then tags(i_num) = txtFileName.Text
+
+            i_fields = Split(str_array(i_num - 1), Chr(1))
+            dbappointment_0.ExportICS(i_fields, tags(i_num), (chkOne.CheckState = CheckState.Checked And i_num = 1) Or chkOne.CheckState = CheckState.Unchecked, (chkOne.CheckState = CheckState.Checked And i_num = UBound(tags)) Or chkOne.CheckState = CheckState.Unchecked)
+            If i_num / 10 = i_num \ 10 Then pbProgressBar.Value = i_num \ 10 + 1
+
+        Next
+    End Sub
+
+    Private Sub _ImportICS()
+
+
+        Dim strfile1 As String
+
+        Dim i_num As Short
+        Dim aa As Integer
+        If bool_0 Then
+            For aa = 0 To UBound(tags)
+                Dim str_detail As String = common_0.GetFileContent(tags(aa))
+                Call Append(strfile1, str_detail, vbCrLf)
+            Next
+            dbappointment_0.ImportToServer(2, System.Text.Encoding.UTF8.GetBytes(strfile1))
+        Else
+
+            dbappointment_0.BeginTransaction("import")
+            For i_num = 0 To UBound(tags)
+                dbappointment_0.ImportICS(tags(i_num))
+            Next
+            dbappointment_0.Commit("import")
+        End If
+    End Sub
+
+    Private Function ValueToString(ByRef strValue As String) As String
+        If InStr(1, strValue, ",") Or InStr(1, strValue, vbCrLf) Then
+            Return Chr(34) & strValue & Chr(34)
+        Else
+            Return strValue
+        End If
+    End Function
+    Private Sub _ProduceHTML(ByVal sbHtml As System.Text.StringBuilder, Optional ByVal strTitle As String = "", Optional ByVal blnNoStyle As Boolean = False)
+
+
+        writeln(sbHtml, "")
+        writeln(sbHtml, "")
+        writeln(sbHtml, "")
+        Call writeln(sbHtml, "<meta name=""GENERATOR"" content=""" & My.Application.Info.CompanyName & "--" & VersionNumber(2000) & """>")
+        If strTitle <> "" Then
+            writeln(sbHtml, "<title>" & txtTitle.Text & "</title>")
+        End If
+        If blnNoStyle Then GoTo 1
+        writeln(sbHtml, "<STYLE type='text/css'> body, table {font-family:'" & VersionNumber(1000) & "'; font-size: 14px; line-height:18px;}</STYLE>")
+
+1:
+        Call writeln(sbHtml, "")
+    End Sub
+    Private Sub _ProduceGeneric()
+
+        Dim i_row, i As Integer
+        Dim i_field() As String
+        Dim int_arrange As Object
+        Dim j_field As String
+        Dim i_col, aa As Integer
+        Dim clist As New System.Text.StringBuilder()
+        Dim obj_list As System.Windows.Forms.ListView
+        If bool_14 = False Then
+            obj_list = FrmMain.lvListView
+        Else
+            obj_list = FrmFinder.lvReport
+        End If
+        Call GetIntArray(int_arrange)
+        Call EnableTimeStamp(obj_list)
+        If obj_list.Items.Count <> 0 Then
+            Call _ProduceHTML(clist, txtTitle.Text, False)
+            Call writeln(clist, "")
+            Call writeln(clist, "<table border=" & txtBorder.Text & ">")
+
+
+            Call writeln(clist, "<caption align=top>" & txtBookName.Text & "</caption>")
+            Call writeln(clist, "")
+
+
+            For i_col = 0 To obj_list.Columns.Count - 1
+                For aa = 0 To obj_list.Columns.Count - 1
+                    If obj_list.Columns(aa).DisplayIndex = i_col Then GoTo start
+                Next
+                GoTo skip
+start:
+                Call writeln(clist, "    <td width=""" & (obj_list.Columns(aa).Width / obj_list.Width) * 100 & "%"">" & obj_list.Columns(aa).Text & "</td>")
+
+skip:
+            Next
+
+            Call writeln(clist, "")
+
+            If optAll.Checked = False Then
+                pbProgressBar.Maximum = obj_list.SelectedItems.Count
+            Else
+                pbProgressBar.Maximum = obj_list.Items.Count
+            End If
+
+            ReDim i_field(obj_list.Columns.Count - 1)
+
+            For i_row = 0 To obj_list.Items.Count - 1
+                If obj_list.Items(i_row).Selected Or optAll.Checked Then
+                    i += 1
+                    If i / 10 = i \ 10 Then pbProgressBar.Value = i
+                    Call writeln(clist, "")
+                    For aa = 0 To obj_list.Columns.Count - 1
+                        i_field(obj_list.Columns.Item(aa).DisplayIndex) = obj_list.Items(i_row).SubItems(aa).Text
+                    Next
+
+                    For i_col = 0 To obj_list.Columns.Count - 1
+                        j_field = i_field(i_col)
+                        Dim j_html As String = System.Net.WebUtility.HtmlEncode(j_field)
+                        Select Case int_arrange(int_5(i_col))
+                            Case 7, 8
+                                If Len(j_field) <= 0 Then
+                                    Call writeln(clist, "")
+                                ElseIf InStr(1, j_field, "maito:", CompareMethod.Text) <> 1 Then
+                                    Call writeln(clist, "    <td><a href=""mailto:" & j_html & """>" & j_html & "</a></td>")
+                                Else
+                                    Call writeln(clist, "    <td><a href=""" & j_html & """>" & j_html & "</a></td>")
+                                End If
+                            Case 10, 35
+                                If Len(j_field) > 0 Then
+                                    If InStr(1, j_field, "http://", CompareMethod.Text) = 1 Then
+                                        Call writeln(clist, "    <td><a href=""" & j_html & """>" & j_html & "</a></td>")
+                                    Else
+                                        Call writeln(clist, "    <td><a href=""http://" & j_html & """>" & j_html & "</a></td>")
+
+                                    End If
+                                Else
+                                    Call writeln(clist, "")
+                                End If
+                            Case CyveRo15.DBContact.ContactFields.Photo
+                                If InStr(j_field, "TAG_NO") Then
+                                    Call writeln(clist, "")
+                                Else
+                                    Call writeln(clist, "")
+                                End If
+                            Case Else
+                                If Len(j_field) <= 0 Then
+                                    Call writeln(clist, "")
+                                Else
+                                    Call writeln(clist, "    <td>" & j_html & "</td>")
+                                End If
+                        End Select
+                    Next
+                    Call writeln(clist, "")
+
+                End If
+            Next
+            pbProgressBar.Value = pbProgressBar.Maximum
+        End If
+        Call writeln(clist, "")
+        Call writeln(clist, "")
+        Call writeln(clist, "")
+        System.IO.File.WriteAllText(strFileName, clist.ToString)
+    End Sub
+    Private Function Orgstr() As String
+
+
+        Dim obj_list As System.Windows.Forms.ListView
+        If bool_14 = False Then
+            obj_list = FrmMain.lvListView
+        Else
+            obj_list = FrmFinder.lvReport
+        End If
+
+        Dim int_len, i_num As Integer
+        Dim clist As New System.Text.StringBuilder()
+        For i_num = 0 To obj_list.Items.Count - 1
+
+            If (optSelect.Checked And obj_list.Items(i_num).Selected) Or optAll.Checked Then
+                If obj_list.Items(i_num).ImageKey = "FOLDER" Then Continue For
+                Call GetTag(obj_list.Items(i_num).Name, int_len)
+                clist.Append(int_len & ",")
+            End If
+
+        Next
+        Dim bb As String = clist.ToString()
+        If bb.Length Then bb = Strings.Left(bb, bb.Length - 1)
+        Return bb
+    End Function
+End Class
+End Namespace
+#End If

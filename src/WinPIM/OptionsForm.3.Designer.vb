@@ -1,0 +1,82 @@
+Namespace WinPIM
+Partial Class OptionsForm
+    Inherits System.Windows.Forms.Form
+#Region "Windows Form Designer generated code "
+    Public WithEvents _lvAccount_ColumnHeader_1 As System.Windows.Forms.ColumnHeader
+    Public WithEvents _lvAccount_ColumnHeader_2 As System.Windows.Forms.ColumnHeader
+    Public WithEvents _txtFontSize_3 As System.Windows.Forms.TextBox
+    Public WithEvents _txtFontName_3 As System.Windows.Forms.TextBox
+    Public WithEvents _cmdFont_3 As System.Windows.Forms.Button
+    Public WithEvents cmdDefault As System.Windows.Forms.Button
+    Public WithEvents cmdOpen As System.Windows.Forms.Button
+    Public WithEvents cmdDel As System.Windows.Forms.Button
+    Public WithEvents cmdNew As System.Windows.Forms.Button
+    Friend WithEvents NotesTab As System.Windows.Forms.TabPage
+    Public WithEvents chkNoteAttach As System.Windows.Forms.CheckBox
+    Public WithEvents Frame18 As System.Windows.Forms.GroupBox
+    Public WithEvents chkNoteTips As System.Windows.Forms.CheckBox
+    Public WithEvents chkEditNote As System.Windows.Forms.CheckBox
+    Public WithEvents Frame9 As System.Windows.Forms.GroupBox
+    Public WithEvents _cmdFont_1 As System.Windows.Forms.Button
+    Public WithEvents _txtFontSize_1 As System.Windows.Forms.TextBox
+    Public WithEvents _Label1_4 As System.Windows.Forms.Label
+    Public WithEvents _txtFontName_1 As System.Windows.Forms.TextBox
+    Public WithEvents imgNote As System.Windows.Forms.PictureBox
+    Public WithEvents chkInfo As System.Windows.Forms.CheckBox
+    Friend WithEvents TasksTab As System.Windows.Forms.TabPage
+    Public WithEvents fraTask As System.Windows.Forms.GroupBox
+    Public WithEvents colorTaskBack As WinPIM16.ComboBoxColorPicker
+    Public WithEvents colorTaskFore As WinPIM16.ComboBoxColorPicker
+    Public WithEvents _Label1_24 As System.Windows.Forms.Label
+    Public WithEvents _Label1_22 As System.Windows.Forms.Label
+    Public WithEvents txtTaskTag As System.Windows.Forms.TextBox
+    Public WithEvents _Label1_23 As System.Windows.Forms.Label
+    Public WithEvents tvTask As System.Windows.Forms.TreeView
+    Public WithEvents Frame8 As System.Windows.Forms.GroupBox
+    Public WithEvents chkTaskTips As System.Windows.Forms.CheckBox
+    Public WithEvents chkTaskBack As System.Windows.Forms.CheckBox
+    Public WithEvents chkTaskGrid As System.Windows.Forms.CheckBox
+    Public WithEvents imgTasks As System.Windows.Forms.PictureBox
+    Friend WithEvents CalendarTab As System.Windows.Forms.TabPage
+    Public WithEvents Frame14 As System.Windows.Forms.GroupBox
+    Public WithEvents cboScale As System.Windows.Forms.ComboBox
+    Public WithEvents Label18 As System.Windows.Forms.Label
+    Public WithEvents Frame7 As System.Windows.Forms.GroupBox
+    Public WithEvents cboFirstDay As System.Windows.Forms.ComboBox
+    Public WithEvents Label9 As System.Windows.Forms.Label
+    Friend WithEvents WorkTimeCheck As System.Windows.Forms.CheckBox
+    Public WithEvents cboStart As System.Windows.Forms.ComboBox
+    Public WithEvents cboEnd As System.Windows.Forms.ComboBox
+    Public WithEvents lvWeek As System.Windows.Forms.ListView
+    Public WithEvents _lvWeek_ColumnHeader_1 As System.Windows.Forms.ColumnHeader
+    Public WithEvents Label16 As System.Windows.Forms.Label
+    Public WithEvents lblStart As System.Windows.Forms.Label
+    Public WithEvents Label15 As System.Windows.Forms.Label
+    Public WithEvents fraLunar As System.Windows.Forms.GroupBox
+    Public WithEvents cboLunar As System.Windows.Forms.ComboBox
+    Public WithEvents imgCalendar As System.Windows.Forms.PictureBox
+    Public WithEvents fraCalendar As System.Windows.Forms.GroupBox
+    Public WithEvents colorCalendarBack As WinPIM16.ComboBoxColorPicker
+    Public WithEvents txtPre As System.Windows.Forms.TextBox
+    Public WithEvents cboStyle As System.Windows.Forms.ComboBox
+    Public WithEvents txtStyle As System.Windows.Forms.TextBox
+    Public WithEvents _Label1_7 As System.Windows.Forms.Label
+    Public WithEvents _Label1_3 As System.Windows.Forms.Label
+    Public WithEvents lblPre As System.Windows.Forms.Label
+    Public WithEvents colorCalendarFore As WinPIM16.ComboBoxColorPicker
+    Public WithEvents tvType As System.Windows.Forms.TreeView
+    Public WithEvents Frame2 As System.Windows.Forms.GroupBox
+    Public WithEvents chkWeenNumber As System.Windows.Forms.CheckBox
+    Public WithEvents chkCalTips As System.Windows.Forms.CheckBox
+    Friend WithEvents StyleTab As System.Windows.Forms.TabPage
+    Public WithEvents cboName As System.Windows.Forms.ComboBox
+    Public WithEvents cmdRestoreAll As System.Windows.Forms.Button
+    Public WithEvents Image3 As System.Windows.Forms.PictureBox
+    Public WithEvents cmdRestore As System.Windows.Forms.Button
+    Public WithEvents cmdChange As System.Windows.Forms.Button
+    Public WithEvents _Label1_13 As System.Windows.Forms.Label
+    Public WithEvents Label3 As System.Windows.Forms.Label
+    Public WithEvents cboCountry As System.Windows.Forms.ComboBox
+#End Region
+End Class
+End Namespace

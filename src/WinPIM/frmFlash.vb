@@ -1,0 +1,50 @@
+Namespace WinPIM
+Friend Class frmFlash
+    Private Sub frmFlash_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
+
+
+        ' The pixel at (1,1) is taken as the bitmap's background color and becomes see-through on
+        ' the form.
+        Dim bmTemp As System.Drawing.Bitmap = My.Resources.winpim_no
+        Dim colBack As System.Drawing.Color
+        colBack = bmTemp.GetPixel(1, 1)       'get the color in the top left pixel
+        'set the background color and give it a color to make transparent
+        bmTemp.MakeTransparent(colBack)
+        Me.BackgroundImage = bmTemp
+        Me.BackColor = colBack
+        ' The back color must equal the transparency key, so the transparent bitmap pixels show
+        ' that color and the form drops it.
+        Me.TransparencyKey = colBack
+        common.ResourceLoadFormStrings(Me)
+        Cursor = System.Windows.Forms.Cursors.WaitCursor
+        If Not bolShowShare Then
+
+        
+            lblRegister.Text = LoadResString(20105)
+            Dim Reg As String = ReadSetting_Renamed("WinPIM", "Register6", "1", "sampleuser[URET]")
+            If Reg = "" Then
+                ' Ampersands are doubled so the label shows them instead of treating them as
+                ' mnemonic prefixes.
+                lblRegName.Text = Replace(strRegName, "&", "&&")
+            Else
+                lblRegName.Text = Replace(Reg, "&", "&&")
+            End If
+            lblRegName.Visible = True
+            If g_Licence1 = 1 Then
+                lblEdition.Text = LoadResString(20119)
+            Else
+                lblEdition.Text = LoadResString(20120)
+            End If
+        Else
+            lblRegister.Text = Resources.LoadResString(20106)
+            If Not bolShowFee Then
+                lblEdition.Text = Resources.LoadResString(20118)
+            Else
+                lblEdition.Text = Resources.LoadResString(22413)
+            End If
+        End If
+        lblCopyright.Top = Me.Height - lblCopyright.Height - 40
+        Me.TopMost = True
+    End Sub
+End Class
+End Namespace

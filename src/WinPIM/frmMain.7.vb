@@ -1,0 +1,444 @@
+Option Strict Off
+Option Explicit On
+
+Imports Microsoft.VisualBasic.Compatibility
+Namespace WinPIM
+Partial Friend Class frmMain
+	Inherits Divelements.SandRibbon.RibbonForm
+	Implements IMessageFilter
+	
+	Private Sub CreateDbinfo(ByVal iType As Short)
+		
+		Dim sList As String
+		Dim sUIDs As String
+		Dim i As Short
+		Dim nRowID As Integer
+		
+		' In mode 7 only the current row is used, not the list selection.
+		If gOLmode = 7 Then
+			sList = CStr(nCurrentRowID)
+		Else
+			For i = 0 To glvItems.Items.Count - 1
+				' Only selected items with an empty Tag are collected.
+				If glvItems.Items(i).Tag = "" And glvItems.Items(i).Selected Then
+					Call GetRowID(glvItems.Items(i).Name, nRowID)
+					Call AddDelimited(sList, CStr(nRowID), ",", False)
+				End If
+			Next
+		End If
+		
+		If sList <> "" Then
+			' The query returns UIDs separated by vbNullChar; they are turned into a comma list
+			' for the new window.
+			sUIDs = dbContact.Query("select UID from main where ROWID in ('" & Replace(sList, ",", "','") & "')")
+			sUIDs = Replace(sUIDs, vbNullChar, ",")
+			' 1 creates an appointment, 2 a task, 3 a note; any other value does nothing.
+			Select Case iType
+				Case 1
+					dbAppointment.NewWindow(Today, sUIDs, Date.MinValue, Date.MinValue, "", "", "", False)
+				Case 2
+					dbTask.NewWindow(sUIDs, "", "", 0, "", #12:00:00 PM#, False)
+				Case 3
+					dbNote.NewWindow(1, Nothing, sUIDs, "", False)
+			End Select
+		End If
+		
+	End Sub
+	
+	Private Sub mCreateTask_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mCreateTask.Click ' -- Create DbInfo 3.3
+		CreateDbinfo(2)
+	End Sub
+	
+	Private Sub ContactItemMenu_Opening(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles ContactItemMenu.Opening
+		
+		Dim bAccess As Boolean
+		
+		' Menu strings are loaded only while mContactOpen still shows a numeric caption.
+		If IsNumeric(mContactOpen.Text) Then
+			Call modCommon.ResourceLoadMenuStrings(CType(ContactItemMenu, Object))
+		End If
+		
+		' -- contact merge
+		Call ModuleMenuEnable(mTemplateMerge)
+		
+		Call ContactInfoEnable(mDialSP, 10429, bAccess) ' -- bizphone
+		Call ContactInfoEnable(mDialSP2, 10429, bAccess) ' -- bizphone
+		Call ContactInfoEnable(mDialHP, 10429, bAccess) ' -- homephone
+		Call ContactInfoEnable(mDialHP2, 10429, bAccess) ' -- homephone
+		Call ContactInfoEnable(mDialMP, 10429, bAccess) ' -- mobile phone
+		Call ContactInfoEnable(mDialMP2, 10429, bAccess) ' -- mobile phone
+		Call ContactInfoEnable(mDialBP, 10429, bAccess)
+		mDialSep.Visible = bAccess And (bHavePhone Or bAdmin)
+		' Reset so the fax separator reflects only the two fax fields, not the phone fields above.
+		bAccess = False
+		Call ContactInfoEnable(mFaxS, 10430, bAccess)
+		Call ContactInfoEnable(mFaxH, 10430, bAccess)
+		mFaxSep.Visible = bAccess And (bHaveFax Or bAdmin)
+		
+		mMailMerge.Visible = bHaveEmail Or bAdmin
+		mSMSSep.Visible = bHaveSMS Or bAdmin
+		mSMSSelect.Visible = bHaveSMS Or bAdmin
+		
+		' Reset so the fax result does not carry into mMapSep below.
+		bAccess = False
+		mMapHome.Text = MLSinfo(10488, MLSconvert(30069), "", "")
+		mMapHome.Visible = Not dbContact.IsEmptyAddress(11, bAccess)
+		mMapCompany.Text = MLSinfo(10488, MLSconvert(30068), "", "")
+		mMapCompany.Visible = Not dbContact.IsEmptyAddress(23, bAccess)
+		mMapOther.Text = MLSinfo(10488, MLSconvert(30103), "", "")
+		mMapOther.Visible = Not dbContact.IsEmptyAddress(55, bAccess)
+		mMapSep.Visible = bAccess
+		
+		' With Option Strict Off a nonzero length counts as True, as in the lines below.
+		mGSMMsg.Visible = (Len(dbContact.GetField(WinPIM15.DBContact.ContactFields.e_BizPhone)) Or Len(dbContact.GetField(WinPIM15.DBContact.ContactFields.e_MobilePhone)) Or (bHaveSMS Or bAdmin))
+		
+		mMailEmpty.Enabled = Len(dbContact.GetField(WinPIM15.DBContact.ContactFields.e_EMail1Address))
+		mMailModule.Enabled = Len(dbContact.GetField(WinPIM15.DBContact.ContactFields.e_EMail1Address))
+		mWWWPersonal.Visible = Len(dbContact.GetField(WinPIM15.DBContact.ContactFields.e_WebPage))
+		mWWWS.Visible = Len(dbContact.GetField(WinPIM15.DBContact.ContactFields.e_CompWebPage))
+		mWebSep.Visible = Len(dbContact.GetField(WinPIM15.DBContact.ContactFields.e_WebPage)) Or Len(dbContact.GetField(WinPIM15.DBContact.ContactFields.e_CompWebPage))
+		mSendIM.Visible = Len(dbContact.GetField(WinPIM15.DBContact.ContactFields.e_IMAddress)) And (bHaveIM Or bAdmin)
+		
+		If Len(dbContact.GetField(WinPIM15.DBContact.ContactFields.e_EMail1Address)) Then Call ModuleMenuLoad(mMailModule)
+		' Clipboard and move commands are hidden in mode 7 and above.
+		mContactCut.Visible = (gOLmode < 7)
+		mContactCopy.Visible = (gOLmode < 7)
+		mContactMove.Visible = (gOLmode < 7)
+		mContactShortcut.Visible = (gOLmode < 7)
+		mContactClipSep.Visible = (gOLmode < 7)
+		
+	End Sub
+	
+	Private Sub ContactInfoEnable(ByVal AMenu As System.Object, ByVal nMLSkey As Integer, Optional ByRef bAccess As Boolean = False)
+		
+		Dim iField As Short
+		Dim LateBindStrings As Object
+		
+		LateBindStrings = AMenu
+		
+		' The menu item's Tag holds the contact field index that it shows and dials.
+		iField = LateBindStrings.Tag
+		If bAccess = False Then bAccess = Not (dbContact.GetField(iField) = "")
+		LateBindStrings.Visible = Not (dbContact.GetField(iField) = "")
+		If nMLSkey = 10429 And Not (bHavePhone Or bAdmin) Then LateBindStrings.Visible = False
+		If nMLSkey = 10430 And Not (bHaveFax Or bAdmin) Then LateBindStrings.Visible = False
+		' Caption is "<field label>: <field value>".
+		LateBindStrings.Text = MLSinfo(nMLSkey, dbContact.FieldDefineName(iField), "", "") & ": " & dbContact.GetField(iField)
+		
+		LateBindStrings = Nothing
+		
+	End Sub
+	
+	' -- direct dialing
+	Private Sub mDialSP_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mDialSP.Click
+		' -- business phone direct dialing
+		cModem.DialPhone(dbContact.GetField(sender.Tag), dbContact.GetPointer)
+	End Sub
+	Private Sub mDialSP2_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mDialSP2.Click
+		' -- business phone2 direct dialing
+		cModem.DialPhone(dbContact.GetField(sender.Tag), dbContact.GetPointer)
+	End Sub
+	
+	Private Sub mDialHP_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mDialHP.Click
+		' -- home phone direct dialing
+		cModem.DialPhone(dbContact.GetField(sender.Tag), dbContact.GetPointer)
+	End Sub
+	Private Sub mDialHP2_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mDialHP2.Click
+		' -- home phone direct dialing
+		cModem.DialPhone(dbContact.GetField(sender.Tag), dbContact.GetPointer)
+	End Sub
+	
+	Private Sub mDialMP_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mDialMP.Click
+		' -- mobile phone direct dialing
+		cModem.DialPhone(dbContact.GetField(sender.Tag), dbContact.GetPointer)
+	End Sub
+	Private Sub mDialMP2_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mDialMP2.Click
+		' -- mobile phone direct dialing
+		cModem.DialPhone(dbContact.GetField(sender.Tag), dbContact.GetPointer)
+	End Sub
+	
+	Private Sub mDialBP_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mDialBP.Click
+		' -- business fax direct dialing
+		cModem.DialPhone(dbContact.GetField(sender.Tag), dbContact.GetPointer)
+	End Sub
+	
+	Private Sub mFaxS_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mFaxS.Click
+		Call StartFax(dbContact.GetField(sender.Tag))
+	End Sub
+	
+	Private Sub mFaxH_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mFaxH.Click
+		Call StartFax(dbContact.GetField(sender.Tag))
+	End Sub
+	
+	Private Sub mGSMMsg_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mGSMMsg.Click
+		SMSsendContact()
+	End Sub
+	
+	Private Sub mSMSSelect_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mSMSSelect.Click ' -- BatchSMS() 3.3
+		BatchSMS()
+	End Sub
+	
+	Public Sub SMSsendContact() ' -- # moved to frmmain from frmfinder v. 3.3
+		
+		Dim sTo As String
+		Dim sNumbers As String
+		sTo = cContact.stripnumbers(dbContact.GetField(WinPIM15.DBContact.ContactFields.e_FullName), dbContact.GetField(WinPIM15.DBContact.ContactFields.e_Company))
+		
+		' Builds "Name<number>" entries joined by commas, e.g. "Ann<123>,Ann<456>".
+		If dbContact.GetField(WinPIM15.DBContact.ContactFields.e_BizPhone) <> "" Then sNumbers = sTo & "<" & dbContact.GetField(WinPIM15.DBContact.ContactFields.e_BizPhone) & ">"
+		If dbContact.GetField(WinPIM15.DBContact.ContactFields.e_MobilePhone) <> "" Then
+			If sNumbers <> "" Then sNumbers = sNumbers & ","
+			sNumbers = sNumbers & sTo & "<" & dbContact.GetField(WinPIM15.DBContact.ContactFields.e_MobilePhone) & ">"
+		End If
+		
+		' -- added for option to include both numbers vs. single number from contact record
+		Call sendtoSMSmessager(sNumbers)
+		
+	End Sub
+	
+	Private Sub sendtoSMSmessager(ByVal sNumbers As String)
+		
+		Dim sCMD As String
+		
+		' When ExecExternal handles the send, the external messenger is not started.
+		If ExecExternal("send" & Chr(1) & sNumbers, 1) Then Exit Sub
+		
+		sCMD = "-f" & gsMailAddress & vbTab & "-u" & gsMailName & vbTab & "-p" & CheckPassword(gsMailPassword) & vbTab & "-d" & sNumbers
+		' Spaces are replaced by "&nbsp" so values keep together on the Shell command line; the
+		' arguments themselves are split by tabs.
+		sCMD = Replace(sCMD, " ", "&nbsp")
+		' If the executable is missing, nothing is sent and no message is shown.
+		If FileExists(sProgramPath & "smsmsger15.exe") Then Call Shell(sProgramPath & "smsmsger15.exe " & sCMD, AppWinStyle.NormalFocus)
+		
+	End Sub
+	
+	Public Sub BatchSMS()
+		
+		Dim slist As ListView
+		Dim sReturn As String
+		Dim sSQL As String
+		Dim q As String
+		Dim asplit() As String
+		Dim i As Short
+		
+		If bAction Then
+			slist = frmFinder.lvReport
+		Else
+			slist = lvListView
+		End If
+		
+		sReturn = getListView(slist)
+		If sReturn <> "" Then
+			' Each ROWID is quoted, e.g. "3,7" becomes "'3','7'".
+			sReturn = "'" & Replace(sReturn, ",", "','") & "'"
+			sSQL = dbContact.Query("select FullName,CompanyName,MobileTelephoneNumber,MobileTelephone2Number from main where ROWID in (" & sReturn & ")")
+			If sSQL <> "" Then
+				' Records are separated by vbNullChar, their fields by Chr(1).
+				asplit = Split(sSQL, vbNullChar)
+				For i = 0 To UBound(asplit)
+					CheckOneSMSnumber(asplit(i), q)
+				Next
+			End If
+		End If
+		
+		' Called even when no selected contact has a mobile number, so q may be empty.
+		sendtoSMSmessager(q)
+		
+	End Sub
+	
+	Private Sub CheckOneSMSnumber(ByVal sRecord As String, ByRef sList As String)
+		
+		Dim aTemp() As String
+		Dim sTo As String
+		
+		If sRecord = "" Then Exit Sub
+		' Fields arrive in the order of the select in BatchSMS: name, company, mobile, mobile 2,
+		' separated by Chr(1).
+		aTemp = Split(sRecord, Chr(1))
+		
+		' -- name, or company if the name is empty
+		If aTemp(0) = "" Then
+			sTo = aTemp(1)
+		Else
+			sTo = aTemp(0)
+		End If
+		
+		If aTemp(2) = "" Then ' -- mobile phone
+		ElseIf InStr(sList, aTemp(2)) = 0 Then ' -- mobile phone not yet in dialing list
+			If sList <> "" Then sList = sList & ","
+			sList = sList & sTo & "<" & aTemp(2) & ">"
+		End If
+		
+		If aTemp(3) = "" Then ' -- mobile phone 2
+		Else ' -- mobile phone 2
+			' Duplicates are found by substring search, so a number contained in an entry already
+			' listed is skipped as well.
+			If InStr(sList, aTemp(3)) Then Exit Sub ' -- mobile phone 2 already in dialing list
+			If sList <> "" Then sList = sList & ","
+			sList = sList & sTo & "<" & aTemp(3) & ">"
+		End If
+		
+	End Sub
+	
+	
+	Private Sub mMailEmpty_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mMailEmpty.Click
+		Call RunEmail(dbContact.MailName & " <" & dbContact.GetField(WinPIM15.DBContact.ContactFields.e_EMail1Address) & ">", 1)
+	End Sub
+	
+	Private Sub mMailSelect_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mMailSelect.Click
+		' -- Single To list.
+		TempMailList(False)
+	End Sub
+	
+	Private Sub mMailModuleNew_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mMailModuleNew.Click
+		Call dbMail.ModuleManagement()
+	End Sub
+	
+	' -- Copy Internet address to Clipboard.
+	Private Sub mCopyMail_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mCopyMail.Click
+		CopyMailToClipboard()
+	End Sub
+	
+	Private Sub mWWWS_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mWWWS.Click
+		' -- company web home page
+		StartWWW((dbContact.GetField(WinPIM15.DBContact.ContactFields.e_CompWebPage)))
+	End Sub
+	
+	Private Sub mWWWPersonal_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mWWWPersonal.Click
+		' -- personal web home page
+		StartWWW((dbContact.GetField(WinPIM15.DBContact.ContactFields.e_WebPage)))
+	End Sub
+	
+	Private Sub mSendIM_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mSendIM.Click
+		Call RunEmail("tencent://message/?uin=" & dbContact.GetField(WinPIM15.DBContact.ContactFields.e_IMAddress), 0)
+	End Sub
+	
+	Private Sub StartWWW(ByVal sURL As String)
+		
+		If sURL <> "" Then
+			sURL = If(InStr(sURL, "://"), sURL, "http://" & sURL)
+			Call RunEmail(sURL, 2)
+		End If
+		
+	End Sub
+	
+	Private Sub UpdateGroupStatus()
+		
+		' Errors are skipped, e.g. when no tree node is selected.
+		On Error Resume Next
+		
+		Dim nUnread As Integer
+		Dim nTotal As Integer
+		
+		Select Case gOLmode
+			Case 11
+				' In mode 11 only nodes named "C_*" show group status; any other node shows the
+				' info box instead.
+				If tvInfo.SelectedNode.Name Like "C_*" Then
+				Else
+					MsgBox(MLSconvert(30116) & MLSconvert(30194) & vbCrLf & vbCrLf & MLSinfo(30195, MLSconvert(30200), "", "") & tvInfo.SelectedNode.Text & vbCrLf & MLSconvert(30197) & dbNote.GetInfo("WinPIMInfo", "Version", ""), MsgBoxStyle.Information)
+					Exit Sub
+				End If
+				With tvInfo.SelectedNode
+					If .Tag <> "" Then
+						If IsNumeric(.Tag) Then
+							dbNote.GetGroupInfo(CInt(.Tag), nTotal, nUnread, .Tag <> 1)
+							' Group 1 never reports unread items.
+							If .Tag = 1 Then nUnread = 0
+							ShowGroupStatus(CInt(.Tag), StripCount(.Text), StripCount(.FullPath), nUnread, nTotal, False)
+						End If
+					End If
+				End With
+			Case Else
+				With tvTreeView.SelectedNode
+					If .Tag <> "" Then
+						If IsNumeric(.Tag) Then
+							dbContact.GetGroupInfo(CInt(.Tag), nTotal, nUnread, .Tag <> 1)
+							If .Tag = 1 Then nUnread = 0
+							ShowGroupStatus(CInt(.Tag), StripCount(.Text), StripCount(.FullPath), nUnread, nTotal, False)
+						End If
+					End If
+				End With
+		End Select
+		
+	End Sub
+	
+	Private Function StripCount(ByVal sPath As String) As String
+		
+		Dim aSplit() As String
+		Dim i As Short
+		Dim iPos As Short
+		
+		aSplit = Split(sPath, "\")
+		For i = 0 To aSplit.Length - 1
+			iPos = InStrRev(aSplit(i), " (")
+			If iPos <> 0 Then
+				If Strings.Right(aSplit(i), 1) = ")" Then
+					' Example: "Work (12)\Team (3)" becomes "Work\Team"; "Notes (draft)" stays as
+					' it is because the bracket text is not numeric.
+					If IsNumeric(aSplit(i).Substring(iPos + 1, aSplit(i).Length - iPos - 2)) Then
+						aSplit(i) = aSplit(i).Substring(0, iPos - 1)
+					End If
+				End If
+			End If
+		Next
+		
+		Return Join(aSplit, "\")
+		
+	End Function
+	
+	Private Sub ShowFinder()
+		
+		Dim oNode As TreeNode
+		
+		With frmFinder
+			.Show()
+			Select Case gOLmode
+				Case 7
+					.TabStrip.SelectedIndex = 1
+				Case 9
+					.TabStrip.SelectedIndex = 2
+				Case 11
+					.TabStrip.SelectedIndex = 3
+					' Non-numeric tags and the search node fall back to the all-groups label with
+					' Tag 0.
+					If Not (IsNumeric(tvInfo.SelectedNode.Tag) And Not (tvInfo.SelectedNode.Name = "search")) Then
+						.txtGroup.Text = MLSconvert(30089)
+						.txtGroup.Tag = 0
+					Else
+						.txtGroup.Text = StripCount(tvInfo.SelectedNode.FullPath)
+						.txtGroup.Tag = tvInfo.SelectedNode.Tag
+					End If
+				Case 13
+					.TabStrip.SelectedIndex = 4
+					If tvMail.SelectedNode.Name = "search" Then
+						.txtGroup.Text = MLSconvert(10414)
+						.txtGroup.Tag = Nothing
+					Else
+						' The folder name is appended only when txtGroup holds no path yet.
+						If InStr(.txtGroup.Text, "\") Then
+						Else
+							.txtGroup.Text = .txtGroup.Text & "\" & cMail.FolderName(tvMail.SelectedNode.Text)
+						End If
+						.txtGroup.Tag = tvMail.SelectedNode.Tag
+					End If
+				Case Else
+					.TabStrip.SelectedIndex = 0
+					oNode = GetContactGroupNode(Nothing)
+					' Recent and search nodes are replaced by the root node "C_0", which must
+					' exist in tvTreeView.
+					If oNode.Name = "Recent" Or oNode.Name = "search" Then
+						oNode = tvTreeView.Nodes.Find("C_0", True)(0)
+					End If
+					.txtGroup.Text = StripCount(oNode.FullPath)
+					.txtGroup.Tag = oNode.Tag
+			End Select
+			.txtFind.Focus()
+			' The search text is carried over only when txtSearch.Tag is not empty.
+			If txtSearch.Tag <> "" Then .txtFind.Text = txtSearch.Text
+		End With
+		
+	End Sub
+	
+End Class
+End Namespace

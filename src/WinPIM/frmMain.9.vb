@@ -1,0 +1,700 @@
+Namespace WinPIM
+Partial Class frmMain
+    Inherits Divelements.SandRibbon.RibbonForm
+
+    Private bool_5 As Boolean
+    Private int_15 As Integer
+    Private treeNode_2 As TreeNode
+    Friend WithEvents RibbonChunk_3 As Divelements.SandRibbon.RibbonChunk
+
+    Private Sub Button_42_Activate(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button_42.Activate
+        ' Module codes: 9 is tasks, 11 notes, 13 mail. Every other code, including calendar (7),
+        ' uses the contact delete.
+        Select Case CurrWorkActive
+            Case 9
+                mnuTaskDel_Click(sender, e)
+            Case 11
+                mNoteDel_Click(sender, e)
+            Case 13
+                mMailDel_Click(sender, e)
+            Case Else
+                mContactDel_Click(sender, e)
+        End Select
+    End Sub
+
+    Private Sub LoadSearchHistory(ByVal cboSearch As Divelements.SandRibbon.ComboBox)
+        Dim i As Integer
+        Dim aryIndexes() As String
+        Dim GB As Divelements.SandRibbon.GalleryButton
+
+        Dim sSection As String
+        ' This mapping must match the one in SaveSearchHistory, or history is read from a
+        ' different section than it is saved to.
+        Select Case CurrWorkActive
+            Case 7
+                sSection = "Calendar"
+            Case 9
+                sSection = "Task"
+            Case 11
+                sSection = "Memo"
+            Case 13
+                sSection = "Mail"
+            Case Else
+                sSection = "Contact"
+        End Select
+
+        cboSearch.Items.Clear()
+        Dim ss As String = ReadOption(sSection, "Search", "")
+
+        ' With no stored history the box stays empty, and the underlined last item is not added
+        ' either.
+        If ss = "" Then Exit Sub
+        aryIndexes = Split(ss, ",")
+        For i = 0 To UBound(aryIndexes)
+            GB = New Divelements.SandRibbon.GalleryButton
+            GB.Text = aryIndexes(i)
+            GB.MinimumSize = New System.Drawing.Size(115, 13)
+            GB.Padding = New Divelements.SandRibbon.WidgetEdges(2, 2, 2, 2)
+
+            cboSearch.Items.Add(GB)
+        Next i
+
+        ' The underlined item is always added after the history entries.
+        GB = New Divelements.SandRibbon.GalleryButton
+        GB.Text = LoadMsg(50071)
+        GB.Font = New System.Drawing.Font(GB.Font, System.Drawing.FontStyle.Underline)
+        GB.MinimumSize = New System.Drawing.Size(115, 13)
+        GB.Padding = New Divelements.SandRibbon.WidgetEdges(2, 2, 2, 2)
+
+        cboSearch.Items.Add(GB)
+    End Sub
+
+    Private Sub SaveSearchHistory(ByVal str As String)
+        Dim s As String
+        Dim i As Integer
+        Dim aryIndexes() As String
+
+        Dim sSection As String
+        Select Case CurrWorkActive
+            Case 7
+                sSection = "Calendar"
+            Case 9
+                sSection = "Task"
+            Case 11
+                sSection = "Memo"
+            Case 13
+                sSection = "Mail"
+
+            Case Else
+                sSection = "Contact"
+        End Select
+
+        s = ReadOption(sSection, "Search", "")
+        If s = "" Then
+            s = "," & str & ","
+        Else
+            aryIndexes = Split(s, ",")
+            s = "," & str & ","
+            For i = 0 To UBound(aryIndexes)
+                ' An old entry is kept only if it is not empty and not already in the list
+                ' (case-insensitive), so the newest term is always first and appears only once.
+                If InStr(s, "," & aryIndexes(i) & ",", CompareMethod.Text) = 0 And aryIndexes(i) <> "" Then
+                    s = s & aryIndexes(i) & ","
+                End If
+            Next
+        End If
+        ' The list is built as ",new,old1,old2," and the outer commas are cut here. Example:
+        ' stored "b,a" and new "A" give ",A,b," and then "A,b", because "a" matches ",A,"
+        ' case-insensitively and is dropped.
+        s = Mid(s, 2, s.Length - 2)
+        WriteOption(sSection, "Search", s)
+    End Sub
+
+    Private Function SeekPYOver(ByVal iWithTopItem As Short) As Boolean
+        Dim sID As String
+        sID = cPinYin_0.SeekPYOver(Trim(txtSearch.Text), iWithTopItem, CurrWorkActive <> 11, lvActive)
+
+        ' When nothing matches, the function returns False.
+        If sID = "" Then Exit Function
+        SeekListviewByPY2(sID)
+
+        SeekPYOver = sID <> ""
+    End Function
+
+    Private Sub SeekListViewByPY()
+        Dim sID As String
+        sID = cPinYin_0.SeekListviewByPY(txtSearch.Text, CurrWorkActive <> 11, lvActive)
+
+        If sID = "" Then Exit Sub
+        SeekListviewByPY2(sID)
+        ' Set only when a match was found.
+        bool_5 = True
+    End Sub
+
+    Private Sub SeekListviewByPY2(ByVal sFocusedItem As String)
+
+        Select Case CurrWorkActive
+            Case 11
+                With lvInfo
+                    ListViewSelectItem(lvInfo, sFocusedItem)
+                    lvInfo_SelectedIndexChanged(.FocusedItem, False)
+                End With
+
+            ' Codes 6 and above, other than 11, do not move the selection.
+            Case Is < 6
+                With lvListView
+                    ListViewSelectItem(lvListView, sFocusedItem)
+                End With
+        End Select
+    End Sub
+
+    Private Sub BackSeachToComm()
+        Dim lvTag As ListViewItem
+
+        lvTag = GetListViewTag(lvListView)
+        If lvTag Is Nothing Then
+            If Button_47.Checked Then
+                ContactDB.BindWindowsChangeView(-1)
+                RibbonChunk_3.Visible = False
+                RibbonChunk_4.Visible = False
+            End If
+        Else
+
+            lvListView_SelectedIndexChanged(lvTag)
+        End If
+
+    End Sub
+
+    Private Sub DoSearch(Optional ByVal bTreeNode As Boolean = True, Optional ByVal bSubNode As Boolean = True)
+        Dim sPKValue As String
+        Dim sCondt As String
+        Dim oldParent As Integer
+        Dim sAddErrFlag As String
+        Dim sAccounts As String
+        Dim sNoteParents As String
+        Dim sTaskIds As String
+        Dim sIds As String
+        Dim sAddresss As String
+        Dim sAccount() As String
+        Dim i As Integer
+        Dim searchNode As TreeNode
+        Dim Ltmp As ListView
+        Dim tmp As Object
+
+        ' Gray text is the placeholder. It leaves sPKValue empty, so the search ends just below.
+        If txtSearch.ForeColor <> System.Drawing.Color.Gray Then
+            sPKValue = txtSearch.Text
+        Else
+            txtSearch.Focus()
+        End If
+
+        If sPKValue = "" Then Exit Sub
+        SearchText = sPKValue
+
+        Select Case CurrWorkActive
+            Case Is <= 6
+                ClearAllListView()
+
+                sCondt = GetSearchCondt(30110, SearchText, "")
+
+                If tvTreeView.Nodes.ContainsKey("search") Then
+                    searchNode = tvTreeView.Nodes("search")
+                Else
+                    ' When the search node already exists, this branch is skipped and oldParent
+                    ' stays 0.
+                    oldParent = 0
+                    ' The parent is read from the node selected before the search node takes the
+                    ' selection. A tag of 0 or one that is not a number searches the whole tree
+                    ' from 1. A tag of 1 limits the search to parent 1.
+                    Integer.TryParse(tvTreeView.SelectedNode.Tag, oldParent)
+                    If oldParent = 0 Then
+                        bTreeNode = True
+                        oldParent = 1
+                    ElseIf oldParent = 1 Then
+                        bTreeNode = False
+                    End If
+
+                    searchNode = tvTreeView.Nodes.Add("search", LoadMsg(10483), "ZSearch", "ZSearch")
+                    searchNode.Tag = ""
+                End If
+
+                tvTreeView.SelectedNode = searchNode
+
+                If bTreeNode = False Then
+                    clsContact.ShowData(lvListView, sCondt, oldParent, bSubNode)
+                Else
+                    clsContact.ShowData(lvListView, sCondt, 1, True)
+                End If
+
+                BackSeachToComm()
+
+            Case 13 'mail
+                oldParent = CInt(tvMail.SelectedNode.Tag)
+
+                If tvMail.Nodes.ContainsKey("search") = False Then
+                    searchNode = tvMail.Nodes.Add("search", LoadMsg(10483), "ZSearch", "ZSearch")
+                    searchNode.Tag = ""
+                Else
+                    searchNode = tvMail.Nodes("search")
+                End If
+
+                tvMail.SelectedNode = searchNode
+
+                sAddresss = LCase(MailDB.GetAllAccountsAddress(Nothing, True, False, ""))
+                sAccount = Split(sAddresss, ",")
+                For i = 0 To UBound(sAccount)
+                    If sAccount(i) = "" Then Continue For
+                    If sAccounts <> "" Then sAccounts = sAccounts & ","
+                    ' Each address is quoted with its single quotes doubled, for example a@x and
+                    ' b'y@z giving 'a@x','b''y@z'.
+                    sAccounts = sAccounts & "'" & Replace(sAccount(i), "'", "''") & "'"
+                Next
+                ' With no account addresses nothing is shown and the term is not saved to history,
+                ' but the search node stays selected.
+                If sAccounts = "" Then Exit Sub
+
+                sCondt = sCondt & " and Account in (" & sAccounts & ")"
+                If bTreeNode = False Then
+                    If bSubNode = False Then
+                        sAddErrFlag = "'" & oldParent & "'"
+                    Else
+                        ' The database object goes through tmp and is assigned back after the
+                        ' call, so MailDB holds whatever the call leaves in that reference.
+                        tmp = MailDB
+                        GetAllSubNodeValue(tmp, oldParent, sAddErrFlag)
+                        MailDB = tmp
+                    End If
+                    sIds = MailDB.Query("select ROWID from main where Parent in (" & sAddErrFlag & ")")
+                    ' Body search returns ROWIDs separated by Chr(0). Each separator becomes "','"
+                    ' to build a quoted IN list, for example "3", Chr(0), "7" giving ('3','7').
+                    sIds = MailDB.QueryBody("select ROWID from main where ROWID in ('" & Replace(sIds, Chr(0), "','") & "') and BodyText like '%" & Replace(SearchText, "'", "''") & "%'")
+                    sCondt = sCondt & " and Parent in (" & sAddErrFlag & ")"
+                Else
+                    sIds = MailDB.QueryBody("select ROWID from main where BodyText like '%" & Replace(SearchText, "'", "''") & "%'")
+
+                End If
+
+                ' A mail matches if its body contains the text or the header condition matches.
+                clsMail.ShowData(sCondt & " and (ROWID in ('" & Replace(sIds, Chr(0), "','") & "') or (" & GetSearchCondt(10414, SearchText, "") & "))")
+
+                If lvMail.Items.Count = 0 Then
+                    ShowErrorNavigateHTML("nomail.htm")
+                Else
+                    Ltmp = lvMail
+                    tmp = 0
+                    ListViewSelectItem(Ltmp, tmp)
+
+                    ShowMail(lvMail.Items(0).Tag, False)
+                End If
+
+            Case 11 'note
+                If tvInfo.Nodes.ContainsKey("search") = False Then
+                    If IsNumeric(tvInfo.SelectedNode.Tag) Then
+                        oldParent = CInt(tvInfo.SelectedNode.Tag)
+                    End If
+
+                    If oldParent = 0 Then
+                        bTreeNode = True
+                        oldParent = 1
+                    ElseIf oldParent = 1 Then
+                        bTreeNode = False
+                    End If
+
+                    searchNode = tvInfo.Nodes.Add("search", LoadMsg(10483), "ZSearch", "ZSearch")
+                    ' Unlike the contact search node, this one keeps the parent the search started
+                    ' from.
+                    searchNode.Tag = oldParent
+                Else
+                    searchNode = tvInfo.Nodes("search")
+                End If
+
+                tvInfo.SelectedNode = searchNode
+
+                lvInfo.Items.Clear()
+                If bTreeNode = False Then
+                    If bSubNode = False Then
+                        sNoteParents = "'" & oldParent & "'"
+                    Else
+                        tmp = NoteDB
+                        GetAllSubNodeValue(tmp, oldParent, sNoteParents)
+                        NoteDB = tmp
+                    End If
+                    ShowNote(GetSearchCondt(30117, SearchText, "") & " and Parent in (" & sNoteParents & ")", 0, True)
+                Else
+                    ShowNote(GetSearchCondt(30117, SearchText, ""), 0, True)
+                End If
+
+                If lvInfo.Items.Count = 0 Then
+                    ShowErrorNavigateHTML("nonote.htm")
+                Else
+                    lvInfo.Items(0).Selected = True
+                    lvInfo_SelectedIndexChanged(lvInfo.Items(0), False)
+                End If
+
+            Case 9
+                Dim sTaskCondt As String = GetSearchCondt(30115, SearchText, "")
+                GetAllSubNodeValue(0, sTaskIds, False, Nothing)
+                If sTaskIds <> "" Then
+                    sTaskCondt = sTaskCondt & " and Parent in (" & sTaskIds & ")"
+                End If
+                clsTask.GetTaskInfo(sTaskCondt)
+
+            Case 7
+                PanelPreview.Panel1Collapsed = True
+                picCal.Visible = False
+                With lvTime
+                    ' The size is set before docking so the column widths use the panel's width.
+                    .SetBounds(0, 0, PanelPreview.Panel2.Width, PanelPreview.Panel2.Height)
+                    .Columns(0).Width = 200
+                    ' Column 1 gets two thirds of the width left after column 0, for example (500
+                    ' - 200) * 2 / 3 = 200.
+                    .Columns(1).Width = (.Width - .Columns(0).Width) * 2 / 3
+                End With
+                Ltmp = lvTime
+                InitListView(Ltmp)
+                lvTime.Dock = DockStyle.Fill
+                lvTime.Visible = True
+                lvTime.BringToFront()
+
+                clsTime.ReadPeriodInfo(GetSearchCondt(30114, SearchText, ""))
+        End Select
+
+        lvActive.BackColor = System.Drawing.ColorTranslator.FromOle(&HFFFFFF)
+        lvActive.BackgroundImage = My.Resources.search
+        ' Every module saves to history only after its search has run. The early exits above skip
+        ' this.
+        SaveSearchHistory(SearchText)
+
+        If lvActive IsNot Nothing Then
+            ShowStatusBarMessage(LoadMsg(30131, lvActive.Items.Count, lvActive.SelectedItemsCount(), ""))
+        End If
+    End Sub
+
+    Private Sub DeleteNote(ByVal sender As Object, ByVal e As System.EventArgs)
+        ' Pending bound-panel edits are settled before anything is deleted.
+        ExitBindView()
+        Dim sIds As String
+        Dim sMsg As String
+        Dim sFolders As String
+        Dim sText As String
+        Dim iFolder As Integer
+
+        If tvInfo.Focused Then
+            ' Folder nodes are named "C_" plus a number. C_0 and C_1 cannot be deleted from here.
+            If tvInfo.SelectedNode.Name Like "C_*" And tvInfo.SelectedNode.Name <> "C_0" And tvInfo.SelectedNode.Name <> "C_1" Then
+                sText = " " & LoadMsg(20403)
+                SmartGetInteger(tvInfo.SelectedNode.Name, iFolder)
+                clsNote.Delete(iFolder, -1, GetNodeCaption(tvInfo.SelectedNode.Text) & sText)
+                objCommon.PlaySound(WinPIM15.Common.YQSound.Delete, 1)
+                Exit Sub
+            End If
+        ElseIf lvInfo.SelectedItemsCount() <> 0 Then
+            GetSelectedNoteIds(lvInfo, sIds, sFolders, sMsg)
+            If sIds <> "" Then
+                clsNote.Delete(sIds, -1, sMsg)
+            End If
+            If sFolders <> "" Then
+                clsNote.DeleteFolders(sFolders)
+            End If
+            ' The sound plays whether or not the delete call succeeded.
+            objCommon.PlaySound(WinPIM15.Common.YQSound.Delete, 1)
+        End If
+    End Sub
+
+    Private Function FindNextInTreeNode(ByRef tn As TreeNode) As Boolean
+        Dim child As TreeNode
+        Dim i As Short
+        Dim sName As String
+
+        If tn.GetNodeCount(False) = 0 Then
+            Return FindNextInNode(tn)
+        End If
+
+        child = tn.FirstNode
+        ' A blank first child stands in for children not loaded yet. Expanding loads them, and the
+        ' node is looked up again by name. Because tn is ByRef, the caller also gets the reloaded
+        ' node.
+        If Trim(child.Text) = "" Then
+            sName = tn.Name
+            tn.Expand()
+            tn = tvActive.Nodes.Find(sName, True)(0)
+            ' If expanding still leaves no real child, the subtree is skipped and the result is
+            ' False.
+            If tn.GetNodeCount(False) = 0 OrElse tn.GetNodeCount(False) <= 0 OrElse Trim(tn.FirstNode.Text) = "" Then
+                Exit Function
+            End If
+            child = tn.FirstNode
+            tn.Collapse()
+        End If
+
+        ' A node's own items are searched before its children, depth first.
+        If FindNextInNode(tn) Then Return True
+
+        For i = 1 To tn.GetNodeCount(False)
+            If FindNextInTreeNode(child) Then Return True
+            child = child.NextNode
+        Next
+    End Function
+
+    Private Function FindNextInNode(ByVal tn As TreeNode) As Boolean
+        Dim vInfo As Object
+        Dim aryItems As Object
+        Dim iFields As Short
+        Dim iStart As Short
+        Dim i As Short
+        Dim sItem As String
+        Dim sFind As String
+
+        vInfo = NoteDB.GetInfo(tn.Text, "Fields", tn.Tag)
+        aryItems = Split(vInfo, ",")
+        iFields = UBound(aryItems) + 1
+        vInfo = NoteDB.GetInfo(tn.Text, "Items", tn.Tag)
+        aryItems = Split(vInfo, ",")
+        ' The search resumes after the last hit only when it is in the same node. Any other node
+        ' is scanned from index 0.
+        If treeNode_2 IsNot Nothing AndAlso treeNode_2.Name = tn.Name AndAlso short_6 >= 0 Then
+            iStart = short_6 + 1
+        End If
+
+        sFind = txtSearch.Text
+        For i = iStart To UBound(aryItems)
+            sItem = aryItems(i)
+            If InStr(1, sItem, sFind, CompareMethod.Text) <> 0 Then
+                With tvInfo
+                    If .SelectedNode.Text <> tn.Text Then
+                        .SelectedNode = tn
+                    End If
+                End With
+                With lvInfo
+                    ' Items are one flat comma list holding iFields values per record, and the
+                    ' list item is named after the record's first index. Example: iFields = 3 and
+                    ' a match at i = 7 give 7 \ 3 = 2, so item "name_6" is selected.
+                    ListViewSelectItem(lvInfo, tn.Name & "_" & (i \ iFields) * iFields)
+                    .FocusedItem.EnsureVisible()
+                End With
+                ' These two fields are the resume point for the next find-next call.
+                treeNode_2 = tn
+                short_6 = i
+                Return True
+            End If
+        Next
+    End Function
+
+    Private Sub mNoteDel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mNoteDel.Click
+        If CurrWorkActive = 11 Then
+            DeleteNote(sender, e)
+        Else
+            ' Outside the notes module the note is taken from int_15, and it is removed from view
+            ' only if the delete succeeds.
+            If clsNote.Delete(int_15, -1, "") Then
+                Removenote()
+            End If
+        End If
+    End Sub
+
+    Private Sub mNoteOpen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mNoteOpen.Click
+        Dim tmp As Integer
+
+        If CurrWorkActive = 11 Then
+            SmartGetInteger(lvInfo.FocusedItem.Name, tmp)
+            ' The search term is passed only while the search result node is selected.
+            NoteDB.Show(tmp, False, "", IIf(tvInfo.SelectedNode.Name = "search", SearchText, ""))
+        Else
+            NoteDB.Show(int_15, False, "", "")
+        End If
+    End Sub
+
+    Private Sub Button_47_Activate(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button_47.Activate
+        Button_47.Checked = Not Button_47.Checked
+    End Sub
+
+    Private Sub RemoveMouseHover_BindWindow()
+        If RibbonChunk_4.Visible = False Then Exit Sub
+
+        ContactDB.BindWindowCheckChange()
+        RibbonChunk_4.Visible = False
+    End Sub
+
+    Private Sub ExitBindView()
+        If RibbonChunk_4.Visible = False Then Exit Sub
+
+        ' A visible RibbonChunk_4 means the bound panel has unsaved edits. Yes saves them. No
+        ' drops them by only hiding the group.
+        If MsgBox(LoadMsg(30404), MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
+            'Save change
+            SaveBindChanges(Nothing, Nothing)
+        Else
+            RibbonChunk_4.Visible = False
+            Exit Sub
+        End If
+    End Sub
+
+    Private Sub Button_47_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button_47.CheckedChanged
+
+        Select Case CurrWorkActive
+            Case 11
+                ExitBindView()
+                ' In notes, the preview panel is toggled only while a "C_" folder is selected.
+                If tvInfo.SelectedNode.Name Like "C_*" Then
+                    PanelPreview.Panel2Collapsed = Not Button_47.Checked
+                End If
+
+                If Button_47.Checked Then
+                    RemoveMouseHover_BindWidow()
+                End If
+                If lvInfo.FocusedItem IsNot Nothing Then
+                    lvInfo_SelectedIndexChanged(lvInfo.FocusedItem, False)
+                End If
+
+            Case 13
+                PanelPreview.Panel2Collapsed = Not Button_47.Checked
+                If Button_47.Checked Then
+                    RemoveMouseHover_BindWidow()
+                End If
+                MailDB.BindPanel.Visible = Button_47.Checked
+                If lvMail.FocusedItem IsNot Nothing Then
+                    ShowMail(lvMail.FocusedItem.Tag, False)
+                End If
+
+            Case Else
+                RemoveMouseHover_BindWindow()
+
+                PanelPreview.Panel2Collapsed = Not Button_47.Checked
+                MenuItem_62_Activate(sender, e)
+
+                InitContactPanel()
+                ContactDB.BindPanel.Visible = Button_47.Checked
+
+                RibbonChunk_3.Visible = Button_47.Checked
+
+                If Button_47.Checked Then
+                    BackSeachToComm()
+                End If
+
+        End Select
+
+    End Sub
+
+    Private Sub InitContactPanel()
+
+        ' Panel2.Tag records which control Panel2 currently hosts, so the control is moved there
+        ' only when the host changes. This method and RemoveMouseHover_BindWidow share Panel2.
+        If PanelPreview.Panel2.Tag <> "Contact" Then
+            PanelPreview.Panel2.Tag = "Contact"
+            ContactDB.BindContacts().Parent = PanelPreview.Panel2
+        End If
+    End Sub
+
+    Private Sub RemoveMouseHover_BindWidow()
+        If PanelPreview.Panel2.Tag <> "Mail" Then
+            PanelPreview.Panel2.Tag = "Mail"
+            MailDB.BindMail().Parent = PanelPreview.Panel2
+        End If
+    End Sub
+
+    Private Sub ShowBindWindow(ByVal ID As Integer, ByVal button_53 As Divelements.SandRibbon.Button)
+        InitContactPanel()
+
+        If RibbonChunk_3.Visible = False Then
+            RibbonChunk_3.Visible = True
+            Button_31.Checked = True
+            Button_4.Checked = False
+            Button_3.Checked = False
+            Button_2.Checked = False
+        End If
+        If Button_4.Checked = False And Button_3.Checked = False And Button_2.Checked = False And Button_31.Checked = False Then Button_31.Checked = True
+        ContactDB.ShowInBindWindow(ID, button_53, IIf(tvTreeView.SelectedNode.Name = "search", SearchText, ""))
+        RibbonChunk_4.Visible = False
+    End Sub
+
+    Private Sub ShowMailInBindWindow(ByVal ID As Integer, ByVal sShowBody As Boolean)
+        Dim currTreeNode As String = vbNullString
+
+        RemoveMouseHover_BindWidow()
+
+        If Not tvMail.SelectedNode Is Nothing Then
+            ' From the search node no folder is passed. Otherwise the folder of the search result
+            ' is.
+            If tvMail.SelectedNode.Name = "search" Then
+            Else
+                currTreeNode = clsMail.SearchResultFolder()
+            End If
+        End If
+
+        Dim s As String = MailDB.ShowInBindWindow(ID, sShowBody, SearchText, currTreeNode)
+
+        RibbonChunk_4.Visible = False
+        ' An empty result means nothing was shown. A numeric non-zero result starts the mark-read
+        ' delay.
+        If s = "" Then Exit Sub
+
+        If IsNumeric(s) Then
+            If CBool(s) Then
+                If CBool(ReadOption("Mail", "MarkRead", 1)) Then
+                    ' The option is stored in seconds, so the default of 5 gives 5000 ms.
+                    TimerMail.Interval = CDbl(ReadOption("Mail", "MarkReadTime", 5)) * 1000
+                    ' Turning the timer off before turning it on restarts the countdown. Tag holds
+                    ' the mail that will be marked read.
+                    TimerMail.Enabled = False
+                    TimerMail.Tag = ID
+                    TimerMail.Enabled = True
+                End If
+            End If
+        End If
+    End Sub
+
+    Private Sub MenuItem_65_Activate(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem_65.Activate
+        PanelPreview.Orientation = System.Windows.Forms.Orientation.Horizontal
+    End Sub
+
+    Private Sub MenuItem_64_Activate(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem_64.Activate
+        PanelPreview.Orientation = System.Windows.Forms.Orientation.Vertical
+    End Sub
+
+    Private Sub NoteItemMenu_Opening(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles NoteItemMenu.Opening
+        Dim itmTmp As Integer
+
+        ' A numeric caption means the menu strings have not been loaded from resources yet.
+        If IsNumeric(mNoteOpen.Text) Then
+            objCommon.ResourceLoadMenuStrings(NoteItemMenu)
+        End If
+
+        ' Cut, move and shortcut only apply in the notes module.
+        mNoteCut.Visible = CurrWorkActive = 11
+        mNoteMove.Visible = CurrWorkActive = 11
+        mNoteShortcut.Visible = CurrWorkActive = 11
+        mNoteClipSep.Visible = CurrWorkActive = 11
+
+        If CurrWorkActive <> 11 Then
+            itmTmp = int_15
+        Else
+            SmartGetInteger(lvInfo.FocusedItem.Name, itmTmp)
+        End If
+
+        clsNote.SetNoteFieldValues(itmTmp)
+        ' The contacts entry and its separator show only when the note has linked contacts.
+        mNoteContacts.Visible = clsNote.GetNoteFieldValue(WinPIM15.DBNote.NoteFields.Contacts) <> ""
+        mNoteContactsSep.Visible = clsNote.GetNoteFieldValue(WinPIM15.DBNote.NoteFields.Contacts) <> ""
+    End Sub
+
+    Private Sub SaveBindChanges(ByVal sender As Object, ByVal e As System.EventArgs)
+        If IsReadOnlyMode() Then Exit Sub
+
+        ' The group is hidden first and shown again if saving fails, so the pending edits can
+        ' still be saved or cancelled. In read-only mode the group is left as it is.
+        RibbonChunk_4.Visible = False
+
+        If Not MailDB.SaveBingChanges() Then
+            RibbonChunk_4.Visible = True
+        End If
+    End Sub
+
+    Private Sub CancelBindChanges(ByVal sender As Object, ByVal e As System.EventArgs)
+
+        MailDB.BindPanel.Tag = ""
+        RibbonChunk_4.Visible = False
+        lvInfo_SelectedIndexChanged(lvInfo.FocusedItem, False)
+    End Sub
+
+End Class
+End Namespace

@@ -1,0 +1,139 @@
+Imports System.IO
+Namespace WinPIM
+Public Class frmMoveable
+    Private lngTotalFiles As Integer
+    Private strTargetDataFolder As String
+
+    Private Sub frmMoveable_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
+        If e.KeyCode = Keys.Escape Then Me.Close()
+    End Sub
+    Private Sub frmMoveable_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+        ' The dialog cannot be closed while cmdGo is disabled, which is during the copy. This
+        ' includes Escape, since that also calls Close.
+        If e.CloseReason = CloseReason.UserClosing And cmdGo.Enabled = False Then
+            e.Cancel = True
+
+        End If
+    End Sub
+    Private Sub frmMoveable_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        common.ResourceLoadFormStrings(Me)
+    End Sub
+    Private Sub cmdGo_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdGo.Click
+        Dim lngCopiedFiles As Integer
+        If EmptyReaderError() Then Exit Sub
+        Dim TargetDrive As String
+        Dim bolNotTransportable As Boolean = Not IsTransportable(False, 3)
+        If bolNotTransportable Then
+            If MsgBox(TextFormatter(LoadResString(50408), LoadResString(21339), "", "") & Chr(13) & Chr(10) & LoadResString(50410), MsgBoxStyle.OkCancel + MsgBoxStyle.Exclamation) = MsgBoxResult.Cancel Then Exit Sub
+        End If
+        If bolUseCommonData Then If MsgBox(LoadResString(50409) & Chr(13) & Chr(10) & LoadResString(50410), MsgBoxStyle.OkCancel + MsgBoxStyle.Exclamation) = MsgBoxResult.Cancel Then Exit Sub
+
+        ' An empty drive list must stop here, because the drive letter below is cut from the
+        ' selected text.
+        If cboDisc.Items.Count = 0 Then
+            MsgBox(LoadResString(50405), MsgBoxStyle.Exclamation)
+            Me.Close()
+            Exit Sub
+        End If
+
+        ' The entry text is built by Timer1 as "label (X:)", so the last three characters minus
+        ' the ")" give the drive. For example, "USB (E:)" gives "E:".
+        TargetDrive = Me.cboDisc.Text.Substring(Me.cboDisc.Text.Length - 3, 2)
+
+        TargetDrive = TargetDrive & "\WinPIM"
+        If Not FileExists(TargetDrive) Then
+            MkDir(TargetDrive)
+        Else
+            If MsgBox(LoadResString(50406), MsgBoxStyle.OkCancel) = MsgBoxResult.Cancel Then Exit Sub
+        End If
+
+        TargetDrive = TargetDrive & "\"
+        cmdGo.Enabled = False
+        ' The True passes fill lngTotalFiles before it becomes the progress maximum. The same
+        ' folders must be passed again below with False, or the bar will not reach its end.
+        FileSysDialog(strMainDataFolder, True, True, lngTotalFiles)
+        ' Shared folders are skipped when common data is used or the data is not transportable.
+        If Not (bolUseCommonData Or bolNotTransportable) Then FileSysDialog(strSharedPrefix, False, True, lngTotalFiles)
+        If Not (bolUseCommonData Or bolNotTransportable) Then FileSysDialog(strSharedPrefix & "attach", False, True, lngTotalFiles)
+        If Not (bolUseCommonData Or bolNotTransportable) Then FileSysDialog(strSharedPrefix & "photo", False, True, lngTotalFiles)
+
+        pb.Visible = True
+        pb.Maximum = lngTotalFiles
+        strTargetDataFolder = TargetDrive
+        FileSysDialog(strMainDataFolder, True, False, lngCopiedFiles)
+        ' The main data goes to the WinPIM folder. The shared folders below go to its Data
+        ' subfolder, which matches LocalDataFolder in the INI file.
+        strTargetDataFolder = TargetDrive & "Data"
+        If Not FileExists(strTargetDataFolder) Then
+            MkDir(strTargetDataFolder)
+        End If
+        strTargetDataFolder = strTargetDataFolder & "\"
+
+        If Not (bolUseCommonData Or bolNotTransportable) Then FileSysDialog(strSharedPrefix, False, False, lngCopiedFiles)
+        If Not (bolUseCommonData Or bolNotTransportable) Then FileSysDialog(strSharedPrefix & "attach", False, False, lngCopiedFiles)
+        If Not (bolUseCommonData Or bolNotTransportable) Then FileSysDialog(strSharedPrefix & "photo", False, False, lngCopiedFiles)
+
+        'Save INI file
+        common.SaveSettingEx(TargetDrive & "winpim.ini", "Setting", "UseINI", CStr(1))
+        common.SaveSettingEx(TargetDrive & "winpim.ini", "Setting", "LocalDataFolder", "Data")
+        ' Stored registration values are copied to the INI file, and unset values are written
+        ' empty.
+        common.SaveSettingEx(TargetDrive & "winpim.ini", "Register6", "Name71", (ReadSetting_Renamed("WinPIM", "Register6", "Name71", "")))
+        common.SaveSettingEx(TargetDrive & "winpim.ini", "Register6", "SN11", ReadSetting_Renamed("WinPIM", "Register6", "SN11", ""))
+        common.SaveSettingEx(TargetDrive & "winpim.ini", "Setting", "Name71", ReadSetting_Renamed("WinPIM", "Setting", "Name71", ""))
+        common.SaveSettingEx(TargetDrive & "winpim.ini", "Register6", "WABName", ReadSetting_Renamed("WinPIM", "Register6", "WABName", ""))
+        common.SaveSettingEx(TargetDrive & "winpim.ini", "Register6", "WABCode", ReadSetting_Renamed("WinPIM", "Register6", "WABCode", ""))
+        MsgBox(LoadResString(50407), MsgBoxStyle.Information)
+        ' Close from code also arrives as UserClosing, so cmdGo must be enabled first or the close
+        ' is cancelled.
+        cmdGo.Enabled = True
+
+        Me.Close()
+    End Sub
+
+
+
+    ''' <summary>
+    ''' Every 200 ms this adds removable drives that are ready and removes entries whose drive is
+    ''' gone. Any error just skips that tick.
+    ''' </summary>
+    Private Sub Timer1_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles Timer1.Tick
+        Try
+            Dim col As Collection = New Collection
+            Dim i, j As Integer
+            For i = 0 To cboDisc.Items.Count - 1
+                col.Add(cboDisc.Items.Item(i), CStr(cboDisc.Items.Item(i)))
+            Next
+            For Each d As IO.DriveInfo In My.Computer.FileSystem.Drives
+                If d.DriveType = IO.DriveType.Removable And d.IsReady Then
+                    Dim s As String
+                    s = d.VolumeLabel & " (" & d.Name.Substring(0, 2) & ")"
+                    If Not cboDisc.Items.Contains(s) Then
+                        cboDisc.Items.Add(s)
+                    End If
+                    ' Entries still left in col after this loop belong to drives that are no
+                    ' longer present.
+                    If col.Contains(s) Then col.Remove(s)
+                End If
+            Next
+
+            For i = 1 To col.Count
+                For j = cboDisc.Items.Count - 1 To 0 Step -1
+                    If cboDisc.Items.Item(j) = col.Item(i) Then
+                        GoTo L
+                    End If
+                Next
+                Continue For
+L:              cboDisc.Items.RemoveAt(j)
+            Next
+            ' The first drive is selected if none is selected, so cmdGo always has a drive text to
+            ' parse.
+            If cboDisc.Items.Count > 0 And cboDisc.SelectedIndex < 0 Then cboDisc.SelectedIndex = 0
+
+        Catch
+        End Try
+    End Sub
+
+
+End Class
+End Namespace
