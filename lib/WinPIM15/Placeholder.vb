@@ -1,0 +1,2 @@
+Namespace WinPIM15
+End Namespace
