@@ -31,11 +31,11 @@ Friend Class frmCloudSync
 
                 Select Case ReadSetting("SyncCloud", "MailAccount" & CStr(i) & "Action", 1)
                     Case 1
-                        lv.SubItems.Add(LoadRes(30111))
+                        lv.SubItems.Add(Class8.smethod_2(30111))
                     Case 2
-                        lv.SubItems.Add(LoadRes(30110))
+                        lv.SubItems.Add(Class8.smethod_2(30110))
                     Case 3
-                        lv.SubItems.Add(LoadRes(30110) & ", " & LoadRes(30111))
+                        lv.SubItems.Add(Class8.smethod_2(30110) & ", " & Class8.smethod_2(30111))
                 End Select
 
                 ' Tag holds the setting index, not the row position, because deleted accounts are
@@ -89,7 +89,7 @@ Friend Class frmCloudSync
 
     Private Sub cmdDel_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdDel.Click
         If lvCloud.SelectedItems.Count = 0 Then Exit Sub
-        If MsgBox(LoadRes(21120, lvCloud.SelectedItems(0).Text, "", ""), CType(MsgBoxStyle.OkCancel + MsgBoxStyle.Exclamation + MsgBoxStyle.DefaultButton2, MsgBoxStyle)) = MsgBoxResult.Ok Then
+        If MsgBox(Class8.smethod_1(21120, lvCloud.SelectedItems(0).Text, "", ""), CType(MsgBoxStyle.OkCancel + MsgBoxStyle.Exclamation + MsgBoxStyle.DefaultButton2, MsgBoxStyle)) = MsgBoxResult.Ok Then
             ' Only the Deleted flag is set and User is left as it is, so the slot keeps its number
             ' and RefreshServers still reads past it.
             WriteSetting("SyncCloud", "MailAccount" & lvCloud.SelectedItems(0).Tag & "Deleted", 1)

@@ -312,7 +312,7 @@ Partial Friend Class frmMain
         Else
             ' int_22 is set just before a message box that has a help button.
             int_22 = helpId
-            MsgBox(smethod_1(30416, fileName, string_29, ""), vbCritical + MsgBoxStyle.Question + vbMsgBoxHelpButton)
+            MsgBox(Class8.smethod_1(30416, fileName, string_29, ""), vbCritical + MsgBoxStyle.Question + vbMsgBoxHelpButton)
         End If
     End Sub
 
@@ -353,7 +353,7 @@ Partial Friend Class frmMain
 
                     If TypeName(popup.Items(i)) = "PopupHeading" Then
                         With popup.Items(i)
-                            .text = smethod_2(CInt(popup.Items(i).text))
+                            .text = Class8.smethod_2(CInt(popup.Items(i).text))
                         End With
                     Else
                         common_0.ResourceLoadRibbonStrings(popup.Items(i))
@@ -577,7 +577,7 @@ Partial Friend Class frmMain
             Case "end"
                 bool_20 = True
                 int_22 = 260
-                MsgBox(smethod_2(30405), vbCritical + MsgBoxStyle.Question + vbMsgBoxHelpButton)
+                MsgBox(Class8.smethod_2(30405), vbCritical + MsgBoxStyle.Question + vbMsgBoxHelpButton)
 
         End Select
 

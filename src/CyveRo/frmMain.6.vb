@@ -104,7 +104,7 @@ Partial Friend Class frmMain
         ' the comma list of rule numbers, for example "1,3".
         If aMenu.Items.Count Then
             aItem = New Divelements.SandRibbon.MenuItem
-            aItem.Text = Lang.tr(50152)
+            aItem.Text = Class8.smethod_2(50152)
             aItem.Tag = sMenuName
             aItem.GroupName = "All"
             AddHandler aItem.Activate, AddressOf ApplyRule
@@ -113,7 +113,7 @@ Partial Friend Class frmMain
     End Sub
     Private Sub ApplyRule(ByVal sender As Object, ByVal e As System.EventArgs)
         Dim Result As MsgBoxResult
-        Result = MsgBox(Lang.tr(50153, GetFolderName(tvMail.SelectedNode.Text), "", ""), MsgBoxStyle.OkCancel)
+        Result = MsgBox(Class8.smethod_1(50153, GetFolderName(tvMail.SelectedNode.Text), "", ""), MsgBoxStyle.OkCancel)
         If Result = MsgBoxResult.Ok Then
             ' sender.tag is either one rule number or the comma list carried by the "All" entry.
             oMailRules.doRuleProcess(tvMail.SelectedNode.Tag, sender.tag)
@@ -189,7 +189,7 @@ Partial Friend Class frmMain
     Private Sub dbMail_StatusChanged(ByVal sValue As String) Handles DBMail_0.StatusTextChanged
         '用于邮件列表显示发送、接收等信息
         If sValue = "" Then
-            SetStatusInfo(Lang.tr(30131, CStr(gridMail.Items.Count), CStr(gridMail.GetSelectedCount), ""))
+            SetStatusInfo(Class8.smethod_1(30131, CStr(gridMail.Items.Count), CStr(gridMail.GetSelectedCount), ""))
         Else
             SetStatusInfo(sValue)
         End If
@@ -300,7 +300,7 @@ Partial Friend Class frmMain
     Private Sub BackgroundWorker_0_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BackgroundWorker_0.RunWorkerCompleted
         ' Any non-zero count shows the button. The count includes the +50 first-start marker.
         If iMissingComponents Then
-            Button_26.Text = Lang.tr(33701, CStr(iMissingComponents), "", "")
+            Button_26.Text = Class8.smethod_1(33701, CStr(iMissingComponents), "", "")
             Button_26.Visible = True
         End If
         DisableDIAL()
@@ -355,7 +355,7 @@ Partial Friend Class frmMain
 
     Private Sub Popup_18_BeforePopup(ByVal sender As System.Object, ByVal e As Divelements.SandRibbon.BeforePopupEventArgs) Handles Popup_18.BeforePopup
         If IsNumeric(MenuItem_79.Text) Then
-            MenuItem_79.Text = Lang.tr(CInt(MenuItem_79.Text))
+            MenuItem_79.Text = Class8.smethod_2(CInt(MenuItem_79.Text))
         End If
 
     End Sub
@@ -394,11 +394,11 @@ Partial Friend Class frmMain
         ' provider, 21-24 Outlook, 31-35 folder. Any other code leaves sDisplayText as Nothing.
         Select Case e.ProgressPercentage
             Case 1
-                sDisplayText = Lang.tr(30091) & " " & Lang.tr(30110)
+                sDisplayText = Class8.smethod_2(30091) & " " & Class8.smethod_2(30110)
             Case 2
-                sDisplayText = Lang.tr(30091) & " " & Lang.tr(30111)
+                sDisplayText = Class8.smethod_2(30091) & " " & Class8.smethod_2(30111)
             Case 3
-                sDisplayText = Lang.tr(30091) & " " & Lang.tr(30115)
+                sDisplayText = Class8.smethod_2(30091) & " " & Class8.smethod_2(30115)
             Case 11
                 sDisplayText = "Yahoo"
             Case 12
@@ -406,29 +406,29 @@ Partial Friend Class frmMain
             Case 13
                 sDisplayText = "Google"
             Case 21
-                sDisplayText = "Outlook " & Lang.tr(30110)
+                sDisplayText = "Outlook " & Class8.smethod_2(30110)
             Case 22
-                sDisplayText = "Outlook " & Lang.tr(30111)
+                sDisplayText = "Outlook " & Class8.smethod_2(30111)
             Case 23
-                sDisplayText = "Outlook " & Lang.tr(30115)
+                sDisplayText = "Outlook " & Class8.smethod_2(30115)
             Case 24
-                sDisplayText = "Outlook " & Lang.tr(30117)
+                sDisplayText = "Outlook " & Class8.smethod_2(30117)
             Case 31
-                sDisplayText = Lang.tr(20724) & " " & Lang.tr(30110)
+                sDisplayText = Class8.smethod_2(20724) & " " & Class8.smethod_2(30110)
             Case 32
-                sDisplayText = Lang.tr(20724) & " " & Lang.tr(30111)
+                sDisplayText = Class8.smethod_2(20724) & " " & Class8.smethod_2(30111)
             Case 33
-                sDisplayText = Lang.tr(20724) & " " & Lang.tr(30115)
+                sDisplayText = Class8.smethod_2(20724) & " " & Class8.smethod_2(30115)
             Case 34
-                sDisplayText = Lang.tr(20724) & " " & Lang.tr(30117)
+                sDisplayText = Class8.smethod_2(20724) & " " & Class8.smethod_2(30117)
             Case 35
-                sDisplayText = Lang.tr(20724) & " " & Lang.tr(10414)
+                sDisplayText = Class8.smethod_2(20724) & " " & Class8.smethod_2(10414)
 
 
         End Select
-        Label_2.Text = Lang.tr(45003, sDisplayText, "", "")
+        Label_2.Text = Class8.smethod_1(45003, sDisplayText, "", "")
         ' UserState carries the detail text, which is shown in the tooltip.
-        Label_2.ToolTip = New Divelements.SandRibbon.SuperToolTip(Lang.tr(22650), CStr(e.UserState), My.Resources.Sync16, False)
+        Label_2.ToolTip = New Divelements.SandRibbon.SuperToolTip(Class8.smethod_2(22650), CStr(e.UserState), My.Resources.Sync16, False)
         If Not Me.Label_2.Visible Then Me.Label_2.Visible = True
 
     End Sub
@@ -510,7 +510,7 @@ Partial Friend Class frmMain
             ' Fields within a row are separated by Chr(1).
             sContactsName = Split(sContacts(iSerial), Chr(1))
             sContactName = oContactFormat.GetDisplayName(sContactsName(1), sContactsName(2))
-            aMailItem = mnuParent.DropDownItems.Add(Lang.tr(30430, sContactName, "", ""))
+            aMailItem = mnuParent.DropDownItems.Add(Class8.smethod_1(30430, sContactName, "", ""))
             ' The name prefix ("open", "mailto", "qq") tells doContactClick which action to take.
             ' The Tag carries the ROWID, the addresses or the QQ number.
             aMailItem.Name = "open" & sContactsName(0)
@@ -518,7 +518,7 @@ Partial Friend Class frmMain
             AddHandler aMailItem.Click, AddressOf doContactClick
             If sContactsName(3) = "" And sContactsName(4) = "" Then
             Else
-                aMailItem = mnuParent.DropDownItems.Add(Lang.tr(30431, sContactName, "", ""))
+                aMailItem = mnuParent.DropDownItems.Add(Class8.smethod_1(30431, sContactName, "", ""))
                 aMailItem.Name = "mailto" & sContactsName(0)
                 sEmail = ""
                 AddHandler aMailItem.Click, AddressOf doContactClick
@@ -548,7 +548,7 @@ Partial Friend Class frmMain
             End If
             If sContactsName(5) = "" Then
             Else
-                aMailItem = mnuParent.DropDownItems.Add(Lang.tr(30432, sContactName, "", ""))
+                aMailItem = mnuParent.DropDownItems.Add(Class8.smethod_1(30432, sContactName, "", ""))
                 aMailItem.Name = "qq" & sContactsName(0)
                 aMailItem.Tag = sContactsName(5)
                 AddHandler aMailItem.Click, AddressOf doContactClick

@@ -46,7 +46,7 @@ Friend Class frmRegist
         SaveSet("CyveRo", "Register6", "Name71", modGeneral.NameU)
         SaveSet("CyveRo", "Register6", "SN11", UCase(modGeneral.SNU))
 
-        MsgBox(sd(20908), MsgBoxStyle.Information Or MsgBoxStyle.OKOnly)
+        MsgBox(Class8.smethod_2(20908), MsgBoxStyle.Information Or MsgBoxStyle.OKOnly)
         Me.Close()
     End Sub
     Private Sub Command2_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command2.Click

@@ -157,12 +157,12 @@ skip:
         writeln(sbHtml, "")
         writeln(sbHtml, "")
         writeln(sbHtml, "")
-        Call writeln(sbHtml, "<meta name=""GENERATOR"" content=""" & My.Application.Info.CompanyName & "--" & VersionNumber(2000) & """>")
+        Call writeln(sbHtml, "<meta name=""GENERATOR"" content=""" & My.Application.Info.CompanyName & "--" & Class8.smethod_2(2000) & """>")
         If strTitle <> "" Then
             writeln(sbHtml, "<title>" & txtTitle.Text & "</title>")
         End If
         If blnNoStyle Then GoTo 1
-        writeln(sbHtml, "<STYLE type='text/css'> body, table {font-family:'" & VersionNumber(1000) & "'; font-size: 14px; line-height:18px;}</STYLE>")
+        writeln(sbHtml, "<STYLE type='text/css'> body, table {font-family:'" & Class8.smethod_2(1000) & "'; font-size: 14px; line-height:18px;}</STYLE>")
 
 1:
         Call writeln(sbHtml, "")

@@ -286,12 +286,12 @@ Public Class CloudCalendarSync
                 Case 5 'CalDAV
                     sServerPrefix = sURL
             End Select
-            ReportProgress(ResourceStrings.GetLanguageFormat(45003, sCurrentServer & ResourceStrings.GetLanguage(30111), "", ""), 1)
+            ReportProgress(Class8.smethod_1(45003, sCurrentServer & Class8.smethod_2(30111), "", ""), 1)
 
             sAPPSELECT = "ROWID," & sAPPTAG & "," & sAPPURL & ",Subject,Start,End,Body,ReminderTimeBeforeStart,RecurrenceType,PatternEndDate,DayOfWeekMask,Interval,ExceptList,Location"
 
             If ProviderKind = 2 Then
-                ReportProgress(ResourceStrings.GetLanguageFormat(45003, sCurrentServer & ResourceStrings.GetLanguage(30111), "", ""), 2)
+                ReportProgress(Class8.smethod_1(45003, sCurrentServer & Class8.smethod_2(30111), "", ""), 2)
             ElseIf ProviderKind = 5 Then
                 ' CalDAV uses its URL directly as the calendar home; Yahoo, Google and ownCloud
                 ' use the user name.
@@ -312,7 +312,7 @@ Public Class CloudCalendarSync
             ' Nothing more happens when no calendar was found.
             GetiCloudFolderList(sAccountPath)
             If ServerData.Count <> 0 Then
-                ReportProgress(ResourceStrings.GetLanguageFormat(45003, sCurrentServer & ResourceStrings.GetLanguage(30111), "", ""), 3)
+                ReportProgress(Class8.smethod_1(45003, sCurrentServer & Class8.smethod_2(30111), "", ""), 3)
                 If ServerData.Count = 0 Then Return
                 SyncEventChanges()
                 Return
@@ -424,7 +424,7 @@ Public Class CloudCalendarSync
                     Next
                 Next
             End If
-            ReportProgress(ResourceStrings.GetLanguageFormat(45003, sCurrentServer & ResourceStrings.GetLanguage(30111), "", ""), 4)
+            ReportProgress(Class8.smethod_1(45003, sCurrentServer & Class8.smethod_2(30111), "", ""), 4)
             CompleteSync()
         Catch ex As Exception
             ReportProgress(ex.Message, -1)
@@ -943,9 +943,9 @@ Public Class CloudCalendarSync
         Dim i As Integer
         Dim Added As Boolean
         Select Case CalendarTemp.DisplayName
-            Case ResourceStrings.GetLanguage(21252)
+            Case Class8.smethod_2(21252)
                 CalendarTemp.ColorIndex = 1
-            Case ResourceStrings.GetLanguage(21253)
+            Case Class8.smethod_2(21253)
                 CalendarTemp.ColorIndex = 2
             Case Else
                 For i = 3 To 11
@@ -957,7 +957,7 @@ Public Class CloudCalendarSync
                 If Not Added Then
                     'add a new calendar
                     For i = 3 To 11
-                        If AppState.GetUserSetting("Calendar", "NT_" & i, "") = "" Or AppState.GetUserSetting("Calendar", "NT_" & i, "") = ResourceStrings.GetLanguage(21254) & " " & i - 2 Then
+                        If AppState.GetUserSetting("Calendar", "NT_" & i, "") = "" Or AppState.GetUserSetting("Calendar", "NT_" & i, "") = Class8.smethod_2(21254) & " " & i - 2 Then
                             CalendarTemp.ColorIndex = i
                             AppState.SaveUserSetting("Calendar", "NT_" & i, CalendarTemp.DisplayName)
                             AppState.SaveUserSetting("Calendar", "T_" & i, System.Drawing.ColorTranslator.ToOle(CalendarTemp.Color).ToString)
@@ -1908,11 +1908,11 @@ Public Class CloudCalendarSync
             AppState.DB.BeginTransaction("cloud")
             sServerRows = CollectOrphanedRows(sServerRows)
             AppState.DB.Commit("cloud")
-            ReportProgress(ResourceStrings.GetLanguageFormat(45003, sCurrentServer & ResourceStrings.GetLanguage(30111), "", ""), 5)
+            ReportProgress(Class8.smethod_1(45003, sCurrentServer & Class8.smethod_2(30111), "", ""), 5)
             If sServerRows <> "" Then
                 RareContacts(sServerRows)
             End If
-            ReportProgress(ResourceStrings.GetLanguageFormat(45003, sCurrentServer & ResourceStrings.GetLanguage(30111), "", ""), 6)
+            ReportProgress(Class8.smethod_1(45003, sCurrentServer & Class8.smethod_2(30111), "", ""), 6)
             ApplyCalendarStyles()
             UpdateStatusText()
         Catch ex As Exception

@@ -18,7 +18,7 @@ Public Class MapForm
         MhtBuilder.ResourceLoadFormStrings(Me)
         With Me.MapBrowser
             .Navigate("about:blank")
-            .Document.Write("<center>" + ResourceStrings.LoadResString(60026) + "<br><img src='" + ToLocalFileUrl(g_AppPath + "icons\loading.gif").ToString() + "'></center>")
+            .Document.Write("<center>" + Class8.smethod_2(60026) + "<br><img src='" + ToLocalFileUrl(g_AppPath + "icons\loading.gif").ToString() + "'></center>")
         End With
         HashQuery = GetListViewCheckedString(MainForm.lvListView)
         bgGetData.WorkerSupportsCancellation = True
@@ -236,7 +236,7 @@ Public Class MapForm
 
     Private Sub bgGetData_RunWorkerCompleted(sender As Object, e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles bgGetData.RunWorkerCompleted
         MapBrowser.Navigate(FileMap)
-        InfoLabel.Text = ResourceStrings.FormatResString(60022, DataCount, "", "")
+        InfoLabel.Text = Class8.smethod_1(60022, DataCount, "", "")
     End Sub
 
 End Class

@@ -64,7 +64,7 @@ Friend Class frmAbout
         Exit Sub
 
 errLabel:
-        MsgBox(Translate(20104), MsgBoxStyle.Information)
+        MsgBox(Class8.smethod_2(20104), MsgBoxStyle.Information)
 
     End Sub
 
@@ -80,7 +80,7 @@ errLabel:
 
         If bAlreadyRegistered Then
 
-            lblRegister.Text = Translate(20106)
+            lblRegister.Text = Class8.smethod_2(20106)
 
         Else
 
@@ -91,12 +91,12 @@ errLabel:
                 If sBuf = "" Then
                     ' Labels treat a single & as an access-key marker, so doubling keeps
                     ' ampersands in the name visible.
-                    lblRegister.Text = Translate(20105) & Replace(GetINIString("WinPIM", "Register6", "Name71", ""), "&", "&&")
+                    lblRegister.Text = Class8.smethod_2(20105) & Replace(GetINIString("WinPIM", "Register6", "Name71", ""), "&", "&&")
                 Else
-                    lblRegister.Text = Translate(20105) & Replace(sBuf, "&", "&&")
+                    lblRegister.Text = Class8.smethod_2(20105) & Replace(sBuf, "&", "&&")
                 End If
             Else
-                lblRegister.Text = Translate(20105) & Replace(GetINIString("WinPIM", "Register6", "Name75", ""), "&", "&&")
+                lblRegister.Text = Class8.smethod_2(20105) & Replace(GetINIString("WinPIM", "Register6", "Name75", ""), "&", "&&")
             End If
         End If
 
@@ -104,9 +104,9 @@ errLabel:
 
         Select Case lJustUpgraded
             Case 1 ' Just upgraded to new version
-                lblTitle.Text = lblTitle.Text & " " & Translate(20119)
+                lblTitle.Text = lblTitle.Text & " " & Class8.smethod_2(20119)
             Case 2 ' Evaluation version
-                lblTitle.Text = lblTitle.Text & " " & Translate(20120)
+                lblTitle.Text = lblTitle.Text & " " & Class8.smethod_2(20120)
         End Select
 
         ' Activate about dialog. 

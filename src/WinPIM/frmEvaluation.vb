@@ -105,7 +105,7 @@ Friend Class frmEvaluation
         Common.objCommon.ResourceLoadFormStrings(Me)
         '残り日数
         Dim egg As Integer = Common.GetRemainingDays()
-        lblUses.Text = modResource.LoadFormatString(22407, egg, "", "")
+        lblUses.Text = Class8.smethod_1(22407, egg, "", "")
 
         'iniファイルから使用するエディションを取得
         Select Case Common.ReadIniSetting("WinPIM", "Setting", "UseEdition", 1)

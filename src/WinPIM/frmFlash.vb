@@ -20,7 +20,7 @@ Friend Class frmFlash
         If Not bolShowShare Then
 
         
-            lblRegister.Text = LoadResString(20105)
+            lblRegister.Text = Class8.smethod_2(20105)
             Dim Reg As String = ReadSetting_Renamed("WinPIM", "Register6", "1", "sampleuser[URET]")
             If Reg = "" Then
                 ' Ampersands are doubled so the label shows them instead of treating them as
@@ -31,16 +31,16 @@ Friend Class frmFlash
             End If
             lblRegName.Visible = True
             If g_Licence1 = 1 Then
-                lblEdition.Text = LoadResString(20119)
+                lblEdition.Text = Class8.smethod_2(20119)
             Else
-                lblEdition.Text = LoadResString(20120)
+                lblEdition.Text = Class8.smethod_2(20120)
             End If
         Else
-            lblRegister.Text = Resources.LoadResString(20106)
+            lblRegister.Text = Class8.smethod_2(20106)
             If Not bolShowFee Then
-                lblEdition.Text = Resources.LoadResString(20118)
+                lblEdition.Text = Class8.smethod_2(20118)
             Else
-                lblEdition.Text = Resources.LoadResString(22413)
+                lblEdition.Text = Class8.smethod_2(22413)
             End If
         End If
         lblCopyright.Top = Me.Height - lblCopyright.Height - 40

@@ -112,11 +112,11 @@ Partial Public Class frmFolderSync
         '同期項目
         lstA.Columns(0).AutoResize(ColumnHeaderAutoResizeStyle.HeaderSize)
 
-        lstA.Items.Add(GetResString(30110))
-        lstA.Items.Add(GetResString(30111))
-        lstA.Items.Add(GetResString(30115))
-        lstA.Items.Add(GetResString(30117))
-        lstA.Items.Add(GetResString(10414))
+        lstA.Items.Add(Class8.smethod_2(30110))
+        lstA.Items.Add(Class8.smethod_2(30111))
+        lstA.Items.Add(Class8.smethod_2(30115))
+        lstA.Items.Add(Class8.smethod_2(30117))
+        lstA.Items.Add(Class8.smethod_2(10414))
 
         '過去設定した値取得
         iSyncInfo = CInt(GetSetting("SyncFolder", "Sync_Items", CStr(&HFF)))
@@ -131,8 +131,8 @@ Partial Public Class frmFolderSync
 
         '同期タイプ（手動、自動）
         cboA = cboSync
-        cboA.Items.Add(GetResString(50503))
-        cboA.Items.Add(GetResString(50504))
+        cboA.Items.Add(Class8.smethod_2(50503))
+        cboA.Items.Add(Class8.smethod_2(50504))
         ' The saved value must be 0 or 1. Any other value makes SelectedIndex throw.
         cboA.SelectedIndex = CInt(GetSetting("SyncFolder", "Sync_Auto", CStr(0)))
         cboA = Nothing
@@ -153,7 +153,7 @@ Partial Public Class frmFolderSync
 
         With Dialog
             'タイトル
-            .Description = GetResString(20708)
+            .Description = Class8.smethod_2(20708)
 
             If .ShowDialog = DialogResult.OK Then
                 strPath = .SelectedPath
@@ -206,7 +206,7 @@ Partial Public Class frmFolderSync
         ' Items.Count acts as a truth value here. With an empty user list and a blank user, both
         ' the login and the save are skipped, yet the dialog still closes with bolOK set.
         If cboUser.Text = "" And cboUser.Items.Count Then
-            MsgBox(GetResString(20709), vbExclamation)
+            MsgBox(Class8.smethod_2(20709), vbExclamation)
             Exit Sub
         Else
 
@@ -232,7 +232,7 @@ Partial Public Class frmFolderSync
                 Else
                     'エラー
                     DB.CloseDB()
-                    MsgBox(GetResString(30502), vbExclamation)
+                    MsgBox(Class8.smethod_2(30502), vbExclamation)
                     Return
                 End If
             End If

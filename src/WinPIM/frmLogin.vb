@@ -62,7 +62,7 @@ Partial Friend Class frmLogin
                 strDB = strDB & ":6512"
             Else
                 If Not IsNumeric(Mid(strDB, p + 1)) Then
-                    MsgBox(Lang.ResString(21208), MsgBoxStyle.Exclamation)
+                    MsgBox(Class8.smethod_2(21208), MsgBoxStyle.Exclamation)
                     Exit Sub
                 End If
             End If
@@ -185,7 +185,7 @@ Partial Friend Class frmLogin
         cboUser.Items.Clear()
         user.DataFolder = g_strDefaultDataFolder
         If user.DataFolder = "" Then
-            MsgBox(Lang.ResStringFormat(20725, g_strDefaultDataFolder, "", ""), MsgBoxStyle.Exclamation)
+            MsgBox(Class8.smethod_1(20725, g_strDefaultDataFolder, "", ""), MsgBoxStyle.Exclamation)
             Exit Sub
         End If
 
@@ -305,9 +305,9 @@ Partial Friend Class frmLogin
         Next i
         ContextMenuStrip1.Items.Add("-")
         Dim x As ToolStripItem
-        x = ContextMenuStrip1.Items.Add(Lang.ResString(20726))
+        x = ContextMenuStrip1.Items.Add(Class8.smethod_2(20726))
         AddHandler x.MouseUp, AddressOf MenuItem2_Click
-        x = ContextMenuStrip1.Items.Add(Lang.ResString(20727))
+        x = ContextMenuStrip1.Items.Add(Class8.smethod_2(20727))
         AddHandler x.MouseUp, AddressOf MenuItem2_Click
 
     End Sub
@@ -366,7 +366,7 @@ Partial Friend Class frmLogin
     Private Sub MenuItem2_Click(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
         ' The two action items are told apart by text, so resource strings 20726 and 20727 must
         ' differ.
-        If sender.text = Lang.ResString(20726) Then
+        If sender.text = Class8.smethod_2(20726) Then
             CreateUser()
         Else
             AddNewServer()

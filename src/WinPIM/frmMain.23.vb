@@ -38,9 +38,9 @@ Partial Friend Class frmMain
         ' out. Full builds hide the check, register and evaluation entries.
         If b_REISDEMO Then
             If Not g_bTrialExpired Then
-                MenuItem_47.Text = LoadResString(22416)
+                MenuItem_47.Text = Class8.smethod_2(22416)
             Else
-                MenuItem_47.Text = LoadResString(22415)
+                MenuItem_47.Text = Class8.smethod_2(22415)
             End If
         Else
             MenuItem_36.Visible = False

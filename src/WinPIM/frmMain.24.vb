@@ -150,7 +150,7 @@ Partial Class frmMain
 
         Dim strText As String
 
-        If Not commonUtil.InputBoxEx(GetResString(50148), strText, GetResString(50147), "") Then Return
+        If Not commonUtil.InputBoxEx(Class8.smethod_2(50148), strText, Class8.smethod_2(50147), "") Then Return
 
         If CheckReadOnly() Then Return
 
@@ -274,12 +274,12 @@ Partial Class frmMain
         ' up.
         mICalStyle.DropDownItems.Clear()
 
-        Dim strStyle As String = GetResString(40041) & vbTab & GetResString(21252) & vbTab & GetResString(21253)
+        Dim strStyle As String = Class8.smethod_2(40041) & vbTab & Class8.smethod_2(21252) & vbTab & Class8.smethod_2(21253)
         Dim i As Integer
         ' Three fixed styles come first, then nine named ones (NT_3 to NT_11), twelve in all. Each
         ' item's Tag is its position, 0 to 11, which method_425 stores as the style.
         For i = 3 To 11
-            strStyle = strStyle & vbTab & ReadIniValue("Calendar", "NT_" & i, GetResString(21254) & " " & (i - 2))
+            strStyle = strStyle & vbTab & ReadIniValue("Calendar", "NT_" & i, Class8.smethod_2(21254) & " " & (i - 2))
         Next
 
         Dim str() As String = Split(strStyle, vbTab)
@@ -317,7 +317,7 @@ Partial Class frmMain
 
     Private Sub mICalDel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mICalDel.Click
 
-        If MsgBox(GetResString(21909) & vbCrLf & iCalMenu.Tag.text, MsgBoxStyle.Information Or MsgBoxStyle.OkCancel) <> MsgBoxResult.Ok Then Return
+        If MsgBox(Class8.smethod_2(21909) & vbCrLf & iCalMenu.Tag.text, MsgBoxStyle.Information Or MsgBoxStyle.OkCancel) <> MsgBoxResult.Ok Then Return
 
         Dim strIniFile As String = ReadIniFile("Calendar", Mid(iCalMenu.Tag.Name, 5), "")
         Dim strSplit() As String = Split(strIniFile, vbTab)
@@ -445,19 +445,19 @@ Partial Class frmMain
 
     Private Sub method_429() Handles lvListView.Event_0
 
-        method_45(GetResStringFormat(30131, lvListView.Items.Count, lvListView.method_9(), ""))
+        method_45(Class8.smethod_1(30131, lvListView.Items.Count, lvListView.method_9(), ""))
 
     End Sub
 
     Private Sub method_430() Handles lvInfo.Event_0
 
-        method_45(GetResStringFormat(30131, lvInfo.Items.Count, lvInfo.method_9(), ""))
+        method_45(Class8.smethod_1(30131, lvInfo.Items.Count, lvInfo.method_9(), ""))
 
     End Sub
 
     Private Sub method_431() Handles lvMail.Event_0
 
-        method_45(GetResStringFormat(30131, lvMail.Items.Count, lvMail.method_9(), ""))
+        method_45(Class8.smethod_1(30131, lvMail.Items.Count, lvMail.method_9(), ""))
 
     End Sub
 
@@ -561,19 +561,19 @@ Partial Class frmMain
 
         End If
 
-        method_45(GetResStringFormat(30131, lvTask.Items.Count, lvTask.method_9(), ""))
+        method_45(Class8.smethod_1(30131, lvTask.Items.Count, lvTask.method_9(), ""))
 
     End Sub
 
     Private Sub method_433() Handles lvTask.Event_0
 
-        method_45(GetResStringFormat(30131, lvTask.Items.Count, lvTask.method_9(), ""))
+        method_45(Class8.smethod_1(30131, lvTask.Items.Count, lvTask.method_9(), ""))
 
     End Sub
 
     Private Sub method_434() Handles lvTime.Event_0
 
-        method_45(GetResStringFormat(30131, lvTime.Items.Count, lvTime.method_9(), ""))
+        method_45(Class8.smethod_1(30131, lvTime.Items.Count, lvTime.method_9(), ""))
 
     End Sub
 

@@ -12,9 +12,9 @@ Partial Friend Class frmMain
         ' Integer And Boolean is a bitwise And, so the count is shown only when total is nonzero
         ' and not in viewer mode.
         If total And Not IsViewerMode Then
-            rootNode.Text = Lang(33028) & " (" & total & ")"
+            rootNode.Text = Class8.smethod_2(33028) & " (" & total & ")"
         Else
-            rootNode.Text = Lang(33028)
+            rootNode.Text = Class8.smethod_2(33028)
         End If
 
         tagNode = rootNode.FirstNode
@@ -60,10 +60,10 @@ Partial Friend Class frmMain
         tvTreeView.Dock = DockStyle.Fill
         tvTreeView.TreeViewNodeSorter = New WinPIM15.TreeViewSorter
         tvTreeView.Nodes.Clear()
-        Dim node As TreeNode = tvTreeView.Nodes.Add("C_0", Lang(30214), "CONTACT", "CONTACT")
+        Dim node As TreeNode = tvTreeView.Nodes.Add("C_0", Class8.smethod_2(30214), "CONTACT", "CONTACT")
         node.Tag = 0
         node.Expand()
-        node = tvTreeView.Nodes.Add("Recent", Lang(50073), "AContactsRecent", "AContactsRecent")
+        node = tvTreeView.Nodes.Add("Recent", Class8.smethod_2(50073), "AContactsRecent", "AContactsRecent")
         node.Tag = "Recent"
         node = tvTreeView.Nodes.Item("C_0").Nodes.Add("C_1", "", "CONTACT", "CONTACT")
         node.Tag = CStr(1)
@@ -109,16 +109,16 @@ Partial Friend Class frmMain
     Public Sub UpdateTitle()
         Dim title As String
         If IsViewerMode Then
-            title = Lang(22413) & " - "
+            title = Class8.smethod_2(22413) & " - "
         ElseIf IsSharedMode Then
-            title = Lang(20106) & " - "
+            title = Class8.smethod_2(20106) & " - "
         End If
-        title = title & ProfileName & IIf(IsWritable, "", "(" & Lang(21119) & ")")
+        title = title & ProfileName & IIf(IsWritable, "", "(" & Class8.smethod_2(21119) & ")")
         Select Case CurrentView
             Case 7
-                title = title & " - " & Lang(30111)
+                title = title & " - " & Class8.smethod_2(30111)
             Case 9
-                title = title & " - " & Lang(30113)
+                title = title & " - " & Class8.smethod_2(30113)
         End Select
         Me.Text = title
 
@@ -145,7 +145,7 @@ Partial Friend Class frmMain
         ' code.
         If position <= Len(RegisteredName) Then Exit Sub
 
-        Dim languageMark As String = Lang(2000)
+        Dim languageMark As String = Class8.smethod_2(2000)
         If Asc(Strings.Left(languageMark, 1)) < 0 Then
             If Len(languageMark) > 2 Then
                 RegisteredName = Mid(languageMark, 3, 1) & RegisteredName

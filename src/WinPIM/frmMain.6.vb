@@ -95,7 +95,7 @@ Partial Friend Class frmMain
                 aSize(usertableCnt) = VB6.TwipsToPixelsX(CShort(aSize(usertableCnt)))
             Next
 
-            lvListView.Columns.Add("Name", MsgTxt(21602) & "  ", CInt(aSize(0)))
+            lvListView.Columns.Add("Name", Class8.smethod_2(21602) & "  ", CInt(aSize(0)))
 
             Dim cnt As Int16
             Dim Index As Int16
@@ -127,12 +127,12 @@ Partial Friend Class frmMain
 
             End If
         Else
-            lvListView.Columns.Add("Name", MsgTxt(21602) & "  ", 100)
+            lvListView.Columns.Add("Name", Class8.smethod_2(21602) & "  ", 100)
         End If
 
         If tvTreeView.SelectedNode.Name <> "Recent" Then Exit Sub
 
-        HeaderColumn = lvListView.Columns.Add("", MsgTxt(50082), 100)
+        HeaderColumn = lvListView.Columns.Add("", Class8.smethod_2(50082), 100)
         HeaderColumn.Tag = "Date"
         HeaderColumn.Name = "Recent"
     End Sub
@@ -187,7 +187,7 @@ Partial Friend Class frmMain
         End If
 
         pubDBContact.NewContact()
-        pubDBContact.SetField(39, MsgTxt(30130))
+        pubDBContact.SetField(39, Class8.smethod_2(30130))
 
         If _PublicGetSetting("Setting", "Private", 0) <> 0 Then
             pubDBContact.SetField(85, pubDBUser)
@@ -414,7 +414,7 @@ Partial Friend Class frmMain
         End If
 
         ' Runs on every click, including clicks on empty space.
-        MainStatusLabel(MsgTxtFormat(30131, lvListView.Items.Count, lvListView.GetCheckedCount(), ""))
+        MainStatusLabel(Class8.smethod_1(30131, lvListView.Items.Count, lvListView.GetCheckedCount(), ""))
 
     End Sub
 
@@ -553,7 +553,7 @@ Partial Friend Class frmMain
                 Exit Sub
             End If
 
-            prefixText = " " & MsgTxt(20403)
+            prefixText = " " & Class8.smethod_2(20403)
             GetTreeNodeID(.SelectedNode.Name, nodeID)
 
             pubContactManager.DeleteItem(nodeID, -1, GetFullPath(.SelectedNode.Text) & prefixText)

@@ -24,14 +24,14 @@ Public Class frmMoveable
         Dim TargetDrive As String
         Dim bolNotTransportable As Boolean = Not IsTransportable(False, 3)
         If bolNotTransportable Then
-            If MsgBox(TextFormatter(LoadResString(50408), LoadResString(21339), "", "") & Chr(13) & Chr(10) & LoadResString(50410), MsgBoxStyle.OkCancel + MsgBoxStyle.Exclamation) = MsgBoxResult.Cancel Then Exit Sub
+            If MsgBox(TextFormatter(Class8.smethod_2(50408), Class8.smethod_2(21339), "", "") & Chr(13) & Chr(10) & Class8.smethod_2(50410), MsgBoxStyle.OkCancel + MsgBoxStyle.Exclamation) = MsgBoxResult.Cancel Then Exit Sub
         End If
-        If bolUseCommonData Then If MsgBox(LoadResString(50409) & Chr(13) & Chr(10) & LoadResString(50410), MsgBoxStyle.OkCancel + MsgBoxStyle.Exclamation) = MsgBoxResult.Cancel Then Exit Sub
+        If bolUseCommonData Then If MsgBox(Class8.smethod_2(50409) & Chr(13) & Chr(10) & Class8.smethod_2(50410), MsgBoxStyle.OkCancel + MsgBoxStyle.Exclamation) = MsgBoxResult.Cancel Then Exit Sub
 
         ' An empty drive list must stop here, because the drive letter below is cut from the
         ' selected text.
         If cboDisc.Items.Count = 0 Then
-            MsgBox(LoadResString(50405), MsgBoxStyle.Exclamation)
+            MsgBox(Class8.smethod_2(50405), MsgBoxStyle.Exclamation)
             Me.Close()
             Exit Sub
         End If
@@ -44,7 +44,7 @@ Public Class frmMoveable
         If Not FileExists(TargetDrive) Then
             MkDir(TargetDrive)
         Else
-            If MsgBox(LoadResString(50406), MsgBoxStyle.OkCancel) = MsgBoxResult.Cancel Then Exit Sub
+            If MsgBox(Class8.smethod_2(50406), MsgBoxStyle.OkCancel) = MsgBoxResult.Cancel Then Exit Sub
         End If
 
         TargetDrive = TargetDrive & "\"
@@ -83,7 +83,7 @@ Public Class frmMoveable
         common.SaveSettingEx(TargetDrive & "winpim.ini", "Setting", "Name71", ReadSetting_Renamed("WinPIM", "Setting", "Name71", ""))
         common.SaveSettingEx(TargetDrive & "winpim.ini", "Register6", "WABName", ReadSetting_Renamed("WinPIM", "Register6", "WABName", ""))
         common.SaveSettingEx(TargetDrive & "winpim.ini", "Register6", "WABCode", ReadSetting_Renamed("WinPIM", "Register6", "WABCode", ""))
-        MsgBox(LoadResString(50407), MsgBoxStyle.Information)
+        MsgBox(Class8.smethod_2(50407), MsgBoxStyle.Information)
         ' Close from code also arrives as UserClosing, so cmdGo must be enabled first or the close
         ' is cancelled.
         cmdGo.Enabled = True

@@ -50,7 +50,7 @@ Friend Class frmProp
         ' Single quotes in the path are doubled to keep the SQL literal intact. Every row whose
         ' ROWID appears in SelSql gets the same photo and company value.
         ContactDB.Execute("update [main] set Photo='" & Replace(sPhoto, "'", "''") & "',CustomField5='" & sCompany & "' where ROWID in (" & SelSql & ")", True)
-        MsgBox(ResourceLoadString(21414), MsgBoxStyle.Information)
+        MsgBox(Class8.smethod_2(21414), MsgBoxStyle.Information)
     End Sub
 
     Private Sub cmdCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdCancel.Click
@@ -203,9 +203,9 @@ Friend Class frmProp
         ' blank is 0, then 1 to 3.
         With cboColor '颜色类型
             .Items.Add("")
-            .Items.Add(ResourceLoadString(10925))
-            .Items.Add(ResourceLoadString(10926))
-            .Items.Add(ResourceLoadString(10927))
+            .Items.Add(Class8.smethod_2(10925))
+            .Items.Add(Class8.smethod_2(10926))
+            .Items.Add(Class8.smethod_2(10927))
         End With
 
         If nListType <> 11 Then
@@ -398,7 +398,7 @@ Friend Class frmProp
     Private Sub mnuBrowser_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuBrowser.Click
         Dim cd As System.Windows.Forms.OpenFileDialog = New System.Windows.Forms.OpenFileDialog()
         Dim sPath As String
-        cd.Filter = ResourceLoadString(30203)
+        cd.Filter = Class8.smethod_2(30203)
         cd.ShowDialog()
         sPath = cd.FileName
         If sPath = "" Then Exit Sub

@@ -41,7 +41,7 @@ Friend Class frmRule
 		
 		If lvRule.Items.Count = 0 Then Exit Sub
 		
-		If MsgBox(GetResString(21909), MsgBoxStyle.OkCancel) <> MsgBoxResult.Ok Then Exit Sub
+		If MsgBox(Class8.smethod_2(21909), MsgBoxStyle.OkCancel) <> MsgBoxResult.Ok Then Exit Sub
 		
 		
 		GetI(lvRule.FocusedItem.Name, index)
@@ -86,7 +86,7 @@ Friend Class frmRule
 		Dim active As Boolean
 		
 		If Trim(txtName.Text) = "" Then
-			MsgBox(GetResString(20820), MsgBoxStyle.Exclamation)
+			MsgBox(Class8.smethod_2(20820), MsgBoxStyle.Exclamation)
 			txtName.Focus()
 			SaveRule = False
 			Exit Function
@@ -100,7 +100,7 @@ Friend Class frmRule
 		Next I
 		
 		If active = False Then
-			MsgBox(GetResString(33209), MsgBoxStyle.Exclamation)
+			MsgBox(Class8.smethod_2(33209), MsgBoxStyle.Exclamation)
 			lvCondition.Focus()
 			SaveRule = False
 			Exit Function
@@ -115,7 +115,7 @@ Friend Class frmRule
 		Next I
 		
 		If active = False Then
-			MsgBox(GetResString(33210), MsgBoxStyle.Exclamation)
+			MsgBox(Class8.smethod_2(33210), MsgBoxStyle.Exclamation)
 			lvAction.Focus()
 			SaveRule = False
 			Exit Function
@@ -159,7 +159,7 @@ Friend Class frmRule
 		' Save is enabled only in an edit state, so this asks about unsaved edits. Cancel keeps
 		' the form open, Yes keeps it open if validation fails, and No discards.
 		If cmdSave.Enabled Then
-			Select Case MsgBox(GetResString(30404), MsgBoxStyle.YesNoCancel)
+			Select Case MsgBox(Class8.smethod_2(30404), MsgBoxStyle.YesNoCancel)
 				Case MsgBoxResult.Cancel
 					eventArgs.Cancel = True
 				Case MsgBoxResult.Yes
@@ -246,12 +246,12 @@ Friend Class frmRule
 		
 		With lvCondition
 			.Items.Clear()
-			.Items.Add(GetResString(33201, GetResString(33007), "...", ""))
-			.Items.Add(GetResString(33201, GetResString(21921), "...", ""))
-			.Items.Add(GetResString(33201, GetResString(33008), "...", ""))
-			.Items.Add(GetResString(33201, GetResString(33012), "...", ""))
-			.Items.Add(GetResString(33202, "...", "", ""))
-			.Items.Add(GetResString(33203))
+			.Items.Add(Class8.smethod_1(33201, Class8.smethod_2(33007), "...", ""))
+			.Items.Add(Class8.smethod_1(33201, Class8.smethod_2(21921), "...", ""))
+			.Items.Add(Class8.smethod_1(33201, Class8.smethod_2(33008), "...", ""))
+			.Items.Add(Class8.smethod_1(33201, Class8.smethod_2(33012), "...", ""))
+			.Items.Add(Class8.smethod_1(33202, "...", "", ""))
+			.Items.Add(Class8.smethod_2(33203))
 			
 			' SubItems(1).Tag keeps the caption template with "..." so a value can be substituted
 			' again later. SubItems(2).Tag keeps the code that SaveRule writes. Only the first
@@ -275,9 +275,9 @@ Friend Class frmRule
 		
 		With lvAction
 			.Items.Clear()
-			.Items.Add(GetResString(33204, "...", "", ""))
-			.Items.Add(GetResString(33205, "...", "", ""))
-			.Items.Add(GetResString(33206, "...", "", ""))
+			.Items.Add(Class8.smethod_1(33204, "...", "", ""))
+			.Items.Add(Class8.smethod_1(33205, "...", "", ""))
+			.Items.Add(Class8.smethod_1(33206, "...", "", ""))
 			For I = 0 To .Items.Count - 1
 				.Items(I).Name = item(I)
 				.Items(I).SubItems.Add("...")

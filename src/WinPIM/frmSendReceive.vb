@@ -157,7 +157,7 @@ Partial Friend Class frmSendReceive
 		iAccountCRC = crc.Value
 
 		With POPS
-			ShowStatus(GetUIStringFormat(32030, GetSetting("MailAccount" & iAccount, "POP3", ""), "", ""))
+			ShowStatus(Class8.smethod_1(32030, GetSetting("MailAccount" & iAccount, "POP3", ""), "", ""))
 			Me.Invoke(dUpdate, 0, New String() {""})
 			' The same Pop3 object is reused for every account, so any earlier session is closed
 			' first.
@@ -206,8 +206,8 @@ Partial Friend Class frmSendReceive
 
 				' UI strings hold "&&" for a literal ampersand; this turns them into the single
 				' "&" form used by remote-list actions.
-				sGetCopy = Replace(GetUIString(33105), "&&", "&")
-				sGetDelete = Replace(GetUIString(33106), "&&", "&")
+				sGetCopy = Replace(Class8.smethod_2(33105), "&&", "&")
+				sGetDelete = Replace(Class8.smethod_2(33106), "&&", "&")
 				iMessageCount = 0
 				iMessageIndex = 0
 
@@ -301,7 +301,7 @@ Partial Friend Class frmSendReceive
 						Next
 						If iFound >= 0 Then
 							sAction = Replace(aRemoteItems(iFound).sAction, "&", "&&")
-							If sAction = GetUIString(33107) Then
+							If sAction = Class8.smethod_2(33107) Then
 								aMessages(k).bSelected = False
 								AppendList(sRemoved, sRemoveKey, ",", False)
 							End If
@@ -320,7 +320,7 @@ Partial Friend Class frmSendReceive
 						Case 0
 							If aMessages(k).bSelected Then
 								iMessageIndex = iMessageIndex + 1
-								ShowStatus(GetUIStringFormat(32054, CStr(iMessageIndex), iMessageCount & ", " & FormatSize(aMessages(k).iSize) & "/" & FormatSize(lTotalSize), ""))
+								ShowStatus(Class8.smethod_1(32054, CStr(iMessageIndex), iMessageCount & ", " & FormatSize(aMessages(k).iSize) & "/" & FormatSize(lTotalSize), ""))
 								bMailInstalled = False
 								' POP3 message numbers start at 1, while aMessages starts at 0.
 								.GetMessage(k + 1, ms)
@@ -342,14 +342,14 @@ Partial Friend Class frmSendReceive
 						Case 1
 							iMessageIndex = iMessageIndex + 1
 							If iMessageIndex <= iMessageCount Then
-								ShowStatus(GetUIStringFormat(32054, CStr(iMessageIndex), CStr(iMessageCount), ""))
+								ShowStatus(Class8.smethod_1(32054, CStr(iMessageIndex), CStr(iMessageCount), ""))
 								.GetMessageHeaders(k + 1, ms)
 								ShowHeaders(ms, k)
 							End If
 						Case 2
 							If aMessages(k).bSelected Then
 								iMessageIndex = iMessageIndex + 1
-								ShowStatus(GetUIStringFormat(32054, CStr(iMessageIndex), CStr(iMessageCount), ""))
+								ShowStatus(Class8.smethod_1(32054, CStr(iMessageIndex), CStr(iMessageCount), ""))
 								.GetMessageHeaders(k + 1, ms)
 								ShowHeaders(ms, k)
 							End If
@@ -367,7 +367,7 @@ Partial Friend Class frmSendReceive
 								Select Case sAction
 									Case sGetCopy, sGetDelete
 										iMessageIndex = iMessageIndex + 1
-										ShowStatus(GetUIStringFormat(32054, CStr(iMessageIndex), iMessageCount & ", " & FormatSize(aMessages(k).iSize) & "/" & FormatSize(lTotalSize), ""))
+										ShowStatus(Class8.smethod_1(32054, CStr(iMessageIndex), iMessageCount & ", " & FormatSize(aMessages(k).iSize) & "/" & FormatSize(lTotalSize), ""))
 										bMailInstalled = False
 										.GetMessage(k + 1, ms)
 										iMessageSize = aMessages(k).iSize
@@ -384,21 +384,21 @@ Partial Friend Class frmSendReceive
 												Me.Invoke(dUpdate, 0, New String() {CStr(5), sItemKey})
 											End If
 										Else
-											ShowStatus(GetUIString(10238), sItemKey)
+											ShowStatus(Class8.smethod_2(10238), sItemKey)
 											.Delete(k + 1)
 											Me.Invoke(dUpdate, 0, New String() {CStr(5), sItemKey})
 										End If
-									Case GetUIString(10238)
-										ShowStatus(GetUIString(10238), sItemKey)
+									Case Class8.smethod_2(10238)
+										ShowStatus(Class8.smethod_2(10238), sItemKey)
 										.Delete(k + 1)
 										Me.Invoke(dUpdate, 0, New String() {CStr(5), sItemKey})
 									' This action re-selects the message only when its UIDL is not
 									' yet known.
-									Case GetUIString(33104)
+									Case Class8.smethod_2(33104)
 										If Not cUIDL.Contains(aMessages(k).sUIDL) Then
 											aMessages(k).bSelected = True
 										End If
-									Case GetUIString(33107)
+									Case Class8.smethod_2(33107)
 										If Not bSilentMode Then
 											aMessages(k).bSelected = False
 											Me.Invoke(dUpdate, 0, New String() {CStr(5), sItemKey})
@@ -415,7 +415,7 @@ Partial Friend Class frmSendReceive
 			End If
 
 			If bCancelSendReceive Then Return
-			ShowStatus(GetUIString(32039))
+			ShowStatus(Class8.smethod_2(32039))
 			.Disconnect()
 		End With
 	End Sub
@@ -475,10 +475,10 @@ Partial Friend Class frmSendReceive
 				oItem = New System.Windows.Forms.ListViewItem
 				oItem.Name = "U" & aMessages(i).sUIDL
 				If Not cUIDL.Contains(aMessages(i).sUIDL) Then
-					oItem.Text = GetUIString(IIf(bLeaveOnServer, 33105, 33106))
+					oItem.Text = Class8.smethod_2(IIf(bLeaveOnServer, 33105, 33106))
 					oItem.ImageKey = "_MAIL"
 				Else
-					oItem.Text = GetUIString(33107)
+					oItem.Text = Class8.smethod_2(33107)
 					oItem.ForeColor = ColorTranslator.FromOle(8421504)
 					oItem.ImageKey = "MAIL"
 					AppendList(sUIDLList, aMessages(i).sUIDL, ",", False)
@@ -524,7 +524,7 @@ Partial Friend Class frmSendReceive
 
 		If msData.Length = 0 Then
 			bError = True
-			Me.Invoke(dUpdate, 0, New String() {CStr(2), CStr(iAccountId), "ERROR", GetUIString(32024)})
+			Me.Invoke(dUpdate, 0, New String() {CStr(2), CStr(iAccountId), "ERROR", Class8.smethod_2(32024)})
 			Return
 		End If
 
@@ -542,18 +542,18 @@ Partial Friend Class frmSendReceive
 	Private Sub CheckMailInstalled()
 		If Not bMailInstalled Then
 			With lvAccounts.Items(iAccountId).SubItems(1)
-				.Text = GetUIString(32024)
+				.Text = Class8.smethod_2(32024)
 			End With
 			pbMail.Value = 100
 			bError = True
-			Me.Invoke(dUpdate, 0, New String() {CStr(2), CStr(iAccountId), "ERROR", GetUIString(32024)})
+			Me.Invoke(dUpdate, 0, New String() {CStr(2), CStr(iAccountId), "ERROR", Class8.smethod_2(32024)})
 		End If
 	End Sub
 
 	Private Sub ReceiveIMAP(ByVal iAccount As Integer)
 		bError = False
 		bListLoaded = False
-		ShowStatus(GetUIStringFormat(32030, GetSetting("MailAccount" & iAccount, "POP3", ""), "", ""))
+		ShowStatus(Class8.smethod_1(32030, GetSetting("MailAccount" & iAccount, "POP3", ""), "", ""))
 
 		If Not bCancelSendReceive Then
 			Dim iPos As Long
@@ -581,7 +581,7 @@ Partial Friend Class frmSendReceive
 					' 2 then 1 of 2.
 					For iPos = au.Length - 4 To 0 Step -4
 						If bCancelSendReceive Then Return
-						ShowStatus(GetUIStringFormat(32054, CStr(iPos / 4 + 1), CStr((UBound(au) + 1) / 4) & ", " & FormatSize(CLng(au(iPos))) & "/" & FormatSize(lTotalSize), ""))
+						ShowStatus(Class8.smethod_1(32054, CStr(iPos / 4 + 1), CStr((UBound(au) + 1) / 4) & ", " & FormatSize(CLng(au(iPos))) & "/" & FormatSize(lTotalSize), ""))
 						cIMAPHeader.DownloadMessage(au(iPos + 1), lTotalSize, sFolder, CShort(iAccount), Nothing, 0)
 						If cIMAPHeader.GetMessageStream() IsNot Nothing Then
 							ms = cIMAPHeader.GetMessageStream()
@@ -594,14 +594,14 @@ Partial Friend Class frmSendReceive
 					Next
 				End If
 			Else
-				ShowStatus(GetUIString(32311))
+				ShowStatus(Class8.smethod_2(32311))
 				If Not cIMAPHeader.SyncFolder(au(1), CShort(aAccounts(iAccountId).iAccount), oMailStore.GetFolderId(au(1), sAccountUIDL, CShort(iAccount)), False) Then
 					bError = True
 				End If
 			End If
 
 			If Not bCancelSendReceive Then
-				ShowStatus(GetUIString(32039))
+				ShowStatus(Class8.smethod_2(32039))
 			End If
 		End If
 	End Sub
@@ -1037,7 +1037,7 @@ lbl_ERROR:
 
                     Else
                         Str(2) = "DONE"
-                        Str(3) = GetUIString(32049)
+                        Str(3) = Class8.smethod_2(32049)
                     End If
                 Else
                     Str(2) = "ERROR"

@@ -67,7 +67,7 @@ Partial Friend Class frmUser
             strValidName = modMain.gCommon.GetValidFileName(txtName.Text, "")
             txtName.Text = Trim(strValidName)
             If txtName.Text = "" Then
-                MsgBox(Lang.GetText(20709), MsgBoxStyle.Exclamation)
+                MsgBox(Class8.smethod_2(20709), MsgBoxStyle.Exclamation)
                 txtName.Focus()
                 Exit Function
             End If
@@ -86,7 +86,7 @@ Partial Friend Class frmUser
                     ' than the item's own fails, so a case-only rename passes. For a new user or
                     ' group, any case-insensitive match fails.
                     If strExisting = strNewName And strNewName <> LCase(lvUser.FocusedItem.Text) And (optNew.Checked = False And optGroup.Checked = False) Or (optNew.Checked Or optGroup.Checked) And strNewName = strExisting Then
-                        MsgBox(Lang.GetText(41027), MsgBoxStyle.Exclamation)
+                        MsgBox(Class8.smethod_2(41027), MsgBoxStyle.Exclamation)
                         txtName.Focus()
                         Exit Function
                     End If
@@ -97,12 +97,12 @@ Partial Friend Class frmUser
         If optGroup.Checked = True Then
         ElseIf Not txtPassword.ReadOnly Then
             If txtPassword.Text <> txtVerify.Text Then
-                MsgBox(Lang.GetText(41028), MsgBoxStyle.Exclamation)
+                MsgBox(Class8.smethod_2(41028), MsgBoxStyle.Exclamation)
                 Exit Function
             End If
             ' An empty password is accepted only after the user answers Yes.
             If txtPassword.Text = "" Then
-                If MsgBox(Lang.GetText(41029), MsgBoxStyle.YesNo Or MsgBoxStyle.Exclamation) = MsgBoxResult.No Then
+                If MsgBox(Class8.smethod_2(41029), MsgBoxStyle.YesNo Or MsgBoxStyle.Exclamation) = MsgBoxResult.No Then
                     Exit Function
                 End If
             End If
@@ -115,7 +115,7 @@ Partial Friend Class frmUser
         ' handler can show topic 438.
         If cboLevel.SelectedIndex <> 4 AndAlso modMain.gEdition = 1 Then
             HelpID = 438
-            MsgBox(Lang.GetText(20716), MsgBoxStyle.MsgBoxHelp)
+            MsgBox(Class8.smethod_2(20716), MsgBoxStyle.MsgBoxHelp)
             cboLevel.SelectedIndex = 4
         End If
     End Sub
@@ -124,7 +124,7 @@ Partial Friend Class frmUser
         cmdBack.Enabled = False
         fraPage(0).Visible = True
         fraPage(1).Visible = False
-        cmdNext.Text = Lang.GetText(21320)
+        cmdNext.Text = Class8.smethod_2(21320)
     End Sub
 
     Private Sub cmdCancel_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdCancel.Click
@@ -140,7 +140,7 @@ Partial Friend Class frmUser
         Dim bytAccess(1) As Byte
 		' The Next button's text doubles as the page state. While it reads text 21320 page 0 is
 		' showing, and any other text means page 1, where a click commits.
-		If cmdNext.Text <> Lang.GetText(21320) Then
+		If cmdNext.Text <> Class8.smethod_2(21320) Then
 			If ValidateData Then
 				If optNew.Checked Then
 					CreateUser()
@@ -189,11 +189,11 @@ Partial Friend Class frmUser
             If optGroup.Checked Then
                 If modMain.gEdition = 1 Then
                     HelpID = 438
-                    MsgBox(Lang.GetText(20716), MsgBoxStyle.MsgBoxHelp)
+                    MsgBox(Class8.smethod_2(20716), MsgBoxStyle.MsgBoxHelp)
                     Exit Sub
                 End If
             End If
-			cmdNext.Text = Lang.GetText(21329)
+			cmdNext.Text = Class8.smethod_2(21329)
 			cmdBack.Enabled = True
 			fraPage(0).Visible = False
 			fraPage(1).Visible = True
@@ -227,8 +227,8 @@ Partial Friend Class frmUser
                     ' selects index 2.
                     cboLevel.SelectedIndex = CInt(Val(lvUser.FocusedItem.SubItems.Item(1).Text) - 1)
                 End If
-				lblInfo.Text = Lang.GetText(21116) & lvUser.FocusedItem.Text
-				lblNew.Text = Lang.GetText(21114)
+				lblInfo.Text = Class8.smethod_2(21116) & lvUser.FocusedItem.Text
+				lblNew.Text = Class8.smethod_2(21114)
                 txtName.Text = lvUser.FocusedItem.Text
                 Randomize()
                 ' Rnd() is below 1, so this is below 10,000,000. The dot is then stripped and the
@@ -241,15 +241,15 @@ Partial Friend Class frmUser
                 ' becomes a''b.
                 txtEMail.Text = modMain.gDbContact.Query("select email from users where name='" & Replace(txtName.Text, "'", "''") & "'")
             ElseIf optNew.Checked Then
-                lblInfo.Text = Lang.GetText(21125)
-                lblNew.Text = Lang.GetText(21114)
+                lblInfo.Text = Class8.smethod_2(21125)
+                lblNew.Text = Class8.smethod_2(21114)
                 txtName.Text = ""
                 txtPassword.Text = ""
                 txtVerify.Text = ""
                 txtEMail.Text = ""
             ElseIf optGroup.Checked Then
-                lblInfo.Text = Lang.GetText(21130)
-                lblNew.Text = Lang.GetText(21131)
+                lblInfo.Text = Class8.smethod_2(21130)
+                lblNew.Text = Class8.smethod_2(21131)
                 txtName.Text = ""
                 txtEMail.Text = ""
             End If
@@ -273,7 +273,7 @@ Partial Friend Class frmUser
         If lvUser.FocusedItem.Text = modMain.gUserName And tvGroup.SelectedNode.Index = 0 Then Exit Sub
         Dim SettingPath As String
         Dim res As MsgBoxResult
-        res = MsgBox(Lang.GetTextFormat(21120, lvUser.FocusedItem.Text, "", ""), MsgBoxStyle.OkCancel Or MsgBoxStyle.Exclamation Or MsgBoxStyle.DefaultButton2)
+        res = MsgBox(Class8.smethod_1(21120, lvUser.FocusedItem.Text, "", ""), MsgBoxStyle.OkCancel Or MsgBoxStyle.Exclamation Or MsgBoxStyle.DefaultButton2)
         If res = MsgBoxResult.Ok Then
             ' Under "All" the account is deleted outright along with its settings file. Under a
             ' group only the membership is removed.

@@ -197,10 +197,10 @@ Partial Friend Class frmWizard
 		cboStart.CanBeEmpty = False
 		cboEnd.CanBeEmpty = False
 		If short_2 = 7 Then
-			Text = smethod_2(21339)
+			Text = Class8.smethod_2(21339)
 		End If
 		If short_1 = 8 Then
-			Text = smethod_2(21340)
+			Text = Class8.smethod_2(21340)
 		End If
 		' These two actions bypass the action list, open page 6 directly, and relabel Next.
 		If short_2 = 7 Or short_1 = 8 Then
@@ -213,7 +213,7 @@ Partial Friend Class frmWizard
 				chkFiles.Visible = Not boolean_0
 			End If
 			cmdBack.Visible = False
-			cmdNext.Text = smethod_2(20000)
+			cmdNext.Text = Class8.smethod_2(20000)
 			cmdNext.Enabled = True
 		Else
 			If bln_Finder = False Then
@@ -236,79 +236,79 @@ Partial Friend Class frmWizard
 				Select Case int_0
 					' Every int_0 below 7 gets this action set.
 					Case Is < 7
-						Text = smethod_2(30110)
+						Text = Class8.smethod_2(30110)
 						If blnScan Then
-							.Items.Add(smethod_1(30145, smethod_2(21359), "", ""))
+							.Items.Add(Class8.smethod_1(30145, Class8.smethod_2(21359), "", ""))
 							SetItemData(lstAction, .Items.Count - 1, 2)
-							.Items.Add(smethod_1(30145, smethod_2(21360), "", ""))
+							.Items.Add(Class8.smethod_1(30145, Class8.smethod_2(21360), "", ""))
 							SetItemData(lstAction, .Items.Count - 1, 1)
-							.Items.Add(smethod_1(30145, smethod_2(21361), "", ""))
+							.Items.Add(Class8.smethod_1(30145, Class8.smethod_2(21361), "", ""))
 							SetItemData(lstAction, .Items.Count - 1, 3)
 						End If
 						If Not bln_Finder Then
-							.Items.Add(smethod_1(30150, smethod_2(21359), "", ""))
+							.Items.Add(Class8.smethod_1(30150, Class8.smethod_2(21359), "", ""))
 							SetItemData(lstAction, .Items.Count - 1, -2)
-							.Items.Add(smethod_1(30150, smethod_2(21360), "", ""))
+							.Items.Add(Class8.smethod_1(30150, Class8.smethod_2(21360), "", ""))
 							SetItemData(lstAction, .Items.Count - 1, -1)
 						End If
 					Case 7
-						Text = smethod_2(30114)
+						Text = Class8.smethod_2(30114)
 						If blnScan Then
-							.Items.Add(smethod_1(30145, smethod_2(21362), "", ""))
+							.Items.Add(Class8.smethod_1(30145, Class8.smethod_2(21362), "", ""))
 							SetItemData(lstAction, .Items.Count - 1, 5)
-							.Items.Add(smethod_1(30145, smethod_2(21363), "", ""))
+							.Items.Add(Class8.smethod_1(30145, Class8.smethod_2(21363), "", ""))
 							SetItemData(lstAction, .Items.Count - 1, 6)
-							.Items.Add(smethod_1(30145, smethod_2(21361), "", ""))
+							.Items.Add(Class8.smethod_1(30145, Class8.smethod_2(21361), "", ""))
 							SetItemData(lstAction, .Items.Count - 1, 3)
 							If bln_Finder Then
-								.Items.Add(smethod_1(30145, smethod_2(21359), "", ""))
+								.Items.Add(Class8.smethod_1(30145, Class8.smethod_2(21359), "", ""))
 								SetItemData(lstAction, .Items.Count - 1, 2)
 							End If
 						End If
 						If Not bln_Finder Then
 
-							.Items.Add(smethod_1(30150, smethod_2(21359), "", ""))
+							.Items.Add(Class8.smethod_1(30150, Class8.smethod_2(21359), "", ""))
 							SetItemData(lstAction, .Items.Count - 1, -2)
-							.Items.Add(smethod_1(30150, smethod_2(21362), "", ""))
+							.Items.Add(Class8.smethod_1(30150, Class8.smethod_2(21362), "", ""))
 							SetItemData(lstAction, .Items.Count - 1, -5)
-							.Items.Add(smethod_1(30150, smethod_2(21363), "", ""))
+							.Items.Add(Class8.smethod_1(30150, Class8.smethod_2(21363), "", ""))
 							SetItemData(lstAction, .Items.Count - 1, -6)
 						End If
 					Case 9
-						Text = smethod_2(30115)
+						Text = Class8.smethod_2(30115)
 						If blnScan Then
-							.Items.Add(smethod_1(30145, smethod_2(21359), "", ""))
+							.Items.Add(Class8.smethod_1(30145, Class8.smethod_2(21359), "", ""))
 							SetItemData(lstAction, .Items.Count - 1, 2)
 						End If
 						If Not bln_Finder Then
-							.Items.Add(smethod_1(30150, smethod_2(21359), "", ""))
+							.Items.Add(Class8.smethod_1(30150, Class8.smethod_2(21359), "", ""))
 							SetItemData(lstAction, .Items.Count - 1, -2)
 						End If
 					Case 11
-						Text = smethod_2(30117)
+						Text = Class8.smethod_2(30117)
 						If blnScan Then
-							.Items.Add(smethod_1(30145, smethod_2(21364), "", ""))
+							.Items.Add(Class8.smethod_1(30145, Class8.smethod_2(21364), "", ""))
 
 							SetItemData(lstAction, .Items.Count - 1, 4)
 						End If
 						If Not bln_Finder Then
-							.Items.Add(smethod_1(30150, smethod_2(21364), "", ""))
+							.Items.Add(Class8.smethod_1(30150, Class8.smethod_2(21364), "", ""))
 							SetItemData(lstAction, .Items.Count - 1, -4)
-							.Items.Add(smethod_1(30150, smethod_2(21359), "", ""))
+							.Items.Add(Class8.smethod_1(30150, Class8.smethod_2(21359), "", ""))
 							SetItemData(lstAction, .Items.Count - 1, -2)
 						End If
 					Case 13
-						Text = smethod_2(10414)
+						Text = Class8.smethod_2(10414)
 						If blnScan Then
-							.Items.Add(smethod_1(30145, smethod_2(21365), "", ""))
+							.Items.Add(Class8.smethod_1(30145, Class8.smethod_2(21365), "", ""))
 							SetItemData(lstAction, .Items.Count - 1, 9)
-							.Items.Add(smethod_1(30145, smethod_2(21366), "", ""))
+							.Items.Add(Class8.smethod_1(30145, Class8.smethod_2(21366), "", ""))
 							SetItemData(lstAction, .Items.Count - 1, 10)
 						End If
 						If Not bln_Finder Then
-							.Items.Add(smethod_1(30150, smethod_2(21365), "", ""))
+							.Items.Add(Class8.smethod_1(30150, Class8.smethod_2(21365), "", ""))
 							SetItemData(lstAction, .Items.Count - 1, -9)
-							.Items.Add(smethod_1(30150, smethod_2(21366), "", ""))
+							.Items.Add(Class8.smethod_1(30150, Class8.smethod_2(21366), "", ""))
 							SetItemData(lstAction, .Items.Count - 1, -10)
 						End If
 				End Select
@@ -354,10 +354,10 @@ Partial Friend Class frmWizard
 		chkOne.Visible = False
 		Select Case short_2
 			Case 5
-				chkOne.Text = smethod_2(21347)
+				chkOne.Text = Class8.smethod_2(21347)
 				chkOne.Visible = True
 			Case 1
-				chkOne.Text = smethod_2(21347)
+				chkOne.Text = Class8.smethod_2(21347)
 				chkOne.Visible = True
 		End Select
 
@@ -367,17 +367,17 @@ Partial Friend Class frmWizard
 			Select Case short_1
 				Case 4
 					j1 = 30152
-					cmdNext.Text = smethod_2(21329)
+					cmdNext.Text = Class8.smethod_2(21329)
 				Case 1, 5, 6, 9, 10
 					j1 = 30152
-					cmdNext.Text = smethod_2(21329)
+					cmdNext.Text = Class8.smethod_2(21329)
 					txtFileName.ReadOnly = True
 				Case Else
 					j1 = 30152
 
 			End Select
 			pbProgressBar.Visible = False
-			lblProgress.Text = smethod_2(30153)
+			lblProgress.Text = Class8.smethod_2(30153)
 			lblView.Visible = False
 			cmdView.Visible = False
 		Else
@@ -397,11 +397,11 @@ Partial Friend Class frmWizard
 				Case 5
 					cmdView.Visible = False
 					lblView.Visible = False
-					If Not bln_Finder Then cmdNext.Text = smethod_2(21329)
+					If Not bln_Finder Then cmdNext.Text = Class8.smethod_2(21329)
 				Case 6
 					cmdView.Visible = False
 					lblView.Visible = False
-					cmdNext.Text = smethod_2(21329)
+					cmdNext.Text = Class8.smethod_2(21329)
 				Case 9
 					cmdView.Visible = False
 					lblView.Visible = False
@@ -412,9 +412,9 @@ Partial Friend Class frmWizard
 					optSelect.Checked = True
 			End Select
 
-			lblProgress.Text = smethod_2(30149)
+			lblProgress.Text = Class8.smethod_2(30149)
 		End If
-		lblFileName.Text = smethod_2(j1)
+		lblFileName.Text = Class8.smethod_2(j1)
 
 		If short_2 = 2 Or short_1 = 2 Then
 			lsField.Items.Clear()
@@ -424,16 +424,16 @@ Partial Friend Class frmWizard
 				cboStart.DateValue = common_0.DateInSameMonth(FrmMain_0.dateTime_0, CShort(1))
 				cboEnd.DateValue = common_0.DateInSameMonth(FrmMain_0.dateTime_0, CShort(-1))
 				With cboImport
-					.Items.Add(smethod_1(21371, smethod_2(30114), "", ""))
-					.Items.Add(smethod_1(21371, smethod_2(30115), "", ""))
+					.Items.Add(Class8.smethod_1(21371, Class8.smethod_2(30114), "", ""))
+					.Items.Add(Class8.smethod_1(21371, Class8.smethod_2(30115), "", ""))
 					' The first entry is preselected when int_0 is 7, and the second otherwise.
 					.SelectedIndex = IIf(int_0 = 7, 0, 1)
 					.Visible = True
 				End With
 			Else
 				If short_116 = 11 Then
-					cboYS.Items.Add(New Microsoft.VisualBasic.Compatibility.VB6.ListBoxItem(smethod_2(21342), CShort(2)))
-					cboYS.Items.Add(New Microsoft.VisualBasic.Compatibility.VB6.ListBoxItem(smethod_2(33028), CShort(21)))
+					cboYS.Items.Add(New Microsoft.VisualBasic.Compatibility.VB6.ListBoxItem(Class8.smethod_2(21342), CShort(2)))
+					cboYS.Items.Add(New Microsoft.VisualBasic.Compatibility.VB6.ListBoxItem(Class8.smethod_2(33028), CShort(21)))
 				Else
 					strValue = dbcontact_0.GetSortedFields(False, False, False, True)
 					vardate = Split(strValue, ",")
