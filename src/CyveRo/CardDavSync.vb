@@ -178,7 +178,7 @@ Public Class CardDavSync
                     providerName = " CardDav "
                     serverUrl = url
             End Select
-            ReportProgress(Class8.smethod_1(45003, providerName & Class8.smethod_2(30110), "", ""), 1)
+            ReportProgress(WinPIM.Class8.smethod_1(45003, providerName & WinPIM.Class8.smethod_2(30110), "", ""), 1)
             addressBookUrl = ""
             remoteIdList = ""
             remoteCards.Clear()
@@ -192,14 +192,14 @@ Public Class CardDavSync
                     principal = credentials(0)
                 Else
                     If ProviderKind <> 2 Then principal = GetPrincipal()
-                    ReportProgress(Class8.smethod_1(45003, providerName & Class8.smethod_2(30110), "", ""), 2)
+                    ReportProgress(WinPIM.Class8.smethod_1(45003, providerName & WinPIM.Class8.smethod_2(30110), "", ""), 2)
                 End If
                 ResolveAddressBook(principal)
             Else
                 addressBookUrl = url
             End If
             If addressBookUrl = "" Then Exit Sub
-            ReportProgress(Class8.smethod_1(45003, providerName & Class8.smethod_2(30110), "", ""), 3)
+            ReportProgress(WinPIM.Class8.smethod_1(45003, providerName & WinPIM.Class8.smethod_2(30110), "", ""), 3)
             FetchRemoteCards()
         Catch ex As Exception
             ReportProgress(ex.Message, -1)
@@ -279,7 +279,7 @@ Public Class CardDavSync
                     Next
                 Next
             End If
-            ReportProgress(Class8.smethod_1(45003, providerName & Class8.smethod_2(30110), "", ""), 4)
+            ReportProgress(WinPIM.Class8.smethod_1(45003, providerName & WinPIM.Class8.smethod_2(30110), "", ""), 4)
             CompleteSync()
         Catch ex As Exception
             ReportProgress(ex.Message, -1)
@@ -1350,11 +1350,11 @@ CollectDeleted:
             AppState.ContactDb.BeginTransaction("cloud")
             rowData = MergeRemoteRows(rowData)
             AppState.ContactDb.Commit("cloud")
-            ReportProgress(Class8.smethod_1(45003, providerName & Class8.smethod_2(30110), "", ""), 5)
+            ReportProgress(WinPIM.Class8.smethod_1(45003, providerName & WinPIM.Class8.smethod_2(30110), "", ""), 5)
             If rowData <> "" Then
                 UploadRows(rowData)
             End If
-            ReportProgress(Class8.smethod_1(45003, providerName & Class8.smethod_2(30110), "", ""), 6)
+            ReportProgress(WinPIM.Class8.smethod_1(45003, providerName & WinPIM.Class8.smethod_2(30110), "", ""), 6)
             UpdateSummary()
         Catch ex As Exception
             ReportProgress(ex.Message, -1)

@@ -6,13 +6,13 @@ Namespace WinPIM
     ''' no file supplies reads as its number, so captions then show their ids.
     ''' </summary>
     Friend Module Class8
-        Private string_0 As String
-        Private dictionary_0 As Dictionary(Of Integer, String)
+        Private loadedCode As String
+        Private loadedTable As Dictionary(Of Integer, String)
 
         ''' <summary>The text of a string id.</summary>
         Public Function smethod_2(ByVal id As Integer) As String
             Dim text As String = Nothing
-            If smethod_0().TryGetValue(id, text) Then Return text
+            If LoadTable().TryGetValue(id, text) Then Return text
             Return CStr(id)
         End Function
 
@@ -37,9 +37,9 @@ Namespace WinPIM
         End Function
 
         ' The table of the current language, read again when the language changes.
-        Private Function smethod_0() As Dictionary(Of Integer, String)
+        Private Function LoadTable() As Dictionary(Of Integer, String)
             Dim code As String = Class5.string_6 & ""
-            If dictionary_0 IsNot Nothing AndAlso string_0 = code Then Return dictionary_0
+            If loadedTable IsNot Nothing AndAlso loadedCode = code Then Return loadedTable
             Dim table As New Dictionary(Of Integer, String)
             Dim path As String = IO.Path.Combine(IO.Path.Combine(IO.Path.Combine(Application.StartupPath, "Language"), code), "Language.ini")
             If code <> "" AndAlso IO.File.Exists(path) Then
@@ -49,8 +49,8 @@ Namespace WinPIM
                     If pos > 1 AndAlso Integer.TryParse(Trim(Left(line, pos - 1)), id) Then table(id) = Mid(line, pos + 1)
                 Next
             End If
-            dictionary_0 = table
-            string_0 = code
+            loadedTable = table
+            loadedCode = code
             Return table
         End Function
     End Module
