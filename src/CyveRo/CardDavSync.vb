@@ -1320,7 +1320,7 @@ CollectDeleted:
 
     End Sub
     Private Function ComputeHash(ByVal source As String) As String
-        Dim checksum As New CyveRo16.CRC, sourceBytes() As Byte
+        Dim checksum As New WinPIM15.CRC, sourceBytes() As Byte
         sourceBytes = Encoding.Unicode.GetBytes(source)
         checksum.CalculateBytes(sourceBytes)
         Return (Hex(checksum.Value))

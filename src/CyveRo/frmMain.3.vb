@@ -3,7 +3,7 @@ Imports System.Data.SQLite
 Imports Divelements.SandRibbon
 Imports CyveRo
 Imports Rebex.Mail
-Imports CyveRo15
+Imports WinPIM15
 
 Namespace CyveRo
 Partial Friend Class frmMain

@@ -6,8 +6,8 @@ Partial Friend Class frmMain
 	Inherits Divelements.SandRibbon.RibbonForm
 	Implements System.Windows.Forms.IMessageFilter
 
-	Friend WithEvents ECalendar As CyveRo15.DBAppointment
-	Friend WithEvents EContact As CyveRo15.DBContact
+	Friend WithEvents ECalendar As WinPIM15.DBAppointment
+	Friend WithEvents EContact As WinPIM15.DBContact
 
 	Private short_0 As Short
 
@@ -65,7 +65,7 @@ Partial Friend Class frmMain
 	Private Sub TimerCheck_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles TimerCheck.Tick
 		Dim bool_check As Boolean
 		Dim string_multiple As String
-		Dim o_CRC As New CyveRo15.CRC
+		Dim o_CRC As New WinPIM15.CRC
 		Static date_lastcheck As Date
 		Static string_machinecode As String
 		Static date_serialnumber As Date
@@ -493,7 +493,7 @@ Partial Friend Class frmMain
                     Class5.class9_0.method_13(int_2)
                     ' Flag bit 2 becomes TaskTag 2, otherwise 1. The contact case below follows
                     ' the same rule.
-                    If (Class5.class9_0.method_14(CyveRo15.DBMail.EMailFields.Flag) And 2) > 0 Then  '2010.08.05
+                    If (Class5.class9_0.method_14(WinPIM15.DBMail.EMailFields.Flag) And 2) > 0 Then  '2010.08.05
                         Class5.dbmail_0.Execute("update main set TaskDate='" & Class5.smethod_90(dateTime_2, False) & "',TaskTag=2 where ROWID=" & int_2, True)
                     Else
                         Class5.dbmail_0.Execute("update main set TaskDate='" & Class5.smethod_90(dateTime_2, False) & "',TaskTag=1 where ROWID=" & int_2, True)
@@ -501,7 +501,7 @@ Partial Friend Class frmMain
                     method_203()
                 Case 4
                     Class5.class12_0.method_29(int_2)
-                    If (Class5.class12_0.method_30(CyveRo15.DBContact.ContactFields.FollowUpFlag) And 2) > 0 Then  '2010.08.05
+                    If (Class5.class12_0.method_30(WinPIM15.DBContact.ContactFields.FollowUpFlag) And 2) > 0 Then  '2010.08.05
                         Class5.dbcontact_0.Execute("update main set TaskDate='" & Class5.smethod_90(dateTime_2, False) & "',TaskTag=2 where ROWID=" & int_2, True)
                     Else
                         Class5.dbcontact_0.Execute("update main set TaskDate='" & Class5.smethod_90(dateTime_2, False) & "',TaskTag=1 where ROWID=" & int_2, True)

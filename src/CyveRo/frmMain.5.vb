@@ -8,7 +8,7 @@ Imports System.Web.HttpUtility
 
 Imports Microsoft.Win32
 Imports Microsoft.VisualBasic.Compatibility.VB6
-Imports CyveRo15
+Imports WinPIM15
 Namespace CyveRo
 Partial Friend Class frmMain
     Inherits Divelements.SandRibbon.RibbonForm

@@ -4,9 +4,9 @@ Partial Friend Class frmMain
     Implements IMessageFilter
 
 #Region "主程序"
-    Friend WithEvents dbappointment_0 As CyveRo15.DBAppointment
-    Friend WithEvents dbcontact_0 As CyveRo15.DBContact
-    Friend WithEvents dbmail_0 As CyveRo15.DBMail
+    Friend WithEvents dbappointment_0 As WinPIM15.DBAppointment
+    Friend WithEvents dbcontact_0 As WinPIM15.DBContact
+    Friend WithEvents dbmail_0 As WinPIM15.DBMail
     Private string_2 As String
     Private bool_7 As Boolean
     Public bool_10 As Boolean
@@ -29,10 +29,10 @@ Partial Friend Class frmMain
     Friend WithEvents mnuTaskContacts As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mnuTimeContacts As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mNoteContacts As System.Windows.Forms.ToolStripMenuItem
-    Private WithEvents CSyncNet_0 As CyveRo15.cSyncNet
+    Private WithEvents CSyncNet_0 As WinPIM15.cSyncNet
     Private WithEvents GClass2_0 As clsCloudSync
     Private WithEvents Class14_0 As clsOutlookSync
-    Private WithEvents CFolderSync_0 As CyveRo15.cFolderSync
+    Private WithEvents CFolderSync_0 As WinPIM15.cFolderSync
     Private WithEvents BackgroundWorker_1 As System.ComponentModel.BackgroundWorker
 #End Region
 

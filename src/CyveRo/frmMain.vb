@@ -15,7 +15,7 @@ Partial Friend Class frmMain
     Friend WithEvents ProgressBar_0 As Divelements.SandRibbon.ProgressBar
     Friend WithEvents FolderMenu As ContextMenuStrip
 
-    Private WithEvents EMail As CyveRo15.DBMail
+    Private WithEvents EMail As WinPIM15.DBMail
     Private treeNode_0 As TreeNode
     Private treeNode_1 As TreeNode
     Private int_0 As Integer

@@ -13,8 +13,8 @@ Partial Friend Class frmWizard
     Public WithEvents txtBorder As System.Windows.Forms.TextBox
     Public WithEvents optSelect As System.Windows.Forms.RadioButton
     Public WithEvents optAll As System.Windows.Forms.RadioButton
-    Friend WithEvents cboStart As CyveRo15.DatePicker
-    Friend WithEvents cboEnd As CyveRo15.DatePicker
+    Friend WithEvents cboStart As WinPIM15.DatePicker
+    Friend WithEvents cboEnd As WinPIM15.DatePicker
     Public WithEvents WebBrowser1 As System.Windows.Forms.WebBrowser
     Friend WithEvents lsField As System.Windows.Forms.ListView
     Friend WithEvents ColumnHeader1 As System.Windows.Forms.ColumnHeader
@@ -246,7 +246,7 @@ skip:
                                 Else
                                     Call writeln(clist, "")
                                 End If
-                            Case CyveRo15.DBContact.ContactFields.Photo
+                            Case WinPIM15.DBContact.ContactFields.Photo
                                 If InStr(j_field, "TAG_NO") Then
                                     Call writeln(clist, "")
                                 Else

@@ -1,5 +1,5 @@
-Imports WinPIM16
-Imports WinPIM16.DBAppointment
+Imports WinPIM15
+Imports WinPIM15.DBAppointment
 Imports System.Text
 Imports VB6 = Microsoft.VisualBasic.Compatibility.VB6
 

@@ -1,4 +1,4 @@
-Imports WinPIM16.DBContact
+Imports WinPIM15.DBContact
 Namespace WinPIM
 Public Class CloudAccountForm
     Public AccountNumber As Integer
@@ -43,8 +43,8 @@ Public Class CloudAccountForm
         Case 1
             txtGroup.Text = Class8.smethod_2(30214) & "\" & Class8.smethod_2(50094)
         Case Else
-            Dim cContact As New WinPIM16.DBContact.Item
-            txtGroup.Text = Class8.smethod_2(30214) & cContact.FieldString(WinPIM16.DBContact.Item.FieldIndex.GROUP, CStr(iKey))
+            Dim cContact As New WinPIM15.DBContact.Item
+            txtGroup.Text = Class8.smethod_2(30214) & cContact.FieldString(WinPIM15.DBContact.Item.FieldIndex.GROUP, CStr(iKey))
         End Select
     End Sub
 

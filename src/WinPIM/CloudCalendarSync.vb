@@ -1836,7 +1836,7 @@ Public Class CloudCalendarSync
     ''' identically (separators, date formats, sorted exceptions), or every event reads as changed.
     ''' </summary>
     Private Function GetCrcHash(ByVal sText As String) As String
-        Dim oCrc As New WinPIM16.CRC
+        Dim oCrc As New WinPIM15.CRC
         Dim arrBytes() As Byte = System.Text.Encoding.Unicode.GetBytes(sText)
         oCrc.CalculateBytes(arrBytes)
         Return Hex(oCrc.Value)

@@ -19,11 +19,11 @@ Friend Class ContactManager
 #Region "Public Variables"
     Public _nameOrder As Short
 
-    Dim Pinyin As New WinPIM16.cPinYin
+    Dim Pinyin As New WinPIM15.cPinYin
 
     Dim _flagCaption As String = Class8.smethod_2(50074)
 
-    Dim _fieldHelper As New WinPIM16.DBContact.Item
+    Dim _fieldHelper As New WinPIM15.DBContact.Item
 #End Region
     Private Structure ContactRecord
         Dim Id As Integer
@@ -107,7 +107,7 @@ Friend Class ContactManager
     ''' Copies each listed contact into folderId as a new item.
     ''' </summary>
     Public Sub ImportContacts(ByVal ids As String, ByVal folderId As Integer) 'contacts,paste to folder
-        Dim rst As WinPIM16.DBContact.Item
+        Dim rst As WinPIM15.DBContact.Item
         Dim items() As String, item() As String, fields As String
         Dim i As Integer, j As Integer
         Dim fTmp As Integer
@@ -123,7 +123,7 @@ Friend Class ContactManager
         For i = 0 To UBound(items)
             item = Split(items(i), Chr(1))
 
-            rst = New WinPIM16.DBContact.Item
+            rst = New WinPIM15.DBContact.Item
             rst.Parent = folderId
 
             ' Index j matches the select list built above from field names 0 to 78. Index 0 and
@@ -149,7 +149,7 @@ Friend Class ContactManager
         Return AppState.CanOpenFolder(ids, parentId, AppState.ContactDb, operation)
     End Function
 
-    Public Function GetContactDates(ByVal contact As WinPIM16.DBContact.Item) As String
+    Public Function GetContactDates(ByVal contact As WinPIM15.DBContact.Item) As String
         ' Slot 0 is a placeholder and real entries start at 1. The sort and the output loop both
         ' begin at 1, and an empty result still has a valid array.
         ReDim Tomany(0)
@@ -452,7 +452,7 @@ Friend Class ContactManager
                         ' The shared LunarCalendar must be set to the value before its Chinese
                         ' properties are read. Modes other than 0 and 1 return Nothing.
                         AppState.LunarCalendar.DateNow = value
-                        AppState.LunarCalendar.ChineseDateType = WinPIM16.Lunar.TypesOfChineseDate.Normal
+                        AppState.LunarCalendar.ChineseDateType = WinPIM15.Lunar.TypesOfChineseDate.Normal
                         FormatDateWithLunar = AppState.LunarCalendar.ChineseGanZhi & AppState.LunarCalendar.ChineseDate
 
                 End Select
@@ -469,12 +469,12 @@ Friend Class ContactManager
                         tmp = WeekdayName(Weekday(value)) & AppState.ContactDb.GetXZ(value, ", ", False)
                         If AppState.Language = "chs" Or AppState.Language = "cht" Then
                             AppState.LunarCalendar.DateNow = value
-                            AppState.LunarCalendar.ChineseDateType = WinPIM16.Lunar.TypesOfChineseDate.Normal
+                            AppState.LunarCalendar.ChineseDateType = WinPIM15.Lunar.TypesOfChineseDate.Normal
                             tmp = tmp & ", " & AppState.LunarCalendar.ChineseGanZhi & AppState.LunarCalendar.ChineseDate & ", " & AppState.LunarCalendar.ChineseAnimal
                         End If
                     Case 1
                         AppState.LunarCalendar.DateNow = value
-                        AppState.LunarCalendar.ChineseDateType = WinPIM16.Lunar.TypesOfChineseDate.Normal
+                        AppState.LunarCalendar.ChineseDateType = WinPIM15.Lunar.TypesOfChineseDate.Normal
                         tmp = VB6.Format(value, "long date")
                         If InStr(tmp, WeekdayName(Weekday(value))) = 0 Then
                             tmp = WeekdayName(Weekday(value)) & ", " & tmp
@@ -767,7 +767,7 @@ Friend Class ContactManager
     ''' <summary>
     ''' Field ids not listed return Nothing.
     ''' </summary>
-    Public Function GetRecordField(ByVal field As WinPIM16.DBContact.ContactFields) As Object
+    Public Function GetRecordField(ByVal field As WinPIM15.DBContact.ContactFields) As Object
         With _currentRecord
             Select Case field
                 Case &H16 '22

@@ -2,7 +2,7 @@ Imports System.Text
 Imports System.IO
 Imports Rebex.Net
 Imports Rebex.Mime
-Imports WinPIM16
+Imports WinPIM15
 
 Namespace WinPIM
 Class ImapMailSync

@@ -81,7 +81,7 @@ Public Class MapForm
         If HashQuery = "" Then Return
 
         HashQuery = Replace(Replace(HashQuery, "'", "''"), ",", "','")
-        strFullName = CType(MainDatabase, WinPIM16.DBDirect).Query("select HomeAddressState,HomeAddressCity,HomeAddress,BusinessAddressState,BusinessAddressCity,BusinessAddress,OtherAddressState,OtherAddressCity,OtherAddress,DefaultAddress,FullName,CompanyName from main where ROWID in ('" + HashQuery + "')")
+        strFullName = CType(MainDatabase, WinPIM15.DBDirect).Query("select HomeAddressState,HomeAddressCity,HomeAddress,BusinessAddressState,BusinessAddressCity,BusinessAddress,OtherAddressState,OtherAddressCity,OtherAddress,DefaultAddress,FullName,CompanyName from main where ROWID in ('" + HashQuery + "')")
         FullNameArray = Split(strFullName, vbNullChar)
         For i = 0 To FullNameArray.Length - 1
             strAddrAll = ""
@@ -139,7 +139,7 @@ Public Class MapForm
     End Sub
 
     Private Function GetCRC32(ByVal text As String, Optional ByVal asDecimal As Boolean = False) As String
-        Dim crc32 As New WinPIM16.CRC()
+        Dim crc32 As New WinPIM15.CRC()
         Dim buttedStrBytes As Byte() = System.Text.Encoding.Unicode.GetBytes(text)
 
         crc32.CalculateBytes(buttedStrBytes)

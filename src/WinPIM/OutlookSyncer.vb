@@ -9,14 +9,14 @@ Namespace WinPIM
 		Private hash As Hashtable
 		Private hash2 As Hashtable
 		Private hash3 As Hashtable
-		Private m_icrc As WinPIM16.CRC
+		Private m_icrc As WinPIM15.CRC
 		Private sFieldString() As Short
 		Private bFounded As Boolean
 		Public _isRunning As Boolean
-		Private m_contact As WinPIM16.DBContact.Item
-		Private m_appoint As WinPIM16.DBAppointment.Item
-		Private m_task As WinPIM16.DBTask.Item
-		Private m_note As WinPIM16.DBNote.Item
+		Private m_contact As WinPIM15.DBContact.Item
+		Private m_appoint As WinPIM15.DBAppointment.Item
+		Private m_task As WinPIM15.DBTask.Item
+		Private m_note As WinPIM15.DBNote.Item
 		Private iSyncType As Short
 		Private m_rs As Object
 		Private m_iMaxOrg As Integer
@@ -95,13 +95,13 @@ Namespace WinPIM
 		Private Sub backupCurrentItem(ByVal iPointer As Integer)
 			Select Case iSyncType
 				Case 1
-					m_contact = New WinPIM16.DBContact.Item(CStr(iPointer))
+					m_contact = New WinPIM15.DBContact.Item(CStr(iPointer))
 				Case 2
-					m_appoint = New WinPIM16.DBAppointment.Item(CStr(iPointer))
+					m_appoint = New WinPIM15.DBAppointment.Item(CStr(iPointer))
 				Case 3
-					m_task = New WinPIM16.DBTask.Item(CStr(iPointer))
+					m_task = New WinPIM15.DBTask.Item(CStr(iPointer))
 				Case 4
-					m_note = New WinPIM16.DBNote.Item(CStr(iPointer))
+					m_note = New WinPIM15.DBNote.Item(CStr(iPointer))
 			End Select
 		End Sub
 
@@ -164,7 +164,7 @@ Namespace WinPIM
 
 			If xVal Then
 				'从OLOutlook到Main，Main更新
-				m_note = New WinPIM16.DBNote.Item
+				m_note = New WinPIM15.DBNote.Item
 				m_note.SetField(9, 1)
 			End If
 
@@ -189,7 +189,7 @@ Namespace WinPIM
 
 			If xVal Then
 				'从OLOutlook到Main，Main更新
-				m_task = New WinPIM16.DBTask.Item
+				m_task = New WinPIM15.DBTask.Item
 			End If
 
 			With m_task
@@ -263,7 +263,7 @@ Namespace WinPIM
 
 			If xVal Then
 				'从OLOutlook到Main，Main更新
-				m_appoint = New WinPIM16.DBAppointment.Item
+				m_appoint = New WinPIM15.DBAppointment.Item
 			End If
 
 			With m_appoint
@@ -327,7 +327,7 @@ Namespace WinPIM
 
 			If xVal Then
 				'从OLOutlook到Main，Main更新
-				m_contact = New WinPIM16.DBContact.Item
+				m_contact = New WinPIM15.DBContact.Item
 				m_contact.Parent = 1
 			End If
 
@@ -872,7 +872,7 @@ Namespace WinPIM
 			hash = New Hashtable
 			hash2 = New Hashtable
 			hash3 = New Hashtable
-			m_icrc = New WinPIM16.CRC
+			m_icrc = New WinPIM15.CRC
 			ReDim sFieldString(40)
 			pulshSyncTagCode()
 		End Sub
@@ -1038,11 +1038,11 @@ Namespace WinPIM
 		Private Sub switchFinished()
 			Select Case iSyncType
 				Case 1
-					CType(AppState.ContactDB, WinPIM16.DBDirect).Commit("outlook")
+					CType(AppState.ContactDB, WinPIM15.DBDirect).Commit("outlook")
 				Case 2
-					CType(AppState.AppointmentDB, WinPIM16.DBDirect).Commit("outlook")
+					CType(AppState.AppointmentDB, WinPIM15.DBDirect).Commit("outlook")
 				Case 3
-					CType(AppState.TaskDB, WinPIM16.DBDirect).Commit("outlook")
+					CType(AppState.TaskDB, WinPIM15.DBDirect).Commit("outlook")
 				Case 4
 					AppState.NoteDB.Commit("outlook")
 			End Select

@@ -379,11 +379,11 @@ Public Class SearchDialog
             Case 11
                 ' Household and banking kinds read their categories from their own databases;
                 ' every other kind uses the main one.
-                categoryList = CType(AppState.HouseholdDb, WinPIM16.DBDirect).Categories
+                categoryList = CType(AppState.HouseholdDb, WinPIM15.DBDirect).Categories
             Case 13
-                categoryList = CType(AppState.BankingDb, WinPIM16.DBDirect).Categories
+                categoryList = CType(AppState.BankingDb, WinPIM15.DBDirect).Categories
             Case Else
-                categoryList = CType(AppState.MainDb, WinPIM16.DBDirect).Categories
+                categoryList = CType(AppState.MainDb, WinPIM15.DBDirect).Categories
         End Select
         Dim categories As String() = Split(categoryList, ",")
         Dim current As Short

@@ -1,5 +1,5 @@
 Imports Microsoft.VisualBasic.Compatibility
-Imports WinPIM16
+Imports WinPIM15
 
 Namespace WinPIM
 Public Class SmsBroadcastForm

@@ -37,7 +37,7 @@ Namespace WinPIM
             ParentKeys.Clear()
             ParentKeys.Add("", "C_0")
             If AllTaskID = "" Then
-                AllTaskID = DirectCast(AppState.TaskDB, WinPIM16.DBDirect).Query("select ROWID from main where DeletedTime='' and ROWID in (select Parent from main where Parent<>0 and DeletedTime='')")
+                AllTaskID = DirectCast(AppState.TaskDB, WinPIM15.DBDirect).Query("select ROWID from main where DeletedTime='' and ROWID in (select Parent from main where Parent<>0 and DeletedTime='')")
             Else
                 AllTaskID = AllTaskID.Trim
                 If AllTaskID = "" Then Exit Sub
@@ -82,7 +82,7 @@ Namespace WinPIM
             Strfields = "DateCompleted,End,Start,CREATETIME,MODIFYTIME,Importance,Status,Attachments,Complete,ROWID,Type,Style,Body,Contacts,Categories,Creator,MODIFIER,ModifyAccess,RecurrenceType,Subject,ReadAccess"
             AppendFilters(ss1)
             Dim All_Record As String
-            All_Record = DirectCast(AppState.TaskDB, WinPIM16.DBDirect).Query("select " & Strfields & " from [main] where " & ss1)
+            All_Record = DirectCast(AppState.TaskDB, WinPIM15.DBDirect).Query("select " & Strfields & " from [main] where " & ss1)
             Dim index_Insert As Short
             Dim Row_Item() As ListViewItem
             Dim sortColumn As String
@@ -348,26 +348,26 @@ Namespace WinPIM
                 .Kind = 3
                 .ParentId = 0
                 .TaskId = id
-                .Creator = CStr(AppState.MailController.GetFieldByCol(WinPIM16.DBMail.EMailFields.From))
+                .Creator = CStr(AppState.MailController.GetFieldByCol(WinPIM15.DBMail.EMailFields.From))
 
-                If (AppState.MailController.GetFieldByCol(WinPIM16.DBMail.EMailFields.FlagStatus) And 2) > 0 Then
+                If (AppState.MailController.GetFieldByCol(WinPIM15.DBMail.EMailFields.FlagStatus) And 2) > 0 Then
                     ' flag completed
                     .PercentComplete = 100
-                    .CompletedDate = CDate(AppState.MailController.GetFieldByCol(WinPIM16.DBMail.EMailFields.FlagDate))
+                    .CompletedDate = CDate(AppState.MailController.GetFieldByCol(WinPIM15.DBMail.EMailFields.FlagDate))
                     .Status = 2
                     .StartDate = Nothing
                     .DueDate = Nothing
                 Else
-                    .StartDate = CDate(AppState.MailController.GetFieldByCol(WinPIM16.DBMail.EMailFields.FlagDate))
-                    .DueDate = .StartDate.AddDays(AppState.MailController.GetFlagDays(CInt(AppState.MailController.GetFieldByCol(WinPIM16.DBMail.EMailFields.FlagStatus))))
+                    .StartDate = CDate(AppState.MailController.GetFieldByCol(WinPIM15.DBMail.EMailFields.FlagDate))
+                    .DueDate = .StartDate.AddDays(AppState.MailController.GetFlagDays(CInt(AppState.MailController.GetFieldByCol(WinPIM15.DBMail.EMailFields.FlagStatus))))
                     .Status = 0
                     .PercentComplete = 0
                     .CompletedDate = Nothing
                 End If
 
-                .Attachments = CStr(AppState.MailController.GetFieldByCol(WinPIM16.DBMail.EMailFields.Attachments))
+                .Attachments = CStr(AppState.MailController.GetFieldByCol(WinPIM15.DBMail.EMailFields.Attachments))
 
-                Select Case AppState.MailController.GetFieldByCol(WinPIM16.DBMail.EMailFields.Priority)
+                Select Case AppState.MailController.GetFieldByCol(WinPIM15.DBMail.EMailFields.Priority)
                     Case 1, 2
                         .Priority = 2
                     Case 3
@@ -376,13 +376,13 @@ Namespace WinPIM
                         .Priority = 0
                 End Select
 
-                .RecurrenceType = CStr(AppState.MailController.GetFieldByCol(WinPIM16.DBMail.EMailFields.Categories))
-                .ReadAccess = CStr(AppState.MailController.GetFieldByCol(WinPIM16.DBMail.EMailFields.ReadAccess))
-                .Style = CStr(AppState.MailController.GetFieldByCol(WinPIM16.DBMail.EMailFields.Style))
-                .Modifier = CStr(AppState.MailController.GetFieldByCol(WinPIM16.DBMail.EMailFields.Modifier))
-                .Type = CStr(AppState.MailController.GetFieldByCol(WinPIM16.DBMail.EMailFields.ItemType))
-                .ModifiedDate = CDate(AppState.MailController.GetFieldByCol(WinPIM16.DBMail.EMailFields.ModifyTime))
-                .CreatedDate = CDate(AppState.MailController.GetFieldByCol(WinPIM16.DBMail.EMailFields.CreateTime))
+                .RecurrenceType = CStr(AppState.MailController.GetFieldByCol(WinPIM15.DBMail.EMailFields.Categories))
+                .ReadAccess = CStr(AppState.MailController.GetFieldByCol(WinPIM15.DBMail.EMailFields.ReadAccess))
+                .Style = CStr(AppState.MailController.GetFieldByCol(WinPIM15.DBMail.EMailFields.Style))
+                .Modifier = CStr(AppState.MailController.GetFieldByCol(WinPIM15.DBMail.EMailFields.Modifier))
+                .Type = CStr(AppState.MailController.GetFieldByCol(WinPIM15.DBMail.EMailFields.ItemType))
+                .ModifiedDate = CDate(AppState.MailController.GetFieldByCol(WinPIM15.DBMail.EMailFields.ModifyTime))
+                .CreatedDate = CDate(AppState.MailController.GetFieldByCol(WinPIM15.DBMail.EMailFields.CreateTime))
             End With
             mailIdList = mailIdList & CStr(id) & ","
             AddMailItem = I
@@ -407,32 +407,32 @@ Namespace WinPIM
                 .Kind = 4
                 .ParentId = 0
                 .TaskId = id
-                .Creator = AppState.ContactController.GetContactName(CStr(AppState.ContactController.GetFieldByCol(WinPIM16.DBContact.ContactFields.FileAs)), CStr(AppState.ContactController.GetFieldByCol(WinPIM16.DBContact.ContactFields.Company)))
+                .Creator = AppState.ContactController.GetContactName(CStr(AppState.ContactController.GetFieldByCol(WinPIM15.DBContact.ContactFields.FileAs)), CStr(AppState.ContactController.GetFieldByCol(WinPIM15.DBContact.ContactFields.Company)))
 
-                If Not ((AppState.ContactController.GetFieldByCol(WinPIM16.DBContact.ContactFields.FollowUpFlag) And 2) > 0) Then
-                    .StartDate = CDate(AppState.ContactController.GetFieldByCol(WinPIM16.DBContact.ContactFields.FollowUpDate))
-                    .DueDate = .StartDate.AddDays(AppState.MailController.GetFlagDays(CInt(AppState.ContactController.GetFieldByCol(WinPIM16.DBContact.ContactFields.FollowUpFlag))))
+                If Not ((AppState.ContactController.GetFieldByCol(WinPIM15.DBContact.ContactFields.FollowUpFlag) And 2) > 0) Then
+                    .StartDate = CDate(AppState.ContactController.GetFieldByCol(WinPIM15.DBContact.ContactFields.FollowUpDate))
+                    .DueDate = .StartDate.AddDays(AppState.MailController.GetFlagDays(CInt(AppState.ContactController.GetFieldByCol(WinPIM15.DBContact.ContactFields.FollowUpFlag))))
                     .Status = 0
                     .PercentComplete = 0
                     .CompletedDate = Nothing
                 Else
                     ' follow-up completed
                     .PercentComplete = 100
-                    .CompletedDate = CDate(AppState.ContactController.GetFieldByCol(WinPIM16.DBContact.ContactFields.FollowUpDate))
+                    .CompletedDate = CDate(AppState.ContactController.GetFieldByCol(WinPIM15.DBContact.ContactFields.FollowUpDate))
                     .Status = 2
                     .StartDate = Nothing
                     .DueDate = Nothing
                 End If
-                .Attachments = CStr(AppState.ContactController.GetFieldByCol(WinPIM16.DBContact.ContactFields.Attachments))
+                .Attachments = CStr(AppState.ContactController.GetFieldByCol(WinPIM15.DBContact.ContactFields.Attachments))
                 .Priority = 1
 
-                .RecurrenceType = CStr(AppState.ContactController.GetFieldByCol(WinPIM16.DBContact.ContactFields.Categories))
-                .ReadAccess = CStr(AppState.ContactController.GetFieldByCol(WinPIM16.DBContact.ContactFields.ReadAccess))
-                .Style = CStr(AppState.ContactController.GetFieldByCol(WinPIM16.DBContact.ContactFields.Style))
-                .Modifier = CStr(AppState.ContactController.GetFieldByCol(WinPIM16.DBContact.ContactFields.Modifier))
-                .Type = CStr(AppState.ContactController.GetFieldByCol(WinPIM16.DBContact.ContactFields.ItemType))
-                .ModifiedDate = CDate(AppState.ContactController.GetFieldByCol(WinPIM16.DBContact.ContactFields.ModifyTime))
-                .CreatedDate = CDate(AppState.ContactController.GetFieldByCol(WinPIM16.DBContact.ContactFields.CreateTime))
+                .RecurrenceType = CStr(AppState.ContactController.GetFieldByCol(WinPIM15.DBContact.ContactFields.Categories))
+                .ReadAccess = CStr(AppState.ContactController.GetFieldByCol(WinPIM15.DBContact.ContactFields.ReadAccess))
+                .Style = CStr(AppState.ContactController.GetFieldByCol(WinPIM15.DBContact.ContactFields.Style))
+                .Modifier = CStr(AppState.ContactController.GetFieldByCol(WinPIM15.DBContact.ContactFields.Modifier))
+                .Type = CStr(AppState.ContactController.GetFieldByCol(WinPIM15.DBContact.ContactFields.ItemType))
+                .ModifiedDate = CDate(AppState.ContactController.GetFieldByCol(WinPIM15.DBContact.ContactFields.ModifyTime))
+                .CreatedDate = CDate(AppState.ContactController.GetFieldByCol(WinPIM15.DBContact.ContactFields.CreateTime))
             End With
             contactIdList = contactIdList & CStr(id) & ","
             AddContactItem = I
@@ -675,10 +675,10 @@ Namespace WinPIM
             cols(6) = RGB(0, 192, 192)
 
             If owner Is Nothing Then
-                owner = CStr(GetFieldByCol(WinPIM16.DBTask.TaskFields.ReadAccess))
-                itemStatus = CShort(GetFieldByCol(WinPIM16.DBTask.TaskFields.Status))
-                itemType = CShort(GetFieldByCol(WinPIM16.DBTask.TaskFields.Style))
-                itemPriority = CShort(GetFieldByCol(WinPIM16.DBTask.TaskFields.Importance))
+                owner = CStr(GetFieldByCol(WinPIM15.DBTask.TaskFields.ReadAccess))
+                itemStatus = CShort(GetFieldByCol(WinPIM15.DBTask.TaskFields.Status))
+                itemType = CShort(GetFieldByCol(WinPIM15.DBTask.TaskFields.Style))
+                itemPriority = CShort(GetFieldByCol(WinPIM15.DBTask.TaskFields.Importance))
             End If
 
             'U_ = user colour is set, FU_ = text colour of the user, FT_ = text colour of the type
@@ -698,10 +698,10 @@ Namespace WinPIM
 
         Public Function GetSubItemColor(Optional ByVal itemType As Short = 0, Optional ByVal itemStatus As Short = 0, Optional ByVal itemPriority As Short = 0, Optional ByVal owner As String = Nothing) As System.Drawing.Color
             If owner Is Nothing Then
-                owner = CStr(GetFieldByCol(WinPIM16.DBTask.TaskFields.ReadAccess))
-                itemStatus = CShort(GetFieldByCol(WinPIM16.DBTask.TaskFields.Status))
-                itemType = CShort(GetFieldByCol(WinPIM16.DBTask.TaskFields.Style))
-                itemPriority = CShort(GetFieldByCol(WinPIM16.DBTask.TaskFields.Importance))
+                owner = CStr(GetFieldByCol(WinPIM15.DBTask.TaskFields.ReadAccess))
+                itemStatus = CShort(GetFieldByCol(WinPIM15.DBTask.TaskFields.Status))
+                itemType = CShort(GetFieldByCol(WinPIM15.DBTask.TaskFields.Style))
+                itemPriority = CShort(GetFieldByCol(WinPIM15.DBTask.TaskFields.Importance))
             End If
 
             Dim Col1 As Integer
@@ -747,9 +747,9 @@ Namespace WinPIM
         End Sub
 
         Public Function GetDateRangeText() As String
-            Dim dateFrom As Date = CDate(GetFieldByCol(WinPIM16.DBTask.TaskFields.StartDate))
+            Dim dateFrom As Date = CDate(GetFieldByCol(WinPIM15.DBTask.TaskFields.StartDate))
             Dim dateTo As Date
-            dateTo = CDate(GetFieldByCol(WinPIM16.DBTask.TaskFields.DueDate))
+            dateTo = CDate(GetFieldByCol(WinPIM15.DBTask.TaskFields.DueDate))
             If dateFrom = Nothing Then
                 If dateTo = Nothing Then
                 Else
@@ -763,7 +763,7 @@ Namespace WinPIM
         End Function
 
         Private Function GetImportanceText() As String
-            Select Case GetFieldByCol(WinPIM16.DBTask.TaskFields.Importance)
+            Select Case GetFieldByCol(WinPIM15.DBTask.TaskFields.Importance)
                 Case 0
                     GetImportanceText = Class8.smethod_2(21235)
                 Case 1
@@ -808,7 +808,7 @@ Namespace WinPIM
             LoadChildren(Aid)
 
             If ok Then
-                tip = Class8.smethod_2(21921) & ": " & Ttf.GetFieldByCol(WinPIM16.DBTask.TaskFields.Subject) & vbCrLf
+                tip = Class8.smethod_2(21921) & ": " & Ttf.GetFieldByCol(WinPIM15.DBTask.TaskFields.Subject) & vbCrLf
             End If
             tip = tip & Class8.smethod_2(21917) & ": " & GetImportanceText() & vbCrLf
 
@@ -816,7 +816,7 @@ Namespace WinPIM
             Dim count As Integer
             Dim interval As Short
             Dim easter As Date
-            Dim dataformat As Date = CDate(Ttf.GetFieldByCol(WinPIM16.DBTask.TaskFields.StartDate))
+            Dim dataformat As Date = CDate(Ttf.GetFieldByCol(WinPIM15.DBTask.TaskFields.StartDate))
             Dim mask As Integer
             Dim created As Date
 
@@ -824,41 +824,41 @@ Namespace WinPIM
             Else
                 AppState.Add2Str(tip, Class8.smethod_2(21905) & ": " & CStr(dataformat), vbCrLf, False)
             End If
-            dataformat = CDate(Ttf.GetFieldByCol(WinPIM16.DBTask.TaskFields.DueDate))
+            dataformat = CDate(Ttf.GetFieldByCol(WinPIM15.DBTask.TaskFields.DueDate))
             If dataformat <> Nothing Then
                 AppState.Add2Str(tip, Class8.smethod_2(21906) & ": " & CStr(dataformat), vbCrLf, False)
             End If
 
-            If Ttf.GetFieldByCol(WinPIM16.DBTask.TaskFields.Status) = 2 Then
-                dataformat = CDate(Ttf.GetFieldByCol(WinPIM16.DBTask.TaskFields.DateCompleted))
+            If Ttf.GetFieldByCol(WinPIM15.DBTask.TaskFields.Status) = 2 Then
+                dataformat = CDate(Ttf.GetFieldByCol(WinPIM15.DBTask.TaskFields.DateCompleted))
                 If dataformat <> Nothing Then
                     AppState.Add2Str(tip, Class8.smethod_2(30207) & ": " & CStr(dataformat), vbCrLf, False)
                 End If
             End If
 
             If Not ok Then
-                If Ttf.GetFieldByCol(WinPIM16.DBTask.TaskFields.RecurrenceType) > 0 Then
-                    dataformat = CDate(Ttf.GetFieldByCol(WinPIM16.DBTask.TaskFields.StartDate))
+                If Ttf.GetFieldByCol(WinPIM15.DBTask.TaskFields.RecurrenceType) > 0 Then
+                    dataformat = CDate(Ttf.GetFieldByCol(WinPIM15.DBTask.TaskFields.StartDate))
                     If dataformat <> Nothing Then
                     Else
-                        created = CDate(GetFieldByCol(WinPIM16.DBTask.TaskFields.CreateTime))
+                        created = CDate(GetFieldByCol(WinPIM15.DBTask.TaskFields.CreateTime))
                         dataformat = created.Date
                         AppState.Add2Str(tip, Class8.smethod_1(30160, VB6.Format(dataformat, "long date"), "", ""), vbCrLf, False)
                     End If
-                    interval = CShort(Val(Ttf.GetFieldByCol(WinPIM16.DBTask.TaskFields.RecurrenceInterval)))
+                    interval = CShort(Val(Ttf.GetFieldByCol(WinPIM15.DBTask.TaskFields.RecurrenceInterval)))
                     If interval <> 0 Then
                     Else
                         interval = 1
                     End If
                     AppState.MyLunar.DateNow = dataformat
 
-                    If Ttf.GetFieldByCol(WinPIM16.DBTask.TaskFields.RecurrenceEnd) <> New Date Then
-                        tip = tip & vbCrLf & Class8.smethod_1(30161, VB6.Format(Ttf.GetFieldByCol(WinPIM16.DBTask.TaskFields.RecurrenceEnd), "long date"), "", "")
+                    If Ttf.GetFieldByCol(WinPIM15.DBTask.TaskFields.RecurrenceEnd) <> New Date Then
+                        tip = tip & vbCrLf & Class8.smethod_1(30161, VB6.Format(Ttf.GetFieldByCol(WinPIM15.DBTask.TaskFields.RecurrenceEnd), "long date"), "", "")
                     End If
                     tip = tip & vbCrLf & Class8.smethod_2(30162)
 
-                    mask = CInt(Val(Ttf.GetFieldByCol(WinPIM16.DBTask.TaskFields.RecurrenceDays)))
-                    Select Case Ttf.GetFieldByCol(WinPIM16.DBTask.TaskFields.RecurrenceType) - 1
+                    mask = CInt(Val(Ttf.GetFieldByCol(WinPIM15.DBTask.TaskFields.RecurrenceDays)))
+                    Select Case Ttf.GetFieldByCol(WinPIM15.DBTask.TaskFields.RecurrenceType) - 1
                         Case 0
                             tip &= Class8.smethod_1(30163, CStr(interval), Class8.smethod_2(21016), " ")
                         Case 1
@@ -877,7 +877,7 @@ Namespace WinPIM
                                 Case 1
                                     detail = Class8.smethod_1(21211, Class8.smethod_1(21228, Class8.OrdinalText(AppState.MhtBuilder.WeekDayNumberInMonth(dataformat)), "", ""), WeekdayName(Weekday(dataformat, FirstDayOfWeek.Sunday), False, FirstDayOfWeek.Sunday), "")
                                 Case 2
-                                    AppState.MyLunar.ChineseDateType = WinPIM16.Lunar.TypesOfChineseDate.FullChineseDate
+                                    AppState.MyLunar.ChineseDateType = WinPIM15.Lunar.TypesOfChineseDate.FullChineseDate
                                     detail = Class8.smethod_1(21229, Right(CStr(AppState.MyLunar.ChineseDate), 2), "", "")
                                 Case 3
                                     detail = Class8.smethod_1(21211, Class8.smethod_2(20311), WeekdayName(Weekday(dataformat, FirstDayOfWeek.Sunday), False, FirstDayOfWeek.Sunday), "")
@@ -893,7 +893,7 @@ Namespace WinPIM
                                 Case 1
                                     detail = Class8.smethod_1(21213, MonthName(Month(dataformat), False), Class8.smethod_1(21228, Class8.OrdinalText(AppState.MhtBuilder.WeekDayNumberInMonth(dataformat)), "", ""), WeekdayName(Weekday(dataformat, FirstDayOfWeek.Sunday), False, FirstDayOfWeek.Sunday))
                                 Case 2
-                                    AppState.MyLunar.ChineseDateType = WinPIM16.Lunar.TypesOfChineseDate.FullChineseDate
+                                    AppState.MyLunar.ChineseDateType = WinPIM15.Lunar.TypesOfChineseDate.FullChineseDate
                                     detail = Class8.smethod_1(21230, CStr(AppState.MyLunar.ChineseDate), "", "")
                                 Case 3
                                     detail = Class8.smethod_1(21213, MonthName(Month(dataformat), False), Class8.smethod_2(20311), WeekdayName(Weekday(dataformat, FirstDayOfWeek.Sunday), False, FirstDayOfWeek.Sunday))
@@ -911,7 +911,7 @@ Namespace WinPIM
                     End Select
                 End If
 
-                count = CInt(Val(Ttf.GetFieldByCol(WinPIM16.DBTask.TaskFields.Reminder)))
+                count = CInt(Val(Ttf.GetFieldByCol(WinPIM15.DBTask.TaskFields.Reminder)))
                 If count >= 0 Then
                     If tip = "" Then
                     Else
@@ -922,13 +922,13 @@ Namespace WinPIM
                         detail = Class8.smethod_2(21016)
                     End If
                     tip &= Class8.smethod_1(30164, CStr(reminderValue), detail, "")
-                    If Ttf.GetFieldByCol(WinPIM16.DBTask.TaskFields.Location) <> "" Then
-                        tip = tip & vbCrLf & Class8.smethod_1(30165, CStr(Ttf.GetFieldByCol(WinPIM16.DBTask.TaskFields.Location)), "", "")
+                    If Ttf.GetFieldByCol(WinPIM15.DBTask.TaskFields.Location) <> "" Then
+                        tip = tip & vbCrLf & Class8.smethod_1(30165, CStr(Ttf.GetFieldByCol(WinPIM15.DBTask.TaskFields.Location)), "", "")
                     End If
                 End If
 
-                If Ttf.GetFieldByCol(WinPIM16.DBTask.TaskFields.Attachments) <> "" Then
-                    detail = CStr(Ttf.GetFieldByCol(WinPIM16.DBTask.TaskFields.Attachments))
+                If Ttf.GetFieldByCol(WinPIM15.DBTask.TaskFields.Attachments) <> "" Then
+                    detail = CStr(Ttf.GetFieldByCol(WinPIM15.DBTask.TaskFields.Attachments))
                     parts = Split(detail, "?")
                     If tip = "" Then
                     Else
@@ -940,26 +940,26 @@ Namespace WinPIM
             End If
 
             tip = tip & vbCrLf & vbCrLf & Class8.smethod_2(22002) & ": " & _
-                GetStatusText(CInt(Ttf.GetFieldByCol(WinPIM16.DBTask.TaskFields.Status)), CInt(Ttf.GetFieldByCol(WinPIM16.DBTask.TaskFields.Complete))) & " " & _
-                GetPercentText(CInt(Ttf.GetFieldByCol(WinPIM16.DBTask.TaskFields.Status)), CInt(Ttf.GetFieldByCol(WinPIM16.DBTask.TaskFields.Complete)))
+                GetStatusText(CInt(Ttf.GetFieldByCol(WinPIM15.DBTask.TaskFields.Status)), CInt(Ttf.GetFieldByCol(WinPIM15.DBTask.TaskFields.Complete))) & " " & _
+                GetPercentText(CInt(Ttf.GetFieldByCol(WinPIM15.DBTask.TaskFields.Status)), CInt(Ttf.GetFieldByCol(WinPIM15.DBTask.TaskFields.Complete)))
 
-            If Ttf.GetFieldByCol(WinPIM16.DBTask.TaskFields.Contacts) <> "" Then
+            If Ttf.GetFieldByCol(WinPIM15.DBTask.TaskFields.Contacts) <> "" Then
                 If tip <> "" Then
                     tip &= vbCrLf & vbCrLf
                 End If
-                tip = tip & Class8.smethod_2(30110) & ": " & AppState.ContactDB.GetContactsFromID(CStr(Ttf.GetFieldByCol(WinPIM16.DBTask.TaskFields.Contacts)), ", ", False, False)
+                tip = tip & Class8.smethod_2(30110) & ": " & AppState.ContactDB.GetContactsFromID(CStr(Ttf.GetFieldByCol(WinPIM15.DBTask.TaskFields.Contacts)), ", ", False, False)
             End If
 
-            If Ttf.GetFieldByCol(WinPIM16.DBTask.TaskFields.ReadAccess) <> AppState.AppTitle Then
-                tip = tip & vbCrLf & vbCrLf & Class8.smethod_2(30074) & ": " & Ttf.GetFieldByCol(WinPIM16.DBTask.TaskFields.ReadAccess)
+            If Ttf.GetFieldByCol(WinPIM15.DBTask.TaskFields.ReadAccess) <> AppState.AppTitle Then
+                tip = tip & vbCrLf & vbCrLf & Class8.smethod_2(30074) & ": " & Ttf.GetFieldByCol(WinPIM15.DBTask.TaskFields.ReadAccess)
             End If
 
-            If Ttf.GetFieldByCol(WinPIM16.DBTask.TaskFields.Body) <> "" Then
+            If Ttf.GetFieldByCol(WinPIM15.DBTask.TaskFields.Body) <> "" Then
                 If tip = "" Then
                 Else
                     tip &= vbCrLf & vbCrLf
                 End If
-                tip &= Left(CStr(Ttf.GetFieldByCol(WinPIM16.DBTask.TaskFields.Body)), 200)
+                tip &= Left(CStr(Ttf.GetFieldByCol(WinPIM15.DBTask.TaskFields.Body)), 200)
                 tip = AppState.MhtBuilder.GetFormattedTips(tip)
             End If
 
@@ -977,7 +977,7 @@ Namespace WinPIM
             End Get
             Set(ByVal Value As String)
                 If Value <> "" Then
-                    If DirectCast(AppState.TaskDB, WinPIM16.DBDirect).Categories = "" Then
+                    If DirectCast(AppState.TaskDB, WinPIM15.DBDirect).Categories = "" Then
                         Value = ""
                     End If
                 End If
@@ -1028,8 +1028,8 @@ Namespace WinPIM
         End Property
 
         Public Sub DeleteTask(ByVal BodyID As Integer)
-            Dim iY As WinPIM16.DBTask.Item
-            iY = New WinPIM16.DBTask.Item(CStr(BodyID))
+            Dim iY As WinPIM15.DBTask.Item
+            iY = New WinPIM15.DBTask.Item(CStr(BodyID))
             Dim parentTaskId As Integer = iY.Parent
             Dim CTR As SortableListView
             CTR = My.Forms.MainForm.lvTask
@@ -1078,7 +1078,7 @@ Namespace WinPIM
             ss.BeginUpdate()
             ss.Items.RemoveAt(sss)
             ss.EndUpdate()
-            Dim abc As WinPIM16.DBTask.Item = New WinPIM16.DBTask.Item(CStr(base1))
+            Dim abc As WinPIM15.DBTask.Item = New WinPIM15.DBTask.Item(CStr(base1))
             InsertTaskItem(abc, base1, CShort(base2), False)
             ss = Nothing
         End Sub
@@ -1144,7 +1144,7 @@ nextemail:
                 Next
                 If names <> "" Then
                     Dim userIds As String
-                    userIds = DirectCast(AppState.TaskDB, WinPIM16.DBDirect).Query("select ROWID from users where name in ('" & Replace(Replace(names, "'", "''"), ",", "','") & "')")
+                    userIds = DirectCast(AppState.TaskDB, WinPIM15.DBDirect).Query("select ROWID from users where name in ('" & Replace(Replace(names, "'", "''"), ",", "','") & "')")
                     users = Split(userIds, vbNullChar)
                     For i = 0 To UBound(users)
                         If sql <> "" Then
@@ -1216,7 +1216,7 @@ nextemail:
                     tasks = results(0)
                     childIds = results(1)
                 Else
-                    tasks = DirectCast(AppState.TaskDB, WinPIM16.DBDirect).Query("select * from [main] where " & where)
+                    tasks = DirectCast(AppState.TaskDB, WinPIM15.DBDirect).Query("select * from [main] where " & where)
                     If tasks = "" Then
                         tasks = " "
                     End If
@@ -1230,7 +1230,7 @@ nextemail:
                 For i = 0 To UBound(calendarEntries)
                     With calendarEntries(i)
                         LoadChildren(.TaskId)
-                        parentTaskId = CInt(GetFieldByCol(WinPIM16.DBTask.TaskFields.Parent))
+                        parentTaskId = CInt(GetFieldByCol(WinPIM15.DBTask.TaskFields.Parent))
                         If parentTaskId > 0 Then
                             ' hide the task when one of its parents is deleted or done
                             Do While parentTaskId <> 0
@@ -1239,17 +1239,17 @@ nextemail:
                                 End If
                                 visited = visited & "," & CStr(parentTaskId) & ","
                                 LoadChildren(parentTaskId)
-                                If GetFieldByCol(WinPIM16.DBTask.TaskFields.DeletedTime) <> New Date Then
+                                If GetFieldByCol(WinPIM15.DBTask.TaskFields.DeletedTime) <> New Date Then
                                     .TaskId = 0
                                     .Date = Nothing
                                     Exit Do
                                 End If
-                                If Not showDone AndAlso Val(GetFieldByCol(WinPIM16.DBTask.TaskFields.Status)) = 2 Then
+                                If Not showDone AndAlso Val(GetFieldByCol(WinPIM15.DBTask.TaskFields.Status)) = 2 Then
                                     .TaskId = 0
                                     .Date = Nothing
                                     Exit Do
                                 End If
-                                parentTaskId = CInt(GetFieldByCol(WinPIM16.DBTask.TaskFields.Parent))
+                                parentTaskId = CInt(GetFieldByCol(WinPIM15.DBTask.TaskFields.Parent))
                             Loop
                         End If
                     End With
@@ -1279,11 +1279,11 @@ nextemail:
             Dim i As Short
             For i = 1 To temtask.Count
                 Var_List_Temp = DirectCast(temtask(i), String())
-                Dim startDate As Date = CDate(GetFieldByCol(WinPIM16.DBTask.TaskFields.StartDate))
+                Dim startDate As Date = CDate(GetFieldByCol(WinPIM15.DBTask.TaskFields.StartDate))
                 Dim entryDate As Date
-                Dim endDate As Date = CDate(GetFieldByCol(WinPIM16.DBTask.TaskFields.DueDate))
-                If GetFieldByCol(WinPIM16.DBTask.TaskFields.Status) = 2 Then
-                    entryDate = CDate(GetFieldByCol(WinPIM16.DBTask.TaskFields.DateCompleted))
+                Dim endDate As Date = CDate(GetFieldByCol(WinPIM15.DBTask.TaskFields.DueDate))
+                If GetFieldByCol(WinPIM15.DBTask.TaskFields.Status) = 2 Then
+                    entryDate = CDate(GetFieldByCol(WinPIM15.DBTask.TaskFields.DateCompleted))
                 ElseIf Not showInStart Then
                     If endDate <> Nothing Then
                         If endDate >= Today Then
@@ -1308,7 +1308,7 @@ nextemail:
                     entryDate = startDate
                 End If
                 calendarEntries(i - 1).Date = entryDate
-                calendarEntries(i - 1).TaskId = CInt(GetFieldByCol(WinPIM16.DBTask.TaskFields.ID))
+                calendarEntries(i - 1).TaskId = CInt(GetFieldByCol(WinPIM15.DBTask.TaskFields.ID))
             Next
         End Sub
 
@@ -1316,7 +1316,7 @@ nextemail:
             If records <> "" Then
                 records = records.Trim
             Else
-                records = DirectCast(AppState.TaskDB, WinPIM16.DBDirect).Query("select * from [main] where ROWID in ('" & Replace(ids, "'", "''") & "')")
+                records = DirectCast(AppState.TaskDB, WinPIM15.DBDirect).Query("select * from [main] where ROWID in ('" & Replace(ids, "'", "''") & "')")
             End If
 
             If records = "" Then
@@ -1375,7 +1375,7 @@ nextemail:
                 AddItemToList(index, 0, True)
             ElseIf Not My.Forms.MainForm.lvTask.FocusedItem.Name Like "Contact_*" Then
                 Dim Strfields As String = "DateCompleted,End,Start,CREATETIME,ModifyTime,Importance,Status,Attachments,Complete,ROWID,Type,Style,Body,Contacts,Categories,Creator,MODIFIER,ModifyAccess,RecurrenceType,Subject,ReadAccess,Parent"
-                records = DirectCast(AppState.TaskDB, WinPIM16.DBDirect).Query("select " & Strfields & " from [main] where ROWID in ('" & Replace(Replace(records, "'", "''"), ",", "','") & "')")
+                records = DirectCast(AppState.TaskDB, WinPIM15.DBDirect).Query("select " & Strfields & " from [main] where ROWID in ('" & Replace(Replace(records, "'", "''"), ",", "','") & "')")
                 If records <> "" Then
                     rows = Split(records, vbNullChar)
                     If HasCategoriesColumn() Then AppState.ExtractFieldToCollection(rows, 13, MyCol)
@@ -1536,7 +1536,7 @@ nextemail:
                 Dim records As String
                 Dim RS() As String
 
-                records = DirectCast(AppState.TaskDB, WinPIM16.DBDirect).Query("select Body,Contacts,Categories,Subject,UID" & _
+                records = DirectCast(AppState.TaskDB, WinPIM15.DBDirect).Query("select Body,Contacts,Categories,Subject,UID" & _
                 " from main where ROWID in ('" & Replace(Replace(BodyID, "'", "''"), ",", "','") & "')")
                 RS = Split(records, vbNullChar)
                 Dim I As Integer
