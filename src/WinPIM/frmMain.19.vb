@@ -195,7 +195,7 @@ Partial Friend Class frmMain
         method_308(contactBox)
         font_0 = picCal.Font
 
-        Dim caption As String = Language.smethod_2(30110) & ": " & DBUtil.smethod_64(DBUtil.class12_0.method_30(DBContact.ContactFields.FirstName), DBUtil.class12_0.method_30(DBContact.ContactFields.LastName))
+        Dim caption As String = Class8.smethod_2(30110) & ": " & DBUtil.smethod_64(DBUtil.class12_0.method_30(DBContact.ContactFields.FirstName), DBUtil.class12_0.method_30(DBContact.ContactFields.LastName))
         Dim dueDate As Date
         Dim status As Integer
 
@@ -241,7 +241,7 @@ Partial Friend Class frmMain
         Dim mailBox As New System.Windows.Forms.CheckBox
         method_308(mailBox)
         font_0 = picCal.Font
-        Dim caption As String = Language.smethod_2(10414) & ": " & DBUtil.class9_0.method_14(DBMail.EMailFields.Sender)
+        Dim caption As String = Class8.smethod_2(10414) & ": " & DBUtil.class9_0.method_14(DBMail.EMailFields.Sender)
         Dim dueDate As Date
         Dim status As Integer
         status = DBUtil.class9_0.method_14(DBMail.EMailFields.Status)

@@ -276,7 +276,7 @@ Partial Class frmMain
         ' Nodes named "folder_*" only get a new tree node here. Anything else creates a folder
         ' record in the mail database first.
         If tvMail.SelectedNode.Name Like "folder_*" Then
-            tnnew = tvMail.SelectedNode.Nodes.Add("", Language.smethod_2(30130), "FOLDER", "FOLDER")
+            tnnew = tvMail.SelectedNode.Nodes.Add("", Class8.smethod_2(30130), "FOLDER", "FOLDER")
             tvMail.SelectedNode = tnnew
         Else
 
@@ -286,7 +286,7 @@ Partial Class frmMain
                 .Group = 0
                 .NewMail()
                 .SetField(DBMail.EMailFields.Mailbox, 0)
-                .SetField(DBMail.EMailFields.Subject, Language.smethod_2(30130))
+                .SetField(DBMail.EMailFields.Subject, Class8.smethod_2(30130))
                 .SetField(DBMail.EMailFields.CodePage, 9)
                 folderId = .AddMail("", Nothing)
             End With
@@ -345,7 +345,7 @@ Partial Class frmMain
                 Parent = 1
             End If
             .NewNote()
-            .SetField(DBNote.NoteFields.Subject, Language.smethod_2(30130))
+            .SetField(DBNote.NoteFields.Subject, Class8.smethod_2(30130))
             .SetField(DBNote.NoteFields.DateStart, Now)
             ' A nonzero "Private" setting stamps ClassName and ProgID with string_4.
             If shortPIM15.smethod_86("Setting", "Private", 0) = 0 Then
@@ -476,9 +476,9 @@ Partial Class frmMain
 
                     'set menu text depending on selected node
                     If tvMail.SelectedNode.Name = "spam" Then
-                        mFolderEmpty.Text = Language.smethod_1(33022, Language.smethod_2(32092), "", "")
+                        mFolderEmpty.Text = Class8.smethod_1(33022, Class8.smethod_2(32092), "", "")
                     Else
-                        mFolderEmpty.Text = Language.smethod_1(33022, Language.smethod_2(32006), "", "")
+                        mFolderEmpty.Text = Class8.smethod_1(33022, Class8.smethod_2(32006), "", "")
                     End If
                 End If
 
@@ -540,7 +540,7 @@ Partial Class frmMain
                 'deleting a notebook?
                 If tvInfo.SelectedNode.Name Like "T_*" Then
                     ' ask before deleting the notebook
-                    If MsgBox(Language.smethod_1(33034, method_103(tvInfo.SelectedNode.Text), "", ""), vbOKCancel) <> vbOK Then Exit Sub
+                    If MsgBox(Class8.smethod_1(33034, method_103(tvInfo.SelectedNode.Text), "", ""), vbOKCancel) <> vbOK Then Exit Sub
 
                     Dim itemsFound As String
                     ' The notebook node name "T_12" becomes ",12,". The commas on both sides stop
