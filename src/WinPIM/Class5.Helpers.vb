@@ -61,10 +61,36 @@ Namespace WinPIM
             Return text
         End Function
 
-        ''' <summary>A tree node caption without its " (n)" count.</summary>
+        ''' <summary>A tree node caption, or a node path, without the " (n)" counts.</summary>
         Public Function smethod_100(ByVal caption As String) As String
-            Return Regex.Replace(caption & "", " \(\d+\)$", "")
+            Return Regex.Replace(caption & "", " \(\d+\)(?=\\|$)", "")
         End Function
+
+        ''' <summary>Shows a count after a tree node caption: count, or one less than shown for
+        ''' -1; none for 0.</summary>
+        Public Sub UpdateUnreadCount(ByVal node As TreeNode, ByVal count As Integer)
+            Dim shown As Match = Regex.Match(node.Text, " \((\d+)\)$")
+            If count = -1 Then count = If(shown.Success, CInt(shown.Groups(1).Value) - 1, 0)
+            node.Text = smethod_100(node.Text) & If(count > 0, " (" & count & ")", "")
+        End Sub
+
+        Public Sub Sleep(ByVal milliseconds As Integer)
+            Threading.Thread.Sleep(milliseconds)
+        End Sub
+
+        ''' <summary>How many main windows are open (0 or 1).</summary>
+        Public Function IsMainRunning(ByVal unused As Integer) As Integer
+            Dim count As Integer
+            For Each frm As Form In Application.OpenForms
+                If TypeOf frm Is frmMain Then count += 1
+            Next
+            Return count
+        End Function
+
+        ''' <summary>Repaints a list.</summary>
+        Public Sub RefreshListView(ByVal list As ListView)
+            list.Refresh()
+        End Sub
 
         ''' <summary>A date as the data files store it: "yyyy-MM-dd HH:mm:ss", or the date alone.</summary>
         Public Function smethod_90(ByVal value As Date, ByVal dateOnly As Boolean) As String

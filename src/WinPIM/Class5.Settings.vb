@@ -202,5 +202,12 @@ Namespace WinPIM
             End If
             Return text
         End Function
+
+        ''' <summary>Asks the vendor's directory for the database server of an account (command
+        ''' "Get2"). That service is not part of the program and no address for it is set, so
+        ''' every lookup finds nothing ("").</summary>
+        Public Function LookupServer(ByVal command As String, ByVal account As String, ByVal password As String, ByVal extra As String, ByVal showErrors As Boolean) As String
+            Return ""
+        End Function
     End Module
 End Namespace

@@ -78,6 +78,8 @@ Namespace WinPIM
         Public bool_14 As Boolean
         ' The wizard changed the data (import, new login): the main window reloads.
         Public bool_5 As Boolean
+        ' The search window is open.
+        Public bool_16 As Boolean
         ' The mail list shows a search among deleted items.
         Public bool_21 As Boolean
         ' Components found on this computer: e-mail, phone dialer, fax, SMS, instant messenger,
