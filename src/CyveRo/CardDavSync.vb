@@ -44,20 +44,20 @@ Public Class CardDavSync
         ' ProviderKind = 1:YAHOO, 2:iCloud, 3:google, 4:CyveRo, 5:carddav server
         Dim accountIndex As Integer
         syncParameter = parameter
-        If Not (syncParameter <> "" And AppState.ReadSetting("SyncCloud", "Sync_Auto", 0) = 0) Then
+        If Not (syncParameter <> "" And WinPIM.Class5.smethod_86("SyncCloud", "Sync_Auto", 0) = 0) Then
             IsBusy = True
             Do
                 accountIndex += 1
-                If AppState.ReadSetting("SyncCloud", "MailAccount" & accountIndex & "User") = "" Then Exit Do
-                If AppState.ReadSetting("SyncCloud", "MailAccount" & accountIndex & "Deleted") = "1" Then
+                If WinPIM.Class5.smethod_86("SyncCloud", "MailAccount" & accountIndex & "User") = "" Then Exit Do
+                If WinPIM.Class5.smethod_86("SyncCloud", "MailAccount" & accountIndex & "Deleted") = "1" Then
                     Continue Do
                 End If
-                Dim userName As String = AppState.ReadSetting("SyncCloud", "MailAccount" & accountIndex & "User")
-                Dim password As String = AppState.DecodePassword(AppState.ReadSetting("SyncCloud", "MailAccount" & accountIndex & "PWD"))
-                Dim actionFlags As Integer = CInt(AppState.ReadSetting("SyncCloud", "MailAccount" & accountIndex & "Action"))
-                If (AppState.HasFlag(actionFlags, 1)) Then
-                    groupId = CInt(AppState.ReadSetting("SyncCloud", "MailAccount" & accountIndex & "GROUP", "0"))
-                    includeSubGroups = CBool(AppState.ReadSetting("SyncCloud", "MailAccount" & accountIndex & "SUBGROUP", "1"))
+                Dim userName As String = WinPIM.Class5.smethod_86("SyncCloud", "MailAccount" & accountIndex & "User")
+                Dim password As String = WinPIM.Class5.StringDecode(WinPIM.Class5.smethod_86("SyncCloud", "MailAccount" & accountIndex & "PWD"))
+                Dim actionFlags As Integer = CInt(WinPIM.Class5.smethod_86("SyncCloud", "MailAccount" & accountIndex & "Action"))
+                If (WinPIM.Class5.smethod_40(actionFlags, 1)) Then
+                    groupId = CInt(WinPIM.Class5.smethod_86("SyncCloud", "MailAccount" & accountIndex & "GROUP", "0"))
+                    includeSubGroups = CBool(WinPIM.Class5.smethod_86("SyncCloud", "MailAccount" & accountIndex & "SUBGROUP", "1"))
                     Select Case groupId
                         Case 0
                             groupId = 1
@@ -65,7 +65,7 @@ Public Class CardDavSync
                         Case 1
                             includeSubGroups = False
                     End Select
-                    Dim accountType As String = AppState.ReadSetting("SyncCloud", "MailAccount" & accountIndex & "Type", 0)
+                    Dim accountType As String = WinPIM.Class5.smethod_86("SyncCloud", "MailAccount" & accountIndex & "Type", 0)
                     Select Case accountType
                         Case 0
                             EnsureSyncColumns(accountIndex, syncField, syncTagField)
@@ -82,11 +82,11 @@ Public Class CardDavSync
                         Case 3
                             EnsureSyncColumns(accountIndex, syncField, syncTagField)
                             ProviderKind = 4
-                            SyncAccount(userName, password, AppState.ReadSetting("SyncCloud", "MailAccount" & accountIndex & "URL"))
+                            SyncAccount(userName, password, WinPIM.Class5.smethod_86("SyncCloud", "MailAccount" & accountIndex & "URL"))
                         Case 4
                             EnsureSyncColumns(accountIndex, syncField, syncTagField)
                             ProviderKind = 5
-                            SyncAccount(userName, password, AppState.ReadSetting("SyncCloud", "MailAccount" & accountIndex & "URL"))
+                            SyncAccount(userName, password, WinPIM.Class5.smethod_86("SyncCloud", "MailAccount" & accountIndex & "URL"))
                     End Select
                 End If
             Loop
@@ -99,7 +99,7 @@ Public Class CardDavSync
     End Sub
     Private Sub EnsureSyncColumns(ByVal accountIndex As Integer, ByRef fieldName As String, ByRef tagFieldName As String)
         Dim fieldIndex As Short, currentName As String
-        Dim accountType As String = AppState.ReadSetting("SyncCloud", "MailAccount" & accountIndex & "Type", 0)
+        Dim accountType As String = WinPIM.Class5.smethod_86("SyncCloud", "MailAccount" & accountIndex & "Type", 0)
         Select Case accountType
             Case 0
                 fieldName = "GoogleSync"
@@ -119,15 +119,15 @@ Public Class CardDavSync
         End Select
         Do
             fieldIndex += 1
-            currentName = AppState.ContactDb.FieldName(fieldIndex)
+            currentName = WinPIM.Class5.dbcontact_0.FieldName(fieldIndex)
             If currentName = fieldName Then
                 syncFieldIndex = fieldIndex
                 Exit Sub
             End If
         Loop Until currentName = ""
-        AppState.ContactDb.Execute("ALTER TABLE main ADD " & fieldName & " TEXT", True)
+        WinPIM.Class5.dbcontact_0.Execute("ALTER TABLE main ADD " & fieldName & " TEXT", True)
         syncFieldIndex = fieldIndex
-        AppState.ContactDb.Execute("ALTER TABLE main ADD " & tagFieldName & " TEXT", True)
+        WinPIM.Class5.dbcontact_0.Execute("ALTER TABLE main ADD " & tagFieldName & " TEXT", True)
 
     End Sub
     Private Sub SyncAccount(ByVal userName As String, ByVal password As String, Optional ByVal url As String = "")
@@ -150,7 +150,7 @@ Public Class CardDavSync
                     serverUrl = "https://carddav.address.yahoo.com/"
                 Case 2
                     providerName = " iCloud "
-                    Dim serverNumber As Short = AppState.ReadSetting("SyncCloud", "iCloudServer", 3)
+                    Dim serverNumber As Short = WinPIM.Class5.smethod_86("SyncCloud", "iCloudServer", 3)
                     serverUrl = "https://p" & serverNumber.ToString("00") & "-contacts.icloud.com"
                     principal = GetPrincipal()
                     If principal = "" Then
@@ -158,7 +158,7 @@ Public Class CardDavSync
                             serverUrl = "https://p" & serverNumber.ToString("00") & "-contacts.icloud.com"
                             principal = GetPrincipal()
                             If principal <> "" Then
-                                AppState.WriteSetting("SyncCloud", "iCloudServer", serverNumber)
+                                WinPIM.Class5.smethod_87("SyncCloud", "iCloudServer", serverNumber)
                                 Exit For
                             End If
                         Next
@@ -269,7 +269,7 @@ Public Class CardDavSync
                                         cardId = cardFields(86)
                                         If Not (remoteCards.Contains(cardId)) Then
                                             remoteCards.Add(cardId, cardFields)
-                                            AppState.AppendItem(remoteIdList, cardId, vbNullChar, False)
+                                            WinPIM.Class5.smethod_47(remoteIdList, cardId, vbNullChar, False)
                                         End If
                                         IncrementProcessed()
                                     End If
@@ -535,7 +535,7 @@ Public Class CardDavSync
                     charset = Mid(key, charsetStart + 8, charsetEnd - charsetStart - 8)
                 End If
             End If
-            value = AppState.MhtBuilder.Decoding_Q_P(value, "", charset)
+            value = WinPIM.Class5.common_0.Decoding_Q_P(value, "", charset)
 CheckBase64:
             position = InStr(UCase(key), ";ENCODING=B")
             If position <> 0 Then
@@ -590,7 +590,7 @@ CheckBase64:
                     fields(40) = Val(value)
                 Case "BDAY"
                     If IsDate(value) Then
-                        fields(51) = AppState.ParseDate(value)
+                        fields(51) = WinPIM.Class5.smethod_63(value)
                     Else
                         fields(51) = DateSerial(CInt(Val(Left(value, 4))), CInt(Val(Mid(value, 5, 2))), CInt(Val(Right(value, 2))))
                     End If
@@ -657,7 +657,7 @@ CheckBase64:
                 Case "X-ID", "UID"
                     fields(86) = value
                 Case "PHOTO"
-                    AppState.AppendItem(extraLines, lineText, vbCrLf, False)
+                    WinPIM.Class5.smethod_47(extraLines, lineText, vbCrLf, False)
                     For paramIndex As Integer = 1 To keyParts.Length - 1
                         parts = Split(keyParts(paramIndex), "=")
                         Select Case parts(0).ToUpper
@@ -677,12 +677,12 @@ CheckBase64:
                     End If
                     Select Case photoEncoding.ToUpper
                         Case "BASE64", "B"
-                            photoData = AppState.MhtBuilder.DecodeBase64(value)
+                            photoData = WinPIM.Class5.common_0.DecodeBase64(value)
                     End Select
                 Case "PRODID"
                 Case "REV", "BEGIN", "VERSION"
                 Case Else
-                    AppState.AppendItem(extraLines, lineText, vbCrLf, False)
+                    WinPIM.Class5.smethod_47(extraLines, lineText, vbCrLf, False)
             End Select
         Next
         Return Nothing
@@ -872,7 +872,7 @@ CardComplete:
 
     End Sub
     Private Function ExportCard(ByVal rowId As String, ByVal rows() As String, ByVal rowStart As Integer) As String
-        Return AppState.ContactDb.ExportvCard(CInt(rowId), "", "")
+        Return WinPIM.Class5.dbcontact_0.ExportvCard(CInt(rowId), "", "")
     End Function
     Public Function MergeRemoteRows(ByVal remoteData As String) As String
         Dim matched(localByContent.Count - 1) As Boolean
@@ -965,7 +965,7 @@ CardComplete:
             End If
             If record.Data IsNot Nothing Then
                 Dim savedPath As String
-                savedPath = AppState.MhtBuilder.SaveDocument(record.Data, ToFileName(rows(rowStart + 39)) & "." & ToFileName(record.Extension))
+                savedPath = WinPIM.Class5.common_0.SaveDocument(record.Data, ToFileName(rows(rowStart + 39)) & "." & ToFileName(record.Extension))
                 photoReference = savedPath & "?" & rows(rowStart + 39)
             End If
         End If
@@ -983,7 +983,7 @@ CardComplete:
         Dim names() As String
         ReDim names(columnCount)
         For index As Integer = 1 To columnCount - 2
-            names(index) = AppState.ContactDb.FieldName(index)
+            names(index) = WinPIM.Class5.dbcontact_0.FieldName(index)
         Next
         names(columnCount - 1) = syncField
         names(columnCount) = syncTagField
@@ -1019,21 +1019,21 @@ CardComplete:
         Else
             values(81) = "'" & Date.Now.ToString("yyyy-MM-dd HH:mm:ss") & "'"
             values(86) = "'" & Date.Now.Ticks.ToString("x") & "'"
-            values(82) = "'" & AppState.UserManager.UserID(AppState.AppTitle) & "'"
-            values(83) = "'" & AppState.UserManager.UserID(AppState.AppTitle) & "'"
+            values(82) = "'" & WinPIM.Class5.user_0.UserID(WinPIM.Class5.string_4) & "'"
+            values(83) = "'" & WinPIM.Class5.user_0.UserID(WinPIM.Class5.string_4) & "'"
             values(76) = "'" & groupId & "'"
-            If AppState.ReadSetting("Setting", "Private", 0) <> 0 Then
-                values(84) = "'," & AppState.UserManager.UserID(AppState.AppTitle) & ",'"
-                values(85) = "'," & AppState.UserManager.UserID(AppState.AppTitle) & ",'"
+            If WinPIM.Class5.smethod_86("Setting", "Private", 0) <> 0 Then
+                values(84) = "'," & WinPIM.Class5.user_0.UserID(WinPIM.Class5.string_4) & ",'"
+                values(85) = "'," & WinPIM.Class5.user_0.UserID(WinPIM.Class5.string_4) & ",'"
             End If
             sql = "insert into main (" & String.Join(",", names, 1, columnCount) & ") " & _
                     "VALUES (" & String.Join(",", values, 1, columnCount) & ")"
             addedLocal += 1
         End If
         UpdateSummary()
-        AppState.ContactDb.Execute(sql, True)
+        WinPIM.Class5.dbcontact_0.Execute(sql, True)
         If values(86).Substring(0, 1) = "'" Then
-            AppState.AppendItem(newRowIds, values(86).Substring(1, values(86).Length - 2), ",", False)
+            WinPIM.Class5.smethod_47(newRowIds, values(86).Substring(1, values(86).Length - 2), ",", False)
         End If
     End Sub
     Private Function ToFileName(ByVal name As String) As String
@@ -1065,10 +1065,10 @@ CardComplete:
         toDelete = ""
         For index = 0 To ids.Length - 1
             If InStr(remoteIdList, ids(index)) <> 0 Then
-                AppState.RemoveItem(remoteIdList, ids(index), vbNullChar)
+                WinPIM.Class5.RemoveItem(remoteIdList, ids(index), vbNullChar)
                 If remoteCards.ContainsKey(ids(index)) Then
                     expectedCount += 1
-                    AppState.AppendItem(toDelete, ids(index), ",", False)
+                    WinPIM.Class5.smethod_47(toDelete, ids(index), ",", False)
                 End If
             End If
         Next
@@ -1138,10 +1138,10 @@ CardComplete:
         If Not (includeSubGroups) Then
             condition &= " and (Parent='" & groupId & "' or Instr(MapList,'," & groupId & ",')) and Type<>9"
         Else
-            AppState.GetCategoryIds(AppState.ContactDb, groupId, categoryIds)
+            WinPIM.Class5.GetCategoryIds(WinPIM.Class5.dbcontact_0, groupId, categoryIds)
             condition &= " and Parent in (" & categoryIds & ") and Type<>9"
         End If
-        queryResult = AppState.ContactDb.Query("select * from main where " & condition)
+        queryResult = WinPIM.Class5.dbcontact_0.Query("select * from main where " & condition)
         If queryResult = "" Then GoTo LoadRows
         rows = Split(queryResult, vbNullChar)
         restoreIds = ""
@@ -1163,7 +1163,7 @@ CardComplete:
                 unchanged = True
             End If
             If Not (unchanged) Then
-                AppState.AppendItem(restoreIds, rowFields(0), ",", False)
+                WinPIM.Class5.smethod_47(restoreIds, rowFields(0), ",", False)
             Else
                 deletedLocal.Add(rowFields(syncFieldIndex), rowFields(0))
             End If
@@ -1171,7 +1171,7 @@ CardComplete:
         If restoreIds = "" Then GoTo LoadRows
         rows = Split(restoreIds, ",")
         restoreIds = Replace(restoreIds, ",", "','")
-        AppState.ContactDb.Execute("update main set DeletedTime='' where ROWID in ('" & restoreIds & "')", True)
+        WinPIM.Class5.dbcontact_0.Execute("update main set DeletedTime='' where ROWID in ('" & restoreIds & "')", True)
         addedLocal += rows.Length
         UpdateSummary()
 LoadRows:
@@ -1211,7 +1211,7 @@ CollectUnseen:
         For index = localCount - 1 To 0 Step -1
 
             If Not (seen(index)) Then
-                AppState.AppendItem(unseenIndexes, CStr(index), ",", False)
+                WinPIM.Class5.smethod_47(unseenIndexes, CStr(index), ",", False)
             End If
         Next
         prunedIds = ""
@@ -1228,7 +1228,7 @@ CollectUnseen:
             End If
             If unchanged Then
                 localByContent.Remove(content)
-                AppState.AppendItem(prunedIds, localFields(0), ",", False)
+                WinPIM.Class5.smethod_47(prunedIds, localFields(0), ",", False)
                 localById.Remove(KeyAt(localById, CInt(indexList(index))))
                 localRows.Remove("C_" & localFields(0))
             End If
@@ -1236,7 +1236,7 @@ CollectUnseen:
 MarkDeleted:
         If prunedIds = "" Then GoTo CollectDeleted
         prunedIds = Replace(prunedIds, ",", "','")
-        AppState.ContactDb.Execute("update main set " & syncField & "='',DeletedTime='" & Date.Now.ToString("yyyy-MM-dd HH:mm:ss") & "' where ROWID in ('" & prunedIds & "')", True)
+        WinPIM.Class5.dbcontact_0.Execute("update main set " & syncField & "='',DeletedTime='" & Date.Now.ToString("yyyy-MM-dd HH:mm:ss") & "' where ROWID in ('" & prunedIds & "')", True)
         prunedList = Split(prunedIds, ",")
         deletedLocalCount += prunedList.Length
         UpdateSummary()
@@ -1263,10 +1263,10 @@ CollectDeleted:
         If Not (includeSubGroups) Then
             condition &= " and (Parent='" & groupId & "' or Instr(MapList,'," & groupId & ",')) and Type<>9"
         Else
-            AppState.GetCategoryIds(AppState.ContactDb, groupId, categoryIds)
+            WinPIM.Class5.GetCategoryIds(WinPIM.Class5.dbcontact_0, groupId, categoryIds)
             condition &= " and Parent in (" & categoryIds & ") and Type<>9"
         End If
-        queryResult = AppState.ContactDb.Query("select * from [main] where " & condition)
+        queryResult = WinPIM.Class5.dbcontact_0.Query("select * from [main] where " & condition)
         If queryResult = "" Then Exit Sub
         rows = Split(queryResult, vbNullChar)
         For rowIndex = 0 To rows.Length - 1
@@ -1312,10 +1312,10 @@ CollectDeleted:
     Private Sub UpdateSyncTag(ByVal remoteId As String, ByVal rowId As String, ByVal currentSync As String, ByVal currentTag As String, ByVal content As String)
         Dim contentHash As String = ComputeHash(content)
         If Not (currentSync = remoteId) Then
-            AppState.ContactDb.Execute("update main set " & syncField & "='" & Replace(remoteId, "'", "''") & "'," & syncTagField & "='" & contentHash & "' where ROWID='" & rowId & "'", True)
+            WinPIM.Class5.dbcontact_0.Execute("update main set " & syncField & "='" & Replace(remoteId, "'", "''") & "'," & syncTagField & "='" & contentHash & "' where ROWID='" & rowId & "'", True)
         Else
             If currentTag <> contentHash Then _
-                AppState.ContactDb.Execute("update main set " & syncTagField & "='" & contentHash & "' where ROWID='" & rowId & "'", True)
+                WinPIM.Class5.dbcontact_0.Execute("update main set " & syncTagField & "='" & contentHash & "' where ROWID='" & rowId & "'", True)
         End If
 
     End Sub
@@ -1347,9 +1347,9 @@ CollectDeleted:
             Dim deletedIds As String = PruneRows(remoteIdList)
             DeleteRemoteCards(deletedIds)
             rowData = BuildRemoteRows()
-            AppState.ContactDb.BeginTransaction("cloud")
+            WinPIM.Class5.dbcontact_0.BeginTransaction("cloud")
             rowData = MergeRemoteRows(rowData)
-            AppState.ContactDb.Commit("cloud")
+            WinPIM.Class5.dbcontact_0.Commit("cloud")
             ReportProgress(WinPIM.Class8.smethod_1(45003, providerName & WinPIM.Class8.smethod_2(30110), "", ""), 5)
             If rowData <> "" Then
                 UploadRows(rowData)

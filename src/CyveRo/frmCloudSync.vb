@@ -14,11 +14,11 @@ Friend Class frmCloudSync
         ' Accounts are numbered from 1 with no gaps, and the loop stops at the first index whose
         ' User is empty. A deleted account keeps its User and is only flagged, so later accounts
         ' stay reachable.
-        While ReadSetting("SyncCloud", "MailAccount" & CStr(i) & "User", "") <> ""
-            If ReadSetting("SyncCloud", "MailAccount" & CStr(i) & "Deleted", "") <> "1" Then
+        While WinPIM.Class5.smethod_86("SyncCloud", "MailAccount" & CStr(i) & "User", "") <> ""
+            If WinPIM.Class5.smethod_86("SyncCloud", "MailAccount" & CStr(i) & "Deleted", "") <> "1" Then
                 lv = lvCloud.Items.Add("")
 
-                Select Case ReadSetting("SyncCloud", "MailAccount" & CStr(i) & "Type", 0)
+                Select Case WinPIM.Class5.smethod_86("SyncCloud", "MailAccount" & CStr(i) & "Type", 0)
                     Case 0
                         lv.Text = "Google"
                     Case 1
@@ -27,9 +27,9 @@ Friend Class frmCloudSync
                         lv.Text = "Yahoo"
                 End Select
 
-                lv.SubItems.Add(ReadSetting("SyncCloud", "MailAccount" & CStr(i) & "User", ""))
+                lv.SubItems.Add(WinPIM.Class5.smethod_86("SyncCloud", "MailAccount" & CStr(i) & "User", ""))
 
-                Select Case ReadSetting("SyncCloud", "MailAccount" & CStr(i) & "Action", 1)
+                Select Case WinPIM.Class5.smethod_86("SyncCloud", "MailAccount" & CStr(i) & "Action", 1)
                     Case 1
                         lv.SubItems.Add(Class8.smethod_2(30111))
                     Case 2
@@ -64,7 +64,7 @@ Friend Class frmCloudSync
 
     Private Sub frmCloudSync_FormClosed(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         ' This runs on every close, including Escape. SelectedIndex is -1 when no entry is chosen.
-        WriteSetting("SyncCloud", "Sync_Auto", cboSync.SelectedIndex)
+        WinPIM.Class5.smethod_87("SyncCloud", "Sync_Auto", cboSync.SelectedIndex)
     End Sub
 
     Private Sub cmdAdd_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdAdd.Click
@@ -92,14 +92,14 @@ Friend Class frmCloudSync
         If MsgBox(Class8.smethod_1(21120, lvCloud.SelectedItems(0).Text, "", ""), CType(MsgBoxStyle.OkCancel + MsgBoxStyle.Exclamation + MsgBoxStyle.DefaultButton2, MsgBoxStyle)) = MsgBoxResult.Ok Then
             ' Only the Deleted flag is set and User is left as it is, so the slot keeps its number
             ' and RefreshServers still reads past it.
-            WriteSetting("SyncCloud", "MailAccount" & lvCloud.SelectedItems(0).Tag & "Deleted", 1)
-            WriteSetting("SyncCloud", "MailAccount" & lvCloud.SelectedItems(0).Tag & "PWD", "")
+            WinPIM.Class5.smethod_87("SyncCloud", "MailAccount" & lvCloud.SelectedItems(0).Tag & "Deleted", 1)
+            WinPIM.Class5.smethod_87("SyncCloud", "MailAccount" & lvCloud.SelectedItems(0).Tag & "PWD", "")
             RefreshServers()
         End If
     End Sub
 
     Private Sub cmdHelp_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdHelp.Click
-        ShowHelp(Me, 1008)
+        WinPIM.Class5.smethod_15(Me, 1008)
     End Sub
 
     Private Sub frmCloudSync_KeyDown(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown

@@ -44,22 +44,22 @@ Partial Friend Class frmMain
             Node.Tag = "CHECKBOX2"
             s1 = ReadMailFolderPath(0)
 
-            Do Until ReadRegistry("MailAccount" & j, "Mail", "") = ""
-                If ReadRegistry("MailAccount" & j, "Deleted", "") = "" Then
+            Do Until WinPIM.Class5.smethod_86("MailAccount" & j, "Mail", "") = ""
+                If WinPIM.Class5.smethod_86("MailAccount" & j, "Deleted", "") = "" Then
                     'Internet-Mail
-                    If Not ReadRegistry("MailAccount" & j, "Type", 0) = 1 Then
-                        NodeKey = "MailServer" & LCase(ReadRegistry("MailAccount" & j, "Mail", ""))
-                        ChildNode = Node.Nodes.Add(NodeKey, ReadRegistry("MailAccount" & j, "From", ""))
+                    If Not WinPIM.Class5.smethod_86("MailAccount" & j, "Type", 0) = 1 Then
+                        NodeKey = "MailServer" & LCase(WinPIM.Class5.smethod_86("MailAccount" & j, "Mail", ""))
+                        ChildNode = Node.Nodes.Add(NodeKey, WinPIM.Class5.smethod_86("MailAccount" & j, "From", ""))
                         If ChildNode.Text = "" Then
-                            ChildNode.Text = LCase(ReadRegistry("MailAccount" & j, "Mail", ""))
+                            ChildNode.Text = LCase(WinPIM.Class5.smethod_86("MailAccount" & j, "Mail", ""))
                         Else
                             ' InStr and InStrRev differ only when this From text occurs more than
                             ' once in s1. In that case the address is appended to tell the
                             ' accounts apart.
-                            If InStr(s1, "," & ChildNode.Text & ",") <> InStrRev(s1, "," & ChildNode.Text & ",") Then ChildNode.Text &= " (" & ReadRegistry("MailAccount" & j, "Mail", "") & ")"
+                            If InStr(s1, "," & ChildNode.Text & ",") <> InStrRev(s1, "," & ChildNode.Text & ",") Then ChildNode.Text &= " (" & WinPIM.Class5.smethod_86("MailAccount" & j, "Mail", "") & ")"
                         End If
                         ChildNode.Tag = "CHECKBOX"
-                        SetBind(tvFilter.Nodes.Find(NodeKey, True)(0), ReadRegistry("Mail", NodeKey, True), False)
+                        SetBind(tvFilter.Nodes.Find(NodeKey, True)(0), WinPIM.Class5.smethod_86("Mail", NodeKey, True), False)
                         u += 1
                     End If
                 End If
@@ -69,7 +69,7 @@ Partial Friend Class frmMain
             ' u counts the listed accounts. With fewer than two, the All Accounts parent is
             ' removed.
             If u > 1 Then
-                If ReadRegistry("Mail", "ExpandAccounts", 1) Then
+                If WinPIM.Class5.smethod_86("Mail", "ExpandAccounts", 1) Then
                     Node.Expand()
                 End If
             Else
@@ -79,7 +79,7 @@ Partial Friend Class frmMain
             Node = tvFilter.Nodes.Add("MailFilters", Class8.smethod_2(30917), "OPTION_1", "OPTION_1")
             Node.Tag = "OPTION_1"
 
-            i = CShort(ReadRegistry("Mail", "MailFilter", 1))
+            i = CShort(WinPIM.Class5.smethod_86("Mail", "MailFilter", 1))
             ' Values above 4 fall back to All Mails. A value of 0 or below leaves no option
             ' marked.
             If i > 4 Then i = 1
@@ -93,7 +93,7 @@ Partial Friend Class frmMain
             ChildNode = Node.Nodes.Add("MailHasAttach", Class8.smethod_2(30918), IIf(i = 4, "OPTION_1", "OPTION_0"), IIf(i = 4, "OPTION_1", "OPTION_0"))
             ChildNode.Tag = "OPTION"
 
-            If ReadRegistry("Mail", "ExpandFilter", 1) Then Node.Expand()
+            If WinPIM.Class5.smethod_86("Mail", "ExpandFilter", 1) Then Node.Expand()
         End If
 
         If sStartItem = 9 Then
@@ -108,26 +108,26 @@ Partial Friend Class frmMain
             ' range nodes exist.
             SetRange()
             ' A stored range with no matching node fails the Find and leaves no range checked.
-            SetBind(tvFilter.Nodes.Find("TasksRange_" & ReadRegistry("Task", "Range", 0), True)(0), True, False)
-            If ReadRegistry("Task", "ExpandRange", 1) Then Node.Expand()
+            SetBind(tvFilter.Nodes.Find("TasksRange_" & WinPIM.Class5.smethod_86("Task", "Range", 0), True)(0), True, False)
+            If WinPIM.Class5.smethod_86("Task", "ExpandRange", 1) Then Node.Expand()
 
             Node = tvFilter.Nodes.Add("TasksAll", Class8.smethod_2(30905))
             Node.Tag = "CHECKBOX2"
             ' The default 255 sets every bit, so all five states start checked. Bits 0 to 4 map to
             ' the five children in order.
-            iStatus = CInt(ReadRegistry("Task", "TaskStatusFilter", 255))
-            ChildNode = Node.Nodes.Add("ShowTasks", Class8.smethod_2(22003), IIf(isBitSet(iStatus, 0), "CHECK_1", "CHECK_0"), IIf(isBitSet(iStatus, 0), "CHECK_1", "CHECK_0"))
+            iStatus = CInt(WinPIM.Class5.smethod_86("Task", "TaskStatusFilter", 255))
+            ChildNode = Node.Nodes.Add("ShowTasks", Class8.smethod_2(22003), IIf(WinPIM.Class5.smethod_40(iStatus, 0), "CHECK_1", "CHECK_0"), IIf(WinPIM.Class5.smethod_40(iStatus, 0), "CHECK_1", "CHECK_0"))
             ChildNode.Tag = "CHECKBOX"
-            ChildNode = Node.Nodes.Add("ShowInProgressTasks", Class8.smethod_2(22005), IIf(isBitSet(iStatus, 1), "CHECK_1", "CHECK_0"), IIf(isBitSet(iStatus, 1), "CHECK_1", "CHECK_0"))
+            ChildNode = Node.Nodes.Add("ShowInProgressTasks", Class8.smethod_2(22005), IIf(WinPIM.Class5.smethod_40(iStatus, 1), "CHECK_1", "CHECK_0"), IIf(WinPIM.Class5.smethod_40(iStatus, 1), "CHECK_1", "CHECK_0"))
             ChildNode.Tag = "CHECKBOX"
-            ChildNode = Node.Nodes.Add("ShowDoneTasks", Class8.smethod_2(22004), IIf(isBitSet(iStatus, 2), "CHECK_1", "CHECK_0"), IIf(isBitSet(iStatus, 2), "CHECK_1", "CHECK_0"))
+            ChildNode = Node.Nodes.Add("ShowDoneTasks", Class8.smethod_2(22004), IIf(WinPIM.Class5.smethod_40(iStatus, 2), "CHECK_1", "CHECK_0"), IIf(WinPIM.Class5.smethod_40(iStatus, 2), "CHECK_1", "CHECK_0"))
             ChildNode.Tag = "CHECKBOX"
-            ChildNode = Node.Nodes.Add("ShowWaitingTasks", Class8.smethod_2(22008), IIf(isBitSet(iStatus, 3), "CHECK_1", "CHECK_0"), IIf(isBitSet(iStatus, 3), "CHECK_1", "CHECK_0"))
+            ChildNode = Node.Nodes.Add("ShowWaitingTasks", Class8.smethod_2(22008), IIf(WinPIM.Class5.smethod_40(iStatus, 3), "CHECK_1", "CHECK_0"), IIf(WinPIM.Class5.smethod_40(iStatus, 3), "CHECK_1", "CHECK_0"))
             ChildNode.Tag = "CHECKBOX"
-            ChildNode = Node.Nodes.Add("ShowDeferredTasks", Class8.smethod_2(22009), IIf(isBitSet(iStatus, 4), "CHECK_1", "CHECK_0"), IIf(isBitSet(iStatus, 4), "CHECK_1", "CHECK_0"))
+            ChildNode = Node.Nodes.Add("ShowDeferredTasks", Class8.smethod_2(22009), IIf(WinPIM.Class5.smethod_40(iStatus, 4), "CHECK_1", "CHECK_0"), IIf(WinPIM.Class5.smethod_40(iStatus, 4), "CHECK_1", "CHECK_0"))
             ChildNode.Tag = "CHECKBOX"
             SetStatus(Node)
-            If ReadRegistry("Task", "ExpandState", 1) Then Node.Expand()
+            If WinPIM.Class5.smethod_86("Task", "ExpandState", 1) Then Node.Expand()
         End If
 
         'Users
@@ -136,13 +136,13 @@ Partial Friend Class frmMain
                 ' Each query is "database" & Tab & "SQL", and queries are separated by vbCr.
                 ' Results are read back by position, so index 2 exists only when the calendar
                 ' query is added for 7.
-                tUsers = iUsersDB & vbTab & "select Name from [users] where Name<>'' and IsGroup='0'"
+                tUsers = WinPIM.Class5.user_0 & vbTab & "select Name from [users] where Name<>'' and IsGroup='0'"
                 tUsers &= vbCr & iTasksDB & vbTab & "select Name from Categories where Name<>''"
                 If sStartItem = 7 Then
                     tUsers &= vbCr & iCalendarDB & vbTab & "select Name from Categories where Name<>''"
                 End If
 
-                strArr1 = cCommon.QueryJoin(tUsers)
+                strArr1 = WinPIM.Class5.common_0.QueryJoin(tUsers)
                 s1 = strArr1(0)
                 s3 = strArr1(1)
                 If sStartItem = 7 Then
@@ -163,11 +163,11 @@ Partial Friend Class frmMain
                 Node.Tag = "CHECKBOX2"
                 For j = 0 To UBound(strArr)
                     ChildNode = Node.Nodes.Add("User_" & strArr(j), strArr(j), "CHECK_0", "CHECK_0")
-                    If Not strArr(j) = strUser And sStartItem = 7 Then
+                    If Not strArr(j) = WinPIM.Class5.string_4 And sStartItem = 7 Then
                         ' A custom color is applied only when the stored value differs from the
                         ' default passed in.
-                        If ReadRegistry("Calendar", "U_" & strArr(j), &H8000000F) <> &H8000000F Then ChildNode.BackColor = System.Drawing.ColorTranslator.FromOle(ReadRegistry("Calendar", "U_" & strArr(j), &H8000000F))
-                        If ReadRegistry("Calendar", "FU_" & strArr(j), &H80000012) <> &H80000012 Then ChildNode.ForeColor = System.Drawing.ColorTranslator.FromOle(ReadRegistry("Calendar", "FU_" & strArr(j), &H80000012))
+                        If WinPIM.Class5.smethod_86("Calendar", "U_" & strArr(j), &H8000000F) <> &H8000000F Then ChildNode.BackColor = System.Drawing.ColorTranslator.FromOle(WinPIM.Class5.smethod_86("Calendar", "U_" & strArr(j), &H8000000F))
+                        If WinPIM.Class5.smethod_86("Calendar", "FU_" & strArr(j), &H80000012) <> &H80000012 Then ChildNode.ForeColor = System.Drawing.ColorTranslator.FromOle(WinPIM.Class5.smethod_86("Calendar", "FU_" & strArr(j), &H80000012))
                     End If
                     ChildNode.Tag = "CHECKBOX"
                 Next
@@ -196,13 +196,13 @@ Partial Friend Class frmMain
                     SetBind(Node, True, False)
                 End If
 
-                If ReadRegistry(IIf(sStartItem = 9, "Task", "Calendar"), "ExpandUser", 1) Then Node.Expand()
+                If WinPIM.Class5.smethod_86(IIf(sStartItem = 9, "Task", "Calendar"), "ExpandUser", 1) Then Node.Expand()
             End If
         End If
 
         If sStartItem = 7 Then
             Dim tt As String
-            tt = ReadRegistry("Calendar", "Subscribe", "")
+            tt = WinPIM.Class5.smethod_86("Calendar", "Subscribe", "")
             ' With no subscriptions, the subscription block is skipped and building continues with
             ' categories.
             If tt = "" Then GoTo L0
@@ -213,10 +213,10 @@ Partial Friend Class frmMain
                 Node = tvFilter.Nodes.Add("UsersAll", Class8.smethod_2(50150), "CHECK_0", "CHECK_0")
                 Node.Tag = "CHECKBOX2"
 
-                ChildNode = Node.Nodes.Add("User_" & strUser, strUser, "CHECK_0", "CHECK_0")
+                ChildNode = Node.Nodes.Add("User_" & WinPIM.Class5.string_4, WinPIM.Class5.string_4, "CHECK_0", "CHECK_0")
                 ChildNode.Tag = "CHECKBOX"
-                If cMailPath.gUser = "" Then cMailPath.gUser = ",," & strUser & ",,"
-                If InStr(cMailPath.gUser, "," & strUser & ",") Then SetBind(ChildNode, True, False)
+                If cMailPath.gUser = "" Then cMailPath.gUser = ",," & WinPIM.Class5.string_4 & ",,"
+                If InStr(cMailPath.gUser, "," & WinPIM.Class5.string_4 & ",") Then SetBind(ChildNode, True, False)
             Else
                 Node = tvFilter.Nodes.Find("UsersAll", True)(0)
             End If
@@ -227,7 +227,7 @@ Partial Friend Class frmMain
             strArr = Split(tt, ",")
             For j = 0 To UBound(strArr)
                 NodeKey = fURL(strArr(j))
-                strArr1 = Split(ReadRegistry("Calendar", NodeKey, ""), vbTab)
+                strArr1 = Split(WinPIM.Class5.smethod_86("Calendar", NodeKey, ""), vbTab)
                 ' Each stored entry needs at least three tab-separated fields. A short or unnamed
                 ' entry is widened to five fields, seeded with the URL as both name fields and
                 ' written back.
@@ -235,7 +235,7 @@ Partial Friend Class frmMain
                     ReDim Preserve strArr1(4)
                     strArr1(1) = strArr(j)
                     strArr1(2) = strArr(j)
-                    WriteRegistry("Calendar", NodeKey, Join(strArr1, vbTab))
+                    WinPIM.Class5.smethod_87("Calendar", NodeKey, Join(strArr1, vbTab))
                 End If
                 ChildNode = Node.Nodes.Add("URL_" & NodeKey, strArr1(1), "CHECK_0", "CHECK_0")
                 ChildNode.Tag = "CHECKBOX"
@@ -258,7 +258,7 @@ Partial Friend Class frmMain
                 If Not ChildNode Is Nothing Then SetBind(ChildNode, True, False)
             Next
 L5:
-            If ReadRegistry(IIf(sStartItem = 9, "Task", "Calendar"), "ExpandUser", 1) Then Node.Expand()
+            If WinPIM.Class5.smethod_86(IIf(sStartItem = 9, "Task", "Calendar"), "ExpandUser", 1) Then Node.Expand()
         End If
 L0:
         If sStartItem = 9 Or sStartItem = 7 Then
@@ -328,7 +328,7 @@ L6:
                 If u = 0 Then s6.CatFilter = "" : SetBind(Node, True, False)
             End If
 
-            If ReadRegistry(s, "ExpandCat", 1) Then Node.Expand()
+            If WinPIM.Class5.smethod_86(s, "ExpandCat", 1) Then Node.Expand()
         End If
 
 
@@ -337,7 +337,7 @@ L6:
             If bNoImg Then
                 Node.ImageKey = "CHECK_0"
             Else
-                Node.ImageKey = IIf(ReadRegistry("Calendar", "ShowTasksInCalendar", 1), "CHECK_1", "CHECK_0")
+                Node.ImageKey = IIf(WinPIM.Class5.smethod_86("Calendar", "ShowTasksInCalendar", 1), "CHECK_1", "CHECK_0")
             End If
             Node.SelectedImageKey = Node.ImageKey
             Node.Tag = "CHECKBOX"
@@ -352,14 +352,14 @@ L6:
             ChildNode = ig.Nodes.Add("ShowInDue", Class8.smethod_2(30912), "OPTION_0", "CHECK_0")
             ChildNode.Tag = "OPTION"
 
-            If ReadRegistry("Calendar", "ExpandNotDoneTasks", 1) Then ig.Expand()
+            If WinPIM.Class5.smethod_86("Calendar", "ExpandNotDoneTasks", 1) Then ig.Expand()
 
             ' Child settings are restored only while the parent is checked. bNoImg forces the
             ' parent unchecked.
             If Node.ImageKey = "CHECK_1" Then
-                SetBind(tvFilter.Nodes.Find("ShowDoneTasksInCalendar", True)(0), ReadRegistry("Calendar", "ShowDoneTasksInCalendar", 1), False)
-                SetBind(tvFilter.Nodes.Find("ShowNotDoneTasksInCalendar", True)(0), ReadRegistry("Calendar", "ShowNotDoneTasksInCalendar", 1), False)
-                If ReadRegistry("Calendar", "ShowInStart", 0) Then
+                SetBind(tvFilter.Nodes.Find("ShowDoneTasksInCalendar", True)(0), WinPIM.Class5.smethod_86("Calendar", "ShowDoneTasksInCalendar", 1), False)
+                SetBind(tvFilter.Nodes.Find("ShowNotDoneTasksInCalendar", True)(0), WinPIM.Class5.smethod_86("Calendar", "ShowNotDoneTasksInCalendar", 1), False)
+                If WinPIM.Class5.smethod_86("Calendar", "ShowInStart", 0) Then
                     SetBind(tvFilter.Nodes.Find("ShowInStart", True)(0), True, False)
                 Else
                     SetBind(tvFilter.Nodes.Find("ShowInDue", True)(0), True, False)
@@ -367,13 +367,13 @@ L6:
 
             End If
 
-            If ReadRegistry("Calendar", "ExpandTask", 1) Then Node.Expand()
+            If WinPIM.Class5.smethod_86("Calendar", "ExpandTask", 1) Then Node.Expand()
 
             Node = tvFilter.Nodes.Add("ShowDiaryInCalendar", Class8.smethod_2(30922))
             If bNoImg Then
                 Node.ImageKey = "CHECK_0"
             Else
-                Node.ImageKey = IIf(ReadRegistry("Calendar", "ShowDiaryInCalendar", 1), "CHECK_1", "CHECK_0")
+                Node.ImageKey = IIf(WinPIM.Class5.smethod_86("Calendar", "ShowDiaryInCalendar", 1), "CHECK_1", "CHECK_0")
             End If
             Node.SelectedImageKey = Node.ImageKey
             Node.Tag = "CHECKBOX"

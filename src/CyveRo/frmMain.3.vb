@@ -195,10 +195,10 @@ Partial Friend Class frmMain
                             value = _sFields(8)
                         ElseIf histKey = 14 Then
                             value = _sFields(3)
-                            dTime = Class5.Date2Time(_sFields(3))
+                            dTime = Class5.smethod_63(_sFields(3))
                         ElseIf histKey = 13 Then
                             value = _sFields(4)
-                            dTime = Class5.Date2Time(_sFields(4))
+                            dTime = Class5.smethod_63(_sFields(4))
                         ElseIf histKey = 15 Then
                             value = _sFields(9)
                         ElseIf histKey = 16 Then
@@ -208,7 +208,7 @@ Partial Friend Class frmMain
                         ElseIf histKey = 18 Then
                             value = _sFields(12)
                         ElseIf histKey = 20 Then
-                            dTime = Class5.Date2Time(_sFields(14))
+                            dTime = Class5.smethod_63(_sFields(14))
                         End If
 
                         If (listItem.SubItems.Count <= i + 1) Then
@@ -249,7 +249,7 @@ Partial Friend Class frmMain
                         listItem.Tag = _sFields(0) & "_" & _sFields(14)
                         If (_sFields(14) = "") Then
                             listItem.Remove()
-                        ElseIf (Me.tvInfo.SelectedNode.Name <> Class5.Date2Time(_sFields(14)).ToString("S_yyyyMMdd").Substring(0, Me.tvInfo.SelectedNode.Name.Length)) Then
+                        ElseIf (Me.tvInfo.SelectedNode.Name <> Class5.smethod_63(_sFields(14)).ToString("S_yyyyMMdd").Substring(0, Me.tvInfo.SelectedNode.Name.Length)) Then
                             listItem.Remove()
                         End If
                     End If
@@ -338,15 +338,15 @@ Partial Friend Class frmMain
         s = node.Name
 
         If s = "TasksRange" Then
-            Class5.SetState("Task", "ExpandRange", expanded)
+            Class5.smethod_87("Task", "ExpandRange", expanded)
 
         ElseIf s = "TasksAll" Then
 
-            Class5.SetState("Task", "ExpandState", expanded)
+            Class5.smethod_87("Task", "ExpandState", expanded)
 
         ElseIf s = "UsersAll" Then
 
-            Class5.SetState(IIf(Class5.short_116 = 9, "Task", "Calendar"), "ExpandUser", expanded)
+            Class5.smethod_87(IIf(Class5.short_116 = 9, "Task", "Calendar"), "ExpandUser", expanded)
 
         ElseIf s = "CatAll" Then
 
@@ -362,19 +362,19 @@ Partial Friend Class frmMain
 
             End If
 
-            Class5.SetState(r, "ExpandCat", expanded)
+            Class5.smethod_87(r, "ExpandCat", expanded)
 
         ElseIf s = "ShowTasksInCalendar" Then
-            Class5.SetState("Calendar", "ExpandTask", expanded)
+            Class5.smethod_87("Calendar", "ExpandTask", expanded)
 
         ElseIf s = "ShowNotDoneTasksInCalendar" Then
-            Class5.SetState("Calendar", "ExpandNotDoneTasks", expanded)
+            Class5.smethod_87("Calendar", "ExpandNotDoneTasks", expanded)
 
         ElseIf s = "MailAllAccounts" Then
-            Class5.SetState("Mail", "ExpandAccounts", expanded)
+            Class5.smethod_87("Mail", "ExpandAccounts", expanded)
 
         ElseIf s = "MailFilters" Then
-            Class5.SetState("Mail", "ExpandFilter", expanded)
+            Class5.smethod_87("Mail", "ExpandFilter", expanded)
 
         End If
 
@@ -418,7 +418,7 @@ Partial Friend Class frmMain
             sArray(1) = e.Label
             s = Join(sArray, vbTab)
 
-            Class5.SetState("Calendar", Mid(e.Node.Name, 5), s)
+            Class5.smethod_87("Calendar", Mid(e.Node.Name, 5), s)
 
         End If
 

@@ -31,7 +31,7 @@ Partial Friend Class frmMain
             ' Walk backwards because RemoveAt shifts the indexes of every later item.
             For k = .Items.Count - 1 To 0 Step -1
                 If .Items.Item(k).Selected = True Then
-                    smethod_52(.Items.Item(k).Name, itemId)
+                    WinPIM.Class5.smethod_113(.Items.Item(k).Name, itemId)
 
                     ' Ghost items are collected by name, not id, so each list holds only one kind.
                     If Not .Items.Item(k).ImageKey Like "GHOST*" Then

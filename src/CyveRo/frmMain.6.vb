@@ -40,20 +40,20 @@ Partial Friend Class frmMain
     Private Sub MenuItem_62_Activate(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem_62.Activate
         MenuItem_62.Checked = Not MenuItem_62.Checked
         ' The new check state is saved right away.
-        WriteSetting("Setting", "RecycleConfirm", MenuItem_62.Checked)
+        WinPIM.Class5.smethod_87("Setting", "RecycleConfirm", MenuItem_62.Checked)
     End Sub
     Private Sub Popup_13_BeforePopup(ByVal sender As System.Object, ByVal e As Divelements.SandRibbon.BeforePopupEventArgs) Handles Popup_13.BeforePopup
         ' Numeric menu text means the ribbon strings have not been loaded yet, so they are loaded
         ' once, on first popup.
         If IsNumeric(MenuItem_62.Text) Then
-            oCommon.ResourceLoadRibbonStrings(Popup_13)
+            WinPIM.Class5.common_0.ResourceLoadRibbonStrings(Popup_13)
         End If
         ' Re-reads the stored value, default 1, so the check mark follows the setting each time
         ' the popup opens.
         MenuItem_62.Checked = ReadSettingValue("Setting", "RecycleConfirm", 1)
     End Sub
     Private Sub MenuItem_66_Activate(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem_66.Activate
-        dbContact.NewWindow(False, "", "", False, 1, "", "", False)
+        WinPIM.Class5.dbcontact_0.NewWindow(False, "", "", False, 1, "", "", False)
     End Sub
 
     Private Sub MenuItem_69_Activate(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem_69.Activate
@@ -69,7 +69,7 @@ Partial Friend Class frmMain
 
     Private Sub Popup_16_BeforePopup(ByVal sender As System.Object, ByVal e As Divelements.SandRibbon.BeforePopupEventArgs) Handles Popup_16.BeforePopup
         If IsNumeric(MenuItem_72.Text) Then
-            oCommon.ResourceLoadRibbonStrings(sender.Items(0))
+            WinPIM.Class5.common_0.ResourceLoadRibbonStrings(sender.Items(0))
         End If
     End Sub
     Private Sub Popup_17_BeforePopup(ByVal sender As System.Object, ByVal e As Divelements.SandRibbon.BeforePopupEventArgs) Handles Popup_17.BeforePopup
@@ -86,7 +86,7 @@ Partial Friend Class frmMain
         '列出所有规则
         i = 1
         Do
-            sRule = ReadSetting("Mail", "Rule" & i, "")
+            sRule = WinPIM.Class5.smethod_86("Mail", "Rule" & i, "")
             If sRule = "" Then Exit Do
             aRuleString = Split(sRule, vbTab)
             If UBound(aRuleString) > 1 Then
@@ -95,7 +95,7 @@ Partial Friend Class frmMain
                 aItem.Tag = i
                 AddHandler aItem.Activate, AddressOf ApplyRule
                 aMenu.Items.Add(aItem)
-                AddStr(sMenuName, i, ",", False)
+                WinPIM.Class5.smethod_47(sMenuName, i, ",", False)
             End If
             i += 1
         Loop
@@ -128,7 +128,7 @@ Partial Friend Class frmMain
     Private Sub mMailSendAgain_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mMailSendAgain.Click
         ' Does nothing when no mail item has focus.
         If lvMail.FocusedItem Is Nothing Then Exit Sub
-        dbMail.Show(lvMail.FocusedItem.Tag, True, "")
+        WinPIM.Class5.dbmail_0.Show(lvMail.FocusedItem.Tag, True, "")
     End Sub
     Private Sub MenuItem_73_Activate(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem_73.Activate
         SetMailList(1)
@@ -139,30 +139,30 @@ Partial Friend Class frmMain
         Dim bChanged As Boolean = False
         For i = 0 To lvMail.Items.Count - 1
             If lvMail.Items(i).Selected Then
-                AddStr(sSelected, lvMail.Items(i).Tag, ",", False)
+                WinPIM.Class5.smethod_47(sSelected, lvMail.Items(i).Tag, ",", False)
             End If
         Next
         If sSelected = "" Then Exit Sub
-        oCommon.InfoDB.SetPointer(4)
-        Dim MailList As String = oCommon.InfoDB.GetField(iField)
+        WinPIM.Class5.common_0.InfoDB.SetPointer(4)
+        Dim MailList As String = WinPIM.Class5.common_0.InfoDB.GetField(iField)
         '去掉已选择的邮件已在list中的
         sSelected = Replace(Replace(sSelected, "'", "''"), ",", "','")
-        Dim MailSender As String = dbMail.Query("select MailFrom from main where ROWID in ('" & sSelected & "')")
+        Dim MailSender As String = WinPIM.Class5.dbmail_0.Query("select MailFrom from main where ROWID in ('" & sSelected & "')")
         '遍历已选择邮件的邮件地址
         Dim aSenders() As String = Split(MailSender, vbNullChar)
         For i = 0 To aSenders.Length - 1
-            Dim UserString As String = dbMail.GetSenderInfo(aSenders(i), 1, ";")
+            Dim UserString As String = WinPIM.Class5.dbmail_0.GetSenderInfo(aSenders(i), 1, ";")
             ' A sender is added only when its text is not already found in the stored list.
             If InStr(MailList, UserString) = 0 Then
-                AddStr(MailList, UserString, ",", False)
+                WinPIM.Class5.smethod_47(MailList, UserString, ",", False)
                 bChanged = True
             End If
         Next
         If bChanged Then
             ' The list is saved wrapped in leading and trailing commas, and only when something
             ' was added.
-            oCommon.InfoDB.SetField(iField, "," & MailList & ",")
-            oCommon.InfoDB.EditRecord(False, 0, "", Nothing)
+            WinPIM.Class5.common_0.InfoDB.SetField(iField, "," & MailList & ",")
+            WinPIM.Class5.common_0.InfoDB.EditRecord(False, 0, "", Nothing)
         End If
     End Sub
 
@@ -176,7 +176,7 @@ Partial Friend Class frmMain
 
     Private Sub Hyperlink_0_Activate(ByVal sender As Object, ByVal e As System.EventArgs) Handles Hyperlink_0.Activate
         If Not bMagicBoolean Then
-            CallBrowser(sNewsUrl, 0)
+            WinPIM.Class5.smethod_17(sNewsUrl, 0)
         End If
     End Sub
 #End Region
@@ -207,7 +207,7 @@ Partial Friend Class frmMain
         ' A check that raises an error does not stop the checks after it, so one failing probe
         ' cannot cancel the rest.
         On Error Resume Next
-        bHiddenFunctions = Not CBool(ReadSetting("Setting", "HideFunctions", 1))
+        WinPIM.Class5.bool_12 = Not CBool(WinPIM.Class5.smethod_86("Setting", "HideFunctions", 1))
         iMissingComponents = 0
         ' The Outlook result is cached in the registry as "", "YES" or "NO". COM creation is only
         ' tried while the value is empty, so clearing the setting forces a new probe on the next
@@ -248,29 +248,29 @@ Partial Friend Class frmMain
             iMissingComponents += 1
         Else
             SaveSetting("CyveRo", "Setting", "CanDial", 1)
-            bCanDial = True
+            WinPIM.Class5.bool_8 = True
         End If
         If CanCreateObject("FaxComEx.FaxDocument") OrElse CanCreateObject("WinFax.SDKSend") Then
             SaveSetting("CyveRo", "Setting", "CanFax", 1)
-            bCanFax = True
+            WinPIM.Class5.bool_9 = True
         Else
             SaveSetting("CyveRo", "Setting", "CanFax", 0)
             iMissingComponents += 1
         End If
         If CanSMS() Then
             SaveSetting("CyveRo", "Setting", "CanSMS", 1)
-            bSMS = True
+            WinPIM.Class5.bool_10 = True
         Else
             SaveSetting("CyveRo", "Setting", "CanSMS", 0)
             iMissingComponents += 1
         End If
         ' &H80000001 is HKEY_CURRENT_USER. QQ counts as missing when the key cannot be read or
         ' when its default value is empty.
-        If GetRegValue(&H80000001, "Software\Classes\Tencent\shell\open\command", "", sValue) Then
+        If WinPIM.Class5.RegQueryString(&H80000001, "Software\Classes\Tencent\shell\open\command", "", sValue) Then
             If sValue = "" Then
                 iMissingComponents += 1
             Else
-                bQQ = True
+                WinPIM.Class5.bool_11 = True
             End If
         Else
             iMissingComponents += 1
@@ -308,8 +308,8 @@ Partial Friend Class frmMain
     Private Sub DisableDIAL()
         ' Each button stays visible when its component is present or when hidden functions are
         ' switched on. HideFunctions defaults to 1, which leaves bHiddenFunctions False.
-        Button_22.Visible = bWordInstalled Or bHiddenFunctions
-        Button_36.Visible = bSMS Or bHiddenFunctions
+        Button_22.Visible = bWordInstalled Or WinPIM.Class5.bool_12
+        Button_36.Visible = WinPIM.Class5.bool_10 Or WinPIM.Class5.bool_12
     End Sub
 #End Region
 
@@ -331,12 +331,12 @@ Partial Friend Class frmMain
         Sync_Net_CheckClick()
     End Sub
     Private Sub Sync_Net_CheckClick()
-        Dim webUser As String = ReadSetting("Setting", "Sync_Net_User", "")
+        Dim webUser As String = WinPIM.Class5.smethod_86("Setting", "Sync_Net_User", "")
         If webUser = "" Then
-            CallBrowser("www.organizer.example", 0)
+            WinPIM.Class5.smethod_17("www.organizer.example", 0)
         Else
             ' The user name is URL-encoded before it is placed in the query string.
-            CallBrowser("www.organizer.example?name=" & System.Web.HttpUtility.UrlEncode(webUser), 0)
+            WinPIM.Class5.smethod_17("www.organizer.example?name=" & System.Web.HttpUtility.UrlEncode(webUser), 0)
         End If
     End Sub
 
@@ -437,7 +437,7 @@ Partial Friend Class frmMain
         ' A cancelled run returns early and leaves Label_2 as it was.
         If e.Cancelled Then Exit Sub
         Label_2.Visible = False
-        If iCurrentView = 13 Then Exit Sub
+        If WinPIM.Class5.short_116 = 13 Then Exit Sub
         RefreshView()
     End Sub
 
@@ -449,27 +449,27 @@ Partial Friend Class frmMain
 
     Private Sub mnuTaskContacts_DropDownOpening(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuTaskContacts.DropDownOpening
         Dim iContectUID As Integer
-        If iCurrentView = 9 Then
+        If WinPIM.Class5.short_116 = 9 Then
             ' In view 9 the focused task is used; otherwise int_12 is used. Field 8 holds the
             ' comma-separated contact UID list.
             iContectUID = lvTask.FocusedItem.Tag
         Else
             iContectUID = int_12
         End If
-        dbTask.GetBuffer(iContectUID)
-        Dim sValues As String = dbTask.GetBufferField(8)
+        WinPIM.Class5.dbtask_0.GetBuffer(iContectUID)
+        Dim sValues As String = WinPIM.Class5.dbtask_0.GetBufferField(8)
         doContactList(mnuTaskContacts, sValues)
     End Sub
     Private Sub doContactClick(ByVal sender As Object, ByVal e As System.EventArgs)
         ' Prefix matching on Name dispatches the click that doContactList set up.
         If sender.Name Like "open*" Then
-            dbContact.Show(sender.tag, False, "", "")
+            WinPIM.Class5.dbcontact_0.Show(sender.tag, False, "", "")
         End If
         If sender.Name Like "mailto*" Then
-            CallBrowser(sender.tag, 1)
+            WinPIM.Class5.smethod_17(sender.tag, 1)
         End If
         If sender.name Like "qq*" Then
-            CallBrowser("tencent://message/?uin=" & sender.tag, 0)
+            WinPIM.Class5.smethod_17("tencent://message/?uin=" & sender.tag, 0)
         End If
     End Sub
     ''' <summary>
@@ -499,7 +499,7 @@ Partial Friend Class frmMain
 
         ' UIDs are quoted the same way as in SetMailList. Fields come back in this order: ROWID,
         ' FullName, CompanyName, EMailAddress, Email2Address, QQ.
-        aString = dbContact.Query("select ROWID,FullName,CompanyName,EMailAddress,Email2Address,QQ from [main] where UID in ('" & Replace(Replace(sUidList, "'", "''"), ",", "','") & "')")
+        aString = WinPIM.Class5.dbcontact_0.Query("select ROWID,FullName,CompanyName,EMailAddress,Email2Address,QQ from [main] where UID in ('" & Replace(Replace(sUidList, "'", "''"), ",", "','") & "')")
         ' With no matching contacts, item 0 keeps the visibility and Tag it had before.
         If aString = "" Then
             Exit Sub
@@ -560,33 +560,33 @@ Partial Friend Class frmMain
     End Sub
 
     Private Sub mnuTaskContactsSendAll_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuTaskContactsSendAll.Click
-        CallBrowser(sender.tag, 1)
+        WinPIM.Class5.smethod_17(sender.tag, 1)
     End Sub
 
     Private Sub mnuTimeContacts_DropDownOpening(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuTimeContacts.DropDownOpening
-        dbAppointment.GetBuffer(int_9)
-        doContactList(mnuTimeContacts, dbAppointment.GetBufferField(9))
+        WinPIM.Class5.dbappointment_0.GetBuffer(int_9)
+        doContactList(mnuTimeContacts, WinPIM.Class5.dbappointment_0.GetBufferField(9))
     End Sub
 
     Private Sub mnuTimeContactsSendAll_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuTimeContactsSendAll.Click
-        CallBrowser(sender.tag, 1)
+        WinPIM.Class5.smethod_17(sender.tag, 1)
     End Sub
 
     Private Sub mNoteContactsSendAll_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mNoteContactsSendAll.Click
-        CallBrowser(sender.tag, 1)
+        WinPIM.Class5.smethod_17(sender.tag, 1)
     End Sub
 
     Private Sub mNoteContacts_DropDownOpening(ByVal sender As Object, ByVal e As System.EventArgs) Handles mNoteContacts.DropDownOpening
         Dim iDBID As Integer
         ' In view 11 the UID comes from the focused item's Name; otherwise int_15 is used.
-        If iCurrentView = 11 Then
+        If WinPIM.Class5.short_116 = 11 Then
             GetUid(lvInfo.FocusedItem.Name, iDBID)
         Else
             iDBID = int_15
 
         End If
-        dbNote.WaitUid(iDBID)
-        doContactList(mNoteContacts, dbNote.GetField(22))
+        WinPIM.Class5.dbnote_0.WaitUid(iDBID)
+        doContactList(mNoteContacts, WinPIM.Class5.dbnote_0.GetField(22))
     End Sub
 End Class
 End Namespace

@@ -26,7 +26,7 @@ Friend Class frmOutlookSync
                 Call SetBit(item, i)
             End If
         Next i
-        SetPrivateProfileString("SyncOutlook", "SyncItem", item)
+        WinPIM.Class5.smethod_87("SyncOutlook", "SyncItem", item)
 
         If optSync.Checked = True Then
             item = 0
@@ -37,12 +37,12 @@ Friend Class frmOutlookSync
                 If optCyveRo2Outlook.Checked = True Then item = 2
             End If
         End If
-        SetPrivateProfileString("SyncOutlook", "SyncAction", item)
+        WinPIM.Class5.smethod_87("SyncOutlook", "SyncAction", item)
         ' Stored one-based; with no selection this writes 0.
-        SetPrivateProfileString("SyncOutlook", "OutlookFolder", cboOutlook.SelectedIndex + 1)
+        WinPIM.Class5.smethod_87("SyncOutlook", "OutlookFolder", cboOutlook.SelectedIndex + 1)
         If optAll.Checked = True Then
             ' Clearing LastSync makes the next sync take every item, not only changes.
-            SetPrivateProfileString("SyncOutlook", "LastSync", "")
+            WinPIM.Class5.smethod_87("SyncOutlook", "LastSync", "")
         End If
 
     End Sub
@@ -56,13 +56,13 @@ Friend Class frmOutlookSync
 
         Save()
         ' Written only on close; -1 when nothing is selected.
-        SetPrivateProfileString("SyncOutlook", "Sync_Auto", cboSync.SelectedIndex)
+        WinPIM.Class5.smethod_87("SyncOutlook", "Sync_Auto", cboSync.SelectedIndex)
         olnp = Nothing
         olFolder = Nothing
     End Sub
 
     Private Sub cmdHelp_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdHelp.Click
-        ShowMyhelp(Me, 1005)
+        WinPIM.Class5.smethod_15(Me, 1005)
     End Sub
 
     Private Sub frmOutlookSync_KeyDown(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown

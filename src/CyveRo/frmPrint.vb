@@ -60,7 +60,7 @@ Partial Friend Class frmPrint
                 lstItems.Items(lstItems.Items.Count - 1).Checked = True
             Next itemIndex
         End If
-		AdjustLVHeaders(lstItems)
+		WinPIM.Class5.smethod_43(lstItems)
 	End Sub
 
 	Private Sub method_21()
@@ -88,15 +88,15 @@ Partial Friend Class frmPrint
 			End If
 		End With
         If PageSetupDialog_0.ShowDialog = System.Windows.Forms.DialogResult.OK Then
-            SaveAppSetting("Setting", "MarginsLeft", PrintDocument_0.DefaultPageSettings.Margins.Left)
-            SaveAppSetting("Setting", "MarginsTop", PrintDocument_0.DefaultPageSettings.Margins.Top)
-            SaveAppSetting("Setting", "MarginsRight", PrintDocument_0.DefaultPageSettings.Margins.Right)
-            SaveAppSetting("Setting", "MarginsBottom", PrintDocument_0.DefaultPageSettings.Margins.Bottom)
+            WinPIM.Class5.smethod_87("Setting", "MarginsLeft", PrintDocument_0.DefaultPageSettings.Margins.Left)
+            WinPIM.Class5.smethod_87("Setting", "MarginsTop", PrintDocument_0.DefaultPageSettings.Margins.Top)
+            WinPIM.Class5.smethod_87("Setting", "MarginsRight", PrintDocument_0.DefaultPageSettings.Margins.Right)
+            WinPIM.Class5.smethod_87("Setting", "MarginsBottom", PrintDocument_0.DefaultPageSettings.Margins.Bottom)
         End If
         ' Paper size and orientation are saved per layout (the key ends in short_118) and whatever
         ' the dialog result. Margins are shared by all layouts and saved only on OK.
-        SaveAppSetting("Setting", "PrintPage" & short_118, PrintDocument_0.DefaultPageSettings.PaperSize.RawKind)
-        SaveAppSetting("Setting", "PrintLandscape" & short_118, PrintDocument_0.DefaultPageSettings.Landscape)
+        WinPIM.Class5.smethod_87("Setting", "PrintPage" & short_118, PrintDocument_0.DefaultPageSettings.PaperSize.RawKind)
+        WinPIM.Class5.smethod_87("Setting", "PrintLandscape" & short_118, PrintDocument_0.DefaultPageSettings.Landscape)
 
         Call method_0()
 		method_33()
@@ -210,7 +210,7 @@ ExitFunction:
                         End If
 
 						If .Tag Like "*Numeric*" And Not .Locked Then
-							If Not ValidNumberTextBox(CType(Me.Controls.Item(controlIndex), System.Windows.Forms.TextBox)) Then Exit Function
+							If Not WinPIM.Class5.smethod_105(CType(Me.Controls.Item(controlIndex), System.Windows.Forms.TextBox)) Then Exit Function
 						End If
 					End If
 				End With
@@ -454,10 +454,10 @@ lab_preview:
         printMargins = New Margins
         ' Defaults are 59 hundredths of an inch (about 15 mm) on each side when nothing has been
         ' saved.
-        printMargins.Left = GetAppSetting("Setting", "MarginsLeft", 59)
-        printMargins.Top = GetAppSetting("Setting", "MarginsTop", 59)
-        printMargins.Right = GetAppSetting("Setting", "MarginsRight", 59)
-        printMargins.Bottom = GetAppSetting("Setting", "MarginsBottom", 59)
+        printMargins.Left = WinPIM.Class5.smethod_86("Setting", "MarginsLeft", 59)
+        printMargins.Top = WinPIM.Class5.smethod_86("Setting", "MarginsTop", 59)
+        printMargins.Right = WinPIM.Class5.smethod_86("Setting", "MarginsRight", 59)
+        printMargins.Bottom = WinPIM.Class5.smethod_86("Setting", "MarginsBottom", 59)
         PrintDocument_0.DefaultPageSettings.Margins = printMargins
 
         ' Stepping through 2 makes the final assignment of 1 a real change even when the value
@@ -477,10 +477,10 @@ lab_preview:
 
         ' The template file comes from the server when modMain.bool_0 is set, otherwise from the
         ' string_2 folder. If neither gives a path, the string_7 copy is used.
-        If modMain.bool_0 Then
+        If WinPIM.Class5.bool_0 Then
             moduleFile = common_0.GetFileFromServer("PrintMod2.xml", 2, "")
         Else
-            If FileExists(string_2 & "PrintMod2.xml") Then
+            If WinPIM.Class5.smethod_5(string_2 & "PrintMod2.xml") Then
                 moduleFile = string_2 & "PrintMod2.xml"
             End If
 
@@ -497,7 +497,7 @@ lab_preview:
 
         ' Setting the saved format index raises cboFormat_SelectedIndexChanged, which refills
         ' lstItems for that format.
-        cboFormat.SelectedIndex = GetAppSetting("Letter", "Format", 0)
+        cboFormat.SelectedIndex = WinPIM.Class5.smethod_86("Letter", "Format", 0)
     End Sub
 
     Private Structure Struct6
@@ -529,7 +529,7 @@ lab_preview:
     Private Sub method_28()
         ' The key spelling "PrintFontSiez" must stay as it is, or sizes already saved under it are
         ' no longer found. The font is kept per layout and defaults to the form font at 11 points.
-        font_0 = New Font(GetAppSetting("Setting", "PrintFontName" & short_118, Me.Font.Name), GetAppSetting("Setting", "PrintFontSiez" & short_118, 11))
+        font_0 = New Font(WinPIM.Class5.smethod_86("Setting", "PrintFontName" & short_118, Me.Font.Name), WinPIM.Class5.smethod_86("Setting", "PrintFontSiez" & short_118, 11))
     End Sub
 
     Private Sub method_29(ByVal int_19 As Integer)
@@ -681,7 +681,7 @@ lab_preview:
             ' contact IDs and the Text their display names.
             If cboFormat.Items.Count = 0 Then
                 method_27()
-                txtFrom.Tag = GetAppSetting("Letter", "From", "")
+                txtFrom.Tag = WinPIM.Class5.smethod_86("Letter", "From", "")
                 txtFrom.Text = dbcontact_0.GetContactsFromID(txtFrom.Tag, ", ", False, False)
             End If
         End If

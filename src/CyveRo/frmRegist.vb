@@ -3,7 +3,7 @@ Namespace CyveRo
 Friend Class frmRegist
     Inherits System.Windows.Forms.Form
     Private Sub cmdHelp_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdHelp.Click
-        modGeneral.ShowHelp(Me, 260)
+        WinPIM.Class5.smethod_15(Me, 260)
     End Sub
 
     Private Sub Command1_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command1.Click
@@ -25,26 +25,26 @@ Friend Class frmRegist
         ' characters: GXYZ1234 gives NameU GXYZ and SNU 1234, and the typed name is kept only
         ' under NameX.
         If StrComp(VB.Left(temp, 1), "F") > 0 Then
-            modGeneral.NameU = VB.Mid(temp, 1, 4)
-            modGeneral.SNU = VB.Mid(temp, 5)
-            SaveSet("CyveRo", "Register6", "NameX", Trim(name1.Text))
+            WinPIM.Class5.NameU = VB.Mid(temp, 1, 4)
+            WinPIM.Class5.SNU = VB.Mid(temp, 5)
+            WinPIM.Class5.smethod_2("CyveRo", "Register6", "NameX", Trim(name1.Text))
         Else
-            modGeneral.NameU = Trim(name1.Text)
-            modGeneral.NameU = VB.Replace(modGeneral.NameU, vbCr, "")
-            modGeneral.NameU = VB.Replace(modGeneral.NameU, vbLf, "")
-            modGeneral.NameU = VB.Replace(modGeneral.NameU, vbTab, "")
-            modGeneral.SNU = temp
+            WinPIM.Class5.NameU = Trim(name1.Text)
+            WinPIM.Class5.NameU = VB.Replace(WinPIM.Class5.NameU, vbCr, "")
+            WinPIM.Class5.NameU = VB.Replace(WinPIM.Class5.NameU, vbLf, "")
+            WinPIM.Class5.NameU = VB.Replace(WinPIM.Class5.NameU, vbTab, "")
+            WinPIM.Class5.SNU = temp
         End If
 
         ' Letter O is read as zero, so SO0O is stored as S000.
-        modGeneral.SNU = VB.Replace(modGeneral.SNU, "O", "0", , , CompareMethod.Text)
+        WinPIM.Class5.SNU = VB.Replace(WinPIM.Class5.SNU, "O", "0", , , CompareMethod.Text)
 
         ' A key of only tabs or line breaks, or a prefixed key of four characters or fewer, ends
         ' up empty here and nothing is saved.
-        If modGeneral.NameU = "" Or modGeneral.SNU = "" Then Exit Sub
+        If WinPIM.Class5.NameU = "" Or WinPIM.Class5.SNU = "" Then Exit Sub
 
-        SaveSet("CyveRo", "Register6", "Name71", modGeneral.NameU)
-        SaveSet("CyveRo", "Register6", "SN11", UCase(modGeneral.SNU))
+        WinPIM.Class5.smethod_2("CyveRo", "Register6", "Name71", WinPIM.Class5.NameU)
+        WinPIM.Class5.smethod_2("CyveRo", "Register6", "SN11", UCase(WinPIM.Class5.SNU))
 
         MsgBox(Class8.smethod_2(20908), MsgBoxStyle.Information Or MsgBoxStyle.OKOnly)
         Me.Close()
@@ -54,7 +54,7 @@ Friend Class frmRegist
     End Sub
     Private Sub frmRegist_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
         common15.ResourceLoadFormStrings(Me)
-        If modGeneral.Language = "chs" Then
+        If WinPIM.Class5.string_6 = "chs" Then
             lblOrder.Visible = True
         End If
     End Sub

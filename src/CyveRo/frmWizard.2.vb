@@ -113,9 +113,9 @@ Partial Friend Class frmWizard
                 Dim AppointmentROWID As String
 
                 If optAll.Checked = False Then
-                    AppointmentROWID = GetSelectedROWID(m)
+                    AppointmentROWID = WinPIM.Class5.smethod_49(m)
                 Else
-                    AppointmentROWID = GetAllROWID(m)
+                    AppointmentROWID = WinPIM.Class5.smethod_51(m)
                 End If
 
                 ' With nothing to export, only the header line is written.
@@ -123,7 +123,7 @@ Partial Friend Class frmWizard
 
                     ' Each comma-separated ROWID becomes its own quoted literal after quotes are
                     ' doubled, so "5,7" becomes ('5','7').
-                    sData = CBData.Query("select " & Join(strQuery, ",") & " from main where ROWID in ('" & Replace(Replace(AppointmentROWID, "'", "''"), ",", "','") & "')")
+                    sData = WinPIM.Class5.dbappointment_0.Query("select " & Join(strQuery, ",") & " from main where ROWID in ('" & Replace(Replace(AppointmentROWID, "'", "''"), ",", "','") & "')")
                     ' Result rows are separated by Chr(0) and the fields within a row by Chr(1),
                     ' in the order of strQuery.
                     tp = Split(sData, Chr(0))
@@ -210,9 +210,9 @@ Partial Friend Class frmWizard
                 Dim TaskUID As String
 
                 If optAll.Checked = False Then
-                    TaskUID = GetSelectedROWID(m)
+                    TaskUID = WinPIM.Class5.smethod_49(m)
                 Else
-                    TaskUID = GetAllROWID(m)
+                    TaskUID = WinPIM.Class5.smethod_51(m)
                 End If
 
                 If TaskUID <> "" Then
@@ -223,7 +223,7 @@ Partial Friend Class frmWizard
 
                     ' Maps every task's ROWID to its UID so the Parent column can be written as a
                     ' UID; a duplicate ROWID key would make Add throw.
-                    strUIDROWID = CBTask.Query("select ROWID,UID from main")
+                    strUIDROWID = WinPIM.Class5.dbtask_0.Query("select ROWID,UID from main")
                     tp = Split(strUIDROWID, Chr(0))
 
                     For nRecord = 0 To UBound(tp)
@@ -231,7 +231,7 @@ Partial Friend Class frmWizard
                         collUIDROWID.Add(vl(1), vl(0))
                     Next nRecord
 
-                    sData = CBTask.Query("select " & Join(strQuery, ",") & " from main where ROWID in ('" & Replace(Replace(TaskUID, "'", "''"), ",", "','") & "')")
+                    sData = WinPIM.Class5.dbtask_0.Query("select " & Join(strQuery, ",") & " from main where ROWID in ('" & Replace(Replace(TaskUID, "'", "''"), ",", "','") & "')")
                     tp = Split(sData, Chr(0))
 
                     For nRecord = 0 To UBound(tp)
@@ -290,9 +290,9 @@ Partial Friend Class frmWizard
                 ' columns and values stay aligned.
                 For nRecord = 0 To lsField.Items.Count - 1
 
-                    AddString2String(sFields_Value, lsField.Items(nRecord).Tag, ",", False)
+                    WinPIM.Class5.smethod_47(sFields_Value, lsField.Items(nRecord).Tag, ",", False)
 
-                    AddString2String(sLine, CBContact.FieldDefineName(lsField.Items(nRecord).Tag), ",", False)
+                    WinPIM.Class5.smethod_47(sLine, WinPIM.Class5.dbcontact_0.FieldDefineName(lsField.Items(nRecord).Tag), ",", False)
 
                 Next nRecord
 
@@ -320,7 +320,7 @@ Partial Friend Class frmWizard
 
                     ' Each entry of sFields_Key is handed to SetPointer as one record before its
                     ' fields are read.
-                    CBContact.SetPointer(tp(nRecord))
+                    WinPIM.Class5.dbcontact_0.SetPointer(tp(nRecord))
                     sLine = ""
                     nStr = 0
                     For nField = 0 To xfields.Length - 1
@@ -330,7 +330,7 @@ Partial Friend Class frmWizard
                             sLine = sLine & ","
                         End If
 
-                        sLine = sLine & ConvertWEB(CBContact.FieldString(xfields(nField), ""))
+                        sLine = sLine & ConvertWEB(WinPIM.Class5.dbcontact_0.FieldString(xfields(nField), ""))
                         nStr = nStr + 1
 
                     Next nField

@@ -287,7 +287,7 @@ skip:
 
             If (optSelect.Checked And obj_list.Items(i_num).Selected) Or optAll.Checked Then
                 If obj_list.Items(i_num).ImageKey = "FOLDER" Then Continue For
-                Call GetTag(obj_list.Items(i_num).Name, int_len)
+                Call WinPIM.Class5.smethod_113(obj_list.Items(i_num).Name, int_len)
                 clist.Append(int_len & ",")
             End If
 

@@ -42,7 +42,7 @@ Partial Friend Class AppointmentView
                     contacts = Split(contactField, ",")
                     For iRef = 0 To contacts.Length - 1
                         If InStr(attendeeIDs, contacts(iRef)) <> 0 Then Continue For
-                        AddInList(attendeeIDs, contacts(iRef), ",", False)
+                        Class5.smethod_47(attendeeIDs, contacts(iRef), ",", False)
                     Next
                 End If
             Next
@@ -179,7 +179,7 @@ Partial Friend Class AppointmentView
             Dim aryShowUid() As String = Split(m_SharedUsers, ",")
             For i = 1 To UBound(aryShowUid) - 1
                 If aryShowUid(i) = "" Then Continue For
-                AddInList(seprator, aryShowUid(i), ",", False)
+                Class5.smethod_47(seprator, aryShowUid(i), ",", False)
             Next
             If seprator <> "" Then
                 'users
@@ -201,16 +201,16 @@ Partial Friend Class AppointmentView
             seprator = "" : Dim wherecat As String = ""
 
             'subscribed calendars
-            Dim AllUrls As String = GetProfileItems("Calendar", "Subscribe", "")
+            Dim AllUrls As String = Class5.smethod_86("Calendar", "Subscribe", "")
 
             Dim AryCatlist As String() = Split(m_SubscribedCalendars, ",")
             For i = 1 To UBound(AryCatlist) - 1
                 If AryCatlist(i) <> "" Then
                     ' A profile entry holds tab-separated fields with the calendar URL third. It
                     ' is only used while that URL is still in the subscribe list.
-                    Dim fields() As String = Split(GetProfileItems("Calendar", AryCatlist(i), ""), vbTab)
+                    Dim fields() As String = Split(Class5.smethod_86("Calendar", AryCatlist(i), ""), vbTab)
                     If fields.Length >= 3 Then
-                        If InStr(AllUrls, fields(2), CompareMethod.Text) <> 0 Then AddInList(seprator, fields(2), ",", False)
+                        If InStr(AllUrls, fields(2), CompareMethod.Text) <> 0 Then Class5.smethod_47(seprator, fields(2), ",", False)
                     End If
                 End If
             Next
@@ -264,15 +264,15 @@ Partial Friend Class AppointmentView
             Dim oleColor As Integer
             ' &H80000012 is both the default and the "no user colour set" marker. In that case the
             ' colour comes from the automatic category.
-            If flag = AppTitle Or flag = "" Or GetProfileItems("Calendar", "FU_" & flag, &H80000012) = &H80000012 Then
+            If flag = AppTitle Or flag = "" Or Class5.smethod_86("Calendar", "FU_" & flag, &H80000012) = &H80000012 Then
                 Dim autoCategory As Short = GetAutoCategory(True)
                 If autoCategory <> 0 Then
-                    oleColor = GetProfileSetting("Calendar", "FT_" & autoCategory, &H80000012)
+                    oleColor = Class5.smethod_86("Calendar", "FT_" & autoCategory, &H80000012)
                 Else
-                    oleColor = GetProfileSetting("Calendar", "FT_" & autoCategory, &H80000012)
+                    oleColor = Class5.smethod_86("Calendar", "FT_" & autoCategory, &H80000012)
                 End If
             Else
-                oleColor = GetProfileItems("Calendar", "FU_" & flag, &H80000012)
+                oleColor = Class5.smethod_86("Calendar", "FU_" & flag, &H80000012)
             End If
             AppointmentColor = ColorTranslator.FromOle(oleColor)
         End Get
@@ -307,8 +307,8 @@ Partial Friend Class AppointmentView
             Dim sDate As Date = .GetBufferField(AppointmentFields.StartTime)
 
             If IsMultiDayAppointment() Then
-                AddInList(TimeString, Class8.smethod_2(21903) & ": " & FormatShortDateTime(sDate), vbCrLf, False)
-                AddInList(TimeString, Class8.smethod_2(21904) & ": " & FormatShortDateTime(.GetBufferField(AppointmentFields.EndTime)), vbCrLf, False)
+                Class5.smethod_47(TimeString, Class8.smethod_2(21903) & ": " & FormatShortDateTime(sDate), vbCrLf, False)
+                Class5.smethod_47(TimeString, Class8.smethod_2(21904) & ": " & FormatShortDateTime(.GetBufferField(AppointmentFields.EndTime)), vbCrLf, False)
             Else
                 If MhtBuilder.TimeValueEx(sDate) <> #12:00:00 AM# Then
                     TimeString = Class8.smethod_2(30333) & ": " & sDate.ToShortDateString() & " " & sDate.ToShortTimeString() & " - " & .GetBufferField(AppointmentFields.EndTime).ToShortTimeString
@@ -513,9 +513,9 @@ Partial Friend Class AppointmentView
             ' Categories 1 and 2 fall back to their own number as icon index; all others fall back
             ' to 0.
             Case 1, 2
-                GetIconIndex = GetProfileSetting("Calendar", "IT_" & autoCategory, autoCategory)
+                GetIconIndex = Class5.smethod_86("Calendar", "IT_" & autoCategory, autoCategory)
             Case Else
-                GetIconIndex = GetProfileSetting("Calendar", "IT_" & autoCategory, 0)
+                GetIconIndex = Class5.smethod_86("Calendar", "IT_" & autoCategory, 0)
         End Select
     End Function
 
@@ -538,11 +538,11 @@ Partial Friend Class AppointmentView
         Dim flag As String = CStr(ndb.GetBufferField(AppointmentFields.AppointmentFlag))
         If flag = AppTitle Then
         Else
-            label = GetProfileItems("Calendar", "PU_" & flag, "")
+            label = Class5.smethod_86("Calendar", "PU_" & flag, "")
         End If
         Dim priority As Short = CShort(ndb.GetBufferField(AppointmentFields.Priority))
         If priority <> 0 Then
-            Dim priorityText As String = GetProfileSetting("Calendar", "PT_" & priority, "")
+            Dim priorityText As String = Class5.smethod_86("Calendar", "PT_" & priority, "")
             If priorityText <> "" Then label &= priorityText
         End If
         Return label & GetSubjectText(CStr(ndb.GetBufferField(AppointmentFields.Subject)), CStr(ndb.GetBufferField(AppointmentFields.TipField)))

@@ -88,7 +88,7 @@ Friend Class CertificateVerifier
             ' kept in the Trusted setting.
             Dim certHash As String = BitConverter.ToString(user_certificate.GetCertHash())
 
-            Dim sValidCert As String = AppState.GetSetting("Setting", "Trusted", "")
+            Dim sValidCert As String = Class5.smethod_86("Setting", "Trusted", "")
             ' This is a case-insensitive substring search of the comma-delimited Trusted list. A
             ' hit accepts without asking.
             If (InStr(sValidCert, certHash, CompareMethod.Text) > 0) Then
@@ -119,8 +119,8 @@ Friend Class CertificateVerifier
                         If InStr(sValidCert, certHash, CompareMethod.Text) = 0 Then
                             Dim sSubValue As String = certHash
                             Dim sDelim As String = ","
-                            AppState.AddToDelimitedList(sValidCert, sSubValue, sDelim, False)
-                            AppState.SaveSetting("Setting", "Trusted", sValidCert)
+                            Class5.smethod_47(sValidCert, sSubValue, sDelim, False)
+                            Class5.smethod_87("Setting", "Trusted", sValidCert)
                         End If
                     Else
                         Dim ttt As New CertificateStore(CertificateStoreName.Root)

@@ -19,18 +19,18 @@ Public Class CloudAccountForm
         End With
         ' Zero means a new account. Any other value is the settings slot to edit.
         If AccountNumber Then
-            CboType.SelectedIndex = CInt(INIGetStringStd("SyncCloud", "MailAccount" & AccountNumber & "Type", 0))
-            TxtUser.Text = INIGetStringStd("SyncCloud", "MailAccount" & AccountNumber & "User", "")
-            txtPwd.Text = StringDecode(INIGetStringStd("SyncCloud", "MailAccount" & AccountNumber & "PWD", ""))
-            TxtUrl.Text = INIGetStringStd("SyncCloud", "MailAccount" & AccountNumber & "URL", "")
-            FillGroup(CInt(INIGetStringStd("SyncCloud", "MailAccount" & AccountNumber & "GROUP", "0")))
-            chkGroup.Checked = CBool(INIGetStringStd("SyncCloud", "MailAccount" & AccountNumber & "SUBGROUP", "1"))
+            CboType.SelectedIndex = CInt(Class5.smethod_86("SyncCloud", "MailAccount" & AccountNumber & "Type", 0))
+            TxtUser.Text = Class5.smethod_86("SyncCloud", "MailAccount" & AccountNumber & "User", "")
+            txtPwd.Text = StringDecode(Class5.smethod_86("SyncCloud", "MailAccount" & AccountNumber & "PWD", ""))
+            TxtUrl.Text = Class5.smethod_86("SyncCloud", "MailAccount" & AccountNumber & "URL", "")
+            FillGroup(CInt(Class5.smethod_86("SyncCloud", "MailAccount" & AccountNumber & "GROUP", "0")))
+            chkGroup.Checked = CBool(Class5.smethod_86("SyncCloud", "MailAccount" & AccountNumber & "SUBGROUP", "1"))
             Dim iAction As Integer
-            iAction = CInt(INIGetStringStd("SyncCloud", "MailAccount" & AccountNumber & "Action", 1))
+            iAction = CInt(Class5.smethod_86("SyncCloud", "MailAccount" & AccountNumber & "Action", 1))
             ' Calendar uses bit 0 and contacts bit 1. CmdOk_Click writes the same positions, so
             ' change both together.
-            ChkCalendar.Checked = BitAND(iAction, 0)
-            ChkContacts.Checked = BitAND(iAction, 1)
+            ChkCalendar.Checked = Class5.smethod_40(iAction, 0)
+            ChkContacts.Checked = Class5.smethod_40(iAction, 1)
         Else
             FillGroup(0)
         End If
@@ -87,25 +87,25 @@ Public Class CloudAccountForm
         If AccountNumber = 0 Then
             Do
                 AccountNumber = AccountNumber + 1
-            Loop Until INIGetStringStd("SyncCloud", "MailAccount" & AccountNumber & "User", "") = "" Or _
-            INIGetStringStd("SyncCloud", "MailAccount" & AccountNumber & "Deleted", "") = "1"
+            Loop Until Class5.smethod_86("SyncCloud", "MailAccount" & AccountNumber & "User", "") = "" Or _
+            Class5.smethod_86("SyncCloud", "MailAccount" & AccountNumber & "Deleted", "") = "1"
         End If
-        INIPutString("SyncCloud", "MailAccount" & AccountNumber & "Type", CboType.SelectedIndex)
-        INIPutString("SyncCloud", "MailAccount" & AccountNumber & "User", TxtUser.Text)
-        INIPutString("SyncCloud", "MailAccount" & AccountNumber & "PWD", StringEncode(txtPwd.Text))
+        Class5.smethod_87("SyncCloud", "MailAccount" & AccountNumber & "Type", CboType.SelectedIndex)
+        Class5.smethod_87("SyncCloud", "MailAccount" & AccountNumber & "User", TxtUser.Text)
+        Class5.smethod_87("SyncCloud", "MailAccount" & AccountNumber & "PWD", StringEncode(txtPwd.Text))
         ' Clearing the flag makes a reused deleted slot active again.
-        INIPutString("SyncCloud", "MailAccount" & AccountNumber & "Deleted", "")
-        INIPutString("SyncCloud", "MailAccount" & AccountNumber & "URL", TxtUrl.Text.Trim)
+        Class5.smethod_87("SyncCloud", "MailAccount" & AccountNumber & "Deleted", "")
+        Class5.smethod_87("SyncCloud", "MailAccount" & AccountNumber & "URL", TxtUrl.Text.Trim)
 
         ' The Tag holds the group key set by FillGroup or cmdGroup_Click.
-        INIPutString("SyncCloud", "MailAccount" & AccountNumber & "GROUP", txtGroup.Tag)
-        INIPutString("SyncCloud", "MailAccount" & AccountNumber & "SUBGROUP", chkGroup.Checked)
+        Class5.smethod_87("SyncCloud", "MailAccount" & AccountNumber & "GROUP", txtGroup.Tag)
+        Class5.smethod_87("SyncCloud", "MailAccount" & AccountNumber & "SUBGROUP", chkGroup.Checked)
         Dim iAction As Integer
         ' A hidden box counts as unchecked, so a type without calendar or contacts always saves
         ' that bit cleared.
-        If ChkCalendar.Checked And ChkCalendar.Visible Then IntegerMakeBit(iAction, 0)
-        If ChkContacts.Checked And ChkContacts.Visible Then IntegerMakeBit(iAction, 1)
-        INIPutString("SyncCloud", "MailAccount" & AccountNumber & "Action", iAction)
+        If ChkCalendar.Checked And ChkCalendar.Visible Then Class5.smethod_38(iAction, 0)
+        If ChkContacts.Checked And ChkContacts.Visible Then Class5.smethod_38(iAction, 1)
+        Class5.smethod_87("SyncCloud", "MailAccount" & AccountNumber & "Action", iAction)
 
         Me.Close()
     End Sub
@@ -132,7 +132,7 @@ Public Class CloudAccountForm
     End Sub
 
     Private Sub LinkiCloud_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles LinkiCloud.LinkClicked
-        OpenWebsite("https://appleid.apple.com/account/home", 0)
+        Class5.smethod_17("https://appleid.apple.com/account/home", 0)
     End Sub
 End Class
 End Namespace

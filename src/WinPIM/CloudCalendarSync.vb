@@ -142,7 +142,7 @@ Public Class CloudCalendarSync
         Dim sAccountType As String
 
         sCurrentSyncService = sServiceName
-        If sCurrentSyncService <> "" And AppState.GetSetting("SyncCloud", "Sync_Auto", 0) = 0 Then
+        If sCurrentSyncService <> "" And Class5.smethod_86("SyncCloud", "Sync_Auto", 0) = 0 Then
             RaiseEvent SyncCompleted(sCurrentSyncService)
             Return
         End If
@@ -152,14 +152,14 @@ Public Class CloudCalendarSync
         ' deleted are skipped without ending it.
         Do
             i = i + 1
-            If AppState.GetSetting("SyncCloud", "MailAccount" & i & "User", "") = "" Then Exit Do
-            If AppState.GetSetting("SyncCloud", "MailAccount" & i & "Deleted", "") = "1" Then Continue Do
-            sUserAccount = AppState.GetSetting("SyncCloud", "MailAccount" & i & "User", "")
-            sPassword = AppState.DecodePassword(AppState.GetSetting("SyncCloud", "MailAccount" & i & "PWD", ""))
-            iAction = AppState.GetSetting("SyncCloud", "MailAccount" & i & "Action", "")
+            If Class5.smethod_86("SyncCloud", "MailAccount" & i & "User", "") = "" Then Exit Do
+            If Class5.smethod_86("SyncCloud", "MailAccount" & i & "Deleted", "") = "1" Then Continue Do
+            sUserAccount = Class5.smethod_86("SyncCloud", "MailAccount" & i & "User", "")
+            sPassword = Class5.StringDecode(Class5.smethod_86("SyncCloud", "MailAccount" & i & "PWD", ""))
+            iAction = Class5.smethod_86("SyncCloud", "MailAccount" & i & "Action", "")
             ' Bit 0 of Action enables calendar sync for the account.
-            If AppState.IsBitSet(iAction, 0) Then
-                sAccountType = AppState.GetSetting("SyncCloud", "MailAccount" & i & "Type", 0)
+            If Class5.smethod_40(iAction, 0) Then
+                sAccountType = Class5.smethod_86("SyncCloud", "MailAccount" & i & "Type", 0)
                 ' Account Type and ProviderKind differ: Type 0 is 3, 1 is 2, 2 is 1, 3 is 4, 5 is
                 ' 5. Type 4 has no case and is skipped.
                 Select Case sAccountType
@@ -178,11 +178,11 @@ Public Class CloudCalendarSync
                     Case 3 'ownCloud
                         GetCurrentSyncField(i, sAPPTAG, sAPPURL)
                         ProviderKind = 4
-                        Me.UpdateCloudCalendar(sUserAccount, sPassword, AppState.GetSetting("SyncCloud", "MailAccount" & i & "URL", ""))
+                        Me.UpdateCloudCalendar(sUserAccount, sPassword, Class5.smethod_86("SyncCloud", "MailAccount" & i & "URL", ""))
                     Case 5 'CalDAV
                         GetCurrentSyncField(i, sAPPTAG, sAPPURL)
                         ProviderKind = 5
-                        Me.UpdateCloudCalendar(sUserAccount, sPassword, AppState.GetSetting("SyncCloud", "MailAccount" & i & "URL", ""))
+                        Me.UpdateCloudCalendar(sUserAccount, sPassword, Class5.smethod_86("SyncCloud", "MailAccount" & i & "URL", ""))
                 End Select
             End If
         Loop
@@ -200,7 +200,7 @@ Public Class CloudCalendarSync
         Dim i As Short
         Dim sTemp As String
 
-        Select Case AppState.GetSetting("SyncCloud", "MailAccount" & iAccountID & "Type", 0)
+        Select Case Class5.smethod_86("SyncCloud", "MailAccount" & iAccountID & "Type", 0)
             Case 0
                 sFieldName = "GoogleSync"
                 sTagName = "GoogleSyncTag"
@@ -220,12 +220,12 @@ Public Class CloudCalendarSync
 
         Do
             i = i + 1
-            sTemp = AppState.DB.FieldName(i)
+            sTemp = Class5.dbappointment_0.FieldName(i)
             If sTemp = sFieldName Then Exit Sub
             If sTemp = "" Then Exit Do
         Loop
-        AppState.DB.Execute("ALTER TABLE main ADD " & sFieldName & " TEXT", True)
-        AppState.DB.Execute("ALTER TABLE main ADD " & sTagName & " TEXT", True)
+        Class5.dbappointment_0.Execute("ALTER TABLE main ADD " & sFieldName & " TEXT", True)
+        Class5.dbappointment_0.Execute("ALTER TABLE main ADD " & sTagName & " TEXT", True)
     End Sub
 
 
@@ -261,7 +261,7 @@ Public Class CloudCalendarSync
                     ' The saved iCloud node, default 3, is formatted as two digits ("p03"). If no
                     ' principal answers there, p01 to p25 are tried and the first that answers is
                     ' saved.
-                    Dim iCloudServer As Short = AppState.GetSetting("SyncCloud", "iCloudServer", 3)
+                    Dim iCloudServer As Short = Class5.smethod_86("SyncCloud", "iCloudServer", 3)
                     sServerPrefix = "https://p" & iCloudServer.ToString("00") & "-caldav.icloud.com"
                     sAccountPath = GetiCloudInfo()
                     If sAccountPath = "" Then
@@ -269,7 +269,7 @@ Public Class CloudCalendarSync
                             sServerPrefix = "https://p" & iCloudServer.ToString("00") & "-caldav.icloud.com"
                             sAccountPath = GetiCloudInfo()
                             If sAccountPath <> "" Then
-                                AppState.SaveSetting("SyncCloud", "iCloudServer", iCloudServer)
+                                Class5.smethod_87("SyncCloud", "iCloudServer", iCloudServer)
                                 Exit For
                             End If
                         Next
@@ -407,7 +407,7 @@ Public Class CloudCalendarSync
                                                     If Not ServerEvent.Contains(strUID) Then
                                                         oServerItem.CalendarKey = GetHashTalbeItem(hashNewResult, i)
                                                         ServerEvent.Add(strUID, oServerItem)
-                                                        AppState.SplitAdd(sServerUIDList, strUID, Chr(0), False)
+                                                        Class5.smethod_47(sServerUIDList, strUID, Chr(0), False)
                                                     End If
                                                     ItemProcessed()
                                                 End If
@@ -466,11 +466,11 @@ Public Class CloudCalendarSync
                 If arrElements(iLoop).IndexOf(sLineBreak & "RECURRENCE-ID", StringComparison.CurrentCultureIgnoreCase) > 0 Then
                     Dim sOneItemContent As String = sHeader & sLineBreak & "BEGIN:VEVENT" & sLineBreak & arrElements(iLoop) & sLineBreak & sFooter
                     Dim sExcept As String = GetEventStartDate(strCalendarData, "RECURRENCE-ID", dtCalDate, sLineBreak)
-                    If sExcept <> "" And InStr(sExceptDates, sExcept) = 0 Then AppState.SplitAdd(sExceptDates, sExcept, ",", False)
+                    If sExcept <> "" And InStr(sExceptDates, sExcept) = 0 Then Class5.smethod_47(sExceptDates, sExcept, ",", False)
                     ' A cancelled override still adds its date to the exceptions; it is just not
                     ' imported.
                     If sOneItemContent.IndexOf(sLineBreak & "STATUS:CANCELLED" & sLineBreak, StringComparison.CurrentCultureIgnoreCase) > -1 Then Continue For
-                    AppState.DB.ImportICS(sOneItemContent, True, False, "", Nothing)
+                    Class5.dbappointment_0.ImportICS(sOneItemContent, True, False, "", Nothing)
                 End If
             Next
             For iLoop As Integer = 1 To arrElements.Length - 1
@@ -483,10 +483,10 @@ Public Class CloudCalendarSync
                         sUID = sUID.Substring(0, sUID.IndexOf("@"))
                     End If
                     ' A hit returns "rowid<Chr(1)>ExceptList".
-                    Dim sTmpQuery As String = AppState.DB.Query("select rowid,ExceptList from main where " & sAPPTAG & "='" & Replace(sUID, "'", "''") & "'")
+                    Dim sTmpQuery As String = Class5.dbappointment_0.Query("select rowid,ExceptList from main where " & sAPPTAG & "='" & Replace(sUID, "'", "''") & "'")
                     If sTmpQuery = "" Then
                         UpdateOriginalItem(sOneItemContent, dtCalDate, sExceptDates, sLineBreak)
-                        AppState.DB.ImportICS(sOneItemContent, True, False, "", Nothing)
+                        Class5.dbappointment_0.ImportICS(sOneItemContent, True, False, "", Nothing)
                     Else
                         Dim arrEx() As String = Split(sTmpQuery, Chr(1))
                         UpdateOriginalExceptDate(arrEx(0), dtCalDate, sExceptDates, arrEx(1))
@@ -522,14 +522,14 @@ Public Class CloudCalendarSync
 
             Dim arrExceptList() As String = Split(sExceptList, ",")
             For ii As Integer = 0 To arrExceptList.Length - 1
-                If InStr(sOriginalExceptList, arrExceptList(ii)) = 0 Then AppState.SplitAdd(sOriginalExceptList, arrExceptList(ii), ",", False)
+                If InStr(sOriginalExceptList, arrExceptList(ii)) = 0 Then Class5.smethod_47(sOriginalExceptList, arrExceptList(ii), ",", False)
             Next
 
             sSQL = sSQL & "ExceptList='" & sOriginalExceptList & "'"
         End If
 
         sSQL = sSQL & " where ROWID=" & sROWID
-        AppState.DB.Execute(sSQL, True)
+        Class5.dbappointment_0.Execute(sSQL, True)
     End Sub
 
     ''' <summary>
@@ -584,7 +584,7 @@ Public Class CloudCalendarSync
             For i As Integer = 0 To Exarray.Length - 1
                 Dim tmp As Date
                 If Date.TryParse(Exarray(i), tmp) Then
-                    AppState.SplitAdd(ExDate, tmp.ToString("yyyyMMdd"), ",", False)
+                    Class5.smethod_47(ExDate, tmp.ToString("yyyyMMdd"), ",", False)
                 End If
             Next
             iStartPos = strCalendarData.IndexOf(sPrefix & "END:VEVENT", StringComparison.CurrentCultureIgnoreCase)
@@ -617,7 +617,7 @@ Public Class CloudCalendarSync
             ElseIf Not ServerEvent.Contains(displayname1) Then
                 oCalendatItem.CalendarKey = sCalendarKey
                 ServerEvent.Add(displayname1, oCalendatItem)
-                AppState.SplitAdd(sServerUIDList, displayname1, Chr(0), False)
+                Class5.smethod_47(sServerUIDList, displayname1, Chr(0), False)
             End If
             ItemProcessed()
         Catch ex As System.Exception
@@ -815,7 +815,7 @@ Public Class CloudCalendarSync
         Dim propElement As Xml.XmlElement
         Dim statusElement As Xml.XmlElement
         Dim hrefElement As Xml.XmlElement = Nothing
-        str_oldict_ctag_name = AppState.DB.Query("select DISTINCT Style from main")
+        str_oldict_ctag_name = Class5.dbappointment_0.Query("select DISTINCT Style from main")
         str_oldict_ctag_name = Chr(0) & str_oldict_ctag_name & Chr(0)
         ' A failed PROPFIND gives Nothing here; the exception reaches UpdateCloudCalendar's Catch.
         If Not doc.HasChildNodes Then
@@ -949,7 +949,7 @@ Public Class CloudCalendarSync
                 CalendarTemp.ColorIndex = 2
             Case Else
                 For i = 3 To 11
-                    If AppState.GetUserSetting("Calendar", "NT_" & i, "").ToLower = CalendarTemp.DisplayName.ToLower Then
+                    If Class5.smethod_86("Calendar", "NT_" & i, "").ToLower = CalendarTemp.DisplayName.ToLower Then
                         CalendarTemp.ColorIndex = i
                         Return
                     End If
@@ -957,10 +957,10 @@ Public Class CloudCalendarSync
                 If Not Added Then
                     'add a new calendar
                     For i = 3 To 11
-                        If AppState.GetUserSetting("Calendar", "NT_" & i, "") = "" Or AppState.GetUserSetting("Calendar", "NT_" & i, "") = Class8.smethod_2(21254) & " " & i - 2 Then
+                        If Class5.smethod_86("Calendar", "NT_" & i, "") = "" Or Class5.smethod_86("Calendar", "NT_" & i, "") = Class8.smethod_2(21254) & " " & i - 2 Then
                             CalendarTemp.ColorIndex = i
-                            AppState.SaveUserSetting("Calendar", "NT_" & i, CalendarTemp.DisplayName)
-                            AppState.SaveUserSetting("Calendar", "T_" & i, System.Drawing.ColorTranslator.ToOle(CalendarTemp.Color).ToString)
+                            Class5.smethod_87("Calendar", "NT_" & i, CalendarTemp.DisplayName)
+                            Class5.smethod_87("Calendar", "T_" & i, System.Drawing.ColorTranslator.ToOle(CalendarTemp.Color).ToString)
                             Return
                         End If
                     Next
@@ -980,7 +980,7 @@ Public Class CloudCalendarSync
         Dim xidCalendartem As CalendarEventData = Nothing
         Dim tmpArray As String()
 
-        tmpArray = AppState.DB.ImportICS(strCalendarString, False, False, "", Nothing)
+        tmpArray = Class5.dbappointment_0.ImportICS(strCalendarString, False, False, "", Nothing)
 
         If Not tmpArray Is Nothing Then
             Dim i As Integer
@@ -1142,7 +1142,7 @@ Public Class CloudCalendarSync
         doTimeEnd = CDate(StrArray(iStartPos + 2))
         ' All-day items use DATE values with an exclusive end. Local 2024-03-15 to 2024-03-15
         ' gives DTSTART 20240315 and DTEND 20240316. Timed items are sent in UTC with a Z suffix.
-        If AppState.MhtBuilder.TimeValueEx(doTimeStart) = Nothing And AppState.MhtBuilder.TimeValueEx(doTimeEnd) = Nothing Then
+        If Class5.common_0.TimeValueEx(doTimeStart) = Nothing And Class5.common_0.TimeValueEx(doTimeEnd) = Nothing Then
             FullDayEvent = True
             doTimeEnd = doTimeEnd.AddDays(1)
             sOneCandidate = sOneCandidate & vbCrLf & "DTSTART;VALUE=DATE:" & doTimeStart.ToString("yyyyMMdd")
@@ -1174,13 +1174,13 @@ Public Class CloudCalendarSync
                 Dim bBitSet As Boolean
                 Select Case DateDiff(DateInterval.Day, dtStartDate, doTimeStart.Date)
                     Case -1
-                        bBitSet = AppState.IsBitSet(iDayOfWeekMask, 0)
+                        bBitSet = Class5.smethod_40(iDayOfWeekMask, 0)
                         iDayOfWeekMask = iDayOfWeekMask >> 1
-                        If bBitSet Then AppState.SetBit(iDayOfWeekMask, 6)
+                        If bBitSet Then Class5.smethod_38(iDayOfWeekMask, 6)
                     Case 1
-                        bBitSet = AppState.IsBitSet(iDayOfWeekMask, 6)
+                        bBitSet = Class5.smethod_40(iDayOfWeekMask, 6)
                         iDayOfWeekMask = iDayOfWeekMask << 1
-                        If bBitSet Then AppState.SetBit(iDayOfWeekMask, 0)
+                        If bBitSet Then Class5.smethod_38(iDayOfWeekMask, 0)
                 End Select
             End If
             ' UNTIL carries the date only, and only when PatternEndDate parses.
@@ -1195,7 +1195,7 @@ Public Class CloudCalendarSync
                     strType = "WEEKLY"
                     Dim strDAY As String = ""
                     For iLoop = 0 To 6
-                        If AppState.IsBitSet(iDayOfWeekMask, CShort(iLoop)) Then strDAY = strDAY & "," & GetWeekDays(iLoop)
+                        If Class5.smethod_40(iDayOfWeekMask, CShort(iLoop)) Then strDAY = strDAY & "," & GetWeekDays(iLoop)
                     Next
                     strByX = "BYDAY=" & Mid(strDAY, 2)
                 Case 2
@@ -1464,24 +1464,24 @@ Public Class CloudCalendarSync
             ' A new local UID column value from the current tick count in hex, separate from the
             ' cloud UID in sAPPTAG.
             arrValues(15) = "'" & Date.Now.Ticks.ToString("x") & "'"
-            arrValues(16) = "'" & CStr(AppState.Users.UserID(AppState.AppTitle)) & "'"
-            arrValues(17) = "'" & CStr(AppState.Users.UserID(AppState.AppTitle)) & "'"
-            If AppState.GetSetting("Setting", "Private", 0) <> 0 Then
+            arrValues(16) = "'" & CStr(Class5.user_0.UserID(Class5.string_4)) & "'"
+            arrValues(17) = "'" & CStr(Class5.user_0.UserID(Class5.string_4)) & "'"
+            If Class5.smethod_86("Setting", "Private", 0) <> 0 Then
                 ReDim Preserve arrFields(19)
                 ReDim Preserve arrValues(19)
                 arrFields(18) = "ReadAccess"
                 arrFields(19) = "ModifyAccess"
-                arrValues(18) = "'," & CStr(AppState.Users.UserID(AppState.AppTitle)) & ",'"
-                arrValues(19) = "'," & CStr(AppState.Users.UserID(AppState.AppTitle)) & ",'"
+                arrValues(18) = "'," & CStr(Class5.user_0.UserID(Class5.string_4)) & ",'"
+                arrValues(19) = "'," & CStr(Class5.user_0.UserID(Class5.string_4)) & ",'"
             End If
             sSQL = "insert into main (" & String.Join(",", arrFields) & ") VALUES (" & String.Join(",", arrValues) & ")"
             iLocal_Created = iLocal_Created + 1
         End If
         UpdateStatusText()
-        AppState.DB.Execute(sSQL, True)
+        Class5.dbappointment_0.Execute(sSQL, True)
         If arrValues(11).Substring(0, 1) = "'" Then
             ' New cloud UIDs are collected for ApplyCalendarStyles.
-            AppState.SplitAdd(sNewUIDList, arrValues(11).Substring(1, arrValues(11).Length - 2), ",", False)
+            Class5.smethod_47(sNewUIDList, arrValues(11).Substring(1, arrValues(11).Length - 2), ",", False)
         End If
     End Sub
 
@@ -1515,13 +1515,13 @@ Public Class CloudCalendarSync
         sDelete = ""
         For i As Integer = 0 To arrUIDs.Length - 1
             If InStr(sServerUIDList, arrUIDs(i)) <> 0 Then
-                AppState.SplitRemove(sServerUIDList, arrUIDs(i), Chr(0))
+                Class5.RemoveItem(sServerUIDList, arrUIDs(i), Chr(0))
                 For j As Integer = 0 To ServerEvent.Count - 1
                     Dim oEvent As CalendarEventData = GetHashTalbeValue(ServerEvent, j)
                     If oEvent.EventUid = arrUIDs(i) Then
                         ' Balances the iProcessedCount increment in DeleteServerEvent.
                         iExpectedCount = iExpectedCount + 1
-                        AppState.SplitAdd(sDelete, arrUIDs(i), ",", False)
+                        Class5.smethod_47(sDelete, arrUIDs(i), ",", False)
                         Exit For
                     End If
                 Next
@@ -1602,7 +1602,7 @@ Public Class CloudCalendarSync
     ''' hashLocalDeleted so the deletion goes to the server.
     ''' </summary>
     Public Sub ReconcileLocalRows()
-        Dim sRows As String = AppState.DB.Query("select ROWID," & sAPPTAG & "," & sAPPURL & " from main where DeletedTime<>'' and (URL='' or URL is null)")
+        Dim sRows As String = Class5.dbappointment_0.Query("select ROWID," & sAPPTAG & "," & sAPPURL & " from main where DeletedTime<>'' and (URL='' or URL is null)")
         If sRows <> "" Then
             Dim sRestore As String
             Dim arrRows() As String = Split(sRows, Chr(0))
@@ -1620,7 +1620,7 @@ Public Class CloudCalendarSync
                         bDeleted = True
                     End If
                     If Not bDeleted Then
-                        AppState.SplitAdd(sRestore, arrRow(0), ",", False)
+                        Class5.smethod_47(sRestore, arrRow(0), ",", False)
                     Else
                         hashLocalDeleted.Add(arrRow(1), arrRow(0))
                     End If
@@ -1630,7 +1630,7 @@ Public Class CloudCalendarSync
                 arrRows = Split(sRestore, ",")
                 sRestore = Replace(sRestore, ",", "','")
                 ' Restored rows count as local creations.
-                AppState.DB.Execute("update main set DeletedTime='' where ROWID in ('" & sRestore & "')", True)
+                Class5.dbappointment_0.Execute("update main set DeletedTime='' where ROWID in ('" & sRestore & "')", True)
                 iLocal_Created = iLocal_Created + arrRows.Length
                 UpdateStatusText()
             End If
@@ -1671,7 +1671,7 @@ Public Class CloudCalendarSync
         ' All indexes come from one snapshot and are listed highest first, before any entry is
         ' removed.
         For i = iCount - 1 To 0 Step -1
-            If Not bFound(i) Then AppState.SplitAdd(sIndexes, CStr(i), ",", False)
+            If Not bFound(i) Then Class5.smethod_47(sIndexes, CStr(i), ",", False)
         Next
         sRowIDs = ""
         If sIndexes <> "" Then
@@ -1684,7 +1684,7 @@ Public Class CloudCalendarSync
                 If sHash = arrRow(2) Then bMatch = True
                 If bMatch Then
                     hashLocalData.Remove(sValues)
-                    AppState.SplitAdd(sRowIDs, arrRow(0), ",", False)
+                    Class5.smethod_47(sRowIDs, arrRow(0), ",", False)
                     hashLocalEvent.Remove(GetHashTalbeItem(hashLocalEvent, CInt(arrIndexes(i))))
                     hashUID.Remove("C_" & arrRow(0))
                 End If
@@ -1692,7 +1692,7 @@ Public Class CloudCalendarSync
         End If
         If sRowIDs <> "" Then
             sRowIDs = Replace(sRowIDs, ",", "','")
-            AppState.DB.Execute("update main set " & sAPPTAG & "='',DeletedTime='" & Date.Now.ToString("yyyy-MM-dd HH:mm:ss") & "' where ROWID in ('" & sRowIDs & "')", True)
+            Class5.dbappointment_0.Execute("update main set " & sAPPTAG & "='',DeletedTime='" & Date.Now.ToString("yyyy-MM-dd HH:mm:ss") & "' where ROWID in ('" & sRowIDs & "')", True)
             arrUIDs = Split(sRowIDs, ",")
             iLocal_Deleted = iLocal_Deleted + arrUIDs.Length
             UpdateStatusText()
@@ -1729,14 +1729,14 @@ Public Class CloudCalendarSync
     ''' </summary>
     Private Sub PrepareLocalData()
         Dim sContactString As String
-        sContactString = AppState.DB.Query("select " & sAPPSELECT & ",Style from [main] where (DeletedTime='' or DeletedTime is null) and (URL='' or URL is null)")
+        sContactString = Class5.dbappointment_0.Query("select " & sAPPSELECT & ",Style from [main] where (DeletedTime='' or DeletedTime is null) and (URL='' or URL is null)")
         If sContactString <> "" Then
             Dim arrContacts() As String
             arrContacts = Split(sContactString, Chr(0))
             For ii As Integer = 0 To arrContacts.Length - 1
                 Dim arrContactItem() As String
                 arrContactItem = Split(arrContacts(ii), Chr(1))
-                If AppState.MhtBuilder.TimeValueEx(CDate(arrContactItem(4))) = Nothing And AppState.MhtBuilder.TimeValueEx(CDate(arrContactItem(5))) = Nothing Then
+                If Class5.common_0.TimeValueEx(CDate(arrContactItem(4))) = Nothing And Class5.common_0.TimeValueEx(CDate(arrContactItem(5))) = Nothing Then
                     arrContactItem(4) = CDate(arrContactItem(4)).ToString("yyyy-MM-dd")
                     arrContactItem(5) = CDate(arrContactItem(5)).ToString("yyyy-MM-dd")
                 End If
@@ -1825,9 +1825,9 @@ Public Class CloudCalendarSync
 
         Dim sHash As String = GetCrcHash(strCalendarData)
         If CloudID <> strUID Then
-            AppState.DB.Execute("update main set " & sAPPTAG & "='" & Replace(strUID, "'", "''") & "'," & sAPPURL & "='" & sHash & "'" & " where ROWID='" & ROWID & "'", True)
+            Class5.dbappointment_0.Execute("update main set " & sAPPTAG & "='" & Replace(strUID, "'", "''") & "'," & sAPPURL & "='" & sHash & "'" & " where ROWID='" & ROWID & "'", True)
         ElseIf CloudModifytime <> sHash Then
-            AppState.DB.Execute("update main set " & sAPPURL & "='" & sHash & "'" & " where ROWID='" & ROWID & "'", True)
+            Class5.dbappointment_0.Execute("update main set " & sAPPURL & "='" & sHash & "'" & " where ROWID='" & ROWID & "'", True)
         End If
     End Sub
 
@@ -1853,7 +1853,7 @@ Public Class CloudCalendarSync
         If ServerEvent.Contains(sUID) Then
             Dim oEvent As CalendarEventData = ServerEvent(sUID)
             sValues = oEvent.Subject
-            If Not (AppState.MhtBuilder.TimeValueEx(oEvent.Start) = Nothing And AppState.MhtBuilder.TimeValueEx(oEvent.End) = Nothing) Then
+            If Not (Class5.common_0.TimeValueEx(oEvent.Start) = Nothing And Class5.common_0.TimeValueEx(oEvent.End) = Nothing) Then
                 sValues = sValues & sSep & oEvent.Start.ToString("yyyy-MM-dd HH:mm")
                 sValues = sValues & sSep & oEvent.End.ToString("yyyy-MM-dd HH:mm")
             Else
@@ -1863,14 +1863,14 @@ Public Class CloudCalendarSync
             sValues = sValues & sSep & oEvent.Location
             sValues = sValues & sSep & oEvent.ReminderMinutes
             If oEvent.RecurrenceType > 0 Then
-                AppState.SplitAdd(sValues, CStr(oEvent.RecurrenceType), sSep, False)
+                Class5.smethod_47(sValues, CStr(oEvent.RecurrenceType), sSep, False)
                 If oEvent.RecurrenceEndDate = Nothing Then
                     sValues = sValues & sSep
                 Else
-                    AppState.SplitAdd(sValues, oEvent.RecurrenceEndDate.ToString("yyyy-MM-dd"), sSep, False)
+                    Class5.smethod_47(sValues, oEvent.RecurrenceEndDate.ToString("yyyy-MM-dd"), sSep, False)
                 End If
-                AppState.SplitAdd(sValues, CStr(oEvent.RecurrenceInterval), sSep, False)
-                AppState.SplitAdd(sValues, CStr(oEvent.DayOfWeekMask), sSep, False)
+                Class5.smethod_47(sValues, CStr(oEvent.RecurrenceInterval), sSep, False)
+                Class5.smethod_47(sValues, CStr(oEvent.DayOfWeekMask), sSep, False)
                 sValues = sValues & sSep & oEvent.ExceptionDates
             Else
                 ' A non-recurring event gives "0" and four empty fields, keeping the count at five
@@ -1905,9 +1905,9 @@ Public Class CloudCalendarSync
             DeleteRemovedServerEvents(sRemoved)
             sServerRows = BuildServerData()
             ' Only the writes of CollectOrphanedRows are inside the "cloud" transaction.
-            AppState.DB.BeginTransaction("cloud")
+            Class5.dbappointment_0.BeginTransaction("cloud")
             sServerRows = CollectOrphanedRows(sServerRows)
-            AppState.DB.Commit("cloud")
+            Class5.dbappointment_0.Commit("cloud")
             ReportProgress(Class8.smethod_1(45003, sCurrentServer & Class8.smethod_2(30111), "", ""), 5)
             If sServerRows <> "" Then
                 RareContacts(sServerRows)
@@ -1939,12 +1939,12 @@ Public Class CloudCalendarSync
                         If ServerEvent.ContainsKey(arrUIDs(j)) Then
                             Dim oEvent As CalendarEventData = ServerEvent(arrUIDs(j))
                             If oEvent.CalendarKey = GetHashTalbeItem(ServerData, i) Then
-                                AppState.SplitAdd(sList, "'" & arrUIDs(j) & "'", ",", False)
+                                Class5.smethod_47(sList, "'" & arrUIDs(j) & "'", ",", False)
                             End If
                         End If
                     Next
                     If sList = "" Then Continue For
-                    AppState.DB.Execute("update main set Style=" & iStyle & " where " & sAPPTAG & " in (" & sList & ")", True)
+                    Class5.dbappointment_0.Execute("update main set Style=" & iStyle & " where " & sAPPTAG & " in (" & sList & ")", True)
                 End If
             Next
         End If

@@ -52,13 +52,13 @@ Friend Class ContactManager
         Dim i As Short
 
         ' Default column order when no setting exists: 22,7,28,16,5 and &H49 (73).
-        temp = Split(AppState.GetSetting("ListView", "ListView", "22,7,28,16,5," & CType(&H49S, String)), ",")
+        temp = Split(Class5.smethod_86("ListView", "ListView", "22,7,28,16,5," & CType(&H49S, String)), ",")
 
         'assign column order array
         If UBound(temp) >= 0 Then
-            ReDim AppState.ColumnOrder(UBound(temp))
+            ReDim Class5.ColumnOrder(UBound(temp))
             For i = 0 To UBound(temp)
-                AppState.ColumnOrder(i) = temp(i)
+                Class5.ColumnOrder(i) = temp(i)
             Next i
         End If
 
@@ -77,15 +77,15 @@ Friend Class ContactManager
 
         temp = Split(ids, ",")
         For i = 0 To UBound(temp)
-            AppState.ParseItemKey(temp(i), id)
-            AppState.AppendItem(where1, CStr(id), ",", False)
+            Class5.smethod_113(temp(i), id)
+            Class5.smethod_47(where1, CStr(id), ",", False)
         Next i
 
         'first, dim update group
         sql = "update main set Maplist = case ROWID "
 
         Dim tmp As String
-        tmp = AppState.ContactDb.Query("select ROWID,MapList,Parent from main where rowid in (" & where1 & ")")
+        tmp = Class5.dbcontact_0.Query("select ROWID,MapList,Parent from main where rowid in (" & where1 & ")")
 
         temp = Split(tmp, vbNullChar)
         For i = 0 To temp.Length - 1
@@ -101,7 +101,7 @@ Friend Class ContactManager
         Next i
 
         sql = sql & " end where rowid in (" & where1 & ")"
-        AppState.ContactDb.Execute(sql, True)
+        Class5.dbcontact_0.Execute(sql, True)
     End Sub
     ''' <summary>
     ''' Copies each listed contact into folderId as a new item.
@@ -113,13 +113,13 @@ Friend Class ContactManager
         Dim fTmp As Integer
 
         For fTmp = 0 To 78
-            AppState.AppendItem(fields, AppState.ContactDb.FieldName(fTmp), ",", False)
+            Class5.smethod_47(fields, Class5.dbcontact_0.FieldName(fTmp), ",", False)
         Next
 
-        items = Split(AppState.ContactDb.Query("select " & fields & " from main where ROWID in ('" & Replace(Replace(ids, "'", "''"), ",", "','") & "')"), vbNullChar)
+        items = Split(Class5.dbcontact_0.Query("select " & fields & " from main where ROWID in ('" & Replace(Replace(ids, "'", "''"), ",", "','") & "')"), vbNullChar)
 
         ' All saves run in one "import" transaction, committed after the last row.
-        AppState.ContactDb.BeginTransaction("import")
+        Class5.dbcontact_0.BeginTransaction("import")
         For i = 0 To UBound(items)
             item = Split(items(i), Chr(1))
 
@@ -137,16 +137,16 @@ Friend Class ContactManager
             Next j
             ' When the Private setting is nonzero, fields 84 and 85 of each copy are set to
             ' AppState.AppTitle.
-            If AppState.GetSetting("Setting", "Private", 0) <> 0 Then
-                rst.SetField(85, AppState.AppTitle)
-                rst.SetField(84, AppState.AppTitle)
+            If Class5.smethod_86("Setting", "Private", 0) <> 0 Then
+                rst.SetField(85, Class5.string_4)
+                rst.SetField(84, Class5.string_4)
             End If
             rst.Save(False)
         Next
-        AppState.ContactDb.Commit("import")
+        Class5.dbcontact_0.Commit("import")
     End Sub
     Public Function TryExecute(ByVal ids As String, Optional ByVal parentId As Integer = -1, Optional ByVal operation As String = "") As Boolean
-        Return AppState.CanOpenFolder(ids, parentId, AppState.ContactDb, operation)
+        Return Class5.CanOpenFolder(ids, parentId, Class5.dbcontact_0, operation)
     End Function
 
     Public Function GetContactDates(ByVal contact As WinPIM15.DBContact.Item) As String
@@ -163,7 +163,7 @@ Friend Class ContactManager
 
         'birthday,anniversary
         signal = "Body,Start,IsBirthday"
-        temp = AppState.CalendarDb.Query("select " & signal & " from main where instr(Contacts,'" & Replace(contact.GetField(86) & "", "'", "''") & "')")
+        temp = Class5.dbappointment_0.Query("select " & signal & " from main where instr(Contacts,'" & Replace(contact.GetField(86) & "", "'", "''") & "')")
 
         If temp <> "" Then
             array = Split(temp, vbNullChar)
@@ -192,7 +192,7 @@ Friend Class ContactManager
         'memo day
         signal = "Body,Start"
 
-        temp = AppState.MemoDb.Query("select " & signal & " from main where instr(Contacts,'" & Replace(contact.GetField(86) & "", "'", "''") & "')")
+        temp = Class5.dbnote_0.Query("select " & signal & " from main where instr(Contacts,'" & Replace(contact.GetField(86) & "", "'", "''") & "')")
         If temp <> "" Then
             array = Split(temp, vbNullChar)
             For j = 0 To UBound(array)
@@ -336,33 +336,33 @@ Friend Class ContactManager
         ' Column i fills subitem i + 1 because subitem 0 is the item text. When the item has a
         ' group, its subitems already exist and are overwritten. Otherwise they are appended in
         ' column order.
-        For i = 0 To CType(UBound(AppState.ColumnOrder), Short)
+        For i = 0 To CType(UBound(Class5.ColumnOrder), Short)
             Dim m_order As Short
-            m_order = AppState.ColumnOrder(i)
+            m_order = Class5.ColumnOrder(i)
             Select Case m_order
                 ' These two columns are derived from values(1) rather than through columnMap.
                 Case &H58, &H57
-                    tmp = _fieldHelper.FieldString(AppState.ColumnOrder(i), values(1))
+                    tmp = _fieldHelper.FieldString(Class5.ColumnOrder(i), values(1))
                 Case &H33, &H50, &H51
-                    d = AppState.ParseDate(values(columnMap(i)))
-                    tmp = AppState.MhtBuilder.FriendlyDate(d)
+                    d = Class5.smethod_63(values(columnMap(i)))
+                    tmp = Class5.common_0.FriendlyDate(d)
                 Case &H49 '信息日期
                     tmp = ""
-                    d = AppState.ParseDate(values(columnMap(i)))
-                    AppState.MailCache.GetFlagTags(values(UBound(values)), d, tmp, s)
+                    d = Class5.smethod_63(values(columnMap(i)))
+                    Class5.class9_0.GetFlagTags(values(UBound(values)), d, tmp, s)
                 Case &H28
-                    tmp = _fieldHelper.FieldString(AppState.ColumnOrder(i), values(columnMap(i)))
+                    tmp = _fieldHelper.FieldString(Class5.ColumnOrder(i), values(columnMap(i)))
                 Case Else
                     tmp = CType(values(columnMap(i)), String)
             End Select
             If bHasGroup Then listItem.SubItems(i + 1).Text = tmp Else listItem.SubItems.Add(tmp)
-            Dim iSwitch As Short = AppState.ColumnOrder(i)
+            Dim iSwitch As Short = Class5.ColumnOrder(i)
             Select Case iSwitch
                 ' Date columns keep the Date itself in Tag next to the friendly text, and &H33
                 ' also stores the long form in Name.
                 Case &H33, &H50, &H51
-                    If AppState.ColumnOrder(i) = &H33 Then
-                        item.SubItems(i + 1).Name = AppState.Contacts.FormatLongDate(d, 0)
+                    If Class5.ColumnOrder(i) = &H33 Then
+                        item.SubItems(i + 1).Name = Class5.class12_0.FormatLongDate(d, 0)
                     End If
                     item.SubItems(i + 1).Tag = d
                 Case &H49
@@ -395,9 +395,9 @@ Friend Class ContactManager
         ' fieldList, matched case-insensitively. A field not present is appended and gets the next
         ' position, e.g. "ROWID,FullName" plus Email gives "ROWID,FullName,Email" and index 2. For
         ' columns &H57 and &H58 only a comma is added.
-        For i = 0 To CType(UBound(AppState.ColumnOrder), Short)
-            If AppState.ColumnOrder(i) <> &H58 And AppState.ColumnOrder(i) <> &H57 Then 'not username
-                tmp_str = AppState.ContactDb.FieldName(AppState.ColumnOrder(i))
+        For i = 0 To CType(UBound(Class5.ColumnOrder), Short)
+            If Class5.ColumnOrder(i) <> &H58 And Class5.ColumnOrder(i) <> &H57 Then 'not username
+                tmp_str = Class5.dbcontact_0.FieldName(Class5.ColumnOrder(i))
                 If tmp_str = "" Then 'no content
                 Else
                     If InStr(1, fieldList, "," & tmp_str & ",", vbTextCompare) Then 'exists
@@ -408,11 +408,11 @@ Friend Class ContactManager
                             End If
                         Next j
                         If j <= UBound(tmp_field) Then
-                            AppState.AppendItem(indexList, CType(j, String), ",", False)
+                            Class5.smethod_47(indexList, CType(j, String), ",", False)
                         End If
                     Else 'not exists
                         fieldList = fieldList & tmp_str & ","
-                        AppState.AppendItem(indexList, CType(len_field, String), ",", False)
+                        Class5.smethod_47(indexList, CType(len_field, String), ",", False)
                         len_field = len_field + 1
                     End If
                 End If
@@ -451,9 +451,9 @@ Friend Class ContactManager
                     Case 1
                         ' The shared LunarCalendar must be set to the value before its Chinese
                         ' properties are read. Modes other than 0 and 1 return Nothing.
-                        AppState.LunarCalendar.DateNow = value
-                        AppState.LunarCalendar.ChineseDateType = WinPIM15.Lunar.TypesOfChineseDate.Normal
-                        FormatDateWithLunar = AppState.LunarCalendar.ChineseGanZhi & AppState.LunarCalendar.ChineseDate
+                        Class5.lunar_0.DateNow = value
+                        Class5.lunar_0.ChineseDateType = WinPIM15.Lunar.TypesOfChineseDate.Normal
+                        FormatDateWithLunar = Class5.lunar_0.ChineseGanZhi & Class5.lunar_0.ChineseDate
 
                 End Select
         End Select
@@ -466,20 +466,20 @@ Friend Class ContactManager
             Case Else
                 Select Case mode
                     Case 0
-                        tmp = WeekdayName(Weekday(value)) & AppState.ContactDb.GetXZ(value, ", ", False)
-                        If AppState.Language = "chs" Or AppState.Language = "cht" Then
-                            AppState.LunarCalendar.DateNow = value
-                            AppState.LunarCalendar.ChineseDateType = WinPIM15.Lunar.TypesOfChineseDate.Normal
-                            tmp = tmp & ", " & AppState.LunarCalendar.ChineseGanZhi & AppState.LunarCalendar.ChineseDate & ", " & AppState.LunarCalendar.ChineseAnimal
+                        tmp = WeekdayName(Weekday(value)) & Class5.dbcontact_0.GetXZ(value, ", ", False)
+                        If Class5.string_6 = "chs" Or Class5.string_6 = "cht" Then
+                            Class5.lunar_0.DateNow = value
+                            Class5.lunar_0.ChineseDateType = WinPIM15.Lunar.TypesOfChineseDate.Normal
+                            tmp = tmp & ", " & Class5.lunar_0.ChineseGanZhi & Class5.lunar_0.ChineseDate & ", " & Class5.lunar_0.ChineseAnimal
                         End If
                     Case 1
-                        AppState.LunarCalendar.DateNow = value
-                        AppState.LunarCalendar.ChineseDateType = WinPIM15.Lunar.TypesOfChineseDate.Normal
+                        Class5.lunar_0.DateNow = value
+                        Class5.lunar_0.ChineseDateType = WinPIM15.Lunar.TypesOfChineseDate.Normal
                         tmp = VB6.Format(value, "long date")
                         If InStr(tmp, WeekdayName(Weekday(value))) = 0 Then
                             tmp = WeekdayName(Weekday(value)) & ", " & tmp
                         End If
-                        tmp = tmp & AppState.ContactDb.GetXZ(value, ", ", False) & ", " & AppState.LunarCalendar.ChineseAnimal
+                        tmp = tmp & Class5.dbcontact_0.GetXZ(value, ", ", False) & ", " & Class5.lunar_0.ChineseAnimal
                 End Select
 
                 ' Age in whole years is the year difference, less one while this year's
@@ -526,7 +526,7 @@ Friend Class ContactManager
             If tmp <> "" Then
                 If Asc(Left(tmp, 1)) > 0 Then 'for west name 
                     Dim xNameAs As Integer
-                    xNameAs = CShort(AppState.GetSetting("Setting", "NameAs", 0))
+                    xNameAs = CShort(Class5.smethod_86("Setting", "NameAs", 0))
                     ' NameAs 1 gives "first, last" and any other nonzero value gives "last first".
                     ' Both parts must be non-empty, otherwise the full name stays. Names whose
                     ' first character has a negative Asc code skip this.
@@ -586,23 +586,23 @@ Friend Class ContactManager
 
         xl_DateView.Clear()
 
-        If (AppState.CurrentView = &H7 Or AppState.CurrentView = &H9) And AppState.IsFiltered = False Then 'task
-            If (CBool(AppState.GetSetting("Calendar", "ShowTasksInCalendar", 1)) Or AppState.CurrentView = &H9) Then
+        If (Class5.short_116 = &H7 Or Class5.short_116 = &H9) And Class5.IsFiltered = False Then 'task
+            If (CBool(Class5.smethod_86("Calendar", "ShowTasksInCalendar", 1)) Or Class5.short_116 = &H9) Then
 
                 ' The caller's showInDue is replaced here. It is true only in view &H7 with the
                 ' ShowInDue setting on, and then unfinished tasks are placed on their reminder
                 ' date d3.
-                showInDue = CBool(AppState.GetSetting("Calendar", "ShowInDue", 1)) And AppState.CurrentView = &H7
+                showInDue = CBool(Class5.smethod_86("Calendar", "ShowInDue", 1)) And Class5.short_116 = &H7
 
                 Dim mydate As Date
                 mydate = startDate.AddDays(days)
                 xl_DateView.Clear()
 
                 Dim bShowComplete As Boolean
-                bShowComplete = CBool(AppState.GetSetting("Calendar", "ShowDoneTasksInCalendar", 1))
+                bShowComplete = CBool(Class5.smethod_86("Calendar", "ShowDoneTasksInCalendar", 1))
 
-                AppState.GetSelectedFolderIds(AppState.ContactDb, 1, folderIds)
-                tmp = AppState.ContactDb.Query("select ROWID,FullName,CompanyName,TaskDate,TaskTag,Attachments,Categories,Creator,Modifier,ReadAccess,ModifyAccess,CREATETIME,ModifyTime from [main] where length(DeletedTime)=0 and TaskTag>0 and Parent in (" & folderIds & ")")
+                Class5.GetCategoryIds(Class5.dbcontact_0, 1, folderIds)
+                tmp = Class5.dbcontact_0.Query("select ROWID,FullName,CompanyName,TaskDate,TaskTag,Attachments,Categories,Creator,Modifier,ReadAccess,ModifyAccess,CREATETIME,ModifyTime from [main] where length(DeletedTime)=0 and TaskTag>0 and Parent in (" & folderIds & ")")
                 If tmp = "" Then Exit Sub
 
                 items = Split(tmp, vbNullChar)
@@ -612,7 +612,7 @@ Friend Class ContactManager
                     d2 = CDate(item(3))
                     tag = CByte(item(4))
                     If d2 <> Nothing Then
-                        d3 = d2.AddDays(AppState.MailCache.GetReminderDays(tag))
+                        d3 = d2.AddDays(Class5.class9_0.GetReminderDays(tag))
 
                         h1 = Not ((tag And &H2) = 0)
 
@@ -674,7 +674,7 @@ Friend Class ContactManager
             For j = 1 To xl_DateView.Count
                 DateView = CType(xl_DateView.Item(j), ContactRecord)
                 If DateView.Id = CDbl(items(i)) Then 'ID match
-                    AppState.AppendItem(s1, items(i), ",", False)
+                    Class5.smethod_47(s1, items(i), ",", False)
                     Exit For
                 End If
             Next
@@ -689,7 +689,7 @@ Friend Class ContactManager
         Dim DateView As ContactRecord
         Dim i As Short
 
-        temp = AppState.ContactDb.Query("select ROWID,FullName,CompanyName,TaskDate,TaskTag,Attachments,Categories,Creator,Modifier,ReadAccess,ModifyAccess,CREATETIME,ModifyTime from [main] where ROWID in ('" & Replace(Replace(ids, "'", "''"), ",", "','") & "')")
+        temp = Class5.dbcontact_0.Query("select ROWID,FullName,CompanyName,TaskDate,TaskTag,Attachments,Categories,Creator,Modifier,ReadAccess,ModifyAccess,CREATETIME,ModifyTime from [main] where ROWID in ('" & Replace(Replace(ids, "'", "''"), ",", "','") & "')")
         If temp = "" Then Exit Sub
 
         items = Split(temp, vbNullChar)
@@ -719,15 +719,15 @@ Friend Class ContactManager
             .NickName = fields(1)
             .FullName = fields(2)
             .ContactType = fields(4)
-            .Birthday = AppState.ParseDate(fields(3))
+            .Birthday = Class5.smethod_63(fields(3))
             .Company = fields(5)
             .Remark = fields(6)
             .Address = fields(7)
             .Email = fields(8)
             .Website = fields(9)
             .Tag = fields(10)
-            .CreatedTime = AppState.ParseDate(fields(11))
-            .ModifiedTime = AppState.ParseDate(fields(12))
+            .CreatedTime = Class5.smethod_63(fields(11))
+            .ModifiedTime = Class5.smethod_63(fields(12))
         End With
     End Sub
     Public Function GetTaskIdsOnDate(ByVal value As Date) As String
@@ -832,7 +832,7 @@ Friend Class ContactManager
 
         Select Case fieldId
             Case -99 'All Field
-                tmp = AppState.MhtBuilder.InAllFields(30110, value, "")
+                tmp = Class5.common_0.InAllFields(30110, value, "")
             Case 201 'zodiac sign of the birthday
                 GetZodiacRange(optionValue, dayFrom, dayTo)
                 ' Capricorn (9) runs over the year end (1222 to 0120), so its match is an OR of
@@ -867,22 +867,22 @@ Friend Class ContactManager
                 End If
 
             Case &H52, &H53
-                d = AppState.ContactDb.Query("select ROWID from users where name='" & Replace(value, "'", "''") & "'")
-                tmp = AppState.ContactDb.FieldName(CShort(fieldId)) & hz & "'" & d & "'"
+                d = Class5.dbcontact_0.Query("select ROWID from users where name='" & Replace(value, "'", "''") & "'")
+                tmp = Class5.dbcontact_0.FieldName(CShort(fieldId)) & hz & "'" & d & "'"
             Case &H55
-                d = AppState.ContactDb.Query("select ROWID from users where name='" & Replace(value, "'", "''") & "'")
+                d = Class5.dbcontact_0.Query("select ROWID from users where name='" & Replace(value, "'", "''") & "'")
                 ' The access fields hold comma-wrapped user ids. Only ops 8 and 9 set d1, giving
                 ' ">0" (contains) or "=0" (does not contain).
                 tmp = "instr(ModifyAccess,'," & d & ",')" & d1
             Case &H54
-                d = AppState.ContactDb.Query("select ROWID from users where name='" & Replace(value, "'", "''") & "'")
+                d = Class5.dbcontact_0.Query("select ROWID from users where name='" & Replace(value, "'", "''") & "'")
                 tmp = "instr(ReadAccess,'," & d & ",')" & d1
             Case &H33, &H50, &H51
-                tmp = AppState.BuildFieldCondition(AppState.ContactDb, fieldId, subField, hz, value)
+                tmp = AppState.BuildFieldCondition(Class5.dbcontact_0, fieldId, subField, hz, value)
             Case &H4E ' TextLen.
-                tmp = AppState.BuildTextCondition(AppState.ContactDb, hz, d1, value, optionValue)
+                tmp = AppState.BuildTextCondition(Class5.dbcontact_0, hz, d1, value, optionValue)
             Case Else
-                tmp = AppState.MhtBuilder.InAllFields(30110, value, AppState.ContactDb.FieldName(CShort(fieldId)))
+                tmp = Class5.common_0.InAllFields(30110, value, Class5.dbcontact_0.FieldName(CShort(fieldId)))
         End Select
         BuildCondition = tmp
     End Function
@@ -945,7 +945,7 @@ Friend Class ContactManager
 
             Next i
             ids = Replace(Replace(ids, "'", "''"), ",", "','")
-            tmp = AppState.ContactDb.Query("select " & tmp & " from main where rowid in ('" & ids & "')")
+            tmp = Class5.dbcontact_0.Query("select " & tmp & " from main where rowid in ('" & ids & "')")
             Dim item() As String, items() As String
             items = Split(tmp, vbNullChar)
             If Not progress Is Nothing Then
@@ -967,14 +967,14 @@ Friend Class ContactManager
                         filename = path
                     End If
                 Else
-                    filename = AppState.CombinePath(path, AppState.SafeFileName(item(0), " ") & ".vcf")
+                    filename = Class5.smethod_92(path, Class5.smethod_74(item(0), " ") & ".vcf")
                 End If
 
-                If AppState.CanWriteFile(filename) Then
+                If Class5.smethod_103(filename) Then
                     If (singleFile And b Is Nothing) Or (Not singleFile) Then
                         b = New StringBuilder
                     End If
-                    Call AppState.ContactDb.ExportvCard(item, b, IIf(useUtf8, "UTF-8", AppState.GetCharsetName(AppState.Options.ExportCharset)))
+                    Call Class5.dbcontact_0.ExportvCard(item, b, IIf(useUtf8, "UTF-8", Class5.GetCharsetName(AppState.Options.ExportCharset)))
 
                     If Not singleFile Then
                         System.IO.File.WriteAllText(filename, b.ToString())

@@ -157,7 +157,7 @@ Public Class CountedTreeView
         If (Name = "tvMail" Or Name = "tvSMS") And tvIsExtraNode(e.Node.Text) Then
             'Subject (e-mail)
             S = e.Node.Text
-            S2 = AppState.StripCount(S)
+            S2 = Class5.smethod_100(S)
             With e.Graphics
                 .DrawString(S2, Font, SB, e.Node.Bounds.X - 1, e.Node.Bounds.Y + 1)
                 br = e.Graphics.MeasureString(S2, Font)
@@ -170,7 +170,7 @@ Public Class CountedTreeView
             'For Bold Caption Followed By Normal Text
             Dim bFont = New Font(Font.Name, Font.Size, FontStyle.Bold)
             S = e.Node.Text
-            S2 = AppState.StripCount(S)
+            S2 = Class5.smethod_100(S)
             With e.Graphics
                 .DrawString(S2, bFont, SB, e.Node.Bounds.X - 1, e.Node.Bounds.Y + 1)
                 br = e.Graphics.MeasureString(S2, bFont)
@@ -213,8 +213,8 @@ Public Class CountedTreeView
                 I = 4
         End Select
         If I Then
-            If AppState.ClipboardItems.Contains("Clipboard_" & I) Then
-                Dim tvNI As AppState.ClipboardEntry = DirectCast(AppState.ClipboardItems("Clipboard_" & I), AppState.ClipboardEntry)
+            If Class5.collection_0.Contains("Clipboard_" & I) Then
+                Dim tvNI As Class5.FolderType_Info = DirectCast(Class5.collection_0("Clipboard_" & I), Class5.FolderType_Info)
                 If tvNI.Ids.Contains(tvNode.Tag) Then Return True
             End If
         End If
@@ -241,7 +241,7 @@ Public Class CountedTreeView
             ' later draws reuse it.
             If imgKey Like "CUT_*" Then
                 Dim bmp As Bitmap = CType(ImageList.Images(Mid(imgKey, 5)), Bitmap)
-                AppState.BMPisTransparent(bmp, 196)
+                Class5.BMPisTransparent(bmp, 196)
                 ImageList.Images.Add(imgKey, bmp)
             End If
         End If

@@ -14,7 +14,7 @@ Public Class CsvCombineDialog
     Public _insertText As String
 
     Private Sub CsvCombineDialog_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        AppState.MhtBuilder.ResourceLoadFormStrings(Me)
+        Class5.common_0.ResourceLoadFormStrings(Me)
     End Sub
     Private Sub OnCancelClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CancelBtn.Click
         Me.Close()

@@ -101,7 +101,7 @@ Class ImapMailSync
         Dim sAccountKey As String
 
         Try
-            sAccountKey = AppState.Database.MailAccountID(lIMAP_iAccount_Last, "")
+            sAccountKey = Class5.dbmail_0.MailAccountID(lIMAP_iAccount_Last, "")
             With IMAPS
                 If (sIMAP_Account <> sAccountKey) Or (IMAPS.State <> ImapState.Authenticated) Then
                     If (IMAPS.State <> ImapState.Disconnected) And (sIMAP_Account = sAccountKey) Then
@@ -149,7 +149,7 @@ Class ImapMailSync
 
         On Error Resume Next
 
-        sIDs_Local = AppState.Database.Query("select ROWID,UID,Status,UnRead,TaskTag,Folder from main where length(DeletedTime)=0 and Account=" & AppState.Database.MailAccountID(lIMAP_iAccount_Last, "") & " and Parent='" & lSaveFolderKey & "'")
+        sIDs_Local = Class5.dbmail_0.Query("select ROWID,UID,Status,UnRead,TaskTag,Folder from main where length(DeletedTime)=0 and Account=" & Class5.dbmail_0.MailAccountID(lIMAP_iAccount_Last, "") & " and Parent='" & lSaveFolderKey & "'")
 
         sUniqueIDs_Local = ""
 
@@ -203,7 +203,7 @@ Class ImapMailSync
         Next
 
         If lUnReadTemp <> "" Then
-            AppState.Database.Execute("update main set Folder='" & Replace(IMAPS.CurrentFolder.Name, "'", "''") & "' where rowid in (" & lUnReadTemp & ")", True)
+            Class5.dbmail_0.Execute("update main set Folder='" & Replace(IMAPS.CurrentFolder.Name, "'", "''") & "' where rowid in (" & lUnReadTemp & ")", True)
         End If
 
         lSaveFolderID = lSaveFolderKey
@@ -236,9 +236,9 @@ Class ImapMailSync
         If sUniqueIDs_Local = "" Then GoTo SyncMessagesExit
 
         Dim sIN As String
-        sIN = AppState.Database.Query("select ROWID from main where Account='" & AppState.Database.MailAccountID(lIMAP_iAccount_Last, "") & "' and UID in ('" & Replace(Replace(sUniqueIDs_Local, "'", "''"), vbTab, "','") & "')  and Parent='" & lSaveFolderID & "'")
+        sIN = Class5.dbmail_0.Query("select ROWID from main where Account='" & Class5.dbmail_0.MailAccountID(lIMAP_iAccount_Last, "") & "' and UID in ('" & Replace(Replace(sUniqueIDs_Local, "'", "''"), vbTab, "','") & "')  and Parent='" & lSaveFolderID & "'")
 
-        AppState.Database.Execute("delete from main where ROWID in ('" & Replace(sIN, vbNullChar, "','") & "')", False)
+        Class5.dbmail_0.Execute("delete from main where ROWID in ('" & Replace(sIN, vbNullChar, "','") & "')", False)
 
         sCFields = New String() {STATUS_DELETED, sIN}
 
@@ -280,7 +280,7 @@ SyncMessagesExit:
 
             vEntry = Split(vExist, Chr(1))
             Dim i_Status As Integer = CInt(vEntry(4))
-            If AppState.IsFlagSet(i_Status, 2) And bDock_HdrCached Then GoTo ModifyExists
+            If Class5.smethod_40(i_Status, 2) And bDock_HdrCached Then GoTo ModifyExists
 
             If imi.IsSeen Then
                 If vEntry(3) = 0 Then
@@ -296,7 +296,7 @@ SyncMessagesExit:
             End If
 
             If vEntry(5) <> IMAPS.CurrentFolder.Name Then
-                AppState.AppendDelimited(sUnReadList, "'" & vEntry(0) & "'", ",", False)
+                Class5.smethod_47(sUnReadList, "'" & vEntry(0) & "'", ",", False)
             End If
 
             If bModified Then
@@ -313,7 +313,7 @@ SyncMessagesExit:
                     sSetList = sSetList & "status=1"
                 End If
 
-                AppState.Database.Execute("update main set " & sSetList & " where rowid=" & vEntry(0), False)
+                Class5.dbmail_0.Execute("update main set " & sSetList & " where rowid=" & vEntry(0), False)
             End If
             Return True
 ModifyExists:
@@ -366,7 +366,7 @@ ModifyExists:
             .SetField(DBMail.EMailFields.mail_To, IMAP_AddressList_To_String(imiCurrent.To))
             .SetField(DBMail.EMailFields.mail_CC, IMAP_AddressList_To_String(imiCurrent.CC))
             .SetField(DBMail.EMailFields.mail_Subject, imiCurrent.Subject)
-            .SetField(DBMail.EMailFields.mail_ReceivedTimeString, AppState.Database.GetMsgDate(imiCurrent))
+            .SetField(DBMail.EMailFields.mail_ReceivedTimeString, Class5.dbmail_0.GetMsgDate(imiCurrent))
             .SetField(DBMail.EMailFields.mail_UniqueID, imiCurrent.UniqueId)
             .SetField(DBMail.EMailFields.mail_Length, imiCurrent.Length)
 
@@ -384,9 +384,9 @@ ModifyExists:
             .SetField(DBMail.EMailFields.mail_Account, sIMAP_Account)
             .SetField(DBMail.EMailFields.mail_Folder, sFolder)
 
-            If AppState.ReadSetting("Setting", "Private", 0) Then
-                .SetField(DBMail.EMailFields.mail_PicsList, AppState.AppTitle)
-                .SetField(DBMail.EMailFields.mail_Struct, AppState.AppTitle)
+            If Class5.smethod_86("Setting", "Private", 0) Then
+                .SetField(DBMail.EMailFields.mail_PicsList, Class5.string_4)
+                .SetField(DBMail.EMailFields.mail_Struct, Class5.string_4)
             End If
 
             .Save("", Nothing, False)
@@ -399,7 +399,7 @@ ModifyExists:
         Dim lPos As Integer
 
         For lPos = 0 To MyImap.Count - 1
-            AppState.AppendDelimited(IMAP_AddressList_To_String, MyImap.Item(lPos).ToString, ",", False)
+            Class5.smethod_47(IMAP_AddressList_To_String, MyImap.Item(lPos).ToString, ",", False)
         Next
     End Function
 

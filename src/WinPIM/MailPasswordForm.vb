@@ -13,7 +13,7 @@ Friend Class MailPasswordForm
     Public ServerAddress As String    ' mail server name
 
     Private Sub MailPasswordForm_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
-        AppState.MhtBuilder.ResourceLoadFormStrings(Me)   ' Load Form Strings
+        Class5.common_0.ResourceLoadFormStrings(Me)   ' Load Form Strings
         ServerLabel.Text = Class8.smethod_1(50051, ServerAddress, "", "")
 
         txtUser.Text = SavedUser

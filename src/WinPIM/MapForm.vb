@@ -18,7 +18,7 @@ Public Class MapForm
         MhtBuilder.ResourceLoadFormStrings(Me)
         With Me.MapBrowser
             .Navigate("about:blank")
-            .Document.Write("<center>" + Class8.smethod_2(60026) + "<br><img src='" + ToLocalFileUrl(g_AppPath + "icons\loading.gif").ToString() + "'></center>")
+            .Document.Write("<center>" + Class8.smethod_2(60026) + "<br><img src='" + ToLocalFileUrl(Class5.string_29 + "icons\loading.gif").ToString() + "'></center>")
         End With
         HashQuery = GetListViewCheckedString(MainForm.lvListView)
         bgGetData.WorkerSupportsCancellation = True
@@ -153,8 +153,8 @@ Public Class MapForm
     End Function
 
     Private Sub MapBrowser_DocumentCompleted(sender As Object, e As WebBrowserDocumentCompletedEventArgs) Handles MapBrowser.DocumentCompleted
-        RemoveFile(FileData)
-        RemoveFile(FileMap)
+        Class5.smethod_126(FileData)
+        Class5.smethod_126(FileMap)
     End Sub
 
     Private Sub CloseLink_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles CloseLink.LinkClicked
@@ -222,10 +222,10 @@ Public Class MapForm
         Dim strData As String
         strData = "var data = {""data"":[" + points.ToString + "],""total"":" & DataCount & ",""rt_loc_cnt"":47764510,""errorno"":0,""NearestTime"":""2014-08-29 15:20:00"",""userTime"":""2014-08-29 15:32:11""}"
 
-        FileData = MhtBuilder.GetTempFileName("wpdata.js", True, g_TempDir, 0)
+        FileData = MhtBuilder.GetTempFileName("wpdata.js", True, Class5.smethod_67, 0)
         File.WriteAllText(FileData, strData)
 
-        FileMap = MhtBuilder.GetTempFileName("mapmark.htm", True, g_TempDir, 0)
+        FileMap = MhtBuilder.GetTempFileName("mapmark.htm", True, Class5.smethod_67, 0)
         File.WriteAllText(FileMap, GetHtml())
     End Sub
 

@@ -169,7 +169,7 @@ Namespace WinPIM
 			End If
 
 			With m_note
-				.SetField(1, AppState.NoteText2Memo(objOrg(iPointer)))
+				.SetField(1, Class5.smethod_65(objOrg(iPointer)))
 				.SetField(2, objOrg(iPointer))
 				.SetField(21, objOrg(iPointer + 1))
 				.SetField(8, 3)
@@ -232,10 +232,10 @@ Namespace WinPIM
 					' (bits 0 and 6). getTaskCurTime rotates it back.
 					iVal = CInt(Val(objOrg(iPointer + 11)))
 					If Val(objOrg(iPointer + 9)) = 2 Then
-						bRev = AppState.HasBit(iVal, 0)
-						AppState.ClearBit(iVal, 0)
-						AppState.ShiftRight(iVal, 1)
-						If bRev Then AppState.SetBit(iVal, 6)
+						bRev = Class5.smethod_40(iVal, 0)
+						Class5.smethod_39(iVal, 0)
+						Class5.ShiftRight(iVal, 1)
+						If bRev Then Class5.smethod_38(iVal, 6)
 					End If
 					.SetField(17, iVal)
 					If objOrg(iPointer + 9) <> 4 Then
@@ -299,10 +299,10 @@ Namespace WinPIM
 					' Same rotation as for tasks, keyed on the value at iPointer+6: 3 becomes 65.
 					iVal = CInt(Val(objOrg(iPointer + 8)))
 					If Val(objOrg(iPointer + 6)) = 2 Then
-						bRev = AppState.HasBit(iVal, 0)
-						AppState.ClearBit(iVal, 0)
-						AppState.ShiftRight(iVal, 1)
-						If bRev Then AppState.SetBit(iVal, 6)
+						bRev = Class5.smethod_40(iVal, 0)
+						Class5.smethod_39(iVal, 0)
+						Class5.ShiftRight(iVal, 1)
+						If bRev Then Class5.smethod_38(iVal, 6)
 					End If
 					.SetField(15, iVal)
 					If objOrg(iPointer + 6) <> 4 Then
@@ -420,7 +420,7 @@ Namespace WinPIM
 				Case 3
 					' Tasks gather child folders from 0 whatever iParent is; when none come back,
 					' every undeleted row is used.
-					AppState.GetChildFolders(0, sParents, False, AppState.TaskDB)
+					Class5.GetChildFolders(0, sParents, False, Class5.dbtask_0)
 					If sParents = "" Then
 						sResult = m_rs.Query("select ROWID from [main] where DeletedTime=''")
 					Else
@@ -568,21 +568,21 @@ Namespace WinPIM
 				If dTime = Nothing Then
 					strResult = strResult & strSplit
 				Else
-					strResult = strResult & strSplit & AppState.BuildDateTime(dTime, False)
+					strResult = strResult & strSplit & Class5.smethod_90(dTime, False)
 				End If
 				'DueDate
 				dTime = .GetField(2)
 				If dTime = Nothing Then
 					strResult = strResult & strSplit
 				Else
-					strResult = strResult & strSplit & AppState.BuildDateTime(dTime, False)
+					strResult = strResult & strSplit & Class5.smethod_90(dTime, False)
 				End If
 				'CompleteDate
 				dTime = .GetField(12)
 				If dTime = Nothing Then
 					strResult = strResult & strSplit
 				Else
-					strResult = strResult & strSplit & AppState.BuildDateTime(dTime, False)
+					strResult = strResult & strSplit & Class5.smethod_90(dTime, False)
 				End If
 				'Complete
 				strResult = strResult & strSplit & .GetField(11)
@@ -591,7 +591,7 @@ Namespace WinPIM
 				If Not (.GetField(7) >= 0) Then
 					strResult = strResult & strSplit
 				Else
-					strResult = strResult & strSplit & AppState.BuildDateTime(DateAdd(DateInterval.Day, -.GetField(7), .GetField(2)), False)
+					strResult = strResult & strSplit & Class5.smethod_90(DateAdd(DateInterval.Day, -.GetField(7), .GetField(2)), False)
 				End If
 
 				strResult = strResult & strSplit & .GetField(9)
@@ -607,7 +607,7 @@ Namespace WinPIM
 					'ReminderTime
 					dTime = .GetField(18)
 					If dTime <> Nothing Then
-						strResult = strResult & strSplit & AppState.BuildDateTime(dTime, False)
+						strResult = strResult & strSplit & Class5.smethod_90(dTime, False)
 					Else
 						strResult = strResult & strSplit
 					End If
@@ -617,10 +617,10 @@ Namespace WinPIM
 					' else becomes 0.
 					iVal = .GetField(17)
 					If .GetField(15) = 2 Then
-						bRev = AppState.HasBit(iVal, 6)
-						AppState.ClearBit(iVal, 6)
-						AppState.ShiftLeft(iVal, 1)
-						If bRev Then AppState.SetBit(iVal, 0)
+						bRev = Class5.smethod_40(iVal, 6)
+						Class5.smethod_39(iVal, 6)
+						Class5.ShiftLeft(iVal, 1)
+						If bRev Then Class5.smethod_38(iVal, 0)
 					ElseIf .GetField(15) = 3 Or .GetField(15) = 4 Then
 						Select Case iVal
 							Case 0, 1, 3
@@ -646,9 +646,9 @@ Namespace WinPIM
 					End If
 
 					If .GetField(1) <> #12:00:00 AM# Then
-						strResult = strResult & strSplit & AppState.BuildDateTime(.GetField(1), False)
+						strResult = strResult & strSplit & Class5.smethod_90(.GetField(1), False)
 					Else
-						strResult = strResult & strSplit & AppState.BuildDateTime(.GetField(25), False)
+						strResult = strResult & strSplit & Class5.smethod_90(.GetField(25), False)
 					End If
 				End If
 
@@ -722,17 +722,17 @@ Namespace WinPIM
 
 					dTime = .GetField(16)
 					If dTime <> Nothing Then
-						strResult = strResult & strSplit & AppState.BuildDateTime(dTime, False)
+						strResult = strResult & strSplit & Class5.smethod_90(dTime, False)
 					Else
 						strResult = strResult & strSplit
 					End If
 
 					iVal = .GetField(15)
 					If .GetField(13) = 2 Then
-						bRev = AppState.HasBit(iVal, 6)
-						AppState.ClearBit(iVal, 6)
-						AppState.ShiftLeft(iVal, 1)
-						If bRev Then AppState.SetBit(iVal, 0)
+						bRev = Class5.smethod_40(iVal, 6)
+						Class5.smethod_39(iVal, 6)
+						Class5.ShiftLeft(iVal, 1)
+						If bRev Then Class5.smethod_38(iVal, 0)
 					ElseIf .GetField(13) = 3 Or .GetField(13) = 4 Then
 						Select Case iVal
 							Case 0, 1, 3
@@ -800,7 +800,7 @@ Namespace WinPIM
 				Next
 
 				If .GetField(51) <> #12:00:00 AM# Then
-					strResult = strResult & strSplit & AppState.BuildDateTime(.GetField(51), False)
+					strResult = strResult & strSplit & Class5.smethod_90(.GetField(51), False)
 				Else
 					strResult = strResult & strSplit & ""
 				End If
@@ -990,23 +990,23 @@ Namespace WinPIM
 		''' </summary>
 		Public Sub RunSync(ByVal iType As Short, ByVal strClassName As String)
 			m_strClassName = strClassName
-			If Not (m_strClassName <> "" And AppState.ReadIniFile("SyncOutlook", "Sync_Auto", 0) = 0) Then
+			If Not (m_strClassName <> "" And Class5.smethod_86("SyncOutlook", "Sync_Auto", 0) = 0) Then
 				_isRunning = True
 				' An unreadable LastSync leaves m_lastSync as Nothing. OutlookSync then skips
 				' reconciliation, and the Chr(0) tags omit OLSync values.
-				If IsDate(AppState.ReadIniFile("SyncOutlook", "LastSync", "")) Then
-					m_lastSync = CDate(AppState.ReadIniFile("SyncOutlook", "LastSync", ""))
+				If IsDate(Class5.smethod_86("SyncOutlook", "LastSync", "")) Then
+					m_lastSync = CDate(Class5.smethod_86("SyncOutlook", "LastSync", ""))
 				Else
 					m_lastSync = Nothing
 				End If
 				iSyncType = iType
 				Dim iSyncFolders As Integer
 
-				iSyncFolders = AppState.ReadIniFile("SyncOutlook", "SyncItem", 255)
+				iSyncFolders = Class5.smethod_86("SyncOutlook", "SyncItem", 255)
 				mailObject = CreateObject("Outlook.Application")
 				m_nameSpace = mailObject.GetNamespace("MAPI")
 
-				If Not AppState.HasBit(iSyncFolders, iType - 1) Then
+				If Not Class5.smethod_40(iSyncFolders, iType - 1) Then
 					If iSyncType <> 4 Then
 						RunSync(iSyncType + 1, m_strClassName)
 					Else
@@ -1038,16 +1038,16 @@ Namespace WinPIM
 		Private Sub switchFinished()
 			Select Case iSyncType
 				Case 1
-					CType(AppState.ContactDB, WinPIM15.DBDirect).Commit("outlook")
+					CType(Class5.dbcontact_0, WinPIM15.DBDirect).Commit("outlook")
 				Case 2
-					CType(AppState.AppointmentDB, WinPIM15.DBDirect).Commit("outlook")
+					CType(Class5.dbappointment_0, WinPIM15.DBDirect).Commit("outlook")
 				Case 3
-					CType(AppState.TaskDB, WinPIM15.DBDirect).Commit("outlook")
+					CType(Class5.dbtask_0, WinPIM15.DBDirect).Commit("outlook")
 				Case 4
-					AppState.NoteDB.Commit("outlook")
+					Class5.dbnote_0.Commit("outlook")
 			End Select
 			If iSyncType = 4 Then
-				AppState.WriteIniFile("SyncOutlook", "LastSync", VB6.Format(DateAdd(DateInterval.Second, 3, Now), "YYYY-MM-DD HH:NN:SS"))
+				Class5.smethod_87("SyncOutlook", "LastSync", VB6.Format(DateAdd(DateInterval.Second, 3, Now), "YYYY-MM-DD HH:NN:SS"))
 			Else
 				iSyncType = iSyncType + 1
 				RunSync(iSyncType, m_strClassName)
@@ -1210,7 +1210,7 @@ Namespace WinPIM
 			Dim iIdx As Integer
 			Dim sName As String
 
-			iFolderCount = AppState.ReadIniFile("SyncOutlook", "OutlookFolder", 1)
+			iFolderCount = Class5.smethod_86("SyncOutlook", "OutlookFolder", 1)
 			If iFolderCount > m_nameSpace.folders.count Or iFolderCount < 1 Then iFolderCount = 1
 
 			Try
@@ -1448,7 +1448,7 @@ Namespace WinPIM
 				If Not (.Birthday <> #1/1/4501#) Then
 					sb.Append(strSplit & "")
 				Else
-					sb.Append(strSplit & AppState.BuildDateTime(.Birthday, False))
+					sb.Append(strSplit & Class5.smethod_90(.Birthday, False))
 				End If
 				' EntryID is always the last field, offset 42 for contacts, which is the value
 				' saved to OLSync.

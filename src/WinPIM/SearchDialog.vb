@@ -53,7 +53,7 @@ Public Class SearchDialog
                 AddField(Class8.smethod_2(21243), 6)
                 AddField(Class8.smethod_2(21950), 22)
                 AddField(Class8.smethod_2(21929), 25)
-                AddField(AppState.MainDb.FieldDefineName(80), 24)
+                AddField(Class5.dbcontact_0.FieldDefineName(80), 24)
                 AddField(Class8.smethod_2(30074), 26)
                 AddField(Class8.smethod_2(30077), 27)
                 AddField(Class8.smethod_2(33405), 28)
@@ -84,7 +84,7 @@ Public Class SearchDialog
                 AddField(Class8.smethod_2(33033), 20)
                 AddField(Class8.smethod_2(30110), 22)
                 AddField(Class8.smethod_2(21929), 14)
-                AddField(AppState.MainDb.FieldDefineName(80), 13)
+                AddField(Class5.dbcontact_0.FieldDefineName(80), 13)
                 AddField(Class8.smethod_2(30074), 15)
                 AddField(Class8.smethod_2(30077), 16)
                 AddField(Class8.smethod_2(33405), 17)
@@ -108,7 +108,7 @@ Public Class SearchDialog
             ' kind below 7 shares the main database's field list.
             Case Is < 7
                 txtGroup.Text = Class8.smethod_2(30214)
-                Dim fieldList As String = AppState.MainDb.GetSortedFields(False, True, False, False)
+                Dim fieldList As String = Class5.dbcontact_0.GetSortedFields(False, True, False, False)
                 Dim fields As String() = Split(fieldList, ",")
                 Dim current As Integer
                 Dim field As String
@@ -117,13 +117,13 @@ Public Class SearchDialog
                     ' Field 201 has its caption from resources and appears only when the Zodiac
                     ' setting is on; a missing setting defaults to "0", which is False.
                     If field = CStr(201) Then
-                        If CBool(AppState.ReadSetting("Setting", "Zodiac", CStr(0))) Then
+                        If CBool(Class5.smethod_86("Setting", "Zodiac", CStr(0))) Then
                             AddField(Class8.smethod_2(21914), 201)
                         End If
                     Else
                         ' Each entry is a numeric field id. It is converted to Short for the item
                         ' data, so a non-numeric entry raises a conversion error.
-                        AddField(AppState.MainDb.FieldDefineName(fields(current)), fields(current))
+                        AddField(Class5.dbcontact_0.FieldDefineName(fields(current)), fields(current))
                     End If
                 Next
 
@@ -166,7 +166,7 @@ Public Class SearchDialog
                 title = Class8.smethod_2(30214)
         End Select
         ' txtGroup keeps its text and Tag unless BrowseFolder returns True.
-        If AppState.MhtBuilder.BrowseFolder(title, groupName, groupId) Then
+        If Class5.common_0.BrowseFolder(title, groupName, groupId) Then
             txtGroup.Text = groupName
             txtGroup.Tag = groupId
         End If
@@ -231,7 +231,7 @@ Public Class SearchDialog
                                 ' default to the resource caption plus current minus 2, so NT_3
                                 ' shows "... 1" and NT_11 shows "... 9". After the three fixed
                                 ' entries, the list index equals the type number, 0 to 11.
-                                .Items.Add(AppState.ReadIniValue("Calendar", "NT" & "_" & current, Class8.smethod_2(21254) & " " & current - 2))
+                                .Items.Add(Class5.smethod_86("Calendar", "NT" & "_" & current, Class8.smethod_2(21254) & " " & current - 2))
                             Next
                         Case 1, 2, 20, 21
                             LoadLogic(1)
@@ -379,11 +379,11 @@ Public Class SearchDialog
             Case 11
                 ' Household and banking kinds read their categories from their own databases;
                 ' every other kind uses the main one.
-                categoryList = CType(AppState.HouseholdDb, WinPIM15.DBDirect).Categories
+                categoryList = CType(Class5.dbnote_0, WinPIM15.DBDirect).Categories
             Case 13
-                categoryList = CType(AppState.BankingDb, WinPIM15.DBDirect).Categories
+                categoryList = CType(Class5.dbmail_0, WinPIM15.DBDirect).Categories
             Case Else
-                categoryList = CType(AppState.MainDb, WinPIM15.DBDirect).Categories
+                categoryList = CType(Class5.dbcontact_0, WinPIM15.DBDirect).Categories
         End Select
         Dim categories As String() = Split(categoryList, ",")
         Dim current As Short

@@ -12,14 +12,14 @@ Public Class SearchGroupForm
     End Sub
 
     Private Sub Form_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        AppState.Common.ResourceLoadFormStrings(Me)
+        Class5.common_0.ResourceLoadFormStrings(Me)
 
         ' For example, a label at 12 that is 47 wide starts the line at 69.
         LineLabel.Left = lblCondition.Left + lblCondition.Width + 10
         LineLabel.Width = Me.Width - LineLabel.Left - 20
 
         ControlBinder.BindControls(txtGroup, cmdGroup, cboFields, cboType, cboLogic, txtFind, cboValue)
-        ControlBinder.LoadFieldList(AppState.CurrentModule)
+        ControlBinder.LoadFieldList(Class5.short_116)
 
         If EditingRule <> "" Then
             Dim rules As String()
@@ -29,10 +29,10 @@ Public Class SearchGroupForm
             header = Split(rules(0), ",,")
             txtName.Text = header(0)
             ' An unknown folder id shows a fallback text, but Tag still keeps the id.
-            If AppState.FolderTree.Nodes.Find("C_" & header(1), True).Length = 0 Then
+            If Class5.treeView_0.Nodes.Find("C_" & header(1), True).Length = 0 Then
                 txtGroup.Text = Class8.smethod_2(33101)
             Else
-                txtGroup.Text = AppState.FormatFolderPath(AppState.FolderTree.Nodes.Find("C_" & header(1), True)(0).FullPath)
+                txtGroup.Text = Class5.smethod_100(Class5.treeView_0.Nodes.Find("C_" & header(1), True)(0).FullPath)
             End If
             txtGroup.Tag = header(1)
             chkGroup.CheckState = CInt(header(2))
@@ -46,7 +46,7 @@ Public Class SearchGroupForm
             ' Assumes the stored group holds at least one rule.
             RuleList.Items(0).Selected = True
         End If
-        AppState.SetupListView(RuleList)
+        Class5.smethod_43(RuleList)
     End Sub
 
     Private Sub cmdOK_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles OkButton.Click
@@ -56,7 +56,7 @@ Public Class SearchGroupForm
         Dim groupName As String
         Dim moduleName As String
 
-        If AppState.IsLocked() Then Exit Sub
+        If Class5.smethod_19() Then Exit Sub
 
         If txtName.Text.Trim = "" Then
             MsgBox(Class8.smethod_2(20820), MsgBoxStyle.Exclamation)
@@ -67,7 +67,7 @@ Public Class SearchGroupForm
             Exit Sub
         End If
 
-        Select Case AppState.CurrentModule
+        Select Case Class5.short_116
             Case 11
                 moduleName = "Memo"
             Case 13
@@ -80,10 +80,10 @@ Public Class SearchGroupForm
         ' separate fields, rules and groups.
         groupName = txtName.Text.Trim.Replace(",,", ",").Replace(";;", ";").Replace(",;", ",")
 
-        If AppState.FolderTree.Nodes("search").Nodes.ContainsKey("search" & groupName) Then
+        If Class5.treeView_0.Nodes("search").Nodes.ContainsKey("search" & groupName) Then
             ' An existing node with the same name is accepted only when its Tag is the group being
             ' edited.
-            If AppState.FolderTree.Nodes("search").Nodes("search" & groupName).Tag <> EditingRule Then
+            If Class5.treeView_0.Nodes("search").Nodes("search" & groupName).Tag <> EditingRule Then
                 MsgBox(Class8.smethod_2(60013), MsgBoxStyle.Exclamation)
                 txtName.Focus()
                 Exit Sub
@@ -96,7 +96,7 @@ Public Class SearchGroupForm
         For index = 0 To RuleList.Items.Count - 1
             ruleText = ruleText & ",;" & RuleList.Items(index).Tag
         Next index
-        savedGroups = AppState.ReadSetting(moduleName, "SearchGroup", "")
+        savedGroups = Class5.smethod_86(moduleName, "SearchGroup", "")
         If savedGroups <> "" Then
             If EditingRule = "" Then
                 ruleText = savedGroups & ";;" & ruleText
@@ -106,7 +106,7 @@ Public Class SearchGroupForm
                 ruleText = Replace(savedGroups, EditingRule, ruleText)
             End If
         End If
-        AppState.WriteSetting(moduleName, "SearchGroup", ruleText)
+        Class5.smethod_87(moduleName, "SearchGroup", ruleText)
         Me.SavedFlag = True
         Me.Close()
     End Sub

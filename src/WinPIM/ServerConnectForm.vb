@@ -8,7 +8,7 @@ Public Class ServerConnectForm
 
 
     Private Sub frmNewServer_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        AppState.MhtBuilder.ResourceLoadFormStrings(Me)
+        Class5.common_0.ResourceLoadFormStrings(Me)
         IpTextBox.Focus()
     End Sub
 
@@ -22,8 +22,8 @@ Public Class ServerConnectForm
                     ' Add winpim to Firewall
                     '   - Redirect error and ignore
                     '   - If Firewall disable then error and ignore
-                    AddFirewallException("WinPIM", AppState.AppPath & "winpim.exe")
-                    AddFirewallException("WinPIM Alerts", AppState.AppPath & "Alerts16.exe")
+                    AddFirewallException("WinPIM", Class5.string_29 & "winpim.exe")
+                    AddFirewallException("WinPIM Alerts", Class5.string_29 & "Alerts16.exe")
                     Me.Close()
                 Else
                     Exit Sub
@@ -39,7 +39,7 @@ Public Class ServerConnectForm
             If ValidateEntry(IdTextBox) = False Then Exit Sub
             If ValidateEntry(PasswordTextBox) = False Then Exit Sub
 
-            Dim result As String = AppState.LookupServer("Get2", IdTextBox.Text, PasswordTextBox.Text, "", False)
+            Dim result As String = Class5.LookupServer("Get2", IdTextBox.Text, PasswordTextBox.Text, "", False)
             ' A result without a dot counts as a failed lookup. Only "1" gets a message; any other
             ' such result returns silently and leaves the dialog open.
             If InStr(result, ".") = 0 Then
@@ -59,12 +59,12 @@ Public Class ServerConnectForm
             Dim section As String = "Setting"
             ' The key includes the ID, so each account's password is saved under its own setting.
             Dim key As String = "Server_" & IdTextBox.Text
-            Dim value As String = AppState.EncryptString(PasswordTextBox.Text)
+            Dim value As String = Class5.StringEncode(PasswordTextBox.Text)
 
-            AppState.SaveAppSetting(appName, section, key, value)
+            Class5.smethod_2(appName, section, key, value)
             ' Add winpim to Firewall
-            AddFirewallException("WinPIM", AppState.AppPath & "winpim.exe")
-            AddFirewallException("WinPIM Alerts", AppState.AppPath & "Alerts16.exe")
+            AddFirewallException("WinPIM", Class5.string_29 & "winpim.exe")
+            AddFirewallException("WinPIM Alerts", Class5.string_29 & "Alerts16.exe")
             Me.Close()
         End If
     End Sub
@@ -122,7 +122,7 @@ Public Class ServerConnectForm
     End Sub
 
     Private Sub cmdHelp_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdHelp.Click
-        AppState.ShowHelp(Me, 445)
+        Class5.smethod_15(Me, 445)
     End Sub
 End Class
 End Namespace

@@ -27,13 +27,13 @@ Public Class SmsBroadcastForm
         Dim query As String = "select FullName,CompanyName"
         Dim wh As String = " from main where Type='0' and length(DeletedTime)=0"
         '包括文件夹以及所有所有子文件夹的联系人
-        Call AppState.GetThisAllSub(AppState.ContactDb, 0, folder)
+        Call Class5.GetCategoryIds(Class5.dbcontact_0, 0, folder)
         ' The in-list relies on folder having been filled by the call above.
         wh = wh & " and Parent in (" & folder & ")"
         '只显示手机，串、已停用、网络号码等拨不了的号码
         query = query & ",MobileTelephoneNumber,MobileTelephone2Number,BusinessTelephoneNumber,BusinessTelephone2Number,BusinessFaxNumber,HomeTelephoneNumber,HomeTelephone2Number,HomeFaxNumber,PagerNumber"
         wh = wh & " and (MobileTelephoneNumber<>'' or MobileTelephone2Number<>'' or BusinessTelephoneNumber<>'' or BusinessTelephone2Number<>'' or BusinessFaxNumber<>'' or HomeTelephoneNumber<>'' or HomeTelephone2Number<>'' or HomeFaxNumber<>'' or PagerNumber<>'')"
-        c = AppState.ContactDb.Query(query & wh)
+        c = Class5.dbcontact_0.Query(query & wh)
         ' An empty result means no rows. Splitting "" would give one empty row and fail on n(2).
         If c = "" Then Exit Sub
         t = Split(c, Chr(0))
@@ -53,7 +53,7 @@ Public Class SmsBroadcastForm
                 ' Only 11-digit numbers starting with 1 are kept, which are mobile numbers. For a
                 ' number shared by several contacts, the first contact read keeps it.
                 If IsNumeric(n(index)) And (n(index).Length = 11) Then
-                    fullname = AppState.ContactFormatter.GetDisplayName(n(0), n(1))
+                    fullname = Class5.class12_0.ComposeDisplayName(n(0), n(1))
                     tmp = n(index).Substring(0, 1)
                     If tmp = "1" AndAlso Not c_contact.Contains(n(index)) Then
                         c_contact.Add(fullname, n(index))
@@ -80,43 +80,43 @@ Public Class SmsBroadcastForm
         ' bounds. A minimized window saves only the splitter.
         Select Case Me.WindowState
             Case FormWindowState.Normal
-                AppState.WriteSetting("SMS", "Width", Me.Width)
-                AppState.WriteSetting("SMS", "Left", Me.Left)
-                AppState.WriteSetting("SMS", "Height", Me.Height)
-                AppState.WriteSetting("SMS", "Top", Me.Top)
-                AppState.WriteSetting("SMS", "WindowState", Me.WindowState)
+                Class5.smethod_87("SMS", "Width", Me.Width)
+                Class5.smethod_87("SMS", "Left", Me.Left)
+                Class5.smethod_87("SMS", "Height", Me.Height)
+                Class5.smethod_87("SMS", "Top", Me.Top)
+                Class5.smethod_87("SMS", "WindowState", Me.WindowState)
             Case FormWindowState.Maximized
-                AppState.WriteSetting("SMS", "WindowState", Me.WindowState)
+                Class5.smethod_87("SMS", "WindowState", Me.WindowState)
         End Select
-        AppState.WriteSetting("SMS", "Splitter", MainSplitContainer.SplitterDistance)
+        Class5.smethod_87("SMS", "Splitter", MainSplitContainer.SplitterDistance)
     End Sub
 
     Private Sub Move_to_defaut_location()
         Dim width As Integer
         Dim height As Integer
 
-        width = AppState.ReadSetting("SMS", "Width", 700)
-        height = AppState.ReadSetting("SMS", "Height", 500)
+        width = Class5.smethod_86("SMS", "Width", 700)
+        height = Class5.smethod_86("SMS", "Height", 500)
         ' When no position is saved, the window is centred. The default is stored as a string and
         ' may have a fraction, hence CSng before CInt. For example, (1365-700)/2 = 332.5 becomes
         ' 332.
-        Me.SetBounds(CInt(CSng(AppState.ReadSetting("SMS", "Left", CStr((Screen.PrimaryScreen.Bounds.Width - width) / 2)))), CInt(CSng(AppState.ReadSetting("SMS", "Top", CStr((Screen.PrimaryScreen.Bounds.Height - height) / 2)))), width, height)
+        Me.SetBounds(CInt(CSng(Class5.smethod_86("SMS", "Left", CStr((Screen.PrimaryScreen.Bounds.Width - width) / 2)))), CInt(CSng(Class5.smethod_86("SMS", "Top", CStr((Screen.PrimaryScreen.Bounds.Height - height) / 2)))), width, height)
         ' With one screen, a left edge saved beyond the primary screen would leave the window out
         ' of sight.
         If ((Screen.AllScreens.Length = 1) And (Me.Left > Screen.PrimaryScreen.Bounds.Width)) Then
             Me.Left = 0
         End If
         ' The saved value is a FormWindowState number, 0 or 2, since minimized is never saved.
-        Me.WindowState = CShort(AppState.ReadSetting("SMS", "WindowState", 0))
-        MainSplitContainer.SplitterDistance = AppState.ReadSetting("SMS", "Splitter", 200)
+        Me.WindowState = CShort(Class5.smethod_86("SMS", "WindowState", 0))
+        MainSplitContainer.SplitterDistance = Class5.smethod_86("SMS", "Splitter", 200)
     End Sub
 
     Private Sub SmsBroadcastForm_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
         Dim AccountN, tmp As TreeNode
 
         Me.Icon = Nothing
-        AppState.MhtBuilder.ResourceLoadFormStrings(Me)
-        ESMS = AppState.SmsDb
+        Class5.common_0.ResourceLoadFormStrings(Me)
+        ESMS = Class5.dbsms
 
         Call Move_to_defaut_location()
 
@@ -141,7 +141,7 @@ Public Class SmsBroadcastForm
     End Sub
 
     Private Sub check_account()
-        If AppState.ReadSetting("Setting", "Sync_Net_User", "") = "" Or AppState.ReadSetting("Setting", "Sync_Net_PWD", "") = "" Then
+        If Class5.smethod_86("Setting", "Sync_Net_User", "") = "" Or Class5.smethod_86("Setting", "Sync_Net_PWD", "") = "" Then
             Call Login_Msg("请登陆网页版账号才能群发短信")
         Else
             ' RunWorkerAsync must not be called while a run is still going, so overlapping
@@ -162,12 +162,12 @@ Public Class SmsBroadcastForm
         Dim rows As String
 
         '通知网页版发送没有发送成功的短信
-        rows = AppState.SmsDb.Query("select UID from main where Status='0' and DeletedTime='' and Parent='" & AppState.SmsDb.GetMailFolderPointer(DBSMS.MailFolder.Outbox) & "'")
+        rows = Class5.dbsms.Query("select UID from main where Status='0' and DeletedTime='' and Parent='" & Class5.dbsms.GetMailFolderPointer(DBSMS.MailFolder.Outbox) & "'")
         If rows <> "" Then
             newmsg += Chr(0) & "send_status" & Chr(1) & Replace(rows, Chr(0), ",")
         End If
         '通知网页版同步模板到本地
-        rows = AppState.SmsDb.Query("select UID from main where Status='0' and DeletedTime='' and Parent='" & AppState.SmsDb.GetMailFolderPointer(DBSMS.MailFolder.Templet) & "'")
+        rows = Class5.dbsms.Query("select UID from main where Status='0' and DeletedTime='' and Parent='" & Class5.dbsms.GetMailFolderPointer(DBSMS.MailFolder.Templet) & "'")
         If rows <> "" Then
             newmsg += Chr(0) & "templet_status" & Chr(1) & Replace(rows, Chr(0), ",")
         End If
@@ -182,7 +182,7 @@ Public Class SmsBroadcastForm
         Dim tmparray() As String
         Dim replay As String
 
-        replaydate = AppState.SmsDb.DoMethod("query", newmsg)
+        replaydate = Class5.dbsms.DoMethod("query", newmsg)
         ' An empty reply is taken as no SMS service and shown as a clickable message.
         If replaydate = "" Then
             bgAccount.ReportProgress(1, "请在网页版中购买短信群发服务才能群发短信")
@@ -207,7 +207,7 @@ Public Class SmsBroadcastForm
                 For j = 1 To p.Length - 1
                     u = Split(p(j), ",")
                     ' Val gives 0 for a non-numeric status.
-                    AppState.SmsDb.Execute("update main set Status=" & Val(u(1)) & " where UID='" & u(0).Trim.Replace("'", "''") & "'", True)
+                    Class5.dbsms.Execute("update main set Status=" & Val(u(1)) & " where UID='" & u(0).Trim.Replace("'", "''") & "'", True)
                 Next
             ElseIf tmp = "send_status" Then
                 For j = 1 To p.Length - 1
@@ -215,13 +215,13 @@ Public Class SmsBroadcastForm
                         ' Each entry is "uid,status".
                         u = Split(p(j), ",")
                         If u(1) = "1" Then
-                            AppState.SmsDb.Execute("update main set UnRead=0,Parent='" & AppState.SmsDb.GetMailFolderPointer(DBSMS.MailFolder.Sent) & "',Status=" & Val(u(1)) & " where UID='" & u(0).Trim.Replace("'", "''") & "'", True)
+                            Class5.dbsms.Execute("update main set UnRead=0,Parent='" & Class5.dbsms.GetMailFolderPointer(DBSMS.MailFolder.Sent) & "',Status=" & Val(u(1)) & " where UID='" & u(0).Trim.Replace("'", "''") & "'", True)
                         Else
                             ' A failed status is applied only when the same section has no "uid,1"
                             ' entry for that UID. A success therefore wins whatever order the
                             ' entries come in. Both branches move the message to Sent.
                             If InStr(tmpreplay(i), u(0) & ",1") = 0 Then
-                                AppState.SmsDb.Execute("update main set UnRead=0,Parent='" & AppState.SmsDb.GetMailFolderPointer(DBSMS.MailFolder.Sent) & "',Status=" & Val(u(1)) & " where UID='" & u(0).Trim.Replace("'", "''") & "'", True)
+                                Class5.dbsms.Execute("update main set UnRead=0,Parent='" & Class5.dbsms.GetMailFolderPointer(DBSMS.MailFolder.Sent) & "',Status=" & Val(u(1)) & " where UID='" & u(0).Trim.Replace("'", "''") & "'", True)
                             End If
                         End If
                     End If
@@ -231,20 +231,20 @@ Public Class SmsBroadcastForm
                     ' Each entry is "number#@#message#@#time" and is stored in the Inbox as
                     ' unread.
                     tmparray = Split(p(j), "#@#")
-                    AppState.SmsDb.Execute("insert into main (Parent,Number,Message,MessageTime,UnRead,MODIFYTIME,CREATETIME) values ('" & AppState.SmsDb.GetMailFolderPointer(DBSMS.MailFolder.Inbox) & "','" & tmparray(0).Replace("'", "''") & "','" & tmparray(1).Replace("'", "''") & "','" & AppState.ParseDate(tmparray(2)).ToString("yyyy-MM-dd HH:mm:ss") & "','1','" & Now().ToString("yyyy-MM-dd HH:mm:ss") & "','" & Now().ToString("yyyy-MM-dd HH:mm:ss") & "')", True)
+                    Class5.dbsms.Execute("insert into main (Parent,Number,Message,MessageTime,UnRead,MODIFYTIME,CREATETIME) values ('" & Class5.dbsms.GetMailFolderPointer(DBSMS.MailFolder.Inbox) & "','" & tmparray(0).Replace("'", "''") & "','" & tmparray(1).Replace("'", "''") & "','" & Class5.smethod_63(tmparray(2)).ToString("yyyy-MM-dd HH:mm:ss") & "','1','" & Now().ToString("yyyy-MM-dd HH:mm:ss") & "','" & Now().ToString("yyyy-MM-dd HH:mm:ss") & "')", True)
                 Next
             End If
         Next
 
         ' Each result row is "count\1parent", one row per folder that has unread items.
-        tmp = AppState.SmsDb.Query("select count(rowid),parent from main where UnRead='1' and DeletedTime='' and Parent in ('" & AppState.SmsDb.GetMailFolderPointer(DBSMS.MailFolder.Inbox) & "','" & AppState.SmsDb.GetMailFolderPointer(DBSMS.MailFolder.Outbox) & "') group by Parent")
+        tmp = Class5.dbsms.Query("select count(rowid),parent from main where UnRead='1' and DeletedTime='' and Parent in ('" & Class5.dbsms.GetMailFolderPointer(DBSMS.MailFolder.Inbox) & "','" & Class5.dbsms.GetMailFolderPointer(DBSMS.MailFolder.Outbox) & "') group by Parent")
         If tmp <> "" Then
             bgAccount.ReportProgress(2, tmp)
         End If
     End Sub
 
     Private Sub cmdNewMsg_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NewMsgButton.Click
-        AppState.SmsDb.NewSMS("", False)
+        Class5.dbsms.NewSMS("", False)
     End Sub
 
     Private Sub tvSMS_AfterSelect(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles tvSMS.AfterSelect
@@ -263,7 +263,7 @@ Public Class SmsBroadcastForm
                 MessageList.Columns.Add("内容")
                 MessageList.Items.Clear()
 
-                tmp = AppState.SmsDb.Query("select Number,MessageTime,Message,ROWID,UnRead from main where DeletedTime='' and Parent='" & e.Node.Tag & "'")
+                tmp = Class5.dbsms.Query("select Number,MessageTime,Message,ROWID,UnRead from main where DeletedTime='' and Parent='" & e.Node.Tag & "'")
                 If tmp <> "" Then
                     t = Split(tmp, Chr(0))
                     Dim obj(t.Length - 1) As ListViewItem
@@ -277,7 +277,7 @@ Public Class SmsBroadcastForm
                             temp.Text = n(0)
                         End If
                         temp.SubItems.Add(n(1))
-                        temp.SubItems(1).Tag = AppState.ParseDate(n(1))
+                        temp.SubItems(1).Tag = Class5.smethod_63(n(1))
                         temp.SubItems.Add(n(2))
                         temp.Tag = n(3)
                         ' Tag holds the ROWID. Name "C_" + ROWID is the key LVOrder_DBChange
@@ -292,7 +292,7 @@ Public Class SmsBroadcastForm
                     Next
                     MessageList.Items.AddRange(obj)
                 End If
-                AppState.FormatListView(MessageList)
+                Class5.smethod_43(MessageList)
             Case "outbox", "sent", "draft"
                 MessageList.Columns.Clear()
                 MessageList.Columns.Add("收信号码", 120)
@@ -301,7 +301,7 @@ Public Class SmsBroadcastForm
                 MessageList.Columns.Add("内容")
                 MessageList.Items.Clear()
 
-                tmp = AppState.SmsDb.Query("select Number,CREATETIME,MessageTime,Message,ROWID,UnRead from main where DeletedTime='' and Parent='" & e.Node.Tag & "'")
+                tmp = Class5.dbsms.Query("select Number,CREATETIME,MessageTime,Message,ROWID,UnRead from main where DeletedTime='' and Parent='" & e.Node.Tag & "'")
                 If tmp <> "" Then
                     t = Split(tmp, Chr(0))
                     Dim obj(t.Length - 1) As ListViewItem
@@ -342,13 +342,13 @@ Public Class SmsBroadcastForm
                     Next
                     MessageList.Items.AddRange(obj)
                 End If
-                AppState.FormatListView(MessageList)
+                Class5.smethod_43(MessageList)
             Case "template"
                 MessageList.Columns.Clear()
                 MessageList.Columns.Add("状态", 100)
                 MessageList.Columns.Add("内容", 450)
                 MessageList.Items.Clear()
-                tmp = AppState.SmsDb.Query("select Number,Status,ROWID from main where DeletedTime='' and Parent='" & e.Node.Tag & "'")
+                tmp = Class5.dbsms.Query("select Number,Status,ROWID from main where DeletedTime='' and Parent='" & e.Node.Tag & "'")
                 If tmp <> "" Then
                     t = Split(tmp, Chr(0))
                     Dim obj(t.Length - 1) As ListViewItem
@@ -372,7 +372,7 @@ Public Class SmsBroadcastForm
                     Next
                     MessageList.Items.AddRange(obj)
                 End If
-                AppState.FormatListView(MessageList)
+                Class5.smethod_43(MessageList)
         End Select
         InfoLabel.Text = MessageList.Items.Count & " 条记录。"
     End Sub
@@ -420,12 +420,12 @@ Public Class SmsBroadcastForm
         item = MessageList.HitTest(e.X, e.Y).Item
         Select Case tvSMS.SelectedNode.Name
             Case "draft", "template"
-                AppState.SmsDb.Show(CInt(item.Tag))
+                Class5.dbsms.Show(CInt(item.Tag))
         End Select
     End Sub
 
     Private Sub cmdNewTemplate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NewTemplateButton.Click
-        AppState.SmsDb.NewSMS("", True)
+        Class5.dbsms.NewSMS("", True)
     End Sub
 
     Private Sub LinkLabel_LinkClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs)
@@ -453,10 +453,10 @@ Public Class SmsBroadcastForm
                     fields = Split(tmparray(i), Chr(1))
                     ' Folder pointers are compared as strings.
                     path = fields(1)
-                    If path = CStr(AppState.SmsDb.GetMailFolderPointer(DBSMS.MailFolder.Inbox)) Then
-                        AppState.TreeCounter.UpdateUnreadCount(tvSMS.Nodes("msg").Nodes("inbox"), CInt(fields(0)))
-                    ElseIf path = CStr(AppState.SmsDb.GetMailFolderPointer(DBSMS.MailFolder.Outbox)) Then
-                        AppState.TreeCounter.UpdateUnreadCount(tvSMS.Nodes("msg").Nodes("outbox"), CInt(fields(0)))
+                    If path = CStr(Class5.dbsms.GetMailFolderPointer(DBSMS.MailFolder.Inbox)) Then
+                        Class5.UpdateUnreadCount(tvSMS.Nodes("msg").Nodes("inbox"), CInt(fields(0)))
+                    ElseIf path = CStr(Class5.dbsms.GetMailFolderPointer(DBSMS.MailFolder.Outbox)) Then
+                        Class5.UpdateUnreadCount(tvSMS.Nodes("msg").Nodes("outbox"), CInt(fields(0)))
                     End If
                 Next
             Case 3
@@ -490,7 +490,7 @@ Public Class SmsBroadcastForm
 
         ' Quotes are doubled because the text goes inside an SQL string literal.
         r = SearchTextBox.Text.Replace("'", "''")
-        tmp = AppState.SmsDb.Query("select Number,MessageTime,Message,Parent from main where Type<>9 and DeletedTime='' and (instr(Number,'" & r & "')>0 or instr(Message,'" & r & "')>0)")
+        tmp = Class5.dbsms.Query("select Number,MessageTime,Message,Parent from main where Type<>9 and DeletedTime='' and (instr(Number,'" & r & "')>0 or instr(Message,'" & r & "')>0)")
         If tmp = "" Then Return
         t = Split(tmp, Chr(0))
         Dim obj(t.Length - 1) As ListViewItem
@@ -505,25 +505,25 @@ Public Class SmsBroadcastForm
                 temp.Text = p(0)
             End If
             temp.SubItems.Add(n(1))
-            temp.SubItems(1).Tag = AppState.ParseDate(n(1))
+            temp.SubItems(1).Tag = Class5.smethod_63(n(1))
             tmp = n(3)
             Select Case tmp
-                Case CStr(AppState.SmsDb.GetMailFolderPointer(DBSMS.MailFolder.Inbox))
+                Case CStr(Class5.dbsms.GetMailFolderPointer(DBSMS.MailFolder.Inbox))
                     temp.SubItems.Add("收件箱")
-                Case CStr(AppState.SmsDb.GetMailFolderPointer(DBSMS.MailFolder.Inner))
+                Case CStr(Class5.dbsms.GetMailFolderPointer(DBSMS.MailFolder.Inner))
                     temp.SubItems.Add("草稿")
-                Case CStr(AppState.SmsDb.GetMailFolderPointer(DBSMS.MailFolder.Templet))
+                Case CStr(Class5.dbsms.GetMailFolderPointer(DBSMS.MailFolder.Templet))
                     temp.SubItems.Add("模板")
-                Case CStr(AppState.SmsDb.GetMailFolderPointer(DBSMS.MailFolder.Outbox))
+                Case CStr(Class5.dbsms.GetMailFolderPointer(DBSMS.MailFolder.Outbox))
                     temp.SubItems.Add("已发送")
-                Case CStr(AppState.SmsDb.GetMailFolderPointer(DBSMS.MailFolder.Sent))
+                Case CStr(Class5.dbsms.GetMailFolderPointer(DBSMS.MailFolder.Sent))
                     temp.SubItems.Add("已提交")
             End Select
             temp.SubItems.Add(n(2))
             obj(i) = temp
         Next
         MessageList.Items.AddRange(obj)
-        AppState.FormatListView(MessageList)
+        Class5.smethod_43(MessageList)
     End Sub
 
     Private Sub txtSearch_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles SearchTextBox.KeyUp
@@ -537,11 +537,11 @@ Public Class SmsBroadcastForm
         Dim listitem As ListViewItem = MessageList.HitTest(e.Location).Item
         If listitem IsNot Nothing Then
             ' Only the inbox and outbox track unread state.
-            If (tvSMS.SelectedNode.Tag = AppState.SmsDb.GetMailFolderPointer(DBSMS.MailFolder.Inbox) Or tvSMS.SelectedNode.Tag = AppState.SmsDb.GetMailFolderPointer(DBSMS.MailFolder.Outbox)) Then
+            If (tvSMS.SelectedNode.Tag = Class5.dbsms.GetMailFolderPointer(DBSMS.MailFolder.Inbox) Or tvSMS.SelectedNode.Tag = Class5.dbsms.GetMailFolderPointer(DBSMS.MailFolder.Outbox)) Then
                 If listitem.Font.Bold Then
-                    AppState.SmsDb.Execute("update main set Unread='0' where rowid=" & listitem.Tag, False)
+                    Class5.dbsms.Execute("update main set Unread='0' where rowid=" & listitem.Tag, False)
                     listitem.Font = VB6.FontChangeBold(listitem.Font, False)
-                    AppState.TreeCounter.UpdateUnreadCount(tvSMS.SelectedNode, -1)
+                    Class5.UpdateUnreadCount(tvSMS.SelectedNode, -1)
                 End If
             End If
             If e.Button = Windows.Forms.MouseButtons.Right Then
@@ -556,9 +556,9 @@ Public Class SmsBroadcastForm
 
         ' Comma-joined tags become a quoted list, for example "3,7" becomes "'3','7'". The list
         ' items are not removed here; only LVOrder_DBChange removes them.
-        tmp = AppState.GetSelectedTags(MessageList, "")
+        tmp = Class5.smethod_49(MessageList, "")
         tmp = Replace(tmp, ",", "','")
-        AppState.SmsDb.Execute("update main set DeletedTime='" & Now.ToString("yyyy-MM-dd HH:mm:ss") & "' where ROWID in ('" & tmp & "')", False)
+        Class5.dbsms.Execute("update main set DeletedTime='" & Now.ToString("yyyy-MM-dd HH:mm:ss") & "' where ROWID in ('" & tmp & "')", False)
     End Sub
 
     Private Sub LVOrder_DBChange(ByVal Kind As Short, ByVal query As String, ByVal tick As Short) Handles ESMS.DBChange

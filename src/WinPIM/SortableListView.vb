@@ -131,7 +131,7 @@ Partial Public Class SortableListView
     ' Ctrl-A select all items
     If (e.Control And e.KeyCode = Keys.A) Then
       ' Handlers of SelectAllRequested run only after AppState.SelectAllItems has returned.
-      AppState.SelectAllItems(CType(Me, System.Windows.Forms.Control))
+      Class5.SelectAllItems(CType(Me, System.Windows.Forms.Control))
       RaiseEvent SelectAllRequested()
     End If
   End Sub
@@ -189,7 +189,7 @@ Partial Public Class SortableListView
           Me.AddShortcutOverlay(image, (sizePrefix <> "B_"))
         End If
 
-        AppState.FadeImage(image, 128)
+        Class5.BMPisTransparent(image, 128)
         Me.imageCache.Add(image, cutPrefix & sizePrefix & imageKey)
       End If
 
@@ -230,8 +230,8 @@ Partial Public Class SortableListView
 
     ' clipboardId stays 0 for any other control name, and 0 counts as False, so such lists never
     ' show items as cut.
-    If clipboardId AndAlso AppState.SessionData.Contains("Clipboard_" & clipboardId) Then
-      Dim entry As AppState.ClipboardEntry = CType(AppState.SessionData("Clipboard_" & clipboardId), AppState.ClipboardEntry)
+    If clipboardId AndAlso Class5.collection_0.Contains("Clipboard_" & clipboardId) Then
+      Dim entry As Class5.FolderType_Info = CType(Class5.collection_0("Clipboard_" & clipboardId), Class5.FolderType_Info)
       ' Only entries whose Mode is 2 make an item count as cut.
       If entry.ItemNames.Contains(item.Name) And entry.Mode = 2 Then Return True
     End If
@@ -284,7 +284,7 @@ Partial Public Class SortableListView
 
   Public Function GetNativeMessageResult() As Integer
     Dim result As Integer
-    result = AppState.SendMessageByLong(CInt(Me.Handle), 4146, 0, 0)
+    result = Class5.SendMessageA_1(CInt(Me.Handle), 4146, 0, 0)
     Return result
   End Function
 

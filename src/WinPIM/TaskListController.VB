@@ -37,7 +37,7 @@ Namespace WinPIM
             ParentKeys.Clear()
             ParentKeys.Add("", "C_0")
             If AllTaskID = "" Then
-                AllTaskID = DirectCast(AppState.TaskDB, WinPIM15.DBDirect).Query("select ROWID from main where DeletedTime='' and ROWID in (select Parent from main where Parent<>0 and DeletedTime='')")
+                AllTaskID = DirectCast(Class5.dbtask_0, WinPIM15.DBDirect).Query("select ROWID from main where DeletedTime='' and ROWID in (select Parent from main where Parent<>0 and DeletedTime='')")
             Else
                 AllTaskID = AllTaskID.Trim
                 If AllTaskID = "" Then Exit Sub
@@ -82,7 +82,7 @@ Namespace WinPIM
             Strfields = "DateCompleted,End,Start,CREATETIME,MODIFYTIME,Importance,Status,Attachments,Complete,ROWID,Type,Style,Body,Contacts,Categories,Creator,MODIFIER,ModifyAccess,RecurrenceType,Subject,ReadAccess"
             AppendFilters(ss1)
             Dim All_Record As String
-            All_Record = DirectCast(AppState.TaskDB, WinPIM15.DBDirect).Query("select " & Strfields & " from [main] where " & ss1)
+            All_Record = DirectCast(Class5.dbtask_0, WinPIM15.DBDirect).Query("select " & Strfields & " from [main] where " & ss1)
             Dim index_Insert As Short
             Dim Row_Item() As ListViewItem
             Dim sortColumn As String
@@ -90,7 +90,7 @@ Namespace WinPIM
             If All_Record <> "" Then
                 Dim All_Record_list As Object = Split(All_Record, vbNullChar)
                 Dim MyCol As New Collection
-                If HasCategoriesColumn() Then AppState.ExtractFieldToCollection(All_Record_list, 13, MyCol)
+                If HasCategoriesColumn() Then Class5.ExtractFieldToCollection(All_Record_list, 13, MyCol)
                 For index_Insert = 0 To UBound(All_Record_list)
                     Dim List_Record_Field As Object = Split(All_Record_list(index_Insert), Chr(1))
                     AddTaskRecord(List_Record_Field, 0, MyCol)
@@ -118,7 +118,7 @@ Namespace WinPIM
                 Next
 
                 Call My.Forms.MainForm.lvTask.Items.AddRange(Row_Item)
-                Call AppState.SortLvColumn(My.Forms.MainForm.lvTask, sortColumn)
+                Call Class5.smethod_110(My.Forms.MainForm.lvTask, sortColumn)
             End If
             My.Forms.MainForm.lvTask.SortDirection = System.Windows.Forms.SortOrder.None
         End Sub
@@ -165,7 +165,7 @@ Namespace WinPIM
                         End If
                     End If
                 End If
-                useBackColor = CBool(AppState.GetMySetting("Task", "BackColor", CStr(True)))
+                useBackColor = CBool(Class5.smethod_86("Task", "BackColor", CStr(True)))
 
                 ShowRecord(I, oItem, bChilds)
 
@@ -203,7 +203,7 @@ Namespace WinPIM
                     oItem.ImageKey = "REPEAT"
                 End If
 
-                oItem.Text = AppState.GetDisplaySubject(.Subject, .Creator)
+                oItem.Text = Class5.smethod_64(.Subject, .Creator)
                 oItem.Tag = CStr(.TaskId)
                 oItem.ForeColor = GetItemColor(.ColorCode, .Status, .Priority, .ReadAccess)
                 oItem.Font = VB6.FontChangeBold(My.Forms.MainForm.lvTask.Font, False)
@@ -221,7 +221,7 @@ Namespace WinPIM
                 Dim collionname As Integer
                 Dim infof1 As String
                 For ict = 1 To My.Forms.MainForm.lvTask.Columns.Count - 1
-                    AppState.GetFID(My.Forms.MainForm.lvTask.Columns(ict).Name, collionname)
+                    Class5.smethod_113(My.Forms.MainForm.lvTask.Columns(ict).Name, collionname)
                     Dim infof As String = ""
 
                     Select Case collionname
@@ -229,13 +229,13 @@ Namespace WinPIM
                             If .StartDate = Nothing Then
                                 infof1 = ""
                             Else
-                                infof1 = AppState.MhtBuilder.FriendlyDate(.StartDate)
+                                infof1 = Class5.common_0.FriendlyDate(.StartDate)
                             End If
                         Case SortField.DueDate
                             If .DueDate = Nothing Then
                                 infof1 = ""
                             Else
-                                infof1 = AppState.MhtBuilder.FriendlyDate(.DueDate)
+                                infof1 = Class5.common_0.FriendlyDate(.DueDate)
                             End If
                         Case SortField.Categories
                             infof1 = .Contacts
@@ -260,7 +260,7 @@ Namespace WinPIM
                             If .CompletedDate = Nothing Then
                                 infof1 = ""
                             Else
-                                infof1 = AppState.MhtBuilder.FriendlyDate(.CompletedDate)
+                                infof1 = Class5.common_0.FriendlyDate(.CompletedDate)
                             End If
                         Case SortField.RecurrenceType
                             infof1 = .RecurrenceType
@@ -268,13 +268,13 @@ Namespace WinPIM
                             If .CreatedDate = Nothing Then
                                 infof1 = ""
                             Else
-                                infof1 = AppState.MhtBuilder.FriendlyDate(.CreatedDate)
+                                infof1 = Class5.common_0.FriendlyDate(.CreatedDate)
                             End If
                         Case SortField.ModifiedDate
                             If .ModifiedDate = Nothing Then
                                 infof1 = ""
                             Else
-                                infof1 = AppState.MhtBuilder.FriendlyDate(.ModifiedDate)
+                                infof1 = Class5.common_0.FriendlyDate(.ModifiedDate)
                             End If
                         Case 26
                             infof1 = .ReadAccess
@@ -316,7 +316,7 @@ Namespace WinPIM
                                 oItem.SubItems(ict).Text = ""
                             Else
                                 oItem.SubItems(ict).Text = Chr(1) & "ATTACH"
-                                oItem.SubItems(ict).Name = AppState.MhtBuilder.GetAttachInfo(.Attachments)
+                                oItem.SubItems(ict).Name = Class5.common_0.GetAttachInfo(.Attachments)
                             End If
                     End Select
                 Next ict
@@ -348,26 +348,26 @@ Namespace WinPIM
                 .Kind = 3
                 .ParentId = 0
                 .TaskId = id
-                .Creator = CStr(AppState.MailController.GetFieldByCol(WinPIM15.DBMail.EMailFields.From))
+                .Creator = CStr(Class5.class9_0.GetFieldByCol(WinPIM15.DBMail.EMailFields.From))
 
-                If (AppState.MailController.GetFieldByCol(WinPIM15.DBMail.EMailFields.FlagStatus) And 2) > 0 Then
+                If (Class5.class9_0.GetFieldByCol(WinPIM15.DBMail.EMailFields.FlagStatus) And 2) > 0 Then
                     ' flag completed
                     .PercentComplete = 100
-                    .CompletedDate = CDate(AppState.MailController.GetFieldByCol(WinPIM15.DBMail.EMailFields.FlagDate))
+                    .CompletedDate = CDate(Class5.class9_0.GetFieldByCol(WinPIM15.DBMail.EMailFields.FlagDate))
                     .Status = 2
                     .StartDate = Nothing
                     .DueDate = Nothing
                 Else
-                    .StartDate = CDate(AppState.MailController.GetFieldByCol(WinPIM15.DBMail.EMailFields.FlagDate))
-                    .DueDate = .StartDate.AddDays(AppState.MailController.GetFlagDays(CInt(AppState.MailController.GetFieldByCol(WinPIM15.DBMail.EMailFields.FlagStatus))))
+                    .StartDate = CDate(Class5.class9_0.GetFieldByCol(WinPIM15.DBMail.EMailFields.FlagDate))
+                    .DueDate = .StartDate.AddDays(Class5.class9_0.GetFlagDays(CInt(Class5.class9_0.GetFieldByCol(WinPIM15.DBMail.EMailFields.FlagStatus))))
                     .Status = 0
                     .PercentComplete = 0
                     .CompletedDate = Nothing
                 End If
 
-                .Attachments = CStr(AppState.MailController.GetFieldByCol(WinPIM15.DBMail.EMailFields.Attachments))
+                .Attachments = CStr(Class5.class9_0.GetFieldByCol(WinPIM15.DBMail.EMailFields.Attachments))
 
-                Select Case AppState.MailController.GetFieldByCol(WinPIM15.DBMail.EMailFields.Priority)
+                Select Case Class5.class9_0.GetFieldByCol(WinPIM15.DBMail.EMailFields.Priority)
                     Case 1, 2
                         .Priority = 2
                     Case 3
@@ -376,13 +376,13 @@ Namespace WinPIM
                         .Priority = 0
                 End Select
 
-                .RecurrenceType = CStr(AppState.MailController.GetFieldByCol(WinPIM15.DBMail.EMailFields.Categories))
-                .ReadAccess = CStr(AppState.MailController.GetFieldByCol(WinPIM15.DBMail.EMailFields.ReadAccess))
-                .Style = CStr(AppState.MailController.GetFieldByCol(WinPIM15.DBMail.EMailFields.Style))
-                .Modifier = CStr(AppState.MailController.GetFieldByCol(WinPIM15.DBMail.EMailFields.Modifier))
-                .Type = CStr(AppState.MailController.GetFieldByCol(WinPIM15.DBMail.EMailFields.ItemType))
-                .ModifiedDate = CDate(AppState.MailController.GetFieldByCol(WinPIM15.DBMail.EMailFields.ModifyTime))
-                .CreatedDate = CDate(AppState.MailController.GetFieldByCol(WinPIM15.DBMail.EMailFields.CreateTime))
+                .RecurrenceType = CStr(Class5.class9_0.GetFieldByCol(WinPIM15.DBMail.EMailFields.Categories))
+                .ReadAccess = CStr(Class5.class9_0.GetFieldByCol(WinPIM15.DBMail.EMailFields.ReadAccess))
+                .Style = CStr(Class5.class9_0.GetFieldByCol(WinPIM15.DBMail.EMailFields.Style))
+                .Modifier = CStr(Class5.class9_0.GetFieldByCol(WinPIM15.DBMail.EMailFields.Modifier))
+                .Type = CStr(Class5.class9_0.GetFieldByCol(WinPIM15.DBMail.EMailFields.ItemType))
+                .ModifiedDate = CDate(Class5.class9_0.GetFieldByCol(WinPIM15.DBMail.EMailFields.ModifyTime))
+                .CreatedDate = CDate(Class5.class9_0.GetFieldByCol(WinPIM15.DBMail.EMailFields.CreateTime))
             End With
             mailIdList = mailIdList & CStr(id) & ","
             AddMailItem = I
@@ -407,32 +407,32 @@ Namespace WinPIM
                 .Kind = 4
                 .ParentId = 0
                 .TaskId = id
-                .Creator = AppState.ContactController.GetContactName(CStr(AppState.ContactController.GetFieldByCol(WinPIM15.DBContact.ContactFields.FileAs)), CStr(AppState.ContactController.GetFieldByCol(WinPIM15.DBContact.ContactFields.Company)))
+                .Creator = Class5.class12_0.GetContactName(CStr(Class5.class12_0.GetFieldByCol(WinPIM15.DBContact.ContactFields.FileAs)), CStr(Class5.class12_0.GetFieldByCol(WinPIM15.DBContact.ContactFields.Company)))
 
-                If Not ((AppState.ContactController.GetFieldByCol(WinPIM15.DBContact.ContactFields.FollowUpFlag) And 2) > 0) Then
-                    .StartDate = CDate(AppState.ContactController.GetFieldByCol(WinPIM15.DBContact.ContactFields.FollowUpDate))
-                    .DueDate = .StartDate.AddDays(AppState.MailController.GetFlagDays(CInt(AppState.ContactController.GetFieldByCol(WinPIM15.DBContact.ContactFields.FollowUpFlag))))
+                If Not ((Class5.class12_0.GetFieldByCol(WinPIM15.DBContact.ContactFields.FollowUpFlag) And 2) > 0) Then
+                    .StartDate = CDate(Class5.class12_0.GetFieldByCol(WinPIM15.DBContact.ContactFields.FollowUpDate))
+                    .DueDate = .StartDate.AddDays(Class5.class9_0.GetFlagDays(CInt(Class5.class12_0.GetFieldByCol(WinPIM15.DBContact.ContactFields.FollowUpFlag))))
                     .Status = 0
                     .PercentComplete = 0
                     .CompletedDate = Nothing
                 Else
                     ' follow-up completed
                     .PercentComplete = 100
-                    .CompletedDate = CDate(AppState.ContactController.GetFieldByCol(WinPIM15.DBContact.ContactFields.FollowUpDate))
+                    .CompletedDate = CDate(Class5.class12_0.GetFieldByCol(WinPIM15.DBContact.ContactFields.FollowUpDate))
                     .Status = 2
                     .StartDate = Nothing
                     .DueDate = Nothing
                 End If
-                .Attachments = CStr(AppState.ContactController.GetFieldByCol(WinPIM15.DBContact.ContactFields.Attachments))
+                .Attachments = CStr(Class5.class12_0.GetFieldByCol(WinPIM15.DBContact.ContactFields.Attachments))
                 .Priority = 1
 
-                .RecurrenceType = CStr(AppState.ContactController.GetFieldByCol(WinPIM15.DBContact.ContactFields.Categories))
-                .ReadAccess = CStr(AppState.ContactController.GetFieldByCol(WinPIM15.DBContact.ContactFields.ReadAccess))
-                .Style = CStr(AppState.ContactController.GetFieldByCol(WinPIM15.DBContact.ContactFields.Style))
-                .Modifier = CStr(AppState.ContactController.GetFieldByCol(WinPIM15.DBContact.ContactFields.Modifier))
-                .Type = CStr(AppState.ContactController.GetFieldByCol(WinPIM15.DBContact.ContactFields.ItemType))
-                .ModifiedDate = CDate(AppState.ContactController.GetFieldByCol(WinPIM15.DBContact.ContactFields.ModifyTime))
-                .CreatedDate = CDate(AppState.ContactController.GetFieldByCol(WinPIM15.DBContact.ContactFields.CreateTime))
+                .RecurrenceType = CStr(Class5.class12_0.GetFieldByCol(WinPIM15.DBContact.ContactFields.Categories))
+                .ReadAccess = CStr(Class5.class12_0.GetFieldByCol(WinPIM15.DBContact.ContactFields.ReadAccess))
+                .Style = CStr(Class5.class12_0.GetFieldByCol(WinPIM15.DBContact.ContactFields.Style))
+                .Modifier = CStr(Class5.class12_0.GetFieldByCol(WinPIM15.DBContact.ContactFields.Modifier))
+                .Type = CStr(Class5.class12_0.GetFieldByCol(WinPIM15.DBContact.ContactFields.ItemType))
+                .ModifiedDate = CDate(Class5.class12_0.GetFieldByCol(WinPIM15.DBContact.ContactFields.ModifyTime))
+                .CreatedDate = CDate(Class5.class12_0.GetFieldByCol(WinPIM15.DBContact.ContactFields.CreateTime))
             End With
             contactIdList = contactIdList & CStr(id) & ","
             AddContactItem = I
@@ -526,7 +526,7 @@ Namespace WinPIM
                 Case SortField.DueDate
                     GetSortValue = items(index).DueDate.ToOADate()
                 Case SortField.Subject
-                    GetSortValue = AppState.GetDisplaySubject(items(index).Subject, items(index).Creator)
+                    GetSortValue = Class5.smethod_64(items(index).Subject, items(index).Creator)
                 Case SortField.Attachments
                     GetSortValue = items(index).Attachments
                 Case SortField.Categories
@@ -580,7 +580,7 @@ Namespace WinPIM
             For I As Int16 = 0 To My.Forms.MainForm.lvTask.Columns.Count - 1
                 If Len(My.Forms.MainForm.lvTask.Columns.Item(I).Text) > 1 Then
                     Dim sss As Integer
-                    AppState.GetFID(My.Forms.MainForm.lvTask.Columns.Item(I).Name, sss)
+                    Class5.smethod_113(My.Forms.MainForm.lvTask.Columns.Item(I).Name, sss)
                     If sss <> SFD Then
                         My.Forms.MainForm.lvTask.Columns.Item(I).ImageKey = ""
                     Else
@@ -685,10 +685,10 @@ Namespace WinPIM
             Dim Col1 As Integer
             If itemStatus <> 2 Then
                 itemType = CShort(GetColorIndex(itemPriority, itemType))
-                If Not (owner = AppState.AppTitle Or CDbl(AppState.GetMySetting("Task", "U_" & owner, CStr(-2147483633))) = -2147483633) Then
-                    Col1 = CInt(AppState.GetMySetting("Task", "FU_" & owner, CStr(-2147483630)))
+                If Not (owner = Class5.string_4 Or CDbl(Class5.smethod_86("Task", "U_" & owner, CStr(-2147483633))) = -2147483633) Then
+                    Col1 = CInt(Class5.smethod_86("Task", "FU_" & owner, CStr(-2147483630)))
                 Else
-                    Col1 = CInt(AppState.GetColorSetting("Task", "FT_" & CStr(itemType), CStr(cols(itemType))))
+                    Col1 = CInt(Class5.smethod_86("Task", "FT_" & CStr(itemType), CStr(cols(itemType))))
                 End If
             Else
                 Col1 = &H888888
@@ -707,10 +707,10 @@ Namespace WinPIM
             Dim Col1 As Integer
             If itemStatus <> 2 Then
                 itemType = CShort(GetColorIndex(itemPriority, itemType))
-                If owner = AppState.AppTitle Or CDbl(AppState.GetMySetting("Task", "U_" & owner, CStr(-2147483643))) = -2147483643 Then
-                    Col1 = CInt(AppState.GetColorSetting("Task", "T_" & CStr(itemType), CStr(-2147483643)))
+                If owner = Class5.string_4 Or CDbl(Class5.smethod_86("Task", "U_" & owner, CStr(-2147483643))) = -2147483643 Then
+                    Col1 = CInt(Class5.smethod_86("Task", "T_" & CStr(itemType), CStr(-2147483643)))
                 Else
-                    Col1 = CInt(AppState.GetMySetting("Task", "U_" & owner, CStr(14540253)))
+                    Col1 = CInt(Class5.smethod_86("Task", "U_" & owner, CStr(14540253)))
                 End If
             Else
                 Col1 = -2147483643
@@ -730,7 +730,7 @@ Namespace WinPIM
         End Function
 
         Public Function RecordExists(ByVal MyID As String, Optional ByVal id As Integer = -1, Optional ByVal MyWhere As String = "") As Boolean
-            Return AppState.RecordExists(MyID, id, AppState.TaskDB, MyWhere)
+            Return Class5.CanOpenFolder(MyID, id, Class5.dbtask_0, MyWhere)
         End Function
 
         Private Sub Load_Tmp_Col()
@@ -804,7 +804,7 @@ Namespace WinPIM
             Dim detail As String
             Dim reminderValue As Short
             Dim weekDays As String
-            Dim Ttf As TaskListController = AppState.TaskList
+            Dim Ttf As TaskListController = Class5.class7_0
             LoadChildren(Aid)
 
             If ok Then
@@ -822,17 +822,17 @@ Namespace WinPIM
 
             If dataformat = Nothing Then
             Else
-                AppState.Add2Str(tip, Class8.smethod_2(21905) & ": " & CStr(dataformat), vbCrLf, False)
+                Class5.smethod_47(tip, Class8.smethod_2(21905) & ": " & CStr(dataformat), vbCrLf, False)
             End If
             dataformat = CDate(Ttf.GetFieldByCol(WinPIM15.DBTask.TaskFields.DueDate))
             If dataformat <> Nothing Then
-                AppState.Add2Str(tip, Class8.smethod_2(21906) & ": " & CStr(dataformat), vbCrLf, False)
+                Class5.smethod_47(tip, Class8.smethod_2(21906) & ": " & CStr(dataformat), vbCrLf, False)
             End If
 
             If Ttf.GetFieldByCol(WinPIM15.DBTask.TaskFields.Status) = 2 Then
                 dataformat = CDate(Ttf.GetFieldByCol(WinPIM15.DBTask.TaskFields.DateCompleted))
                 If dataformat <> Nothing Then
-                    AppState.Add2Str(tip, Class8.smethod_2(30207) & ": " & CStr(dataformat), vbCrLf, False)
+                    Class5.smethod_47(tip, Class8.smethod_2(30207) & ": " & CStr(dataformat), vbCrLf, False)
                 End If
             End If
 
@@ -843,14 +843,14 @@ Namespace WinPIM
                     Else
                         created = CDate(GetFieldByCol(WinPIM15.DBTask.TaskFields.CreateTime))
                         dataformat = created.Date
-                        AppState.Add2Str(tip, Class8.smethod_1(30160, VB6.Format(dataformat, "long date"), "", ""), vbCrLf, False)
+                        Class5.smethod_47(tip, Class8.smethod_1(30160, VB6.Format(dataformat, "long date"), "", ""), vbCrLf, False)
                     End If
                     interval = CShort(Val(Ttf.GetFieldByCol(WinPIM15.DBTask.TaskFields.RecurrenceInterval)))
                     If interval <> 0 Then
                     Else
                         interval = 1
                     End If
-                    AppState.MyLunar.DateNow = dataformat
+                    Class5.lunar_0.DateNow = dataformat
 
                     If Ttf.GetFieldByCol(WinPIM15.DBTask.TaskFields.RecurrenceEnd) <> New Date Then
                         tip = tip & vbCrLf & Class8.smethod_1(30161, VB6.Format(Ttf.GetFieldByCol(WinPIM15.DBTask.TaskFields.RecurrenceEnd), "long date"), "", "")
@@ -864,7 +864,7 @@ Namespace WinPIM
                         Case 1
                             Dim dayIndex As Short
                             For dayIndex = 0 To 6
-                                If AppState.ContainsDay(mask, dayIndex) Then
+                                If Class5.smethod_40(mask, dayIndex) Then
                                     weekDays = weekDays & WeekdayName(dayIndex + 1, False, FirstDayOfWeek.Monday) & ","
                                 End If
                             Next
@@ -875,15 +875,15 @@ Namespace WinPIM
                                 Case 0
                                     detail = Class8.smethod_1(21210, Class8.OrdinalText(CShort(Day(dataformat))), "", "")
                                 Case 1
-                                    detail = Class8.smethod_1(21211, Class8.smethod_1(21228, Class8.OrdinalText(AppState.MhtBuilder.WeekDayNumberInMonth(dataformat)), "", ""), WeekdayName(Weekday(dataformat, FirstDayOfWeek.Sunday), False, FirstDayOfWeek.Sunday), "")
+                                    detail = Class8.smethod_1(21211, Class8.smethod_1(21228, Class8.OrdinalText(Class5.common_0.WeekDayNumberInMonth(dataformat)), "", ""), WeekdayName(Weekday(dataformat, FirstDayOfWeek.Sunday), False, FirstDayOfWeek.Sunday), "")
                                 Case 2
-                                    AppState.MyLunar.ChineseDateType = WinPIM15.Lunar.TypesOfChineseDate.FullChineseDate
-                                    detail = Class8.smethod_1(21229, Right(CStr(AppState.MyLunar.ChineseDate), 2), "", "")
+                                    Class5.lunar_0.ChineseDateType = WinPIM15.Lunar.TypesOfChineseDate.FullChineseDate
+                                    detail = Class8.smethod_1(21229, Right(CStr(Class5.lunar_0.ChineseDate), 2), "", "")
                                 Case 3
                                     detail = Class8.smethod_1(21211, Class8.smethod_2(20311), WeekdayName(Weekday(dataformat, FirstDayOfWeek.Sunday), False, FirstDayOfWeek.Sunday), "")
                                 Case 4
                                     ' counted from the last day of the month
-                                    detail = Class8.smethod_1(21210, Class8.smethod_1(21247, Class8.OrdinalText(CShort(AppState.MhtBuilder.DaysInMonth(dataformat, 0, 0) - Day(dataformat) + 1)), "", ""), "", "")
+                                    detail = Class8.smethod_1(21210, Class8.smethod_1(21247, Class8.OrdinalText(CShort(Class5.common_0.DaysInMonth(dataformat, 0, 0) - Day(dataformat) + 1)), "", ""), "", "")
                             End Select
                             tip &= Class8.smethod_1(30163, CStr(interval), Class8.smethod_2(21019), detail)
                         Case 3
@@ -891,14 +891,14 @@ Namespace WinPIM
                                 Case 0
                                     detail = Class8.smethod_1(21212, Class8.smethod_1(21227, MonthName(Month(dataformat), False), CStr(Day(dataformat)), ""), "", "")
                                 Case 1
-                                    detail = Class8.smethod_1(21213, MonthName(Month(dataformat), False), Class8.smethod_1(21228, Class8.OrdinalText(AppState.MhtBuilder.WeekDayNumberInMonth(dataformat)), "", ""), WeekdayName(Weekday(dataformat, FirstDayOfWeek.Sunday), False, FirstDayOfWeek.Sunday))
+                                    detail = Class8.smethod_1(21213, MonthName(Month(dataformat), False), Class8.smethod_1(21228, Class8.OrdinalText(Class5.common_0.WeekDayNumberInMonth(dataformat)), "", ""), WeekdayName(Weekday(dataformat, FirstDayOfWeek.Sunday), False, FirstDayOfWeek.Sunday))
                                 Case 2
-                                    AppState.MyLunar.ChineseDateType = WinPIM15.Lunar.TypesOfChineseDate.FullChineseDate
-                                    detail = Class8.smethod_1(21230, CStr(AppState.MyLunar.ChineseDate), "", "")
+                                    Class5.lunar_0.ChineseDateType = WinPIM15.Lunar.TypesOfChineseDate.FullChineseDate
+                                    detail = Class8.smethod_1(21230, CStr(Class5.lunar_0.ChineseDate), "", "")
                                 Case 3
                                     detail = Class8.smethod_1(21213, MonthName(Month(dataformat), False), Class8.smethod_2(20311), WeekdayName(Weekday(dataformat, FirstDayOfWeek.Sunday), False, FirstDayOfWeek.Sunday))
                                 Case 4
-                                    easter = AppState.MhtBuilder.EasterDate(CShort(Year(dataformat)))
+                                    easter = Class5.common_0.EasterDate(CShort(Year(dataformat)))
                                     If easter = dataformat Then
                                         detail = Class8.smethod_2(21238)
                                     ElseIf easter <= dataformat Then
@@ -935,7 +935,7 @@ Namespace WinPIM
                         tip &= vbCrLf & vbCrLf
                     End If
                     tip = tip & Class8.smethod_2(21243) & " (" & CStr(UBound(parts) + 1) & "):"
-                    tip = tip & vbCrLf & AppState.MhtBuilder.GetAttachInfo(detail)
+                    tip = tip & vbCrLf & Class5.common_0.GetAttachInfo(detail)
                 End If
             End If
 
@@ -947,10 +947,10 @@ Namespace WinPIM
                 If tip <> "" Then
                     tip &= vbCrLf & vbCrLf
                 End If
-                tip = tip & Class8.smethod_2(30110) & ": " & AppState.ContactDB.GetContactsFromID(CStr(Ttf.GetFieldByCol(WinPIM15.DBTask.TaskFields.Contacts)), ", ", False, False)
+                tip = tip & Class8.smethod_2(30110) & ": " & Class5.dbcontact_0.GetContactsFromID(CStr(Ttf.GetFieldByCol(WinPIM15.DBTask.TaskFields.Contacts)), ", ", False, False)
             End If
 
-            If Ttf.GetFieldByCol(WinPIM15.DBTask.TaskFields.ReadAccess) <> AppState.AppTitle Then
+            If Ttf.GetFieldByCol(WinPIM15.DBTask.TaskFields.ReadAccess) <> Class5.string_4 Then
                 tip = tip & vbCrLf & vbCrLf & Class8.smethod_2(30074) & ": " & Ttf.GetFieldByCol(WinPIM15.DBTask.TaskFields.ReadAccess)
             End If
 
@@ -960,7 +960,7 @@ Namespace WinPIM
                     tip &= vbCrLf & vbCrLf
                 End If
                 tip &= Left(CStr(Ttf.GetFieldByCol(WinPIM15.DBTask.TaskFields.Body)), 200)
-                tip = AppState.MhtBuilder.GetFormattedTips(tip)
+                tip = Class5.common_0.GetFormattedTips(tip)
             End If
 
             If tip <> "" Then
@@ -977,7 +977,7 @@ Namespace WinPIM
             End Get
             Set(ByVal Value As String)
                 If Value <> "" Then
-                    If DirectCast(AppState.TaskDB, WinPIM15.DBDirect).Categories = "" Then
+                    If DirectCast(Class5.dbtask_0, WinPIM15.DBDirect).Categories = "" Then
                         Value = ""
                     End If
                 End If
@@ -991,7 +991,7 @@ Namespace WinPIM
             End Get
             Set(ByVal Value As String)
                 If Value <> "" Then
-                    If UBound(AppState.GetUserList(True, False)) = 0 Then
+                    If UBound(Class5.GetUserList(True, False)) = 0 Then
                         Value = ""
                     End If
                 End If
@@ -1124,7 +1124,7 @@ nextemail:
         Public Sub AppendFilters(ByRef where As String)
             Dim sql As String
             If sfield <> "" Then
-                sql = AppState.GetCategorySql(sfield, AppState.TaskDB)
+                sql = Class5.GetCategorySql(sfield, Class5.dbtask_0)
                 If sql <> "" Then
                     where = where & " and (" & sql & ")"
                 End If
@@ -1139,12 +1139,12 @@ nextemail:
                 users = Split(swhere, ",")
                 For i = 1 To UBound(users) - 1
                     If users(i) <> "" Then
-                        AppState.Add2Str(names, users(i), ",", False)
+                        Class5.smethod_47(names, users(i), ",", False)
                     End If
                 Next
                 If names <> "" Then
                     Dim userIds As String
-                    userIds = DirectCast(AppState.TaskDB, WinPIM15.DBDirect).Query("select ROWID from users where name in ('" & Replace(Replace(names, "'", "''"), ",", "','") & "')")
+                    userIds = DirectCast(Class5.dbtask_0, WinPIM15.DBDirect).Query("select ROWID from users where name in ('" & Replace(Replace(names, "'", "''"), ",", "','") & "')")
                     users = Split(userIds, vbNullChar)
                     For i = 0 To UBound(users)
                         If sql <> "" Then
@@ -1160,7 +1160,7 @@ nextemail:
         End Sub
 
         Public Sub ShowTask(ByVal taskId As Integer, Optional ByVal asNew As Boolean = False)
-            AppState.TaskDB.Show(taskId, asNew)
+            Class5.dbtask_0.Show(taskId, asNew)
         End Sub
 
         Public Sub LoadCalendarTasks(ByVal daat As Date, ByVal days As Short)
@@ -1169,13 +1169,13 @@ nextemail:
             Dim excluded As String
             ReDim calendarEntries(-1)
 
-            If CBool(AppState.GetMySetting("Calendar", "ShowTasksInCalendar", CStr(1))) And Not AppState.HideTasks Then
+            If CBool(Class5.smethod_86("Calendar", "ShowTasksInCalendar", CStr(1))) And Not Class5.HideTasks Then
                 Load_Tmp_Col()
-                Dim showDone As Boolean = CBool(AppState.GetMySetting("Calendar", "ShowDoneTasksInCalendar", CStr(1)))
-                Dim fromDate As String = AppState.FormatDbDate(daat, False)
+                Dim showDone As Boolean = CBool(Class5.smethod_86("Calendar", "ShowDoneTasksInCalendar", CStr(1)))
+                Dim fromDate As String = Class5.smethod_90(daat, False)
                 Dim toDate As String
-                toDate = AppState.FormatDbDate(daat.AddDays(days), False)
-                AppState.GetAllTaskChildId(0, excluded, True, Nothing)
+                toDate = Class5.smethod_90(daat.AddDays(days), False)
+                Class5.GetChildFolders(0, excluded, True, Nothing)
                 Dim where As String
 
                 If excluded <> "" Then
@@ -1196,9 +1196,9 @@ nextemail:
                 End If
 
                 Dim filter As String
-                filter = AppState.AppointmentIndex.CategoryFilter
+                filter = Class5.class6_0.CategoryFilter
                 If filter <> "" Then
-                    Dim sql As String = AppState.GetCategorySql(filter, AppState.TaskDB)
+                    Dim sql As String = Class5.GetCategorySql(filter, Class5.dbtask_0)
                     If sql = "" Then
                         where &= " and ROWID<0"
                     Else
@@ -1207,22 +1207,22 @@ nextemail:
                 End If
 
                 Dim tasks As String
-                If AppState.UseQueryJoin Then
+                If Class5.UseQueryJoin Then
                     Dim query As String
                     Dim results() As String
-                    query = CStr(AppState.MySetHead) & vbTab & "select * from [main] where " & where
-                    query = query & vbCr & CStr(AppState.MySetHead) & vbTab & "select * from main where DeletedTime='' and ROWID in (select Parent from main where Parent<>0 and DeletedTime='')"
-                    results = AppState.MhtBuilder.QueryJoin(query)
+                    query = CStr(Class5.MySetHead) & vbTab & "select * from [main] where " & where
+                    query = query & vbCr & CStr(Class5.MySetHead) & vbTab & "select * from main where DeletedTime='' and ROWID in (select Parent from main where Parent<>0 and DeletedTime='')"
+                    results = Class5.common_0.QueryJoin(query)
                     tasks = results(0)
                     childIds = results(1)
                 Else
-                    tasks = DirectCast(AppState.TaskDB, WinPIM15.DBDirect).Query("select * from [main] where " & where)
+                    tasks = DirectCast(Class5.dbtask_0, WinPIM15.DBDirect).Query("select * from [main] where " & where)
                     If tasks = "" Then
                         tasks = " "
                     End If
                 End If
 
-                BuildCalendarEntries(tasks, CBool(AppState.GetMySetting("Calendar", "ShowInStart", CStr(0))))
+                BuildCalendarEntries(tasks, CBool(Class5.smethod_86("Calendar", "ShowInStart", CStr(0))))
                 LoadParentKeys(childIds)
 
                 Dim i As Short
@@ -1316,7 +1316,7 @@ nextemail:
             If records <> "" Then
                 records = records.Trim
             Else
-                records = DirectCast(AppState.TaskDB, WinPIM15.DBDirect).Query("select * from [main] where ROWID in ('" & Replace(ids, "'", "''") & "')")
+                records = DirectCast(Class5.dbtask_0, WinPIM15.DBDirect).Query("select * from [main] where ROWID in ('" & Replace(ids, "'", "''") & "')")
             End If
 
             If records = "" Then
@@ -1352,14 +1352,14 @@ nextemail:
             Dim i As Short
             For i = 0 To UBound(rows)
                 Dim fields As Object = Split(rows(i), Chr(1))
-                AppState.TaskDB.NewWindow(fields(1), fields(0), fields(2), 0, fields(3), #12:00:00 PM#, False)
+                Class5.dbtask_0.NewWindow(fields(1), fields(0), fields(2), 0, fields(3), #12:00:00 PM#, False)
             Next
         End Sub
 
         Public Sub OpenFocusedItem(Optional ByVal ids As String = "")
             Dim records As String
             If ids = "" Then
-                records = AppState.GetSelectedIds(My.Forms.MainForm.lvTask, "")
+                records = Class5.smethod_49(My.Forms.MainForm.lvTask, "")
             Else
                 records = ids
             End If
@@ -1370,15 +1370,15 @@ nextemail:
             Dim index As Short
 
             If My.Forms.MainForm.lvTask.FocusedItem.Name Like "Mail_*" Then
-                AppState.MailController.LoadChildren(CInt(My.Forms.MainForm.lvTask.FocusedItem.Tag))
+                Class5.class9_0.LoadChildren(CInt(My.Forms.MainForm.lvTask.FocusedItem.Tag))
                 index = AddMailItem(CInt(My.Forms.MainForm.lvTask.FocusedItem.Tag))
                 AddItemToList(index, 0, True)
             ElseIf Not My.Forms.MainForm.lvTask.FocusedItem.Name Like "Contact_*" Then
                 Dim Strfields As String = "DateCompleted,End,Start,CREATETIME,ModifyTime,Importance,Status,Attachments,Complete,ROWID,Type,Style,Body,Contacts,Categories,Creator,MODIFIER,ModifyAccess,RecurrenceType,Subject,ReadAccess,Parent"
-                records = DirectCast(AppState.TaskDB, WinPIM15.DBDirect).Query("select " & Strfields & " from [main] where ROWID in ('" & Replace(Replace(records, "'", "''"), ",", "','") & "')")
+                records = DirectCast(Class5.dbtask_0, WinPIM15.DBDirect).Query("select " & Strfields & " from [main] where ROWID in ('" & Replace(Replace(records, "'", "''"), ",", "','") & "')")
                 If records <> "" Then
                     rows = Split(records, vbNullChar)
-                    If HasCategoriesColumn() Then AppState.ExtractFieldToCollection(rows, 13, MyCol)
+                    If HasCategoriesColumn() Then Class5.ExtractFieldToCollection(rows, 13, MyCol)
                     For i = 0 To UBound(rows)
                         fields = Split(rows(i), Chr(1))
                         index = AddTaskRecord(fields, CInt(fields(21)), MyCol)
@@ -1386,7 +1386,7 @@ nextemail:
                     Next
                 End If
             Else
-                AppState.ContactController.LoadChildren(CInt(My.Forms.MainForm.lvTask.FocusedItem.Tag))
+                Class5.class12_0.LoadChildren(CInt(My.Forms.MainForm.lvTask.FocusedItem.Tag))
                 index = AddContactItem(CInt(My.Forms.MainForm.lvTask.FocusedItem.Tag))
                 AddItemToList(index, 0, True)
             End If
@@ -1395,7 +1395,7 @@ nextemail:
         Private Function HasCategoriesColumn() As Boolean
             Dim fid As Integer
             For i As Integer = 1 To My.Forms.MainForm.lvTask.Columns.Count - 1
-                AppState.GetFID(My.Forms.MainForm.lvTask.Columns(i).Name, fid)
+                Class5.smethod_113(My.Forms.MainForm.lvTask.Columns(i).Name, fid)
                 If fid = SortField.Categories Then
                     Return True
                 End If
@@ -1431,7 +1431,7 @@ nextemail:
 
         Public Function IsDescendantAt(ByVal index As Short, ByVal target As Integer) As Boolean
             Dim level As Integer
-            Dim parentLevel As Integer = AppState.TaskList.GetItemLevel(index)
+            Dim parentLevel As Integer = Class5.class7_0.GetItemLevel(index)
             Dim count As Integer = My.Forms.MainForm.lvTask.Items.Count
             For i As Integer = index + 1 To count - 1
                 GetItemState(i, level)
@@ -1536,14 +1536,14 @@ nextemail:
                 Dim records As String
                 Dim RS() As String
 
-                records = DirectCast(AppState.TaskDB, WinPIM15.DBDirect).Query("select Body,Contacts,Categories,Subject,UID" & _
+                records = DirectCast(Class5.dbtask_0, WinPIM15.DBDirect).Query("select Body,Contacts,Categories,Subject,UID" & _
                 " from main where ROWID in ('" & Replace(Replace(BodyID, "'", "''"), ",", "','") & "')")
                 RS = Split(records, vbNullChar)
                 Dim I As Integer
                 For I = 0 To UBound(RS)
                     Dim x() As String
                     x = Split(RS(I), Chr(1))
-                    AppState.AppointmentDB.NewWindow(time, x(1), Date.MinValue, Date.MinValue, x(0), x(2), x(3), False, x(4))
+                    Class5.dbappointment_0.NewWindow(time, x(1), Date.MinValue, Date.MinValue, x(0), x(2), x(3), False, x(4))
                 Next I
             End If
         End Sub

@@ -36,7 +36,7 @@ Friend Class frmAbout
         Me.Close()
 
         ' Activate sound
-        common.PlaySound(WinPIM15.Common.YQSound.YQ_DEFAULT, 4)
+        Class5.common_0.PlaySound(WinPIM15.Common.YQSound.YQ_DEFAULT, 4)
 
     End Sub
 
@@ -49,9 +49,9 @@ Friend Class frmAbout
 
         ' PATH holds the full program path. The fallback key holds only a folder, so MSINFO32.EXE
         ' is appended there and must exist first.
-        If Not RegReadString(gHKEY_LOCAL_MACHINE, sKEY, sVALUE, sBuf) Then
+        If Not Class5.RegQueryString(gHKEY_LOCAL_MACHINE, sKEY, sVALUE, sBuf) Then
             ' Check if the MS Info file really exists.
-            If RegReadString(gHKEY_LOCAL_MACHINE, sMSINFO2, sMSINFO, sBuf) AndAlso f_FileExists(sBuf & "\MSINFO32.EXE") Then
+            If Class5.RegQueryString(gHKEY_LOCAL_MACHINE, sMSINFO2, sMSINFO, sBuf) AndAlso Class5.smethod_5(sBuf & "\MSINFO32.EXE") Then
                 sBuf = sBuf & "\MSINFO32.EXE"
             Else
                 GoTo errLabel
@@ -73,7 +73,7 @@ errLabel:
         Dim sBuf As String
 
         ' Load form strings
-        common.ResourceLoadFormStrings(Me)
+        Class5.common_0.ResourceLoadFormStrings(Me)
 
         ' Get the small versions to use on the screen
         icoImage.Image = My.Forms.frmMain.Icon.ToBitmap
@@ -87,16 +87,16 @@ errLabel:
             ' Value 2 marks an evaluation copy, whose name comes from Name75. Other copies read
             ' key "1" and fall back to Name71 when it comes back empty.
             If lJustUpgraded <> 2 Then
-                sBuf = GetINIString("WinPIM", "Register6", "1", "jalvatix[URET]")
+                sBuf = Class5.smethod_1("WinPIM", "Register6", "1", "jalvatix[URET]")
                 If sBuf = "" Then
                     ' Labels treat a single & as an access-key marker, so doubling keeps
                     ' ampersands in the name visible.
-                    lblRegister.Text = Class8.smethod_2(20105) & Replace(GetINIString("WinPIM", "Register6", "Name71", ""), "&", "&&")
+                    lblRegister.Text = Class8.smethod_2(20105) & Replace(Class5.smethod_1("WinPIM", "Register6", "Name71", ""), "&", "&&")
                 Else
                     lblRegister.Text = Class8.smethod_2(20105) & Replace(sBuf, "&", "&&")
                 End If
             Else
-                lblRegister.Text = Class8.smethod_2(20105) & Replace(GetINIString("WinPIM", "Register6", "Name75", ""), "&", "&&")
+                lblRegister.Text = Class8.smethod_2(20105) & Replace(Class5.smethod_1("WinPIM", "Register6", "Name75", ""), "&", "&&")
             End If
         End If
 
@@ -110,50 +110,50 @@ errLabel:
         End Select
 
         ' Activate about dialog. 
-        common.PlaySound(WinPIM15.Common.YQSound.YQ_DEFAULT, 9)
+        Class5.common_0.PlaySound(WinPIM15.Common.YQSound.YQ_DEFAULT, 9)
 
     End Sub
 
     Private Sub frmAbout_FormClosed(ByVal eventSender As Object, ByVal eventArgs As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
 
         ' Activate sound
-        common.PlaySound(WinPIM15.Common.YQSound.YQ_DEFAULT, 4)
+        Class5.common_0.PlaySound(WinPIM15.Common.YQSound.YQ_DEFAULT, 4)
 
     End Sub
 
     Private Sub hlblEMail_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles hlblEMail.Click
 
-        LaunchAddress("WinPIM Support <support@organizer.example>", 1)
+        Class5.smethod_17("WinPIM Support <support@organizer.example>", 1)
 
     End Sub
 
     Private Sub hlblWeb_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles hlblWeb.Click
 
-        LaunchAddress("www.organizer.example", 2)
+        Class5.smethod_17("www.organizer.example", 2)
 
     End Sub
 
     Private Sub HyperLabel1_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles HyperLabel1.Click
 
-        LaunchAddress("www.organizer-net.example", 2)
+        Class5.smethod_17("www.organizer-net.example", 2)
 
     End Sub
 
     Private Sub hlblWeb_LinkClicked(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles hlblWeb.LinkClicked
 
-        LaunchAddress("www.organizer.example", 2)
+        Class5.smethod_17("www.organizer.example", 2)
 
     End Sub
 
     Private Sub HyperLabel1_LinkClicked(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles HyperLabel1.LinkClicked
 
-        LaunchAddress("www.organizer-net.example", 2)
+        Class5.smethod_17("www.organizer-net.example", 2)
 
     End Sub
 
     Private Sub HyperLabel2_LinkClicked(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles hlblEMail.LinkClicked
 
-        LaunchAddress("WinPIM Support <support@organizer.example>", 1)
+        Class5.smethod_17("WinPIM Support <support@organizer.example>", 1)
 
     End Sub
 

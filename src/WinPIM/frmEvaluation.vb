@@ -36,7 +36,7 @@ Friend Class frmEvaluation
             Edition = 2
         End If
         blnFreeEdition = (Edition = 0)
-        Common.WriteIniSetting("WinPIM", "Setting", "UseEdition", Edition) 'エディションをiniファイルに保存する。
+        Class5.smethod_2("WinPIM", "Setting", "UseEdition", Edition) 'エディションをiniファイルに保存する。
         ' The message holds three tab-separated fields; the last is blnFreeEdition as text.
         frmMain.txtMsg.Text = strStatus1 & vbTab & strStatus2 & vbTab & blnFreeEdition
         Me.Close() 'フォームを閉じる
@@ -49,7 +49,7 @@ Friend Class frmEvaluation
     '■Remarks
     ' 
     Private Sub cmdHelp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdHelp.Click
-        Common.ShowHelp(Me, 260)
+        Class5.smethod_15(Me, 260)
     End Sub
 
     '■ cmdOrder_Click
@@ -102,13 +102,13 @@ Friend Class frmEvaluation
         'フォームのアイコンを解除
         Me.Icon = Nothing
 
-        Common.objCommon.ResourceLoadFormStrings(Me)
+        Class5.common_0.ResourceLoadFormStrings(Me)
         '残り日数
         Dim egg As Integer = Common.GetRemainingDays()
         lblUses.Text = Class8.smethod_1(22407, egg, "", "")
 
         'iniファイルから使用するエディションを取得
-        Select Case Common.ReadIniSetting("WinPIM", "Setting", "UseEdition", 1)
+        Select Case Class5.smethod_1("WinPIM", "Setting", "UseEdition", 1)
             Case 0
                 '無料版の設定
                 optFree.Checked = True

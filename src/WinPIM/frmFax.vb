@@ -68,10 +68,10 @@ Partial Friend Class frmFax
 
     Private Sub frmFax_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
         Me.Icon = Nothing
-        gCommon.ResourceLoadFormStrings(Me)
+        Class5.common_0.ResourceLoadFormStrings(Me)
         cmdCover.Height = cboCover.Height
         cmdFile.Height = txtFile.Height
-        txtName.Text = gContactHelper.CombineNames(gDBContact.GetField(DBContact.ContactFields.cwztxm), gDBContact.GetField(DBContact.ContactFields.cwzt))
+        txtName.Text = gContactHelper.CombineNames(Class5.dbcontact_0.GetField(DBContact.ContactFields.cwztxm), Class5.dbcontact_0.GetField(DBContact.ContactFields.cwzt))
         GetCoverfilesByFileSystem()
     End Sub
 
@@ -98,14 +98,14 @@ Partial Friend Class frmFax
                 Next
             End If
             ' The saved cover is restored only when the common cover folder exists.
-            cboCover.Text = GetAppSetting("Setting", "FaxCover", "")
+            cboCover.Text = Class5.smethod_86("Setting", "FaxCover", "")
         End If
 
     End Sub
 
     Private Sub frmFax_FormClosed(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         ' Runs on every close, including Cancel, so an empty box overwrites the remembered cover.
-        SaveAppSetting("Setting", "FaxCover", cboCover.Text)
+        Class5.smethod_87("Setting", "FaxCover", cboCover.Text)
     End Sub
 
 End Class

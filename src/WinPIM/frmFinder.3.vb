@@ -126,7 +126,7 @@ Partial Friend Class frmFinder
               .Items.Add(Class8.smethod_2(21253))
               For TmpLong = 3 To 11
                 ' The NT_3 to NT_11 labels fall back to a numbered default, 1 to 9.
-                .Items.Add(GetOrganization("Calendar", "NT_" & CStr(TmpLong), Class8.smethod_2(21254) & " " & CStr(TmpLong - 2)))
+                .Items.Add(Class5.smethod_86("Calendar", "NT_" & CStr(TmpLong), Class8.smethod_2(21254) & " " & CStr(TmpLong - 2)))
               Next
 
             Case 1, 2, 20, 21
@@ -397,17 +397,17 @@ End Sub
 			tmpQuery = "Parent=" & txtGroup.Tag
 		ElseIf txtGroup.Tag > 0 Then
       ' 找出其下所有階層
-      tmpObj = ModMain.dbmail_0
+      tmpObj = Class5.dbmail_0
       ' recID must hold a comma-separated list of folder IDs after this call, since it is placed
       ' straight into the in-clause.
       GetAllQuery(tmpObj, CInt(txtGroup.Tag), recID)
-      ModMain.dbmail_0 = tmpObj
+      Class5.dbmail_0 = tmpObj
       tmpQuery = "Parent in (" & recID & ")"
 		Else '全部
 			Return ""
 		End If
 
-		tmpBuff = ModMain.dbmail_0.Query("select ROWID from main where " & tmpQuery)
+		tmpBuff = Class5.dbmail_0.Query("select ROWID from main where " & tmpQuery)
 
 		' Query separates ROWIDs with null characters. Each one becomes a quote-comma-quote, so
 		' "4\07" turns into '4','7'.

@@ -40,7 +40,7 @@ Partial Friend Class frmFinder
 
         ' TipsTime is in seconds and AutoPopDelay is in milliseconds. The default 10 gives 10000
         ' ms.
-        cTT.AutoPopDelay = CDbl(SettingsRead("Setting", "TipsTime", 10)) * 1000
+        cTT.AutoPopDelay = CDbl(Class5.smethod_86("Setting", "TipsTime", 10)) * 1000
         cTT.SetToolTip(lvReport, " ")
         cTT.Tag = ""
         ' Set only after every setup step above has run. FormClosed clears it again.
@@ -196,7 +196,7 @@ Partial Friend Class frmFinder
                 Case 7
                     ' On page 7 the Tag holds the type code, so the record id is obtained through
                     ' smethod_52 from the item's Name.
-                    smethod_52(lvItem.Name, all)
+                    Class5.smethod_113(lvItem.Name, all)
                     Select Case lvItem.Tag
                         Case 30110S
                             Call Class5.dbcontact_0.Show(all, False, "", "")
@@ -382,7 +382,7 @@ Partial Friend Class frmFinder
                 ' Pages 6 and up mix record types. The id is taken from the Name and the type from
                 ' the Tag.
                 If Not ((TabStrip.SelectedIndex + 1) < 6) Then
-                    smethod_52(item.Name, all)
+                    Class5.smethod_113(item.Name, all)
                     Select Case CInt(item.Tag)
                         Case 30110
                             builders1.Append(all & ",")
@@ -397,7 +397,7 @@ Partial Friend Class frmFinder
                                 ' appointment's Except list through smethod_55.
                                 If item.Name Like "E*" Then
                                     Dim strExcept As String = Class5.dbappointment_0.Query("select Except from main where rowid=" & all)
-                                    smethod_55(strExcept, CStr(item.SubItems(1).Tag), ",")
+                                    Class5.smethod_47(strExcept, CStr(item.SubItems(1).Tag), ",")
                                     Class5.dbappointment_0.Execute("update main set Except='" & Replace(strExcept, "'", "''") & "' where rowid=" & all, False)
                                 Else
                                     builders2.Append(all & ",")

@@ -15,13 +15,13 @@ Friend Class frmFlash
         ' The back color must equal the transparency key, so the transparent bitmap pixels show
         ' that color and the form drops it.
         Me.TransparencyKey = colBack
-        common.ResourceLoadFormStrings(Me)
+        Class5.common_0.ResourceLoadFormStrings(Me)
         Cursor = System.Windows.Forms.Cursors.WaitCursor
         If Not bolShowShare Then
 
         
             lblRegister.Text = Class8.smethod_2(20105)
-            Dim Reg As String = ReadSetting_Renamed("WinPIM", "Register6", "1", "sampleuser[URET]")
+            Dim Reg As String = Class5.smethod_1("WinPIM", "Register6", "1", "sampleuser[URET]")
             If Reg = "" Then
                 ' Ampersands are doubled so the label shows them instead of treating them as
                 ' mnemonic prefixes.

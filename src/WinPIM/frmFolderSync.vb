@@ -21,11 +21,11 @@ Partial Public Class frmFolderSync
         ' never confirmed. bytData starts at 0.
         For i = 0 To Me.lstItem.Items.Count - 1
             If lstItem.Items(i).Checked Then
-                SetDatatoByte(bytData, CShort(i))
+                Class5.smethod_38(bytData, CShort(i))
             End If
         Next
 
-        SetSetting("SyncFolder", "Sync_Items", CObj(bytData))
+        Class5.smethod_87("SyncFolder", "Sync_Items", CObj(bytData))
 
     End Sub
 
@@ -47,11 +47,11 @@ Partial Public Class frmFolderSync
         Dim X As Integer
 
         'リソースロード
-        gCommon.ResourceLoadFormStrings(Me)
+        Class5.common_0.ResourceLoadFormStrings(Me)
 
         For i = 1 To 12
-            strPath = GetRegSetting("WinPIM", "RecentDataFolder", "DataFolder" & CStr(i), "")
-            If (strPath <> "") And (strPath <> gUser.DataFolder) Then
+            strPath = Class5.smethod_1("WinPIM", "RecentDataFolder", "DataFolder" & CStr(i), "")
+            If (strPath <> "") And (strPath <> Class5.user_0.DataFolder) Then
                 bolSW = True
                 If gRunMode = 1 Then
                     ' True for a drive-relative path such as "C:data". These paths and network
@@ -103,7 +103,7 @@ Partial Public Class frmFolderSync
             X += 4
 
             ret = cboPath.Handle
-            SendMessageByLong(ret.ToInt32, 352, X, 0)
+            Class5.SendMessageA_1(ret.ToInt32, 352, X, 0)
 
         Next
 
@@ -168,7 +168,7 @@ Partial Public Class frmFolderSync
                     strPath &= "\"
                 End If
 
-                If strPath <> gUser.DataFolder Then
+                If strPath <> Class5.user_0.DataFolder Then
                     If cboPath.Items.Contains(strPath) = False Then
                         cboPath.Items.Add(strPath)
                     End If
@@ -223,10 +223,10 @@ Partial Public Class frmFolderSync
                 ' Settings are written only after a successful login. Sync_Folder stores the combo
                 ' text, not the path as changed by FixPath.
                 If DB.Login(cboUser.Text, txtPass.Text, "") <> -1 Then
-                    SetSetting("SyncFolder", "Sync_Folder", cboPath.Text)
-                    SetSetting("SyncFolder", "Sync_User", cboUser.Text)
-                    SetSetting("SyncFolder", "Sync_PWD", EncryptPassword(txtPass.Text))
-                    SetSetting("SyncFolder", "Sync_Auto", CObj(Me.cboSync.SelectedIndex))
+                    Class5.smethod_87("SyncFolder", "Sync_Folder", cboPath.Text)
+                    Class5.smethod_87("SyncFolder", "Sync_User", cboUser.Text)
+                    Class5.smethod_87("SyncFolder", "Sync_PWD", EncryptPassword(txtPass.Text))
+                    Class5.smethod_87("SyncFolder", "Sync_Auto", CObj(Me.cboSync.SelectedIndex))
 
                     DB.CloseDB()
                 Else
@@ -244,7 +244,7 @@ Partial Public Class frmFolderSync
     End Sub
 
     Private Sub cmdHelp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdHelp.Click
-        ShowHelp(Me, 1001)
+        Class5.smethod_15(Me, 1001)
     End Sub
 
     'キーイベント

@@ -78,13 +78,13 @@ Partial Friend Class frmLogin
         ' When started with a mailto: command line, the mail folder setting takes precedence over
         ' the recent list.
         If LCase(Command()) Like "mailto:*" Then
-            Me.strDataFolder = GetRegister("WinPIM", "Setting", "MailFolder", "")
+            Me.strDataFolder = Class5.smethod_1("WinPIM", "Setting", "MailFolder", "")
         End If
 
         If Me.strDataFolder = "" Then
             ' The 12 recent slots are searched in order and the first filled one wins.
             For i As Short = 1 To 12
-                Dim strFolder As String = GetRegister("WinPIM", "RecentDataFolder", "DataFolder" & CStr(i), "")
+                Dim strFolder As String = Class5.smethod_1("WinPIM", "RecentDataFolder", "DataFolder" & CStr(i), "")
                 If strFolder <> "" Then
                     Me.strDataFolder = strFolder
                     Exit For
@@ -94,12 +94,12 @@ Partial Friend Class frmLogin
 
         ' A colon without ":\" marks a server address such as "host:6512"; a drive path like
         ' "C:\Data" counts as local.
-        G_bNetworkDB = ((InStr(Me.strDataFolder, ":") <> 0) And (InStr(Me.strDataFolder, ":\") = 0))
+        Class5.bool_0 = ((InStr(Me.strDataFolder, ":") <> 0) And (InStr(Me.strDataFolder, ":\") = 0))
     End Sub
 
 
     Private Sub frmLogin_HelpRequested(ByVal sender As Object, ByVal hlpevent As System.Windows.Forms.HelpEventArgs) Handles Me.HelpRequested
-        ShowHelp(Me, intHelpID)
+        Class5.smethod_15(Me, intHelpID)
     End Sub
 
 
@@ -146,7 +146,7 @@ Partial Friend Class frmLogin
 
 
     Private Sub frmLogin_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
-        gCommon.ResourceLoadFormStrings(Me)
+        Class5.common_0.ResourceLoadFormStrings(Me)
 
         Me.Icon = Nothing
         picLogo_Paint()
@@ -164,7 +164,7 @@ Partial Friend Class frmLogin
     Public Sub FilterDb()
         Call Get_MailFolder()
         If G_ReadOnlyMode Then
-            strDataFolder = g_strDefaultDataFolder
+            strDataFolder = Class5.string_2
         End If
         Retrieve_DataFolder(strDataFolder)
 
@@ -183,15 +183,15 @@ Partial Friend Class frmLogin
         Dim b As Boolean
 
         cboUser.Items.Clear()
-        user.DataFolder = g_strDefaultDataFolder
-        If user.DataFolder = "" Then
-            MsgBox(Class8.smethod_1(20725, g_strDefaultDataFolder, "", ""), MsgBoxStyle.Exclamation)
+        Class5.user_0.DataFolder = Class5.string_2
+        If Class5.user_0.DataFolder = "" Then
+            MsgBox(Class8.smethod_1(20725, Class5.string_2, "", ""), MsgBoxStyle.Exclamation)
             Exit Sub
         End If
 
         ' The list is tab-separated triples; the third field is a flag, and users whose flag is
         ' true are left out.
-        s = Split(user.GetUsersList, vbTab)
+        s = Split(Class5.user_0.GetUsersList, vbTab)
         If UBound(s) > 0 Then
             For p = 0 To UBound(s) Step 3
                 b = False
@@ -226,24 +226,24 @@ Partial Friend Class frmLogin
         If InStr(strDB, "@") > 0 And InStr(strDB, ":") > 0 Then
             Dim n As Integer = InStr(strDB, ":")
             Dim strAccount As String = VB.Left(strDB, n - 1)
-            Dim strServer As String = Registry_Retrieve("Get2", strAccount, SaveIniStr(GetRegister("WinPIM", "Setting", "Server_" & strAccount, "")), "", False)
+            Dim strServer As String = Class5.LookupServer("Get2", strAccount, Class5.StringEncode(Class5.smethod_1("WinPIM", "Setting", "Server_" & strAccount, "")), "", False)
             If InStr(strServer, ".") <> 0 Then
                 G_strUserNameDB = strDB
-                UnSaveIniStr(G_strUserNameDB)
+                Class5.StringDecode(G_strUserNameDB)
                 strDB = strServer
             End If
 
         End If
 
         strDataFolder = strDB
-        g_strDefaultDataFolder = strDB
-        UnSaveIniStr(g_strDefaultDataFolder)
+        Class5.string_2 = strDB
+        Class5.StringDecode(Class5.string_2)
 
         ' A password typed for the previous location must not carry over.
         txtPassword.Text = ""
         ' Same rule as in Get_MailFolder: "host:6512" is a network database, "C:\Data" is a local
         ' folder.
-        G_bNetworkDB = ((InStr(g_strDefaultDataFolder, ":") <> 0) And (InStr(g_strDefaultDataFolder, ":\") = 0))
+        Class5.bool_0 = ((InStr(Class5.string_2, ":") <> 0) And (InStr(Class5.string_2, ":\") = 0))
 
         GetUser()
 
@@ -251,7 +251,7 @@ Partial Friend Class frmLogin
         ' network database.
         If cboUser.Items.Count <> 0 Then
             ShowRecent()
-        ElseIf user.DataFolder <> "" And (DB_Tenant_Exists(g_strDefaultDataFolder) Or G_bNetworkDB) Then
+        ElseIf Class5.user_0.DataFolder <> "" And (DB_Tenant_Exists(Class5.string_2) Or Class5.bool_0) Then
             'Add first user
             AddNewUser()
         End If
@@ -264,7 +264,7 @@ Partial Friend Class frmLogin
 
 
     Private Sub MenuItem3_Click(ByVal eventSender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs)
-        ShowHelp(Me, 1024)
+        Class5.smethod_15(Me, 1024)
     End Sub
 
 
@@ -289,7 +289,7 @@ Partial Friend Class frmLogin
             Dim s As String
             Dim n As ToolStripItem
 
-            s = GetRegister("WinPIM", "RecentDataFolder", "DataFolder" & CStr(i), "")
+            s = Class5.smethod_1("WinPIM", "RecentDataFolder", "DataFolder" & CStr(i), "")
             If s = "" Then Continue For
             n = ContextMenuStrip1.Items.Add(s)
             ' The current location is shown bold, whether it matches as a folder or as an account
@@ -344,10 +344,10 @@ Partial Friend Class frmLogin
     Private Sub MenuItem1_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
         If CancelRemove Then
             For i As Short = 1 To 12
-                If GetRegister("WinPIM", "RecentDataFolder", "DataFolder" & CStr(i), "") = sender.text Then
+                If Class5.smethod_1("WinPIM", "RecentDataFolder", "DataFolder" & CStr(i), "") = sender.text Then
                     ' Only the first matching slot is emptied; the slot stays in place as an empty
                     ' string.
-                    SaveRegister("WinPIM", "RecentDataFolder", "DataFolder" & CStr(i), "")
+                    Class5.smethod_2("WinPIM", "RecentDataFolder", "DataFolder" & CStr(i), "")
                     Exit For
                 End If
             Next i

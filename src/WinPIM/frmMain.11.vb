@@ -448,7 +448,7 @@ Partial Friend Class frmMain
             End If
         End If
 
-        WinPIM.Class5.smethod_52(Me.lvTask.Columns.Item(e.Column).Name, int_25)
+        WinPIM.Class5.smethod_113(Me.lvTask.Columns.Item(e.Column).Name, int_25)
         ' Enum1_0 never receives 100; that value is replaced by 9.
         If int_25 = 100 Then int_25 = 9
         WinPIM.Class5.class7_0.Enum1_0 = int_25

@@ -80,7 +80,7 @@ Partial Friend Class frmMain
 		If short_116 = 13 Then
 			rowId = lvMail.FocusedItem.Tag
 		ElseIf short_116 <= 6 Then 
-			Call smethod_52((lvListView.FocusedItem.Name), rowId)
+			Call Class5.smethod_113((lvListView.FocusedItem.Name), rowId)
 			isContact = True
 		Else
 			rowId = lvTask.FocusedItem.Tag

@@ -61,7 +61,7 @@ Implements IMessageFilter
                     sSpot(icats) = ",0" & vbTab & vcats(0) & ","
                 Else
 
-                    dbAppointments.GetBuffer(vcats(0))
+                    Class5.dbappointment_0.GetBuffer(vcats(0))
                     If InCurDay(dAt, vcats(0)) Then
                         If Not Holiday(vcats(0)) Then
                             DefaultMonthDaySubject(g, CStr(vcats(0)), rect.Left, rect.Top, cH - 4, rect.Bottom - rect.Top, True, InCurrentDay(CStr(vcats(0))), InStillDay(CStr(vcats(0))))
@@ -105,7 +105,7 @@ Implements IMessageFilter
                         DefaultMonthDaySubject(g, CStr(vcats(i)), rect.Left, iTop, cH - 4, typSpots.iDaySpotHeight, False, False, False)
                     Else
 
-                        dbAppointments.GetBuffer(vcats(i))
+                        Class5.dbappointment_0.GetBuffer(vcats(i))
                         If InCurDay(dAt, vcats(i)) Then
                             ' A holiday takes a row here even though it is drawn as a background
                             ' image, not as a row.
@@ -116,7 +116,7 @@ Implements IMessageFilter
                                 If Holiday(CStr(vcats(i))) Then
                                     ' Only the date parts count, so a holiday starting and ending
                                     ' on the same day gives 0 and no further arrows are drawn.
-                                    iDays = CInt(DateDiff(DateInterval.Day, CDate(dbAppointments.GetBufferField(DBAppointment.AppointmentFields.StartDate)).Date, CDate(dbAppointments.GetBufferField(DBAppointment.AppointmentFields.EndDate)).Date))
+                                    iDays = CInt(DateDiff(DateInterval.Day, CDate(Class5.dbappointment_0.GetBufferField(DBAppointment.AppointmentFields.StartDate)).Date, CDate(Class5.dbappointment_0.GetBufferField(DBAppointment.AppointmentFields.EndDate)).Date))
                                     For iDay = 1 To iDays
                                         Call cal_getRect(dAt.AddDays(iDay), rectNext)
                                         g.DrawImage(colDeleted("DOWN"), rectNext.Right - 16 + 1, rectNext.Bottom - 8 + 1)

@@ -44,9 +44,9 @@ Partial Friend Class frmMain
                 Case 34
                     DatGoDate = DateAdd(DateInterval.Month, 1, m_CalandarStartDate)
                 Case 35
-                    DatGoDate = ECommon.DateInSameMonth(m_CalandarStartDate, -1)
+                    DatGoDate = Class5.common_0.DateInSameMonth(m_CalandarStartDate, -1)
                 Case 36
-                    DatGoDate = ECommon.DateInSameMonth(m_CalandarStartDate, 1)
+                    DatGoDate = Class5.common_0.DateInSameMonth(m_CalandarStartDate, 1)
                 Case 37
                     DatGoDate = m_CalandarStartDate.AddDays(-1)
                 Case 38
@@ -151,7 +151,7 @@ Partial Friend Class frmMain
         picCal.SetBounds(0, 0, PanelClient.Panel2.Width, PanelClient.Panel2.Height)
         gfxCal = picCal.CreateGraphics()
 
-        DClass.ResetMaxSort2(Today)
+        Class5.class6_0.ResetMaxSort2(Today)
         P = 20
         iHight = 20
         ' The left column gets 60% of the width left after three 20 px margins. A width of 1060
@@ -165,7 +165,7 @@ Partial Friend Class frmMain
         iHight = iHight + lblCaption.Height + 5
 
         dateToday = Today
-        DClass.GetMaxSort2(strSql)
+        Class5.class6_0.GetMaxSort2(strSql)
 
         ' The TodayDays setting lists that many days, starting today.
         For x = 0 To CShort(GetSetting("Setting", "TodayDays", 5)) - 1
@@ -278,7 +278,7 @@ Partial Friend Class frmMain
 
         EClass.ReplaceStar(strSql)
 
-        Dim s As String = GlobalTask.Query(strSql & " Order By SortValue")
+        Dim s As String = Class5.dbtask_0.Query(strSql & " Order By SortValue")
 
         ' An empty result means no tasks at this level, and Split would otherwise yield one empty
         ' row.
@@ -347,7 +347,7 @@ Partial Friend Class frmMain
         Select Case sender.Tag
 
             Case "NewMail"
-                GlobalMail.NewWindow("", 0, False)
+                Class5.dbmail_0.NewWindow("", 0, False)
 
             Case "Mail"
                 ActivateButton(13)
@@ -364,9 +364,9 @@ Partial Friend Class frmMain
                 tvMail.SelectedNode = tvMail.Nodes.Find("outbox", True)(0)
 
             Case "NewAppointment"
-                DClass.NewWindow(Today.Date, "", Date.MinValue, Date.MinValue, 0, "", "", "")
+                Class5.class6_0.NewWindow(Today.Date, "", Date.MinValue, Date.MinValue, 0, "", "", "")
             Case "NewTask"
-                GlobalTask.NewWindow("", "", "", 0, "", #12:00:00 PM#, False)
+                Class5.dbtask_0.NewWindow("", "", "", 0, "", #12:00:00 PM#, False)
             Case "Calendar"
                 ActivateButton(7)
             Case "Task"
@@ -377,7 +377,7 @@ Partial Friend Class frmMain
                 ' Keys starting with "A" carry the date in characters 2 to 9 as year, month and
                 ' day.
                 If strKey Like "A*" Then
-                    DClass.DayCalendarPreview2(intIndex, 0, DateSerial(Mid(strKey, 2, 4), Mid(strKey, 6, 2), Mid(strKey, 8, 2)), False)
+                    Class5.class6_0.DayCalendarPreview2(intIndex, 0, DateSerial(Mid(strKey, 2, 4), Mid(strKey, 6, 2), Mid(strKey, 8, 2)), False)
                 Else
                     EClass.DisplayLastWindow(intIndex, False)
                 End If

@@ -15,7 +15,7 @@ Partial Friend Class frmMain
 
         If e.Button = System.Windows.Forms.MouseButtons.Left Then
             Dim isContact As Boolean
-            DBUtil.smethod_113(CType(sender.tag, String), rowId)
+            Class5.smethod_113(CType(sender.tag, String), rowId)
             isContact = (sender.tag Like "CT_*")
             Dim isMail As Boolean
             isMail = (sender.tag Like "M_*")
@@ -29,12 +29,12 @@ Partial Friend Class frmMain
                 If Not isContact Then
 
                     If isMail Then
-                        DBUtil.dbmail_0.Show(rowId, False, "")
+                        Class5.dbmail_0.Show(rowId, False, "")
                     Else
-                        DBUtil.dbtask_0.Show(rowId, False)
+                        Class5.dbtask_0.Show(rowId, False)
                     End If
                 Else
-                    DBUtil.dbcontact_0.Show(rowId, False, "", "")
+                    Class5.dbcontact_0.Show(rowId, False, "", "")
                 End If
                 Exit Sub
             End If
@@ -44,11 +44,11 @@ Partial Friend Class frmMain
                 ' Both branches rewrite TaskDate to today. Only the TaskTag value and the text
                 ' style differ between reopening and completing.
                 If Not CType(sender.checked, Boolean) Then
-                    DBUtil.dbcontact_0.Execute("update main set TaskDate='" & DBUtil.smethod_90(Today.Date, False) & "',TaskTag=" & DBUtil.class9_0.method_15(0, False) & " where ROWID=" & rowId, True)
+                    Class5.dbcontact_0.Execute("update main set TaskDate='" & Class5.smethod_90(Today.Date, False) & "',TaskTag=" & Class5.class9_0.method_15(0, False) & " where ROWID=" & rowId, True)
                     newFont = New System.Drawing.Font(picCal.Font, FontStyle.Regular)
                     sender.forecolor = System.Drawing.Color.Black
                 Else
-                    DBUtil.dbcontact_0.Execute("update main set TaskDate='" & DBUtil.smethod_90(Today.Date, False) & "',TaskTag=" & DBUtil.class9_0.method_15(0, True) & " where ROWID=" & rowId, True)
+                    Class5.dbcontact_0.Execute("update main set TaskDate='" & Class5.smethod_90(Today.Date, False) & "',TaskTag=" & Class5.class9_0.method_15(0, True) & " where ROWID=" & rowId, True)
                     newFont = New System.Drawing.Font(picCal.Font, FontStyle.Strikeout)
                     sender.forecolor = System.Drawing.Color.Gray
                 End If
@@ -57,11 +57,11 @@ Partial Friend Class frmMain
                 sender.font = newFont
             ElseIf isMail Then
                 If Not CType(sender.checked, Boolean) Then
-                    DBUtil.dbmail_0.Execute("update main set TaskDate='" & DBUtil.smethod_90(Today.Date, False) & "',TaskTag=" & DBUtil.class9_0.method_15(0, False) & " where ROWID=" & rowId, True)
+                    Class5.dbmail_0.Execute("update main set TaskDate='" & Class5.smethod_90(Today.Date, False) & "',TaskTag=" & Class5.class9_0.method_15(0, False) & " where ROWID=" & rowId, True)
                     newFont = New System.Drawing.Font(picCal.Font, FontStyle.Regular)
                     sender.forecolor = System.Drawing.Color.Black
                 Else
-                    DBUtil.dbmail_0.Execute("update main set TaskDate='" & DBUtil.smethod_90(Today.Date, False) & "',TaskTag=" & DBUtil.class9_0.method_15(0, True) & " where ROWID=" & rowId, True)
+                    Class5.dbmail_0.Execute("update main set TaskDate='" & Class5.smethod_90(Today.Date, False) & "',TaskTag=" & Class5.class9_0.method_15(0, True) & " where ROWID=" & rowId, True)
                     newFont = New System.Drawing.Font(picCal.Font, FontStyle.Strikeout)
                     sender.forecolor = System.Drawing.Color.Gray
                 End If
@@ -70,14 +70,14 @@ Partial Friend Class frmMain
                 If Not CType(sender.checked, Boolean) Then
                     ' Reopening a task resets Status to 0 and clears DateCompleted, so it shows as
                     ' open again.
-                    DBUtil.dbtask_0.Execute("update main set Status=0,DateCompleted='' where ROWID=" & rowId, True)
+                    Class5.dbtask_0.Execute("update main set Status=0,DateCompleted='' where ROWID=" & rowId, True)
                 Else
                     int_12 = rowId
                     method_226()
                 End If
                 ' The column order must match the indexes method_314 reads: End at 3, Status at 5,
                 ' Importance at 7, Style at 8, Subject at 9.
-                queryResult = DBUtil.dbtask_0.Query("select ROWID,Body,Start,End,DateCompleted,Status,Type,Importance,Style,Subject from main where ROWID=" & rowId)
+                queryResult = Class5.dbtask_0.Query("select ROWID,Body,Start,End,DateCompleted,Status,Type,Importance,Style,Subject from main where ROWID=" & rowId)
                 method_314(Split(queryResult, Chr(1)), sender)
 
             End If
@@ -88,7 +88,7 @@ Partial Friend Class frmMain
         Dim taskBox As New System.Windows.Forms.CheckBox
         method_308(taskBox)
         font_0 = picCal.Font
-        Dim caption As String = DBUtil.smethod_64(CType(row(9), String), row(1))
+        Dim caption As String = Class5.smethod_64(CType(row(9), String), row(1))
         ' A Status of 2 means the task is done. It drives the strikeout, the check mark and the
         ' overdue test.
         Dim isDone As Boolean = (row(5) = 2)
@@ -103,7 +103,7 @@ Partial Friend Class frmMain
         Else
             font_0 = Support.FontChangeStrikeout(font_0, True)
         End If
-        dueDate = DBUtil.smethod_63(CType(row(3), String))
+        dueDate = Class5.smethod_63(CType(row(3), String))
         ' The default Date value means no due date, so no date is appended and the item cannot be
         ' overdue.
         If dueDate <> #12:00:00 AM# Then
@@ -142,8 +142,8 @@ Partial Friend Class frmMain
         taskBox.Tag = "TC_" & row(0)
         taskBox.Font = Me.font_0
         taskBox.SetBounds(CInt(xPos), (yPos + 5), (itemWidth - 5), Me.int_7)
-        taskBox.ForeColor = DBUtil.class7_0.method_23(row(8), row(5), row(7), row(5))
-        taskBox.BackColor = DBUtil.class7_0.method_24(row(8), row(5), row(7), row(5))
+        taskBox.ForeColor = Class5.class7_0.method_23(row(8), row(5), row(7), row(5))
+        taskBox.BackColor = Class5.class7_0.method_24(row(8), row(5), row(7), row(5))
         ' A lone "&" would be taken as a mnemonic prefix and hidden, so it is doubled.
         taskBox.Text = Replace(caption, "&", "&&")
         If row(5) = 2 Then
@@ -159,8 +159,8 @@ Partial Friend Class frmMain
 
         font_0 = picCal.Font
 
-        Dim caption As String = DBUtil.smethod_64(CType(row(9), String), row(1))
-        Dim dueDate As Date = DBUtil.smethod_63(CType(row(3), String))
+        Dim caption As String = Class5.smethod_64(CType(row(9), String), row(1))
+        Dim dueDate As Date = Class5.smethod_63(CType(row(3), String))
         If dueDate <> #12:00:00 AM# Then
             caption = caption & " (" & dueDate.ToShortDateString & ")"
             If (dueDate < Today) And Not (row(5) = 2) Then
@@ -182,8 +182,8 @@ Partial Friend Class frmMain
 
         With taskBox
             .Font = font_0
-            .ForeColor = DBUtil.class7_0.method_23(row(8), row(5), row(7), row(5))
-            .BackColor = DBUtil.class7_0.method_24(row(8), row(5), row(7), row(5))
+            .ForeColor = Class5.class7_0.method_23(row(8), row(5), row(7), row(5))
+            .BackColor = Class5.class7_0.method_24(row(8), row(5), row(7), row(5))
             .Text = Replace(caption, "&", "&&")
             If row(5) = 2 Then .CheckState = CheckState.Checked
         End With
@@ -195,14 +195,14 @@ Partial Friend Class frmMain
         method_308(contactBox)
         font_0 = picCal.Font
 
-        Dim caption As String = Class8.smethod_2(30110) & ": " & DBUtil.smethod_64(DBUtil.class12_0.method_30(DBContact.ContactFields.FirstName), DBUtil.class12_0.method_30(DBContact.ContactFields.LastName))
+        Dim caption As String = Class8.smethod_2(30110) & ": " & Class5.smethod_64(Class5.class12_0.method_30(DBContact.ContactFields.FirstName), Class5.class12_0.method_30(DBContact.ContactFields.LastName))
         Dim dueDate As Date
         Dim status As Integer
 
-        status = DBUtil.class12_0.method_30(DBContact.ContactFields.Status)
+        status = Class5.class12_0.method_30(DBContact.ContactFields.Status)
         ' The due date is TaskDate moved by a number of days that method_16 derives from the
         ' status.
-        dueDate = DateAdd(DateInterval.Day, DBUtil.class9_0.method_16(status), DBUtil.class12_0.method_30(DBContact.ContactFields.TaskDate))
+        dueDate = DateAdd(DateInterval.Day, Class5.class9_0.method_16(status), Class5.class12_0.method_30(DBContact.ContactFields.TaskDate))
         If dueDate <> #12:00:00 AM# Then
             caption = caption & " (" & dueDate.ToShortDateString & ")"
             ' Bit value 2 of the status marks a contact follow-up as done.
@@ -241,11 +241,11 @@ Partial Friend Class frmMain
         Dim mailBox As New System.Windows.Forms.CheckBox
         method_308(mailBox)
         font_0 = picCal.Font
-        Dim caption As String = Class8.smethod_2(10414) & ": " & DBUtil.class9_0.method_14(DBMail.EMailFields.Sender)
+        Dim caption As String = Class8.smethod_2(10414) & ": " & Class5.class9_0.method_14(DBMail.EMailFields.Sender)
         Dim dueDate As Date
         Dim status As Integer
-        status = DBUtil.class9_0.method_14(DBMail.EMailFields.Status)
-        dueDate = DateAdd(DateInterval.Day, DBUtil.class9_0.method_16(status), DBUtil.class9_0.method_14(DBMail.EMailFields.TaskDate))
+        status = Class5.class9_0.method_14(DBMail.EMailFields.Status)
+        dueDate = DateAdd(DateInterval.Day, Class5.class9_0.method_16(status), Class5.class9_0.method_14(DBMail.EMailFields.TaskDate))
         If dueDate <> #12:00:00 AM# Then
             caption = caption & " (" & dueDate.ToShortDateString & ")"
             ' Bit value 2 of the status marks a mail follow-up as done, the same as for contacts.

@@ -15,7 +15,7 @@ Partial Class frmMain
 
     Private Sub lvPlan_DragEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles lvPlan.DragEnter
         ' When short_116 is 7, any dragged data is accepted as a copy.
-        If shortPIM15.short_116 = 7 Then
+        If Class5.short_116 = 7 Then
             e.Effect = DragDropEffects.Copy
         Else
             ' This format name must match the one DoDragDrop_Calendar puts in the DataObject, or
@@ -38,7 +38,7 @@ Partial Class frmMain
         Dim DragDrop_item As ListViewItem
 
         ' Dragging is disabled while bool_3 is False.
-        If shortPIM15.bool_3 = False Then Exit Sub
+        If Class5.bool_3 = False Then Exit Sub
 
         ' SelectedItems is late-bound on dragSource. A count of 0 gives an empty array.
         ReDim ListViewItems(CInt(dragSource.SelectedItems.Count - 1))
@@ -67,11 +67,11 @@ Partial Class frmMain
             ' Contact rows get no context menu.
             If Not lvPlan.FocusedItem.Name Like "Contact_*" Then
                 If lvPlan.Items.Count <> 0 Then
-                    shortPIM15.smethod_113(lvPlan.FocusedItem.Name, i)
+                    Class5.smethod_113(lvPlan.FocusedItem.Name, i)
                 End If
                 ' When short_116 is 7 the task menu is shown and the id goes to int_12. Otherwise
                 ' the calendar menu is used with int_9.
-                If shortPIM15.short_116 <> 7 Then
+                If Class5.short_116 <> 7 Then
                     int_9 = i
                     CalendarItemMenu.Show(lvPlan, e.X, e.Y)
                 Else
@@ -102,12 +102,12 @@ Partial Class frmMain
         ' Weekday counts from short_4 as the first day, so Today - Weekday + 2 is the second day
         ' of the current week. With Sunday first and Today a Wednesday (weekday 4), this gives
         ' Monday, two days back.
-        method_223(Today.AddDays(-Weekday(Today, shortPIM15.short_4) + 2), 4, False, False)
+        method_223(Today.AddDays(-Weekday(Today, Class5.short_4) + 2), 4, False, False)
     End Sub
 
     Private Sub mTagNextWeek_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mTagNextWeek.Click
         ' The same start day as above, plus 7 days.
-        method_223(Today.AddDays(-Weekday(Today, shortPIM15.short_4) + 2 + 7), 4, False, False)
+        method_223(Today.AddDays(-Weekday(Today, Class5.short_4) + 2 + 7), 4, False, False)
     End Sub
 
     Private Sub mTagNoDate_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mTagNoDate.Click
@@ -125,7 +125,7 @@ Partial Class frmMain
 
     Private Sub mTagCustomize_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mTagCustomize.Click
         Dim newdate As Date
-        newdate = shortPIM15.dbappointment_0.SelectDate(Nothing, "")
+        newdate = Class5.dbappointment_0.SelectDate(Nothing, "")
         ' A default Date means no date was picked.
         If newdate = Nothing Then Exit Sub
         method_223(newdate, 0, False, False)
@@ -145,7 +145,7 @@ Partial Class frmMain
 
         Dim item As ToolStripItem
 
-        Dim b As String = shortPIM15.dbmail_0.Categories
+        Dim b As String = Class5.dbmail_0.Categories
         If b <> "" Then
             cats = Split(b, ",")
             For i As Integer = 0 To UBound(cats)
@@ -165,7 +165,7 @@ Partial Class frmMain
     Private Function CategoryColumnGet() As Integer
         For i As Integer = 0 To lvMail.Columns.Count - 1
             Dim newPOS As Integer
-            shortPIM15.smethod_113(lvMail.Columns(i).Name, newPOS)
+            Class5.smethod_113(lvMail.Columns(i).Name, newPOS)
             ' The category column is the one whose name maps to 20 through smethod_113. If no
             ' column matches, the function ends without Return and yields 0.
             If newPOS = 20 Then Return i
@@ -177,7 +177,7 @@ Partial Class frmMain
         Dim i As Integer = CategoryColumnGet()
         Dim idsToUpdate As String
 
-        idsToUpdate = shortPIM15.smethod_49(lvMail)
+        idsToUpdate = Class5.smethod_49(lvMail)
         For k As Integer = 0 To lvMail.Items.Count - 1
             If lvMail.Items(k).Selected Then
                 ' A row can have fewer subitems than the category column index. In that case the
@@ -201,13 +201,13 @@ Partial Class frmMain
             ' Category names are turned into their ROWIDs. Rows come back separated by vbNullChar,
             ' so ids 3 and 5 arrive as "3" vbNullChar "5" and are stored as ",3,5,". Each id then
             ' sits between two commas.
-            categoryList = shortPIM15.dbmail_0.Query("select ROWID from Categories where Name in ('" & Replace(categoryList, ",", "','") & "')")
+            categoryList = Class5.dbmail_0.Query("select ROWID from Categories where Name in ('" & Replace(categoryList, ",", "','") & "')")
             categoryList = "," & Replace(categoryList, vbNullChar, ",") & ","
         End If
 
         ' The ids "7,9" become "'7','9'" for the IN list. An empty categoryList stores an empty
         ' Categories value.
-        shortPIM15.dbmail_0.Execute("update [main] set Categories='" & categoryList & "' where ROWID in ('" & Replace(idsToUpdate, ",", "','") & "')", False)
+        Class5.dbmail_0.Execute("update [main] set Categories='" & categoryList & "' where ROWID in ('" & Replace(idsToUpdate, ",", "','") & "')", False)
 
     End Sub
 
@@ -226,10 +226,10 @@ Partial Class frmMain
 
         ' After a confirmed choice, the focused record is written directly. When lvMail.method_9()
         ' returns 1, the selection-wide update below is skipped.
-        If common_0.SelectCategory(shortPIM15.dbmail_0, cats) Then
-            shortPIM15.dbmail_0.SetPointer(lvMail.FocusedItem.Tag)
-            shortPIM15.dbmail_0.SetField(DBMail.EMailFields.Categories, cats)
-            shortPIM15.dbmail_0.Update(lvMail.FocusedItem.Tag, "", Nothing)
+        If common_0.SelectCategory(Class5.dbmail_0, cats) Then
+            Class5.dbmail_0.SetPointer(lvMail.FocusedItem.Tag)
+            Class5.dbmail_0.SetField(DBMail.EMailFields.Categories, cats)
+            Class5.dbmail_0.Update(lvMail.FocusedItem.Tag, "", Nothing)
             If lvMail.method_9() = 1 Then Exit Sub
         End If
 
@@ -237,7 +237,7 @@ Partial Class frmMain
     End Sub
 
     Private Sub mMailNew_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mMailNew.Click
-        shortPIM15.dbmail_0.NewWindow("", 0, False)
+        Class5.dbmail_0.NewWindow("", 0, False)
     End Sub
 
     Private Sub mMailSendReceive_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mMailSendReceive.Click
@@ -253,7 +253,7 @@ Partial Class frmMain
     End Sub
 
     Private Sub mMailPrint_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mMailPrint.Click
-        If shortPIM15.short_116 = 13 Then
+        If Class5.short_116 = 13 Then
             method_352()
         Else
             method_439(13, int_13)
@@ -261,7 +261,7 @@ Partial Class frmMain
     End Sub
 
     Private Sub mNotePrint_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mNotePrint.Click
-        If shortPIM15.short_116 = 11 Then
+        If Class5.short_116 = 11 Then
             method_352()
         Else
             method_439(12, int_15)
@@ -282,7 +282,7 @@ Partial Class frmMain
 
             Dim folderId As Integer
 
-            With shortPIM15.dbmail_0
+            With Class5.dbmail_0
                 .Group = 0
                 .NewMail()
                 .SetField(DBMail.EMailFields.Mailbox, 0)
@@ -298,16 +298,16 @@ Partial Class frmMain
             If tnList.Length <> 0 Then
                 tnnew = tnList(0)
             Else
-                tnnew = New TreeNode(shortPIM15.dbmail_0.GetField(DBMail.EMailFields.Subject))
+                tnnew = New TreeNode(Class5.dbmail_0.GetField(DBMail.EMailFields.Subject))
                 tnnew.Tag = folderId
                 tnnew.ImageKey = "Folder"
                 tnnew.SelectedImageKey = "Folder"
                 tnnew.Name = "C_" & folderId
                 ' Parent 0 means a top-level folder, which goes under the "folder" root node.
-                If shortPIM15.dbmail_0.Parent = 0 Then
+                If Class5.dbmail_0.Parent = 0 Then
                     tnparent = tvMail.Nodes.Item("folder")
                 Else
-                    tnparent = tvMail.Nodes.Find("C_" & shortPIM15.dbmail_0.Parent, True)(0)
+                    tnparent = tvMail.Nodes.Find("C_" & Class5.dbmail_0.Parent, True)(0)
                 End If
                 tnparent.Nodes.Add(tnnew)
             End If
@@ -324,8 +324,8 @@ Partial Class frmMain
     Private Sub FolderCreate_Note(ByVal sender As Object, ByVal e As EventArgs)
         ' When bool_2 is set and a non-root node is selected, smethod_19 runs and no folder is
         ' created.
-        If shortPIM15.bool_2 = True AndAlso tvInfo.SelectedNode.Parent Is Nothing = False Then
-            shortPIM15.smethod_19()
+        If Class5.bool_2 = True AndAlso tvInfo.SelectedNode.Parent Is Nothing = False Then
+            Class5.smethod_19()
             Exit Sub
         End If
 
@@ -334,7 +334,7 @@ Partial Class frmMain
         Dim tnparent As TreeNode
         Dim noteId As Integer
 
-        With shortPIM15.dbnote_0
+        With Class5.dbnote_0
             Dim Parent As Integer
             ' A selected folder supplies the parent group, with tag 0 mapped to group 1. Any other
             ' selection also uses group 1.
@@ -348,10 +348,10 @@ Partial Class frmMain
             .SetField(DBNote.NoteFields.Subject, Class8.smethod_2(30130))
             .SetField(DBNote.NoteFields.DateStart, Now)
             ' A nonzero "Private" setting stamps ClassName and ProgID with string_4.
-            If shortPIM15.smethod_86("Setting", "Private", 0) = 0 Then
+            If Class5.smethod_86("Setting", "Private", 0) = 0 Then
             Else
-                .SetField(DBNote.NoteFields.ClassName, shortPIM15.string_4)
-                .SetField(DBNote.NoteFields.ProgID, shortPIM15.string_4)
+                .SetField(DBNote.NoteFields.ClassName, Class5.string_4)
+                .SetField(DBNote.NoteFields.ProgID, Class5.string_4)
             End If
             .SetField(DBNote.NoteFields.CodePage, 9)
             .SetField(DBNote.NoteFields.Group, Parent)
@@ -359,16 +359,16 @@ Partial Class frmMain
         End With
 
         If tvInfo.Nodes.Find("C_" & noteId, True).Length = 0 Then
-            tnnew = New TreeNode(shortPIM15.dbnote_0.GetField(DBNote.NoteFields.Subject))
+            tnnew = New TreeNode(Class5.dbnote_0.GetField(DBNote.NoteFields.Subject))
             tnnew.Tag = noteId
             tnnew.ImageKey = "Folder"
             tnnew.SelectedImageKey = "Folder"
             tnnew.Name = "C_" & noteId
             ' Group 1 is displayed under the root node "C_0".
-            If shortPIM15.dbnote_0.Parent = 1 Then
+            If Class5.dbnote_0.Parent = 1 Then
                 tnparent = tvInfo.Nodes.Item("C_0")
             Else
-                tnparent = tvInfo.Nodes.Find("C_" & shortPIM15.dbnote_0.Parent, True)(0)
+                tnparent = tvInfo.Nodes.Find("C_" & Class5.dbnote_0.Parent, True)(0)
             End If
             tnparent.Nodes.Add(tnnew)
         Else
@@ -383,7 +383,7 @@ Partial Class frmMain
     End Sub
 
     Private Function FolderMove_DropAllowed(ByVal folderType As Integer, ByVal parentId As Integer) As Boolean
-        Dim fti As shortPIM15.FolderType_Info
+        Dim fti As Class5.FolderType_Info
 
         ' isRoot is taken before id 1 is remapped to 0, so only a real 0 counts as the root. Group
         ' 1 is shown under node "C_0", the same mapping FolderCreate_Note uses.
@@ -394,25 +394,25 @@ Partial Class frmMain
 
         Dim i As Integer
         ' If no entry has this type, the loop leaves i at Count + 1 and the drop is refused.
-        For i = 1 To shortPIM15.collection_0.Count
-            fti = shortPIM15.collection_0(i)
+        For i = 1 To Class5.collection_0.Count
+            fti = Class5.collection_0(i)
             If fti.type_ = folderType Then
                 Exit For
             End If
         Next i
 
-        If i > shortPIM15.collection_0.Count Then Return False
+        If i > Class5.collection_0.Count Then Return False
 
         'Check to see if it is a child of itself
         If fti.isTreeView_ Then
 
             Dim tn1, tn2 As TreeNode
-            tn1 = shortPIM15.treeView_0.Nodes.Find("C_" & CStr(parentId), True)(0)
+            tn1 = Class5.treeView_0.Nodes.Find("C_" & CStr(parentId), True)(0)
             ' The drop is refused when the target is inside the cut folder's subtree, is its
             ' current parent, or is the folder itself. collection_0 is 1-based, so (1) is its
             ' first id.
-            tn2 = shortPIM15.treeView_0.Nodes.Find("C_" & fti.collection_0(1), True)(0)
-            If tn1.FullPath Like tn2.FullPath & shortPIM15.treeView_0.PathSeparator & "*" _
+            tn2 = Class5.treeView_0.Nodes.Find("C_" & fti.collection_0(1), True)(0)
+            If tn1.FullPath Like tn2.FullPath & Class5.treeView_0.PathSeparator & "*" _
              Or tn1.Name = tn2.Parent.Name _
              Or tn2.Name = tn1.Name Then
                 Return False
@@ -439,11 +439,11 @@ Partial Class frmMain
 
         ' These defaults are set before the Select. The mail case then overrides mFolderEmpty and
         ' mFolderIMAP for the selected node.
-        mFolderProp.Visible = shortPIM15.short_116 <> 13
-        mFolderEmpty.Visible = shortPIM15.short_116 = 13
-        mFolderIMAP.Visible = shortPIM15.short_116 = 13
+        mFolderProp.Visible = Class5.short_116 <> 13
+        mFolderEmpty.Visible = Class5.short_116 = 13
+        mFolderIMAP.Visible = Class5.short_116 = 13
 
-        Select Case shortPIM15.short_116
+        Select Case Class5.short_116
 
             Case 13
 
@@ -456,7 +456,7 @@ Partial Class frmMain
                     Dim accountNumber As Integer = class9_0.method_31(Nothing)
                     Dim s As String
                     Dim nameWithoutFlag As String
-                    s = shortPIM15.smethod_86("MailAccount" & accountNumber, "NotSelectable", "")
+                    s = Class5.smethod_86("MailAccount" & accountNumber, "NotSelectable", "")
                     ' The "folder_<account>\" prefix is stripped. For account 2,
                     ' "folder_2\Work/Old" becomes "Work/Old", which is then looked up as
                     ' "?Work/Old?" in the NotSelectable list.
@@ -530,7 +530,7 @@ Partial Class frmMain
     Private Sub mFolderDelete_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mFolderDelete.Click
         Dim ids As String
 
-        Select Case shortPIM15.short_116
+        Select Case Class5.short_116
             Case Is < 7
                 mContactDel_Click(sender, e)
 
@@ -551,7 +551,7 @@ Partial Class frmMain
                     Dim list As String
                     ' Each returned row is "ROWID" Chr(1) "Tag", and rows are separated by
                     ' vbNullChar. The split below depends on that layout.
-                    list = shortPIM15.dbnote_0.Query("select ROWID,Tag from main where Tag like '%" + itemsFound + "%'")
+                    list = Class5.dbnote_0.Query("select ROWID,Tag from main where Tag like '%" + itemsFound + "%'")
 
                     Dim lists() As String
                     lists = Split(list, vbNullChar)
@@ -576,12 +576,12 @@ Partial Class frmMain
 
                         ' smethod_47 collects each ROWID into ids, which limits the WHERE clause
                         ' to the rows that have a CASE branch.
-                        shortPIM15.smethod_47(ids, vals(0), ",", False)
+                        Class5.smethod_47(ids, vals(0), ",", False)
                     Next
                     sql = sql & " end where rowid in (" & ids & ")"
 
                     ' phew... now run this update
-                    shortPIM15.dbnote_0.Execute(sql, True)
+                    Class5.dbnote_0.Execute(sql, True)
 
                     Dim tn1 As TreeNode
                     ' The node to reselect is the next sibling, then the previous one, then the
@@ -597,7 +597,7 @@ Partial Class frmMain
                         tn1 = tvInfo.SelectedNode.NextNode
                     End If
 
-                    shortPIM15.smethod_87("Memo", "SelectedNodeKey", tn1.Name)
+                    Class5.smethod_87("Memo", "SelectedNodeKey", tn1.Name)
                     DBInfo_ON(True)
                 Else
                     mNoteDelete_Click(sender, e)
@@ -614,7 +614,7 @@ Partial Class frmMain
     End Sub
 
     Private Sub mFolderRename_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mFolderRename.Click
-        Select Case shortPIM15.short_116
+        Select Case Class5.short_116
             Case Is < 7
                 ' Renaming is delegated to the tree of the active view.
                 tvTreeView.method_2()

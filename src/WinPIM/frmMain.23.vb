@@ -10,7 +10,7 @@ Partial Friend Class frmMain
     Implements System.Windows.Forms.IMessageFilter
 
     Private Sub MenuItem_35_Activate(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem_35.Activate
-        Shell(g_AppPath & "fix15.exe", AppWinStyle.NormalFocus)
+        Shell(Class5.string_29 & "fix15.exe", AppWinStyle.NormalFocus)
     End Sub
 
     Private Sub MenuItem_36_Activate(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem_36.Activate
@@ -63,12 +63,12 @@ Partial Friend Class frmMain
         ' passed.
         If lvListView.FocusedItem IsNot Nothing Then
             lvCodeToId(lvListView.FocusedItem.Name, FocusID)
-            g_ContactDBase.ShowRelation(g_ContactDBase.Query("select UID from main where rowid=" & FocusID))
+            Class5.dbcontact_0.ShowRelation(Class5.dbcontact_0.Query("select UID from main where rowid=" & FocusID))
         ElseIf lvListView.SelectedCount() > 0 Then
             lvCodeToId(lvListView.SelectedItems(0).Name, lvIndex)
-            g_ContactDBase.ShowRelation(g_ContactDBase.Query("select UID from main where rowid=" & lvIndex))
+            Class5.dbcontact_0.ShowRelation(Class5.dbcontact_0.Query("select UID from main where rowid=" & lvIndex))
         Else
-            g_ContactDBase.ShowRelation("")
+            Class5.dbcontact_0.ShowRelation("")
         End If
     End Sub
 
@@ -78,7 +78,7 @@ Partial Friend Class frmMain
 
     Private Sub Popup_8_BeforePopup(ByVal sender As Object, ByVal e As Divelements.SandRibbon.BeforePopupEventArgs) Handles Popup_8.BeforePopup
         If IsNumeric(MenuItem_46.Text) Then
-            common.ResourceLoadRibbonStrings(sender.Items(0))
+            Class5.common_0.ResourceLoadRibbonStrings(sender.Items(0))
         End If
         MenuItem_46.Checked = g_bOtherDays
     End Sub
@@ -86,7 +86,7 @@ Partial Friend Class frmMain
     Private Sub MenuItem_46_Activate(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem_46.Activate
         MenuItem_46.Checked = Not MenuItem_46.Checked
         g_bOtherDays = MenuItem_46.Checked
-        RegWrite("Setting", "OtherDays", g_bOtherDays)
+        Class5.smethod_87("Setting", "OtherDays", g_bOtherDays)
         ' The custom view is rebuilt only when none of the fixed week, work-week or day views is
         ' active.
         If Not (g_bViewWeek7 Or g_bViewWorkWeek5 Or g_bViewDay1) Then
@@ -138,7 +138,7 @@ Partial Friend Class frmMain
                             ElseIf lvItem.Name Like "Time_*" Then
                                 lvType = 1
                             Else
-                                Select Case g_iCurrentView
+                                Select Case Class5.short_116
                                     Case 7
                                         lvType = 1
                                     Case 9
@@ -162,23 +162,23 @@ Partial Friend Class frmMain
                                 cTT.Tag = lvType & lvItem.Name
                                 Select Case lvType
                                     Case 1 'Calendar
-                                        tips = g_clsCalendarView.lvViewTips(lvIndex)
-                                        cTT.ToolTipTitle = g_CalendarDBase.GetBufferField(DBAppointment.AppointmentFields.subject)
+                                        tips = Class5.class6_0.lvViewTips(lvIndex)
+                                        cTT.ToolTipTitle = Class5.dbappointment_0.GetBufferField(DBAppointment.AppointmentFields.subject)
                                     Case 2 'Task
-                                        tips = g_clsTaskView.lvViewTips(lvIndex)
-                                        cTT.ToolTipTitle = g_clsTaskView.GetField(DBTask.TaskFields.Subject)
+                                        tips = Class5.class7_0.lvViewTips(lvIndex)
+                                        cTT.ToolTipTitle = Class5.class7_0.GetField(DBTask.TaskFields.Subject)
                                     Case 3 'Mail
-                                        tips = g_clsMailView.lvViewTips(lvIndex)
-                                        cTT.ToolTipTitle = g_clsMailView.GetField(DBMail.EMailFields.Subject)
+                                        tips = Class5.class9_0.lvViewTips(lvIndex)
+                                        cTT.ToolTipTitle = Class5.class9_0.GetField(DBMail.EMailFields.Subject)
                                     Case 4 'Contact
                                         Dim tvKey As String
                                         tvKey = tvTreeView.SelectedNode.Name
-                                        tips = g_ContactDBase.Tips(lvIndex, IIf(tvKey = "C_0" Or tvKey = "Recent" Or tvKey = "search", True, False) Or IsInGroup(lvItem), True, False, False, ttHeader)
+                                        tips = Class5.dbcontact_0.Tips(lvIndex, IIf(tvKey = "C_0" Or tvKey = "Recent" Or tvKey = "search", True, False) Or IsInGroup(lvItem), True, False, False, ttHeader)
                                         cTT.ToolTipTitle = ttHeader
                                     Case 5 'Info
                                         If Not tvInfo.SelectedNode.Name Like "Info*" Then
-                                            tips = g_NoteDBase.Tips(lvIndex, CBool(g_strCurCBGNoteFolders <> "") Or IsInGroup(lvItem) Or tvInfo.SelectedNode.Name = "C_0")
-                                            cTT.ToolTipTitle = g_NoteDBase.GetField(DBNote.NoteFields.Subject)
+                                            tips = Class5.dbnote_0.Tips(lvIndex, CBool(g_strCurCBGNoteFolders <> "") Or IsInGroup(lvItem) Or tvInfo.SelectedNode.Name = "C_0")
+                                            cTT.ToolTipTitle = Class5.dbnote_0.GetField(DBNote.NoteFields.Subject)
                                         Else
                                             e.Cancel = True
                                         End If
@@ -233,7 +233,7 @@ Partial Friend Class frmMain
         lvNav.Visible = MenuItem_71.Checked
         ' A call with Nothing for e toggles the view without saving the setting.
         If Not e Is Nothing Then
-            RegWrite("Contact", "ListGroup", MenuItem_71.Checked)
+            Class5.smethod_87("Contact", "ListGroup", MenuItem_71.Checked)
         End If
 
         ' Layout is redone before ShowGroups changes so the list and lvNav match the new
@@ -244,8 +244,8 @@ Partial Friend Class frmMain
 
     Private Sub PanelPreview_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles PanelPreview.Resize
         ' No layout happens before the program path is set or while the window is in the tray.
-        If g_ProgramPath = "" Or g_bInTray Then Exit Sub
-        If g_iCurrentView <= 6 Then
+        If Class5.string_29 = "" Or g_bInTray Then Exit Sub
+        If Class5.short_116 <= 6 Then
             If MenuItem_71.Checked Then
                 ' lvNav sits at the right edge with its own width. Example: panel 800, lvNav 120
                 ' puts the list at width 680 and lvNav at x 680.
@@ -256,7 +256,7 @@ Partial Friend Class frmMain
             End If
         End If
 
-        If g_iCurrentView = 7 Then
+        If Class5.short_116 = 7 Then
             If picCal.Visible Then
                 If g_bViewWorkWeek5 Then
                     Calendar_SetCalView_SelectWeek()
@@ -299,8 +299,8 @@ Partial Friend Class frmMain
 
     Private Sub MenuItem_72_Activate(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem_72.Activate
         MenuItem_72.Checked = Not MenuItem_72.Checked
-        RegWrite("Contact", "ListGroupHideIndex", MenuItem_72.Checked)
-        g_clsContactView.ShowSelectedItems()
+        Class5.smethod_87("Contact", "ListGroupHideIndex", MenuItem_72.Checked)
+        Class5.class12_0.ShowSelectedItems()
     End Sub
 
     Private Sub picBarHeader_DragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles picBarHeader.DragDrop
@@ -496,12 +496,12 @@ Partial Friend Class frmMain
         ' Weekday returns 1 for the configured first day, so this is the second day of the current
         ' week. Example: Sunday first and today Wednesday gives Weekday 4, so two days back,
         ' Monday.
-        lvTaskMenu_Click(Today.AddDays(-Weekday(Today, g_iFirstDayOfWeek) + 2), 4, False, False)
+        lvTaskMenu_Click(Today.AddDays(-Weekday(Today, Class5.short_4) + 2), 4, False, False)
     End Sub
 
     Private Sub mContactTagNextWeek_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mContactTagNextWeek.Click
         ' The same day one week later.
-        lvTaskMenu_Click(Today.AddDays(-Weekday(Today, g_iFirstDayOfWeek) + 2 + 7), 4, False, False)
+        lvTaskMenu_Click(Today.AddDays(-Weekday(Today, Class5.short_4) + 2 + 7), 4, False, False)
     End Sub
 
     Private Sub mContactTagNoDate_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mContactTagNoDate.Click
@@ -519,7 +519,7 @@ Partial Friend Class frmMain
     End Sub
 
     Private Sub mContactTagCustomize_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mContactTagCustomize.Click
-        Dim iDate As Date = g_CalendarDBase.SelectDate(Nothing, "")
+        Dim iDate As Date = Class5.dbappointment_0.SelectDate(Nothing, "")
         ' A Nothing date counts as no choice, and the item is left unchanged.
         If iDate = Nothing Then Exit Sub
         lvTaskMenu_Click(iDate, 0, False, False)
@@ -534,11 +534,11 @@ Partial Friend Class frmMain
     End Sub
 
     Private Sub mMailTagThisWeek_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mMailTagThisWeek.Click
-        lvTaskMenu_Click(Today.AddDays(-Weekday(Today, g_iFirstDayOfWeek) + 2), 4, False, False)
+        lvTaskMenu_Click(Today.AddDays(-Weekday(Today, Class5.short_4) + 2), 4, False, False)
     End Sub
 
     Private Sub mMailTagNextWeek_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mMailTagNextWeek.Click
-        lvTaskMenu_Click(Today.AddDays(-Weekday(Today, g_iFirstDayOfWeek) + 2 + 7), 4, False, False)
+        lvTaskMenu_Click(Today.AddDays(-Weekday(Today, Class5.short_4) + 2 + 7), 4, False, False)
     End Sub
 
     Private Sub mMailTagNoDate_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mMailTagNoDate.Click
@@ -554,7 +554,7 @@ Partial Friend Class frmMain
     End Sub
 
     Private Sub mMailTagCustomize_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mMailTagCustomize.Click
-        Dim iDate As Date = g_CalendarDBase.SelectDate(Nothing, "")
+        Dim iDate As Date = Class5.dbappointment_0.SelectDate(Nothing, "")
         If iDate = Nothing Then Exit Sub
         lvTaskMenu_Click(iDate, 0, False, False)
     End Sub
@@ -571,7 +571,7 @@ Partial Friend Class frmMain
             ' A point outside the day cells yields the default date, which ends the drop.
             Dim dt As Date = CType(.HitTest(ptClientCoords.X, ptClientCoords.Y), MonthCalendar.HitTestInfo).Time
             If dt = Nothing Then Exit Sub
-            Select Case g_iCurrentView
+            Select Case Class5.short_116
                 Case 7
                     ' A drop from another source opens a menu to pick the action. The date and the
                     ' menu state are stored first for that menu's handlers.
@@ -596,7 +596,7 @@ Partial Friend Class frmMain
     End Sub
 
     Private Sub dpNav_DragEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles dpNav.DragEnter
-        Select Case g_iCurrentView
+        Select Case Class5.short_116
             Case 7
                 ' The effect shown depends on the view and on whether lvPlan is the drag source.
                 If lvPlan.Focused Then
@@ -633,19 +633,19 @@ Partial Friend Class frmMain
         g_bViewWorkWeek5 = False
         g_bViewWeek7 = True
         ' The current view is reset so it no longer equals 7 when SwitchView(7) runs.
-        g_iCurrentView = -1
+        Class5.short_116 = -1
         blnCalendarDayTail = False
         SwitchView(7)
     End Sub
 
     Private Sub Popup_9_BeforePopup(ByVal sender As Object, ByVal e As Divelements.SandRibbon.BeforePopupEventArgs) Handles Popup_9.BeforePopup
         If IsNumeric(MenuItem_49.Text) Then
-            common.ResourceLoadRibbonStrings(sender.Items(0))
+            Class5.common_0.ResourceLoadRibbonStrings(sender.Items(0))
         End If
         Dim lvIndex As Integer
         ' The setting 0 checks the first pair of items and 1 the second. Any other value leaves
         ' all four unchecked.
-        lvIndex = RegRead("Calendar", "WeekDefault", "0")
+        lvIndex = Class5.smethod_86("Calendar", "WeekDefault", "0")
         MenuItem_76.Checked = (lvIndex = 0)
         MenuItem_77.Checked = (lvIndex = 1)
         MenuItem_49.Checked = (lvIndex = 0)

@@ -9,13 +9,13 @@ Partial Class frmMain
 
     Private Sub MenuItem_76_Activate(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem_76.Activate
 
-        WriteIniFile("Calendar", "WeekDefault", 0)
+        Class5.smethod_87("Calendar", "WeekDefault", 0)
 
     End Sub
 
     Private Sub MenuItem_77_Activate(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem_77.Activate
 
-        WriteIniFile("Calendar", "WeekDefault", 1)
+        Class5.smethod_87("Calendar", "WeekDefault", 1)
 
     End Sub
 
@@ -25,7 +25,7 @@ Partial Class frmMain
         bool_10 = False
         bool_8 = True
 
-        CurrentView = -1
+        Class5.short_116 = -1
 
         bool_13 = True
         Call method_15(7)
@@ -39,7 +39,7 @@ Partial Class frmMain
             .TabStrip.SelectedIndex = 5
             ' The finder's method_12 runs only when the RecycleBin setting is 1. A missing setting
             ' defaults to -1.
-            If ReadSetting("WinPIM", "Setting", "RecycleBin", CStr(-1)) = 1 Then .method_12()
+            If Class5.smethod_1("WinPIM", "Setting", "RecycleBin", CStr(-1)) = 1 Then .method_12()
             .txtFind.Focus()
         End With
 
@@ -51,7 +51,7 @@ Partial Class frmMain
     ''' </summary>
     Private Sub method_421(ByVal sender As Object, ByVal e As DragEventArgs) Handles sbStatusBar.DragDrop
 
-        Select Case CurrentView
+        Select Case Class5.short_116
 
             ' Views below 7 show contacts. This case is tested before Case 7, so view 7 itself
             ' falls through to the later case.
@@ -150,28 +150,28 @@ Partial Class frmMain
 
         Dim strText As String
 
-        If Not commonUtil.InputBoxEx(Class8.smethod_2(50148), strText, Class8.smethod_2(50147), "") Then Return
+        If Not Class5.common_0.InputBoxEx(Class8.smethod_2(50148), strText, Class8.smethod_2(50147), "") Then Return
 
-        If CheckReadOnly() Then Return
+        If Class5.smethod_19() Then Return
 
-        Dim strSubscribe As String = ReadIniFile("Calendar", "Subscribe", "")
+        Dim strSubscribe As String = Class5.smethod_86("Calendar", "Subscribe", "")
         ' This is a case-insensitive substring test, so any URL contained in the stored list
         ' counts as already subscribed.
         If InStr(strSubscribe, strText, CompareMethod.Text) Then Return
 
         Call AddToList(strSubscribe, strText, ",", False)
-        Call WriteIniFile("Calendar", "Subscribe", strSubscribe)
+        Call Class5.smethod_87("Calendar", "Subscribe", strSubscribe)
 
         Dim strKey As String = method_171(strText)
         ' CalendarKeys keeps each key wrapped in double commas. Starting empty and adding k1 then
         ' k2 gives ",,k1,," and then ",,k1,,k2,,".
-        If calendarDownloader.CalendarKeys <> "" Then
-            calendarDownloader.CalendarKeys = calendarDownloader.CalendarKeys & strKey & ",,"
-        ElseIf calendarDownloader.CalendarKeys = "" Then
-            calendarDownloader.CalendarKeys = ",," & strKey & ",,"
+        If Class5.class6_0.CalendarKeys <> "" Then
+            Class5.class6_0.CalendarKeys = Class5.class6_0.CalendarKeys & strKey & ",,"
+        ElseIf Class5.class6_0.CalendarKeys = "" Then
+            Class5.class6_0.CalendarKeys = ",," & strKey & ",,"
         End If
         ' An empty value is what makes method_423 treat this key as new and download it.
-        Call WriteIniFile("Calendar", strKey, "")
+        Call Class5.smethod_87("Calendar", strKey, "")
 
         ' Only one refresh thread runs at a time. If one is still alive, no second thread is
         ' started.
@@ -195,7 +195,7 @@ Partial Class frmMain
         ' stop the others.
         On Error Resume Next
 
-        Dim strSubscribe As String = ReadIniFile("Calendar", "Subscribe", "")
+        Dim strSubscribe As String = Class5.smethod_86("Calendar", "Subscribe", "")
         If strSubscribe = "" Then Return
 
         Dim strSplitSubscribe() As String = Split(strSubscribe, ",")
@@ -208,18 +208,18 @@ Partial Class frmMain
         For i = 0 To UBound(strSplitSubscribe)
 
             strKey = method_171(strSplitSubscribe(i))
-            Dim str_Value As String = ReadIniFile("Calendar", strKey, "")
+            Dim str_Value As String = Class5.smethod_86("Calendar", strKey, "")
             ' An empty value marks a newly added URL. It is downloaded once, and if the download
             ' fails the URL is removed from the subscription list.
             If str_Value = "" Then
-                If calendarDownloader.DownloadCalendar(strSplitSubscribe(i), strName, strFile) Then
+                If Class5.class6_0.DownloadCalendar(strSplitSubscribe(i), strName, strFile) Then
                     bChanged = True
-                    Call WriteIniFile("Calendar", strKey, Now() & vbTab & strName & vbTab & strSplitSubscribe(i) & vbTab & "0" & vbTab & strFile)
+                    Call Class5.smethod_87("Calendar", strKey, Now() & vbTab & strName & vbTab & strSplitSubscribe(i) & vbTab & "0" & vbTab & strFile)
                 Else
                     ' The loop walks the array that was already split, so taking the URL out of
                     ' strSubscribe does not shift the remaining iterations.
-                    RemoveFromList(strSubscribe, strSplitSubscribe(i), ",")
-                    Call WriteIniFile("Calendar", "Subscribe", strSubscribe)
+                    Class5.RemoveItem(strSubscribe, strSplitSubscribe(i), ",")
+                    Call Class5.smethod_87("Calendar", "Subscribe", strSubscribe)
                 End If
                 ' New entries are written with the current time, so the age check below does not
                 ' refresh them again in the same pass.
@@ -233,13 +233,13 @@ Partial Class frmMain
 
             ' Calendars whose stored time is one hour or less before now, as counted by DateDiff,
             ' are skipped.
-            If DateDiff(DateInterval.Hour, ToDateValue(str_Arr(0)), Now) <= 1 Then Continue For
+            If DateDiff(DateInterval.Hour, Class5.smethod_63(str_Arr(0)), Now) <= 1 Then Continue For
 
-            If calendarDownloader.DownloadCalendar(strSplitSubscribe(i), strName, strFile) Then
+            If Class5.class6_0.DownloadCalendar(strSplitSubscribe(i), strName, strFile) Then
                 ' Only the timestamp changes. Name, URL, style and file keep their stored values.
                 str_Arr(0) = Now()
                 bChanged = True
-                Call WriteIniFile("Calendar", strKey, Join(str_Arr, vbTab))
+                Call Class5.smethod_87("Calendar", strKey, Join(str_Arr, vbTab))
             End If
 
         Next
@@ -269,7 +269,7 @@ Partial Class frmMain
     Private Sub iCalMenu_Opening(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles iCalMenu.Opening
 
         ' Numeric menu text means the resource strings have not been loaded into the menu yet.
-        If IsNumeric(mICalDel.Text) Then commonUtil.ResourceLoadMenuStrings(iCalMenu)
+        If IsNumeric(mICalDel.Text) Then Class5.common_0.ResourceLoadMenuStrings(iCalMenu)
         ' The style list is rebuilt on every opening, so old items and their handlers do not pile
         ' up.
         mICalStyle.DropDownItems.Clear()
@@ -279,7 +279,7 @@ Partial Class frmMain
         ' Three fixed styles come first, then nine named ones (NT_3 to NT_11), twelve in all. Each
         ' item's Tag is its position, 0 to 11, which method_425 stores as the style.
         For i = 3 To 11
-            strStyle = strStyle & vbTab & ReadIniValue("Calendar", "NT_" & i, Class8.smethod_2(21254) & " " & (i - 2))
+            strStyle = strStyle & vbTab & Class5.smethod_86("Calendar", "NT_" & i, Class8.smethod_2(21254) & " " & (i - 2))
         Next
 
         Dim str() As String = Split(strStyle, vbTab)
@@ -298,14 +298,14 @@ Partial Class frmMain
     ''' </summary>
     Private Sub method_425(ByVal sender As Object, ByVal e As System.EventArgs)
 
-        Dim strIniFile As String = ReadIniFile("Calendar", Mid(iCalMenu.Tag.Name, 5), "")
+        Dim strIniFile As String = Class5.smethod_86("Calendar", Mid(iCalMenu.Tag.Name, 5), "")
         Dim strSplit() As String = Split(strIniFile, vbTab)
         ' Padding guarantees index 3 exists even for short or empty entries.
         If strSplit.Length < 4 Then ReDim Preserve strSplit(4)
 
         strSplit(3) = sender.tag
 
-        Call WriteIniFile("Calendar", Mid(iCalMenu.Tag.Name, 5), Join(strSplit, vbTab))
+        Call Class5.smethod_87("Calendar", Mid(iCalMenu.Tag.Name, 5), Join(strSplit, vbTab))
 
         ' The style is also written to every appointment row with this calendar's URL. Quotes are
         ' doubled to keep the URL inside the SQL literal.
@@ -319,29 +319,29 @@ Partial Class frmMain
 
         If MsgBox(Class8.smethod_2(21909) & vbCrLf & iCalMenu.Tag.text, MsgBoxStyle.Information Or MsgBoxStyle.OkCancel) <> MsgBoxResult.Ok Then Return
 
-        Dim strIniFile As String = ReadIniFile("Calendar", Mid(iCalMenu.Tag.Name, 5), "")
+        Dim strIniFile As String = Class5.smethod_86("Calendar", Mid(iCalMenu.Tag.Name, 5), "")
         Dim strSplit() As String = Split(strIniFile, vbTab)
         ' The URL is field 2. Entries with fewer than three fields give nothing to remove.
         If strSplit.Length < 3 Then Return
 
         Dim strURL As String = strSplit(2)
-        strIniFile = ReadIniFile("Calendar", "Subscribe", "")
-        RemoveFromList(strIniFile, strURL, ",")
-        WriteIniFile("Calendar", "Subscribe", strIniFile)
+        strIniFile = Class5.smethod_86("Calendar", "Subscribe", "")
+        Class5.RemoveItem(strIniFile, strURL, ",")
+        Class5.smethod_87("Calendar", "Subscribe", strIniFile)
 
         AppointmentDB.Execute("delete from main where URL='" & Replace(strURL, "'", "''") & "'", False)
 
         ' Both downloader caches are cleared so method_170 rebuilds them without the deleted
         ' calendar.
-        calendarDownloader.CalendarList = ""
-        calendarDownloader.CalendarKeys = ""
+        Class5.class6_0.CalendarList = ""
+        Class5.class6_0.CalendarKeys = ""
         method_170()
         method_203()
 
     End Sub
     Private Sub mICalCopy_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mICalCopy.Click
 
-        Dim strIniFile As String = ReadIniFile("Calendar", Mid(iCalMenu.Tag.Name, 5), "")
+        Dim strIniFile As String = Class5.smethod_86("Calendar", Mid(iCalMenu.Tag.Name, 5), "")
         Dim strSplit() As String = Split(strIniFile, vbTab)
         If strSplit.Length < 3 Then Return
         If strSplit(2) = "" Then Return
@@ -351,7 +351,7 @@ Partial Class frmMain
     End Sub
     Private Sub Button_33_Activate(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button_33.Activate
 
-        Select Case CurrentView
+        Select Case Class5.short_116
             Case 11
                 method_426(sender, e)
             Case 13
@@ -362,24 +362,24 @@ Partial Class frmMain
     Private Sub method_426(ByVal sender As Object, ByVal e As System.EventArgs)
 
         If Button_47.Checked Then
-            NoteDB.Share(MailDB.BindFile)
+            Class5.dbnote_0.Share(Class5.dbmail_0.BindFile)
         Else
             Dim iItemID As Integer
             If lvInfo.FocusedItem Is Nothing Then Return
             GetIdFromName(lvInfo.FocusedItem.Name, iItemID)
-            NoteDB.Share(CStr(iItemID))
+            Class5.dbnote_0.Share(CStr(iItemID))
         End If
 
     End Sub
     Private Sub method_427(ByVal sender As Object, ByVal e As System.EventArgs)
 
         If Button_47.Checked Then
-            MailDB.Share(MailDB.BindFile)
+            Class5.dbmail_0.Share(Class5.dbmail_0.BindFile)
         Else
             Dim iItemID As Integer
             If lvMail.FocusedItem Is Nothing Then Return
             GetIdFromName(lvMail.FocusedItem.Name, iItemID)
-            MailDB.Share(CStr(iItemID))
+            Class5.dbmail_0.Share(CStr(iItemID))
         End If
 
     End Sub
@@ -396,19 +396,19 @@ Partial Class frmMain
 
         ' Uses the home address fields of the current ContactDB record. The company and other
         ' handlers differ only in the field set.
-        ContactDB.OpenMap(ContactDB.GetField(DBContact.ContactFields.Home_Street), ContactDB.GetField(DBContact.ContactFields.Home_City), ContactDB.GetField(DBContact.ContactFields.Home_PostalCode), ContactDB.GetField(DBContact.ContactFields.Home_State), ContactDB.GetField(DBContact.ContactFields.Home_Country))
+        Class5.dbcontact_0.OpenMap(Class5.dbcontact_0.GetField(DBContact.ContactFields.Home_Street), Class5.dbcontact_0.GetField(DBContact.ContactFields.Home_City), Class5.dbcontact_0.GetField(DBContact.ContactFields.Home_PostalCode), Class5.dbcontact_0.GetField(DBContact.ContactFields.Home_State), Class5.dbcontact_0.GetField(DBContact.ContactFields.Home_Country))
 
     End Sub
 
     Private Sub MenuItem_54_Activate(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem_54.Activate
 
-        ContactDB.OpenMap(ContactDB.GetField(DBContact.ContactFields.Company_Street), ContactDB.GetField(DBContact.ContactFields.Company_City), ContactDB.GetField(DBContact.ContactFields.Company_PostalCode), ContactDB.GetField(DBContact.ContactFields.Company_State), ContactDB.GetField(DBContact.ContactFields.Company_Country))
+        Class5.dbcontact_0.OpenMap(Class5.dbcontact_0.GetField(DBContact.ContactFields.Company_Street), Class5.dbcontact_0.GetField(DBContact.ContactFields.Company_City), Class5.dbcontact_0.GetField(DBContact.ContactFields.Company_PostalCode), Class5.dbcontact_0.GetField(DBContact.ContactFields.Company_State), Class5.dbcontact_0.GetField(DBContact.ContactFields.Company_Country))
 
     End Sub
 
     Private Sub MenuItem_55_Activate(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem_55.Activate
 
-        ContactDB.OpenMap(ContactDB.GetField(DBContact.ContactFields.Other_Street), ContactDB.GetField(DBContact.ContactFields.Other_City), ContactDB.GetField(DBContact.ContactFields.Other_PostalCode), ContactDB.GetField(DBContact.ContactFields.Other_State), ContactDB.GetField(DBContact.ContactFields.Other_Country))
+        Class5.dbcontact_0.OpenMap(Class5.dbcontact_0.GetField(DBContact.ContactFields.Other_Street), Class5.dbcontact_0.GetField(DBContact.ContactFields.Other_City), Class5.dbcontact_0.GetField(DBContact.ContactFields.Other_PostalCode), Class5.dbcontact_0.GetField(DBContact.ContactFields.Other_State), Class5.dbcontact_0.GetField(DBContact.ContactFields.Other_Country))
 
     End Sub
 
@@ -493,9 +493,9 @@ Partial Class frmMain
                     ' A click on a state-2 icon archives the task. A click on any other state
                     ' marks it completed.
                     If Item.StateImageIndex <> 2 Then
-                        Call taskManager.SetCompleted(CInt(Item.Tag), True)
+                        Call Class5.class7_0.SetCompleted(CInt(Item.Tag), True)
                     Else
-                        Call taskManager.ArchiveTask(Item.Index)
+                        Call Class5.class7_0.ArchiveTask(Item.Index)
                     End If
 
                 End If
@@ -518,7 +518,7 @@ Partial Class frmMain
 
                     ElseIf Item.Name Like "Mail_*" Then
 
-                        SelectOnlyItem(lvTask, Item.Index)
+                        Class5.smethod_95(lvTask, Item.Index)
 
                         ' These values decide what the mail menu and a later status-bar drop act
                         ' on.
@@ -534,8 +534,8 @@ Partial Class frmMain
 
                     Else
 
-                        SelectOnlyItem(lvTask, Item.Index)
-                        ContactDB.SetPointer(CStr(Item.Tag))
+                        Class5.smethod_95(lvTask, Item.Index)
+                        Class5.dbcontact_0.SetPointer(CStr(Item.Tag))
                         int_3 = 4
                         int_2 = CInt(Item.Tag)
                         ContactItemMenu.Show(lvTask, e.X, e.Y)
@@ -552,7 +552,7 @@ Partial Class frmMain
 
                 If Item.Name Like "Mail_*" Or Item.Name Like "Contact_*" Then
 
-                    SelectOnlyItem(lvTask, Item.Index)
+                    Class5.smethod_95(lvTask, Item.Index)
                     ItemTag.Show(lvTask, e.X, e.Y)
 
                 End If
@@ -584,7 +584,7 @@ Partial Class frmMain
         ' Items.Count is read again on every pass.
         Do While Item <> lvTask.Items.Count
 
-            Select Case taskManager.GetTaskState(Item, 0)
+            Select Case Class5.class7_0.GetTaskState(Item, 0)
                 Case TaskManager.TaskState.Completed
                     Call taskManager.ArchiveTask(Item)
             End Select
@@ -603,33 +603,33 @@ Partial Class frmMain
 
     Private Sub Popup_11_BeforePopup(ByVal sender As Object, ByVal e As Divelements.SandRibbon.BeforePopupEventArgs) Handles Popup_11.BeforePopup
 
-        If IsNumeric(MenuItem_57.Text) Then commonUtil.ResourceLoadRibbonStrings(Popup_11)
+        If IsNumeric(MenuItem_57.Text) Then Class5.common_0.ResourceLoadRibbonStrings(Popup_11)
 
     End Sub
 
     Private Sub Button_37_Activate(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button_37.Activate
 
-        If CurrentView = 11 Then
+        If Class5.short_116 = 11 Then
             method_435(sender, e)
         End If
 
     End Sub
     Private Sub method_435(ByVal sender As Object, ByVal e As System.EventArgs)
 
-        If CurrentView = 11 Then
+        If Class5.short_116 = 11 Then
 
             If lvInfo.FocusedItem Is Nothing Then Exit Sub
 
             If lvInfo.FocusedItem.Name Like "C_*" Then
-                If Button_47.Checked Then MailDB.Forward(0, MailDB.BindFile, True)
+                If Button_47.Checked Then Class5.dbmail_0.Forward(0, Class5.dbmail_0.BindFile, True)
             End If
 
             Exit Sub
 
         End If
 
-        Dim strTempNote As String = NoteDB.NoteFile(False, int_15, "", False)
-        MailDB.Forward(0, strTempNote, True)
+        Dim strTempNote As String = Class5.dbnote_0.NoteFile(False, int_15, "", False)
+        Class5.dbmail_0.Forward(0, strTempNote, True)
 
 
     End Sub

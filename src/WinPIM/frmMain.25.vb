@@ -46,13 +46,13 @@ Partial Friend Class frmMain
         Dim frmNewMail As New frmMailProp
         ' The preview view with the preview button checked reads the body from the bound file.
         If ShortView = 13 And btnPreview.Checked = True Then
-            frmNewMail.m_sBody = AppCommon.GetFileContent(MailDB.BindFile, False)
+            frmNewMail.m_sBody = Class5.common_0.GetFileContent(Class5.dbmail_0.BindFile, False)
         Else
             If ShortView <> 13 Then
-                AppCommon.detectTextEncoding(MailDB.GetBody(m_iAttIndex), frmNewMail.m_sBody, 10000)
+                Class5.common_0.detectTextEncoding(Class5.dbmail_0.GetBody(m_iAttIndex), frmNewMail.m_sBody, 10000)
             Else
                 ' Needs a focused list item whose Tag holds the mail index.
-                AppCommon.detectTextEncoding(MailDB.GetBody(CInt(lvMail.FocusedItem.Tag)), frmNewMail.m_sBody, 10000)
+                Class5.common_0.detectTextEncoding(Class5.dbmail_0.GetBody(CInt(lvMail.FocusedItem.Tag)), frmNewMail.m_sBody, 10000)
             End If
         End If
         frmNewMail.ShowDialog()
@@ -67,7 +67,7 @@ Partial Friend Class frmMain
         ' must use the same mapping.
         RegSetting("Mail", _
                    "ShowLinkedItems", IIf(mnuShowLinkedItems.Checked, 0, 1))
-        MailDB.BindPanelShowRelatedItems()
+        Class5.dbmail_0.BindPanelShowRelatedItems()
     End Sub
 
     Private Sub mnuMailNewMeeting_Activate(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuMailNewMeeting.Activate
@@ -85,7 +85,7 @@ Partial Friend Class frmMain
         EndDate = StartDate.AddMinutes(30)
         ' The "g" format follows the current culture's short date and time, so whatever reads this
         ' must parse with the same culture.
-        MailDB.NewWindow("start=" & StartDate.ToString("g") & "&end=" & EndDate.ToString("g"), 0, False)
+        Class5.dbmail_0.NewWindow("start=" & StartDate.ToString("g") & "&end=" & EndDate.ToString("g"), 0, False)
     End Sub
     Private Sub mnuTimeNewMeeting_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuTimeNewMeeting.Click
         ' Arguments are unused, so Nothing is passed.
@@ -98,7 +98,7 @@ Partial Friend Class frmMain
         ipop = mnuTodayDays.Items.Item(0)
         ' The 1 to 15 day items are only added while the menu text is still numeric.
         If IsNumeric(mnuTodayDays.Text) Then
-            AppCommon.ResourceLoadRibbonStrings(sender.Items(0))
+            Class5.common_0.ResourceLoadRibbonStrings(sender.Items(0))
             For lr = 1 To 15
                 mi2 = New Divelements.SandRibbon.MenuItem
                 mi2.Text = lr
@@ -111,11 +111,11 @@ Partial Friend Class frmMain
             mi2 = _
                 ipop.Items.Item(lr)
             ' With no saved value, 5 days is checked.
-            mi2.Checked = CShort(RegRead("Setting", "TodayDays", 5)) = _
+            mi2.Checked = CShort(Class5.smethod_86("Setting", "TodayDays", 5)) = _
                 lr + 1
         Next
         mnuShowNoDueTasks.Checked = _
-            CBool(RegRead("Task", "ShowNoDueTasks", True))
+            CBool(Class5.smethod_86("Task", "ShowNoDueTasks", True))
     End Sub
 
     Private Sub MenuToday_Days_Activate(ByVal sender As Object, ByVal e As System.EventArgs)

@@ -4,14 +4,14 @@ Partial Friend Class frmMain
     Implements IMessageFilter
 
     Private Sub UpdateTagNodes(ByVal tagCounts As Hashtable, ByVal total As Integer)
-        If CBool(ReadSetting("Memo", "ShowTag", 1)) = False Then Exit Sub
+        If CBool(Class5.smethod_86("Memo", "ShowTag", 1)) = False Then Exit Sub
         Dim tagNode, nextNode As TreeNode
         Dim rootNode As TreeNode
         rootNode = tvInfo.Nodes("T_")
 
         ' Integer And Boolean is a bitwise And, so the count is shown only when total is nonzero
         ' and not in viewer mode.
-        If total And Not IsViewerMode Then
+        If total And Not Class5.bool_0 Then
             rootNode.Text = Class8.smethod_2(33028) & " (" & total & ")"
         Else
             rootNode.Text = Class8.smethod_2(33028)
@@ -32,7 +32,7 @@ Partial Friend Class frmMain
                 entry = CStr(tagCounts.Item(tagNode.Name.Substring(2)))
                 ' For "Work,5", commaPos is 5, the text is "Work" and the count is 5.
                 commaPos = InStr(entry, ",")
-                If Not IsViewerMode Then
+                If Not Class5.bool_0 Then
                     tagNode.Text = entry.Substring(0, commaPos - 1) & " (" & CInt(entry.Substring(commaPos)) & ")"
                 Else
                     tagNode.Text = entry.Substring(0, commaPos - 1)
@@ -44,7 +44,7 @@ Partial Friend Class frmMain
 
         For Each entry In tagCounts.Values
             commaPos = InStr(entry, ",")
-            If Not IsViewerMode Then
+            If Not Class5.bool_0 Then
                 rootNode.Nodes.Add("T_" & entry.Substring(0, commaPos - 1), _
                                     entry.Substring(0, commaPos - 1) & " (" & CInt(entry.Substring(commaPos)) & ")")
             Else
@@ -69,7 +69,7 @@ Partial Friend Class frmMain
         node.Tag = CStr(1)
 
         LoadContactFolders()
-        Dim selectedKey As String = ReadSetting("Contact", "SelectedNodeKey", "")
+        Dim selectedKey As String = Class5.smethod_86("Contact", "SelectedNodeKey", "")
         ' An empty or unknown saved key falls back to the root folder.
         If tvTreeView.Nodes.Find(selectedKey, True).Length = 0 OrElse selectedKey = "" Then
             tvTreeView.SelectedNode = tvTreeView.Nodes("C_0")
@@ -77,7 +77,7 @@ Partial Friend Class frmMain
             tvTreeView.SelectedNode = tvTreeView.Nodes.Find(selectedKey, True)(0)
         End If
 
-        If CBool(ReadSetting("ListView", "ToolTips", True)) = True Then
+        If CBool(Class5.smethod_86("ListView", "ToolTips", True)) = True Then
             cTT.SetToolTip(lvListView, " ")
         Else
             cTT.SetToolTip(lvListView, "")
@@ -85,18 +85,18 @@ Partial Friend Class frmMain
 
 
         ' Viewer mode forces grouping off before the setting is read back.
-        If IsViewerMode Then
-            WriteSetting("Contact", "ListGroup", 0)
+        If Class5.bool_0 Then
+            Class5.smethod_87("Contact", "ListGroup", 0)
         End If
-        mnuListGroup.Checked = ReadSetting("Contact", "ListGroup", 1)
+        mnuListGroup.Checked = Class5.smethod_86("Contact", "ListGroup", 1)
         lvListView.ShowGroups = mnuListGroup.Checked
-        mnuListGroupHideIndex.Checked = ReadSetting("Contact", "ListGroupHideIndex", 0)
+        mnuListGroupHideIndex.Checked = Class5.smethod_86("Contact", "ListGroupHideIndex", 0)
 
         contactsLoaded = True
     End Sub
 
     Private Sub RefreshFieldCaptions()
-        ContactDb.GetFieldCaption()
+        Class5.dbcontact_0.GetFieldCaption()
         RefreshContactList()
     End Sub
 
@@ -108,13 +108,13 @@ Partial Friend Class frmMain
 
     Public Sub UpdateTitle()
         Dim title As String
-        If IsViewerMode Then
+        If Class5.bool_0 Then
             title = Class8.smethod_2(22413) & " - "
-        ElseIf IsSharedMode Then
+        ElseIf Class5.IsPortableMode Then
             title = Class8.smethod_2(20106) & " - "
         End If
-        title = title & ProfileName & IIf(IsWritable, "", "(" & Class8.smethod_2(21119) & ")")
-        Select Case CurrentView
+        title = title & Class5.string_4 & IIf(Class5.bool_3, "", "(" & Class8.smethod_2(21119) & ")")
+        Select Case Class5.short_116
             Case 7
                 title = title & " - " & Class8.smethod_2(30111)
             Case 9
@@ -128,9 +128,9 @@ Partial Friend Class frmMain
         Const newNameKey As String = "Name75"
         Const oldNameKey As String = "Name71"
         Const registerSection As String = "Register6"
-        RegisteredName = ReadRegistryValue("WinPIM", registerSection, newNameKey, "")
+        RegisteredName = Class5.smethod_1("WinPIM", registerSection, newNameKey, "")
         If RegisteredName = "" Then
-            RegisteredName = ReadRegistryValue("WinPIM", registerSection, oldNameKey, "")
+            RegisteredName = Class5.smethod_1("WinPIM", registerSection, oldNameKey, "")
         End If
         If RegisteredName = "" Then Exit Sub
 
@@ -164,13 +164,13 @@ Partial Friend Class frmMain
         notesLoaded = False
         mailLoaded = False
         journalLoaded = False
-        CurrentView = -1
+        Class5.short_116 = -1
 
         ' The call is needed for its side effects: it sets StartupView and may write the Calendar
         ' settings.
         Dim viewMode As Int16 = GetStartupViewMode()
         If viewMode <= 6 Then
-            viewMode = ReadSetting("ListView", "ViewMode", "1")
+            viewMode = Class5.smethod_86("ListView", "ViewMode", "1")
         End If
 
     End Sub
@@ -193,7 +193,7 @@ Partial Friend Class frmMain
                     StartupView = 5
             End Select
         Else
-            StartupView = ReadSetting("Setting", "DefaultView", 0)
+            StartupView = Class5.smethod_86("Setting", "DefaultView", 0)
         End If
 
         ' StartupView values outside 0–5 return 0. Case 1 returns the same mode as case 2, but it
@@ -221,16 +221,16 @@ Partial Friend Class frmMain
     Public Sub SaveListViewSettings()
         If lvListView.Columns.Count = 0 Then Exit Sub
 
-        WriteSetting("ListView", "ViewMode", lvListView.View)
-        WriteSetting("ListView", "ListView", listViewState(1))
-        WriteSetting("ListView", "SortOrder", ListSorter.SortOrder)
+        Class5.smethod_87("ListView", "ViewMode", lvListView.View)
+        Class5.smethod_87("ListView", "ListView", listViewState(1))
+        Class5.smethod_87("ListView", "SortOrder", ListSorter.SortOrder)
 
         Dim index As Short
         For index = 0 To lvListView.Columns.Count - 1
             If lvListView.Columns(index).Name = "Recent" Then Continue For
             ' Header numbers follow column positions, so a skipped Recent column leaves a gap.
             ' Widths are stored in twips.
-            WriteSetting("ListView", "Header" & CStr(index + 1), Microsoft.VisualBasic.Compatibility.VB6.Support.PixelsToTwipsX(lvListView.Columns(index).Width))
+            Class5.smethod_87("ListView", "Header" & CStr(index + 1), Microsoft.VisualBasic.Compatibility.VB6.Support.PixelsToTwipsX(lvListView.Columns(index).Width))
         Next
 
         ' ColumnOrder is filled here and must be current before the loop below reads it.
@@ -247,8 +247,8 @@ Partial Friend Class frmMain
 
         ' This drops the trailing comma, so "0,2,1," becomes "0,2,1".
         columnList = Strings.Left(columnList, Len(columnList) - 1)
-        WriteSetting("ListView", "ColOrder", columnList)
-        WriteSetting("ListView", "SortIndex", lvListView.SortColumn)
+        Class5.smethod_87("ListView", "ColOrder", columnList)
+        Class5.smethod_87("ListView", "SortIndex", lvListView.SortColumn)
 
     End Sub
 
@@ -257,15 +257,15 @@ Partial Friend Class frmMain
             ShowMailPreview(count, True)
         End If
         ' A nonzero count And IsWritable (True is -1) enables deletion.
-        btnMailDelete.Enabled = count And IsWritable
+        btnMailDelete.Enabled = count And Class5.bool_3
         Dim isReceived As Boolean
         ' Reply and forward are blocked in the outbox and drafts folders. A mail folder must be
         ' selected.
         isReceived = (InStr(tvMail.SelectedNode.Name, "outbox") = 0) And (InStr(tvMail.SelectedNode.Name, "drafts") = 0)
-        btnReply.Enabled = isReceived And (count > 0) And IsWritable
-        btnReplyAll.Enabled = isReceived And (count > 0) And IsWritable
-        btnForward.Enabled = isReceived And (count > 0) And IsWritable
-        mnuRedirect.Enabled = isReceived And (count > 0) And IsWritable
+        btnReply.Enabled = isReceived And (count > 0) And Class5.bool_3
+        btnReplyAll.Enabled = isReceived And (count > 0) And Class5.bool_3
+        btnForward.Enabled = isReceived And (count > 0) And Class5.bool_3
+        mnuRedirect.Enabled = isReceived And (count > 0) And Class5.bool_3
         btnSendReceive.Enabled = True
 
     End Sub
@@ -327,9 +327,9 @@ Partial Friend Class frmMain
 
     Private Sub CopyDefaultFile(ByVal fileName As String)
         ' An existing user copy is never overwritten. A missing default file is a no-op.
-        If PathExists((UserDataPath & fileName)) = True Then Exit Sub
-        If PathExists((DefaultDataPath & fileName)) = False Then Exit Sub
-        My.Computer.FileSystem.CopyFile(DefaultDataPath & fileName, UserDataPath & fileName)
+        If Class5.FolderExists((UserDataPath & fileName)) = True Then Exit Sub
+        If Class5.FolderExists((Class5.string_2 & fileName)) = False Then Exit Sub
+        My.Computer.FileSystem.CopyFile(Class5.string_2 & fileName, UserDataPath & fileName)
     End Sub
 
     Private Function ForwardToRunningInstance() As Boolean
@@ -347,7 +347,7 @@ Partial Friend Class frmMain
         Dim message As String
         ' The request is forwarded only when the running instance uses the same mail folder and
         ' user as this one. Otherwise the function returns False.
-        If LCase(ReadRegistryValue("WinPIM", "Setting", "MailFolder", "")) = parts(0) And ReadRegistryValue("WinPIM", "Setting", "MailUser", "") = parts(1) Then
+        If LCase(Class5.smethod_1("WinPIM", "Setting", "MailFolder", "")) = parts(0) And Class5.smethod_1("WinPIM", "Setting", "MailUser", "") = parts(1) Then
             If LCase(Command()) Like "mailto:*" Then
                 message = "new" & vbTab & "6" & vbTab & Command()
             Else
@@ -374,7 +374,7 @@ Partial Friend Class frmMain
         ' A non-empty Tag suppresses re-layout while the splitter moves.
         If PanelClient.Tag = "" Then
             ArrangePanels()
-            If CurrentView = 7 Then
+            If Class5.short_116 = 7 Then
                 ArrangeCalendar()
             End If
         End If
@@ -417,7 +417,7 @@ Partial Friend Class frmMain
         If item Is Nothing Then Exit Sub
 
         Dim itemId As Integer
-        GetKeyId(item.Name, itemId)
+        Class5.smethod_113(item.Name, itemId)
         If btnPreviewPane.Checked And item.ImageKey <> "FOLDER" Then
             ShowContactPreview(itemId, btnContactCard)
         End If
@@ -442,9 +442,9 @@ Partial Friend Class frmMain
             Exit Sub
         End If
         Dim folderId As Integer
-        GetKeyId(e.Node.Name, folderId)
+        Class5.smethod_113(e.Node.Name, folderId)
         ' Quotes are doubled to keep the SQL string literal intact.
-        ContactDb.Execute("update main set FullName='" & Replace(newLabel, "'", "''") & "' where ROWID=" & folderId, True)
+        Class5.dbcontact_0.Execute("update main set FullName='" & Replace(newLabel, "'", "''") & "' where ROWID=" & folderId, True)
         UpdateTitle()
     End Sub
 
@@ -482,7 +482,7 @@ Partial Friend Class frmMain
     End Sub
     Private Sub UpdateDropTarget(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs)
         Dim targetPoint As New Point(e.X, e.Y)
-        targetPoint = DragTreeView.PointToClient(targetPoint)
+        targetPoint = Class5.treeView_0.PointToClient(targetPoint)
         Dim targetNode As TreeNode = CType(sender, TreeView).GetNodeAt(targetPoint)
         Dim canDrop As Boolean
 
@@ -490,8 +490,8 @@ Partial Friend Class frmMain
             If targetNode.Name Like "C_*" Then
                 ' When the list has focus, list items are being dragged. They can go to any folder
                 ' except the current one and C_0.
-                If DragListView.Focused Then
-                    If targetNode.Name <> DragTreeView.SelectedNode.Name Then
+                If Class5.gclass0_0.Focused Then
+                    If targetNode.Name <> Class5.treeView_0.SelectedNode.Name Then
                         canDrop = True
                     End If
                     If targetNode.Name = "C_0" Then
@@ -500,7 +500,7 @@ Partial Friend Class frmMain
                 Else
                     ' A tree node cannot be dropped on itself, on its own parent, on any
                     ' descendant, or on C_1.
-                    If targetNode.FullPath Like draggedNode.FullPath & DragTreeView.PathSeparator & "*" Or targetNode.Name = draggedNode.Parent.Name Or draggedNode.Name = targetNode.Name Then
+                    If targetNode.FullPath Like draggedNode.FullPath & Class5.treeView_0.PathSeparator & "*" Or targetNode.Name = draggedNode.Parent.Name Or draggedNode.Name = targetNode.Name Then
                         canDrop = False
                     Else
                         canDrop = targetNode.Name <> "C_1"
@@ -586,7 +586,7 @@ Partial Friend Class frmMain
         ' 1.
         If (lvListView.Columns.Count > 0 And InStr(selectedKey, "C_")) Then
             Dim folderId As Integer
-            GetKeyId(selectedKey, folderId)
+            Class5.smethod_113(selectedKey, folderId)
             If folderId = 0 Then folderId = 1
             Dim savedLayout As String = CType(lvListView.Tag, String)
             Dim currentLayout As String = GetColumnLayout()
@@ -594,7 +594,7 @@ Partial Friend Class frmMain
             ' list's Tag.
             If savedLayout = currentLayout Then Exit Sub
 
-            ContactDb.Execute("update main set Photo='" & Replace(currentLayout, "'", "''") & "' where rowid=" & folderId, True)
+            Class5.dbcontact_0.Execute("update main set Photo='" & Replace(currentLayout, "'", "''") & "' where rowid=" & folderId, True)
 
         End If
     End Sub

@@ -81,12 +81,12 @@ Partial Friend Class frmMain
     Private Sub _PublicColumns(Optional ByVal ColumnSize As String = "")
         lvListView.Columns.Clear()
         Dim HeaderColumn As ColumnHeader
-        If ColumnFieldIDs IsNot Nothing Then
+        If Class5.ColumnOrder IsNot Nothing Then
             Dim usertableCnt As Int16
             Dim aSize As Object = Split(ColumnSize, ",")
             ' Sizes the array to exactly one slot per column. Extra saved widths are dropped and
             ' missing ones come back empty.
-            ReDim Preserve aSize(UBound(ColumnFieldIDs) + 1)
+            ReDim Preserve aSize(UBound(Class5.ColumnOrder) + 1)
             For usertableCnt = 0 To UBound(aSize)
                 If Val(aSize(usertableCnt)) = 0 Then
                     ' Empty or zero widths fall back to 1350 twips, which is 90 pixels at 96 DPI.
@@ -104,14 +104,14 @@ Partial Friend Class frmMain
 
             cnt = 1
 
-            If SortList(ColumnFieldIDs) = False Then
-                For Index = 0 To UBound(ColumnFieldIDs)
-                    Caption = pubDBContact.FieldDefineName(ColumnFieldIDs(Index))
+            If SortList(Class5.ColumnOrder) = False Then
+                For Index = 0 To UBound(Class5.ColumnOrder)
+                    Caption = Class5.dbcontact_0.FieldDefineName(Class5.ColumnOrder(Index))
 
                     cnt = cnt + 1
                     ' cnt - 1 equals Index + 1, because slot 0 belongs to the Name column.
                     HeaderColumn = lvListView.Columns.Add("", Caption, CInt(aSize(cnt - 1)))
-                    fieldID = ColumnFieldIDs(Index)
+                    fieldID = Class5.ColumnOrder(Index)
                     Select Case fieldID
                         Case 80, 51, 81
                             HeaderColumn.Tag = "Date"
@@ -147,7 +147,7 @@ Partial Friend Class frmMain
             .Show()
             .Hide()
             .frmLogin_Initialize()
-            .cboUser.Text = pubDBUser
+            .cboUser.Text = Class5.user_0
             .TopMost = True
             .ShowDialog()
             ' The result is read before the form is disposed.
@@ -161,12 +161,12 @@ Partial Friend Class frmMain
     End Function
 
     Private Sub Button_0_Activate(sender As Object, e As EventArgs) Handles Button_0.Activate
-        pubContactManager.ShowContact(False, "", "", False)
+        Class5.class12_0.ShowContact(False, "", "", False)
     End Sub
 
     Private Sub Button_1_Activate(sender As Object, e As EventArgs) Handles Button_1.Activate
 
-        Select Case shortModule
+        Select Case Class5.short_116
             Case 11
                 FileOpen(sender, e)
                 Return
@@ -186,31 +186,31 @@ Partial Friend Class frmMain
             Exit Sub
         End If
 
-        pubDBContact.NewContact()
-        pubDBContact.SetField(39, Class8.smethod_2(30130))
+        Class5.dbcontact_0.NewContact()
+        Class5.dbcontact_0.SetField(39, Class8.smethod_2(30130))
 
-        If _PublicGetSetting("Setting", "Private", 0) <> 0 Then
-            pubDBContact.SetField(85, pubDBUser)
-            pubDBContact.SetField(84, pubDBUser)
+        If Class5.smethod_86("Setting", "Private", 0) <> 0 Then
+            Class5.dbcontact_0.SetField(85, Class5.user_0)
+            Class5.dbcontact_0.SetField(84, Class5.user_0)
         End If
 
         AddEditContact(True)
 
         Dim aNode As TreeNode
         Dim pNode As TreeNode
-        If tvTreeView.Nodes.Find("C_" & pubDBContact.GetPointer(), True).Length Then
-            aNode = tvTreeView.Nodes.Find("C_" & pubDBContact.GetPointer(), True)(0)
+        If tvTreeView.Nodes.Find("C_" & Class5.dbcontact_0.GetPointer(), True).Length Then
+            aNode = tvTreeView.Nodes.Find("C_" & Class5.dbcontact_0.GetPointer(), True)(0)
         Else
-            aNode = New TreeNode(pubDBContact.GetField(39))
-            aNode.Tag = pubDBContact.GetPointer()
+            aNode = New TreeNode(Class5.dbcontact_0.GetField(39))
+            aNode.Tag = Class5.dbcontact_0.GetPointer()
             aNode.ImageKey = "Folder"
             aNode.SelectedImageKey = "Folder"
-            aNode.Name = "C_" & pubDBContact.GetPointer()
+            aNode.Name = "C_" & Class5.dbcontact_0.GetPointer()
             ' Parent 1 is the top level, which the tree shows under the root node "C_0".
-            If pubDBContact.Parent = 1 Then
+            If Class5.dbcontact_0.Parent = 1 Then
                 pNode = tvTreeView.Nodes("C_0")
             Else
-                pNode = tvTreeView.Nodes.Find("C_" & pubDBContact.Parent, True)(0)
+                pNode = tvTreeView.Nodes.Find("C_" & Class5.dbcontact_0.Parent, True)(0)
             End If
 
             pNode.Nodes.Add(aNode)
@@ -233,23 +233,23 @@ Partial Friend Class frmMain
         End If
 
         ' SET CONTACT FIELD
-        GetTreeNodeID(FocusedTreeNode.Name, InsertGroupID)
+        Class5.smethod_113(FocusedTreeNode.Name, InsertGroupID)
         ' A focused node without an ID is stored as group 1, the same top level that maps to
         ' "C_0".
         If InsertGroupID = 0 Then
-            pubDBContact.Group = 1
+            Class5.dbcontact_0.Group = 1
         Else
-            pubDBContact.Group = InsertGroupID
+            Class5.dbcontact_0.Group = InsertGroupID
         End If
         If isNew Then
-            pubDBContact.SetField(75, 9)
+            Class5.dbcontact_0.SetField(75, 9)
         End If
-        pubDBContact.AddContact(False)
+        Class5.dbcontact_0.AddContact(False)
     End Sub
 
     Private Sub Button_46_Activate(sender As Object, e As EventArgs) Handles Button_46.Activate
 
-        If shortModule = 11 Then Exit Sub
+        If Class5.short_116 = 11 Then Exit Sub
 
         lvListView.ClearGroup()
         If Not IsFullPermission Then
@@ -276,7 +276,7 @@ Partial Friend Class frmMain
         ' check mark stays in step.
         If Not IsFullPermission Then
             If e.Column = 0 Then
-                If Not MenuItem_71.Checked And _PublicGetSetting("Contact", "ListGroup", True) Then
+                If Not MenuItem_71.Checked And Class5.smethod_86("Contact", "ListGroup", True) Then
                     MenuItem_71_Activate(MenuItem_71, Nothing)
 
                 End If
@@ -334,7 +334,7 @@ Partial Friend Class frmMain
     End Sub
 
     Private Sub ChangeWinView(ByVal winViewpostion As Int16)
-        pubDBContact.BindWindowsChangeView(winViewpostion)
+        Class5.dbcontact_0.BindWindowsChangeView(winViewpostion)
 
         ' Exactly one of the four layout buttons ends up checked.
         Button_4.Checked = winViewpostion = 0
@@ -357,9 +357,9 @@ Partial Friend Class frmMain
             Exit Sub
         End If
 
-        If shortModule = 13 Then Exit Sub
+        If Class5.short_116 = 13 Then Exit Sub
         ' In module 11 the controls appear only when the Memo CanEdit setting is not 0.
-        If shortModule = 11 And _PublicGetSetting("Memo", "CanEdit", 1) = 0 Then
+        If Class5.short_116 = 11 And Class5.smethod_86("Memo", "CanEdit", 1) = 0 Then
         Else
             RibbonChunk_4.Visible = True
         End If
@@ -368,7 +368,7 @@ Partial Friend Class frmMain
     Private Sub mSaveChange_Click(sender As Object, e As EventArgs)
         ' The controls are hidden only after SaveBingChanges reports success.
         If SaveEditingItem() Then Exit Sub
-        If pubDBContact.SaveBingChanges() Then
+        If Class5.dbcontact_0.SaveBingChanges() Then
             RibbonChunk_4.Visible = False
         End If
     End Sub
@@ -391,7 +391,7 @@ Partial Friend Class frmMain
 
             If e.Button = MouseButtons.Right Then
                 int_3 = 4
-                GetTreeNodeID(lvItem.Name, int_2)
+                Class5.smethod_113(lvItem.Name, int_2)
                 ' Column positions mean nothing in LargeIcon view, so that view always gets the
                 ' contact menu.
                 If lvListView.View <> View.LargeIcon Then
@@ -433,14 +433,14 @@ Partial Friend Class frmMain
                 ' Only items with an empty Tag are opened.
                 If Not item01.Tag = "" Then Exit Sub
 
-                GetTreeNodeID(item01.Name, contactPointer)
+                Class5.smethod_113(item01.Name, contactPointer)
                 If tvTreeView.SelectedNode.Parent IsNot Nothing Then
                     ' Drops the root's text and one separator character. If the two paths are
                     ' "Contacts\Work" and "Contacts", the result is "Work".
                     nodeV = GetFullPath(tvTreeView.SelectedNode.FullPath).Substring(GetFullPath(tvTreeView.Nodes("C_0").Text).Length + 1)
                 End If
 
-                pubDBContact.Show(contactPointer, False, nodeV, CStr(IIf(tvTreeView.SelectedNode.Name = "search", SearchDBContactCMD, "")))
+                Class5.dbcontact_0.Show(contactPointer, False, nodeV, CStr(IIf(tvTreeView.SelectedNode.Name = "search", SearchDBContactCMD, "")))
 
             End If
         End If
@@ -463,7 +463,7 @@ Partial Friend Class frmMain
         Dim ColumnIndex As Integer
         Dim found As Boolean
         For columns_index = 0 To listView.Columns.Count - 1
-            GetKeyID(listView.Columns.Item(columns_index).Name, ColumnIndex)
+            Class5.smethod_113(listView.Columns.Item(columns_index).Name, ColumnIndex)
             If ColumnIndex = fieldID Then
                 found = True
                 Exit For
@@ -498,19 +498,19 @@ Partial Friend Class frmMain
         ' The pointer comes from the tree when it has focus, from int_14 when the list lacks
         ' focus, and otherwise from the focused list item.
         If tvTreeView.Focused Then
-            GetTreeNodeID(tvTreeView.SelectedNode.Name, Pointer)
-        ElseIf Not MainListView.Focused Then
+            Class5.smethod_113(tvTreeView.SelectedNode.Name, Pointer)
+        ElseIf Not Class5.gclass0_0.Focused Then
             Pointer = int_14
         Else
-            GetKeyID(MainListView.FocusedItem.Name, Pointer)
+            Class5.smethod_113(Class5.gclass0_0.FocusedItem.Name, Pointer)
         End If
 
         searchCmd = ""
-        If shortModule < 7 Then
+        If Class5.short_116 < 7 Then
             If tvTreeView.SelectedNode.Name = "search" Then searchCmd = SearchDBContactCMD
         End If
 
-        pubDBContact.Show(Pointer, False, "", searchCmd)
+        Class5.dbcontact_0.Show(Pointer, False, "", searchCmd)
     End Sub
 
     Private Sub mContactDel_Click(sender As Object, e As EventArgs) Handles mContactDel.Click
@@ -520,8 +520,8 @@ Partial Friend Class frmMain
 
         Dim pointerString As String
 
-        If shortModule = 7 Or shortModule = 9 Then
-            If pubContactManager.DeleteItem(int_2, -1, "") Then
+        If Class5.short_116 = 7 Or Class5.short_116 = 9 Then
+            If Class5.class12_0.DeleteItem(int_2, -1, "") Then
                 ClearEditContact()
                 Exit Sub
             End If
@@ -535,11 +535,11 @@ Partial Friend Class frmMain
             GetListViewSelectNode(lvListView, Pointer, pointerString, selectText)
             If Pointer = "" Then
             Else
-                pubContactManager.DeleteItem(Pointer, -1, selectText)
+                Class5.class12_0.DeleteItem(Pointer, -1, selectText)
             End If
 
             ' Linked entries are removed even when no item pointer came back.
-            If pointerString <> "" Then pubContactManager.RemoveLinked(pointerString)
+            If pointerString <> "" Then Class5.class12_0.RemoveLinked(pointerString)
 
             Exit Sub
         End If
@@ -554,9 +554,9 @@ Partial Friend Class frmMain
             End If
 
             prefixText = " " & Class8.smethod_2(20403)
-            GetTreeNodeID(.SelectedNode.Name, nodeID)
+            Class5.smethod_113(.SelectedNode.Name, nodeID)
 
-            pubContactManager.DeleteItem(nodeID, -1, GetFullPath(.SelectedNode.Text) & prefixText)
+            Class5.class12_0.DeleteItem(nodeID, -1, GetFullPath(.SelectedNode.Text) & prefixText)
             If bool_14 = True Then
                 .SelectedNode = GetTreeViewSelectNode(.SelectedNode)
             End If
@@ -569,7 +569,7 @@ Partial Friend Class frmMain
     ''' "id&lt;Tab&gt;folder[&lt;Tab&gt;state]".
     ''' </summary>
     Private Sub CountTreeCount(ByVal shortcutID As Int16, ByVal argument As String, ByVal husBeenCount As Int16)
-        If shortModule >= 7 Then Exit Sub
+        If Class5.short_116 >= 7 Then Exit Sub
 
         Dim cnt() As String
         Dim newFiles As String
@@ -577,7 +577,7 @@ Partial Friend Class frmMain
 
         Select Case shortcutID
             Case 0
-                pubDBContact.GetFieldCaption()
+                Class5.dbcontact_0.GetFieldCaption()
 
             Case 2
                 ModifyCountOfRecycleBin(argument)
@@ -597,7 +597,7 @@ Partial Friend Class frmMain
                 ' Nothing from GetTreeCount compares equal to "" here, so an empty match is
                 ' skipped.
                 If newFiles <> "" Then
-                    pubContactManager.UpdateItems(newFiles, cid)
+                    Class5.class12_0.UpdateItems(newFiles, cid)
                 End If
                 If shortcutID <> 3 Then
                     If InStr(argument, vbTab) > 0 And GetTreeCountIsRecylebin(argument) = "" Then
@@ -613,7 +613,7 @@ Partial Friend Class frmMain
                         TreeCount()
                     End If
                 Else
-                    pubContactManager.RefreshItems(newFiles)
+                    Class5.class12_0.RefreshItems(newFiles)
 
                 End If
 
@@ -707,7 +707,7 @@ Partial Friend Class frmMain
 
     Private Sub RecycleBoxCount()
         ' Saves the full-bin state so the icon stays right after a restart.
-        _PublicSaveSetting("WinPIM", "Setting", "RecycleBin", 1)
+        Class5.smethod_2("WinPIM", "Setting", "RecycleBin", 1)
 
         Button_27.Image = My.Resources.RecycleBinFull
 
@@ -732,7 +732,7 @@ Partial Friend Class frmMain
         Next
         TMRLIST()
         lvListView.EndUpdate()
-        pubContactManager.UpdateCounts()
+        Class5.class12_0.UpdateCounts()
     End Sub
 
     Private Sub mTemplateNew_Click(sender As Object, e As EventArgs) Handles mTemplateNew.Click
@@ -757,17 +757,17 @@ Partial Friend Class frmMain
     Private Sub mCreateSameCompany_Click(sender As Object, e As EventArgs) Handles mCreateSameCompany.Click
         Dim aPointer As Integer
 
-        If shortModule = 7 Then
+        If Class5.short_116 = 7 Then
             aPointer = int_14
-        ElseIf GetListSelectedItem(MainListView) IsNot Nothing Then
-            GetKeyID(GetListSelectedItem(MainListView).Name, aPointer)
+        ElseIf GetListSelectedItem(Class5.gclass0_0) IsNot Nothing Then
+            Class5.smethod_113(GetListSelectedItem(Class5.gclass0_0).Name, aPointer)
 
         End If
 
         ' A pointer of 0 means nothing was found, so no contact is shown.
         If aPointer Then
-            pubDBContact.SetPointer(aPointer)
-            pubContactManager.ShowContact(False, "", "", True)
+            Class5.dbcontact_0.SetPointer(aPointer)
+            Class5.class12_0.ShowContact(False, "", "", True)
         End If
     End Sub
 

@@ -18,10 +18,10 @@ Partial Friend Class frmMain
 		If gOLmode = 7 Then
 			sList = CStr(nCurrentRowID)
 		Else
-			For i = 0 To glvItems.Items.Count - 1
+			For i = 0 To Class5.gclass0_0.Items.Count - 1
 				' Only selected items with an empty Tag are collected.
-				If glvItems.Items(i).Tag = "" And glvItems.Items(i).Selected Then
-					Call GetRowID(glvItems.Items(i).Name, nRowID)
+				If Class5.gclass0_0.Items(i).Tag = "" And Class5.gclass0_0.Items(i).Selected Then
+					Call GetRowID(Class5.gclass0_0.Items(i).Name, nRowID)
 					Call AddDelimited(sList, CStr(nRowID), ",", False)
 				End If
 			Next
@@ -30,16 +30,16 @@ Partial Friend Class frmMain
 		If sList <> "" Then
 			' The query returns UIDs separated by vbNullChar; they are turned into a comma list
 			' for the new window.
-			sUIDs = dbContact.Query("select UID from main where ROWID in ('" & Replace(sList, ",", "','") & "')")
+			sUIDs = Class5.dbcontact_0.Query("select UID from main where ROWID in ('" & Replace(sList, ",", "','") & "')")
 			sUIDs = Replace(sUIDs, vbNullChar, ",")
 			' 1 creates an appointment, 2 a task, 3 a note; any other value does nothing.
 			Select Case iType
 				Case 1
-					dbAppointment.NewWindow(Today, sUIDs, Date.MinValue, Date.MinValue, "", "", "", False)
+					Class5.dbappointment_0.NewWindow(Today, sUIDs, Date.MinValue, Date.MinValue, "", "", "", False)
 				Case 2
-					dbTask.NewWindow(sUIDs, "", "", 0, "", #12:00:00 PM#, False)
+					Class5.dbtask_0.NewWindow(sUIDs, "", "", 0, "", #12:00:00 PM#, False)
 				Case 3
-					dbNote.NewWindow(1, Nothing, sUIDs, "", False)
+					Class5.dbnote_0.NewWindow(1, Nothing, sUIDs, "", False)
 			End Select
 		End If
 		
@@ -55,7 +55,7 @@ Partial Friend Class frmMain
 		
 		' Menu strings are loaded only while mContactOpen still shows a numeric caption.
 		If IsNumeric(mContactOpen.Text) Then
-			Call modCommon.ResourceLoadMenuStrings(CType(ContactItemMenu, Object))
+			Call Class5.common_0.ResourceLoadMenuStrings(CType(ContactItemMenu, Object))
 		End If
 		
 		' -- contact merge
@@ -68,38 +68,38 @@ Partial Friend Class frmMain
 		Call ContactInfoEnable(mDialMP, 10429, bAccess) ' -- mobile phone
 		Call ContactInfoEnable(mDialMP2, 10429, bAccess) ' -- mobile phone
 		Call ContactInfoEnable(mDialBP, 10429, bAccess)
-		mDialSep.Visible = bAccess And (bHavePhone Or bAdmin)
+		mDialSep.Visible = bAccess And (Class5.bool_8 Or Class5.bool_12)
 		' Reset so the fax separator reflects only the two fax fields, not the phone fields above.
 		bAccess = False
 		Call ContactInfoEnable(mFaxS, 10430, bAccess)
 		Call ContactInfoEnable(mFaxH, 10430, bAccess)
-		mFaxSep.Visible = bAccess And (bHaveFax Or bAdmin)
+		mFaxSep.Visible = bAccess And (Class5.bool_9 Or Class5.bool_12)
 		
-		mMailMerge.Visible = bHaveEmail Or bAdmin
-		mSMSSep.Visible = bHaveSMS Or bAdmin
-		mSMSSelect.Visible = bHaveSMS Or bAdmin
+		mMailMerge.Visible = Class5.bool_7 Or Class5.bool_12
+		mSMSSep.Visible = Class5.bool_10 Or Class5.bool_12
+		mSMSSelect.Visible = Class5.bool_10 Or Class5.bool_12
 		
 		' Reset so the fax result does not carry into mMapSep below.
 		bAccess = False
 		mMapHome.Text = Class8.smethod_1(10488, Class8.smethod_2(30069), "", "")
-		mMapHome.Visible = Not dbContact.IsEmptyAddress(11, bAccess)
+		mMapHome.Visible = Not Class5.dbcontact_0.IsEmptyAddress(11, bAccess)
 		mMapCompany.Text = Class8.smethod_1(10488, Class8.smethod_2(30068), "", "")
-		mMapCompany.Visible = Not dbContact.IsEmptyAddress(23, bAccess)
+		mMapCompany.Visible = Not Class5.dbcontact_0.IsEmptyAddress(23, bAccess)
 		mMapOther.Text = Class8.smethod_1(10488, Class8.smethod_2(30103), "", "")
-		mMapOther.Visible = Not dbContact.IsEmptyAddress(55, bAccess)
+		mMapOther.Visible = Not Class5.dbcontact_0.IsEmptyAddress(55, bAccess)
 		mMapSep.Visible = bAccess
 		
 		' With Option Strict Off a nonzero length counts as True, as in the lines below.
-		mGSMMsg.Visible = (Len(dbContact.GetField(WinPIM15.DBContact.ContactFields.e_BizPhone)) Or Len(dbContact.GetField(WinPIM15.DBContact.ContactFields.e_MobilePhone)) Or (bHaveSMS Or bAdmin))
+		mGSMMsg.Visible = (Len(Class5.dbcontact_0.GetField(WinPIM15.DBContact.ContactFields.e_BizPhone)) Or Len(Class5.dbcontact_0.GetField(WinPIM15.DBContact.ContactFields.e_MobilePhone)) Or (Class5.bool_10 Or Class5.bool_12))
 		
-		mMailEmpty.Enabled = Len(dbContact.GetField(WinPIM15.DBContact.ContactFields.e_EMail1Address))
-		mMailModule.Enabled = Len(dbContact.GetField(WinPIM15.DBContact.ContactFields.e_EMail1Address))
-		mWWWPersonal.Visible = Len(dbContact.GetField(WinPIM15.DBContact.ContactFields.e_WebPage))
-		mWWWS.Visible = Len(dbContact.GetField(WinPIM15.DBContact.ContactFields.e_CompWebPage))
-		mWebSep.Visible = Len(dbContact.GetField(WinPIM15.DBContact.ContactFields.e_WebPage)) Or Len(dbContact.GetField(WinPIM15.DBContact.ContactFields.e_CompWebPage))
-		mSendIM.Visible = Len(dbContact.GetField(WinPIM15.DBContact.ContactFields.e_IMAddress)) And (bHaveIM Or bAdmin)
+		mMailEmpty.Enabled = Len(Class5.dbcontact_0.GetField(WinPIM15.DBContact.ContactFields.e_EMail1Address))
+		mMailModule.Enabled = Len(Class5.dbcontact_0.GetField(WinPIM15.DBContact.ContactFields.e_EMail1Address))
+		mWWWPersonal.Visible = Len(Class5.dbcontact_0.GetField(WinPIM15.DBContact.ContactFields.e_WebPage))
+		mWWWS.Visible = Len(Class5.dbcontact_0.GetField(WinPIM15.DBContact.ContactFields.e_CompWebPage))
+		mWebSep.Visible = Len(Class5.dbcontact_0.GetField(WinPIM15.DBContact.ContactFields.e_WebPage)) Or Len(Class5.dbcontact_0.GetField(WinPIM15.DBContact.ContactFields.e_CompWebPage))
+		mSendIM.Visible = Len(Class5.dbcontact_0.GetField(WinPIM15.DBContact.ContactFields.e_IMAddress)) And (Class5.bool_11 Or Class5.bool_12)
 		
-		If Len(dbContact.GetField(WinPIM15.DBContact.ContactFields.e_EMail1Address)) Then Call ModuleMenuLoad(mMailModule)
+		If Len(Class5.dbcontact_0.GetField(WinPIM15.DBContact.ContactFields.e_EMail1Address)) Then Call ModuleMenuLoad(mMailModule)
 		' Clipboard and move commands are hidden in mode 7 and above.
 		mContactCut.Visible = (gOLmode < 7)
 		mContactCopy.Visible = (gOLmode < 7)
@@ -118,12 +118,12 @@ Partial Friend Class frmMain
 		
 		' The menu item's Tag holds the contact field index that it shows and dials.
 		iField = LateBindStrings.Tag
-		If bAccess = False Then bAccess = Not (dbContact.GetField(iField) = "")
-		LateBindStrings.Visible = Not (dbContact.GetField(iField) = "")
-		If nMLSkey = 10429 And Not (bHavePhone Or bAdmin) Then LateBindStrings.Visible = False
-		If nMLSkey = 10430 And Not (bHaveFax Or bAdmin) Then LateBindStrings.Visible = False
+		If bAccess = False Then bAccess = Not (Class5.dbcontact_0.GetField(iField) = "")
+		LateBindStrings.Visible = Not (Class5.dbcontact_0.GetField(iField) = "")
+		If nMLSkey = 10429 And Not (Class5.bool_8 Or Class5.bool_12) Then LateBindStrings.Visible = False
+		If nMLSkey = 10430 And Not (Class5.bool_9 Or Class5.bool_12) Then LateBindStrings.Visible = False
 		' Caption is "<field label>: <field value>".
-		LateBindStrings.Text = Class8.smethod_1(nMLSkey, dbContact.FieldDefineName(iField), "", "") & ": " & dbContact.GetField(iField)
+		LateBindStrings.Text = Class8.smethod_1(nMLSkey, Class5.dbcontact_0.FieldDefineName(iField), "", "") & ": " & Class5.dbcontact_0.GetField(iField)
 		
 		LateBindStrings = Nothing
 		
@@ -132,42 +132,42 @@ Partial Friend Class frmMain
 	' -- direct dialing
 	Private Sub mDialSP_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mDialSP.Click
 		' -- business phone direct dialing
-		cModem.DialPhone(dbContact.GetField(sender.Tag), dbContact.GetPointer)
+		cModem.DialPhone(Class5.dbcontact_0.GetField(sender.Tag), Class5.dbcontact_0.GetPointer)
 	End Sub
 	Private Sub mDialSP2_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mDialSP2.Click
 		' -- business phone2 direct dialing
-		cModem.DialPhone(dbContact.GetField(sender.Tag), dbContact.GetPointer)
+		cModem.DialPhone(Class5.dbcontact_0.GetField(sender.Tag), Class5.dbcontact_0.GetPointer)
 	End Sub
 	
 	Private Sub mDialHP_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mDialHP.Click
 		' -- home phone direct dialing
-		cModem.DialPhone(dbContact.GetField(sender.Tag), dbContact.GetPointer)
+		cModem.DialPhone(Class5.dbcontact_0.GetField(sender.Tag), Class5.dbcontact_0.GetPointer)
 	End Sub
 	Private Sub mDialHP2_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mDialHP2.Click
 		' -- home phone direct dialing
-		cModem.DialPhone(dbContact.GetField(sender.Tag), dbContact.GetPointer)
+		cModem.DialPhone(Class5.dbcontact_0.GetField(sender.Tag), Class5.dbcontact_0.GetPointer)
 	End Sub
 	
 	Private Sub mDialMP_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mDialMP.Click
 		' -- mobile phone direct dialing
-		cModem.DialPhone(dbContact.GetField(sender.Tag), dbContact.GetPointer)
+		cModem.DialPhone(Class5.dbcontact_0.GetField(sender.Tag), Class5.dbcontact_0.GetPointer)
 	End Sub
 	Private Sub mDialMP2_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mDialMP2.Click
 		' -- mobile phone direct dialing
-		cModem.DialPhone(dbContact.GetField(sender.Tag), dbContact.GetPointer)
+		cModem.DialPhone(Class5.dbcontact_0.GetField(sender.Tag), Class5.dbcontact_0.GetPointer)
 	End Sub
 	
 	Private Sub mDialBP_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mDialBP.Click
 		' -- business fax direct dialing
-		cModem.DialPhone(dbContact.GetField(sender.Tag), dbContact.GetPointer)
+		cModem.DialPhone(Class5.dbcontact_0.GetField(sender.Tag), Class5.dbcontact_0.GetPointer)
 	End Sub
 	
 	Private Sub mFaxS_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mFaxS.Click
-		Call StartFax(dbContact.GetField(sender.Tag))
+		Call StartFax(Class5.dbcontact_0.GetField(sender.Tag))
 	End Sub
 	
 	Private Sub mFaxH_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mFaxH.Click
-		Call StartFax(dbContact.GetField(sender.Tag))
+		Call StartFax(Class5.dbcontact_0.GetField(sender.Tag))
 	End Sub
 	
 	Private Sub mGSMMsg_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mGSMMsg.Click
@@ -182,13 +182,13 @@ Partial Friend Class frmMain
 		
 		Dim sTo As String
 		Dim sNumbers As String
-		sTo = cContact.stripnumbers(dbContact.GetField(WinPIM15.DBContact.ContactFields.e_FullName), dbContact.GetField(WinPIM15.DBContact.ContactFields.e_Company))
+		sTo = cContact.stripnumbers(Class5.dbcontact_0.GetField(WinPIM15.DBContact.ContactFields.e_FullName), Class5.dbcontact_0.GetField(WinPIM15.DBContact.ContactFields.e_Company))
 		
 		' Builds "Name<number>" entries joined by commas, e.g. "Ann<123>,Ann<456>".
-		If dbContact.GetField(WinPIM15.DBContact.ContactFields.e_BizPhone) <> "" Then sNumbers = sTo & "<" & dbContact.GetField(WinPIM15.DBContact.ContactFields.e_BizPhone) & ">"
-		If dbContact.GetField(WinPIM15.DBContact.ContactFields.e_MobilePhone) <> "" Then
+		If Class5.dbcontact_0.GetField(WinPIM15.DBContact.ContactFields.e_BizPhone) <> "" Then sNumbers = sTo & "<" & Class5.dbcontact_0.GetField(WinPIM15.DBContact.ContactFields.e_BizPhone) & ">"
+		If Class5.dbcontact_0.GetField(WinPIM15.DBContact.ContactFields.e_MobilePhone) <> "" Then
 			If sNumbers <> "" Then sNumbers = sNumbers & ","
-			sNumbers = sNumbers & sTo & "<" & dbContact.GetField(WinPIM15.DBContact.ContactFields.e_MobilePhone) & ">"
+			sNumbers = sNumbers & sTo & "<" & Class5.dbcontact_0.GetField(WinPIM15.DBContact.ContactFields.e_MobilePhone) & ">"
 		End If
 		
 		' -- added for option to include both numbers vs. single number from contact record
@@ -208,7 +208,7 @@ Partial Friend Class frmMain
 		' arguments themselves are split by tabs.
 		sCMD = Replace(sCMD, " ", "&nbsp")
 		' If the executable is missing, nothing is sent and no message is shown.
-		If FileExists(sProgramPath & "smsmsger15.exe") Then Call Shell(sProgramPath & "smsmsger15.exe " & sCMD, AppWinStyle.NormalFocus)
+		If Class5.smethod_5(Class5.string_29 & "smsmsger15.exe") Then Call Shell(Class5.string_29 & "smsmsger15.exe " & sCMD, AppWinStyle.NormalFocus)
 		
 	End Sub
 	
@@ -231,7 +231,7 @@ Partial Friend Class frmMain
 		If sReturn <> "" Then
 			' Each ROWID is quoted, e.g. "3,7" becomes "'3','7'".
 			sReturn = "'" & Replace(sReturn, ",", "','") & "'"
-			sSQL = dbContact.Query("select FullName,CompanyName,MobileTelephoneNumber,MobileTelephone2Number from main where ROWID in (" & sReturn & ")")
+			sSQL = Class5.dbcontact_0.Query("select FullName,CompanyName,MobileTelephoneNumber,MobileTelephone2Number from main where ROWID in (" & sReturn & ")")
 			If sSQL <> "" Then
 				' Records are separated by vbNullChar, their fields by Chr(1).
 				asplit = Split(sSQL, vbNullChar)
@@ -282,7 +282,7 @@ Partial Friend Class frmMain
 	
 	
 	Private Sub mMailEmpty_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mMailEmpty.Click
-		Call RunEmail(dbContact.MailName & " <" & dbContact.GetField(WinPIM15.DBContact.ContactFields.e_EMail1Address) & ">", 1)
+		Call Class5.smethod_17(Class5.dbcontact_0.MailName & " <" & Class5.dbcontact_0.GetField(WinPIM15.DBContact.ContactFields.e_EMail1Address) & ">", 1)
 	End Sub
 	
 	Private Sub mMailSelect_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mMailSelect.Click
@@ -291,7 +291,7 @@ Partial Friend Class frmMain
 	End Sub
 	
 	Private Sub mMailModuleNew_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mMailModuleNew.Click
-		Call dbMail.ModuleManagement()
+		Call Class5.dbmail_0.ModuleManagement()
 	End Sub
 	
 	' -- Copy Internet address to Clipboard.
@@ -301,23 +301,23 @@ Partial Friend Class frmMain
 	
 	Private Sub mWWWS_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mWWWS.Click
 		' -- company web home page
-		StartWWW((dbContact.GetField(WinPIM15.DBContact.ContactFields.e_CompWebPage)))
+		StartWWW((Class5.dbcontact_0.GetField(WinPIM15.DBContact.ContactFields.e_CompWebPage)))
 	End Sub
 	
 	Private Sub mWWWPersonal_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mWWWPersonal.Click
 		' -- personal web home page
-		StartWWW((dbContact.GetField(WinPIM15.DBContact.ContactFields.e_WebPage)))
+		StartWWW((Class5.dbcontact_0.GetField(WinPIM15.DBContact.ContactFields.e_WebPage)))
 	End Sub
 	
 	Private Sub mSendIM_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mSendIM.Click
-		Call RunEmail("tencent://message/?uin=" & dbContact.GetField(WinPIM15.DBContact.ContactFields.e_IMAddress), 0)
+		Call Class5.smethod_17("tencent://message/?uin=" & Class5.dbcontact_0.GetField(WinPIM15.DBContact.ContactFields.e_IMAddress), 0)
 	End Sub
 	
 	Private Sub StartWWW(ByVal sURL As String)
 		
 		If sURL <> "" Then
 			sURL = If(InStr(sURL, "://"), sURL, "http://" & sURL)
-			Call RunEmail(sURL, 2)
+			Call Class5.smethod_17(sURL, 2)
 		End If
 		
 	End Sub
@@ -435,7 +435,7 @@ Partial Friend Class frmMain
 			End Select
 			.txtFind.Focus()
 			' The search text is carried over only when txtSearch.Tag is not empty.
-			If txtSearch.Tag <> "" Then .txtFind.Text = txtSearch.Text
+			If Class5.textBox_0.Tag <> "" Then .txtFind.Text = Class5.textBox_0.Text
 		End With
 		
 	End Sub

@@ -291,7 +291,7 @@ m5:
         Else
             Dim idx As Integer
             ' The note's rowid comes from the node name through Class5.smethod_52.
-            Class5.smethod_52(tvInfo.SelectedNode.Name, idx)
+            Class5.smethod_113(tvInfo.SelectedNode.Name, idx)
             Dim sql As String = "update main set Subject='" & Replace(tmp, "'", "''") & "' where rowid=" & idx
             Class5.dbnote_0.Execute(sql, True)
             method_39()

@@ -10,7 +10,7 @@ Partial Class frmMain
     Private Sub Button_42_Activate(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button_42.Activate
         ' Module codes: 9 is tasks, 11 notes, 13 mail. Every other code, including calendar (7),
         ' uses the contact delete.
-        Select Case CurrWorkActive
+        Select Case Class5.short_116
             Case 9
                 mnuTaskDel_Click(sender, e)
             Case 11
@@ -30,7 +30,7 @@ Partial Class frmMain
         Dim sSection As String
         ' This mapping must match the one in SaveSearchHistory, or history is read from a
         ' different section than it is saved to.
-        Select Case CurrWorkActive
+        Select Case Class5.short_116
             Case 7
                 sSection = "Calendar"
             Case 9
@@ -44,7 +44,7 @@ Partial Class frmMain
         End Select
 
         cboSearch.Items.Clear()
-        Dim ss As String = ReadOption(sSection, "Search", "")
+        Dim ss As String = Class5.smethod_86(sSection, "Search", "")
 
         ' With no stored history the box stays empty, and the underlined last item is not added
         ' either.
@@ -75,7 +75,7 @@ Partial Class frmMain
         Dim aryIndexes() As String
 
         Dim sSection As String
-        Select Case CurrWorkActive
+        Select Case Class5.short_116
             Case 7
                 sSection = "Calendar"
             Case 9
@@ -89,7 +89,7 @@ Partial Class frmMain
                 sSection = "Contact"
         End Select
 
-        s = ReadOption(sSection, "Search", "")
+        s = Class5.smethod_86(sSection, "Search", "")
         If s = "" Then
             s = "," & str & ","
         Else
@@ -107,12 +107,12 @@ Partial Class frmMain
         ' stored "b,a" and new "A" give ",A,b," and then "A,b", because "a" matches ",A,"
         ' case-insensitively and is dropped.
         s = Mid(s, 2, s.Length - 2)
-        WriteOption(sSection, "Search", s)
+        Class5.smethod_87(sSection, "Search", s)
     End Sub
 
     Private Function SeekPYOver(ByVal iWithTopItem As Short) As Boolean
         Dim sID As String
-        sID = cPinYin_0.SeekPYOver(Trim(txtSearch.Text), iWithTopItem, CurrWorkActive <> 11, lvActive)
+        sID = cPinYin_0.SeekPYOver(Trim(Class5.textBox_0.Text), iWithTopItem, Class5.short_116 <> 11, Class5.gclass0_0)
 
         ' When nothing matches, the function returns False.
         If sID = "" Then Exit Function
@@ -123,7 +123,7 @@ Partial Class frmMain
 
     Private Sub SeekListViewByPY()
         Dim sID As String
-        sID = cPinYin_0.SeekListviewByPY(txtSearch.Text, CurrWorkActive <> 11, lvActive)
+        sID = cPinYin_0.SeekListviewByPY(Class5.textBox_0.Text, Class5.short_116 <> 11, Class5.gclass0_0)
 
         If sID = "" Then Exit Sub
         SeekListviewByPY2(sID)
@@ -133,7 +133,7 @@ Partial Class frmMain
 
     Private Sub SeekListviewByPY2(ByVal sFocusedItem As String)
 
-        Select Case CurrWorkActive
+        Select Case Class5.short_116
             Case 11
                 With lvInfo
                     ListViewSelectItem(lvInfo, sFocusedItem)
@@ -154,7 +154,7 @@ Partial Class frmMain
         lvTag = GetListViewTag(lvListView)
         If lvTag Is Nothing Then
             If Button_47.Checked Then
-                ContactDB.BindWindowsChangeView(-1)
+                Class5.dbcontact_0.BindWindowsChangeView(-1)
                 RibbonChunk_3.Visible = False
                 RibbonChunk_4.Visible = False
             End If
@@ -182,16 +182,16 @@ Partial Class frmMain
         Dim tmp As Object
 
         ' Gray text is the placeholder. It leaves sPKValue empty, so the search ends just below.
-        If txtSearch.ForeColor <> System.Drawing.Color.Gray Then
-            sPKValue = txtSearch.Text
+        If Class5.textBox_0.ForeColor <> System.Drawing.Color.Gray Then
+            sPKValue = Class5.textBox_0.Text
         Else
-            txtSearch.Focus()
+            Class5.textBox_0.Focus()
         End If
 
         If sPKValue = "" Then Exit Sub
-        SearchText = sPKValue
+        Class5.string_32 = sPKValue
 
-        Select Case CurrWorkActive
+        Select Case Class5.short_116
             Case Is <= 6
                 ClearAllListView()
 
@@ -359,14 +359,14 @@ Partial Class frmMain
                 clsTime.ReadPeriodInfo(GetSearchCondt(30114, SearchText, ""))
         End Select
 
-        lvActive.BackColor = System.Drawing.ColorTranslator.FromOle(&HFFFFFF)
-        lvActive.BackgroundImage = My.Resources.search
+        Class5.gclass0_0.BackColor = System.Drawing.ColorTranslator.FromOle(&HFFFFFF)
+        Class5.gclass0_0.BackgroundImage = My.Resources.search
         ' Every module saves to history only after its search has run. The early exits above skip
         ' this.
-        SaveSearchHistory(SearchText)
+        SaveSearchHistory(Class5.string_32)
 
-        If lvActive IsNot Nothing Then
-            ShowStatusBarMessage(Class8.smethod_1(30131, lvActive.Items.Count, lvActive.SelectedItemsCount(), ""))
+        If Class5.gclass0_0 IsNot Nothing Then
+            ShowStatusBarMessage(Class8.smethod_1(30131, Class5.gclass0_0.Items.Count, Class5.gclass0_0.SelectedItemsCount(), ""))
         End If
     End Sub
 
@@ -383,21 +383,21 @@ Partial Class frmMain
             ' Folder nodes are named "C_" plus a number. C_0 and C_1 cannot be deleted from here.
             If tvInfo.SelectedNode.Name Like "C_*" And tvInfo.SelectedNode.Name <> "C_0" And tvInfo.SelectedNode.Name <> "C_1" Then
                 sText = " " & Class8.smethod_2(20403)
-                SmartGetInteger(tvInfo.SelectedNode.Name, iFolder)
-                clsNote.Delete(iFolder, -1, GetNodeCaption(tvInfo.SelectedNode.Text) & sText)
-                objCommon.PlaySound(WinPIM15.Common.YQSound.Delete, 1)
+                Class5.smethod_113(tvInfo.SelectedNode.Name, iFolder)
+                Class5.class13_0.Delete(iFolder, -1, GetNodeCaption(tvInfo.SelectedNode.Text) & sText)
+                Class5.common_0.PlaySound(WinPIM15.Common.YQSound.Delete, 1)
                 Exit Sub
             End If
         ElseIf lvInfo.SelectedItemsCount() <> 0 Then
             GetSelectedNoteIds(lvInfo, sIds, sFolders, sMsg)
             If sIds <> "" Then
-                clsNote.Delete(sIds, -1, sMsg)
+                Class5.class13_0.Delete(sIds, -1, sMsg)
             End If
             If sFolders <> "" Then
-                clsNote.DeleteFolders(sFolders)
+                Class5.class13_0.DeleteFolders(sFolders)
             End If
             ' The sound plays whether or not the delete call succeeded.
-            objCommon.PlaySound(WinPIM15.Common.YQSound.Delete, 1)
+            Class5.common_0.PlaySound(WinPIM15.Common.YQSound.Delete, 1)
         End If
     End Sub
 
@@ -417,7 +417,7 @@ Partial Class frmMain
         If Trim(child.Text) = "" Then
             sName = tn.Name
             tn.Expand()
-            tn = tvActive.Nodes.Find(sName, True)(0)
+            tn = Class5.treeView_0.Nodes.Find(sName, True)(0)
             ' If expanding still leaves no real child, the subtree is skipped and the result is
             ' False.
             If tn.GetNodeCount(False) = 0 OrElse tn.GetNodeCount(False) <= 0 OrElse Trim(tn.FirstNode.Text) = "" Then
@@ -445,10 +445,10 @@ Partial Class frmMain
         Dim sItem As String
         Dim sFind As String
 
-        vInfo = NoteDB.GetInfo(tn.Text, "Fields", tn.Tag)
+        vInfo = Class5.dbnote_0.GetInfo(tn.Text, "Fields", tn.Tag)
         aryItems = Split(vInfo, ",")
         iFields = UBound(aryItems) + 1
-        vInfo = NoteDB.GetInfo(tn.Text, "Items", tn.Tag)
+        vInfo = Class5.dbnote_0.GetInfo(tn.Text, "Items", tn.Tag)
         aryItems = Split(vInfo, ",")
         ' The search resumes after the last hit only when it is in the same node. Any other node
         ' is scanned from index 0.
@@ -456,7 +456,7 @@ Partial Class frmMain
             iStart = short_6 + 1
         End If
 
-        sFind = txtSearch.Text
+        sFind = Class5.textBox_0.Text
         For i = iStart To UBound(aryItems)
             sItem = aryItems(i)
             If InStr(1, sItem, sFind, CompareMethod.Text) <> 0 Then
@@ -481,12 +481,12 @@ Partial Class frmMain
     End Function
 
     Private Sub mNoteDel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mNoteDel.Click
-        If CurrWorkActive = 11 Then
+        If Class5.short_116 = 11 Then
             DeleteNote(sender, e)
         Else
             ' Outside the notes module the note is taken from int_15, and it is removed from view
             ' only if the delete succeeds.
-            If clsNote.Delete(int_15, -1, "") Then
+            If Class5.class13_0.Delete(int_15, -1, "") Then
                 Removenote()
             End If
         End If
@@ -495,12 +495,12 @@ Partial Class frmMain
     Private Sub mNoteOpen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mNoteOpen.Click
         Dim tmp As Integer
 
-        If CurrWorkActive = 11 Then
-            SmartGetInteger(lvInfo.FocusedItem.Name, tmp)
+        If Class5.short_116 = 11 Then
+            Class5.smethod_113(lvInfo.FocusedItem.Name, tmp)
             ' The search term is passed only while the search result node is selected.
-            NoteDB.Show(tmp, False, "", IIf(tvInfo.SelectedNode.Name = "search", SearchText, ""))
+            Class5.dbnote_0.Show(tmp, False, "", IIf(tvInfo.SelectedNode.Name = "search", Class5.string_32, ""))
         Else
-            NoteDB.Show(int_15, False, "", "")
+            Class5.dbnote_0.Show(int_15, False, "", "")
         End If
     End Sub
 
@@ -511,7 +511,7 @@ Partial Class frmMain
     Private Sub RemoveMouseHover_BindWindow()
         If RibbonChunk_4.Visible = False Then Exit Sub
 
-        ContactDB.BindWindowCheckChange()
+        Class5.dbcontact_0.BindWindowCheckChange()
         RibbonChunk_4.Visible = False
     End Sub
 
@@ -531,7 +531,7 @@ Partial Class frmMain
 
     Private Sub Button_47_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button_47.CheckedChanged
 
-        Select Case CurrWorkActive
+        Select Case Class5.short_116
             Case 11
                 ExitBindView()
                 ' In notes, the preview panel is toggled only while a "C_" folder is selected.
@@ -581,14 +581,14 @@ Partial Class frmMain
         ' only when the host changes. This method and RemoveMouseHover_BindWidow share Panel2.
         If PanelPreview.Panel2.Tag <> "Contact" Then
             PanelPreview.Panel2.Tag = "Contact"
-            ContactDB.BindContacts().Parent = PanelPreview.Panel2
+            Class5.dbcontact_0.BindContacts().Parent = PanelPreview.Panel2
         End If
     End Sub
 
     Private Sub RemoveMouseHover_BindWidow()
         If PanelPreview.Panel2.Tag <> "Mail" Then
             PanelPreview.Panel2.Tag = "Mail"
-            MailDB.BindMail().Parent = PanelPreview.Panel2
+            Class5.dbmail_0.BindMail().Parent = PanelPreview.Panel2
         End If
     End Sub
 
@@ -603,7 +603,7 @@ Partial Class frmMain
             Button_2.Checked = False
         End If
         If Button_4.Checked = False And Button_3.Checked = False And Button_2.Checked = False And Button_31.Checked = False Then Button_31.Checked = True
-        ContactDB.ShowInBindWindow(ID, button_53, IIf(tvTreeView.SelectedNode.Name = "search", SearchText, ""))
+        Class5.dbcontact_0.ShowInBindWindow(ID, button_53, IIf(tvTreeView.SelectedNode.Name = "search", Class5.string_32, ""))
         RibbonChunk_4.Visible = False
     End Sub
 
@@ -617,11 +617,11 @@ Partial Class frmMain
             ' is.
             If tvMail.SelectedNode.Name = "search" Then
             Else
-                currTreeNode = clsMail.SearchResultFolder()
+                currTreeNode = Class5.class9_0.SearchResultFolder()
             End If
         End If
 
-        Dim s As String = MailDB.ShowInBindWindow(ID, sShowBody, SearchText, currTreeNode)
+        Dim s As String = Class5.dbmail_0.ShowInBindWindow(ID, sShowBody, Class5.string_32, currTreeNode)
 
         RibbonChunk_4.Visible = False
         ' An empty result means nothing was shown. A numeric non-zero result starts the mark-read
@@ -630,9 +630,9 @@ Partial Class frmMain
 
         If IsNumeric(s) Then
             If CBool(s) Then
-                If CBool(ReadOption("Mail", "MarkRead", 1)) Then
+                If CBool(Class5.smethod_86("Mail", "MarkRead", 1)) Then
                     ' The option is stored in seconds, so the default of 5 gives 5000 ms.
-                    TimerMail.Interval = CDbl(ReadOption("Mail", "MarkReadTime", 5)) * 1000
+                    TimerMail.Interval = CDbl(Class5.smethod_86("Mail", "MarkReadTime", 5)) * 1000
                     ' Turning the timer off before turning it on restarts the countdown. Tag holds
                     ' the mail that will be marked read.
                     TimerMail.Enabled = False
@@ -656,42 +656,42 @@ Partial Class frmMain
 
         ' A numeric caption means the menu strings have not been loaded from resources yet.
         If IsNumeric(mNoteOpen.Text) Then
-            objCommon.ResourceLoadMenuStrings(NoteItemMenu)
+            Class5.common_0.ResourceLoadMenuStrings(NoteItemMenu)
         End If
 
         ' Cut, move and shortcut only apply in the notes module.
-        mNoteCut.Visible = CurrWorkActive = 11
-        mNoteMove.Visible = CurrWorkActive = 11
-        mNoteShortcut.Visible = CurrWorkActive = 11
-        mNoteClipSep.Visible = CurrWorkActive = 11
+        mNoteCut.Visible = Class5.short_116 = 11
+        mNoteMove.Visible = Class5.short_116 = 11
+        mNoteShortcut.Visible = Class5.short_116 = 11
+        mNoteClipSep.Visible = Class5.short_116 = 11
 
-        If CurrWorkActive <> 11 Then
+        If Class5.short_116 <> 11 Then
             itmTmp = int_15
         Else
-            SmartGetInteger(lvInfo.FocusedItem.Name, itmTmp)
+            Class5.smethod_113(lvInfo.FocusedItem.Name, itmTmp)
         End If
 
-        clsNote.SetNoteFieldValues(itmTmp)
+        Class5.dbnote_0.SetNoteFieldValues(itmTmp)
         ' The contacts entry and its separator show only when the note has linked contacts.
-        mNoteContacts.Visible = clsNote.GetNoteFieldValue(WinPIM15.DBNote.NoteFields.Contacts) <> ""
-        mNoteContactsSep.Visible = clsNote.GetNoteFieldValue(WinPIM15.DBNote.NoteFields.Contacts) <> ""
+        mNoteContacts.Visible = Class5.dbnote_0.GetNoteFieldValue(WinPIM15.DBNote.NoteFields.Contacts) <> ""
+        mNoteContactsSep.Visible = Class5.dbnote_0.GetNoteFieldValue(WinPIM15.DBNote.NoteFields.Contacts) <> ""
     End Sub
 
     Private Sub SaveBindChanges(ByVal sender As Object, ByVal e As System.EventArgs)
-        If IsReadOnlyMode() Then Exit Sub
+        If Class5.smethod_19() Then Exit Sub
 
         ' The group is hidden first and shown again if saving fails, so the pending edits can
         ' still be saved or cancelled. In read-only mode the group is left as it is.
         RibbonChunk_4.Visible = False
 
-        If Not MailDB.SaveBingChanges() Then
+        If Not Class5.dbmail_0.SaveBingChanges() Then
             RibbonChunk_4.Visible = True
         End If
     End Sub
 
     Private Sub CancelBindChanges(ByVal sender As Object, ByVal e As System.EventArgs)
 
-        MailDB.BindPanel.Tag = ""
+        Class5.dbmail_0.BindPanel.Tag = ""
         RibbonChunk_4.Visible = False
         lvInfo_SelectedIndexChanged(lvInfo.FocusedItem, False)
     End Sub

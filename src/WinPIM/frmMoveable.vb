@@ -16,7 +16,7 @@ Public Class frmMoveable
         End If
     End Sub
     Private Sub frmMoveable_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        common.ResourceLoadFormStrings(Me)
+        Class5.common_0.ResourceLoadFormStrings(Me)
     End Sub
     Private Sub cmdGo_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdGo.Click
         Dim lngCopiedFiles As Integer
@@ -26,7 +26,7 @@ Public Class frmMoveable
         If bolNotTransportable Then
             If MsgBox(TextFormatter(Class8.smethod_2(50408), Class8.smethod_2(21339), "", "") & Chr(13) & Chr(10) & Class8.smethod_2(50410), MsgBoxStyle.OkCancel + MsgBoxStyle.Exclamation) = MsgBoxResult.Cancel Then Exit Sub
         End If
-        If bolUseCommonData Then If MsgBox(Class8.smethod_2(50409) & Chr(13) & Chr(10) & Class8.smethod_2(50410), MsgBoxStyle.OkCancel + MsgBoxStyle.Exclamation) = MsgBoxResult.Cancel Then Exit Sub
+        If Class5.IsPortableMode Then If MsgBox(Class8.smethod_2(50409) & Chr(13) & Chr(10) & Class8.smethod_2(50410), MsgBoxStyle.OkCancel + MsgBoxStyle.Exclamation) = MsgBoxResult.Cancel Then Exit Sub
 
         ' An empty drive list must stop here, because the drive letter below is cut from the
         ' selected text.
@@ -41,7 +41,7 @@ Public Class frmMoveable
         TargetDrive = Me.cboDisc.Text.Substring(Me.cboDisc.Text.Length - 3, 2)
 
         TargetDrive = TargetDrive & "\WinPIM"
-        If Not FileExists(TargetDrive) Then
+        If Not Class5.smethod_5(TargetDrive) Then
             MkDir(TargetDrive)
         Else
             If MsgBox(Class8.smethod_2(50406), MsgBoxStyle.OkCancel) = MsgBoxResult.Cancel Then Exit Sub
@@ -51,38 +51,38 @@ Public Class frmMoveable
         cmdGo.Enabled = False
         ' The True passes fill lngTotalFiles before it becomes the progress maximum. The same
         ' folders must be passed again below with False, or the bar will not reach its end.
-        FileSysDialog(strMainDataFolder, True, True, lngTotalFiles)
+        FileSysDialog(Class5.string_2, True, True, lngTotalFiles)
         ' Shared folders are skipped when common data is used or the data is not transportable.
-        If Not (bolUseCommonData Or bolNotTransportable) Then FileSysDialog(strSharedPrefix, False, True, lngTotalFiles)
-        If Not (bolUseCommonData Or bolNotTransportable) Then FileSysDialog(strSharedPrefix & "attach", False, True, lngTotalFiles)
-        If Not (bolUseCommonData Or bolNotTransportable) Then FileSysDialog(strSharedPrefix & "photo", False, True, lngTotalFiles)
+        If Not (Class5.IsPortableMode Or bolNotTransportable) Then FileSysDialog(strSharedPrefix, False, True, lngTotalFiles)
+        If Not (Class5.IsPortableMode Or bolNotTransportable) Then FileSysDialog(strSharedPrefix & "attach", False, True, lngTotalFiles)
+        If Not (Class5.IsPortableMode Or bolNotTransportable) Then FileSysDialog(strSharedPrefix & "photo", False, True, lngTotalFiles)
 
         pb.Visible = True
         pb.Maximum = lngTotalFiles
         strTargetDataFolder = TargetDrive
-        FileSysDialog(strMainDataFolder, True, False, lngCopiedFiles)
+        FileSysDialog(Class5.string_2, True, False, lngCopiedFiles)
         ' The main data goes to the WinPIM folder. The shared folders below go to its Data
         ' subfolder, which matches LocalDataFolder in the INI file.
         strTargetDataFolder = TargetDrive & "Data"
-        If Not FileExists(strTargetDataFolder) Then
+        If Not Class5.smethod_5(strTargetDataFolder) Then
             MkDir(strTargetDataFolder)
         End If
         strTargetDataFolder = strTargetDataFolder & "\"
 
-        If Not (bolUseCommonData Or bolNotTransportable) Then FileSysDialog(strSharedPrefix, False, False, lngCopiedFiles)
-        If Not (bolUseCommonData Or bolNotTransportable) Then FileSysDialog(strSharedPrefix & "attach", False, False, lngCopiedFiles)
-        If Not (bolUseCommonData Or bolNotTransportable) Then FileSysDialog(strSharedPrefix & "photo", False, False, lngCopiedFiles)
+        If Not (Class5.IsPortableMode Or bolNotTransportable) Then FileSysDialog(strSharedPrefix, False, False, lngCopiedFiles)
+        If Not (Class5.IsPortableMode Or bolNotTransportable) Then FileSysDialog(strSharedPrefix & "attach", False, False, lngCopiedFiles)
+        If Not (Class5.IsPortableMode Or bolNotTransportable) Then FileSysDialog(strSharedPrefix & "photo", False, False, lngCopiedFiles)
 
         'Save INI file
-        common.SaveSettingEx(TargetDrive & "winpim.ini", "Setting", "UseINI", CStr(1))
-        common.SaveSettingEx(TargetDrive & "winpim.ini", "Setting", "LocalDataFolder", "Data")
+        Class5.common_0.SaveSettingEx(TargetDrive & "winpim.ini", "Setting", "UseINI", CStr(1))
+        Class5.common_0.SaveSettingEx(TargetDrive & "winpim.ini", "Setting", "LocalDataFolder", "Data")
         ' Stored registration values are copied to the INI file, and unset values are written
         ' empty.
-        common.SaveSettingEx(TargetDrive & "winpim.ini", "Register6", "Name71", (ReadSetting_Renamed("WinPIM", "Register6", "Name71", "")))
-        common.SaveSettingEx(TargetDrive & "winpim.ini", "Register6", "SN11", ReadSetting_Renamed("WinPIM", "Register6", "SN11", ""))
-        common.SaveSettingEx(TargetDrive & "winpim.ini", "Setting", "Name71", ReadSetting_Renamed("WinPIM", "Setting", "Name71", ""))
-        common.SaveSettingEx(TargetDrive & "winpim.ini", "Register6", "WABName", ReadSetting_Renamed("WinPIM", "Register6", "WABName", ""))
-        common.SaveSettingEx(TargetDrive & "winpim.ini", "Register6", "WABCode", ReadSetting_Renamed("WinPIM", "Register6", "WABCode", ""))
+        Class5.common_0.SaveSettingEx(TargetDrive & "winpim.ini", "Register6", "Name71", (Class5.smethod_1("WinPIM", "Register6", "Name71", "")))
+        Class5.common_0.SaveSettingEx(TargetDrive & "winpim.ini", "Register6", "SN11", Class5.smethod_1("WinPIM", "Register6", "SN11", ""))
+        Class5.common_0.SaveSettingEx(TargetDrive & "winpim.ini", "Setting", "Name71", Class5.smethod_1("WinPIM", "Setting", "Name71", ""))
+        Class5.common_0.SaveSettingEx(TargetDrive & "winpim.ini", "Register6", "WABName", Class5.smethod_1("WinPIM", "Register6", "WABName", ""))
+        Class5.common_0.SaveSettingEx(TargetDrive & "winpim.ini", "Register6", "WABCode", Class5.smethod_1("WinPIM", "Register6", "WABCode", ""))
         MsgBox(Class8.smethod_2(50407), MsgBoxStyle.Information)
         ' Close from code also arrives as UserClosing, so cmdGo must be enabled first or the close
         ' is cancelled.

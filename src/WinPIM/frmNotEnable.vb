@@ -2,9 +2,9 @@ Namespace WinPIM
 Partial Public Class frmNotEnable
 
     Private Sub frmNotEnable_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Common.ResourceLoadFormStrings(Me)
+        Class5.common_0.ResourceLoadFormStrings(Me)
         ' Default 1 leaves the box checked when no setting exists.
-        chkHide.Checked = CBool(GetWPSetting("Setting", "HideFunctions", 1))
+        chkHide.Checked = CBool(Class5.smethod_86("Setting", "HideFunctions", 1))
         ' When bm115 is True the box is forced off here and again before saving, so the stored
         ' value is then False.
         If bm115 = True Then chkHide.Checked = False
@@ -14,7 +14,7 @@ Partial Public Class frmNotEnable
 
     Private Sub cmdClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdClose.Click
         If bm115 = True Then chkHide.Checked = False
-        SaveWPSetting("Setting", "HideFunctions", chkHide.Checked)
+        Class5.smethod_87("Setting", "HideFunctions", chkHide.Checked)
         HideFunctionsChecked = Not chkHide.Checked
         Me.Close()
     End Sub
@@ -24,7 +24,7 @@ Partial Public Class frmNotEnable
         If CheckAvailability("Outlook.Application") Then
             SaveSetting("WinPIM", "Setting", "OutlookInstalled", "YES")
             ' These flags are only set True; a failed check keeps an earlier True.
-            bmOutlookInstalled = True
+            Class5.bOutlookInstalled = True
         Else
             SaveSetting("WinPIM", "Setting", "OutlookInstalled", "NO")
             num211 = CShort(num211 + 1)
@@ -35,7 +35,7 @@ Partial Public Class frmNotEnable
             num211 = CShort(num211 + 1)
         Else
             SaveSetting("WinPIM", "Setting", "WordInstalled", "YES")
-            bmWordInstalled = True
+            Class5.bWordInstalled = True
         End If
         LoadList()
     End Sub

@@ -94,9 +94,9 @@ Partial Friend Class frmOption
 			For i = 0 To lvAccount.Items.Count - 1
 				' Only listed accounts are cleared. The focused one is then marked and the list is
 				' rebuilt, so the default suffix moves to it.
-				WriteINI("MailAccount" & lvAccount.Items(i).Tag, "Default", "")
+				Class5.smethod_87("MailAccount" & lvAccount.Items(i).Tag, "Default", "")
 			Next 
-			WriteINI("MailAccount" & lvAccount.FocusedItem.Tag, "Default", 1)
+			Class5.smethod_87("MailAccount" & lvAccount.FocusedItem.Tag, "Default", 1)
 			AccountShow()
 		End If
 	End Sub
@@ -111,12 +111,12 @@ Partial Friend Class frmOption
 		' the INI writes below.
 		On Error Resume Next
 		FrmMain.tvMail.Nodes.RemoveByKey("folder_" & lvAccount.FocusedItem.Tag)
-		WriteINI("MailAccount" & lvAccount.FocusedItem.Tag, "ShowFolders", "")
+		Class5.smethod_87("MailAccount" & lvAccount.FocusedItem.Tag, "ShowFolders", "")
 		' The section is marked Deleted instead of being removed. AccountShow stops at the first
 		' section without a Mail value, so removing a section would hide every account numbered
 		' after it.
-		WriteINI("MailAccount" & lvAccount.FocusedItem.Tag, "Deleted", "1")
-		WriteINI("MailAccount" & lvAccount.FocusedItem.Tag, "PWD", "")
+		Class5.smethod_87("MailAccount" & lvAccount.FocusedItem.Tag, "Deleted", "1")
+		Class5.smethod_87("MailAccount" & lvAccount.FocusedItem.Tag, "PWD", "")
 		' The list item is removed last because each write above reads FocusedItem.Tag.
 		lvAccount.Items.RemoveAt(lvAccount.FocusedItem.Index)
 	End Sub
@@ -145,9 +145,9 @@ Partial Friend Class frmOption
 			' an empty value, so reads fall back to the default path.
 			If strTemp <> strPath Then
 				If strTemp <> g_strUserFolder & "backup" Then
-					WriteINI("Setting", "BackupFolder", strTemp)
+					Class5.smethod_87("Setting", "BackupFolder", strTemp)
 				Else
-					WriteINI("Setting", "BackupFolder", "")
+					Class5.smethod_87("Setting", "BackupFolder", "")
 				End If
 			End If
 		End If
@@ -297,15 +297,15 @@ Partial Friend Class frmOption
 				' gives 2.
 				ICount = CInt(Val(Mid(nodeX.Name, 3)))
 				'show Type
-				nodeX.BackColor = System.Drawing.ColorTranslator.FromOle(CInt(ReadUserINI("Calendar", nodeX.Name, System.Drawing.ColorTranslator.ToOle(objCalendar.GetColorHSL((ICount), False)))))
-				nodeX.ForeColor = System.Drawing.ColorTranslator.FromOle(CInt(ReadUserINI("Calendar", "F" & nodeX.Name, -2147483630)))
+				nodeX.BackColor = System.Drawing.ColorTranslator.FromOle(CInt(Class5.smethod_86("Calendar", nodeX.Name, System.Drawing.ColorTranslator.ToOle(Class5.dbappointment_0.GetColorHSL((ICount), False)))))
+				nodeX.ForeColor = System.Drawing.ColorTranslator.FromOle(CInt(Class5.smethod_86("Calendar", "F" & nodeX.Name, -2147483630)))
 
 				Dim iStyle As Short
 				' If nothing is stored, types 1 and 2 get image style 1 and 2, and every other
 				' type gets no image. A stored "I"-prefixed value overrides this, and any nonzero
 				' value selects the "Style" & n image.
 				If ICount > 0 And ICount < 3 Then iStyle = ICount Else iStyle = 0
-				ICount = CInt(ReadUserINI("Calendar", "I" & nodeX.Name, CStr(iStyle)))
+				ICount = CInt(Class5.smethod_86("Calendar", "I" & nodeX.Name, CStr(iStyle)))
 				If ICount Then
 					nodeX.ImageKey = ("Style" & ICount)
 					nodeX.SelectedImageKey = ("Style" & ICount)
@@ -327,8 +327,8 @@ Partial Friend Class frmOption
 				'show Type
 				Dim ICount As Integer
 				ICount = CInt(Val(Mid(nodeX.Name, 3)))
-				nodeX.BackColor = objSceldule.GetColorTypeTask((ICount), 0, 1, g_strAppFolder)
-				nodeX.ForeColor = objSceldule.GetForeColorTypeTask((ICount), 0, 1, g_strAppFolder)
+				nodeX.BackColor = objSceldule.GetColorTypeTask((ICount), 0, 1, Class5.string_29)
+				nodeX.ForeColor = objSceldule.GetForeColorTypeTask((ICount), 0, 1, Class5.string_29)
 			End If
 		Next nodeX
 	End Sub

@@ -28,25 +28,25 @@ Partial Friend Class frmOption
         SaveSetting("ListView", "GridLines", chkGridLines.CheckState <> 0)
         savesetting("ListView", "ToolTips", chkTips.CheckState <> 0)
         For i = 0 To lvField.Items.Count - 1
-            SaveSettingString("Fields", CStr(lvField.Items(i).Name), lvField.Items(i).SubItems(1).Text)
+            Class5.smethod_87("Fields", CStr(lvField.Items(i).Name), lvField.Items(i).SubItems(1).Text)
         Next i
         ' Field types are read from the first 20 rows of lvField by position, so the list must
         ' hold at least 20 items. Key "Type_1" maps to row 0.
         For i = 1 To 20
-            SaveSettingString("Fields", "Type_" & i, lvField.Items(i - 1).SubItems(2).Tag)
+            Class5.smethod_87("Fields", "Type_" & i, lvField.Items(i - 1).SubItems(2).Tag)
         Next
         ' Runs after both field loops, so every caption and type has already been written when it
         ' is called.
-        g_dbContact.GetFieldCaption()
+        Class5.dbcontact_0.GetFieldCaption()
 
         'calendar
-        g_LunarMode = cboLunar.SelectedIndex
-        SaveSetting("Calendar", "Lunar", g_LunarMode)
+        Class5.short_5 = cboLunar.SelectedIndex
+        SaveSetting("Calendar", "Lunar", Class5.short_5)
         SaveSetting("Calendar", "Tips", chkCalTips.CheckState)
         ' Day 1 is the first list entry. With nothing selected, SelectedIndex is -1 and 0 is
         ' stored.
-        g_FirstDayOfWeek = cboFirstDay.SelectedIndex + 1
-        SaveSetting("Calendar", "FirstDay", g_FirstDayOfWeek)
+        Class5.short_4 = cboFirstDay.SelectedIndex + 1
+        SaveSetting("Calendar", "FirstDay", Class5.short_4)
         ' Bit i of g_Workday mirrors the check box of row i of lvWeek. Unchecked rows clear their
         ' bit, so previously set days are removed.
         For i = 0 To 6
@@ -72,8 +72,8 @@ Partial Friend Class frmOption
             If node.Name Like "T_*" Then
                 ' Colours are stored as OLE values in BGR order, for example Color.Red gives 255.
                 ' T_ nodes are written as strings, other nodes as numbers.
-                SaveSettingString("Calendar", node.Name, ColorTranslator.ToOle(node.BackColor).ToString)
-                SaveSettingString("Calendar", "F" & node.Name, ColorTranslator.ToOle(node.ForeColor).ToString)
+                Class5.smethod_87("Calendar", node.Name, ColorTranslator.ToOle(node.BackColor).ToString)
+                Class5.smethod_87("Calendar", "F" & node.Name, ColorTranslator.ToOle(node.ForeColor).ToString)
                 ' The type number follows the "T_" prefix, so "T_5" gives 5. A non-numeric tail
                 ' gives 0.
                 sValue = Mid(node.Name, 3)
@@ -83,13 +83,13 @@ Partial Friend Class frmOption
                 If iLength > 0 And iLength < 16 Then
                     ' Drops the five-character "Style" prefix of the image key, so "Style3" is
                     ' stored as "3".
-                    SaveSettingString("Calendar", "I" & node.Name, Mid(node.ImageKey, 6))
-                    SaveSettingString("Calendar", "P" & node.Name, node.Tag)
+                    Class5.smethod_87("Calendar", "I" & node.Name, Mid(node.ImageKey, 6))
+                    Class5.smethod_87("Calendar", "P" & node.Name, node.Tag)
                 End If
                 ' Only types 3 to 15 store a name. Types 1 and 2 keep their built-in text, which
                 ' tvType_AfterSelect makes read-only.
                 If iLength > 2 And iLength < 16 Then
-                    SaveSettingString("Calendar", "N" & node.Name, node.Text)
+                    Class5.smethod_87("Calendar", "N" & node.Name, node.Text)
                 End If
             Else
                 SaveSetting("Calendar", node.Name, ColorTranslator.ToOle(node.BackColor))
@@ -108,9 +108,9 @@ Partial Friend Class frmOption
         SaveSetting("Task", "ToolTips", chkTaskTips.CheckState)
         For Each node In tvTask.Nodes
             If node.Name Like "T_*" Then
-                SaveSettingString("Task", node.Name, ColorTranslator.ToOle(node.BackColor).ToString)
-                SaveSettingString("Task", "F" & node.Name, ColorTranslator.ToOle(node.ForeColor).ToString)
-                SaveSettingString("Task", "N" & node.Name, node.Text)
+                Class5.smethod_87("Task", node.Name, ColorTranslator.ToOle(node.BackColor).ToString)
+                Class5.smethod_87("Task", "F" & node.Name, ColorTranslator.ToOle(node.ForeColor).ToString)
+                Class5.smethod_87("Task", "N" & node.Name, node.Text)
             Else
                 SaveSetting("Task", node.Name, ColorTranslator.ToOle(node.BackColor))
                 SaveSetting("Task", "F" & node.Name, ColorTranslator.ToOle(node.ForeColor))
@@ -192,11 +192,11 @@ Partial Friend Class frmOption
                 SetRegistryKeyAndValue(HKEY_CLASSES_ROOT,
                     "mailto\DefaultIcon",
                     "",
-                    g_sAppExePath & "WinPIM.exe")
+                    Class5.string_29 & "WinPIM.exe")
                 SetRegistryKeyAndValue(HKEY_CLASSES_ROOT,
                     "mailto\shell\open\command",
                     "",
-                    Chr(34) & g_sAppExePath & "WinPIM.exe" & Chr(34) & " %1")
+                    Chr(34) & Class5.string_29 & "WinPIM.exe" & Chr(34) & " %1")
                 SetRegistryKeyAndValue(HKEY_CURRENT_USER,
                     "Software\Microsoft\Windows\Shell\Associations\UrlAssociations\mailto\UserChoice",
                     "Progid",
@@ -217,13 +217,13 @@ Partial Friend Class frmOption
         ' CheckState values are combined with a bitwise And. Checked (1) And Indeterminate (2)
         ' gives 0, which counts as false.
         If chkDefaultUser.CheckState And chkDefaultMail.CheckState Then
-            SaveSetting("WinPIM", "Setting", "MailFolder", gs_MailFolder)
-            SaveSetting("WinPIM", "Setting", "MailUser", gs_MailUser)
+            SaveSetting("WinPIM", "Setting", "MailFolder", Class5.string_2)
+            SaveSetting("WinPIM", "Setting", "MailUser", Class5.string_4)
         Else
             ' The shared default is cleared only when it names this mail folder and user, compared
             ' case-insensitively. A default set by another user is left alone.
-            If LCase(GetSetting("WinPIM", "Setting", "MailFolder", "")) = LCase(gs_MailFolder) Then
-                If LCase(GetSetting("WinPIM", "Setting", "MailUser", "")) = LCase(gs_MailUser) Then
+            If LCase(GetSetting("WinPIM", "Setting", "MailFolder", "")) = LCase(Class5.string_2) Then
+                If LCase(GetSetting("WinPIM", "Setting", "MailUser", "")) = LCase(Class5.string_4) Then
                     SaveSetting("WinPIM", "Setting", "MailFolder", "")
                     SaveSetting("WinPIM", "Setting", "MailUser", "")
                 End If
@@ -257,7 +257,7 @@ Partial Friend Class frmOption
         SaveSetting("Setting", "Documents", cboAttach.SelectedIndex)
         SaveSetting("Setting", "AutoScale", cboAutoScale.SelectedIndex)
 
-        g_Common.UpdateSettings()
+        Class5.common_0.UpdateSettings()
         ' Set only after every setting above has been written.
         bCh = True
         Me.Close()
@@ -283,7 +283,7 @@ Partial Friend Class frmOption
             subKey = subKey.CreateSubKey("open")
             subKey = subKey.CreateSubKey("command")
 
-            subKey.SetValue("", Chr(34) & g_sAppExePath & "WinPIM.exe" & Chr(34) & " %1")
+            subKey.SetValue("", Chr(34) & Class5.string_29 & "WinPIM.exe" & Chr(34) & " %1")
             If mailClient Then
                 ' Builds the Capabilities\StartMenu\UrlAssociations chain under the client key
                 ' before its values are written.
@@ -311,7 +311,7 @@ Partial Friend Class frmOption
                 SetRegistryKeyAndValue(HKEY_LOCAL_MACHINE,
                         "SOFTWARE\Clients\Mail\WinPIM\InstallInfo",
                         "HideIconsCommand",
-                        Chr(34) & g_sAppExePath & "WinPIM.exe" & Chr(34) & " /spadhideicons")
+                        Chr(34) & Class5.string_29 & "WinPIM.exe" & Chr(34) & " /spadhideicons")
                 SetRegistryKeyAndValue(HKEY_LOCAL_MACHINE,
                        "SOFTWARE\Clients\Mail\WinPIM\InstallInfo",
                        "IconsVisible",
@@ -319,23 +319,23 @@ Partial Friend Class frmOption
                 SetRegistryKeyAndValue(HKEY_LOCAL_MACHINE,
                        "SOFTWARE\Clients\Mail\WinPIM\InstallInfo",
                        "ReinstallCommand",
-                       Chr(34) & g_sAppExePath & "WinPIM.exe" & Chr(34) & " /spadreinstall")
+                       Chr(34) & Class5.string_29 & "WinPIM.exe" & Chr(34) & " /spadreinstall")
                 SetRegistryKeyAndValue(HKEY_LOCAL_MACHINE,
                        "SOFTWARE\Clients\Mail\WinPIM\InstallInfo",
                        "ShowIconsCommand",
-                       Chr(34) & g_sAppExePath & "WinPIM.exe" & Chr(34) & " /spadshowicons")
+                       Chr(34) & Class5.string_29 & "WinPIM.exe" & Chr(34) & " /spadshowicons")
                 subKey = newkey.CreateSubKey("Protocols")
                 Dim subKey2 As RegistryKey = subKey.CreateSubKey("mailto")
                 subKey = subKey2.CreateSubKey("DefaultIcon")
-                SaveRegKey(subKey, "", g_sAppExePath & "WinPIM.exe ")
+                SaveRegKey(subKey, "", Class5.string_29 & "WinPIM.exe ")
 
                 subKey = subKey2.CreateSubKey("shell")
                 subKey = subKey.CreateSubKey("open")
                 subKey = subKey.CreateSubKey("command")
-                SaveRegKey(subKey, "", Chr(34) & g_sAppExePath & "WinPIM.exe" & Chr(34) & " %1")
+                SaveRegKey(subKey, "", Chr(34) & Class5.string_29 & "WinPIM.exe" & Chr(34) & " %1")
 
                 ' The Send To shortcut is created only on the mail path.
-                CreateShortcut(g_sAppExePath & "WinPIM.exe", "WinPIM", "", 0, 0)
+                CreateShortcut(Class5.string_29 & "WinPIM.exe", "WinPIM", "", 0, 0)
             End If
         Catch
         End Try
@@ -380,11 +380,11 @@ Partial Friend Class frmOption
             Dim HKCR As Microsoft.Win32.RegistryKey = Registry.ClassesRoot
             Dim newkey As Microsoft.Win32.RegistryKey = HKCR.CreateSubKey("WinPIM.Url.Mailto")
             Dim subKey As Microsoft.Win32.RegistryKey = newkey.CreateSubKey("DefaultIcon")
-            SaveRegKey(subKey, "", g_sAppExePath & "WinPIM.exe,0")
+            SaveRegKey(subKey, "", Class5.string_29 & "WinPIM.exe,0")
             subKey = newkey.CreateSubKey("shell")
             subKey = subKey.CreateSubKey("open")
             subKey = subKey.CreateSubKey("command")
-            SaveRegKey(subKey, "", Chr(34) & g_sAppExePath & "WinPIM.exe" & Chr(34) & " %1")
+            SaveRegKey(subKey, "", Chr(34) & Class5.string_29 & "WinPIM.exe" & Chr(34) & " %1")
         Catch
         End Try
     End Sub
@@ -446,7 +446,7 @@ Partial Friend Class frmOption
         If tvType.SelectedNode.Name Like "T_*" Then
             iTag = CInt(Val(Mid(tvType.SelectedNode.Name, 3)))
             ' T_ nodes reset to their type's own colour. Other nodes reset to the tree's colour.
-            colorCalendarBack.DefaultColor = g_CalendarTypes.GetTypeColor(iTag, True)
+            colorCalendarBack.DefaultColor = Class5.class6_0.GetTypeColor(iTag, True)
         Else
             colorCalendarBack.DefaultColor = tvType.BackColor
         End If
@@ -504,7 +504,7 @@ Partial Friend Class frmOption
             colorTaskFore.DefaultColor = tvTask.ForeColor
         Else
             iTag = CInt(Val(Mid(tvTask.SelectedNode.Name, 3)))
-            colorTaskFore.DefaultColor = g_TaskTypes.GetTaskColor(CShort(iTag), 0, 1, gs_MailUser)
+            colorTaskFore.DefaultColor = g_TaskTypes.GetTaskColor(CShort(iTag), 0, 1, Class5.string_4)
         End If
         If node.Name Like "T_*" Then
             If IsNode(True, 0) Then

@@ -83,7 +83,7 @@ errosr:
  
 
     Private Sub lnkSendMsg_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lnkSendMsg.LinkClicked
-        Call ShowHelp(Me, 600)
+        Call Class5.smethod_15(Me, 600)
     End Sub
     Private Sub lvField_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lvField.SelectedIndexChanged
         ' This only reacts while the list has focus, and that also holds for the call made from
@@ -131,7 +131,7 @@ errosr:
             ' Option keys are 1-based, so row 0 reads "Items_1". Choosing mode 2 with no saved
             ' list opens the preset editor.
             If cboSelection.SelectedIndex = 2 And _
-            GetOptionInfo("Fields", "Items_" & lvField.SelectedItems(0).Index + 1, "") = "" AndAlso _
+            Class5.smethod_86("Fields", "Items_" & lvField.SelectedItems(0).Index + 1, "") = "" AndAlso _
             Not ShowPreDefine() Then Exit Sub
         End If
         ' A cancelled preset edit exits above. ShowPreDefine has already set the index to 1, and
@@ -164,7 +164,7 @@ errosr:
         New_PreDefine.int_0 = lvField.SelectedItems(0).Index + 1
         New_PreDefine.ShowDialog()
         ' If no list was saved, the row goes back to mode 1 and False is returned.
-        If GetOptionInfo("Fields", "Items_" & lvField.SelectedItems(0).Index + 1, "") = "" Then
+        If Class5.smethod_86("Fields", "Items_" & lvField.SelectedItems(0).Index + 1, "") = "" Then
             cboSelection.SelectedIndex = 1
             lvField.SelectedItems(0).SubItems(2).Text = CStr(cboSelection.SelectedItem)
             lvField.SelectedItems(0).SubItems(2).Tag = cboSelection.SelectedIndex

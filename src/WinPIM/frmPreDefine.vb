@@ -9,7 +9,7 @@ Public Class frmPreDefine
     Private Sub frmPreDefine_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim tt As String
         common_0.ResourceLoadFormStrings(Me)
-        tt = GetOptionInfo("Fields", "Items_" & int_0, "")
+        tt = Class5.smethod_86("Fields", "Items_" & int_0, "")
         ' Items are stored tab-separated and shown here one per line.
         txtItems.Text = Replace(tt, vbTab, vbCrLf)
     End Sub

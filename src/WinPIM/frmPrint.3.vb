@@ -77,7 +77,7 @@ Partial Friend Class frmPrint
                 Dim stridList As String
                 For i = 0 To list.Items.Count - 1
                     If Not (optSelection.Checked And Not list.Items.Item(i).Selected) Then
-                        Call smethod_52(list.Items.Item(i).Name, rowId)
+                        Call Class5.smethod_113(list.Items.Item(i).Name, rowId)
                         Call smethod_47(stridList, rowId, ",", 0)
                     End If
                 Next
@@ -115,7 +115,7 @@ Partial Friend Class frmPrint
                 If optList.Checked = False Then
                     If optPhone.Checked Then
                         Call method_6(list.Items.Item(i).Text)
-                        Call smethod_52(list.Items.Item(i).Name, rowId)
+                        Call Class5.smethod_113(list.Items.Item(i).Name, rowId)
                         arrContact = colFieldsTmp.Item("C_" & rowId)
                         For j = 1 To UBound(vardata)
                             vardata3 = arrContact(j)
@@ -126,7 +126,7 @@ Partial Friend Class frmPrint
                             End If
                         Next
                     Else
-                        Call smethod_52(list.Items.Item(i).Name, contactId)
+                        Call Class5.smethod_113(list.Items.Item(i).Name, contactId)
                         dbcontact_0.SetPointer(contactId)
                         ' A group record adds no fields, only the blank line appended after this
                         ' block.

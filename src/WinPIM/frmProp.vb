@@ -26,7 +26,7 @@ Friend Class frmProp
     End Sub
 
     Private Sub cmdAccess_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdAccess.Click
-        common.SetAccess(sAccess, sReadAccess, sModifyAccess)
+        Class5.common_0.SetAccess(sAccess, sReadAccess, sModifyAccess)
         Call ShowAccess()
     End Sub
 
@@ -46,10 +46,10 @@ Friend Class frmProp
         ' tests.
         sCompany = IIf(chkCompany.CheckState, 22S, 0)
 
-        Call GetContactRange(ContactDB, sPointer, SelSql)
+        Call GetContactRange(Class5.dbcontact_0, sPointer, SelSql)
         ' Single quotes in the path are doubled to keep the SQL literal intact. Every row whose
         ' ROWID appears in SelSql gets the same photo and company value.
-        ContactDB.Execute("update [main] set Photo='" & Replace(sPhoto, "'", "''") & "',CustomField5='" & sCompany & "' where ROWID in (" & SelSql & ")", True)
+        Class5.dbcontact_0.Execute("update [main] set Photo='" & Replace(sPhoto, "'", "''") & "',CustomField5='" & sCompany & "' where ROWID in (" & SelSql & ")", True)
         MsgBox(Class8.smethod_2(21414), MsgBoxStyle.Information)
     End Sub
 
@@ -67,7 +67,7 @@ Friend Class frmProp
         End If
         ' List type 11 means a note. Load uses the same test, so both sides must branch alike.
         If nListType <> 11 Then
-            With ContactDB
+            With Class5.dbcontact_0
                 .SetPointer(CStr(Mark))
                 .SetField(DBContact.ContactFields.contacts_Comments, txtBZ.Text)
                 .SetField(DBContact.ContactFields.contacts_ReadAccess, sReadAccess)
@@ -117,13 +117,13 @@ Friend Class frmProp
                 SaveIniValue("ListView", "ListView", sTemp)
             End If
         Else
-            NoteDB.SetPointer(CStr(Mark))
-            NoteDB.SetField(DBNote.NoteFields.Notes_BodyText, txtBZ.Text)
-            NoteDB.SetField(DBNote.NoteFields.Notes_Attachments, txtPicture.Tag)
-            NoteDB.SetField(DBNote.NoteFields.Notes_Color, cboColor.SelectedIndex)
-            NoteDB.SetField(DBNote.NoteFields.Notes_ReadAccess, sReadAccess)
-            NoteDB.SetField(DBNote.NoteFields.Notes_ModifyAccess, sModifyAccess)
-            NoteDB.Update(Mark, "")
+            Class5.dbnote_0.SetPointer(CStr(Mark))
+            Class5.dbnote_0.SetField(DBNote.NoteFields.Notes_BodyText, txtBZ.Text)
+            Class5.dbnote_0.SetField(DBNote.NoteFields.Notes_Attachments, txtPicture.Tag)
+            Class5.dbnote_0.SetField(DBNote.NoteFields.Notes_Color, cboColor.SelectedIndex)
+            Class5.dbnote_0.SetField(DBNote.NoteFields.Notes_ReadAccess, sReadAccess)
+            Class5.dbnote_0.SetField(DBNote.NoteFields.Notes_ModifyAccess, sModifyAccess)
+            Class5.dbnote_0.Update(Mark, "")
         End If
 
         Me.Close()
@@ -195,7 +195,7 @@ Friend Class frmProp
     Private Sub frmProp_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
         '加载窗体
         Me.Icon = Nothing
-        common.ResourceLoadFormStrings(Me)
+        Class5.common_0.ResourceLoadFormStrings(Me)
         cmdAccess.Height = txtAccess.Height
         cmdPicture.Height = txtPicture.Height
 
@@ -216,7 +216,7 @@ Friend Class frmProp
             desList.Columns(0).AutoResize(ColumnHeaderAutoResizeStyle.HeaderSize)
             lvOrder.Columns(0).AutoResize(ColumnHeaderAutoResizeStyle.HeaderSize)
 
-            With ContactDB
+            With Class5.dbcontact_0
                 .SetPointer(CStr(Mark))
                 txtBZ.Text = .GetField(DBContact.ContactFields.contacts_Comments)
 
@@ -236,10 +236,10 @@ Friend Class frmProp
             Call LoadFieldOrder(Nothing)
             Dim sSort As String
             Dim sArray() As String
-            sSort = ContactDB.GetSortedFields(False, False, True, False)
+            sSort = Class5.dbcontact_0.GetSortedFields(False, False, True, False)
             sArray = Split(sSort, ",")
             For i = 0 To UBound(sArray)
-                Call 添加到源列表(ContactDB.FieldDefineName(CShort(sArray(i))), CShort(sArray(i)))
+                Call 添加到源列表(Class5.dbcontact_0.FieldDefineName(CShort(sArray(i))), CShort(sArray(i)))
             Next
             ' Checks each saved column in souList, matching on the field number in Tag. The first
             ' match wins.
@@ -255,7 +255,7 @@ Friend Class frmProp
             End If
             ' Moves the checked fields into desList in reverse of souList order.
             Call 添加字段(souList, desList, 0)
-            chkCompany.CheckState = IIf(Val(ContactDB.GetField(DBContact.ContactFields.contacts_Company)) = 22, 1, 0)
+            chkCompany.CheckState = IIf(Val(Class5.dbcontact_0.GetField(DBContact.ContactFields.contacts_Company)) = 22, 1, 0)
 
             Call FillColumn(souList)
             Call FillColumn(desList)
@@ -268,7 +268,7 @@ Friend Class frmProp
             Dim arTemp() As String
             ' Fields come back joined by Chr(1) in the order of the select list, and arTemp(0) to
             ' arTemp(5) rely on that order.
-            sTemp = NoteDB.Query("select BodyText,Attachments,Left,Creator,ReadAccess,ModifyAccess from main where rowid=" & CStr(Mark))
+            sTemp = Class5.dbnote_0.Query("select BodyText,Attachments,Left,Creator,ReadAccess,ModifyAccess from main where rowid=" & CStr(Mark))
             arTemp = Split(sTemp, Chr(1))
             txtBZ.Text = arTemp(0)
             SetPicture(arTemp(1))
@@ -299,7 +299,7 @@ Friend Class frmProp
         nDefault(7) = 17 '别名
         nDefault(8) = 43 '其他电话号码
         If IsNothing(sAllOrder) Then
-            sAllOrder = ContactDB.GetField(DBContact.ContactFields.contacts_FieldsOrder)
+            sAllOrder = Class5.dbcontact_0.GetField(DBContact.ContactFields.contacts_FieldsOrder)
             If sAllOrder = "" Then
                 ' An empty saved order starts with the first four defaults, which gives
                 ' "28,16,30,5".
@@ -320,14 +320,14 @@ Friend Class frmProp
 
         lvOrder.Items.Clear()
         For i = 0 To UBound(txt)
-            itmX = lvOrder.Items.Add(ContactDB.FieldDefineName(CShort(Val(txt(i)))))
+            itmX = lvOrder.Items.Add(Class5.dbcontact_0.FieldDefineName(CShort(Val(txt(i)))))
             itmX.Tag = txt(i)
         Next i
         ' Appends each of the nine defaults not already present. A saved order of "28,16,30,5"
         ' shows those four first, followed by 4, 18, 29, 17 and 43.
         For j = 0 To 8
             If InStr(CStr(sAllOrder), "," & CStr(nDefault(j)) & ",") = 0 Then
-                itmX = lvOrder.Items.Add(ContactDB.FieldDefineName(nDefault(j)))
+                itmX = lvOrder.Items.Add(Class5.dbcontact_0.FieldDefineName(nDefault(j)))
                 itmX.Tag = CStr(nDefault(j))
             End If
         Next j
@@ -417,7 +417,7 @@ Friend Class frmProp
     Private Sub mnuPicture_Opening(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles mnuPicture.Opening
         ' The menu texts are still numbers until they are loaded, so they are loaded only once.
         If IsNumeric(mnuBrowser.Text) Then
-            common.ResourceLoadMenuStrings(mnuPicture)
+            Class5.common_0.ResourceLoadMenuStrings(mnuPicture)
         End If
     End Sub
 End Class

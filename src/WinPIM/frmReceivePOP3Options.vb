@@ -11,7 +11,7 @@ Public Class frmReceivePOP3Options
     End Sub
 
     Private Sub frmReceivePOP3Options_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        common.ResourceLoadFormStrings(Me)
+        Class5.common_0.ResourceLoadFormStrings(Me)
 
         ' Caller must set server name and port before showing the form.
         lblInfo.Text = Class8.smethod_1(32401, m_sPop3ServerName, CStr(m_iPOP3ServerPort), "")

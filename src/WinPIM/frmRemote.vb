@@ -56,13 +56,13 @@ Friend Class frmRemote
         For i = 0 To lvItems.Columns.Count - 1
             ' Widths are stored in twips and converted back to pixels on load. They are saved even
             ' when the close was just cancelled.
-            modMain.CollectionAdd(sColumns, CStr(Int(VB6.PixelsToTwipsX(lvItems.Columns(i).Width))), ",", False)
+            Class5.smethod_47(sColumns, CStr(Int(VB6.PixelsToTwipsX(lvItems.Columns(i).Width))), ",", False)
         Next i
-        modMain.WriteWinPIMSetting("Setting", "RemoteList", sColumns)
+        Class5.smethod_87("Setting", "RemoteList", sColumns)
 
         ' A minimized state is never written, so the window never reopens minimized.
         If Me.WindowState = FormWindowState.Minimized Then Exit Sub
-        modMain.WriteWinPIMSetting("Setting", "RemoteWindow", Me.WindowState)
+        Class5.smethod_87("Setting", "RemoteWindow", Me.WindowState)
     End Sub
 
     Private Sub frmRemote_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
@@ -73,11 +73,11 @@ Friend Class frmRemote
         Dim i As Short
         Dim Account As String
         Dim iState As Short
-        modMain.objCommon.ResourceLoadFormStrings(Me)
+        Class5.common_0.ResourceLoadFormStrings(Me)
 
         EnableControls(False)
 
-        iState = CShort(modMain.ReadWinPIMSetting("Setting", "RemoteWindow", "0"))
+        iState = CShort(Class5.smethod_86("Setting", "RemoteWindow", "0"))
         ' State 1 is never restored, matching the minimized check when saving.
         If iState = 1 Then    ' Minimized
         Else
@@ -86,11 +86,11 @@ Friend Class frmRemote
 
         ' Only account slots 0 to 999 are scanned.
         For i = 0 To 999
-            Account = modMain.ReadWinPIMSetting("MailAccount" & i, "Mail", "")
-            If modMain.ReadWinPIMSetting("MailAccount" & i, "Deleted", "") = "" Then
-                If modMain.ReadWinPIMSetting("MailAccount" & i, "Type", "0") = "1" Then GoTo next_account
+            Account = Class5.smethod_86("MailAccount" & i, "Mail", "")
+            If Class5.smethod_86("MailAccount" & i, "Deleted", "") = "" Then
+                If Class5.smethod_86("MailAccount" & i, "Type", "0") = "1" Then GoTo next_account
                 ' full name
-                iAccount.Items.Add(modMain.ReadWinPIMSetting("MailAccount" & i, "From", "") & " (" & Account & ")")
+                iAccount.Items.Add(Class5.smethod_86("MailAccount" & i, "From", "") & " (" & Account & ")")
                 'handle the deleted accounts
                 ReDim Preserve iAccountIndex(iAccount.Items.Count - 1)
                 iAccountIndex(iAccount.Items.Count - 1) = i
@@ -100,7 +100,7 @@ next_account:
 
         If iAccount.Items.Count = 0 Then
             If MsgBox(Class8.smethod_2(32040), MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
-                modMain.dbMail.MailAccount(0)
+                Class5.dbmail_0.MailAccount(0)
             End If
         Else
             iAccount.SelectedItem = iAccount.Items.Item(0)
@@ -112,7 +112,7 @@ next_account:
 
         iOldAccount = 1
 
-        iColumns = modMain.ReadWinPIMSetting("Setting", "RemoteList", "")
+        iColumns = Class5.smethod_86("Setting", "RemoteList", "")
 
         vColumns = Split(iColumns, ",")
         ' Pads to five entries so indexes 0 to 4 are always valid. A saved "1650,2000" leaves the
@@ -152,7 +152,7 @@ next_account:
         End If
 
         lvItems.ListViewItemSorter = New WinPIM15.ListViewItemComparer(e.Column, lvItems.CurrentSortOrder, lvItems)
-        modMain.WriteColumnHeaders(lvItems, CShort(lLastSelected))
+        Class5.smethod_110(lvItems, CShort(lLastSelected))
 
         If backupkey <> "" Then
             lvItems.Items.Item(backupkey).EnsureVisible()
@@ -168,9 +168,9 @@ next_account:
     End Sub
 
     Private Sub iRun_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles iRun.Click
-        If modMain.CheckMailAccount() Then Exit Sub
+        If Class5.CheckMailAccount() Then Exit Sub
         FrmSendReceive.Show()
-        Dim machinename As String = modMain.ReadWinPIMSetting("MailAccount" & CStr(iAccountIndex(iAccount.SelectedIndex)), "Mail", "")
+        Dim machinename As String = Class5.smethod_86("MailAccount" & CStr(iAccountIndex(iAccount.SelectedIndex)), "Mail", "")
         If FrmSendReceive.bBusy = True Then
         Else
             ' Cleared before the transfer so closing afterwards does not warn about marks that
@@ -245,7 +245,7 @@ next_account:
 
     Private Sub iAll_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles iAll.Click
         If iAccount.Text = "" Then Exit Sub
-        Dim machinename As String = modMain.ReadWinPIMSetting("MailAccount" & CStr(iAccountIndex(iAccount.SelectedIndex)), "Mail", "")
+        Dim machinename As String = Class5.smethod_86("MailAccount" & CStr(iAccountIndex(iAccount.SelectedIndex)), "Mail", "")
 
         If bData Then
             If VB.MsgBox(Class8.smethod_2(33108), MsgBoxStyle.Critical Or MsgBoxStyle.Exclamation Or MsgBoxStyle.OkCancel) = MsgBoxResult.Cancel Then
@@ -269,7 +269,7 @@ next_account:
             End If
         End If
         FrmSendReceive.Show()
-        Dim machinename As String = modMain.ReadWinPIMSetting("MailAccount" & CStr(iAccountIndex(iAccount.SelectedIndex)), "Mail", "")
+        Dim machinename As String = Class5.smethod_86("MailAccount" & CStr(iAccountIndex(iAccount.SelectedIndex)), "Mail", "")
         If FrmSendReceive.bBusy = True Then Exit Sub
         bFromSendReceive = False
         Call EnableControls(False)
@@ -301,7 +301,7 @@ next_account:
     Private Sub MailMenu_Opening(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MailMenu.Opening
         ' Captions hold resource numbers until first shown, so a numeric caption means the menu
         ' strings have not been loaded yet.
-        If IsNumeric(mNotReceived.Text) Then Call modMain.objCommon.ResourceLoadMenuStrings(MailMenu)
+        If IsNumeric(mNotReceived.Text) Then Call Class5.common_0.ResourceLoadMenuStrings(MailMenu)
     End Sub
 
     Private Sub mNotReceived_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mNotReceived.Click

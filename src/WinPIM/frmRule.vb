@@ -47,7 +47,7 @@ Friend Class frmRule
 		GetI(lvRule.FocusedItem.Name, index)
 		' Writes "//" instead of deleting the key, so Load_Rule still reads the rules numbered
 		' after this one.
-		RegSaveSetting("Mail", "Rule" & index, "//")
+		Class5.smethod_87("Mail", "Rule" & index, "//")
 		
 		lvRule.Items.RemoveAt(lvRule.FocusedItem.Index)
 		
@@ -144,7 +144,7 @@ Friend Class frmRule
 			End If
 		Next I
 		
-		RegSaveSetting("Mail", "Rule" & index, txtName.Text & vbTab & data)
+		Class5.smethod_87("Mail", "Rule" & index, txtName.Text & vbTab & data)
 		
 		lvRule.FocusedItem.Text = txtName.Text
 		
@@ -169,14 +169,14 @@ Friend Class frmRule
 		
 		' Settings are refreshed only when a rule was saved or removed and bStartup is set.
 		If menuChanged And bStartup Then
-            oCommon.UpdateSettings()
+            Class5.common_0.UpdateSettings()
 		End If
 		
 	End Sub
 	
 	Private Sub frmRule_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
 		
-		oCommon.ResourceLoadFormStrings(Me)
+		Class5.common_0.ResourceLoadFormStrings(Me)
 		
 		Me.Icon = Nothing
 		
@@ -222,7 +222,7 @@ Friend Class frmRule
 		
 		I = 1
 		Do
-			data = RegGetSetting("Mail", "Rule" & CStr(I), "")
+			data = Class5.smethod_86("Mail", "Rule" & CStr(I), "")
 			If data = "" Then Exit Do
 			item = Split(data, vbTab)
 			If UBound(item) > 1 Then lvRule.Items.Add("C_" & I, item(0), "")
@@ -290,7 +290,7 @@ Friend Class frmRule
 		
 		If index = 0 Then Exit Sub
 		
-		data = RegGetSetting("Mail", "Rule" & CStr(index), "")
+		data = Class5.smethod_86("Mail", "Rule" & CStr(index), "")
 		
 		item = Split(data, vbTab)
 		
@@ -479,7 +479,7 @@ Exit_Sub:
 
         ' On cancel, a row that was ticked but never given a value is unticked, so no condition is
         ' saved without one.
-        If Not oCommon.InputBoxEx(sTag, sData, "", CStr(lvItem.Tag)) Then
+        If Not Class5.common_0.InputBoxEx(sTag, sData, "", CStr(lvItem.Tag)) Then
             'cancel
 
             If (lvItem.Tag = "" And lvItem.Checked) Then
@@ -626,11 +626,11 @@ Exit_Sub:
         ' longer numeric. Otherwise each opening would add them again.
         If Not IsNumeric(mDraft.Text) Then Exit Sub
 
-        oCommon.ResourceLoadMenuStrings(mMailFolder)
+        Class5.common_0.ResourceLoadMenuStrings(mMailFolder)
 
         Dim dt As String
 
-        dt = dbmail.Query("select ROWID,Note,Subject,UID from main where Type='9' and Length(DeletedTime)=0")
+        dt = Class5.dbmail_0.Query("select ROWID,Note,Subject,UID from main where Type='9' and Length(DeletedTime)=0")
 
         Dim list() As String
         Dim li() As String

@@ -303,7 +303,7 @@ Partial Friend Class frmSendReceive
 							sAction = Replace(aRemoteItems(iFound).sAction, "&", "&&")
 							If sAction = Class8.smethod_2(33107) Then
 								aMessages(k).bSelected = False
-								AppendList(sRemoved, sRemoveKey, ",", False)
+								Class5.smethod_47(sRemoved, sRemoveKey, ",", False)
 							End If
 						End If
 					Next
@@ -481,7 +481,7 @@ Partial Friend Class frmSendReceive
 					oItem.Text = Class8.smethod_2(33107)
 					oItem.ForeColor = ColorTranslator.FromOle(8421504)
 					oItem.ImageKey = "MAIL"
-					AppendList(sUIDLList, aMessages(i).sUIDL, ",", False)
+					Class5.smethod_47(sUIDLList, aMessages(i).sUIDL, ",", False)
 				End If
 				oItem.SubItems.Add("")
 				oItem.SubItems.Add("")
@@ -498,7 +498,7 @@ Partial Friend Class frmSendReceive
 			' Quotes are doubled and the list becomes 'a','b' for one IN query. Result rows are
 			' split on NUL and columns on Chr(1).
 			sUIDLList = Replace(Replace(sUIDLList, "'", "''"), ",", "','")
-			sResult = oDBMail.Query("select UID,MailFrom,Subject,Received from main where UID in ('" & sUIDLList & "')")
+			sResult = Class5.dbmail_0.Query("select UID,MailFrom,Subject,Received from main where UID in ('" & sUIDLList & "')")
 			If sResult <> "" Then
 				aRows = Split(sResult, vbNullChar)
 				For r As Integer = 0 To aRows.Length - 1
@@ -561,7 +561,7 @@ Partial Friend Class frmSendReceive
 
 			' A Sync setting of 2 only synchronises the folder without downloading new mail.
 			If GetSetting("MailAccount" & iAccount, "Sync" & au(1), CStr(1)) <> 2 Then
-				iFolderId = oMailStore.GetFolderId(au(1), sAccountUIDL, CShort(iAccount))
+				iFolderId = Class5.dbmail_0.GetFolderId(au(1), sAccountUIDL, CShort(iAccount))
 				Dim sFolder As String = au(1)
 				If Not cIMAPHeader.SyncFolder(sFolder, CShort(aAccounts(iAccountId).iAccount), iFolderId, True) Then
 					bError = True
@@ -595,7 +595,7 @@ Partial Friend Class frmSendReceive
 				End If
 			Else
 				ShowStatus(Class8.smethod_2(32311))
-				If Not cIMAPHeader.SyncFolder(au(1), CShort(aAccounts(iAccountId).iAccount), oMailStore.GetFolderId(au(1), sAccountUIDL, CShort(iAccount)), False) Then
+				If Not cIMAPHeader.SyncFolder(au(1), CShort(aAccounts(iAccountId).iAccount), Class5.dbmail_0.GetFolderId(au(1), sAccountUIDL, CShort(iAccount)), False) Then
 					bError = True
 				End If
 			End If
@@ -651,7 +651,7 @@ Partial Friend Class frmSendReceive
 				End If
 			Next
 			If sb.Length <> 0 Then
-				oMailStore.SaveUIDL(iAccountCRC, sb.ToString())
+				Class5.dbmail_0.SaveUIDL(iAccountCRC, sb.ToString())
 			End If
 		End If
 	End Sub
@@ -663,7 +663,7 @@ Partial Friend Class frmSendReceive
 	''' </summary>
 	Private Function FindOutboxMails(ByVal sPattern As String, ByRef iMailSize As Integer) As String
 		sPattern = LCase(sPattern)
-		Dim sResult As String = oDBMail.Query("select ROWID,MailFrom,Size from [main] where Parent='" & oDBMail.GetMailFolderPointer(DBMail.MailFolder.Outbox) & "'")
+		Dim sResult As String = Class5.dbmail_0.Query("select ROWID,MailFrom,Size from [main] where Parent='" & Class5.dbmail_0.GetMailFolderPointer(DBMail.MailFolder.Outbox) & "'")
 		Dim sIds As String
 
 		If sResult <> "" Then
@@ -671,7 +671,7 @@ Partial Friend Class frmSendReceive
 			Dim aRows As Object = Split(sResult, vbNullChar)
 			For i As Short = 0 To UBound(aRows)
 				aCols = Split(aRows(i), Chr(1))
-				If LCase(oDBMail.GetSenderInfo(aCols(1), 1, ";")) Like sPattern Then
+				If LCase(Class5.dbmail_0.GetSenderInfo(aCols(1), 1, ";")) Like sPattern Then
 					If sIds <> "" Then
 						sIds &= ","
 					End If
@@ -685,7 +685,7 @@ Partial Friend Class frmSendReceive
 	End Function
 
 	Private Function SendMailItem(ByVal iAccount As Integer) As Boolean
-		Dim sResult As String = oDBMail.Query("select Creator,Size from main where rowid=" & iTransferId)
+		Dim sResult As String = Class5.dbmail_0.Query("select Creator,Size from main where rowid=" & iTransferId)
 		Dim aCols() As String = Split(sResult, Chr(1))
 		Dim sCreator As String = aCols(0)
 		Dim iMailSize As Integer = CInt(aCols(1))
@@ -693,7 +693,7 @@ Partial Friend Class frmSendReceive
 		' Mail is sent only when its creator version equals or is older than this program's;
 		' otherwise nothing is sent and False is returned.
 		If sAppVersion = sCreator OrElse GetVersionValue(sAppVersion) > GetVersionValue(sCreator) Then
-			Dim oStream As Stream = New MemoryStream(oDBMail.GetBody(iTransferId))
+			Dim oStream As Stream = New MemoryStream(Class5.dbmail_0.GetBody(iTransferId))
 			With SMTPS
 				Try
 					.Send(oStream)
@@ -710,7 +710,7 @@ Partial Friend Class frmSendReceive
 			' is returned.
 			If Not bCancelSendReceive Then
 				iTotalSize = iTotalSize + iMailSize
-				oDBMail.Execute("update [Main] set Parent=" & oDBMail.GetMailFolderPointer(DBMail.MailFolder.SentItems) & ",UnRead=0,MODIFYTIME='" & VB6.Format(Now, "YYYY-MM-DD HH:NN:SS") & "' where ROWID=" & iTransferId, False)
+				Class5.dbmail_0.Execute("update [Main] set Parent=" & Class5.dbmail_0.GetMailFolderPointer(DBMail.MailFolder.SentItems) & ",UnRead=0,MODIFYTIME='" & VB6.Format(Now, "YYYY-MM-DD HH:NN:SS") & "' where ROWID=" & iTransferId, False)
 				Return True
 			End If
 		End If
@@ -727,7 +727,7 @@ Partial Friend Class frmSendReceive
 		For i As Short = 0 To UBound(aAddr)
 			Dim iStart As Short = InStr(aAddr(i), "<")
 			If iStart = 0 Then
-				AppendList(sList, aAddr(i), ",", False)
+				Class5.smethod_47(sList, aAddr(i), ",", False)
 			Else
 				Dim iEnd As Short = InStr(aAddr(i), ">")
 				If iEnd > iStart Then
@@ -735,7 +735,7 @@ Partial Friend Class frmSendReceive
 					Dim sAddress As String = Trim(Mid(aAddr(i), iStart, iEnd - iStart + 1))
 					sName = Replace(sName, "(", " ")
 					sName = Replace(sName, ")", " ")
-					AppendList(sList, sName & " " & sAddress, ",", False)
+					Class5.smethod_47(sList, sName & " " & sAddress, ",", False)
 				End If
 			End If
 		Next
@@ -773,15 +773,15 @@ Partial Friend Class frmSendReceive
 
 	Private Sub frmSendReceive_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
-		oCommon.ResourceLoadFormStrings(Me)
+		Class5.common_0.ResourceLoadFormStrings(Me)
 
 	End Sub
 
 	Private Sub PrepareTransfer()
 
-        oDBMail.BeginTransaction("receive")
+        Class5.dbmail_0.BeginTransaction("receive")
 
-		oMailStore.BeginReceive()
+		Class5.dbmail_0.BeginReceive()
 
 		pbMail.Value = 0
 		pbMail.Maximum = 100
@@ -871,7 +871,7 @@ Partial Friend Class frmSendReceive
         SaveSetting("Mail", "NotShowError", chkShow.CheckState)
         ' Ends the "receive" transaction that PrepareTransfer began; the two calls must stay
         ' paired.
-        oDBMail.Commit("receive")
+        Class5.dbmail_0.Commit("receive")
 
         DBMail.IsBusy = False
 		OnSendReceiveClosed()
@@ -885,9 +885,9 @@ Partial Friend Class frmSendReceive
 
 
 		If (iTransferId <> 0) Then
-			oDBMail.SetPointer(iTransferId)
+			Class5.dbmail_0.SetPointer(iTransferId)
 		Else
-			oDBMail.NewMail()
+			Class5.dbmail_0.NewMail()
 		End If
 
         Dim au() As String = Split(aAccounts(iAccountId).sKey, ",")
@@ -895,60 +895,60 @@ Partial Friend Class frmSendReceive
 		Dim body() As Byte = ms.ToArray()
 
 		Dim sUIDL As String
-        oDBMail.ImportMailBody(body, (UBound(au) = 1), sUIDL)
+        Class5.dbmail_0.ImportMailBody(body, (UBound(au) = 1), sUIDL)
 		' Errors raised before this line are not handled here and reach the caller; later ones
 		' jump to lbl_ERROR, and the function returns False.
 		On Error GoTo lbl_ERROR
 
         Dim crc As New CRC
         If ((UBound(au) <> 1)) Then
-            If (oMailStore.IsJunkMail(oDBMail.GetField(DBMail.EMailFields.efFolder), oDBMail.GetField(DBMail.EMailFields.efFolder) & oDBMail.GetField(DBMail.EMailFields.efSize) & sUIDL & vbTab & oDBMail.GetField(DBMail.EMailFields.efReceivedDate))) Then
-                oDBMail.Group = oDBMail.GetMailFolderPointer(DBMail.MailFolder.Junk)
+            If (Class5.dbmail_0.IsJunkMail(Class5.dbmail_0.GetField(DBMail.EMailFields.efFolder), Class5.dbmail_0.GetField(DBMail.EMailFields.efFolder) & Class5.dbmail_0.GetField(DBMail.EMailFields.efSize) & sUIDL & vbTab & Class5.dbmail_0.GetField(DBMail.EMailFields.efReceivedDate))) Then
+                Class5.dbmail_0.Group = Class5.dbmail_0.GetMailFolderPointer(DBMail.MailFolder.Junk)
             Else
-                oDBMail.Group = oDBMail.GetMailFolderPointer(DBMail.MailFolder.Inbox)
+                Class5.dbmail_0.Group = Class5.dbmail_0.GetMailFolderPointer(DBMail.MailFolder.Inbox)
             End If
         Else
-            oDBMail.Group = iFolderId
+            Class5.dbmail_0.Group = iFolderId
         End If
 
-        oDBMail.SetField(DBMail.EMailFields.efAccount, oDBMail.Group)
+        Class5.dbmail_0.SetField(DBMail.EMailFields.efAccount, Class5.dbmail_0.Group)
 
         crc.CalculateBytes(System.Text.Encoding.Unicode.GetBytes(au(0)))
-        oDBMail.SetField(DBMail.EMailFields.efDelivery_Report, crc.Value)
+        Class5.dbmail_0.SetField(DBMail.EMailFields.efDelivery_Report, crc.Value)
 
 		Dim iInt As Integer
 
         If (UBound(au) <> 1) Then
-            oDBMail.SetField(DBMail.EMailFields.efUnRead, 1)
+            Class5.dbmail_0.SetField(DBMail.EMailFields.efUnRead, 1)
         Else
             ' For IMAP, mail is unread unless the server flags contain "Seen", and "Answered" sets
             ' bit 0 of the flags.
             If (InStr(sFlags, "Seen") = 0) Then
-                oDBMail.SetField(DBMail.EMailFields.efUnRead, 1)
+                Class5.dbmail_0.SetField(DBMail.EMailFields.efUnRead, 1)
             Else
-                oDBMail.SetField(DBMail.EMailFields.efUnRead, 0)
+                Class5.dbmail_0.SetField(DBMail.EMailFields.efUnRead, 0)
             End If
 
             If (InStr(sFlags, "Answered")) Then
-                iInt = oDBMail.GetField(DBMail.EMailFields.efFlags)
-                SetIntegerBit(iInt, 0)
-                oDBMail.SetField(DBMail.EMailFields.efFlags, iInt)
+                iInt = Class5.dbmail_0.GetField(DBMail.EMailFields.efFlags)
+                Class5.smethod_38(iInt, 0)
+                Class5.dbmail_0.SetField(DBMail.EMailFields.efFlags, iInt)
             End If
 
-            iInt = Val(oDBMail.GetField(DBMail.EMailFields.efFolder2))
+            iInt = Val(Class5.dbmail_0.GetField(DBMail.EMailFields.efFolder2))
 
-            SetIntegerBit(iInt, 3)
-            ClearIntegerBit(iInt, 2)
-            oDBMail.SetField(DBMail.EMailFields.efFolder2, iInt)
+            Class5.smethod_38(iInt, 3)
+            Class5.smethod_39(iInt, 2)
+            Class5.dbmail_0.SetField(DBMail.EMailFields.efFolder2, iInt)
         End If
 
 
-        oDBMail.SetField(DBMail.EMailFields.efPOP3Status, EMail)
+        Class5.dbmail_0.SetField(DBMail.EMailFields.efPOP3Status, EMail)
 
         If (iTransferId = 0) Then
-            oMailStore.AddMail(sUIDL, body)
+            Class5.dbmail_0.AddMail(sUIDL, body)
         Else
-            oDBMail.Update(iTransferId, sUIDL, body)
+            Class5.dbmail_0.Update(iTransferId, sUIDL, body)
         End If
 
 		Return True

@@ -18,7 +18,7 @@ Friend Class frmSpam
     End Sub
     Private Sub cmdAdd2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdAdd2.Click
        Dim Entry As String
-        If CommonObj.InputBoxEx(Class8.smethod_2(33316), Entry, "", "") Then
+        If Class5.common_0.InputBoxEx(Class8.smethod_2(33316), Entry, "", "") Then
             ' Entries without a dot are dropped without a message.
             If InStr(Entry, ".") Then
               lstBlack.Items.Add(Entry)
@@ -49,7 +49,7 @@ Friend Class frmSpam
 
         ' With no selection SelectedIndex is -1, which is below Nothing (0).
         If lstWhite.SelectedIndex < Nothing Then Exit Sub
-        If CommonObj.InputBoxEx(Class8.smethod_2(33316), Entry, "", GetItemString(lstWhite, lstWhite.SelectedIndex)) Then
+        If Class5.common_0.InputBoxEx(Class8.smethod_2(33316), Entry, "", GetItemString(lstWhite, lstWhite.SelectedIndex)) Then
             If InStr(Entry, ".") Then
                 SetItemString(lstWhite, lstWhite.SelectedIndex, Entry)
             End If
@@ -61,7 +61,7 @@ Friend Class frmSpam
         Dim Entry As String
 
         If lstBlack.SelectedIndex < Nothing Then Exit Sub
-        If CommonObj.InputBoxEx(Class8.smethod_2(33316), Entry, "", GetItemString(lstBlack, lstBlack.SelectedIndex)) Then
+        If Class5.common_0.InputBoxEx(Class8.smethod_2(33316), Entry, "", GetItemString(lstBlack, lstBlack.SelectedIndex)) Then
             If InStr(Entry, ".") Then
                 SetItemString(lstBlack, lstBlack.SelectedIndex, Entry)
             End If
@@ -70,7 +70,7 @@ Friend Class frmSpam
     End Sub
     Private Sub cmdNew_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdNew.Click
         Dim Entry As String
-        If CommonObj.InputBoxEx(Class8.smethod_2(33316), Entry, "", "") Then
+        If Class5.common_0.InputBoxEx(Class8.smethod_2(33316), Entry, "", "") Then
             If InStr(Entry, ".") Then
              lstWhite.Items.Add(Entry)
             End If
@@ -80,7 +80,7 @@ Friend Class frmSpam
         Dim DeleteDays As Short
 
         Me.Icon = Nothing
-        CommonObj.ResourceLoadFormStrings(Me)
+        Class5.common_0.ResourceLoadFormStrings(Me)
         If GetSetting("Mail", "Spam", CStr(2)) <> 0 Then
             chkUseFilter.CheckState = System.Windows.Forms.CheckState.Checked
             ' The stored level 1 to 4 selects optFilter index 0 to 3, the reverse of the Switch in
@@ -102,7 +102,7 @@ Friend Class frmSpam
 
         ' Fields 1 and 2 of the record selected here hold the trusted and blocked lists. This must
         ' run before StringToList reads them.
-        CommonObj.InfoDB.SetPointer(CStr(4))
+        Class5.common_0.InfoDB.SetPointer(CStr(4))
         StringToList(lstWhite, 1)
         StringToList(lstBlack, 2)
     End Sub
@@ -119,10 +119,10 @@ Friend Class frmSpam
         SaveSetting("Mail", "SentIsWhite", chkSent.CheckState)
 
         ' The same record must be selected before ListToString writes fields 1 and 2.
-        CommonObj.InfoDB.SetPointer(CStr(4))
+        Class5.common_0.InfoDB.SetPointer(CStr(4))
         ListToString(lstWhite, 1)
         ListToString(lstBlack, 2)
-        CommonObj.InfoDB.EditRecord(False, 0, "", Nothing)
+        Class5.common_0.InfoDB.EditRecord(False, 0, "", Nothing)
 
         Me.Close()
     End Sub
@@ -133,7 +133,7 @@ Friend Class frmSpam
         For n = 0 To listBox.Items.Count - 1
             Add_substr(Str, GetItemString(listBox, n), ",", False)
         Next n
-        CommonObj.InfoDB.SetField(Field, "," & Str & ",")
+        Class5.common_0.InfoDB.SetField(Field, "," & Str & ",")
 
     End Sub
     Private Sub StringToList(ByRef listBox As System.Windows.Forms.ListBox, ByRef Field As Short)
@@ -141,7 +141,7 @@ Friend Class frmSpam
       Dim Names() As String
       Dim n As Short
 
-        Str = CommonObj.InfoDB.GetField(Field)
+        Str = Class5.common_0.InfoDB.GetField(Field)
         If Str = "" Then
                 Exit Sub
         End If
@@ -164,7 +164,7 @@ Friend Class frmSpam
 
         ' The database is closed before its file is deleted and rebuilt with an index on Token.
         BayesDB.CloseDB()
-        DeleteFile(DataPath & "Bayes.dat")
+        Class5.smethod_126(DataPath & "Bayes.dat")
         BayesDB.CreateDB(DataPath & "Bayes.dat", SQL)
         BayesDB.Execute("create index IF NOT EXISTS idxT1 on Main(Token)", (False))
 

@@ -14,7 +14,7 @@ Public Class frmTemplate
     End Sub
 
     Private Sub frmTemplate_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        common.ResourceLoadFormStrings(Me)
+        Class5.common_0.ResourceLoadFormStrings(Me)
     End Sub
 
     Private Sub cmdNext_Click(sender As Object, e As EventArgs) Handles cmdNext.Click
@@ -90,7 +90,7 @@ Public Class frmTemplate
 
                 Case "Contacts_Categories"
                     If lvItems.Items("Contacts_Categories").Checked Then
-                        dbcontact.AddCategories(node.InnerText)
+                        Class5.dbcontact_0.AddCategories(node.InnerText)
                     End If
 
                 Case "Calendar_Style"
@@ -98,7 +98,7 @@ Public Class frmTemplate
 
                 Case "Calendar_Categories"
                     If lvItems.Items("Calendar_Categories").Checked Then
-                        dbappointment.AddCategories(node.InnerText)
+                        Class5.dbappointment_0.AddCategories(node.InnerText)
                     End If
 
                 Case "Task_Style"
@@ -106,7 +106,7 @@ Public Class frmTemplate
 
                 Case "Task_Categories"
                     If lvItems.Items("Task_Categories").Checked Then
-                        dbtask.AddCategories(node.InnerText)
+                        Class5.dbtask_0.AddCategories(node.InnerText)
                     End If
 
                 Case "Note_Group"
@@ -162,7 +162,7 @@ Public Class frmTemplate
                 If str1 = "" Then
                     GoTo goon
                 End If
-                WriteINTreg("Calendar", str1 & style, node.InnerText)
+                Class5.smethod_87("Calendar", str1 & style, node.InnerText)
 goon:
             Next node
         Next stylenode
@@ -199,7 +199,7 @@ goon:
                     GoTo goon
                 End If
 
-                WriteINTreg("Task", str1 & style, node.InnerText)
+                Class5.smethod_87("Task", str1 & style, node.InnerText)
 goon:
             Next node
         Next stylenode
@@ -220,27 +220,27 @@ goon:
                 ' Fields without the CUSTOMFIELD_ prefix, such as PAGER or HOBBY, are stored under
                 ' their own element name.
                 Case Not (elemnode.Name Like "CUSTOMFIELD_*")
-                    WriteINTreg("Fields", elemnode.Name, elemnode.InnerText)
+                    Class5.smethod_87("Fields", elemnode.Name, elemnode.InnerText)
                 Case True
                     ' Strips the 12-character "CUSTOMFIELD_" prefix, so "CUSTOMFIELD_7" gives 7.
                     index = CShort(elemnode.Name.Substring(12))
-                    WriteINTreg("Fields", "Type_" & index, elemnode.GetAttribute("Type"))
+                    Class5.smethod_87("Fields", "Type_" & index, elemnode.GetAttribute("Type"))
                     xmllist = elemnode.ChildNodes
                     For Each node In xmllist
                         If node.Name = "Name" Then
-                            WriteINTreg("Fields", elemnode.Name, node.InnerText)
+                            Class5.smethod_87("Fields", elemnode.Name, node.InnerText)
                         End If
                         If node.Name = "Values" Then
                             ' "\," in the file stands for the tab that separates list items in the
                             ' stored value. This undoes the replacement made on export.
-                            WriteINTreg("Fields", "Items_" & index, Replace(node.InnerText, "\,", Chr(9)))
+                            Class5.smethod_87("Fields", "Items_" & index, Replace(node.InnerText, "\,", Chr(9)))
                         End If
                     Next node
                 Case Else
             End Select
         Next fieldnode
         ' Field captions are reloaded after the registry writes so the new names take effect.
-        dbcontact.GetFieldCaption()
+        Class5.dbcontact_0.GetFieldCaption()
 
     End Sub
 
@@ -270,7 +270,7 @@ goon:
             End If
             ' "; ;" inside the data is turned into a tab.
             string_array2(1) = Replace(string_array2(1), "; ;", Chr(9))
-            dbcontact.Group2Pointer(string_array2(0), string_array2(1))
+            Class5.dbcontact_0.Group2Pointer(string_array2(0), string_array2(1))
         Next istr2
     End Sub
 
@@ -293,7 +293,7 @@ goon:
                 string_array1(istr2) = "\" & string_array1(istr2)
             End If
 
-            dbnote.Group2Pointer(string_array1(istr2))
+            Class5.dbnote_0.Group2Pointer(string_array1(istr2))
         Next istr2
     End Sub
 
@@ -316,27 +316,27 @@ goon:
             If lvItems.Items(i).Checked = False Then Continue For
             Select Case i
                 Case 0
-                    writer.WriteElementString("Contacts_Group", dbcontact.GetAllGroups())
+                    writer.WriteElementString("Contacts_Group", Class5.dbcontact_0.GetAllGroups())
                 Case 1
                     writer.WriteStartElement("Contacts_Fields")
                     WriteContacts_Fields(writer)
                     writer.WriteEndElement()
                 Case 2
-                    writer.WriteElementString("Contacts_Categories", dbcontact.Categories)
+                    writer.WriteElementString("Contacts_Categories", Class5.dbcontact_0.Categories)
                 Case 3
                     writer.WriteStartElement("Calendar_Style")
                     WriteCalendar_leg(writer)
                     writer.WriteEndElement()
                 Case 4
-                    writer.WriteElementString("Calendar_Categories", dbappointment.Categories)
+                    writer.WriteElementString("Calendar_Categories", Class5.dbappointment_0.Categories)
                 Case 5
                     writer.WriteStartElement("Task_Style")
                     WriteTask_leg(writer)
                     writer.WriteEndElement()
                 Case 6
-                    writer.WriteElementString("Task_Categories", dbtask.Categories)
+                    writer.WriteElementString("Task_Categories", Class5.dbtask_0.Categories)
                 Case 7
-                    writer.WriteElementString("Note_Group", dbnote.GetAllGroups())
+                    writer.WriteElementString("Note_Group", Class5.dbnote_0.GetAllGroups())
             End Select
         Next
 
@@ -356,19 +356,19 @@ goon:
             Select Case style
                 Case 0 To 13, 16
                     xmlWriter.WriteStartElement("Style_" & style)
-                    xmlWriter.WriteElementString("BackColor", ReadINTreg("Calendar", "T_" & style, styleColors.GetBackColor(style, False).ToString()))
-                    xmlWriter.WriteElementString("ForeColor", ReadINTreg("Calendar", "FT_" & style, -2147483630))
+                    xmlWriter.WriteElementString("BackColor", Class5.smethod_86("Calendar", "T_" & style, styleColors.GetBackColor(style, False).ToString()))
+                    xmlWriter.WriteElementString("ForeColor", Class5.smethod_86("Calendar", "FT_" & style, -2147483630))
                     ' Icon is written only for styles 1 to 13. Its fallback is the style number
                     ' for 1 and 2, and 0 for the rest.
                     If style <> 0 And style <> 16 Then
                         If style < 3 Then int1 = CShort(style) Else int1 = 0
-                        xmlWriter.WriteElementString("Icon", ReadINTreg("Calendar", "IT_" & style, int1))
+                        xmlWriter.WriteElementString("Icon", Class5.smethod_86("Calendar", "IT_" & style, int1))
                     End If
                     ' Only styles 3 to 11 carry a name and pre-tag. The default name counts from
                     ' 1, so style 3 is numbered 1.
                     If style >= 3 And style <= 11 Then
-                        xmlWriter.WriteElementString("Name", ReadINTreg("Calendar", "NT_" & style, Class8.smethod_2(21254) & " " & (style - 2)))
-                        xmlWriter.WriteElementString("PreTag", ReadINTreg("Calendar", "PT_" & style, ""))
+                        xmlWriter.WriteElementString("Name", Class5.smethod_86("Calendar", "NT_" & style, Class8.smethod_2(21254) & " " & (style - 2)))
+                        xmlWriter.WriteElementString("PreTag", Class5.smethod_86("Calendar", "PT_" & style, ""))
                     End If
                     xmlWriter.WriteEndElement()
             End Select
@@ -391,11 +391,11 @@ goon:
             xmlWriter.WriteStartElement("Style_" & defnum)
             ' Only styles 3 to 11 carry a name, numbered from 1 as in the calendar export.
             If defnum > 2 Then
-                xmlWriter.WriteElementString("Name", ReadINTreg("Task", "NT_" & defnum, Class8.smethod_2(21254) & " " & (defnum - 2)))
+                xmlWriter.WriteElementString("Name", Class5.smethod_86("Task", "NT_" & defnum, Class8.smethod_2(21254) & " " & (defnum - 2)))
             End If
-            xmlWriter.WriteElementString("BackColor", ReadINTreg("Task", "T_" & defnum, -2147483643))
+            xmlWriter.WriteElementString("BackColor", Class5.smethod_86("Task", "T_" & defnum, -2147483643))
             ' aint is only filled up to index 6, so styles 7 to 11 pass 0 here.
-            xmlWriter.WriteElementString("ForeColor", ReadINTreg("Task", "FT_" & defnum, aint(defnum)))
+            xmlWriter.WriteElementString("ForeColor", Class5.smethod_86("Task", "FT_" & defnum, aint(defnum)))
             xmlWriter.WriteEndElement()
         Next defnum
     End Sub
@@ -442,19 +442,19 @@ goon:
 
         For index = 0 To 19
             xmlWriter.WriteStartElement(acustomfield(index))
-            xmlWriter.WriteAttributeString("Type", ReadINTreg("Fields", "Type_" & index, 0))
-            xmlWriter.WriteElementString("Name", dbcontact.FieldDefineName(astrindex(index)))
+            xmlWriter.WriteAttributeString("Type", Class5.smethod_86("Fields", "Type_" & index, 0))
+            xmlWriter.WriteElementString("Name", Class5.dbcontact_0.FieldDefineName(astrindex(index)))
 
             ' A "Values" list is written only for fields whose stored type is 2.
-            If ReadINTreg("Fields", "Type_" & index, 0) = 2 Then
-                xmlWriter.WriteElementString("Values", Replace(ReadINTreg("Fields", "Items_" & index, ""), Chr(9), "\,"))
+            If Class5.smethod_86("Fields", "Type_" & index, 0) = 2 Then
+                xmlWriter.WriteElementString("Values", Replace(Class5.smethod_86("Fields", "Items_" & index, ""), Chr(9), "\,"))
             End If
             xmlWriter.WriteEndElement()
         Next index
         ' Slots 20 to 27 are written as plain elements holding just the field name, with no type
         ' attribute.
         For index = 20 To 27
-            xmlWriter.WriteElementString(acustomfield(index), dbcontact.FieldDefineName(astrindex(index)))
+            xmlWriter.WriteElementString(acustomfield(index), Class5.dbcontact_0.FieldDefineName(astrindex(index)))
         Next index
     End Sub
 

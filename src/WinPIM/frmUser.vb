@@ -29,11 +29,11 @@ Partial Friend Class frmUser
         strUser = Replace(Trim(txtName.Text), Chr(9), "")
         Me.PUSER = strUser
         Password = txtPassword.Text
-        modMain.gUser.CreateUser(Me.PUSER, GetAccessRights(), Password, False, txtEMail.Text)
+        Class5.user_0.CreateUser(Me.PUSER, GetAccessRights(), Password, False, txtEMail.Text)
         ' The "All" node stands for no particular group, so no membership is added.
         If tvGroup.SelectedNode.Name = "All" Then
         Else
-            modMain.gUser.AddUserToGroup(Me.PUSER, tvGroup.SelectedNode.Text)
+            Class5.user_0.AddUserToGroup(Me.PUSER, tvGroup.SelectedNode.Text)
         End If
         ' With bNew the dialog closes right after the first user is created.
         If Me.bNew = True Then
@@ -44,7 +44,7 @@ Partial Friend Class frmUser
         Dim strGroup As String
         strGroup = Replace(Trim(txtName.Text), Chr(9), "")
         Me.PUSER = strGroup
-        modMain.gUser.CreateUser(Me.PUSER, GetAccessRights(), "", True, "")
+        Class5.user_0.CreateUser(Me.PUSER, GetAccessRights(), "", True, "")
         ' The "U_" key prefix must match the RemoveByKey call in cmdRemove_Click.
         tvGroup.Nodes.Add("U_" & Me.PUSER, Me.PUSER, "GROUP", "GROUP")
     End Sub
@@ -64,7 +64,7 @@ Partial Friend Class frmUser
     Private Function ValidateData() As Boolean
         If Not txtName.ReadOnly Then
             Dim strValidName As String
-            strValidName = modMain.gCommon.GetValidFileName(txtName.Text, "")
+            strValidName = Class5.common_0.GetValidFileName(txtName.Text, "")
             txtName.Text = Trim(strValidName)
             If txtName.Text = "" Then
                 MsgBox(Class8.smethod_2(20709), MsgBoxStyle.Exclamation)
@@ -76,7 +76,7 @@ Partial Friend Class frmUser
                 Dim AllUsers As Object
                 Dim strExisting As String
                 Dim strNewName As String
-                AllUsers = Split(modMain.gUser.GetUsersList(), Chr(9))
+                AllUsers = Split(Class5.user_0.GetUsersList(), Chr(9))
                 strNewName = LCase(txtName.Text)
                 ' The list comes in records of three fields, with the name first, so only every
                 ' third entry is compared.
@@ -113,7 +113,7 @@ Partial Friend Class frmUser
     Private Sub cboLevel_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboLevel.SelectedIndexChanged
         ' Edition 1 allows only level index 4. HelpID is set before the message so the form's help
         ' handler can show topic 438.
-        If cboLevel.SelectedIndex <> 4 AndAlso modMain.gEdition = 1 Then
+        If cboLevel.SelectedIndex <> 4 AndAlso Class5.gEdition = 1 Then
             HelpID = 438
             MsgBox(Class8.smethod_2(20716), MsgBoxStyle.MsgBoxHelp)
             cboLevel.SelectedIndex = 4
@@ -132,7 +132,7 @@ Partial Friend Class frmUser
     End Sub
 
     Private Sub cmdEMail_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdEMail.Click
-        modMain.ShowHelp(Me, 426)
+        Class5.smethod_15(Me, 426)
     End Sub
 
 	Private Sub cmdNext_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdNext.Click
@@ -150,25 +150,25 @@ Partial Friend Class frmUser
 					' The password box still holding the random placeholder means it was not
 					' edited, so Nothing is passed to keep the stored password unchanged.
 					If txtPassword.Text = DummyPassword Then
-                        modMain.gUser.ChangeUser(Me.lvUser.FocusedItem.Text, txtName.Text, GetAccessRights(), txtEMail.Text, Nothing)
+                        Class5.user_0.ChangeUser(Me.lvUser.FocusedItem.Text, txtName.Text, GetAccessRights(), txtEMail.Text, Nothing)
 					Else
-                        modMain.gUser.ChangeUser(Me.lvUser.FocusedItem.Text, txtName.Text, GetAccessRights(), txtEMail.Text, txtPassword.Text)
-                        If Me.lvUser.FocusedItem.Text = modMain.gUserName Then
-                            modMain.gUserPassword = txtPassword.Text
+                        Class5.user_0.ChangeUser(Me.lvUser.FocusedItem.Text, txtName.Text, GetAccessRights(), txtEMail.Text, txtPassword.Text)
+                        If Me.lvUser.FocusedItem.Text = Class5.string_4 Then
+                            Class5.gUserPassword = txtPassword.Text
                         End If
                         ' This blanks the UserPWD profile entry keyed by the data path plus the
                         ' new name.
-                        modMain.WriteProfileString("WinPIM", "UserPWD", modMain.gDataPath & txtName.Text, "")
+                        Class5.smethod_2("WinPIM", "UserPWD", Class5.string_2 & txtName.Text, "")
 					End If
                     ' The comparison ignores case, so a case-only rename leaves the list text and
                     ' the session name untouched.
                     If LCase(Me.lvUser.FocusedItem.Text) <> LCase(txtName.Text) Then
-                        If Me.lvUser.FocusedItem.Text = modMain.gUserName Then
-                            modMain.gUserName = txtName.Text
-                            If modMain.IsMainRunning(0) <> 0 Then
+                        If Me.lvUser.FocusedItem.Text = Class5.string_4 Then
+                            Class5.string_4 = txtName.Text
+                            If Class5.IsMainRunning(0) <> 0 Then
                                 ' The main window receives the data path and the new user name as
                                 ' one tab-separated string.
-                                My.Forms.frmMain.txtMsg.Text = modMain.gDataPath & Chr(9) & modMain.gUserName
+                                My.Forms.frmMain.txtMsg.Text = Class5.string_2 & Chr(9) & Class5.string_4
                             End If
                         End If
                         Me.lvUser.FocusedItem.Text = txtName.Text
@@ -183,11 +183,11 @@ Partial Friend Class frmUser
 			End If
         Else
             ' The user limit is checked only when adding a user or group and bNew is False.
-            If bNew = False AndAlso (optGroup.Checked Or optNew.Checked) And modMain.IsUserLimitReached() Then
+            If bNew = False AndAlso (optGroup.Checked Or optNew.Checked) And Class5.IsUserLimitReached() Then
                 Exit Sub
             End If
             If optGroup.Checked Then
-                If modMain.gEdition = 1 Then
+                If Class5.gEdition = 1 Then
                     HelpID = 438
                     MsgBox(Class8.smethod_2(20716), MsgBoxStyle.MsgBoxHelp)
                     Exit Sub
@@ -203,26 +203,26 @@ Partial Friend Class frmUser
                 Dim AllUsers As Object
                 Dim NR As Short
                 Dim DATA_Renamed As Integer
-                AllUsers = Split(modMain.gUser.GetUsersList, Chr(9))
+                AllUsers = Split(Class5.user_0.GetUsersList, Chr(9))
                 For I = 0 To UBound(AllUsers) Step 3
                     If lvUser.FocusedItem.Text = AllUsers(I) Then
                         NR = CShort(Val(Mid(AllUsers(I + 1), iPos + 1)))
-                        modMain.gCommon.CopyMemory(bytAccess, NR)
+                        Class5.common_0.CopyMemory(bytAccess, NR)
                         DATA_Renamed = bytAccess(0)
                         ' Bits 0 to 4 of the first access byte map in order to the first five
                         ' lstAccess items, so lstAccess must already hold at least five items.
-                        lstAccess.Items(0).Checked = modMain.IsBitSet(DATA_Renamed, 0)
-                        lstAccess.Items(1).Checked = modMain.IsBitSet(DATA_Renamed, 1)
-                        lstAccess.Items(2).Checked = modMain.IsBitSet(DATA_Renamed, 2)
-                        lstAccess.Items(3).Checked = modMain.IsBitSet(DATA_Renamed, 3)
-                        lstAccess.Items(4).Checked = modMain.IsBitSet(DATA_Renamed, 4)
+                        lstAccess.Items(0).Checked = Class5.smethod_40(DATA_Renamed, 0)
+                        lstAccess.Items(1).Checked = Class5.smethod_40(DATA_Renamed, 1)
+                        lstAccess.Items(2).Checked = Class5.smethod_40(DATA_Renamed, 2)
+                        lstAccess.Items(3).Checked = Class5.smethod_40(DATA_Renamed, 3)
+                        lstAccess.Items(4).Checked = Class5.smethod_40(DATA_Renamed, 4)
                         Exit For
                     End If
                 Next
                 lvUser_Renamed = lvUser
-                modMain.RefreshListView(lvUser_Renamed)
+                Class5.RefreshListView(lvUser_Renamed)
                 lvUser = CType(lvUser_Renamed, ListViewEx)
-                If modMain.gEdition <> 1 And lvUser.FocusedItem.SubItems.Count > 1 Then
+                If Class5.gEdition <> 1 And lvUser.FocusedItem.SubItems.Count > 1 Then
                     ' The level column is 1-based and the combo is 0-based, so a level of "3"
                     ' selects index 2.
                     cboLevel.SelectedIndex = CInt(Val(lvUser.FocusedItem.SubItems.Item(1).Text) - 1)
@@ -239,7 +239,7 @@ Partial Friend Class frmUser
                 txtVerify.Text = DummyPassword
                 ' Single quotes are doubled so the name stays inside the SQL literal, e.g. a'b
                 ' becomes a''b.
-                txtEMail.Text = modMain.gDbContact.Query("select email from users where name='" & Replace(txtName.Text, "'", "''") & "'")
+                txtEMail.Text = Class5.dbcontact_0.Query("select email from users where name='" & Replace(txtName.Text, "'", "''") & "'")
             ElseIf optNew.Checked Then
                 lblInfo.Text = Class8.smethod_2(21125)
                 lblNew.Text = Class8.smethod_2(21114)
@@ -270,7 +270,7 @@ Partial Friend Class frmUser
     Private Sub cmdRemove_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdRemove.Click
         ' The signed-in user cannot be removed while the first node, index 0, is selected. This
         ' matches the rule in lvUser_MouseUp.
-        If lvUser.FocusedItem.Text = modMain.gUserName And tvGroup.SelectedNode.Index = 0 Then Exit Sub
+        If lvUser.FocusedItem.Text = Class5.string_4 And tvGroup.SelectedNode.Index = 0 Then Exit Sub
         Dim SettingPath As String
         Dim res As MsgBoxResult
         res = MsgBox(Class8.smethod_1(21120, lvUser.FocusedItem.Text, "", ""), MsgBoxStyle.OkCancel Or MsgBoxStyle.Exclamation Or MsgBoxStyle.DefaultButton2)
@@ -278,15 +278,15 @@ Partial Friend Class frmUser
             ' Under "All" the account is deleted outright along with its settings file. Under a
             ' group only the membership is removed.
             If tvGroup.SelectedNode.Name = "All" Then
-                modMain.gUser.DeleteUser(lvUser.FocusedItem.Text)
+                Class5.user_0.DeleteUser(lvUser.FocusedItem.Text)
                 ' Remove any user settings for this user
-                SettingPath = modMain.gDataPath & "setting10_" & lvUser.FocusedItem.Text & ".INI"
-                If modMain.FileExists(SettingPath) Then
-                    modMain.DeleteFile(SettingPath)
+                SettingPath = Class5.string_2 & "setting10_" & lvUser.FocusedItem.Text & ".INI"
+                If Class5.smethod_5(SettingPath) Then
+                    Class5.smethod_126(SettingPath)
                 End If
 
             Else
-                modMain.gUser.RemoveUserFromGroup(lvUser.FocusedItem.Text, tvGroup.SelectedNode.Text)
+                Class5.user_0.RemoveUserFromGroup(lvUser.FocusedItem.Text, tvGroup.SelectedNode.Text)
             End If
             ' Removing a group entry also removes its node from the tree.
             If lvUser.FocusedItem.ImageKey = "GROUP" Then
@@ -297,7 +297,7 @@ Partial Friend Class frmUser
     End Sub
 
     Private Sub frmUser_HelpRequested(ByVal sender As System.Object, ByVal hlpevent As System.Windows.Forms.HelpEventArgs) Handles MyBase.HelpRequested
-        modMain.ShowHelp(Me, HelpID)
+        Class5.smethod_15(Me, HelpID)
 
     End Sub
 
@@ -306,8 +306,8 @@ Partial Friend Class frmUser
         Dim Pcount As Object
         ' Shell5 waits for the converter to exit, so the user list is read only after the
         ' conversion finishes.
-        Shell5(modMain.gAppPath & "convert7.exe " & modMain.gUser.DataFolder)
-        AllUsers = modMain.gUser.GetUsersList()
+        Shell5(Class5.string_29 & "convert7.exe " & Class5.user_0.DataFolder)
+        AllUsers = Class5.user_0.GetUsersList()
         If AllUsers = "" Then
             Exit Sub
         End If
@@ -325,7 +325,7 @@ Partial Friend Class frmUser
     Private Sub tvGroup_DragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles tvGroup.DragDrop
         If Not m_DragNode Is Nothing Then
             RemoverHighlight()
-            modMain.gUser.AddUserToGroup(lvUser.FocusedItem.Text, m_DragNode.Text)
+            Class5.user_0.AddUserToGroup(lvUser.FocusedItem.Text, m_DragNode.Text)
         End If
     End Sub
     Private Sub tvGroup_DragOver(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles tvGroup.DragOver
@@ -391,7 +391,7 @@ Partial Friend Class frmUser
         If Not lvUser.FocusedItem Is Nothing Then
             ' Remove is enabled only for an admin or in bNew mode, and never for the signed-in
             ' user while the first node is selected.
-            cmdRemove.Enabled = (modMain.gIsAdmin Or bNew) And (lvUser.FocusedItem.Text <> modMain.gUserName Or tvGroup.SelectedNode.Index > 0)
+            cmdRemove.Enabled = (Class5.gIsAdmin Or bNew) And (lvUser.FocusedItem.Text <> Class5.string_4 Or tvGroup.SelectedNode.Index > 0)
         End If
     End Sub
 End Class

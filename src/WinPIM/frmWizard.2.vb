@@ -288,10 +288,10 @@ cmdBrowse_ClickError:
             End If
             Dim sPath As String
             sPath = txtFolder.Text
-            PathCombine(sPath)
+            Class5.smethod_4(sPath)
             ' The converter is offered only when contacts.wpf exists without contacts.wpx. In
             ' every other case the user is logged out and asked to log in again.
-            If Not (Not FileExists(sPath & "contacts.wpx") And FileExists(sPath & "contacts.wpf")) Then
+            If Not (Not Class5.smethod_5(sPath & "contacts.wpx") And Class5.smethod_5(sPath & "contacts.wpf")) Then
                 If MsgBox(Class8.smethod_2(21344), MsgBoxStyle.OkCancel Or MsgBoxStyle.Exclamation Or MsgBoxStyle.Question Or MsgBoxStyle.DefaultButton2) = MsgBoxResult.Ok Then
                     Dim MyUsersList As String = user_0.GetUsersList
                     user_0.Logout()
@@ -304,7 +304,7 @@ cmdBrowse_ClickError:
 
 
                 If (MsgBox(Class8.smethod_2(21356), MsgBoxStyle.YesNo) = MsgBoxResult.Yes) Then
-                    If FileExists(string_29 & "convert7.exe") Then
+                    If Class5.smethod_5(string_29 & "convert7.exe") Then
                         Call Shell(string_29 & "convert7.exe", AppWinStyle.NormalFocus)
                     End If
                     Me.Close()
@@ -446,7 +446,7 @@ cmdBrowse_ClickError:
 				'检查文件位置是否正确
 				If Not FolderExportOrNot() And Not short_2 = 0 And short_0 = 1 Then
 					' The overwrite and name checks apply only to single-file exports at step 1.
-					If FileExists(txtFileName.Text) Then
+					If Class5.smethod_5(txtFileName.Text) Then
 						If MsgBox(Class8.smethod_1(21330, txtFileName.Text, "", ""), MsgBoxStyle.Exclamation Or MsgBoxStyle.YesNo) = MsgBoxResult.No Then Exit Sub
                     End If
                     If FileNameEnabled(txtFileName.Text) = False Then
@@ -496,7 +496,7 @@ cmdBrowse_ClickError:
                                     Tempej = lsSourceField.Items.Add(string_1(i))
                                     Tempej.SubItems.Add("")
                                 Next
-                                Call ColumnSize(lsSourceField)
+                                Call Class5.smethod_43(lsSourceField)
                                 With cboYS
                                     ' The combo is placed over the second column of the first row,
                                     ' so ReadCSV must have produced at least one field.
@@ -566,7 +566,7 @@ cmdBrowse_ClickError:
         Dim sDost As String
         With DataView
             sDost = txtFileName.Text
-            PathCombine(sDost)
+            Class5.smethod_4(sDost)
             ' Every row advances the bar, including rows that are not exported.
             pbProgressBar.Maximum = .Items.Count
             For i = 0 To .Items.Count - 1
@@ -575,12 +575,12 @@ cmdBrowse_ClickError:
                 ' And binds tighter than Or: a row is taken when all rows are chosen, or when the
                 ' row is selected under optSelect.
                 If (optSelect.Checked = True And .Items(i).Selected = True) Or optAll.Checked = True Then
-                    StringToInteger(.Items(i).Name, sTempID)
+                    Class5.smethod_113(.Items(i).Name, sTempID)
                     ' Kind 9 uses ExportContactEx and kind 10 uses ExportContact.
                     If short_2 <> 9 Then
-                        ExportImporter.ExportContact(sTempID, sDost, "")
+                        Class5.class9_0.ExportContact(sTempID, sDost, "")
                     Else
-                        ExportImporter.ExportContactEx(sTempID, sDost, "")
+                        Class5.class9_0.ExportContactEx(sTempID, sDost, "")
                     End If
 
                 End If
@@ -599,7 +599,7 @@ cmdBrowse_ClickError:
         End If
         Dim sDost As String
         sDost = txtFileName.Text
-        PathCombine(sDost)
+        Class5.smethod_4(sDost)
         With DataView
             Dim xnTempNode As System.Xml.XmlDocument
             Dim TempStringArr As String()
@@ -611,7 +611,7 @@ cmdBrowse_ClickError:
 
             For i = 0 To .Items.Count - 1
                 If (optSelect.Checked = True And .Items(i).Selected = True) Or optAll.Checked = True Then
-                    StringToInteger(.Items(i).Name, sTempID)
+                    Class5.smethod_113(.Items(i).Name, sTempID)
                     ' This builds a comma separated list of quoted row ids for the IN clause.
                     AppendString(TempStr, "'" & sTempID & "'", ",", False)
                 End If

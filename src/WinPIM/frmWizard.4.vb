@@ -21,7 +21,7 @@ Partial Friend Class frmWizard
 		Dim X As Integer
 		Dim i As Integer
 
-		If bln_Finder Then
+		If Class5.bool_14 Then
 			lv = FrmFinder_0.lvReport
 		Else
 			lv = FrmMain_0.lvListView
@@ -216,7 +216,7 @@ Partial Friend Class frmWizard
 			cmdNext.Text = Class8.smethod_2(20000)
 			cmdNext.Enabled = True
 		Else
-			If bln_Finder = False Then
+			If Class5.bool_14 = False Then
 				int_0 = short_116
 			Else
 				Select Case FrmFinder_0.TabStrip.SelectedIndex
@@ -245,7 +245,7 @@ Partial Friend Class frmWizard
 							.Items.Add(Class8.smethod_1(30145, Class8.smethod_2(21361), "", ""))
 							SetItemData(lstAction, .Items.Count - 1, 3)
 						End If
-						If Not bln_Finder Then
+						If Not Class5.bool_14 Then
 							.Items.Add(Class8.smethod_1(30150, Class8.smethod_2(21359), "", ""))
 							SetItemData(lstAction, .Items.Count - 1, -2)
 							.Items.Add(Class8.smethod_1(30150, Class8.smethod_2(21360), "", ""))
@@ -260,12 +260,12 @@ Partial Friend Class frmWizard
 							SetItemData(lstAction, .Items.Count - 1, 6)
 							.Items.Add(Class8.smethod_1(30145, Class8.smethod_2(21361), "", ""))
 							SetItemData(lstAction, .Items.Count - 1, 3)
-							If bln_Finder Then
+							If Class5.bool_14 Then
 								.Items.Add(Class8.smethod_1(30145, Class8.smethod_2(21359), "", ""))
 								SetItemData(lstAction, .Items.Count - 1, 2)
 							End If
 						End If
-						If Not bln_Finder Then
+						If Not Class5.bool_14 Then
 
 							.Items.Add(Class8.smethod_1(30150, Class8.smethod_2(21359), "", ""))
 							SetItemData(lstAction, .Items.Count - 1, -2)
@@ -280,7 +280,7 @@ Partial Friend Class frmWizard
 							.Items.Add(Class8.smethod_1(30145, Class8.smethod_2(21359), "", ""))
 							SetItemData(lstAction, .Items.Count - 1, 2)
 						End If
-						If Not bln_Finder Then
+						If Not Class5.bool_14 Then
 							.Items.Add(Class8.smethod_1(30150, Class8.smethod_2(21359), "", ""))
 							SetItemData(lstAction, .Items.Count - 1, -2)
 						End If
@@ -291,7 +291,7 @@ Partial Friend Class frmWizard
 
 							SetItemData(lstAction, .Items.Count - 1, 4)
 						End If
-						If Not bln_Finder Then
+						If Not Class5.bool_14 Then
 							.Items.Add(Class8.smethod_1(30150, Class8.smethod_2(21364), "", ""))
 							SetItemData(lstAction, .Items.Count - 1, -4)
 							.Items.Add(Class8.smethod_1(30150, Class8.smethod_2(21359), "", ""))
@@ -305,7 +305,7 @@ Partial Friend Class frmWizard
 							.Items.Add(Class8.smethod_1(30145, Class8.smethod_2(21366), "", ""))
 							SetItemData(lstAction, .Items.Count - 1, 10)
 						End If
-						If Not bln_Finder Then
+						If Not Class5.bool_14 Then
 							.Items.Add(Class8.smethod_1(30150, Class8.smethod_2(21365), "", ""))
 							SetItemData(lstAction, .Items.Count - 1, -9)
 							.Items.Add(Class8.smethod_1(30150, Class8.smethod_2(21366), "", ""))
@@ -350,7 +350,7 @@ Partial Friend Class frmWizard
 		If short_1 = 9 Or short_1 = 10 Then FillAccount()
 
 		' Multi stays False when the wizard is started from the finder.
-		If bln_Finder = False Then Multi = int_0 >= 7 And Not short_116 = 11
+		If Class5.bool_14 = False Then Multi = int_0 >= 7 And Not short_116 = 11
 		chkOne.Visible = False
 		Select Case short_2
 			Case 5
@@ -397,7 +397,7 @@ Partial Friend Class frmWizard
 				Case 5
 					cmdView.Visible = False
 					lblView.Visible = False
-					If Not bln_Finder Then cmdNext.Text = Class8.smethod_2(21329)
+					If Not Class5.bool_14 Then cmdNext.Text = Class8.smethod_2(21329)
 				Case 6
 					cmdView.Visible = False
 					lblView.Visible = False
@@ -506,7 +506,7 @@ Partial Friend Class frmWizard
 			' path, and the handler below then disables Next.
 			If short_1 > 0 Then
 				cmdNext.Enabled = (FileLen(string_0) > 0)
-			ElseIf bln_Finder = False Then
+			ElseIf Class5.bool_14 = False Then
 				If short_2 <> 1 And int_0 <> 13 Then
 					cmdNext.Enabled = (Len(string_0) > 0)
 				Else

@@ -10,7 +10,7 @@ Partial Friend Class frmWizard
     ''' </summary>
     Private Sub CopySettingsFromString(ByVal strFile As String, ByVal strDestFolder As String)
         Dim strTemp As String
-        strTemp = gCommon.GetFileFromServer(":" & strFile, 2, "")
+        strTemp = Class5.common_0.GetFileFromServer(":" & strFile, 2, "")
         If strTemp = "" Then Exit Sub
         ' For settings.xml the returned value is the file content. For any other name it is a path
         ' to a temporary file, which is copied and then deleted. strDestFolder must end with a
@@ -19,7 +19,7 @@ Partial Friend Class frmWizard
             System.IO.File.WriteAllText(strDestFolder & strFile, strTemp)
         Else
             My.Computer.FileSystem.CopyFile(strTemp, strDestFolder & strFile, True)
-            KillFile(strTemp)
+            Class5.smethod_126(strTemp)
         End If
     End Sub
 

@@ -28,7 +28,7 @@ Partial Class frmWizard
                 ' strFields is a flat list of pairs, "fileColumn,fieldID". The list-view index is
                 ' used as the file column, so items must stay in file column order. For example,
                 ' column 0 mapped to field 5 and column 3 mapped to field 12 gives "0,5,3,12".
-                subAddItemToStringList(strFields, CStr(intCount) & "," & CStr(VB6.GetItemData(cboYS, CInt(lsSourceField.Items.Item(intCount).Tag))), ",", False)
+                Class5.smethod_47(strFields, CStr(intCount) & "," & CStr(VB6.GetItemData(cboYS, CInt(lsSourceField.Items.Item(intCount).Tag))), ",", False)
                 If VB6.GetItemData(cboYS, CInt(lsSourceField.Items.Item(intCount).Tag)) = WinPIM15.DBContact.ContactFields.Group Then
                     ' Only the last column mapped to Group is remembered. That column is skipped
                     ' in the field loop, because the group is set separately per row.
@@ -58,7 +58,7 @@ Partial Class frmWizard
 
             ' Add a group for imported contacts
             If intEditID < 7 AndAlso bolGroup = False Then
-                dbcontact.Group = getSelectedIDHeuristic()
+                Class5.dbcontact_0.Group = getSelectedIDHeuristic()
             End If
 
             ' adjust for privacy setting
@@ -66,25 +66,25 @@ Partial Class frmWizard
 
             Select Case intEditID
                 Case 11
-                    dbnote.BeginTransaction("import")
+                    Class5.dbnote_0.BeginTransaction("import")
                 Case Is < 7
                     ' A contact import also opens an appointment transaction. The matching Commit
                     ' calls below must stay paired with these.
-                    dbcontact.BeginTransaction("import")
-                    dbcontact.RefreshID()
-                    dbappointment.BeginTransaction("import")
-                    dbappointment.RefreshID()
+                    Class5.dbcontact_0.BeginTransaction("import")
+                    Class5.dbcontact_0.RefreshID()
+                    Class5.dbappointment_0.BeginTransaction("import")
+                    Class5.dbappointment_0.RefreshID()
                 Case Else
                     If cboImport.SelectedIndex = 0 Then
-                        dbappointment.BeginTransaction("import")
-                        dbappointment.RefreshID()
+                        Class5.dbappointment_0.BeginTransaction("import")
+                        Class5.dbappointment_0.RefreshID()
                     Else
-                        dbtask.BeginTransaction("import")
-                        dbtask.RefreshID()
+                        Class5.dbtask_0.BeginTransaction("import")
+                        Class5.dbtask_0.RefreshID()
                     End If
             End Select
 
-            Dim parser As New TextFieldParser(strInputFile, common.detectTextEncoding(strInputFile, "", 10000, False))
+            Dim parser As New TextFieldParser(strInputFile, Class5.common_0.detectTextEncoding(strInputFile, "", 10000, False))
             parser.TextFieldType = FieldType.Delimited
             parser.SetDelimiters(",")
             parser.HasFieldsEnclosedInQuotes = True
@@ -119,35 +119,35 @@ Partial Class frmWizard
 
                         ' Set group
                         If bolGroup = True Then
-                            dbcontact.Group = dbcontact.Group2Pointer(common.StripQuote(strValues(bytGroupColumn)), "")
+                            Class5.dbcontact_0.Group = Class5.dbcontact_0.Group2Pointer(Class5.common_0.StripQuote(strValues(bytGroupColumn)), "")
                         End If
 
                         ' load work variables
                         Select Case intEditID
                             Case 11
-                                dbnote.NewNote()
-                                dbnote.SetField(WinPIM15.DBNote.NoteFields.Type, 3)
+                                Class5.dbnote_0.NewNote()
+                                Class5.dbnote_0.SetField(WinPIM15.DBNote.NoteFields.Type, 3)
                             Case Is < 7
-                                dbcontact.NewContact()
+                                Class5.dbcontact_0.NewContact()
                                 If bolPrivate = True Then
-                                    dbcontact.SetField(WinPIM15.DBContact.ContactFields.Ownership, string_pim_private)
-                                    dbcontact.SetField(WinPIM15.DBContact.ContactFields.Access, string_pim_private)
+                                    Class5.dbcontact_0.SetField(WinPIM15.DBContact.ContactFields.Ownership, Class5.string_4)
+                                    Class5.dbcontact_0.SetField(WinPIM15.DBContact.ContactFields.Access, Class5.string_4)
                                 End If
                             Case Else
                                 If cboImport.SelectedIndex <> 0 Then
-                                    dbtask.NewTask()
+                                    Class5.dbtask_0.NewTask()
                                     If bolPrivate = True Then
-                                        dbtask.SetField(WinPIM15.DBTask.TaskFields.Ownership, string_pim_private)
-                                        dbtask.SetField(WinPIM15.DBTask.TaskFields.Access, string_pim_private)
+                                        Class5.dbtask_0.SetField(WinPIM15.DBTask.TaskFields.Ownership, Class5.string_4)
+                                        Class5.dbtask_0.SetField(WinPIM15.DBTask.TaskFields.Access, Class5.string_4)
                                     End If
                                     ' The parent UID is cleared for every task, so a parent from
                                     ' the previous row cannot carry over to this one.
                                     strParentUID = ""
                                 Else
-                                    dbappointment.NewAppointment()
+                                    Class5.dbappointment_0.NewAppointment()
                                     If bolPrivate = True Then
-                                        dbappointment.SetField(WinPIM15.DBAppointment.AppointmentFields.Ownership, string_pim_private)
-                                        dbappointment.SetField(WinPIM15.DBAppointment.AppointmentFields.Access, string_pim_private)
+                                        Class5.dbappointment_0.SetField(WinPIM15.DBAppointment.AppointmentFields.Ownership, Class5.string_4)
+                                        Class5.dbappointment_0.SetField(WinPIM15.DBAppointment.AppointmentFields.Access, Class5.string_4)
                                     End If
                                 End If
                         End Select
@@ -164,9 +164,9 @@ Partial Class frmWizard
                                             ' leaves Category unset.
                                             Select Case strData
                                                 Case CStr(WinPIM15.Common.string_pim_false), CStr(0)
-                                                    dbcontact.SetField(WinPIM15.DBContact.ContactFields.Category, 1)
+                                                    Class5.dbcontact_0.SetField(WinPIM15.DBContact.ContactFields.Category, 1)
                                                 Case WinPIM15.Common.string_pim_true, CStr(1)
-                                                    dbcontact.SetField(WinPIM15.DBContact.ContactFields.Category, 2)
+                                                    Class5.dbcontact_0.SetField(WinPIM15.DBContact.ContactFields.Category, 2)
                                                 Case Else
                                                     ' ignore scheme if not parsed
                                             End Select
@@ -174,32 +174,32 @@ Partial Class frmWizard
                                             ' An empty birthday cell clears the field instead of
                                             ' attempting a date conversion.
                                             If Len(strValues(CInt(strHeader(bytColumn)))) > 0 Then
-                                                dbcontact.SetField(WinPIM15.DBContact.ContactFields.Birthday, ConvertToDate(strValues(CInt(strHeader(bytColumn)))))
+                                                Class5.dbcontact_0.SetField(WinPIM15.DBContact.ContactFields.Birthday, Class5.smethod_63(strValues(CInt(strHeader(bytColumn)))))
                                             Else
-                                                dbcontact.SetField(WinPIM15.DBContact.ContactFields.Birthday, Nothing)
+                                                Class5.dbcontact_0.SetField(WinPIM15.DBContact.ContactFields.Birthday, Nothing)
                                             End If
                                         Case CStr(WinPIM15.DBContact.ContactFields.Organization)
-                                            dbcontact.SetField(WinPIM15.DBContact.ContactFields.Organization, strValues(CInt(strHeader(bytColumn))))
+                                            Class5.dbcontact_0.SetField(WinPIM15.DBContact.ContactFields.Organization, strValues(CInt(strHeader(bytColumn))))
                                         Case CStr(WinPIM15.DBContact.ContactFields.Title)
-                                            dbcontact.SetField(WinPIM15.DBContact.ContactFields.Title, strValues(CInt(strHeader(bytColumn))))
+                                            Class5.dbcontact_0.SetField(WinPIM15.DBContact.ContactFields.Title, strValues(CInt(strHeader(bytColumn))))
                                         Case CStr(WinPIM15.DBContact.ContactFields.FirstName)
                                             ' First and last names are held back here and used
                                             ' later to build FileAs.
-                                            strFirstName = common.StripQuote(strValues(CInt(strHeader(bytColumn))))
+                                            strFirstName = Class5.common_0.StripQuote(strValues(CInt(strHeader(bytColumn))))
                                         Case CStr(WinPIM15.DBContact.ContactFields.LastName)
-                                            strLastName = common.StripQuote(strValues(CInt(strHeader(bytColumn))))
+                                            strLastName = Class5.common_0.StripQuote(strValues(CInt(strHeader(bytColumn))))
                                         Case CStr(WinPIM15.DBContact.ContactFields.Group)
                                             Continue For
                                         Case CStr(WinPIM15.DBContact.ContactFields.Email1)
                                             ' A blank e-mail cell is skipped, so the field is not
                                             ' overwritten with an empty value.
-                                            If common.StripQuote(strValues(CInt(strHeader(bytColumn)))) = "" Then
+                                            If Class5.common_0.StripQuote(strValues(CInt(strHeader(bytColumn)))) = "" Then
                                                 Continue For
                                             Else
-                                                dbcontact.SetField(WinPIM15.DBContact.ContactFields.Email1, common.StripQuote(strValues(CInt(strHeader(bytColumn)))))
+                                                Class5.dbcontact_0.SetField(WinPIM15.DBContact.ContactFields.Email1, Class5.common_0.StripQuote(strValues(CInt(strHeader(bytColumn)))))
                                             End If
                                         Case Else
-                                            dbcontact.SetField(CType(CInt(strHeader(bytColumn + 1)), WinPIM15.DBContact.ContactFields), common.StripQuote(strValues(CInt(strHeader(bytColumn)))))
+                                            Class5.dbcontact_0.SetField(CType(CInt(strHeader(bytColumn + 1)), WinPIM15.DBContact.ContactFields), Class5.common_0.StripQuote(strValues(CInt(strHeader(bytColumn)))))
                                     End Select
                                 ElseIf cboImport.SelectedIndex <> 0 Then
                                     ' task fields
@@ -208,36 +208,36 @@ Partial Class frmWizard
                                             ' A cell that does not parse as a date leaves the
                                             ' field at its default.
                                             If IsDate(strValues(CInt(strHeader(bytColumn)))) Then
-                                                dbtask.SetField(CType(CInt(strHeader(bytColumn + 1)), WinPIM15.DBTask.TaskFields), ConvertToDate(strValues(CInt(strHeader(bytColumn)))))
+                                                Class5.dbtask_0.SetField(CType(CInt(strHeader(bytColumn + 1)), WinPIM15.DBTask.TaskFields), Class5.smethod_63(strValues(CInt(strHeader(bytColumn)))))
                                             End If
                                         Case CStr(WinPIM15.DBTask.TaskFields.Priority)
                                             ' Any negative priority is stored as -1. Val reads the
                                             ' leading number, so "-5" gives -1 and "abc" gives 0.
-                                            If Val(common.StripQuote(strValues(CInt(strHeader(bytColumn))))) < 0 Then
-                                                dbtask.SetField(WinPIM15.DBTask.TaskFields.Priority, -1)
+                                            If Val(Class5.common_0.StripQuote(strValues(CInt(strHeader(bytColumn))))) < 0 Then
+                                                Class5.dbtask_0.SetField(WinPIM15.DBTask.TaskFields.Priority, -1)
                                             Else
-                                                dbtask.SetField(WinPIM15.DBTask.TaskFields.Priority, Val(common.StripQuote(strValues(CInt(strHeader(bytColumn))))))
+                                                Class5.dbtask_0.SetField(WinPIM15.DBTask.TaskFields.Priority, Val(Class5.common_0.StripQuote(strValues(CInt(strHeader(bytColumn))))))
                                             End If
                                         Case CStr(WinPIM15.DBTask.TaskFields.ParentUID)
                                             strParentUID = strValues(CInt(strHeader(bytColumn)))
                                         Case Else
-                                            dbtask.SetField(CType(CInt(strHeader(bytColumn + 1)), WinPIM15.DBTask.TaskFields), common.StripQuote(strValues(CInt(strHeader(bytColumn)))))
+                                            Class5.dbtask_0.SetField(CType(CInt(strHeader(bytColumn + 1)), WinPIM15.DBTask.TaskFields), Class5.common_0.StripQuote(strValues(CInt(strHeader(bytColumn)))))
                                     End Select
                                 Else
                                     ' appointment fields
                                     Select Case strHeader(bytColumn + 1)
                                         Case CStr(WinPIM15.DBAppointment.AppointmentFields.StartDate), CStr(WinPIM15.DBAppointment.AppointmentFields.EndDate), CStr(WinPIM15.DBAppointment.AppointmentFields.ReminderDate)
                                             If IsDate(strValues(CInt(strHeader(bytColumn)))) Then
-                                                dbappointment.SetField(CType(CInt(strHeader(bytColumn + 1)), WinPIM15.DBAppointment.AppointmentFields), ConvertToDate(strValues(CInt(strHeader(bytColumn)))))
+                                                Class5.dbappointment_0.SetField(CType(CInt(strHeader(bytColumn + 1)), WinPIM15.DBAppointment.AppointmentFields), Class5.smethod_63(strValues(CInt(strHeader(bytColumn)))))
                                             End If
                                         Case CStr(WinPIM15.DBAppointment.AppointmentFields.Reminder)
                                             ' A negative reminder is ignored. Val("15min") is 15.
-                                            If Val(common.StripQuote(strValues(CInt(strHeader(bytColumn))))) >= 0 Then
-                                                intReminder = CInt(Val(common.StripQuote(strValues(CInt(strHeader(bytColumn))))))
-                                                dbappointment.SetField(WinPIM15.DBAppointment.AppointmentFields.Reminder, intReminder)
+                                            If Val(Class5.common_0.StripQuote(strValues(CInt(strHeader(bytColumn))))) >= 0 Then
+                                                intReminder = CInt(Val(Class5.common_0.StripQuote(strValues(CInt(strHeader(bytColumn))))))
+                                                Class5.dbappointment_0.SetField(WinPIM15.DBAppointment.AppointmentFields.Reminder, intReminder)
                                             End If
                                         Case Else
-                                            dbappointment.SetField(CType(CInt(strHeader(bytColumn + 1)), WinPIM15.DBAppointment.AppointmentFields), common.StripQuote(strValues(CInt(strHeader(bytColumn)))))
+                                            Class5.dbappointment_0.SetField(CType(CInt(strHeader(bytColumn + 1)), WinPIM15.DBAppointment.AppointmentFields), Class5.common_0.StripQuote(strValues(CInt(strHeader(bytColumn)))))
                                     End Select
                                 End If
                             Else
@@ -245,10 +245,10 @@ Partial Class frmWizard
                                 Select Case strHeader(bytColumn + 1)
                                     Case CStr(WinPIM15.DBNote.NoteFields.NoteText)
                                         ' This is the base64 encoded MIME message
-                                        dbnote.SetField(WinPIM15.DBNote.NoteFields.NoteText, strValues(CInt(strHeader(bytColumn))))
+                                        Class5.dbnote_0.SetField(WinPIM15.DBNote.NoteFields.NoteText, strValues(CInt(strHeader(bytColumn))))
                                         ' The raw text is kept in NoteText, and the decoded
                                         ' content goes to Note.
-                                        dbnote.SetField(WinPIM15.DBNote.NoteFields.Note, decodeMimeAttachment(strValues(CInt(strHeader(bytColumn)))))
+                                        Class5.dbnote_0.SetField(WinPIM15.DBNote.NoteFields.Note, decodeMimeAttachment(strValues(CInt(strHeader(bytColumn)))))
                                     Case CStr(WinPIM15.DBNote.NoteFields.Folder)
                                         strData1 = strValues(CInt(strHeader(bytColumn)))
                                         If strData1 <> "" Then
@@ -256,7 +256,7 @@ Partial Class frmWizard
                                             ' becomes ",Work,". An empty cell stays empty.
                                             strData1 = "," & strData1 & ","
                                         End If
-                                        dbnote.SetField(WinPIM15.DBNote.NoteFields.Folder, strData1)
+                                        Class5.dbnote_0.SetField(WinPIM15.DBNote.NoteFields.Folder, strData1)
                                 End Select
                             End If
                         Next
@@ -266,69 +266,69 @@ Partial Class frmWizard
                             If intEditID >= 7 Then
                                 If cboImport.SelectedIndex <> 0 Then
                                     ' A task is saved only when it has a description or a subject.
-                                    If dbtask.GetField(WinPIM15.DBTask.TaskFields.Description) <> "" Or dbtask.GetField(WinPIM15.DBTask.TaskFields.Subject) <> "" Then
-                                        strTaskUID = CStr(dbtask.GetField(WinPIM15.DBTask.TaskFields.UID))
+                                    If Class5.dbtask_0.GetField(WinPIM15.DBTask.TaskFields.Description) <> "" Or Class5.dbtask_0.GetField(WinPIM15.DBTask.TaskFields.Subject) <> "" Then
+                                        strTaskUID = CStr(Class5.dbtask_0.GetField(WinPIM15.DBTask.TaskFields.UID))
                                         ' A UID from the file goes through CheckID before it is
                                         ' written back to the record.
                                         If strTaskUID <> "" Then
-                                            dbtask.CheckID(strTaskUID)
-                                            dbtask.SetField(WinPIM15.DBTask.TaskFields.UID, strTaskUID)
+                                            Class5.dbtask_0.CheckID(strTaskUID)
+                                            Class5.dbtask_0.SetField(WinPIM15.DBTask.TaskFields.UID, strTaskUID)
                                         End If
                                         ' The returned row ID is what the parent pass matches
                                         ' against.
-                                        intTaskID = dbtask.AddTask(False)
+                                        intTaskID = Class5.dbtask_0.AddTask(False)
                                         If strParentUID <> "" Then
                                             ' strTask collects "newRowID,parentUID" pairs for the
                                             ' parent pass after the loop. The parent UID is also
                                             ' added once to strAppoint, which is reused as the SQL
                                             ' IN list.
-                                            subAddItemToStringList(strTask, CStr(intTaskID) & "," & strParentUID, ",", False)
+                                            Class5.smethod_47(strTask, CStr(intTaskID) & "," & strParentUID, ",", False)
                                             If InStr(strAppoint, strParentUID) = 0 Then
                                                 ' Single quotes are doubled for the SQL literal, so
                                                 ' O'Neil becomes 'O''Neil'.
-                                                subAddItemToStringList(strAppoint, "'" & Replace(strParentUID, "'", "''") & "'", ",", False)
+                                                Class5.smethod_47(strAppoint, "'" & Replace(strParentUID, "'", "''") & "'", ",", False)
                                             End If
                                         End If
                                     End If
-                                ElseIf dbappointment.GetField(WinPIM15.DBAppointment.AppointmentFields.StartDate) <> #12:00:00 AM# And (dbappointment.GetField(WinPIM15.DBAppointment.AppointmentFields.Subject) <> "" Or dbappointment.GetField(WinPIM15.DBAppointment.AppointmentFields.Location) <> "") Then
-                                    strAppointUID = CStr(dbappointment.GetField(WinPIM15.DBAppointment.AppointmentFields.UID))
+                                ElseIf Class5.dbappointment_0.GetField(WinPIM15.DBAppointment.AppointmentFields.StartDate) <> #12:00:00 AM# And (Class5.dbappointment_0.GetField(WinPIM15.DBAppointment.AppointmentFields.Subject) <> "" Or Class5.dbappointment_0.GetField(WinPIM15.DBAppointment.AppointmentFields.Location) <> "") Then
+                                    strAppointUID = CStr(Class5.dbappointment_0.GetField(WinPIM15.DBAppointment.AppointmentFields.UID))
                                     If strAppointUID <> "" Then
-                                        dbappointment.CheckID(strAppointUID)
-                                        dbappointment.SetField(WinPIM15.DBAppointment.AppointmentFields.UID, strAppointUID)
+                                        Class5.dbappointment_0.CheckID(strAppointUID)
+                                        Class5.dbappointment_0.SetField(WinPIM15.DBAppointment.AppointmentFields.UID, strAppointUID)
                                     End If
-                                    dbappointment.AddAppointment(False)
+                                    Class5.dbappointment_0.AddAppointment(False)
                                 End If
                             Else
                                 ' FileAs is built only when the file gave none. A first name alone
                                 ' is used as is. Otherwise "Ann","Lee" becomes "Ann Lee", unless
                                 ' the last name's Asc code is negative; then the last name comes
                                 ' first with no space.
-                                If dbcontact.GetField(WinPIM15.DBContact.ContactFields.FileAs) = "" And (strLastName <> "" Or strFirstName <> "") Then
+                                If Class5.dbcontact_0.GetField(WinPIM15.DBContact.ContactFields.FileAs) = "" And (strLastName <> "" Or strFirstName <> "") Then
                                     If strLastName = "" Then
-                                        dbcontact.SetField(WinPIM15.DBContact.ContactFields.FileAs, Trim(strFirstName))
+                                        Class5.dbcontact_0.SetField(WinPIM15.DBContact.ContactFields.FileAs, Trim(strFirstName))
                                     Else
                                         If Asc(strLastName) >= 0 Then
-                                            dbcontact.SetField(WinPIM15.DBContact.ContactFields.FileAs, Trim(strFirstName & " " & strLastName))
+                                            Class5.dbcontact_0.SetField(WinPIM15.DBContact.ContactFields.FileAs, Trim(strFirstName & " " & strLastName))
                                         Else
-                                            dbcontact.SetField(WinPIM15.DBContact.ContactFields.FileAs, Trim(strLastName & strFirstName))
+                                            Class5.dbcontact_0.SetField(WinPIM15.DBContact.ContactFields.FileAs, Trim(strLastName & strFirstName))
                                         End If
                                     End If
                                 End If
 
                                 ' A contact with neither FileAs nor Account is not saved.
-                                If Trim(CStr(dbcontact.GetField(WinPIM15.DBContact.ContactFields.FileAs))) <> "" Or Trim(CStr(dbcontact.GetField(WinPIM15.DBContact.ContactFields.Account))) <> "" Then
-                                    strData1 = CStr(dbcontact.GetField(WinPIM15.DBContact.ContactFields.UID))
+                                If Trim(CStr(Class5.dbcontact_0.GetField(WinPIM15.DBContact.ContactFields.FileAs))) <> "" Or Trim(CStr(Class5.dbcontact_0.GetField(WinPIM15.DBContact.ContactFields.Account))) <> "" Then
+                                    strData1 = CStr(Class5.dbcontact_0.GetField(WinPIM15.DBContact.ContactFields.UID))
                                     If strData1 <> "" Then
-                                        dbcontact.CheckID(strData1)
-                                        dbcontact.SetField(WinPIM15.DBContact.ContactFields.UID, strData1)
+                                        Class5.dbcontact_0.CheckID(strData1)
+                                        Class5.dbcontact_0.SetField(WinPIM15.DBContact.ContactFields.UID, strData1)
                                     End If
-                                    dbcontact.AddContact(False)
+                                    Class5.dbcontact_0.AddContact(False)
                                 End If
                             End If
                         Else
                             ' append mime type and save
-                            strNoteContent = CStr("MIME-Version: 1.0" & ControlChars.CrLf & ControlChars.CrLf & dbnote.GetField(WinPIM15.DBNote.NoteFields.NoteText))
-                            dbnote.AddNote(strNoteContent, False)
+                            strNoteContent = CStr("MIME-Version: 1.0" & ControlChars.CrLf & ControlChars.CrLf & Class5.dbnote_0.GetField(WinPIM15.DBNote.NoteFields.NoteText))
+                            Class5.dbnote_0.AddNote(strNoteContent, False)
                         End If
                     End If
                 Catch ex As Microsoft.VisualBasic.FileIO.MalformedLineException
@@ -340,13 +340,13 @@ Partial Class frmWizard
             ' close files and we are all done
             Select Case intEditID
                 Case 11
-                    dbnote.Commit("import")
+                    Class5.dbnote_0.Commit("import")
                 Case Is < 7
-                    dbcontact.Commit("import")
-                    dbappointment.Commit("import")
+                    Class5.dbcontact_0.Commit("import")
+                    Class5.dbappointment_0.Commit("import")
                 Case Else
                     If cboImport.SelectedIndex = 0 Then
-                        dbappointment.Commit("import")
+                        Class5.dbappointment_0.Commit("import")
                     Else
                         ' link imported tasks to their parents
                         If strAppoint <> "" Then
@@ -356,7 +356,7 @@ Partial Class frmWizard
                             ' Parent tasks are looked up by UID only after every row is added, so
                             ' a parent may appear later in the file than its child. Result rows
                             ' are separated by Chr(0) and columns by Chr(1), as ROWID then UID.
-                            strData = dbtask.Query("select ROWID,UID from main where UID in (" & strAppoint & ")")
+                            strData = Class5.dbtask_0.Query("select ROWID,UID from main where UID in (" & strAppoint & ")")
                             If strData <> "" Then
                                 strKeys = Split(strData, Chr(0))
                                 For intCount = 0 To strKeys.Length - 1
@@ -380,19 +380,19 @@ Partial Class frmWizard
                                 For intCount = 0 To strKeys.Length - 1 Step 2
                                     If colUID.Contains(strKeys(intCount + 1)) = True Then
                                         strNote = strNote & " when '" & strKeys(intCount) & "' then '" & colUID.Item(strKeys(intCount + 1)) & "'"
-                                        subAddItemToStringList(strNoteFolder, strKeys(intCount), ",", False)
+                                        Class5.smethod_47(strNoteFolder, strKeys(intCount), ",", False)
                                     End If
                                 Next
                                 strNote = strNote & " end where rowid in (" & strNoteFolder & ")"
 
-                                dbtask.Execute(strNote, False)
+                                Class5.dbtask_0.Execute(strNote, False)
                             End If
 
                         End If
 
                         ' The parent links are written before this commit, inside the same import
                         ' transaction.
-                        dbtask.Commit("import")
+                        Class5.dbtask_0.Commit("import")
                     End If
 
             End Select
@@ -414,20 +414,20 @@ Partial Class frmWizard
 
             ' The server path re-encodes the whole file as UTF-8 and sends the same column/field
             ' pairs. No local transaction is used.
-            strInput = common.GetFileContent(strInputFile, False)
+            strInput = Class5.common_0.GetFileContent(strInputFile, False)
             byteArray = System.Text.Encoding.UTF8.GetBytes(strInput)
 
             Select Case intEditID
                 Case 11
-                    dbnote.ImportToServer(3, byteArray, strFields)
+                    Class5.dbnote_0.ImportToServer(3, byteArray, strFields)
                 Case Is < 7
                     ' Contacts sent to the server go to the group of the selected tree node.
-                    dbcontact.ImportToServer(3, getSelectedIDHeuristic(), byteArray, strFields)
+                    Class5.dbcontact_0.ImportToServer(3, getSelectedIDHeuristic(), byteArray, strFields)
                 Case Else
                     If cboImport.SelectedIndex = 0 Then
-                        dbappointment.ImportToServer(3, byteArray, strFields)
+                        Class5.dbappointment_0.ImportToServer(3, byteArray, strFields)
                     Else
-                        dbtask.ImportToServer(3, byteArray, strFields)
+                        Class5.dbtask_0.ImportToServer(3, byteArray, strFields)
                     End If
             End Select
         End If
@@ -504,7 +504,7 @@ Partial Class frmWizard
         Dim bolReadFileOK As Boolean
 
         strInput = strInputFile
-        parser = New TextFieldParser(strInput, common.detectTextEncoding(strInputFile, "", 10000, False))
+        parser = New TextFieldParser(strInput, Class5.common_0.detectTextEncoding(strInputFile, "", 10000, False))
         parser.TextFieldType = FieldType.Delimited
         parser.SetDelimiters(",")
 
