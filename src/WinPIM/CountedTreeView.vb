@@ -215,7 +215,7 @@ Public Class CountedTreeView
         If I Then
             If Class5.collection_0.Contains("Clipboard_" & I) Then
                 Dim tvNI As Class5.FolderType_Info = DirectCast(Class5.collection_0("Clipboard_" & I), Class5.FolderType_Info)
-                If tvNI.Ids.Contains(tvNode.Tag) Then Return True
+                If tvNI.collection_0.Contains(tvNode.Tag) Then Return True
             End If
         End If
         Return False

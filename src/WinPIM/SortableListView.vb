@@ -233,7 +233,7 @@ Partial Public Class SortableListView
     If clipboardId AndAlso Class5.collection_0.Contains("Clipboard_" & clipboardId) Then
       Dim entry As Class5.FolderType_Info = CType(Class5.collection_0("Clipboard_" & clipboardId), Class5.FolderType_Info)
       ' Only entries whose Mode is 2 make an item count as cut.
-      If entry.ItemNames.Contains(item.Name) And entry.Mode = 2 Then Return True
+      If entry.collection_0.Contains(item.Name) And entry.Mode = 2 Then Return True
     End If
 
     Return False
