@@ -240,7 +240,7 @@ Namespace WinPIM
         Public Function smethod_49(ByVal list As ListView, Optional ByVal pattern As String = "") As String
             Dim ids As String = ""
             For Each item As ListViewItem In list.SelectedItems
-                If pattern = "" OrElse item.Name Like pattern Then smethod_47(ids, ItemId(item), ",", False)
+                If pattern = "" OrElse item.Name Like pattern Then smethod_47(ids, ListItemId(item), ",", False)
             Next
             Return ids
         End Function
@@ -249,12 +249,12 @@ Namespace WinPIM
         Public Function smethod_51(ByVal list As ListView) As String
             Dim ids As String = ""
             For Each item As ListViewItem In list.Items
-                smethod_47(ids, ItemId(item), ",", False)
+                smethod_47(ids, ListItemId(item), ",", False)
             Next
             Return ids
         End Function
 
-        Private Function ItemId(ByVal item As ListViewItem) As String
+        Private Function ListItemId(ByVal item As ListViewItem) As String
             If item.Tag IsNot Nothing AndAlso CStr(item.Tag) <> "" Then Return CStr(item.Tag)
             Dim id As Integer
             smethod_113(item.Name, id)
@@ -311,14 +311,14 @@ Namespace WinPIM
             combo.DropDownWidth = Math.Min(widest, Math.Max(combo.Width, owner.ClientSize.Width))
         End Sub
 
-        ''' <summary>Lets a text box hold digits only.</summary>
-        Public Sub smethod_105(ByVal box As TextBox)
+        ''' <summary>Lets a text box hold digits only: False when it held other characters.</summary>
+        Public Function smethod_105(ByVal box As TextBox) As Boolean
             Dim digits As String = Regex.Replace(box.Text, "[^0-9]", "")
-            If digits <> box.Text Then
-                box.Text = digits
-                box.SelectionStart = digits.Length
-            End If
-        End Sub
+            If digits = box.Text Then Return True
+            box.Text = digits
+            box.SelectionStart = digits.Length
+            Return False
+        End Function
 
         ''' <summary>Makes a bitmap translucent (alpha 0 to 255).</summary>
         Public Sub BMPisTransparent(ByVal bmp As Bitmap, ByVal alpha As Integer)

@@ -30,7 +30,7 @@ Namespace WinPIM
 
         ''' <summary>Writes a per-user option.</summary>
         Public Sub smethod_87(ByVal section As String, ByVal key As String, ByVal value As Object)
-            WriteIniValue(UserSettingsFile(), section, key, value)
+            StoreIniValue(UserSettingsFile(), section, key, value)
         End Sub
 
         ''' <summary>Reads an app-wide value.</summary>
@@ -45,7 +45,7 @@ Namespace WinPIM
         ''' <summary>Writes an app-wide value.</summary>
         Public Sub smethod_2(ByVal appName As String, ByVal section As String, ByVal key As String, ByVal value As Object)
             If IsPortableMode Then
-                WriteIniValue(PortableSettingsFile(), section, key, value)
+                StoreIniValue(PortableSettingsFile(), section, key, value)
                 Return
             End If
             Using regKey As RegistryKey = Registry.CurrentUser.CreateSubKey(AppSettingsKey & section)
@@ -89,7 +89,7 @@ Namespace WinPIM
             SyncLock iniLock
                 Dim entries As Dictionary(Of String, String) = Nothing
                 Dim value As String = Nothing
-                If ReadIni(fileName).TryGetValue(section, entries) AndAlso entries.TryGetValue(key, value) Then
+                If LoadIniSections(fileName).TryGetValue(section, entries) AndAlso entries.TryGetValue(key, value) Then
                     If size > 0 AndAlso value.Length > size Then value = value.Substring(0, size)
                     Return value
                 End If
@@ -97,9 +97,9 @@ Namespace WinPIM
             End SyncLock
         End Function
 
-        Private Sub WriteIniValue(ByVal fileName As String, ByVal section As String, ByVal key As String, ByVal value As Object)
+        Private Sub StoreIniValue(ByVal fileName As String, ByVal section As String, ByVal key As String, ByVal value As Object)
             SyncLock iniLock
-                Dim sections As Dictionary(Of String, Dictionary(Of String, String)) = ReadIni(fileName)
+                Dim sections As Dictionary(Of String, Dictionary(Of String, String)) = LoadIniSections(fileName)
                 Dim entries As Dictionary(Of String, String) = Nothing
                 If Not sections.TryGetValue(section, entries) Then
                     entries = New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
@@ -119,7 +119,7 @@ Namespace WinPIM
         End Sub
 
         ' The sections of an INI file, read again when the file changed on disk.
-        Private Function ReadIni(ByVal fileName As String) As Dictionary(Of String, Dictionary(Of String, String))
+        Private Function LoadIniSections(ByVal fileName As String) As Dictionary(Of String, Dictionary(Of String, String))
             Dim stamp As Date = Date.MinValue
             If IO.File.Exists(fileName) Then stamp = IO.File.GetLastWriteTimeUtc(fileName)
             Dim cached As KeyValuePair(Of Date, Dictionary(Of String, Dictionary(Of String, String))) = Nothing
@@ -144,7 +144,7 @@ Namespace WinPIM
             Return sections
         End Function
 
-        Private Function OpenHive(ByVal hive As Integer) As RegistryKey
+        Private Function RegistryHive(ByVal hive As Integer) As RegistryKey
             Select Case hive
                 Case HKEY_CLASSES_ROOT : Return Registry.ClassesRoot
                 Case HKEY_LOCAL_MACHINE : Return Registry.LocalMachine
@@ -157,7 +157,7 @@ Namespace WinPIM
         ''' cannot be written.</summary>
         Public Function SetRegistryKeyAndValue(ByVal hive As Integer, ByVal keyPath As String, ByVal valueName As String, ByVal value As String) As Boolean
             Try
-                Using regKey As RegistryKey = OpenHive(hive).CreateSubKey(keyPath)
+                Using regKey As RegistryKey = RegistryHive(hive).CreateSubKey(keyPath)
                     regKey.SetValue(valueName, value)
                 End Using
                 Return True
@@ -169,7 +169,7 @@ Namespace WinPIM
         ''' <summary>Reads a registry string value; False when the key or value is missing.</summary>
         Public Function RegQueryString(ByVal hive As Integer, ByVal keyPath As String, ByVal valueName As String, ByRef value As String) As Boolean
             Try
-                Using regKey As RegistryKey = OpenHive(hive).OpenSubKey(keyPath)
+                Using regKey As RegistryKey = RegistryHive(hive).OpenSubKey(keyPath)
                     If regKey Is Nothing Then Return False
                     Dim data As Object = regKey.GetValue(valueName)
                     If data Is Nothing Then Return False

@@ -97,7 +97,7 @@ Partial Class frmMain
                 Next
                 If sTask = "" Then
                 Else
-                    taskManager.DeleteTasks(sTask, -1, "")
+                    Class5.class7_0.DeleteTasks(sTask, -1, "")
                 End If
                 If sContact = "" Then
                 Else
@@ -116,9 +116,9 @@ Partial Class frmMain
                     Case 2
                         Call TaskDB.Delete(int_2, False)
                     Case 3
-                        Call MailDB.Delete(int_2)
+                        Call Class5.dbmail_0.Delete(int_2)
                     Case 4
-                        Call ContactDB.Delete(int_2, False)
+                        Call Class5.dbcontact_0.Delete(int_2, False)
                     Case Else
                         Call AppointmentDB.Delete(int_2, Date.MinValue, False)
                 End Select

@@ -195,7 +195,7 @@ Partial Class frmMain
             Case Is <= 6
                 ClearAllListView()
 
-                sCondt = GetSearchCondt(30110, SearchText, "")
+                sCondt = GetSearchCondt(30110, Class5.string_32, "")
 
                 If tvTreeView.Nodes.ContainsKey("search") Then
                     searchNode = tvTreeView.Nodes("search")
@@ -240,7 +240,7 @@ Partial Class frmMain
 
                 tvMail.SelectedNode = searchNode
 
-                sAddresss = LCase(MailDB.GetAllAccountsAddress(Nothing, True, False, ""))
+                sAddresss = LCase(Class5.dbmail_0.GetAllAccountsAddress(Nothing, True, False, ""))
                 sAccount = Split(sAddresss, ",")
                 For i = 0 To UBound(sAccount)
                     If sAccount(i) = "" Then Continue For
@@ -260,22 +260,22 @@ Partial Class frmMain
                     Else
                         ' The database object goes through tmp and is assigned back after the
                         ' call, so MailDB holds whatever the call leaves in that reference.
-                        tmp = MailDB
+                        tmp = Class5.dbmail_0
                         GetAllSubNodeValue(tmp, oldParent, sAddErrFlag)
-                        MailDB = tmp
+                        Class5.dbmail_0 = tmp
                     End If
-                    sIds = MailDB.Query("select ROWID from main where Parent in (" & sAddErrFlag & ")")
+                    sIds = Class5.dbmail_0.Query("select ROWID from main where Parent in (" & sAddErrFlag & ")")
                     ' Body search returns ROWIDs separated by Chr(0). Each separator becomes "','"
                     ' to build a quoted IN list, for example "3", Chr(0), "7" giving ('3','7').
-                    sIds = MailDB.QueryBody("select ROWID from main where ROWID in ('" & Replace(sIds, Chr(0), "','") & "') and BodyText like '%" & Replace(SearchText, "'", "''") & "%'")
+                    sIds = Class5.dbmail_0.QueryBody("select ROWID from main where ROWID in ('" & Replace(sIds, Chr(0), "','") & "') and BodyText like '%" & Replace(Class5.string_32, "'", "''") & "%'")
                     sCondt = sCondt & " and Parent in (" & sAddErrFlag & ")"
                 Else
-                    sIds = MailDB.QueryBody("select ROWID from main where BodyText like '%" & Replace(SearchText, "'", "''") & "%'")
+                    sIds = Class5.dbmail_0.QueryBody("select ROWID from main where BodyText like '%" & Replace(Class5.string_32, "'", "''") & "%'")
 
                 End If
 
                 ' A mail matches if its body contains the text or the header condition matches.
-                clsMail.ShowData(sCondt & " and (ROWID in ('" & Replace(sIds, Chr(0), "','") & "') or (" & GetSearchCondt(10414, SearchText, "") & "))")
+                Class5.class9_0.ShowData(sCondt & " and (ROWID in ('" & Replace(sIds, Chr(0), "','") & "') or (" & GetSearchCondt(10414, Class5.string_32, "") & "))")
 
                 If lvMail.Items.Count = 0 Then
                     ShowErrorNavigateHTML("nomail.htm")
@@ -315,13 +315,13 @@ Partial Class frmMain
                     If bSubNode = False Then
                         sNoteParents = "'" & oldParent & "'"
                     Else
-                        tmp = NoteDB
+                        tmp = Class5.dbnote_0
                         GetAllSubNodeValue(tmp, oldParent, sNoteParents)
-                        NoteDB = tmp
+                        Class5.dbnote_0 = tmp
                     End If
-                    ShowNote(GetSearchCondt(30117, SearchText, "") & " and Parent in (" & sNoteParents & ")", 0, True)
+                    ShowNote(GetSearchCondt(30117, Class5.string_32, "") & " and Parent in (" & sNoteParents & ")", 0, True)
                 Else
-                    ShowNote(GetSearchCondt(30117, SearchText, ""), 0, True)
+                    ShowNote(GetSearchCondt(30117, Class5.string_32, ""), 0, True)
                 End If
 
                 If lvInfo.Items.Count = 0 Then
@@ -332,7 +332,7 @@ Partial Class frmMain
                 End If
 
             Case 9
-                Dim sTaskCondt As String = GetSearchCondt(30115, SearchText, "")
+                Dim sTaskCondt As String = GetSearchCondt(30115, Class5.string_32, "")
                 GetAllSubNodeValue(0, sTaskIds, False, Nothing)
                 If sTaskIds <> "" Then
                     sTaskCondt = sTaskCondt & " and Parent in (" & sTaskIds & ")"
@@ -356,7 +356,7 @@ Partial Class frmMain
                 lvTime.Visible = True
                 lvTime.BringToFront()
 
-                clsTime.ReadPeriodInfo(GetSearchCondt(30114, SearchText, ""))
+                clsTime.ReadPeriodInfo(GetSearchCondt(30114, Class5.string_32, ""))
         End Select
 
         Class5.gclass0_0.BackColor = System.Drawing.ColorTranslator.FromOle(&HFFFFFF)
@@ -551,7 +551,7 @@ Partial Class frmMain
                 If Button_47.Checked Then
                     RemoveMouseHover_BindWidow()
                 End If
-                MailDB.BindPanel.Visible = Button_47.Checked
+                Class5.dbmail_0.BindPanel.Visible = Button_47.Checked
                 If lvMail.FocusedItem IsNot Nothing Then
                     ShowMail(lvMail.FocusedItem.Tag, False)
                 End If
@@ -563,7 +563,7 @@ Partial Class frmMain
                 MenuItem_62_Activate(sender, e)
 
                 InitContactPanel()
-                ContactDB.BindPanel.Visible = Button_47.Checked
+                Class5.dbcontact_0.BindPanel.Visible = Button_47.Checked
 
                 RibbonChunk_3.Visible = Button_47.Checked
 

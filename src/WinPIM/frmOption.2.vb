@@ -137,7 +137,7 @@ Partial Friend Class frmOption
 	Private Sub cmdFolder_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdFolder.Click
 		Dim strTemp As String
 		Dim strPath As String
-		strPath = ReadINI("Setting", "BackupFolder", g_strUserFolder & "backup")
+		strPath = Class5.smethod_86("Setting", "BackupFolder", g_strUserFolder & "backup")
 		FolderBrowserDialog_0.SelectedPath = strPath
 		If FolderBrowserDialog_0.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
 			strTemp = FolderBrowserDialog_0.SelectedPath
@@ -179,19 +179,19 @@ Partial Friend Class frmOption
 			i = i + 1
 			' Sections MailAccount1, MailAccount2, ... are read in order until one has no Mail
 			' value. Accounts marked Deleted keep their number but are not listed.
-			If ReadINI("MailAccount" & i, "Mail", "") = "" Then Exit Do
-			If ReadINI("MailAccount" & i, "Deleted", "") = "" Then
-				litem = lvAccount.Items.Add(ReadINI("MailAccount" & i, "From", ""))
-				If ReadINI("MailAccount" & i, "Default", "") <> "" Then litem.Text = litem.Text & " " & Class8.smethod_2(30201)
+			If Class5.smethod_86("MailAccount" & i, "Mail", "") = "" Then Exit Do
+			If Class5.smethod_86("MailAccount" & i, "Deleted", "") = "" Then
+				litem = lvAccount.Items.Add(Class5.smethod_86("MailAccount" & i, "From", ""))
+				If Class5.smethod_86("MailAccount" & i, "Default", "") <> "" Then litem.Text = litem.Text & " " & Class8.smethod_2(30201)
 				If litem.SubItems.Count <= 1 Then
-					litem.SubItems.Insert(1, New System.Windows.Forms.ListViewItem.ListViewSubItem(Nothing, ReadINI("MailAccount" & i, "Mail", "")))
+					litem.SubItems.Insert(1, New System.Windows.Forms.ListViewItem.ListViewSubItem(Nothing, Class5.smethod_86("MailAccount" & i, "Mail", "")))
 				Else
-					litem.SubItems(1).Text = ReadINI("MailAccount" & i, "Mail", "")
+					litem.SubItems(1).Text = Class5.smethod_86("MailAccount" & i, "Mail", "")
 				End If
 				' Tag holds the section number as a string, such as "3" for MailAccount3. Open,
 				' Delete and Default all build the section name from it.
 				litem.Tag = CStr(i)
-				If Val(ReadINI("MailAccount" & i, "Type", "")) = 1 Then Call FrmMain.ShowaMail(i, "")
+				If Val(Class5.smethod_86("MailAccount" & i, "Type", "")) = 1 Then Call FrmMain.ShowaMail(i, "")
 			End If
 		Loop 
 		autoReSize_Renamed(lvAccount)
@@ -205,12 +205,12 @@ Partial Friend Class frmOption
 			objSMail.MailAccount(CShort(.Tag))
 			' After the account dialog closes, the row is refreshed from the INI, including the
 			' default suffix.
-			.Text = ReadINI("MailAccount" & .Tag, "From", "")
-			If ReadINI("MailAccount" & .Tag, "Default", "") <> "" Then .Text = .Text & " " & Class8.smethod_2(30201)
+			.Text = Class5.smethod_86("MailAccount" & .Tag, "From", "")
+			If Class5.smethod_86("MailAccount" & .Tag, "Default", "") <> "" Then .Text = .Text & " " & Class8.smethod_2(30201)
 			If lvAccount.FocusedItem.SubItems.Count <= 1 Then
-				lvAccount.FocusedItem.SubItems.Insert(1, New System.Windows.Forms.ListViewItem.ListViewSubItem(Nothing, ReadINI("MailAccount" & .Tag, "Mail", "")))
+				lvAccount.FocusedItem.SubItems.Insert(1, New System.Windows.Forms.ListViewItem.ListViewSubItem(Nothing, Class5.smethod_86("MailAccount" & .Tag, "Mail", "")))
 			Else
-				lvAccount.FocusedItem.SubItems(1).Text = ReadINI("MailAccount" & .Tag, "Mail", "")
+				lvAccount.FocusedItem.SubItems(1).Text = Class5.smethod_86("MailAccount" & .Tag, "Mail", "")
 			End If
 		End With
 	End Sub
@@ -271,7 +271,7 @@ Partial Friend Class frmOption
 
 	Private Sub showBackup()
 		Dim strBackup As String
-		strBackup = ReadINI("Setting", "BackupFolder", g_strUserFolder & "backup")
+		strBackup = Class5.smethod_86("Setting", "BackupFolder", g_strUserFolder & "backup")
 		' The default folder is shown in short form as "\backup", with no tooltip.
 		If strBackup = g_strUserFolder & "backup" Then
 			txtBackup.Text = "\backup"
@@ -287,8 +287,8 @@ Partial Friend Class frmOption
 			' Nodes not named "T_*" take colours from the shared INI. Type nodes read from the
 			' user INI, with a computed default.
 			If Not nodeX.Name Like "T_*" Then
-				nodeX.BackColor = System.Drawing.ColorTranslator.FromOle(CInt(ReadINI("Calendar", nodeX.Name, 14540253)))
-				nodeX.ForeColor = System.Drawing.ColorTranslator.FromOle(CInt(ReadINI("Calendar", "F" & nodeX.Name, -2147483630)))
+				nodeX.BackColor = System.Drawing.ColorTranslator.FromOle(CInt(Class5.smethod_86("Calendar", nodeX.Name, 14540253)))
+				nodeX.ForeColor = System.Drawing.ColorTranslator.FromOle(CInt(Class5.smethod_86("Calendar", "F" & nodeX.Name, -2147483630)))
 				nodeX.ImageKey = ("EMPTY")
 				nodeX.SelectedImageKey = ("EMPTY")
 			Else
@@ -321,8 +321,8 @@ Partial Friend Class frmOption
 		Dim nodeX As System.Windows.Forms.TreeNode
 		For	Each nodeX In tvTask.Nodes
 			If Not nodeX.Name Like "T_*" Then
-				nodeX.BackColor = System.Drawing.ColorTranslator.FromOle(CInt(ReadINI("Task", nodeX.Name, 14540253)))
-				nodeX.ForeColor = System.Drawing.ColorTranslator.FromOle(CInt(ReadINI("Task", "F" & nodeX.Name, -2147483630)))
+				nodeX.BackColor = System.Drawing.ColorTranslator.FromOle(CInt(Class5.smethod_86("Task", nodeX.Name, 14540253)))
+				nodeX.ForeColor = System.Drawing.ColorTranslator.FromOle(CInt(Class5.smethod_86("Task", "F" & nodeX.Name, -2147483630)))
 			Else
 				'show Type
 				Dim ICount As Integer
