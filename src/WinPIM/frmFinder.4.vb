@@ -71,7 +71,7 @@ CheckDuplicatesOnly:
                 Case 1 'Contact
                     Select Case VB6.GetItemData(cboFields, cboFields.SelectedIndex)
                         Case -99
-                            strQuery = smethod_58(30110, txtFind.Text, "")
+                            strQuery = Class5.common_0.InAllFields(30110, txtFind.Text, "")
                         Case 51, 81, 80
                             strQuery = method_13(Class5.dbcontact_0)
                         Case 201 'Birthday
@@ -127,7 +127,7 @@ CheckDuplicatesOnly:
                         Case 78 'Categories
                             strQuery = method_20(Class5.dbcontact_0, strOperator, strCondition)
                         Case Else
-                            strQuery = smethod_58(30110, txtFind.Text, Class5.dbcontact_0.FieldName(CShort(VB6.GetItemData(cboFields, cboFields.SelectedIndex))))
+                            strQuery = Class5.common_0.InAllFields(30110, txtFind.Text, Class5.dbcontact_0.FieldName(CShort(VB6.GetItemData(cboFields, cboFields.SelectedIndex))))
                     End Select
 
                     ' string_3 is set only while a subset search runs. "3,7" becomes "ROWID in

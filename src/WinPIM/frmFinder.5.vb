@@ -522,7 +522,7 @@ Partial Friend Class frmFinder
     End Sub
 
     Private Sub method_51()
-        smethod_121(lvReport)
+        Class5.SelectAllItems(lvReport)
         method_52()
     End Sub
 
