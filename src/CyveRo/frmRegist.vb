@@ -59,7 +59,7 @@ Friend Class frmRegist
         End If
     End Sub
     Private Sub lblOrder_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lblOrder.LinkClicked
-        modGeneral.OpenWeb("http://www.order-desk.example/QueryOrder.aspx", AppWinStyle.Hide)
+        WinPIM.Class5.smethod_17("http://www.order-desk.example/QueryOrder.aspx", AppWinStyle.Hide)
     End Sub
 End Class
 End Namespace
