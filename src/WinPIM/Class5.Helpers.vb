@@ -261,8 +261,14 @@ Namespace WinPIM
             Return CStr(id)
         End Function
 
-        ''' <summary>Selects and focuses one row of a list.</summary>
-        Public Sub smethod_95(ByVal list As ListView, ByVal index As Integer)
+        ''' <summary>Selects and focuses one row of a list, given by index or by key.</summary>
+        Public Sub smethod_95(ByVal list As ListView, ByVal indexOrKey As Object)
+            Dim index As Integer = -1
+            If TypeOf indexOrKey Is String Then
+                If list.Items.ContainsKey(CStr(indexOrKey)) Then index = list.Items(CStr(indexOrKey)).Index
+            Else
+                index = CInt(indexOrKey)
+            End If
             If index < 0 OrElse index >= list.Items.Count Then Return
             list.SelectedItems.Clear()
             list.Items(index).Selected = True
@@ -351,6 +357,34 @@ Namespace WinPIM
             Catch ex As Exception
             End Try
         End Sub
+
+        ''' <summary>A number that orders version texts ("6.2.10" before "6.10.1").</summary>
+        Public Function GetVersionValue(ByVal version As String) As Long
+            Dim value As Long
+            Dim parts() As String = Split(version & "", ".")
+            For i As Integer = 0 To 3
+                value = value * 100000
+                If i <= UBound(parts) Then value += CLng(Val(parts(i)))
+            Next
+            Return value
+        End Function
+
+        ''' <summary>The file:// address of a local file.</summary>
+        Public Function ToLocalFileUrl(ByVal path As String) As Uri
+            Return New Uri(IO.Path.GetFullPath(path))
+        End Function
+
+        ''' <summary>A size of the screen or of window parts (GetSystemMetrics index): 0/1 screen
+        ''' width/height, 2 vertical scroll bar width, 3 horizontal scroll bar height.</summary>
+        Public Function GetSystemMetrics(ByVal index As Integer) As Integer
+            Select Case index
+                Case 0 : Return Screen.PrimaryScreen.Bounds.Width
+                Case 1 : Return Screen.PrimaryScreen.Bounds.Height
+                Case 2 : Return SystemInformation.VerticalScrollBarWidth
+                Case 3 : Return SystemInformation.HorizontalScrollBarHeight
+                Case Else : Return 0
+            End Select
+        End Function
 
         ''' <summary>A COM program can be created (fax engines, Outlook, Word).</summary>
         Public Function CanCreateObject(ByVal progId As String) As Boolean

@@ -124,6 +124,25 @@ Namespace WinPIM
             Public collection_0 As Collection
         End Structure
 
+        ''' <summary>The work days of the week, one bit a day from Sunday (Calendar\WorkDay).</summary>
+        Public Property g_Workday As Integer
+            Get
+                Return CInt(Val(smethod_86("Calendar", "WorkDay", "62")))
+            End Get
+            Set(ByVal value As Integer)
+                smethod_87("Calendar", "WorkDay", value)
+            End Set
+        End Property
+
+        ''' <summary>The program version, as "major.minor.build".</summary>
+        Public ReadOnly Property sAppVersion As String
+            Get
+                With My.Application.Info.Version
+                    Return .Major & "." & .Minor & "." & .Build
+                End With
+            End Get
+        End Property
+
         ''' <summary>The edition in use (Setting\UseEdition): 0 free, 1 standard.</summary>
         Public ReadOnly Property gEdition As Integer
             Get

@@ -136,14 +136,14 @@ Partial Class frmMain
         Select Case Class5.short_116
             Case 11
                 With lvInfo
-                    ListViewSelectItem(lvInfo, sFocusedItem)
+                    Class5.smethod_95(lvInfo, sFocusedItem)
                     lvInfo_SelectedIndexChanged(.FocusedItem, False)
                 End With
 
             ' Codes 6 and above, other than 11, do not move the selection.
             Case Is < 6
                 With lvListView
-                    ListViewSelectItem(lvListView, sFocusedItem)
+                    Class5.smethod_95(lvListView, sFocusedItem)
                 End With
         End Select
     End Sub
@@ -282,7 +282,7 @@ Partial Class frmMain
                 Else
                     Ltmp = lvMail
                     tmp = 0
-                    ListViewSelectItem(Ltmp, tmp)
+                    Class5.smethod_95(Ltmp, tmp)
 
                     ShowMail(lvMail.Items(0).Tag, False)
                 End If
@@ -469,7 +469,7 @@ Partial Class frmMain
                     ' Items are one flat comma list holding iFields values per record, and the
                     ' list item is named after the record's first index. Example: iFields = 3 and
                     ' a match at i = 7 give 7 \ 3 = 2, so item "name_6" is selected.
-                    ListViewSelectItem(lvInfo, tn.Name & "_" & (i \ iFields) * iFields)
+                    Class5.smethod_95(lvInfo, tn.Name & "_" & (i \ iFields) * iFields)
                     .FocusedItem.EnsureVisible()
                 End With
                 ' These two fields are the resume point for the next find-next call.

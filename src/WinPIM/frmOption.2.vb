@@ -74,9 +74,9 @@ Partial Friend Class frmOption
 
 	Private Sub cmdChange_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdChange.Click
 		Dim sReply As String
-		If isEdit(False, 0) = False Then Exit Sub
+		If Class5.smethod_56(False, 0) = False Then Exit Sub
 		With lvField.FocusedItem
-			If objSOutlook.InputBoxEx(Class8.smethod_2(21653), sReply, "", .SubItems(1).Text) Then
+			If Class5.common_0.InputBoxEx(Class8.smethod_2(21653), sReply, "", .SubItems(1).Text) Then
 				' Subitem 1 holds the user label and may not exist yet, so it is inserted rather
 				' than assigned.
 				If lvField.FocusedItem.SubItems.Count <= 1 Then
@@ -216,7 +216,7 @@ Partial Friend Class frmOption
 	End Sub
 
 	Private Sub cmdRestore_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdRestore.Click
-		If isEdit(False, 0) = False Then Exit Sub
+		If Class5.smethod_56(False, 0) = False Then Exit Sub
 		With lvField.FocusedItem
 			If MsgBox(Class8.smethod_1(21654, .SubItems(1).Text, .Text, ""), MsgBoxStyle.YesNo + MsgBoxStyle.Question) <> MsgBoxResult.Yes Then Exit Sub
 			If lvField.FocusedItem.SubItems.Count > 1 Then
@@ -231,7 +231,7 @@ Partial Friend Class frmOption
 	Private Sub cmdRestoreAll_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdRestoreAll.Click
 		Dim litem As System.Windows.Forms.ListViewItem
 		Dim i As Short
-		If isEdit(False, 0) = False Then Exit Sub
+		If Class5.smethod_56(False, 0) = False Then Exit Sub
 		If MsgBox(Class8.smethod_2(21655), MsgBoxStyle.YesNo + MsgBoxStyle.Question) <> MsgBoxResult.Yes Then Exit Sub
 		For i = 0 To lvField.Items.Count - 1
 			litem = lvField.Items.Item(i)
