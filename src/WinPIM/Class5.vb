@@ -80,6 +80,9 @@ Namespace WinPIM
         Public bool_5 As Boolean
         ' The search window is open.
         Public bool_16 As Boolean
+        ' The main window is up: its timer runs the licence check, and dialogs opened from it
+        ' refresh it first.
+        Public bool_15 As Boolean = True
         ' The mail list shows a search among deleted items.
         Public bool_21 As Boolean
         ' Components found on this computer: e-mail, phone dialer, fax, SMS, instant messenger,
@@ -102,11 +105,10 @@ Namespace WinPIM
         ' The contact list is filtered.
         Public IsFiltered As Boolean
 
-        ' Licence state: registration text ("" = not registered), registered, licence check on,
-        ' terminate notice pending, licence file read, start mode. Set by the licence check only.
+        ' Licence state: registration text ("" = not registered), registered, terminate notice
+        ' pending, licence file read, start mode. Set by the licence check only.
         Public string_0 As String = ""
         Public bool_2 As Boolean
-        Public bool_15 As Boolean = True
         Public bool_18 As Boolean
         Public bool_19 As Boolean
         Public short_0 As Short

@@ -6,6 +6,8 @@ Imports WinPIM15
 Namespace WinPIM
 Partial Friend Class frmFinder
     Inherits Form
+    ' The user's own mail addresses (a form field, not Class5.string_0).
+    Private string_0 As String
 
     Private Sub frmFinder_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         If bool_15 Then My.Forms.FrmMain_0.method_43()

@@ -6,6 +6,8 @@ Imports WinPIM15
 Namespace WinPIM
 Partial Friend Class frmWizard
 	Inherits System.Windows.Forms.Form
+	' The export file path (a form field, not Class5.string_0).
+	Private string_0 As String
 
 	''' <summary>
 	''' Exports the selected contacts as vCard text, either one file per contact named from FullName
