@@ -136,7 +136,7 @@ Partial Friend Class frmMain
                 ' Each query is "database" & Tab & "SQL", and queries are separated by vbCr.
                 ' Results are read back by position, so index 2 exists only when the calendar
                 ' query is added for 7.
-                tUsers = WinPIM.Class5.user_0 & vbTab & "select Name from [users] where Name<>'' and IsGroup='0'"
+                tUsers = iUsersDB & vbTab & "select Name from [users] where Name<>'' and IsGroup='0'"
                 tUsers &= vbCr & iTasksDB & vbTab & "select Name from Categories where Name<>''"
                 If sStartItem = 7 Then
                     tUsers &= vbCr & iCalendarDB & vbTab & "select Name from Categories where Name<>''"

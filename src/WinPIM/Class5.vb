@@ -139,7 +139,7 @@ Namespace WinPIM
         ''' <summary>The program version, as "major.minor.build".</summary>
         Public ReadOnly Property sAppVersion As String
             Get
-                With My.Application.Info.Version
+                With Reflection.Assembly.GetExecutingAssembly().GetName().Version
                     Return .Major & "." & .Minor & "." & .Build
                 End With
             End Get
