@@ -13,7 +13,7 @@ Partial Friend Class AppointmentView
 
     Private Sub FindUrlField()
         Dim fieldIndex As Integer
-        Do Until CType(ndb, DBDirect).FieldName(CShort(fieldIndex)) = "URL"
+        Do Until CType(Class5.dbappointment_0, DBDirect).FieldName(CShort(fieldIndex)) = "URL"
             fieldIndex += 1
         Loop
         m_UrlField = fieldIndex
@@ -23,7 +23,7 @@ Partial Friend Class AppointmentView
         ' Deleted rows keep a DeletedTime value, so only rows with an empty DeletedTime are
         ' listed; the caller's filter is ANDed after it.
         filter = "length(DeletedTime)=0 and " & filter
-        Dim idList As String = ndb.SetBufferList("", filter, "")
+        Dim idList As String = Class5.dbappointment_0.SetBufferList("", filter, "")
         My.MyApplication.FormInstances.MainForm.lvTime.Items.Clear()
 
         If idList <> "" Then
@@ -36,8 +36,8 @@ Partial Friend Class AppointmentView
             ' First pass gathers every distinct contact ID across all rows, so that names are
             ' fetched in one GetContactsFromID call instead of one per row.
             For i = 0 To UBound(idAry)
-                ndb.GetBuffer(idAry(i))
-                contactField = CStr(ndb.GetBufferField(AppointmentFields.Contacts))
+                Class5.dbappointment_0.GetBuffer(idAry(i))
+                contactField = CStr(Class5.dbappointment_0.GetBufferField(AppointmentFields.Contacts))
                 If contactField <> "" Then
                     contacts = Split(contactField, ",")
                     For iRef = 0 To contacts.Length - 1
@@ -50,7 +50,7 @@ Partial Friend Class AppointmentView
             Else
                 ' Each returned record is "name" Chr(1) "id", separated by NUL; the collection is
                 ' keyed by ID so GetAttendeeNames can look names up.
-                contactText = dbContacts.GetContactsFromID(attendeeIDs, vbNullChar, True, False)
+                contactText = Class5.dbcontact_0.GetContactsFromID(attendeeIDs, vbNullChar, True, False)
                 contacts = Split(contactText, vbNullChar)
                 For i = 0 To contacts.Length - 1
                     flds = Split(contacts(i), Chr(1))
@@ -59,18 +59,18 @@ Partial Friend Class AppointmentView
             End If
             'starttime
             For i = 0 To UBound(idAry)
-                ndb.GetBuffer(idAry(i))
-                lvItem = New ListViewItem(ndb.DisplayFullTime(ndb.GetBufferField(AppointmentFields.StartTime), ndb.GetBufferField(AppointmentFields.EndTime)))
+                Class5.dbappointment_0.GetBuffer(idAry(i))
+                lvItem = New ListViewItem(Class5.dbappointment_0.DisplayFullTime(Class5.dbappointment_0.GetBufferField(AppointmentFields.StartTime), Class5.dbappointment_0.GetBufferField(AppointmentFields.EndTime)))
                 itemAry(i) = lvItem
                 lvItem.Name = "Time_" & idAry(i)
                 ' A nonzero recurrence type marks a repeating entry.
-                If ndb.GetBufferField(AppointmentFields.RecurrenceType) Then lvItem.ImageKey = "REPEAT"
-                lvItem.SubItems.Add(AppointmentIndex.GetAppointmentLabel())
-                lvItem.SubItems.Add(GetAttendeeNames(contactList, ndb.GetBufferField(AppointmentFields.Contacts)))
-                lvItem.SubItems.Add(ndb.GetBufferField(AppointmentFields.URL))
-                If AppointmentIndex.HasCustomColor(False) Then
-                    lvItem.ForeColor = AppointmentIndex.AppointmentColor
-                    If AppointmentIndex.HasCustomColor(True) Then lvItem.SubItems(1).ForeColor = AppointmentIndex.GetLabelColor(Nothing, False)
+                If Class5.dbappointment_0.GetBufferField(AppointmentFields.RecurrenceType) Then lvItem.ImageKey = "REPEAT"
+                lvItem.SubItems.Add(Class5.class6_0.GetAppointmentLabel())
+                lvItem.SubItems.Add(GetAttendeeNames(contactList, Class5.dbappointment_0.GetBufferField(AppointmentFields.Contacts)))
+                lvItem.SubItems.Add(Class5.dbappointment_0.GetBufferField(AppointmentFields.URL))
+                If Class5.class6_0.HasCustomColor(False) Then
+                    lvItem.ForeColor = Class5.class6_0.AppointmentColor
+                    If Class5.class6_0.HasCustomColor(True) Then lvItem.SubItems(1).ForeColor = Class5.class6_0.GetLabelColor(Nothing, False)
 
                 End If
             Next
@@ -81,18 +81,18 @@ Partial Friend Class AppointmentView
     End Sub
 
     Public Function SearchAppointments(ByVal SelectValue As String, Optional ByVal FromDB As Integer = -1, Optional ByVal ids As String = "") As Boolean
-        SearchAppointments = BufferDb(SelectValue, FromDB, ndb, ids)
+        SearchAppointments = Class5.CanOpenFolder(SelectValue, FromDB, Class5.dbappointment_0, ids)
     End Function
 
     Public Function GetDaysInfo(Optional ByVal startDate As DateTime = Nothing) As String
         Dim where As String
         BuildFilter(where)
-        GetDaysInfo = ndb.RefreshDaysInfo(startDate, where)
-        If extendRights = 7 Or extendRights = 9 Then My.MyApplication.FormInstances.MainForm.DrawMonthViewBolds(ndb.BoldDates())
+        GetDaysInfo = Class5.dbappointment_0.RefreshDaysInfo(startDate, where)
+        If Class5.short_116 = 7 Or Class5.short_116 = 9 Then My.MyApplication.FormInstances.MainForm.DrawMonthViewBolds(Class5.dbappointment_0.BoldDates())
     End Function
 
     Public Function GetDayList(ByVal SDate As DateTime, ByVal diffCat As String, Optional ByVal endDate As DateTime = Nothing) As String
-        Return ndb.GetOneDayList(SDate, endDate, diffCat)
+        Return Class5.dbappointment_0.GetOneDayList(SDate, endDate, diffCat)
     End Function
 
     Public Function GetCombinedDayList(ByVal SDate As DateTime, Optional ByVal endDate As DateTime = Nothing) As String
@@ -115,8 +115,8 @@ Partial Friend Class AppointmentView
     Public Function IsMultiDayAppointment() As Boolean
         'Interval whose start and end is not the same day
         Dim t1 As Date, t2 As Date
-        t1 = ndb.GetBufferField(AppointmentFields.StartTime)
-        t2 = ndb.GetBufferField(AppointmentFields.EndTime)
+        t1 = Class5.dbappointment_0.GetBufferField(AppointmentFields.StartTime)
+        t2 = Class5.dbappointment_0.GetBufferField(AppointmentFields.EndTime)
         ' Only a one-day span needs a closer look.
         Dim mon As Integer = CInt(DateDiff(DateInterval.Day, t1.Date, t2.Date))
         Select Case mon
@@ -125,7 +125,7 @@ Partial Friend Class AppointmentView
             Case 1
                 ' An entry from 22:00 to midnight the next day counts as a single day. One from
                 ' midnight to midnight the next day counts as multi-day.
-                If MhtBuilder.TimeValueEx(t1) <> #12:00:00 AM# And MhtBuilder.TimeValueEx(t2) = #12:00:00 AM# Then
+                If Class5.common_0.TimeValueEx(t1) <> #12:00:00 AM# And Class5.common_0.TimeValueEx(t2) = #12:00:00 AM# Then
                     IsMultiDayAppointment = False
                 Else
                     IsMultiDayAppointment = True
@@ -138,11 +138,11 @@ Partial Friend Class AppointmentView
     Public Function IsAllDay() As Boolean
         'Interval whose start and end is same day, but has start day and end day both
         Dim t1 As Date, t2 As Date
-        t1 = ndb.GetBufferField(AppointmentFields.StartTime)
+        t1 = Class5.dbappointment_0.GetBufferField(AppointmentFields.StartTime)
         Dim d1 As Date = t1.Date
-        t2 = ndb.GetBufferField(AppointmentFields.EndTime)
+        t2 = Class5.dbappointment_0.GetBufferField(AppointmentFields.EndTime)
         Dim mon As Long = DateDiff(DateInterval.Day, d1, t2.Date)
-        Dim t3 As Date = MhtBuilder.TimeValueEx(t2), t4 As Date
+        Dim t3 As Date = Class5.common_0.TimeValueEx(t2), t4 As Date
         t4 = #12:00:00 AM#
         ' True only when the end falls on the start date at exactly midnight; the start time is
         ' not checked.
@@ -156,7 +156,7 @@ Partial Friend Class AppointmentView
     Public Function HasUrl() As Boolean
         ' Zero means the URL column has not been looked up yet.
         If m_UrlField = 0 Then FindUrlField()
-        Return ndb.GetBufferField(m_UrlField) <> ""
+        Return Class5.dbappointment_0.GetBufferField(m_UrlField) <> ""
     End Function
 
     ''' <summary>
@@ -166,7 +166,7 @@ Partial Friend Class AppointmentView
     Public Sub BuildFilter(ByRef filter As String)
         Dim where As String
         If m_CategoryFilter <> "" Then
-            Dim iStr As String = GetAccessCondition(m_CategoryFilter, ndb)
+            Dim iStr As String = Class5.GetCategorySql(m_CategoryFilter, Class5.dbappointment_0)
             If iStr <> "" Then filter = filter & " and (" & iStr & ")"
         End If
 
@@ -183,7 +183,7 @@ Partial Friend Class AppointmentView
             Next
             If seprator <> "" Then
                 'users
-                Dim RowIDs As String = CType(ndb, DBDirect).Query("select ROWID from users where name in ('" & Replace(Replace(seprator, "'", "''"), ",", "','") & "')")
+                Dim RowIDs As String = CType(Class5.dbappointment_0, DBDirect).Query("select ROWID from users where name in ('" & Replace(Replace(seprator, "'", "''"), ",", "','") & "')")
                 Dim ary() As String = Split(RowIDs, vbNullChar)
                 For i = 0 To UBound(ary)
                     If whereuser <> "" Then whereuser = whereuser & " or "
@@ -260,11 +260,11 @@ Partial Friend Class AppointmentView
 
     Public ReadOnly Property AppointmentColor As Color
         Get
-            Dim flag As String = CStr(ndb.GetBufferField(AppointmentFields.AppointmentFlag))
+            Dim flag As String = CStr(Class5.dbappointment_0.GetBufferField(AppointmentFields.AppointmentFlag))
             Dim oleColor As Integer
             ' &H80000012 is both the default and the "no user colour set" marker. In that case the
             ' colour comes from the automatic category.
-            If flag = AppTitle Or flag = "" Or Class5.smethod_86("Calendar", "FU_" & flag, &H80000012) = &H80000012 Then
+            If flag = Class5.string_4 Or flag = "" Or Class5.smethod_86("Calendar", "FU_" & flag, &H80000012) = &H80000012 Then
                 Dim autoCategory As Short = GetAutoCategory(True)
                 If autoCategory <> 0 Then
                     oleColor = Class5.smethod_86("Calendar", "FT_" & autoCategory, &H80000012)
@@ -282,14 +282,14 @@ Partial Friend Class AppointmentView
         ' Returns Nothing for a same-day entry that ends at midnight.
         If IsMultiDayAppointment() Then
             GetTimeRangeText = FormatShortDateTime(startTime) & " - " & FormatShortDateTime(endTime)
-        ElseIf MhtBuilder.TimeValueEx(endTime) <> #12:00:00 AM# Then
+        ElseIf Class5.common_0.TimeValueEx(endTime) <> #12:00:00 AM# Then
             GetTimeRangeText = startTime.ToShortTimeString() & " - " & endTime.ToShortTimeString()
         End If
     End Function
 
     Private Function FormatShortDateTime(ByVal value As DateTime) As String
         ' A value at exactly midnight is shown as a date only.
-        If MhtBuilder.TimeValueEx(value) = #12:00:00 AM# Then
+        If Class5.common_0.TimeValueEx(value) = #12:00:00 AM# Then
             FormatShortDateTime = value.ToShortDateString()
         Else
             FormatShortDateTime = value.ToShortDateString() & " " & value.ToShortTimeString()
@@ -297,12 +297,12 @@ Partial Friend Class AppointmentView
     End Function
 
     Public Sub OpenNewWindow(ByVal title As String)
-        ndb.NewWindow(title)
+        Class5.dbappointment_0.NewWindow(title)
     End Sub
 
     Public Function GetAppointmentDescription(ByVal RowId As Integer) As String
         Dim TimeString As String, strRepeat As String, strDays As String
-        With ndb
+        With Class5.dbappointment_0
             .GetBuffer(RowId)
             Dim sDate As Date = .GetBufferField(AppointmentFields.StartTime)
 
@@ -310,7 +310,7 @@ Partial Friend Class AppointmentView
                 Class5.smethod_47(TimeString, Class8.smethod_2(21903) & ": " & FormatShortDateTime(sDate), vbCrLf, False)
                 Class5.smethod_47(TimeString, Class8.smethod_2(21904) & ": " & FormatShortDateTime(.GetBufferField(AppointmentFields.EndTime)), vbCrLf, False)
             Else
-                If MhtBuilder.TimeValueEx(sDate) <> #12:00:00 AM# Then
+                If Class5.common_0.TimeValueEx(sDate) <> #12:00:00 AM# Then
                     TimeString = Class8.smethod_2(30333) & ": " & sDate.ToShortDateString() & " " & sDate.ToShortTimeString() & " - " & .GetBufferField(AppointmentFields.EndTime).ToShortTimeString
                 Else
                     TimeString = Class8.smethod_2(30238) & ": " & sDate.ToShortDateString
@@ -336,7 +336,7 @@ Partial Friend Class AppointmentView
                 If RepeatVal = 0 Then RepeatVal = 1
                 ' DateNow is set to the start date so that the ChineseDate values read below refer
                 ' to that date.
-                dbCalendar.DateNow = ssd
+                Class5.lunar_0.DateNow = ssd
                 If .GetBufferField(AppointmentFields.EndDate) <> #12:00:00 AM# Then TimeString = TimeString & vbCrLf & Class8.smethod_1(30161, VB6.Format(.GetBufferField(AppointmentFields.EndDate), "long date"), "", "")
 
                 TimeString += vbCrLf & Class8.smethod_2(30162)
@@ -353,7 +353,7 @@ Partial Friend Class AppointmentView
                         For i = 0 To 6
                             ' Bit i of RepeatRange stands for a weekday, with bit 0 as Monday. For
                             ' example 5 sets bits 0 and 2, giving Monday and Wednesday.
-                            If (CheckBit(rTime, i) = True) Then strDays = strDays & WeekdayName(i + 1, False, FirstDayOfWeek.Monday) & ","
+                            If (Class5.smethod_40(rTime, i) = True) Then strDays = strDays & WeekdayName(i + 1, False, FirstDayOfWeek.Monday) & ","
                         Next 'i
 
                         TimeString += Class8.smethod_1(30163, CStr(RepeatVal), Class8.smethod_2(21018), strDays)
@@ -367,16 +367,16 @@ Partial Friend Class AppointmentView
                             Case 0
                                 strRepeat = Class8.smethod_1(21210, Class8.OrdinalText(CShort(Day(ssd))), "", "")
                             Case 1
-                                strRepeat = Class8.smethod_1(21211, Class8.smethod_1(21228, Class8.OrdinalText(MhtBuilder.WeekDayNumberInMonth(ssd)), "", ""), WeekdayName(Weekday(ssd, FirstDayOfWeek.Sunday), False, FirstDayOfWeek.Sunday), "")
+                                strRepeat = Class8.smethod_1(21211, Class8.smethod_1(21228, Class8.OrdinalText(Class5.common_0.WeekDayNumberInMonth(ssd)), "", ""), WeekdayName(Weekday(ssd, FirstDayOfWeek.Sunday), False, FirstDayOfWeek.Sunday), "")
                             Case 2
-                                dbCalendar.ChineseDateType = 0
-                                strRepeat = Class8.smethod_1(21229, Right(CStr(dbCalendar.ChineseDate), 2), "", "")
+                                Class5.lunar_0.ChineseDateType = 0
+                                strRepeat = Class8.smethod_1(21229, Right(CStr(Class5.lunar_0.ChineseDate), 2), "", "")
                             Case 3
                                 strRepeat = Class8.smethod_1(21211, Class8.smethod_2(20311), WeekdayName(Weekday(ssd, FirstDayOfWeek.Sunday), False, FirstDayOfWeek.Sunday), "")
                             Case 4
                                 ' Counts the day from the end of the month. Day 29 of a 31-day
                                 ' month gives 31 - 29 + 1 = 3.
-                                strRepeat = Class8.smethod_1(21210, Class8.smethod_1(21247, Class8.OrdinalText(CShort(MhtBuilder.DaysInMonth(ssd, 0, 0) - Day(ssd) + 1)), "", ""), "", "")
+                                strRepeat = Class8.smethod_1(21210, Class8.smethod_1(21247, Class8.OrdinalText(CShort(Class5.common_0.DaysInMonth(ssd, 0, 0) - Day(ssd) + 1)), "", ""), "", "")
                         End Select
                         TimeString += Class8.smethod_1(30163, CStr(RepeatVal), Class8.smethod_2(21019), strRepeat)
                     Case 3
@@ -385,16 +385,16 @@ Partial Friend Class AppointmentView
                             Case 0
                                 strRepeat = Class8.smethod_1(21212, Class8.smethod_1(21227, MonthName(Month(ssd), False), CStr(Day(ssd)), ""), "", "")
                             Case 1
-                                strRepeat = Class8.smethod_1(21213, MonthName(Month(ssd), False), Class8.smethod_1(21228, Class8.OrdinalText(MhtBuilder.WeekDayNumberInMonth(ssd)), "", ""), WeekdayName(Weekday(ssd, FirstDayOfWeek.Sunday), False, FirstDayOfWeek.Sunday))
+                                strRepeat = Class8.smethod_1(21213, MonthName(Month(ssd), False), Class8.smethod_1(21228, Class8.OrdinalText(Class5.common_0.WeekDayNumberInMonth(ssd)), "", ""), WeekdayName(Weekday(ssd, FirstDayOfWeek.Sunday), False, FirstDayOfWeek.Sunday))
                             Case 2
-                                dbCalendar.ChineseDateType = 0
-                                strRepeat = Class8.smethod_1(21230, CStr(dbCalendar.ChineseDate), "", "")
+                                Class5.lunar_0.ChineseDateType = 0
+                                strRepeat = Class8.smethod_1(21230, CStr(Class5.lunar_0.ChineseDate), "", "")
                             Case 3
                                 strRepeat = Class8.smethod_1(21213, MonthName(Month(ssd), False), Class8.smethod_2(20311), WeekdayName(Weekday(ssd, FirstDayOfWeek.Sunday), False, FirstDayOfWeek.Sunday))
                             Case 4
                                 ' Describes the start date as Easter itself, or as a number of
                                 ' days after or before it.
-                                Dim Easterday As DateTime = MhtBuilder.EasterDate(CShort(Year(ssd)))
+                                Dim Easterday As DateTime = Class5.common_0.EasterDate(CShort(Year(ssd)))
                                 If Easterday = ssd Then
                                     strRepeat = Class8.smethod_2(21238)
                                 ElseIf Easterday <= ssd Then
@@ -443,7 +443,7 @@ Partial Friend Class AppointmentView
                 Dim attachList As Object = Split(attachText, "?")
                 If TimeString <> "" Then TimeString = TimeString + vbCrLf + vbCrLf
                 TimeString = TimeString & Class8.smethod_2(21243) & " (" & UBound(attachList) + 1 & "):"
-                TimeString = TimeString & vbCrLf & MhtBuilder.GetAttachInfo(attachText)
+                TimeString = TimeString & vbCrLf & Class5.common_0.GetAttachInfo(attachText)
             End If
             If .GetBufferField(AppointmentFields.Contacts) <> "" Then
                 If TimeString = "" Then
@@ -451,10 +451,10 @@ Partial Friend Class AppointmentView
                     TimeString = TimeString + vbCrLf + vbCrLf
                 End If
 
-                TimeString = TimeString & Class8.smethod_2(30110) & ": " & dbContacts.GetContactsFromID(CStr(.GetBufferField(AppointmentFields.Contacts)), ", ", False, False)
+                TimeString = TimeString & Class8.smethod_2(30110) & ": " & Class5.dbcontact_0.GetContactsFromID(CStr(.GetBufferField(AppointmentFields.Contacts)), ", ", False, False)
             End If
 
-            If .GetBufferField(AppointmentFields.AppointmentFlag) <> AppTitle Then TimeString = TimeString & vbCrLf & vbCrLf & Class8.smethod_2(30074) & ": " & .GetBufferField(AppointmentFields.AppointmentFlag)
+            If .GetBufferField(AppointmentFields.AppointmentFlag) <> Class5.string_4 Then TimeString = TimeString & vbCrLf & vbCrLf & Class8.smethod_2(30074) & ": " & .GetBufferField(AppointmentFields.AppointmentFlag)
 
             If .GetBufferField(AppointmentFields.TipField) <> "" Then
                 If TimeString = "" Then
@@ -467,7 +467,7 @@ Partial Friend Class AppointmentView
                 ' runs over the whole description.
                 TimeString = TimeString & Left(CStr(.GetBufferField(AppointmentFields.TipField)), 200)
 
-                TimeString = MhtBuilder.GetFormattedTips(TimeString)
+                TimeString = Class5.common_0.GetFormattedTips(TimeString)
 
             End If
 
@@ -480,19 +480,19 @@ Partial Friend Class AppointmentView
     End Function
 
     Public Sub ShowAppointment(ByVal RecNum As Integer, Optional ByRef itemNumSelected As Short = 0, Optional ByRef n3 As DateTime = Nothing, Optional ByVal bListOnly As Boolean = False)
-        ndb.Show(RecNum, n3, bListOnly)
+        Class5.dbappointment_0.Show(RecNum, n3, bListOnly)
     End Sub
 
     Private Function GetAutoCategory(Optional ByVal bNoDefault As Boolean = False) As Integer
-        Dim autoCategory As Integer = CInt(Val(ndb.GetBufferField(AppointmentFields.Priority)))
+        Dim autoCategory As Integer = CInt(Val(Class5.dbappointment_0.GetBufferField(AppointmentFields.Priority)))
         'see if its now key
-        If IsNowKey(CStr(ndb.GetBufferField(AppointmentFields.Attendees))) Then
+        If IsNowKey(CStr(Class5.dbappointment_0.GetBufferField(AppointmentFields.Attendees))) Then
             autoCategory = 2
         End If
         If bNoDefault Then
             ' With bNoDefault, an entry that starts and ends at midnight and has no category gets
             ' category 16.
-            If autoCategory = 0 And MhtBuilder.TimeValueEx(ndb.GetBufferField(AppointmentFields.StartTime)) = #12:00:00 AM# And MhtBuilder.TimeValueEx(ndb.GetBufferField(AppointmentFields.EndTime)) = #12:00:00 AM# Then autoCategory = 16
+            If autoCategory = 0 And Class5.common_0.TimeValueEx(Class5.dbappointment_0.GetBufferField(AppointmentFields.StartTime)) = #12:00:00 AM# And Class5.common_0.TimeValueEx(Class5.dbappointment_0.GetBufferField(AppointmentFields.EndTime)) = #12:00:00 AM# Then autoCategory = 16
 
         End If
         Return autoCategory
@@ -502,7 +502,7 @@ Partial Friend Class AppointmentView
         If GetAutoCategory(False) <> 0 Then
             HasCustomColor = True
         Else
-            HasCustomColor = ndb.GetBufferField(AppointmentFields.AppointmentFlag) <> AppTitle
+            HasCustomColor = Class5.dbappointment_0.GetBufferField(AppointmentFields.AppointmentFlag) <> Class5.string_4
             If Not bNoDefault AndAlso Not HasCustomColor Then HasCustomColor = False
         End If
     End Function
@@ -529,34 +529,34 @@ Partial Friend Class AppointmentView
         items = Split(text, vbNullChar)
         For i = 0 To UBound(items)
             fields = Split(items(i), Chr(1))
-            ndb.NewWindow(startDate, fields(1), endTime, Date.MinValue, fields(0), fields(2), fields(3), False, "")
+            Class5.dbappointment_0.NewWindow(startDate, fields(1), endTime, Date.MinValue, fields(0), fields(2), fields(3), False, "")
         Next
     End Sub
 
     Public Function GetAppointmentLabel() As String
         Dim label As String
-        Dim flag As String = CStr(ndb.GetBufferField(AppointmentFields.AppointmentFlag))
-        If flag = AppTitle Then
+        Dim flag As String = CStr(Class5.dbappointment_0.GetBufferField(AppointmentFields.AppointmentFlag))
+        If flag = Class5.string_4 Then
         Else
             label = Class5.smethod_86("Calendar", "PU_" & flag, "")
         End If
-        Dim priority As Short = CShort(ndb.GetBufferField(AppointmentFields.Priority))
+        Dim priority As Short = CShort(Class5.dbappointment_0.GetBufferField(AppointmentFields.Priority))
         If priority <> 0 Then
             Dim priorityText As String = Class5.smethod_86("Calendar", "PT_" & priority, "")
             If priorityText <> "" Then label &= priorityText
         End If
-        Return label & GetSubjectText(CStr(ndb.GetBufferField(AppointmentFields.Subject)), CStr(ndb.GetBufferField(AppointmentFields.TipField)))
+        Return label & GetSubjectText(CStr(Class5.dbappointment_0.GetBufferField(AppointmentFields.Subject)), CStr(Class5.dbappointment_0.GetBufferField(AppointmentFields.TipField)))
     End Function
 
     Public Sub CopyAppointmentTo(ByVal rowid As Integer, ByVal dtStartDateTime As DateTime)
-        Dim newDate As Date = ndb.SelectDate(dtStartDateTime, Class8.smethod_2(10122))
+        Dim newDate As Date = Class5.dbappointment_0.SelectDate(dtStartDateTime, Class8.smethod_2(10122))
         If newDate <> Nothing Then
-            ndb.Copy(rowid, newDate, False)
+            Class5.dbappointment_0.Copy(rowid, newDate, False)
         End If
     End Sub
 
     Public Overloads Sub MoveAppointment(ByVal dtStartDateTime As DateTime, ByVal rowid As Integer, ByVal OldRemoveStartTime As Date)
-        Dim newdate As Date = ndb.SelectDate(dtStartDateTime, Class8.smethod_2(10123))
+        Dim newdate As Date = Class5.dbappointment_0.SelectDate(dtStartDateTime, Class8.smethod_2(10123))
         If newdate <> Nothing And newdate <> dtStartDateTime Then
             ' A target at exactly midnight is passed as bNoDelete = True.
             MoveAppointment(rowid, newdate, OldRemoveStartTime, newdate.TimeOfDay.TotalMinutes = 0)
@@ -565,16 +565,16 @@ Partial Friend Class AppointmentView
     End Sub
 
     Public Overloads Sub MoveAppointment(ByVal rowid As Integer, ByVal NewStartTime As Date, ByVal OldRemoveStartTime As Date, Optional bNoDelete As Boolean = False)
-        Dim rType As Integer = CInt(CType(ndb, DBDirect).Query("select RecurrenceType from main where rowid=" & rowid))
+        Dim rType As Integer = CInt(CType(Class5.dbappointment_0, DBDirect).Query("select RecurrenceType from main where rowid=" & rowid))
         ' A single entry is moved in place. A repeating one is copied to the new time, then the
         ' old one is deleted by its original start time.
         If Not rType > 0 Then
-            ndb.Move(rowid, NewStartTime, bNoDelete)
+            Class5.dbappointment_0.Move(rowid, NewStartTime, bNoDelete)
         Else
 
-            ndb.Copy(rowid, NewStartTime, bNoDelete)
+            Class5.dbappointment_0.Copy(rowid, NewStartTime, bNoDelete)
 
-            ndb.Delete(rowid, OldRemoveStartTime, False)
+            Class5.dbappointment_0.Delete(rowid, OldRemoveStartTime, False)
 
         End If
 
@@ -599,12 +599,12 @@ Partial Friend Class AppointmentView
 
         If bytes Is Nothing Then Exit Function
 
-        MhtBuilder.detectTextEncoding(bytes, sICString, 10000, True)
+        Class5.common_0.detectTextEncoding(bytes, sICString, 10000, True)
 
         'add subscribe
-        CType(ndb, DBDirect).BeginTransaction("subscribe")
-        ndb.ImportICS(sICString, True, True, Url, Nothing)
-        CType(ndb, DBDirect).Commit("subscribe")
+        CType(Class5.dbappointment_0, DBDirect).BeginTransaction("subscribe")
+        Class5.dbappointment_0.ImportICS(sICString, True, True, Url, Nothing)
+        CType(Class5.dbappointment_0, DBDirect).Commit("subscribe")
         fileName = GetCalendarProperty(sICString, "X-WR-CALNAME:", Url)
         fileDesc = GetCalendarProperty(sICString, "X-WR-CALDESC:", "")
 

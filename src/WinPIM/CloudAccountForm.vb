@@ -3,7 +3,7 @@ Namespace WinPIM
 Public Class CloudAccountForm
     Public AccountNumber As Integer
     Private Sub CloudAccountForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        MhtBuilder.ResourceLoadFormStrings(Me)
+        Class5.common_0.ResourceLoadFormStrings(Me)
         ' Items are added in a fixed order because the saved Type value is the list index.
         ' Reordering them would remap existing accounts.
         With CboType
@@ -125,7 +125,7 @@ Public Class CloudAccountForm
         Dim iCurrentKey As Integer = CInt(Val(txtGroup.Tag))
         Dim sTitle As String = Class8.smethod_2(30214)
         Dim sNewGroup As String
-        If MhtBuilder.BrowseFolder(sTitle, sNewGroup, iCurrentKey) Then
+        If Class5.common_0.BrowseFolder(sTitle, sNewGroup, iCurrentKey) Then
             txtGroup.Text = sNewGroup
             txtGroup.Tag = iCurrentKey
         End If

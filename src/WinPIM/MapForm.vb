@@ -15,7 +15,7 @@ Public Class MapForm
     End Sub
 
     Private Sub MapForm_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        MhtBuilder.ResourceLoadFormStrings(Me)
+        Class5.common_0.ResourceLoadFormStrings(Me)
         With Me.MapBrowser
             .Navigate("about:blank")
             .Document.Write("<center>" + Class8.smethod_2(60026) + "<br><img src='" + ToLocalFileUrl(Class5.string_29 + "icons\loading.gif").ToString() + "'></center>")
@@ -81,7 +81,7 @@ Public Class MapForm
         If HashQuery = "" Then Return
 
         HashQuery = Replace(Replace(HashQuery, "'", "''"), ",", "','")
-        strFullName = CType(MainDatabase, WinPIM15.DBDirect).Query("select HomeAddressState,HomeAddressCity,HomeAddress,BusinessAddressState,BusinessAddressCity,BusinessAddress,OtherAddressState,OtherAddressCity,OtherAddress,DefaultAddress,FullName,CompanyName from main where ROWID in ('" + HashQuery + "')")
+        strFullName = CType(Class5.dbcontact_0, WinPIM15.DBDirect).Query("select HomeAddressState,HomeAddressCity,HomeAddress,BusinessAddressState,BusinessAddressCity,BusinessAddress,OtherAddressState,OtherAddressCity,OtherAddress,DefaultAddress,FullName,CompanyName from main where ROWID in ('" + HashQuery + "')")
         FullNameArray = Split(strFullName, vbNullChar)
         For i = 0 To FullNameArray.Length - 1
             strAddrAll = ""
@@ -130,7 +130,7 @@ Public Class MapForm
                     strAddressMem = Replace(strAddressMem, """", " ")
                     strAddressMem = Replace(strAddressMem, "\n", " ").Trim
                     hshAddress.Add(strHashKey, strAddressMem + "\n" + strAddrAll)
-                    AddStringWithSeparator(strAddress, strHashKey, ",", False)
+                    Class5.smethod_47(strAddress, strHashKey, ",", False)
                 End If
             End If
         Next
@@ -222,10 +222,10 @@ Public Class MapForm
         Dim strData As String
         strData = "var data = {""data"":[" + points.ToString + "],""total"":" & DataCount & ",""rt_loc_cnt"":47764510,""errorno"":0,""NearestTime"":""2014-08-29 15:20:00"",""userTime"":""2014-08-29 15:32:11""}"
 
-        FileData = MhtBuilder.GetTempFileName("wpdata.js", True, Class5.smethod_67, 0)
+        FileData = Class5.common_0.GetTempFileName("wpdata.js", True, Class5.smethod_67, 0)
         File.WriteAllText(FileData, strData)
 
-        FileMap = MhtBuilder.GetTempFileName("mapmark.htm", True, Class5.smethod_67, 0)
+        FileMap = Class5.common_0.GetTempFileName("mapmark.htm", True, Class5.smethod_67, 0)
         File.WriteAllText(FileMap, GetHtml())
     End Sub
 
