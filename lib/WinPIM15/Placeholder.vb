@@ -1,2 +1,0 @@
-Namespace WinPIM15
-End Namespace
