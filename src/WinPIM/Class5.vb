@@ -165,7 +165,7 @@ Namespace WinPIM
 
         ''' <summary>Shows the registration dialog.</summary>
         Public Sub smethod_16(ByVal owner As Form)
-            Using frm As New CyveRo.frmRegist
+            Using frm As New frmRegist
                 frm.ShowDialog(owner)
             End Using
         End Sub
