@@ -173,9 +173,7 @@ Namespace WinPIM
         ''' <summary>The user limit of the edition is reached: the free edition has one user.</summary>
         Public Function IsUserLimitReached() As Boolean
             If gEdition <> 0 Then Return False
-            If UBound(Split(user_0.GetUsersList(), vbTab)) < 3 Then Return False
-            MsgBox(Class8.smethod_2(20716), MsgBoxStyle.Exclamation)
-            Return True
+            Return UBound(Split(user_0.GetUsersList(), vbTab)) >= 3
         End Function
 
         ''' <summary>Ends the program; with restart it starts again.</summary>
