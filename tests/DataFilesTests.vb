@@ -115,6 +115,19 @@ Public Class DataFilesTests
     End Sub
 
     <Fact>
+    Public Sub FieldEnumsArePositionsOfTheColumnsOfMain()
+        Dim contacts As DBContact = Open(Of DBContact)("contacts.wpx")
+        Assert.Equal("EmailAddress", contacts.FieldName(DBContact.ContactFields.e_EMail1Address))
+        Assert.Equal("TaskDate", contacts.FieldName(DBContact.ContactFields.gl_datetimeSetRemindTime))
+        Assert.Equal("UID", contacts.FieldName(DBContact.ContactFields.UID))
+        Assert.Equal("", contacts.FieldName(87))
+        Assert.Equal("Start", Open(Of DBAppointment)("calendar.wpx").FieldName(DBAppointment.AppointmentFields.StartTime))
+        Assert.Equal("Subject", Open(Of DBTask)("tasks.wpx").FieldName(DBTask.TaskFields.cfTaskSubject))
+        Assert.Equal("Contacts", Open(Of DBNote)("note2_index.wpx").FieldName(DBNote.NoteFields.Contacts))
+        Assert.Equal("UID", Open(Of DBMail)("mail_index.wpx").FieldName(DBMail.EMailFields.mail_UniqueID))
+    End Sub
+
+    <Fact>
     Public Sub FoldersAreRowsWithType9()
         Dim notes As DBNote = Open(Of DBNote)("note2_index.wpx")
         Dim sub1 As Integer = notes.Group2Pointer("\Work\Clients\")

@@ -26,8 +26,8 @@ Namespace WinPIM15
 
         Public Const DateFormat As String = "yyyy-MM-dd HH:mm:ss"
 
-        ' The session user, set by a login against contacts.wpx: Creator, Modifier and the settings
-        ' file of every data file use it.
+        ' The session user, set by a login on the users of the data folder (DataFolder) or on the
+        ' contacts file: Creator, Modifier and the settings file of every data file use it.
         Private Shared sessionID As Integer
         Private Shared sessionName As String = ""
         ' The last opened object of each class, which New Item() records read and write.
@@ -50,6 +50,7 @@ Namespace WinPIM15
         Private groupID As Integer
         Private buffer() As String
         Private knownUIDs As HashSet(Of String)
+        Private usersOfFolder As Boolean
         Protected captions As New Dictionary(Of Integer, String)
 
 #Region "Layout of a class (overridden by the data classes)"
@@ -172,16 +173,20 @@ Namespace WinPIM15
             Set(ByVal value As String)
                 CloseDB()
                 folderPath = ""
+                usersOfFolder = False
                 If value Is Nothing OrElse value.Trim() = "" Then Exit Property
                 If Not (value.EndsWith("\") Or value.EndsWith("/")) Then value &= "\"
                 Try
                     Directory.CreateDirectory(LocalPath(value))
                     For Each db As DBDirect In New DBDirect() {New DBContact, New DBAppointment, New DBTask, New DBNote, New DBMail, New DBSMS}
+                        Dim before As DBDirect = Opened(db.GetType())
                         db.OpenDB(value & db.DataFile)
                         db.CloseDB()
+                        If before IsNot Nothing Then lastOpened(db.GetType()) = before
                     Next
                     OpenDB(value & "contacts.wpx")
                     folderPath = value
+                    usersOfFolder = True
                 Catch
                     CloseDB()
                     folderPath = ""
@@ -210,7 +215,7 @@ Namespace WinPIM15
             If id = "" Then Return -1
             loginID = CInt(id)
             loginName = QueryValue("select name from users where ROWID=" & loginID)
-            If LCase(IO.Path.GetFileName(LocalPath(filePath))) = "contacts.wpx" Then
+            If usersOfFolder OrElse TypeOf Me Is DBContact Then
                 sessionID = loginID
                 sessionName = loginName
             End If
@@ -407,7 +412,12 @@ Namespace WinPIM15
             Using cmd As New SQLiteCommand("PRAGMA main.table_info(main)", conn)
                 Using r As SQLiteDataReader = cmd.ExecuteReader()
                     While r.Read()
-                        columnNames.Add(CStr(r("name")))
+                        Dim name As String = CStr(r("name"))
+                        columnNames.Add(name)
+                        If Not layoutTypes.ContainsKey(name) Then
+                            layoutTypes(name) = If(CStr(r("type")).ToUpper() = "INTEGER", "I"c, "T"c)
+                            layoutDefaults(name) = If(IsDBNull(r("dflt_value")), "", CStr(r("dflt_value")).Trim("'"c))
+                        End If
                     End While
                 End Using
             End Using
