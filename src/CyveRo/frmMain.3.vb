@@ -20,10 +20,10 @@ Partial Friend Class frmMain
 
     Private d As Boolean
 
-    Public WithEvents lvInfo As GClass0
-    Public WithEvents tvInfo As GClass1
+    Public WithEvents lvInfo As WinPIM.SortableListView
+    Public WithEvents tvInfo As WinPIM.CountedTreeView
     Public WithEvents tvFilter As TreeView
-    Public WithEvents lvPlan As GClass0
+    Public WithEvents lvPlan As WinPIM.SortableListView
     Friend WithEvents iCalMenu As ContextMenuStrip
 
     Private Sub DisplayRecips(ByVal sList As String, ByVal pictureID As Integer)

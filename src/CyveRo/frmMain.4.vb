@@ -42,8 +42,8 @@ Partial Friend Class frmMain
 	Public Declare Function GetWindowRect Lib "user32" (ByVal hWnd As Integer, ByRef lpRect As Struct4) As Integer
 	Public Declare Function GetCursorPos Lib "user32" (ByRef lpPoint As Struct3) As Integer
 
-	Public WithEvents lvListView As GClass0
-	Public WithEvents tvTreeView As GClass1
+	Public WithEvents lvListView As WinPIM.SortableListView
+	Public WithEvents tvTreeView As WinPIM.CountedTreeView
 	Friend WithEvents RibMain As Divelements.SandRibbon.Ribbon
 	Friend WithEvents PanelClient As System.Windows.Forms.SplitContainer
 	Friend WithEvents dpNav As System.Windows.Forms.MonthCalendar

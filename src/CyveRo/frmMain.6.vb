@@ -16,7 +16,7 @@ Partial Friend Class frmMain
     Private int_15 As Integer
     Private short_6 As Short
 
-    Public WithEvents lvTask As clsGrid
+    Public WithEvents lvTask As WinPIM.SortableListView
     Friend WithEvents Button_22 As Divelements.SandRibbon.Button
     Friend WithEvents Label_2 As Divelements.SandRibbon.Label
     Friend WithEvents Button_26 As Divelements.SandRibbon.Button
@@ -30,8 +30,8 @@ Partial Friend Class frmMain
     Friend WithEvents mnuTimeContacts As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mNoteContacts As System.Windows.Forms.ToolStripMenuItem
     Private WithEvents CSyncNet_0 As WinPIM15.cSyncNet
-    Private WithEvents GClass2_0 As clsCloudSync
-    Private WithEvents Class14_0 As clsOutlookSync
+    Private WithEvents GClass2_0 As WinPIM.CloudCalendarSync
+    Private WithEvents Class14_0 As WinPIM.OutlookSyncer
     Private WithEvents CFolderSync_0 As WinPIM15.cFolderSync
     Private WithEvents BackgroundWorker_1 As System.ComponentModel.BackgroundWorker
 #End Region

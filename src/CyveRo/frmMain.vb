@@ -7,8 +7,8 @@ Partial Friend Class frmMain
     Implements System.Windows.Forms.IMessageFilter
 
 #Region "Variable"
-    Public WithEvents lvMail As clsShelllistview
-    Public WithEvents tvMail As clsTreeView
+    Public WithEvents lvMail As WinPIM.SortableListView
+    Public WithEvents tvMail As WinPIM.CountedTreeView
     Friend WithEvents RibbonManager_0 As Divelements.SandRibbon.RibbonManager
     Friend WithEvents Button_1 As Divelements.SandRibbon.Button
     Friend WithEvents DragMenu As ContextMenuStrip

@@ -87,7 +87,7 @@ Partial Class frmOption
     Public WithEvents _Label1_20 As System.Windows.Forms.Label
     Public WithEvents chkCheckStartup As System.Windows.Forms.CheckBox
     Public WithEvents _Label1_21 As System.Windows.Forms.Label
-    Public WithEvents lvAccount As CyveRo.GClass0
+    Public WithEvents lvAccount As WinPIM.SortableListView
     Public WithEvents _lvAccount_ColumnHeader_1 As System.Windows.Forms.ColumnHeader
     Public WithEvents _lvAccount_ColumnHeader_2 As System.Windows.Forms.ColumnHeader
     Public WithEvents _txtFontSize_3 As System.Windows.Forms.TextBox

@@ -3,7 +3,7 @@ Option Explicit On
 
 Namespace CyveRo
 Friend Class frmOutlookSync
-    Dim SynObj As New CSynOutlook
+    Dim SynObj As New WinPIM.OutlookSyncer
     Dim olnp As Object
     Dim olFolder As Object
 

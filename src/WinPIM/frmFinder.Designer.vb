@@ -6,7 +6,7 @@ Partial Friend Class frmFinder
         Me.components = New System.ComponentModel.Container
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(frmFinder))
         Me.cTT = New System.Windows.Forms.ToolTip(Me.components)
-        Me.lvReport = New WinPIM.ListViewEx
+        Me.lvReport = New WinPIM.SortableListView
         Me.fraStatistic = New System.Windows.Forms.GroupBox
         Me.cmdSum = New System.Windows.Forms.Button
         Me.txtStatTag = New System.Windows.Forms.TextBox

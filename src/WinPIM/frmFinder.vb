@@ -45,7 +45,7 @@ Namespace WinPIM
 	Public WithEvents Label3 As System.Windows.Forms.Label
 	Public WithEvents Label2 As System.Windows.Forms.Label
 	Public WithEvents PanelSearch As System.Windows.Forms.Panel
-	Public WithEvents lvReport As ListViewEx
+	Public WithEvents lvReport As SortableListView
 	Public WithEvents TabStrip As System.Windows.Forms.TabControl
 	Public WithEvents fraPage As System.Windows.Forms.Panel
 	Friend WithEvents TabPage1 As System.Windows.Forms.TabPage

@@ -379,7 +379,7 @@ Partial Friend Class frmMain
         Dim lvi As System.Windows.Forms.ListViewItem()
         Dim ItemNumber As Integer
 
-        Dim aListView As GClass0 = lvTask
+        Dim aListView As SortableListView = lvTask
 
         lvPlan.Items.Clear()
         ' An empty task list is loaded first and marked NoDoneTasks.

@@ -333,7 +333,7 @@ Partial Friend Class frmMain
     ''' <summary>
     ''' int_25 is passed ByRef, so the list's stored sort column is updated in place.
     ''' </summary>
-    Private Sub method_208(ByVal gclass0_0 As GClass0, ByVal columnClickEventArgs_0 As System.Windows.Forms.ColumnClickEventArgs, ByRef int_25 As Int32)
+    Private Sub method_208(ByVal gclass0_0 As SortableListView, ByVal columnClickEventArgs_0 As System.Windows.Forms.ColumnClickEventArgs, ByRef int_25 As Int32)
         Dim string_47 As String
 
         ' The focused item's name is kept so it can be scrolled back into view once the list is

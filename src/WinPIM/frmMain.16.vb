@@ -5,7 +5,7 @@ Partial Friend Class frmMain
     Inherits Divelements.SandRibbon.RibbonForm
     Implements IMessageFilter
 
-    Dim class10_1 As Class10
+    Dim class10_1 As ImapMailSync
 
     'Mail
     Dim string_0 As String
@@ -24,7 +24,7 @@ Partial Friend Class frmMain
 
     Friend WithEvents Label_0 As Divelements.SandRibbon.Label
 
-    Private WithEvents Class10_0 As Class10
+    Private WithEvents Class10_0 As ImapMailSync
 
 
     Private Function method_268(ByVal dateTime_6 As DateTime) As String
@@ -200,7 +200,7 @@ Partial Friend Class frmMain
     End Sub
 
     Private Sub method_277(ByVal string_5 As String())
-        Class10_0 = New Class10()
+        Class10_0 = New ImapMailSync()
         ' The "header" transaction covers all writes made by method_11.
         Class5.dbmail_0.BeginTransaction("header")
         ' Expects three parts, the second convertible to Short and the third to Integer.

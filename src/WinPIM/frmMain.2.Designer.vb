@@ -3,14 +3,14 @@ Partial Class frmMain
     Inherits Divelements.SandRibbon.RibbonForm
 
     Public WithEvents ImageList1 As System.Windows.Forms.ImageList
-    Public WithEvents lvInfo As WinPIM.GClass0
+    Public WithEvents lvInfo As WinPIM.SortableListView
     Public WithEvents ImageList2 As System.Windows.Forms.ImageList
-    Public WithEvents lvListView As WinPIM.GClass0
-    Public WithEvents lvMail As WinPIM.GClass0
-    Public WithEvents tvTreeView As WinPIM.GClass1
-    Public WithEvents tvInfo As WinPIM.GClass1
-    Public WithEvents tvMail As WinPIM.GClass1
-    Public WithEvents lvTask As WinPIM.GClass0
+    Public WithEvents lvListView As WinPIM.SortableListView
+    Public WithEvents lvMail As WinPIM.SortableListView
+    Public WithEvents tvTreeView As WinPIM.CountedTreeView
+    Public WithEvents tvInfo As WinPIM.CountedTreeView
+    Public WithEvents tvMail As WinPIM.CountedTreeView
+    Public WithEvents lvTask As WinPIM.SortableListView
     Friend WithEvents RibMain As Divelements.SandRibbon.Ribbon
     Friend WithEvents TabContacts As Divelements.SandRibbon.RibbonTab
     Friend WithEvents RibbonManager1 As Divelements.SandRibbon.RibbonManager

@@ -21,10 +21,10 @@ Partial Friend Class frmMain
 #Region "Group 1"
 
     Private WithEvents CSyncNet_0 As New cSyncNet
-    Private WithEvents GClass2_0 As New GClass2
+    Private WithEvents GClass2_0 As New CloudCalendarSync
 
     '3/19/2016'
-    Private WithEvents Class14_0 As New Class14
+    Private WithEvents Class14_0 As New OutlookSyncer
     Private WithEvents CFolderSync_0 As New cFolderSync
 #End Region
 

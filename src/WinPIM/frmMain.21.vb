@@ -613,17 +613,17 @@ L0:
     ''' values stored by TimerMail_Tick.
     ''' </summary>
     Private Sub method_358()
-        Dim x As New Class10
+        Dim x As New ImapMailSync
         x.method_3(string_0, string_1, int_1, Rebex.Net.ImapMessageFlags.Seen, short_1)
     End Sub
 
     Private Sub method_359()
-        Dim x As New Class10
+        Dim x As New ImapMailSync
         x.method_8(string_1, string_0, short_1)
     End Sub
 
     Private Sub method_360()
-        Dim x As New Class10
+        Dim x As New ImapMailSync
         x.method_7(string_1, string_0, string_2, short_1)
     End Sub
 

@@ -46,7 +46,7 @@ Partial Class frmMain
     Friend WithEvents Button_9 As Divelements.SandRibbon.Button
     Friend WithEvents Popup_0 As Divelements.SandRibbon.Popup
     Friend WithEvents MenuItem_0 As Divelements.SandRibbon.MenuItem
-    Public WithEvents lvPlan As WinPIM.lvScheduler
+    Public WithEvents lvPlan As WinPIM.SortableListView
     Friend WithEvents Button_10 As Divelements.SandRibbon.Button
     Friend WithEvents PanelFilter As System.Windows.Forms.SplitContainer
     Friend WithEvents DragMenu As System.Windows.Forms.ContextMenuStrip

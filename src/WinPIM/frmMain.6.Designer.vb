@@ -55,7 +55,7 @@ Partial Class frmMain
     Friend WithEvents mMapSep As System.Windows.Forms.ToolStripSeparator
     Friend WithEvents Button_35 As Divelements.SandRibbon.Button
     Friend WithEvents MenuItem_56 As Divelements.SandRibbon.MenuItem
-    Public WithEvents lvTime As GClass0
+    Public WithEvents lvTime As SortableListView
     Friend WithEvents Button_36 As Divelements.SandRibbon.Button
 End Class
 End Namespace

@@ -163,7 +163,7 @@ Partial Friend Class frmMain
     Friend WithEvents iMonthBeside As Divelements.SandRibbon.MenuItem
     Friend WithEvents iBrief As Divelements.SandRibbon.Button
     Friend WithEvents Separator6 As Divelements.SandRibbon.Separator
-    Friend WithEvents lvNav As ListViewEx
+    Friend WithEvents lvNav As SortableListView
     Friend WithEvents ColumnHeader3 As System.Windows.Forms.ColumnHeader
     Friend WithEvents picBarHeader As System.Windows.Forms.PictureBox
     ''' <summary>
@@ -270,8 +270,8 @@ Partial Friend Class frmMain
     Friend WithEvents ENote As WinPIM15.DBNote
     Friend WithEvents EMail As WinPIM15.DBMail
     Friend WithEvents SyncNet As WinPIM15.cSyncNet
-    Friend WithEvents cCalSync As CalendarSync
-    Friend WithEvents cSyncOutlook As OutlookSync
+    Friend WithEvents cCalSync As CloudCalendarSync
+    Friend WithEvents cSyncOutlook As OutlookSyncer
     Friend WithEvents cSyncFolder As WinPIM15.cFolderSync
     Private m_ModuleIndex As Short
     ''' <summary>
@@ -301,13 +301,13 @@ Partial Friend Class frmMain
     ''' Because this field is WithEvents, assigning a new loader unhooks every Handles binding from
     ''' the old instance and hooks the new one. Assigning Nothing detaches them all.
     ''' </summary>
-    Friend WithEvents cIMAPHeader As ImapHeaderLoader
+    Friend WithEvents cIMAPHeader As ImapMailSync
     Private m_Invoker As InvokeDelegate
     ''' <summary>
     ''' Only a WithEvents field can be the target of a Handles clause. Events of a loader held only
     ''' in this field reach no handler unless AddHandler attaches one.
     ''' </summary>
-    Private m_ImapLoader As ImapHeaderLoader
+    Private m_ImapLoader As ImapMailSync
     Private m_FolderPath As String
     Private m_FolderType As Short
     Private m_AccountName As String

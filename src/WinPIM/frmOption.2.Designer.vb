@@ -108,7 +108,7 @@ Partial Class frmOption
 		Me._Label1_20 = New System.Windows.Forms.Label
 		Me.chkCheckStartup = New System.Windows.Forms.CheckBox
 		Me._Label1_21 = New System.Windows.Forms.Label
-		Me.lvAccount = New WinPIM.ListViewEx
+		Me.lvAccount = New WinPIM.SortableListView
 		Me._lvAccount_ColumnHeader_1 = New System.Windows.Forms.ColumnHeader
 		Me._lvAccount_ColumnHeader_2 = New System.Windows.Forms.ColumnHeader
 		Me.cmdDefault = New System.Windows.Forms.Button
@@ -194,7 +194,7 @@ Partial Class frmOption
 		Me.chkGridLines = New System.Windows.Forms.CheckBox
 		Me.Label5 = New System.Windows.Forms.Label
 		Me.chkTips = New System.Windows.Forms.CheckBox
-		Me.lvField = New WinPIM.ListViewEx
+		Me.lvField = New WinPIM.SortableListView
 		Me._lvField_ColumnHeader_1 = New System.Windows.Forms.ColumnHeader
 		Me._lvField_ColumnHeader_2 = New System.Windows.Forms.ColumnHeader
 		Me.ColumnHeader_1 = New System.Windows.Forms.ColumnHeader

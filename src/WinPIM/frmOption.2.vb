@@ -26,7 +26,7 @@ Partial Friend Class frmOption
 	Public WithEvents txtInternal As System.Windows.Forms.TextBox
 	Public WithEvents chkRead As System.Windows.Forms.CheckBox
 	Public WithEvents chkCheckMail As System.Windows.Forms.CheckBox
-	Public WithEvents lvAccount As ListViewEx
+	Public WithEvents lvAccount As SortableListView
 	Public WithEvents cmdOpen As System.Windows.Forms.Button
 
 	Private Sub cboCountry_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboCountry.SelectedIndexChanged

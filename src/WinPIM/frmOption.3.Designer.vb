@@ -72,7 +72,7 @@ Partial Class frmOption
     Public WithEvents chkGridLines As System.Windows.Forms.CheckBox
     Public WithEvents Label5 As System.Windows.Forms.Label
     Public WithEvents chkTips As System.Windows.Forms.CheckBox
-    Public WithEvents lvField As ListViewEx
+    Public WithEvents lvField As SortableListView
     Public WithEvents _lvField_ColumnHeader_1 As System.Windows.Forms.ColumnHeader
     Public WithEvents _lvField_ColumnHeader_2 As System.Windows.Forms.ColumnHeader
     Public WithEvents tsTabStrip As System.Windows.Forms.TabControl

@@ -115,7 +115,7 @@ Partial Class frmPrint
     ''' bool_14 takes precedence over short_118. A set flag always picks the search window's report
     ''' list.
     ''' </summary>
-    Private Function method_2() As GClass0
+    Private Function method_2() As SortableListView
         If bool_14 Then
             Return My.Class0.Class2_0.FrmFinder_0.lvReport
         ElseIf short_118 = 12 Then

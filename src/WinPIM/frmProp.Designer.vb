@@ -43,7 +43,7 @@ Partial Class frmProp
     Friend WithEvents TabPage1 As System.Windows.Forms.TabPage
     Friend WithEvents TabPage2 As System.Windows.Forms.TabPage
     Friend WithEvents TabPage3 As System.Windows.Forms.TabPage
-    Public WithEvents lvOrder As WinPIM.ListView
+    Public WithEvents lvOrder As WinPIM.SortableListView
     Public WithEvents _lvOrder_ColumnHeader_1 As System.Windows.Forms.ColumnHeader
     Public WithEvents _lblRec_0 As System.Windows.Forms.Label
     Public WithEvents addCommand As Microsoft.VisualBasic.Compatibility.VB6.ButtonArray
@@ -91,7 +91,7 @@ Partial Class frmProp
         Me.TabPage2 = New System.Windows.Forms.TabPage
         Me.cmdDown = New System.Windows.Forms.Button
         Me.cmdUp = New System.Windows.Forms.Button
-        Me.lvOrder = New WinPIM.ListView
+        Me.lvOrder = New WinPIM.SortableListView
         Me._lvOrder_ColumnHeader_1 = New System.Windows.Forms.ColumnHeader
         Me._lblRec_0 = New System.Windows.Forms.Label
         Me.TabPage3 = New System.Windows.Forms.TabPage

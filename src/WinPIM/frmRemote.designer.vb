@@ -18,14 +18,14 @@ Partial Class frmRemote
     End Sub
     'Required by the Windows Form Designer
     Private components As System.ComponentModel.IContainer
-    Public WithEvents lvItems As GListView
+    Public WithEvents lvItems As SortableListView
     'NOTE: The following procedure is required by the Windows Form Designer
     'It can be modified using the Windows Form Designer.
     'Do not modify it using the code editor.
     <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
 Me.components = New System.ComponentModel.Container
 Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(frmRemote))
-Me.lvItems = New GListView
+Me.lvItems = New SortableListView
 Me.StatusBar = New System.Windows.Forms.StatusStrip
 Me.sInfo = New System.Windows.Forms.ToolStripStatusLabel
 Me.sServerInfo = New System.Windows.Forms.ToolStripStatusLabel

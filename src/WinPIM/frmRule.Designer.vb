@@ -34,7 +34,7 @@ Partial Class frmRule
 	Public WithEvents cmdSave As System.Windows.Forms.Button
 	Public WithEvents cmdCancel As System.Windows.Forms.Button
 	Public WithEvents _lvRule_ColumnHeader_1 As System.Windows.Forms.ColumnHeader
-	Public WithEvents lvRule As iaListView
+	Public WithEvents lvRule As SortableListView
 	Public WithEvents Label1 As System.Windows.Forms.Label
 	Public WithEvents lblAction As System.Windows.Forms.Label
 	Public WithEvents lblContidion As System.Windows.Forms.Label
@@ -56,7 +56,7 @@ Partial Class frmRule
         Me.cmdNew = New System.Windows.Forms.Button()
         Me.cmdSave = New System.Windows.Forms.Button()
         Me.cmdCancel = New System.Windows.Forms.Button()
-        Me.lvRule = New iaListView()
+        Me.lvRule = New SortableListView()
         Me._lvRule_ColumnHeader_1 = CType(New System.Windows.Forms.ColumnHeader(), System.Windows.Forms.ColumnHeader)
         Me.Label1 = New System.Windows.Forms.Label()
         Me.lblAction = New System.Windows.Forms.Label()

@@ -88,7 +88,7 @@ Partial Friend Class frmSendReceive
 	Dim sAccountRealname As String
 	Dim sAccountEMail As String
 	'—FORMS OBJECT VARIABLE DECLARATION—
-	Dim WithEvents cIMAPHeader As clsIMAPHeader
+	Dim WithEvents cIMAPHeader As ImapMailSync
 	Private WithEvents POPS As New Rebex.Net.Pop3
 	Private WithEvents IMAPS As New Rebex.Net.Imap
 	Private WithEvents SMTPS As New Rebex.Net.Smtp
@@ -170,7 +170,7 @@ Partial Friend Class frmSendReceive
 				Dim oTls As New TlsParameters
 				oTls.Version = TlsVersion.Any
 				oTls.AllowedSuites = TlsCipherSuite.All
-				oTls.CertificateVerifier = New clsCertificateVerifier
+				oTls.CertificateVerifier = New CertificateVerifier
 				.Connect(GetSetting("MailAccount" & iAccount, "POP3", ""), CInt(GetSetting("MailAccount" & iAccount, "POPPort", "110")), oTls, oSecurity)
 			End If
 
@@ -807,7 +807,7 @@ Partial Friend Class frmSendReceive
 
 		chkShow.CheckState = GetSetting("Mail", "NotShowError", CStr(0))
 
-		cIMAPHeader = New clsIMAPHeader
+		cIMAPHeader = New ImapMailSync
 	End Sub
 
 	Private Sub frmSendReceive_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing

@@ -32,11 +32,11 @@ Partial Class frmUser
     Public WithEvents lblNew As System.Windows.Forms.Label
     Public WithEvents _fraPage_1 As System.Windows.Forms.Panel
     Public WithEvents cmdRemove As System.Windows.Forms.Button
-    Public WithEvents tvGroup As TreeViewEx
+    Public WithEvents tvGroup As CountedTreeView
     Public WithEvents optGroup As System.Windows.Forms.RadioButton
     Public WithEvents _lvUser_ColumnHeader_1 As System.Windows.Forms.ColumnHeader
     Public WithEvents _lvUser_ColumnHeader_2 As System.Windows.Forms.ColumnHeader
-    Public WithEvents lvUser As ListViewEx
+    Public WithEvents lvUser As SortableListView
     Public WithEvents optChange As System.Windows.Forms.RadioButton
     Public WithEvents optNew As System.Windows.Forms.RadioButton
     Public WithEvents Label1 As System.Windows.Forms.Label
@@ -75,9 +75,9 @@ Partial Class frmUser
         Me.lblNew = New System.Windows.Forms.Label
         Me._fraPage_0 = New System.Windows.Forms.Panel
         Me.cmdRemove = New System.Windows.Forms.Button
-        Me.tvGroup = New TreeViewEx
+        Me.tvGroup = New CountedTreeView
         Me.optGroup = New System.Windows.Forms.RadioButton
-        Me.lvUser = New ListViewEx
+        Me.lvUser = New SortableListView
         Me._lvUser_ColumnHeader_1 = New System.Windows.Forms.ColumnHeader
         Me._lvUser_ColumnHeader_2 = New System.Windows.Forms.ColumnHeader
         Me.optChange = New System.Windows.Forms.RadioButton

@@ -221,7 +221,7 @@ Partial Friend Class frmUser
                 Next
                 lvUser_Renamed = lvUser
                 Class5.RefreshListView(lvUser_Renamed)
-                lvUser = CType(lvUser_Renamed, ListViewEx)
+                lvUser = CType(lvUser_Renamed, SortableListView)
                 If Class5.gEdition <> 1 And lvUser.FocusedItem.SubItems.Count > 1 Then
                     ' The level column is 1-based and the combo is 0-based, so a level of "3"
                     ' selects index 2.
