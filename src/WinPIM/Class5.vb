@@ -67,7 +67,14 @@ Namespace WinPIM
         Public string_29 As String = Application.StartupPath & "\"
         ' Signed-in user, language folder code ("" until loaded), current search text.
         Public string_4 As String = ""
-        Public string_6 As String = ""
+        Public Property string_6 As String
+            Get
+                Return WinPIM15.Language.LanguageCode
+            End Get
+            Set(ByVal value As String)
+                WinPIM15.Language.LanguageCode = value
+            End Set
+        End Property
         Public string_32 As String = ""
         ' Password of the signed-in user and whether that user is an administrator.
         Public gUserPassword As String = ""

@@ -1,24 +1,19 @@
 Namespace WinPIM
     ''' <summary>
     ''' The program's texts by numeric id. They come from the language file of the current
-    ''' language (Class5.string_6) beside the program: Language\&lt;code&gt;\Language.ini, one
+    ''' language (Class5.string_6) beside the program, read by the library's look-up (WinPIM15.Language): Language\&lt;code&gt;\Language.ini, one
     ''' "id=text" a line, where %1, %2 and %3 stand for the values smethod_1 fills in. An id that
     ''' no file supplies reads as its number, so captions then show their ids.
     ''' </summary>
     Friend Module Class8
-        Private loadedCode As String
-        Private loadedTable As Dictionary(Of Integer, String)
-
         ''' <summary>The text of a string id.</summary>
         Public Function smethod_2(ByVal id As Integer) As String
-            Dim text As String = Nothing
-            If LoadTable().TryGetValue(id, text) Then Return text
-            Return CStr(id)
+            Return WinPIM15.Language.smethod_2(id)
         End Function
 
         ''' <summary>The text of a string id with its placeholders %1, %2, %3 filled.</summary>
         Public Function smethod_1(ByVal id As Integer, Optional ByVal a1 As String = "", Optional ByVal a2 As String = "", Optional ByVal a3 As String = "") As String
-            Return TextFormatter(smethod_2(id), a1, a2, a3)
+            Return WinPIM15.Language.smethod_1(id, a1, a2, a3)
         End Function
 
         ''' <summary>A text with its placeholders %1, %2, %3 filled.</summary>
@@ -34,24 +29,6 @@ Namespace WinPIM
                 Case 3 : Return n & "rd"
                 Case Else : Return n & "th"
             End Select
-        End Function
-
-        ' The table of the current language, read again when the language changes.
-        Private Function LoadTable() As Dictionary(Of Integer, String)
-            Dim code As String = Class5.string_6 & ""
-            If loadedTable IsNot Nothing AndAlso loadedCode = code Then Return loadedTable
-            Dim table As New Dictionary(Of Integer, String)
-            Dim path As String = IO.Path.Combine(IO.Path.Combine(IO.Path.Combine(Application.StartupPath, "Language"), code), "Language.ini")
-            If code <> "" AndAlso IO.File.Exists(path) Then
-                For Each line As String In IO.File.ReadAllLines(path)
-                    Dim pos As Integer = InStr(line, "=")
-                    Dim id As Integer
-                    If pos > 1 AndAlso Integer.TryParse(Trim(Left(line, pos - 1)), id) Then table(id) = Mid(line, pos + 1)
-                Next
-            End If
-            loadedTable = table
-            loadedCode = code
-            Return table
         End Function
     End Module
 End Namespace
