@@ -93,7 +93,7 @@ Partial Friend Class frmMain
                         t.Expand()
                         t = t.Nodes.Add("C_" & _sFields(0), _sFields(2), "FOLDER", "FOLDER")
                         t.Tag = _sFields(0)
-                        t.ForeColor = ColorTranslator.FromOle(Class5.class13_0.method_3(CShort(_sFields(7))))
+                        t.ForeColor = ColorTranslator.FromOle(Class5.class12_0.GetLabelColor(CShort(_sFields(7))))
 
                     End If
 
@@ -102,7 +102,7 @@ Partial Friend Class frmMain
                     Dim t As TreeNode = Me.tvInfo.Nodes.Find("C_" & _sFields(0), True)(0)
 
                     t.Text = _sFields(2)
-                    t.ForeColor = ColorTranslator.FromOle(Class5.class13_0.method_3(CShort(_sFields(7))))
+                    t.ForeColor = ColorTranslator.FromOle(Class5.class12_0.GetLabelColor(CShort(_sFields(7))))
                     t = Nothing
 
                 End If
@@ -169,14 +169,14 @@ Partial Friend Class frmMain
                     ' is.
                     no = Val(Class5.smethod_86("Memo", "Preview", "2"))
                     If no = 0 Then
-                        listItem.Text = Class5.class13_0.method_5(_sFields(2))
+                        listItem.Text = Class5.TextCutter(_sFields(2))
                     ElseIf no = 1 Then
                         listItem.Text = Class5.TextCutter(_sFields(15))
                     ElseIf no = 2 Then
                         If _sFields(2) = "" Then
                             listItem.Text = Class5.TextCutter(_sFields(15))
                         Else
-                            listItem.Text = Class5.class13_0.method_5(_sFields(2))
+                            listItem.Text = Class5.TextCutter(_sFields(2))
                         End If
                     ElseIf no = 3 Then
 
@@ -190,7 +190,7 @@ Partial Friend Class frmMain
                         Dim dTime As DateTime = Nothing
                         histKey = Val(desc(i))
                         If histKey = 21 Then
-                            value = Class5.class13_0.method_10(_sFields(13))
+                            value = Class5.class13_0.FormatTags(_sFields(13))
                         ElseIf histKey = 11 Then
                             value = _sFields(8)
                         ElseIf histKey = 14 Then

@@ -54,12 +54,12 @@ Partial Friend Class frmMain
             If ghostNames = "" Then
                 Exit Sub
             End If
-            class13_0.method_2(ghostNames, targetGroup)
+            class13_0.SetMapListEntry(ghostNames, targetGroup)
 
 
         ElseIf short_116 = 13 Then
             If tvMail.SelectedNode.Name Like "folder_*" Then
-                short_1 = class9_0.method_31(Nothing)
+                short_1 = class9_0.GetAccountNumber(Nothing)
                 ' Skips the first 8 + digit-count characters of the node name. With short_1 = 12
                 ' the copy starts at position 11, dropping "folder_12" and one separator
                 ' character.
@@ -96,9 +96,9 @@ Partial Friend Class frmMain
             End If
             If ghostNames = "" Then
             Else
-                class12_0.method_2(ghostNames, targetGroup)
+                class12_0.SetMapListEntry(ghostNames, targetGroup)
             End If
-            class12_0.method_11()
+            class12_0.ShowSelectedItems()
         End If
     End Sub
 #End Region
@@ -123,7 +123,7 @@ Partial Friend Class frmMain
             ids = smethod_49(gclass0_0)
 
             If lvListView.Focused Then
-                class12_0.method_4(ids, CInt(treeNode_0.Tag))
+                class12_0.ImportContacts(ids, CInt(treeNode_0.Tag))
             End If
 
             If lvInfo.Focused Then
@@ -519,7 +519,7 @@ Partial Friend Class frmMain
                     Case 1
                         dbcontact_0.Show(CInt(flds(2)), True, "", "")
                     Case 2
-                        class6_0.method_15(CInt(flds(2)), 0, New Date, True)
+                        class6_0.ShowAppointment(CInt(flds(2)), 0, New Date, True)
                     Case 3
                         dbtask_0.Show(CInt(flds(2)), True)
                 End Select
@@ -532,7 +532,7 @@ Partial Friend Class frmMain
 
                         short_116 = 9
                         dateTime_0 = Today()
-                        class6_0.method_12(Today().Date, "", New Date, New Date, 0, "", "", "")
+                        class6_0.NewWindow(Today().Date, "", New Date, New Date, 0, "", "", "")
                     Case 3
                         short_116 = 9
                         dateTime_0 = Today()
@@ -565,7 +565,7 @@ Partial Friend Class frmMain
                     dbcontact_0.NewWindow(flds(1))
                 End If
                 If flds(1) Like "*.ics" Then
-                    class6_0.method_13(flds(1))
+                    class6_0.OpenNewWindow(flds(1))
                 End If
                 If flds(1) Like "*.eml" Then
                     dbmail_0.ShowFile(flds(1))

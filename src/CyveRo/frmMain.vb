@@ -110,8 +110,8 @@ Partial Friend Class frmMain
                         Case "outbox"
                     End Select
                 Else
-                    Dim src As Short = Class5.class9_0.method_31(Nothing)
-                    Dim tg As Short = Class5.class9_0.method_31(node)
+                    Dim src As Short = Class5.class9_0.GetAccountNumber(Nothing)
+                    Dim tg As Short = Class5.class9_0.GetAccountNumber(node)
                     ' A message may only move between folders of the same account, and only onto a
                     ' node that has a folder id in its Tag.
                     If (src <> tg) Or node.Tag = "" Then

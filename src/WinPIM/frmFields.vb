@@ -53,8 +53,8 @@ Friend Class frmFields
             Case 9
                 Class5.smethod_87("Task", "ListFields", strList)
                 Class5.smethod_87("Task", "ColumnsWidth", "")
-                Class5.class7_0.method_18()
-                Class5.class7_0.method_5(My.Forms.FrmMain_0.dateTime_0, False, False)
+                Class5.class7_0.ResetColumns()
+                Class5.class7_0.LoadTasks(My.Forms.FrmMain_0.dateTime_0, False, False)
             Case 11
                 ' This "S_*" test must match the one in frmFields_Load, or the diary and memo
                 ' lists would read and write different keys.
@@ -65,7 +65,7 @@ Friend Class frmFields
                     Class5.smethod_87("Memo", "ListFields", strList)
                     Class5.smethod_87("Memo", "ColumnsWidth", "")
                 End If
-                Class5.class13_0.method_7()
+                Class5.class13_0.ResetColumns()
                 Class5.smethod_87("Memo", "SelectedNodeKey", My.Forms.FrmMain_0.tvInfo.SelectedNode.Name)
                 My.Forms.FrmMain_0.method_203()
             Case 13

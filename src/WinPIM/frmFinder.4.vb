@@ -144,7 +144,7 @@ CheckDuplicatesOnly:
                         Case Is = 1
                             blnSortOrder = False
                     End Select
-                    class12_0.method_9(lvReport, strQuery, strFolder, blnSortOrder)
+                    class12_0.ShowData(lvReport, strQuery, strFolder, blnSortOrder)
                 Case 2
                     method_16()
 

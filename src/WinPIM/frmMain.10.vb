@@ -79,7 +79,7 @@ Partial Friend Class frmMain
 
         Dim aValue As String
         If tvMail.SelectedNode.Name Like "folder_*" Then
-            aValue = Class5.dbmail_0.MailAccountID(Class5.class9_0.method_31(Nothing), "")
+            aValue = Class5.dbmail_0.MailAccountID(Class5.class9_0.GetAccountNumber(Nothing), "")
         Else
             Dim aNode As TreeNode = tvMail.SelectedNode
             aValue = LCase(Class5.dbmail_0.GetAllAccountsAddress(tvFilter, True, False, aNode.Name))
@@ -106,9 +106,9 @@ Partial Friend Class frmMain
         aString = aString & " and Account in (" & aErrorString & ")"
         ' method_37 gets the condition without the folder, and method_43 gets it limited to the
         ' selected folder.
-        Class5.class9_0.method_37(aString)
+        Class5.class9_0.SetBaseFilter(aString)
         aString = aString & " and Parent=" & tvMail.SelectedNode.Tag
-        Class5.class9_0.method_43(aString)
+        Class5.class9_0.ShowData(aString)
 
         If lvMail.Items.Count = 0 Then
             ShowNoItem("nomail.htm")
@@ -121,8 +121,8 @@ Partial Friend Class frmMain
 
         Dim sendValue(2) As String
         If tvMail.SelectedNode.Name Like "folder_*" Then
-            sendValue(0) = Class5.class9_0.method_26()
-            sendValue(1) = Class5.class9_0.method_31(Nothing)
+            sendValue(0) = Class5.class9_0.GetFolderName()
+            sendValue(1) = Class5.class9_0.GetAccountNumber(Nothing)
             ' Val yields 0 when the Tag is not numeric.
             sendValue(2) = Val(tvMail.SelectedNode.Tag)
             thread_0 = New Thread(AddressOf v)
@@ -308,7 +308,7 @@ Partial Friend Class frmMain
         If Class5.short_116 = 11 Then
             Class5.dbnote_0.NewWindow(0, dpNav.SelectionStart, "", "", False)
         Else
-            Class5.class6_0.method_12(dpNav.SelectionStart, "", Date.MinValue, Date.MinValue, 0, "", "", "")
+            Class5.class6_0.NewWindow(dpNav.SelectionStart, "", Date.MinValue, Date.MinValue, 0, "", "", "")
         End If
     End Sub
 
@@ -384,7 +384,7 @@ Partial Friend Class frmMain
         lvPlan.Items.Clear()
         ' An empty task list is loaded first and marked NoDoneTasks.
         If aListView.Items.Count = 0 Then
-            Class5.class7_0.method_5(dpNav.SelectionStart, False, True)
+            Class5.class7_0.LoadTasks(dpNav.SelectionStart, False, True)
             aListView.Tag = "NoDoneTasks"
         Else
 

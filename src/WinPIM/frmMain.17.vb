@@ -54,23 +54,23 @@ Partial Friend Class frmMain
 				If UBound(parts) = 0 And InStr(1, string_4(cellIndex), ",0" & vbTab) > 0 Then
 					itemKey = method_289(string_4(cellIndex), 0)
 					If itemKey Like "M_*" Then
-						Class5.class9_0.method_13(CInt(Mid(itemKey, 3)))
-						itemTitle = CStr(Class5.class9_0.method_14(WinPIM15.DBMail.EMailFields.Subject))
+						Class5.class9_0.LoadChildren(CInt(Mid(itemKey, 3)))
+						itemTitle = CStr(Class5.class9_0.GetFieldByCol(WinPIM15.DBMail.EMailFields.Subject))
 					ElseIf itemKey Like "T_*" Then
-						Class5.class7_0.method_28(CInt(Mid(itemKey, 3)))
-						itemTitle = CStr(Class5.class7_0.method_29(WinPIM15.DBTask.TaskFields.Subject))
+						Class5.class7_0.LoadChildren(CInt(Mid(itemKey, 3)))
+						itemTitle = CStr(Class5.class7_0.GetFieldByCol(WinPIM15.DBTask.TaskFields.Subject))
 					ElseIf itemKey Like "CT_*" Then
-						Class5.class12_0.method_29(CInt(Mid(itemKey, 4)))
-						itemTitle = Class5.class12_0.method_20(CStr(Class5.class12_0.method_30(WinPIM15.DBContact.ContactFields.FullName)), CStr(Class5.class12_0.method_30(WinPIM15.DBContact.ContactFields.Company)))
+						Class5.class12_0.SelectTask(CInt(Mid(itemKey, 4)))
+						itemTitle = Class5.class12_0.ComposeDisplayName(CStr(Class5.class12_0.GetRecordField(WinPIM15.DBContact.ContactFields.FullName)), CStr(Class5.class12_0.GetRecordField(WinPIM15.DBContact.ContactFields.Company)))
 					ElseIf itemKey Like "D_*" Then
-						Class5.class13_0.method_13(CInt(Mid(itemKey, 3)))
-						itemTitle = CStr(Class5.class13_0.method_16(WinPIM15.DBNote.NoteFields.Subject))
+						Class5.class13_0.LoadChildren(CInt(Mid(itemKey, 3)))
+						itemTitle = CStr(Class5.class13_0.GetFieldByCol(WinPIM15.DBNote.NoteFields.Subject))
 					Else
 						Class5.dbappointment_0.GetBuffer(CInt(itemKey))
 						If Not bool_8 Then
-							itemTitle = CStr(IIf(Class5.dbappointment_0.GetBufferField(WinPIM15.DBAppointment.AppointmentFields.StartTime) <> #12:00:00 AM#, Class5.dbappointment_0.GetBufferField(WinPIM15.DBAppointment.AppointmentFields.StartTime).ToShortTimeString & " ", "") & Class5.class6_0.method_21())
+							itemTitle = CStr(IIf(Class5.dbappointment_0.GetBufferField(WinPIM15.DBAppointment.AppointmentFields.StartTime) <> #12:00:00 AM#, Class5.dbappointment_0.GetBufferField(WinPIM15.DBAppointment.AppointmentFields.StartTime).ToShortTimeString & " ", "") & Class5.class6_0.GetAppointmentLabel())
 						Else
-							itemTitle = Class5.dbappointment_0.DisplayTime(CDate(Class5.dbappointment_0.GetBufferField(WinPIM15.DBAppointment.AppointmentFields.StartTime)), CDate(Class5.dbappointment_0.GetBufferField(WinPIM15.DBAppointment.AppointmentFields.EndTime)), "", False) & " " & Class5.class6_0.method_21()
+							itemTitle = Class5.dbappointment_0.DisplayTime(CDate(Class5.dbappointment_0.GetBufferField(WinPIM15.DBAppointment.AppointmentFields.StartTime)), CDate(Class5.dbappointment_0.GetBufferField(WinPIM15.DBAppointment.AppointmentFields.EndTime)), "", False) & " " & Class5.class6_0.GetAppointmentLabel()
 						End If
 					End If
 					textSize = graphics_0.MeasureString(itemTitle, font_0, CInt(float_1 - 7))
@@ -281,10 +281,10 @@ L0:
 		' The week here always starts on Monday. All four stores are loaded for those seven days
 		' before any day is drawn.
 		weekStart = dateTime_0.AddDays(-Weekday(dateTime_0, FirstDayOfWeek.Monday) + 1)
-		Class5.class9_0.method_6(weekStart, 7, False)
-		Class5.class7_0.method_37(weekStart, 7)
-		Class5.class12_0.method_23(weekStart, 7, False)
-		Class5.class13_0.method_12(weekStart, 7)
+		Class5.class9_0.LoadCalendarTasks(weekStart, 7, False)
+		Class5.class7_0.LoadCalendarTasks(weekStart, 7)
+		Class5.class12_0.LoadCalendarTasks(weekStart, 7, False)
+		Class5.class13_0.LoadCalendarTasks(weekStart, 7)
 		' Cleared so that no entry from the previous week can be hit.
 		Array.Clear(string_4, 0, string_4.Length)
 		For dayNo = 0 To 6

@@ -151,7 +151,7 @@ Partial Friend Class frmMain
         picCal.SetBounds(0, 0, PanelClient.Panel2.Width, PanelClient.Panel2.Height)
         gfxCal = picCal.CreateGraphics()
 
-        Class5.class6_0.ResetMaxSort2(Today)
+        Class5.class6_0.GetDaysInfo(Today)
         P = 20
         iHight = 20
         ' The left column gets 60% of the width left after three 20 px margins. A width of 1060
@@ -165,7 +165,7 @@ Partial Friend Class frmMain
         iHight = iHight + lblCaption.Height + 5
 
         dateToday = Today
-        Class5.class6_0.GetMaxSort2(strSql)
+        Class5.class6_0.BuildFilter(strSql)
 
         ' The TodayDays setting lists that many days, starting today.
         For x = 0 To CShort(GetSetting("Setting", "TodayDays", 5)) - 1
@@ -377,7 +377,7 @@ Partial Friend Class frmMain
                 ' Keys starting with "A" carry the date in characters 2 to 9 as year, month and
                 ' day.
                 If strKey Like "A*" Then
-                    Class5.class6_0.DayCalendarPreview2(intIndex, 0, DateSerial(Mid(strKey, 2, 4), Mid(strKey, 6, 2), Mid(strKey, 8, 2)), False)
+                    Class5.class6_0.ShowAppointment(intIndex, 0, DateSerial(Mid(strKey, 2, 4), Mid(strKey, 6, 2), Mid(strKey, 8, 2)), False)
                 Else
                     EClass.DisplayLastWindow(intIndex, False)
                 End If

@@ -162,14 +162,14 @@ Partial Friend Class frmMain
                                 cTT.Tag = lvType & lvItem.Name
                                 Select Case lvType
                                     Case 1 'Calendar
-                                        tips = Class5.class6_0.lvViewTips(lvIndex)
+                                        tips = Class5.class6_0.GetAppointmentDescription(lvIndex)
                                         cTT.ToolTipTitle = Class5.dbappointment_0.GetBufferField(DBAppointment.AppointmentFields.subject)
                                     Case 2 'Task
-                                        tips = Class5.class7_0.lvViewTips(lvIndex)
-                                        cTT.ToolTipTitle = Class5.class7_0.GetField(DBTask.TaskFields.Subject)
+                                        tips = Class5.class7_0.GetTaskTooltip(lvIndex)
+                                        cTT.ToolTipTitle = Class5.class7_0.GetFieldByCol(DBTask.TaskFields.Subject)
                                     Case 3 'Mail
-                                        tips = Class5.class9_0.lvViewTips(lvIndex)
-                                        cTT.ToolTipTitle = Class5.class9_0.GetField(DBMail.EMailFields.Subject)
+                                        tips = Class5.class9_0.GetMailTooltip(lvIndex)
+                                        cTT.ToolTipTitle = Class5.class9_0.GetFieldByCol(DBMail.EMailFields.Subject)
                                     Case 4 'Contact
                                         Dim tvKey As String
                                         tvKey = tvTreeView.SelectedNode.Name

@@ -97,7 +97,7 @@ Partial Class frmMain
                 Next
                 If sTask = "" Then
                 Else
-                    Class5.class7_0.DeleteTasks(sTask, -1, "")
+                    Class5.class7_0.RecordExists(sTask, -1, "")
                 End If
                 If sContact = "" Then
                 Else
@@ -165,10 +165,10 @@ Partial Class frmMain
         Dim strKey As String = method_171(strText)
         ' CalendarKeys keeps each key wrapped in double commas. Starting empty and adding k1 then
         ' k2 gives ",,k1,," and then ",,k1,,k2,,".
-        If Class5.class6_0.CalendarKeys <> "" Then
-            Class5.class6_0.CalendarKeys = Class5.class6_0.CalendarKeys & strKey & ",,"
-        ElseIf Class5.class6_0.CalendarKeys = "" Then
-            Class5.class6_0.CalendarKeys = ",," & strKey & ",,"
+        If Class5.class6_0.SubscribedCalendars <> "" Then
+            Class5.class6_0.SubscribedCalendars = Class5.class6_0.SubscribedCalendars & strKey & ",,"
+        ElseIf Class5.class6_0.SubscribedCalendars = "" Then
+            Class5.class6_0.SubscribedCalendars = ",," & strKey & ",,"
         End If
         ' An empty value is what makes method_423 treat this key as new and download it.
         Call Class5.smethod_87("Calendar", strKey, "")
@@ -212,7 +212,7 @@ Partial Class frmMain
             ' An empty value marks a newly added URL. It is downloaded once, and if the download
             ' fails the URL is removed from the subscription list.
             If str_Value = "" Then
-                If Class5.class6_0.DownloadCalendar(strSplitSubscribe(i), strName, strFile) Then
+                If Class5.class6_0.SubscribeCalendar(strSplitSubscribe(i), strName, strFile) Then
                     bChanged = True
                     Call Class5.smethod_87("Calendar", strKey, Now() & vbTab & strName & vbTab & strSplitSubscribe(i) & vbTab & "0" & vbTab & strFile)
                 Else
@@ -235,7 +235,7 @@ Partial Class frmMain
             ' are skipped.
             If DateDiff(DateInterval.Hour, Class5.smethod_63(str_Arr(0)), Now) <= 1 Then Continue For
 
-            If Class5.class6_0.DownloadCalendar(strSplitSubscribe(i), strName, strFile) Then
+            If Class5.class6_0.SubscribeCalendar(strSplitSubscribe(i), strName, strFile) Then
                 ' Only the timestamp changes. Name, URL, style and file keep their stored values.
                 str_Arr(0) = Now()
                 bChanged = True
@@ -333,8 +333,8 @@ Partial Class frmMain
 
         ' Both downloader caches are cleared so method_170 rebuilds them without the deleted
         ' calendar.
-        Class5.class6_0.CalendarList = ""
-        Class5.class6_0.CalendarKeys = ""
+        Class5.class6_0.SharedUsers = ""
+        Class5.class6_0.SubscribedCalendars = ""
         method_170()
         method_203()
 
@@ -493,9 +493,9 @@ Partial Class frmMain
                     ' A click on a state-2 icon archives the task. A click on any other state
                     ' marks it completed.
                     If Item.StateImageIndex <> 2 Then
-                        Call Class5.class7_0.SetCompleted(CInt(Item.Tag), True)
+                        Call Class5.class7_0.ShowChildren(CInt(Item.Tag), True)
                     Else
-                        Call Class5.class7_0.ArchiveTask(Item.Index)
+                        Call Class5.class7_0.RemoveItemWithChildren(Item.Index)
                     End If
 
                 End If
@@ -584,9 +584,9 @@ Partial Class frmMain
         ' Items.Count is read again on every pass.
         Do While Item <> lvTask.Items.Count
 
-            Select Case Class5.class7_0.GetTaskState(Item, 0)
-                Case TaskManager.TaskState.Completed
-                    Call taskManager.ArchiveTask(Item)
+            Select Case Class5.class7_0.GetItemState(Item, 0)
+                Case TaskListController.ExpandState.Expanded
+                    Call Class5.class7_0.RemoveItemWithChildren(Item)
             End Select
 
             Item += 1

@@ -161,7 +161,7 @@ Partial Friend Class frmMain
     End Function
 
     Private Sub Button_0_Activate(sender As Object, e As EventArgs) Handles Button_0.Activate
-        Class5.class12_0.ShowContact(False, "", "", False)
+        Class5.dbcontact_0.NewWindow(False, "", "", False)
     End Sub
 
     Private Sub Button_1_Activate(sender As Object, e As EventArgs) Handles Button_1.Activate
@@ -521,7 +521,7 @@ Partial Friend Class frmMain
         Dim pointerString As String
 
         If Class5.short_116 = 7 Or Class5.short_116 = 9 Then
-            If Class5.class12_0.DeleteItem(int_2, -1, "") Then
+            If Class5.class12_0.TryExecute(int_2, -1, "") Then
                 ClearEditContact()
                 Exit Sub
             End If
@@ -535,7 +535,7 @@ Partial Friend Class frmMain
             GetListViewSelectNode(lvListView, Pointer, pointerString, selectText)
             If Pointer = "" Then
             Else
-                Class5.class12_0.DeleteItem(Pointer, -1, selectText)
+                Class5.class12_0.TryExecute(Pointer, -1, selectText)
             End If
 
             ' Linked entries are removed even when no item pointer came back.
@@ -556,7 +556,7 @@ Partial Friend Class frmMain
             prefixText = " " & Class8.smethod_2(20403)
             Class5.smethod_113(.SelectedNode.Name, nodeID)
 
-            Class5.class12_0.DeleteItem(nodeID, -1, GetFullPath(.SelectedNode.Text) & prefixText)
+            Class5.class12_0.TryExecute(nodeID, -1, GetFullPath(.SelectedNode.Text) & prefixText)
             If bool_14 = True Then
                 .SelectedNode = GetTreeViewSelectNode(.SelectedNode)
             End If
@@ -732,7 +732,7 @@ Partial Friend Class frmMain
         Next
         TMRLIST()
         lvListView.EndUpdate()
-        Class5.class12_0.UpdateCounts()
+        Class5.class12_0.ShowSelectedItems()
     End Sub
 
     Private Sub mTemplateNew_Click(sender As Object, e As EventArgs) Handles mTemplateNew.Click
@@ -767,7 +767,7 @@ Partial Friend Class frmMain
         ' A pointer of 0 means nothing was found, so no contact is shown.
         If aPointer Then
             Class5.dbcontact_0.SetPointer(aPointer)
-            Class5.class12_0.ShowContact(False, "", "", True)
+            Class5.dbcontact_0.NewWindow(False, "", "", True)
         End If
     End Sub
 

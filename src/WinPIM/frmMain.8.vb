@@ -405,8 +405,8 @@ m2:
         method_149()
         If Class5.dbmail_0.BindPanel IsNot Nothing Then Class5.dbmail_0.BindPanel.Tag = ""
         ' Columns are rebuilt on request or when none exist, and an empty result shows nonote.htm.
-        If resetColumns Or lvInfo.Columns.Count = 0 Then Class5.class13_0.method_7()
-        Class5.class13_0.method_9(query, selectedIndex)
+        If resetColumns Or lvInfo.Columns.Count = 0 Then Class5.class13_0.ResetColumns()
+        Class5.class13_0.LoadItems(query, selectedIndex)
         If lvInfo.Items.Count = 0 Then
             method_177("nonote.htm")
         End If

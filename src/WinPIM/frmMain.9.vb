@@ -221,9 +221,9 @@ Partial Class frmMain
                 tvTreeView.SelectedNode = searchNode
 
                 If bTreeNode = False Then
-                    clsContact.ShowData(lvListView, sCondt, oldParent, bSubNode)
+                    Class5.class12_0.ShowData(lvListView, sCondt, oldParent, bSubNode)
                 Else
-                    clsContact.ShowData(lvListView, sCondt, 1, True)
+                    Class5.class12_0.ShowData(lvListView, sCondt, 1, True)
                 End If
 
                 BackSeachToComm()
@@ -337,7 +337,7 @@ Partial Class frmMain
                 If sTaskIds <> "" Then
                     sTaskCondt = sTaskCondt & " and Parent in (" & sTaskIds & ")"
                 End If
-                clsTask.GetTaskInfo(sTaskCondt)
+                Class5.class7_0.RefreshTasks(sTaskCondt)
 
             Case 7
                 PanelPreview.Panel1Collapsed = True
@@ -356,7 +356,7 @@ Partial Class frmMain
                 lvTime.Visible = True
                 lvTime.BringToFront()
 
-                clsTime.ReadPeriodInfo(GetSearchCondt(30114, Class5.string_32, ""))
+                Class5.class6_0.LoadAppointments(GetSearchCondt(30114, Class5.string_32, ""))
         End Select
 
         Class5.gclass0_0.BackColor = System.Drawing.ColorTranslator.FromOle(&HFFFFFF)
@@ -617,7 +617,7 @@ Partial Class frmMain
             ' is.
             If tvMail.SelectedNode.Name = "search" Then
             Else
-                currTreeNode = Class5.class9_0.SearchResultFolder()
+                currTreeNode = Class5.class9_0.GetSelectedFolderPath()
             End If
         End If
 

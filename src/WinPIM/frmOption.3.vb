@@ -446,7 +446,7 @@ Partial Friend Class frmOption
         If tvType.SelectedNode.Name Like "T_*" Then
             iTag = CInt(Val(Mid(tvType.SelectedNode.Name, 3)))
             ' T_ nodes reset to their type's own colour. Other nodes reset to the tree's colour.
-            colorCalendarBack.DefaultColor = Class5.class6_0.GetTypeColor(iTag, True)
+            colorCalendarBack.DefaultColor = Class5.class6_0.GetLabelColor(iTag, True)
         Else
             colorCalendarBack.DefaultColor = tvType.BackColor
         End If

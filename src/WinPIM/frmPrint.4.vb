@@ -140,7 +140,7 @@ Partial Friend Class frmPrint
 							Case 2
 								text = Class5.smethod_66(CDate(Class5.dbtask_0.GetField(CType(2, WinPIM15.DBTask.TaskFields))))
 						End Select
-						item.color_0 = Class5.class7_0.method_23(CShort(Class5.dbtask_0.GetField(CType(13, WinPIM15.DBTask.TaskFields))), CShort(Class5.dbtask_0.GetField(CType(9, WinPIM15.DBTask.TaskFields))), CShort(Class5.dbtask_0.GetField(CType(11, WinPIM15.DBTask.TaskFields))), CStr(Class5.dbtask_0.GetField(CType(26, WinPIM15.DBTask.TaskFields))))
+						item.color_0 = Class5.class7_0.GetItemColor(CShort(Class5.dbtask_0.GetField(CType(13, WinPIM15.DBTask.TaskFields))), CShort(Class5.dbtask_0.GetField(CType(9, WinPIM15.DBTask.TaskFields))), CShort(Class5.dbtask_0.GetField(CType(11, WinPIM15.DBTask.TaskFields))), CStr(Class5.dbtask_0.GetField(CType(26, WinPIM15.DBTask.TaskFields))))
 					ElseIf Class5.bool_14 Then
 						Select Case col
 							Case 1
