@@ -60,11 +60,11 @@ Partial Class frmMain
                 With Me
 
                     If .tvTreeView.Focused Then
-                        contactManager.DeleteContacts(CStr(treeNode_1.Tag), 1, "")
+                        Class5.class12_0.TryExecute(CStr(treeNode_1.Tag), 1, "")
                     End If
 
                     If .lvListView.Focused Then
-                        contactManager.DeleteContacts(GetSelectedTags(lvListView), -1, "")
+                        Class5.class12_0.TryExecute(GetSelectedTags(lvListView), -1, "")
                     End If
 
                 End With
@@ -101,7 +101,7 @@ Partial Class frmMain
                 End If
                 If sContact = "" Then
                 Else
-                    contactManager.DeleteContacts(sContact, -1, "")
+                    Class5.class12_0.TryExecute(sContact, -1, "")
                 End If
                 If sEmail = "" Then
                 Else
