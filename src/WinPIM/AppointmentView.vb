@@ -23,8 +23,8 @@ Partial Friend Class AppointmentView
         ' Deleted rows keep a DeletedTime value, so only rows with an empty DeletedTime are
         ' listed; the caller's filter is ANDed after it.
         filter = "length(DeletedTime)=0 and " & filter
-        Dim idList As String = Class5.dbappointment_0.SetBufferList("", filter, "")
-        My.MyApplication.FormInstances.MainForm.lvTime.Items.Clear()
+        Dim idList As String = Replace(Class5.dbappointment_0.Query("select ROWID from main where " & filter), vbNullChar, ",")
+        My.Forms.frmMain.lvTime.Items.Clear()
 
         If idList <> "" Then
             Dim idAry() As String = Split(idList, ","),
@@ -60,7 +60,7 @@ Partial Friend Class AppointmentView
             'starttime
             For i = 0 To UBound(idAry)
                 Class5.dbappointment_0.GetBuffer(idAry(i))
-                lvItem = New ListViewItem(Class5.dbappointment_0.DisplayFullTime(Class5.dbappointment_0.GetBufferField(AppointmentFields.StartTime), Class5.dbappointment_0.GetBufferField(AppointmentFields.EndTime)))
+                lvItem = New ListViewItem(Class5.dbappointment_0.DisplayTime(Class5.dbappointment_0.GetBufferField(AppointmentFields.StartTime), Class5.dbappointment_0.GetBufferField(AppointmentFields.EndTime), "", True))
                 itemAry(i) = lvItem
                 lvItem.Name = "Time_" & idAry(i)
                 ' A nonzero recurrence type marks a repeating entry.
@@ -76,7 +76,7 @@ Partial Friend Class AppointmentView
             Next
             ' Items are added in one AddRange call; itemAry has exactly one slot per ID, so every
             ' slot is filled.
-            My.MyApplication.FormInstances.MainForm.lvTime.Items.AddRange(itemAry)
+            My.Forms.frmMain.lvTime.Items.AddRange(itemAry)
         End If
     End Sub
 
@@ -88,7 +88,7 @@ Partial Friend Class AppointmentView
         Dim where As String
         BuildFilter(where)
         GetDaysInfo = Class5.dbappointment_0.RefreshDaysInfo(startDate, where)
-        If Class5.short_116 = 7 Or Class5.short_116 = 9 Then My.MyApplication.FormInstances.MainForm.DrawMonthViewBolds(Class5.dbappointment_0.BoldDates())
+        If Class5.short_116 = 7 Or Class5.short_116 = 9 Then My.Forms.frmMain.method_184(Class5.dbappointment_0.BoldDates())
     End Function
 
     Public Function GetDayList(ByVal SDate As DateTime, ByVal diffCat As String, Optional ByVal endDate As DateTime = Nothing) As String
@@ -99,7 +99,7 @@ Partial Friend Class AppointmentView
         Dim CList As String
         ' An empty source list still adds its separator, which leaves runs of commas; the replaces
         ' below collapse them.
-        CList = GetDayList(SDate, "", endDate) & "," & NameIndex.GetDayList(SDate) & "," & ActivityIndex.GetDayList(SDate) & "," & NoteIndex.GetDayList(SDate) & "," & BirthdayIndex.GetDayList(SDate)
+        CList = GetDayList(SDate, "", endDate) & "," & Class5.class12_0.GetTaskIdsOnDate(SDate) & "," & Class5.class7_0.GetTaskIdsForDate(SDate) & "," & Class5.class13_0.GetTaskIdsForDate(SDate) & "," & Class5.class9_0.GetTaskIdsForDate(SDate)
 
         ' Runs are at most four commas long, so the longest is collapsed first. For example
         ' "5,,,,9" becomes "5,9", and five empty lists give ",,,," then "," then "".
@@ -365,7 +365,7 @@ Partial Friend Class AppointmentView
                         'monthly day
                         Select Case rTime
                             Case 0
-                                strRepeat = Class8.smethod_1(21210, Class8.OrdinalText(CShort(Day(ssd))), "", "")
+                                strRepeat = Class8.smethod_1(21210, Class8.OrdinalText(CShort(DateAndTime.Day(ssd))), "", "")
                             Case 1
                                 strRepeat = Class8.smethod_1(21211, Class8.smethod_1(21228, Class8.OrdinalText(Class5.common_0.WeekDayNumberInMonth(ssd)), "", ""), WeekdayName(Weekday(ssd, FirstDayOfWeek.Sunday), False, FirstDayOfWeek.Sunday), "")
                             Case 2
@@ -376,14 +376,14 @@ Partial Friend Class AppointmentView
                             Case 4
                                 ' Counts the day from the end of the month. Day 29 of a 31-day
                                 ' month gives 31 - 29 + 1 = 3.
-                                strRepeat = Class8.smethod_1(21210, Class8.smethod_1(21247, Class8.OrdinalText(CShort(Class5.common_0.DaysInMonth(ssd, 0, 0) - Day(ssd) + 1)), "", ""), "", "")
+                                strRepeat = Class8.smethod_1(21210, Class8.smethod_1(21247, Class8.OrdinalText(CShort(Class5.common_0.DaysInMonth(ssd, 0, 0) - DateAndTime.Day(ssd) + 1)), "", ""), "", "")
                         End Select
                         TimeString += Class8.smethod_1(30163, CStr(RepeatVal), Class8.smethod_2(21019), strRepeat)
                     Case 3
                         'yearly
                         Select Case rTime
                             Case 0
-                                strRepeat = Class8.smethod_1(21212, Class8.smethod_1(21227, MonthName(Month(ssd), False), CStr(Day(ssd)), ""), "", "")
+                                strRepeat = Class8.smethod_1(21212, Class8.smethod_1(21227, MonthName(Month(ssd), False), CStr(DateAndTime.Day(ssd)), ""), "", "")
                             Case 1
                                 strRepeat = Class8.smethod_1(21213, MonthName(Month(ssd), False), Class8.smethod_1(21228, Class8.OrdinalText(Class5.common_0.WeekDayNumberInMonth(ssd)), "", ""), WeekdayName(Weekday(ssd, FirstDayOfWeek.Sunday), False, FirstDayOfWeek.Sunday))
                             Case 2
@@ -545,7 +545,7 @@ Partial Friend Class AppointmentView
             Dim priorityText As String = Class5.smethod_86("Calendar", "PT_" & priority, "")
             If priorityText <> "" Then label &= priorityText
         End If
-        Return label & GetSubjectText(CStr(Class5.dbappointment_0.GetBufferField(AppointmentFields.Subject)), CStr(Class5.dbappointment_0.GetBufferField(AppointmentFields.TipField)))
+        Return label & Class5.smethod_64(CStr(Class5.dbappointment_0.GetBufferField(AppointmentFields.Subject)), CStr(Class5.dbappointment_0.GetBufferField(AppointmentFields.TipField)))
     End Function
 
     Public Sub CopyAppointmentTo(ByVal rowid As Integer, ByVal dtStartDateTime As DateTime)
@@ -638,6 +638,49 @@ Partial Friend Class AppointmentView
         End If
         Return value
     End Function
+
+    ''' <summary>An entry with attendees counts as a meeting (category 2).</summary>
+    Private Function IsNowKey(ByVal attendees As String) As Boolean
+        Return Replace(attendees & "", ",", "").Trim() <> ""
+    End Function
+
+    ''' <summary>The names of the contact ids of a comma list, from the names LoadAppointments gathered.</summary>
+    Private Function GetAttendeeNames(ByVal names As Collection, ByVal ids As String) As String
+        Dim result As String = ""
+        For Each id As String In Split(ids & "", ",")
+            If id <> "" AndAlso names.Contains(id) Then Class5.smethod_47(result, names(id), ", ", False)
+        Next
+        Return result
+    End Function
+
+    ''' <summary>
+    ''' The back colour of a category. With category Nothing it is that of the buffered entry: its
+    ''' owner's colour (U_) when one is set, else its type's (T_). With builtIn it is the colour a
+    ''' type has before the user sets one.
+    ''' </summary>
+    Public Function GetLabelColor(Optional ByVal category As Object = Nothing, Optional ByVal builtIn As Boolean = False) As Color
+        Const DefaultBack As Integer = &H80000005
+        If builtIn Then Return ColorTranslator.FromOle(DefaultBack)
+        If category Is Nothing Then
+            Dim flag As String = CStr(Class5.dbappointment_0.GetBufferField(AppointmentFields.AppointmentFlag))
+            Dim ownerColor As Integer = CInt(Class5.smethod_86("Calendar", "U_" & flag, DefaultBack))
+            If flag <> Class5.string_4 And flag <> "" And ownerColor <> DefaultBack Then Return ColorTranslator.FromOle(ownerColor)
+            category = GetAutoCategory(True)
+        End If
+        Return ColorTranslator.FromOle(CInt(Class5.smethod_86("Calendar", "T_" & CInt(category), DefaultBack)))
+    End Function
+
+    ''' <summary>Opens the window of a new appointment (in the folder, when one is given).</summary>
+    Public Sub NewWindow(ByVal startDate As Date, ByVal contacts As String, ByVal startTime As Date, ByVal endTime As Date, ByVal folderId As Integer, ByVal body As String, ByVal categories As String, ByVal subject As String)
+        If folderId <> 0 Then Class5.dbappointment_0.Group = folderId
+        Class5.dbappointment_0.NewWindow(startDate, contacts, startTime, endTime, body, categories, subject, False)
+    End Sub
+
+    ''' <summary>Makes the folder of a file path when it is missing.</summary>
+    Public Sub CreateDirIfNotExist(ByVal path As String)
+        Dim folder As String = IO.Path.GetDirectoryName(path)
+        If folder <> "" AndAlso Not IO.Directory.Exists(folder) Then IO.Directory.CreateDirectory(folder)
+    End Sub
 
 End Class
 End Namespace

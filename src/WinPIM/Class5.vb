@@ -25,12 +25,11 @@ Namespace WinPIM
         Public common_0 As New WinPIM15.Common
         Public lunar_0 As New WinPIM15.Lunar
 
-        ' The list controllers of the modules: calendar, tasks, mail, contacts, notes. The mail and
-        ' notes controllers (Class9, Class13) have no class in the tree.
+        ' The list controllers of the modules: calendar, tasks, mail, contacts, notes.
         Public class6_0 As New AppointmentView
         Public class7_0 As New TaskListController
-        Public class9_0 As Class9
-        Public class13_0 As Class13
+        Public class9_0 As New Class9
+        Public class13_0 As New Class13
         Private contactManager_0 As ContactManager
 
         ''' <summary>The contacts list controller, made on first use (after login).</summary>

@@ -568,6 +568,93 @@ Friend Class ContactManager
         End If
     End Function
 
+    Private _shownList As ListView
+    Private _shownWhere As String
+    Private _shownFolder As Integer
+    Private _shownSubFolders As Boolean
+
+    ''' <summary>
+    ''' Fills a list with the contacts of a folder (with its subfolders when asked) that match a
+    ''' condition. Contacts linked into the folder (MapList) come as ghosts "C_folder_id".
+    ''' </summary>
+    Public Sub ShowData(ByVal list As ListView, ByVal where As String, ByVal folderId As Integer, ByVal includeSubFolders As Boolean)
+        _shownList = list
+        _shownWhere = where
+        _shownFolder = folderId
+        _shownSubFolders = includeSubFolders
+        list.BeginUpdate()
+        list.Items.Clear()
+        FillItems(list, where, folderId, includeSubFolders, False)
+        list.EndUpdate()
+    End Sub
+
+    ''' <summary>Shows the list of the last ShowData again.</summary>
+    Public Sub ShowSelectedItems()
+        If _shownList IsNot Nothing Then ShowData(_shownList, _shownWhere, _shownFolder, _shownSubFolders)
+    End Sub
+
+    ''' <summary>Adds the rows of new contacts (a comma list of ids) of a folder to the list shown.</summary>
+    Public Sub UpdateItems(ByVal ids As String, ByVal folderId As Integer)
+        If _shownList IsNot Nothing Then FillItems(_shownList, "ROWID in ('" & Replace(Replace(ids, "'", "''"), ",", "','") & "')", folderId, False, False)
+    End Sub
+
+    ''' <summary>Reads the rows of changed contacts (a comma list of ids) again, where the list shows them.</summary>
+    Public Sub RefreshItems(ByVal ids As String)
+        If _shownList IsNot Nothing Then FillItems(_shownList, "ROWID in ('" & Replace(Replace(ids, "'", "''"), ",", "','") & "')", -1, False, True)
+    End Sub
+
+    ''' <summary>Takes ghosts ("C_folder_id", comma separated) out of their folders: the folder leaves the contact's MapList.</summary>
+    Public Sub RemoveLinked(ByVal keys As String)
+        For Each key As String In Split(keys, ",")
+            Dim parts() As String = Split(key, "_")
+            If parts.Length < 3 Then Continue For
+            Class5.dbcontact_0.Execute("update main set MapList=replace(MapList,'," & CInt(Val(parts(1))) & ",',',') where ROWID=" & CInt(Val(parts(2))), True)
+        Next
+    End Sub
+
+    ''' <summary>The dated entries of the current contact of the contact file.</summary>
+    Public Function GetContactDates() As String
+        Return GetContactDates(New WinPIM15.DBContact.Item(CStr(Class5.dbcontact_0.GetPointer())))
+    End Function
+
+    ''' <summary>Adds (or, with shownOnly, only refreshes) the rows of the contacts that match; folderId -1 takes every folder.</summary>
+    Private Sub FillItems(ByVal list As ListView, ByVal where As String, ByVal folderId As Integer, ByVal includeSubFolders As Boolean, ByVal shownOnly As Boolean)
+        If Class5.ColumnOrder Is Nothing Then LoadColumnTypes()
+        Dim folders As String = CStr(folderId)
+        If includeSubFolders Then Class5.GetCategoryIds(Class5.dbcontact_0, folderId, folders)
+        Dim indexList As String = ""
+        Dim sql As String = "select " & MergeFieldList("ROWID,FullName,CompanyName,Gender,Parent,MapList", indexList) & ",TaskTag from main where length(DeletedTime)=0 and Type<>9"
+        If folderId >= 0 Then sql = sql & " and (Parent in (" & folders & ") or instr(MapList,'," & folderId & ",'))"
+        If where <> "" Then sql = sql & " and (" & where & ")"
+        Dim rows As String = Class5.dbcontact_0.Query(sql)
+        If rows = "" Then Exit Sub
+        Dim columnMap() As String = Split(indexList, ",")
+        For Each row As String In Split(rows, vbNullChar)
+            Dim values() As String = Split(row, Chr(1))
+            Dim key As String = "C_" & values(0)
+            Dim imageKey As String = GetGenderLabel(values(1), CShort(Val(values(3))))
+            If folderId >= 0 AndAlso InStr("," & folders & ",", "," & values(4) & ",") = 0 Then
+                key = "C_" & folderId & "_" & values(0)
+                imageKey = "GHOSTED_" & imageKey
+            End If
+            Dim item As ListViewItem
+            If list.Items.ContainsKey(key) Then
+                item = list.Items(key)
+                item.Group = Nothing
+                item.SubItems.Clear()
+            ElseIf shownOnly Then
+                Continue For
+            Else
+                item = list.Items.Add(key, "", imageKey)
+            End If
+            item.Text = ComposeDisplayName(values(1), values(2))
+            item.Tag = values(0)
+            item.ImageKey = imageKey
+            If item.Text <> "" Then SetSortKey(item)
+            FillSubItems(item, values, columnMap)
+        Next
+    End Sub
+
     Private Sub ClearRecords()
         xl_DateView.Clear()
     End Sub
@@ -612,7 +699,7 @@ Friend Class ContactManager
                     d2 = CDate(item(3))
                     tag = CByte(item(4))
                     If d2 <> Nothing Then
-                        d3 = d2.AddDays(Class5.class9_0.GetReminderDays(tag))
+                        d3 = d2.AddDays(Class5.class9_0.GetFlagDays(tag))
 
                         h1 = Not ((tag And &H2) = 0)
 
@@ -878,9 +965,9 @@ Friend Class ContactManager
                 d = Class5.dbcontact_0.Query("select ROWID from users where name='" & Replace(value, "'", "''") & "'")
                 tmp = "instr(ReadAccess,'," & d & ",')" & d1
             Case &H33, &H50, &H51
-                tmp = AppState.BuildFieldCondition(Class5.dbcontact_0, fieldId, subField, hz, value)
+                tmp = Class5.BuildFieldCondition(Class5.dbcontact_0, fieldId, subField, hz, value)
             Case &H4E ' TextLen.
-                tmp = AppState.BuildTextCondition(Class5.dbcontact_0, hz, d1, value, optionValue)
+                tmp = Class5.BuildTextCondition(Class5.dbcontact_0, hz, d1, value, optionValue)
             Case Else
                 tmp = Class5.common_0.InAllFields(30110, value, Class5.dbcontact_0.FieldName(CShort(fieldId)))
         End Select
@@ -974,7 +1061,7 @@ Friend Class ContactManager
                     If (singleFile And b Is Nothing) Or (Not singleFile) Then
                         b = New StringBuilder
                     End If
-                    Call Class5.dbcontact_0.ExportvCard(item, b, IIf(useUtf8, "UTF-8", Class5.GetCharsetName(AppState.Options.ExportCharset)))
+                    Call Class5.dbcontact_0.ExportvCard(item, b, IIf(useUtf8, "UTF-8", Class5.GetCharsetName(Encoding.Default.CodePage)))
 
                     If Not singleFile Then
                         System.IO.File.WriteAllText(filename, b.ToString())

@@ -57,12 +57,12 @@ Namespace WinPIM
         End Sub
 
         Public Function GetItemState(ByRef index As Integer, ByRef level As Integer) As ExpandState
-            level = CInt(My.Forms.MainForm.lvTask.Items(index).SubItems(1).Tag)
-            GetItemState = CType(My.Forms.MainForm.lvTask.Items(index).StateImageIndex, ExpandState)
+            level = CInt(My.Forms.frmMain.lvTask.Items(index).SubItems(1).Tag)
+            GetItemState = CType(My.Forms.frmMain.lvTask.Items(index).StateImageIndex, ExpandState)
         End Function
 
         Public Function SetItemState(ByRef index As Integer, ByRef level As Integer, ByRef State As ExpandState) As Boolean
-            Return SetItemState(My.Forms.MainForm.lvTask.Items(index), level, State)
+            Return SetItemState(My.Forms.frmMain.lvTask.Items(index), level, State)
         End Function
 
         Public Function SetItemState(ByRef Obj As ListViewItem, ByRef level As Integer, ByRef State As ExpandState) As Boolean
@@ -71,7 +71,7 @@ Namespace WinPIM
         End Function
 
         Public Sub RefreshTasks(ByVal where As String)
-            My.Forms.MainForm.lvTask.Items.Clear()
+            My.Forms.frmMain.lvTask.Items.Clear()
             ReDim Arr_Item_Task(0)
             taskIdList = ","
             mailIdList = ","
@@ -117,10 +117,10 @@ Namespace WinPIM
                     End If
                 Next
 
-                Call My.Forms.MainForm.lvTask.Items.AddRange(Row_Item)
-                Call Class5.smethod_110(My.Forms.MainForm.lvTask, sortColumn)
+                Call My.Forms.frmMain.lvTask.Items.AddRange(Row_Item)
+                Call Class5.smethod_110(My.Forms.frmMain.lvTask, sortColumn)
             End If
-            My.Forms.MainForm.lvTask.SortDirection = System.Windows.Forms.SortOrder.None
+            My.Forms.frmMain.lvTask.SortDirection = System.Windows.Forms.SortOrder.None
         End Sub
 
         Private Sub AddItemToList(ByVal I As Short, Optional ByVal insertAt As Short = 0, Optional ByVal bChilds As Boolean = False)
@@ -133,35 +133,35 @@ Namespace WinPIM
 
                 If .Kind = 3 Then
                     If bChilds Then
-                        oItem = My.Forms.MainForm.lvTask.Items("Mail_" & CStr(.TaskId))
+                        oItem = My.Forms.frmMain.lvTask.Items("Mail_" & CStr(.TaskId))
                         If oItem Is Nothing Then Exit Sub
                     Else
                         If insertAt = 0 Then
-                            oItem = My.Forms.MainForm.lvTask.Items.Add("Mail_" & CStr(.TaskId), "", "")
+                            oItem = My.Forms.frmMain.lvTask.Items.Add("Mail_" & CStr(.TaskId), "", "")
                         Else
-                            oItem = My.Forms.MainForm.lvTask.Items.Insert(insertAt, "Mail_" & CStr(.TaskId), "", "")
+                            oItem = My.Forms.frmMain.lvTask.Items.Insert(insertAt, "Mail_" & CStr(.TaskId), "", "")
                         End If
                     End If
                 ElseIf .Kind = 4 Then
                     If bChilds Then
-                        oItem = My.Forms.MainForm.lvTask.Items("Contact_" & CStr(.TaskId))
+                        oItem = My.Forms.frmMain.lvTask.Items("Contact_" & CStr(.TaskId))
                         If oItem Is Nothing Then Exit Sub
                     Else
                         If insertAt = 0 Then
-                            oItem = My.Forms.MainForm.lvTask.Items.Add("Contact_" & CStr(.TaskId), "", "")
+                            oItem = My.Forms.frmMain.lvTask.Items.Add("Contact_" & CStr(.TaskId), "", "")
                         Else
-                            oItem = My.Forms.MainForm.lvTask.Items.Insert(insertAt, "Contact_" & CStr(.TaskId), "", "")
+                            oItem = My.Forms.frmMain.lvTask.Items.Insert(insertAt, "Contact_" & CStr(.TaskId), "", "")
                         End If
                     End If
                 Else
                     If bChilds Then
-                        oItem = My.Forms.MainForm.lvTask.Items("Task_" & CStr(.TaskId))
+                        oItem = My.Forms.frmMain.lvTask.Items("Task_" & CStr(.TaskId))
                         If oItem Is Nothing Then Exit Sub
                     Else
                         If insertAt = 0 Then
-                            oItem = My.Forms.MainForm.lvTask.Items.Add("Task_" & CStr(.TaskId), "", "")
+                            oItem = My.Forms.frmMain.lvTask.Items.Add("Task_" & CStr(.TaskId), "", "")
                         Else
-                            oItem = My.Forms.MainForm.lvTask.Items.Insert(insertAt, "Task_" & CStr(.TaskId), "", "")
+                            oItem = My.Forms.frmMain.lvTask.Items.Insert(insertAt, "Task_" & CStr(.TaskId), "", "")
                         End If
                     End If
                 End If
@@ -171,9 +171,9 @@ Namespace WinPIM
 
                 If Not bChilds Then ' if not update
                     If .ParentId > 0 Then
-                        NewState = GetItemState(My.Forms.MainForm.lvTask.Items("Task_" & CStr(.ParentId)).Index, parentLevel)
+                        NewState = GetItemState(My.Forms.frmMain.lvTask.Items("Task_" & CStr(.ParentId)).Index, parentLevel)
                         If NewState <> ExpandState.Expanded Then ' expand the parent
-                            SetItemState(My.Forms.MainForm.lvTask.Items("Task_" & CStr(.ParentId)).Index, parentLevel, ExpandState.Expanded)
+                            SetItemState(My.Forms.frmMain.lvTask.Items("Task_" & CStr(.ParentId)).Index, parentLevel, ExpandState.Expanded)
                         End If
                     End If
                     If .HasChildren Then
@@ -206,13 +206,13 @@ Namespace WinPIM
                 oItem.Text = Class5.smethod_64(.Subject, .Creator)
                 oItem.Tag = CStr(.TaskId)
                 oItem.ForeColor = GetItemColor(.ColorCode, .Status, .Priority, .ReadAccess)
-                oItem.Font = VB6.FontChangeBold(My.Forms.MainForm.lvTask.Font, False)
+                oItem.Font = VB6.FontChangeBold(My.Forms.frmMain.lvTask.Font, False)
 
                 'Completed tasks are struck out
                 oItem.Font = VB6.FontChangeStrikeout(oItem.Font, .Status = 2)
 
                 If .Status <> 2 Then
-                    If .DueDate <> Nothing And .DueDate < My.Forms.MainForm.CurrentDate Then
+                    If .DueDate <> Nothing And .DueDate < Today Then
                         oItem.Font = VB6.FontChangeBold(oItem.Font, True)
                     End If
                 End If
@@ -220,8 +220,8 @@ Namespace WinPIM
                 Dim ict As Integer
                 Dim collionname As Integer
                 Dim infof1 As String
-                For ict = 1 To My.Forms.MainForm.lvTask.Columns.Count - 1
-                    Class5.smethod_113(My.Forms.MainForm.lvTask.Columns(ict).Name, collionname)
+                For ict = 1 To My.Forms.frmMain.lvTask.Columns.Count - 1
+                    Class5.smethod_113(My.Forms.frmMain.lvTask.Columns(ict).Name, collionname)
                     Dim infof As String = ""
 
                     Select Case collionname
@@ -323,7 +323,7 @@ Namespace WinPIM
 
                 oItem.SubItems(1).ForeColor = GetSubItemColor(.ColorCode, .Status, .Priority, .ReadAccess)
                 If .ParentId = 0 And useBackColor AndAlso .HasChildren Then
-                    oItem.SubItems(1).ForeColor = My.Forms.MainForm.Ribbon.Renderer.ColorTable.ButtonGroupBackground
+                    oItem.SubItems(1).ForeColor = My.Forms.frmMain.RibMain.Renderer.ColorTable.ButtonGroupBackground
                 End If
             End With
         End Sub
@@ -407,32 +407,32 @@ Namespace WinPIM
                 .Kind = 4
                 .ParentId = 0
                 .TaskId = id
-                .Creator = Class5.class12_0.GetContactName(CStr(Class5.class12_0.GetFieldByCol(WinPIM15.DBContact.ContactFields.FileAs)), CStr(Class5.class12_0.GetFieldByCol(WinPIM15.DBContact.ContactFields.Company)))
+                .Creator = Class5.class12_0.ComposeDisplayName(CStr(Class5.class12_0.GetRecordField(WinPIM15.DBContact.ContactFields.FileAs)), CStr(Class5.class12_0.GetRecordField(WinPIM15.DBContact.ContactFields.Company)))
 
-                If Not ((Class5.class12_0.GetFieldByCol(WinPIM15.DBContact.ContactFields.FollowUpFlag) And 2) > 0) Then
-                    .StartDate = CDate(Class5.class12_0.GetFieldByCol(WinPIM15.DBContact.ContactFields.FollowUpDate))
-                    .DueDate = .StartDate.AddDays(Class5.class9_0.GetFlagDays(CInt(Class5.class12_0.GetFieldByCol(WinPIM15.DBContact.ContactFields.FollowUpFlag))))
+                If Not ((Class5.class12_0.GetRecordField(WinPIM15.DBContact.ContactFields.FollowUpFlag) And 2) > 0) Then
+                    .StartDate = CDate(Class5.class12_0.GetRecordField(WinPIM15.DBContact.ContactFields.FollowUpDate))
+                    .DueDate = .StartDate.AddDays(Class5.class9_0.GetFlagDays(CInt(Class5.class12_0.GetRecordField(WinPIM15.DBContact.ContactFields.FollowUpFlag))))
                     .Status = 0
                     .PercentComplete = 0
                     .CompletedDate = Nothing
                 Else
                     ' follow-up completed
                     .PercentComplete = 100
-                    .CompletedDate = CDate(Class5.class12_0.GetFieldByCol(WinPIM15.DBContact.ContactFields.FollowUpDate))
+                    .CompletedDate = CDate(Class5.class12_0.GetRecordField(WinPIM15.DBContact.ContactFields.FollowUpDate))
                     .Status = 2
                     .StartDate = Nothing
                     .DueDate = Nothing
                 End If
-                .Attachments = CStr(Class5.class12_0.GetFieldByCol(WinPIM15.DBContact.ContactFields.Attachments))
+                .Attachments = CStr(Class5.class12_0.GetRecordField(WinPIM15.DBContact.ContactFields.Attachments))
                 .Priority = 1
 
-                .RecurrenceType = CStr(Class5.class12_0.GetFieldByCol(WinPIM15.DBContact.ContactFields.Categories))
-                .ReadAccess = CStr(Class5.class12_0.GetFieldByCol(WinPIM15.DBContact.ContactFields.ReadAccess))
-                .Style = CStr(Class5.class12_0.GetFieldByCol(WinPIM15.DBContact.ContactFields.Style))
-                .Modifier = CStr(Class5.class12_0.GetFieldByCol(WinPIM15.DBContact.ContactFields.Modifier))
-                .Type = CStr(Class5.class12_0.GetFieldByCol(WinPIM15.DBContact.ContactFields.ItemType))
-                .ModifiedDate = CDate(Class5.class12_0.GetFieldByCol(WinPIM15.DBContact.ContactFields.ModifyTime))
-                .CreatedDate = CDate(Class5.class12_0.GetFieldByCol(WinPIM15.DBContact.ContactFields.CreateTime))
+                .RecurrenceType = CStr(Class5.class12_0.GetRecordField(WinPIM15.DBContact.ContactFields.Categories))
+                .ReadAccess = CStr(Class5.class12_0.GetRecordField(WinPIM15.DBContact.ContactFields.ReadAccess))
+                .Style = CStr(Class5.class12_0.GetRecordField(WinPIM15.DBContact.ContactFields.Style))
+                .Modifier = CStr(Class5.class12_0.GetRecordField(WinPIM15.DBContact.ContactFields.Modifier))
+                .Type = CStr(Class5.class12_0.GetRecordField(WinPIM15.DBContact.ContactFields.ItemType))
+                .ModifiedDate = CDate(Class5.class12_0.GetRecordField(WinPIM15.DBContact.ContactFields.ModifyTime))
+                .CreatedDate = CDate(Class5.class12_0.GetRecordField(WinPIM15.DBContact.ContactFields.CreateTime))
             End With
             contactIdList = contactIdList & CStr(id) & ","
             AddContactItem = I
@@ -577,14 +577,14 @@ Namespace WinPIM
         End Sub
 
         Public Sub UpdateSortImages()
-            For I As Int16 = 0 To My.Forms.MainForm.lvTask.Columns.Count - 1
-                If Len(My.Forms.MainForm.lvTask.Columns.Item(I).Text) > 1 Then
+            For I As Int16 = 0 To My.Forms.frmMain.lvTask.Columns.Count - 1
+                If Len(My.Forms.frmMain.lvTask.Columns.Item(I).Text) > 1 Then
                     Dim sss As Integer
-                    Class5.smethod_113(My.Forms.MainForm.lvTask.Columns.Item(I).Name, sss)
+                    Class5.smethod_113(My.Forms.frmMain.lvTask.Columns.Item(I).Name, sss)
                     If sss <> SFD Then
-                        My.Forms.MainForm.lvTask.Columns.Item(I).ImageKey = ""
+                        My.Forms.frmMain.lvTask.Columns.Item(I).ImageKey = ""
                     Else
-                        My.Forms.MainForm.lvTask.Columns.Item(I).ImageKey = IIf(SortDirection = 1, "UP", "DOWN")
+                        My.Forms.frmMain.lvTask.Columns.Item(I).ImageKey = IIf(SortDirection = 1, "UP", "DOWN")
                     End If
                 End If
             Next
@@ -873,7 +873,7 @@ Namespace WinPIM
                         Case 2
                             Select Case mask
                                 Case 0
-                                    detail = Class8.smethod_1(21210, Class8.OrdinalText(CShort(Day(dataformat))), "", "")
+                                    detail = Class8.smethod_1(21210, Class8.OrdinalText(CShort(DateAndTime.Day(dataformat))), "", "")
                                 Case 1
                                     detail = Class8.smethod_1(21211, Class8.smethod_1(21228, Class8.OrdinalText(Class5.common_0.WeekDayNumberInMonth(dataformat)), "", ""), WeekdayName(Weekday(dataformat, FirstDayOfWeek.Sunday), False, FirstDayOfWeek.Sunday), "")
                                 Case 2
@@ -883,13 +883,13 @@ Namespace WinPIM
                                     detail = Class8.smethod_1(21211, Class8.smethod_2(20311), WeekdayName(Weekday(dataformat, FirstDayOfWeek.Sunday), False, FirstDayOfWeek.Sunday), "")
                                 Case 4
                                     ' counted from the last day of the month
-                                    detail = Class8.smethod_1(21210, Class8.smethod_1(21247, Class8.OrdinalText(CShort(Class5.common_0.DaysInMonth(dataformat, 0, 0) - Day(dataformat) + 1)), "", ""), "", "")
+                                    detail = Class8.smethod_1(21210, Class8.smethod_1(21247, Class8.OrdinalText(CShort(Class5.common_0.DaysInMonth(dataformat, 0, 0) - DateAndTime.Day(dataformat) + 1)), "", ""), "", "")
                             End Select
                             tip &= Class8.smethod_1(30163, CStr(interval), Class8.smethod_2(21019), detail)
                         Case 3
                             Select Case mask
                                 Case 0
-                                    detail = Class8.smethod_1(21212, Class8.smethod_1(21227, MonthName(Month(dataformat), False), CStr(Day(dataformat)), ""), "", "")
+                                    detail = Class8.smethod_1(21212, Class8.smethod_1(21227, MonthName(Month(dataformat), False), CStr(DateAndTime.Day(dataformat)), ""), "", "")
                                 Case 1
                                     detail = Class8.smethod_1(21213, MonthName(Month(dataformat), False), Class8.smethod_1(21228, Class8.OrdinalText(Class5.common_0.WeekDayNumberInMonth(dataformat)), "", ""), WeekdayName(Weekday(dataformat, FirstDayOfWeek.Sunday), False, FirstDayOfWeek.Sunday))
                                 Case 2
@@ -1010,10 +1010,10 @@ Namespace WinPIM
 
         Public ReadOnly Property IsCompleted(Optional ByVal index As Integer = -1) As Boolean
             Get
-                If My.Forms.MainForm.lvTask.Items.Count() = 0 Then Exit Property
+                If My.Forms.frmMain.lvTask.Items.Count() = 0 Then Exit Property
                 If index = -1 Then
-                    If Not My.Forms.MainForm.lvTask.FocusedItem Is Nothing Then
-                        index = My.Forms.MainForm.lvTask.FocusedItem.Index
+                    If Not My.Forms.frmMain.lvTask.FocusedItem Is Nothing Then
+                        index = My.Forms.frmMain.lvTask.FocusedItem.Index
                     Else
                         Exit Property
                     End If
@@ -1021,7 +1021,7 @@ Namespace WinPIM
                 Dim j As Short
                 j = GetCheckSubItemIndex()
                 If j = 0 Then
-                ElseIf My.Forms.MainForm.lvTask.Items(index).SubItems(j).Text = Chr(1) & "CHECK_1" Then
+                ElseIf My.Forms.frmMain.lvTask.Items(index).SubItems(j).Text = Chr(1) & "CHECK_1" Then
                     IsCompleted = True
                 End If
             End Get
@@ -1032,7 +1032,7 @@ Namespace WinPIM
             iY = New WinPIM15.DBTask.Item(CStr(BodyID))
             Dim parentTaskId As Integer = iY.Parent
             Dim CTR As SortableListView
-            CTR = My.Forms.MainForm.lvTask
+            CTR = My.Forms.frmMain.lvTask
             If Not ParentKeys.Contains("C_" & CStr(parentTaskId)) Then
                 ParentKeys.Add("", "C_" & CStr(parentTaskId))
             End If
@@ -1071,7 +1071,7 @@ Namespace WinPIM
 
         Public Sub MoveTask(ByVal base1 As Integer, ByVal base2 As Integer)
             Dim ss As SortableListView
-            ss = My.Forms.MainForm.lvTask
+            ss = My.Forms.frmMain.lvTask
 
             Dim sss As Integer
             sss = ss.Items("Task_" & CStr(base1)).Index
@@ -1090,9 +1090,9 @@ Namespace WinPIM
             Dim ids() As String
             ids = Split(ID, ",")
 
-            My.Forms.MainForm.lvTask.BeginUpdate()
+            My.Forms.frmMain.lvTask.BeginUpdate()
             For i As Integer = 0 To ids.Length - 1
-                lvID = My.Forms.MainForm.lvTask
+                lvID = My.Forms.frmMain.lvTask
                 Dim itemIndex As Integer
                 If lvID.Items.ContainsKey("Task_" & ids(i)) Then
                     itemIndex = lvID.Items("Task_" & ids(i)).Index
@@ -1118,7 +1118,7 @@ Namespace WinPIM
 nextemail:
                 lvID = Nothing
             Next
-            My.Forms.MainForm.lvTask.EndUpdate()
+            My.Forms.frmMain.lvTask.EndUpdate()
         End Sub
 
         Public Sub AppendFilters(ByRef where As String)
@@ -1359,7 +1359,7 @@ nextemail:
         Public Sub OpenFocusedItem(Optional ByVal ids As String = "")
             Dim records As String
             If ids = "" Then
-                records = Class5.smethod_49(My.Forms.MainForm.lvTask, "")
+                records = Class5.smethod_49(My.Forms.frmMain.lvTask, "")
             Else
                 records = ids
             End If
@@ -1369,11 +1369,11 @@ nextemail:
             Dim MyCol As New Collection
             Dim index As Short
 
-            If My.Forms.MainForm.lvTask.FocusedItem.Name Like "Mail_*" Then
-                Class5.class9_0.LoadChildren(CInt(My.Forms.MainForm.lvTask.FocusedItem.Tag))
-                index = AddMailItem(CInt(My.Forms.MainForm.lvTask.FocusedItem.Tag))
+            If My.Forms.frmMain.lvTask.FocusedItem.Name Like "Mail_*" Then
+                Class5.class9_0.LoadChildren(CInt(My.Forms.frmMain.lvTask.FocusedItem.Tag))
+                index = AddMailItem(CInt(My.Forms.frmMain.lvTask.FocusedItem.Tag))
                 AddItemToList(index, 0, True)
-            ElseIf Not My.Forms.MainForm.lvTask.FocusedItem.Name Like "Contact_*" Then
+            ElseIf Not My.Forms.frmMain.lvTask.FocusedItem.Name Like "Contact_*" Then
                 Dim Strfields As String = "DateCompleted,End,Start,CREATETIME,ModifyTime,Importance,Status,Attachments,Complete,ROWID,Type,Style,Body,Contacts,Categories,Creator,MODIFIER,ModifyAccess,RecurrenceType,Subject,ReadAccess,Parent"
                 records = DirectCast(Class5.dbtask_0, WinPIM15.DBDirect).Query("select " & Strfields & " from [main] where ROWID in ('" & Replace(Replace(records, "'", "''"), ",", "','") & "')")
                 If records <> "" Then
@@ -1386,16 +1386,16 @@ nextemail:
                     Next
                 End If
             Else
-                Class5.class12_0.LoadChildren(CInt(My.Forms.MainForm.lvTask.FocusedItem.Tag))
-                index = AddContactItem(CInt(My.Forms.MainForm.lvTask.FocusedItem.Tag))
+                Class5.class12_0.SelectTask(CInt(My.Forms.frmMain.lvTask.FocusedItem.Tag))
+                index = AddContactItem(CInt(My.Forms.frmMain.lvTask.FocusedItem.Tag))
                 AddItemToList(index, 0, True)
             End If
         End Sub
 
         Private Function HasCategoriesColumn() As Boolean
             Dim fid As Integer
-            For i As Integer = 1 To My.Forms.MainForm.lvTask.Columns.Count - 1
-                Class5.smethod_113(My.Forms.MainForm.lvTask.Columns(i).Name, fid)
+            For i As Integer = 1 To My.Forms.frmMain.lvTask.Columns.Count - 1
+                Class5.smethod_113(My.Forms.frmMain.lvTask.Columns(i).Name, fid)
                 If fid = SortField.Categories Then
                     Return True
                 End If
@@ -1406,9 +1406,9 @@ nextemail:
         Public Function FindLastChildIndex(ByVal parentTaskId As Integer) As Integer
             Dim level As Integer
             If parentTaskId < 1 Then
-                FindLastChildIndex = My.Forms.MainForm.lvTask.Items.Count - 1
+                FindLastChildIndex = My.Forms.frmMain.lvTask.Items.Count - 1
             Else
-                Dim index As Short = CShort(My.Forms.MainForm.lvTask.Items("Task_" & CStr(parentTaskId)).Index)
+                Dim index As Short = CShort(My.Forms.frmMain.lvTask.Items("Task_" & CStr(parentTaskId)).Index)
                 Dim parentLevel As Integer
                 Dim j As Short
                 Dim state As ExpandState = GetItemState(index, level)
@@ -1417,7 +1417,7 @@ nextemail:
                     Case ExpandState.None
                         FindLastChildIndex = index
                     Case ExpandState.Expanded
-                        For j = index + 1 To My.Forms.MainForm.lvTask.Items.Count - 1
+                        For j = index + 1 To My.Forms.frmMain.lvTask.Items.Count - 1
                             state = GetItemState(j, level)
                             If level < parentLevel + 1 Then
                                 If level = parentLevel Then Exit For
@@ -1432,7 +1432,7 @@ nextemail:
         Public Function IsDescendantAt(ByVal index As Short, ByVal target As Integer) As Boolean
             Dim level As Integer
             Dim parentLevel As Integer = Class5.class7_0.GetItemLevel(index)
-            Dim count As Integer = My.Forms.MainForm.lvTask.Items.Count
+            Dim count As Integer = My.Forms.frmMain.lvTask.Items.Count
             For i As Integer = index + 1 To count - 1
                 GetItemState(i, level)
                 If level <= parentLevel Then Return False
@@ -1442,8 +1442,8 @@ nextemail:
         End Function
 
         Public Function HasChildren(Optional ByVal index As Short = 0) As Boolean
-            If index = 0 AndAlso My.Forms.MainForm.lvTask.Items.Count > 0 Then
-                index = CShort(My.Forms.MainForm.lvTask.FocusedItem.Index)
+            If index = 0 AndAlso My.Forms.frmMain.lvTask.Items.Count > 0 Then
+                index = CShort(My.Forms.frmMain.lvTask.FocusedItem.Index)
             End If
             If index <> 0 AndAlso GetItemLevel(index) > 0 Then
                 HasChildren = True
@@ -1458,8 +1458,8 @@ nextemail:
 
         Public Function GetParentTaskId(Optional ByVal index As Short = -1) As Integer
             Dim result As Integer = 0
-            If index = -1 AndAlso My.Forms.MainForm.lvTask.FocusedItem IsNot Nothing Then
-                index = CShort(My.Forms.MainForm.lvTask.FocusedItem.Index)
+            If index = -1 AndAlso My.Forms.frmMain.lvTask.FocusedItem IsNot Nothing Then
+                index = CShort(My.Forms.frmMain.lvTask.FocusedItem.Index)
             End If
             If index > 0 Then
                 Dim level As Integer = GetItemLevel(index)
@@ -1467,7 +1467,7 @@ nextemail:
                     Dim j As Short
                     For j = index - 1 To 0 Step -1
                         If GetItemLevel(j) < level Then
-                            result = CInt(My.Forms.MainForm.lvTask.Items(j).Tag)
+                            result = CInt(My.Forms.frmMain.lvTask.Items(j).Tag)
                             Exit For
                         End If
                     Next
@@ -1485,23 +1485,23 @@ nextemail:
             level = GetItemLevel(CShort(index))
             Cursor.Current = Cursors.WaitCursor
             SetItemState(index, level, ExpandState.Collapsed)
-            Dim lastIndex As Integer = My.Forms.MainForm.lvTask.Items.Count - 1
+            Dim lastIndex As Integer = My.Forms.frmMain.lvTask.Items.Count - 1
             If index <> lastIndex Then
-                My.Forms.MainForm.lvTask.BeginUpdate()
+                My.Forms.frmMain.lvTask.BeginUpdate()
                 Do
                     GetItemState(index + 1, childLevel)
                     If childLevel > level Then
-                        My.Forms.MainForm.lvTask.Items.RemoveAt(index + 1)
+                        My.Forms.frmMain.lvTask.Items.RemoveAt(index + 1)
                         lastIndex = lastIndex - 1
                     End If
                 Loop While childLevel > level And index + 1 <= lastIndex
-                My.Forms.MainForm.lvTask.EndUpdate()
+                My.Forms.frmMain.lvTask.EndUpdate()
             End If
         End Sub
 
         Public Function CountChildren(ByVal index As Short) As Short
             Dim level As Integer = GetItemLevel(index)
-            Dim count As Integer = My.Forms.MainForm.lvTask.Items.Count
+            Dim count As Integer = My.Forms.frmMain.lvTask.Items.Count
             Dim childCount As Short
             Dim childLevel As Integer
             For i As Integer = index + 1 To count - 1
@@ -1519,7 +1519,7 @@ nextemail:
                 For j As Integer = index - 1 To 0 Step -1
                     GetItemState(j, level)
                     If level < itemLevel Then
-                        Return CInt(My.Forms.MainForm.lvTask.Items(j).Tag)
+                        Return CInt(My.Forms.frmMain.lvTask.Items(j).Tag)
                     End If
                 Next
                 Return 0
@@ -1546,6 +1546,178 @@ nextemail:
                     Class5.dbappointment_0.NewWindow(time, x(1), Date.MinValue, Date.MinValue, x(0), x(2), x(3), False, x(4))
                 Next I
             End If
+        End Sub
+
+        ''' <summary>The task row at this list index shows as done (Not Item(-1): the focused row is open).</summary>
+        Default Public ReadOnly Property Item(ByVal index As Integer) As Boolean
+            Get
+                Return IsCompleted(index)
+            End Get
+        End Property
+
+        ''' <summary>A field of the task LoadChildren loaded: dates as Date, numbers as Integer, else text.</summary>
+        Public Function GetFieldByCol(ByVal field As WinPIM15.DBTask.TaskFields) As Object
+            If Var_List_Temp Is Nothing OrElse field > UBound(Var_List_Temp) Then Return ""
+            Dim value As String = Var_List_Temp(field)
+            Select Case field
+                Case WinPIM15.DBTask.TaskFields.StartDate, WinPIM15.DBTask.TaskFields.DueDate, WinPIM15.DBTask.TaskFields.DateCompleted,
+                     WinPIM15.DBTask.TaskFields.RecurrenceEnd, WinPIM15.DBTask.TaskFields.CreateTime, 26, WinPIM15.DBTask.TaskFields.DeletedTime
+                    Return Class5.smethod_63(value)
+                Case WinPIM15.DBTask.TaskFields.Reminder, WinPIM15.DBTask.TaskFields.Status, WinPIM15.DBTask.TaskFields.Complete,
+                     WinPIM15.DBTask.TaskFields.Importance, WinPIM15.DBTask.TaskFields.Style, 14, WinPIM15.DBTask.TaskFields.RecurrenceType,
+                     WinPIM15.DBTask.TaskFields.RecurrenceInterval, WinPIM15.DBTask.TaskFields.RecurrenceDays, 19, WinPIM15.DBTask.TaskFields.Parent
+                    Return CInt(Val(value))
+                Case Else
+                    Return value
+            End Select
+        End Function
+
+        ''' <summary>
+        ''' Keeps a task row (the fields of the RefreshTasks select) in the list records, once per
+        ''' task; returns its index.
+        ''' </summary>
+        Private Function AddTaskRecord(ByVal fields As Object, ByVal parentId As Integer, ByVal MyCol As Collection) As Short
+            Dim I As Short
+            Dim id As Integer = CInt(fields(9))
+            If InStr(taskIdList, "," & CStr(id) & ",") <> 0 Then
+                For j As Short = 1 To CShort(UBound(Arr_Item_Task))
+                    If Arr_Item_Task(j).Kind < 3 And Arr_Item_Task(j).TaskId = id Then I = j : Exit For
+                Next
+            End If
+            If I = 0 Then
+                ReDim Preserve Arr_Item_Task(UBound(Arr_Item_Task) + 1)
+                I = CShort(UBound(Arr_Item_Task))
+                taskIdList = taskIdList & CStr(id) & ","
+            End If
+            With Arr_Item_Task(I)
+                .Kind = 0
+                .TaskId = id
+                .ParentId = parentId
+                .CompletedDate = Class5.smethod_63(fields(0))
+                .DueDate = Class5.smethod_63(fields(1))
+                .StartDate = Class5.smethod_63(fields(2))
+                .CreatedDate = Class5.smethod_63(fields(3))
+                .ModifiedDate = Class5.smethod_63(fields(4))
+                .Priority = CShort(Val(fields(5)))
+                .Status = CShort(Val(fields(6)))
+                .Attachments = fields(7)
+                .PercentComplete = CShort(Val(fields(8)))
+                .Type = fields(10)
+                .Style = fields(11)
+                .ColorCode = CShort(Val(fields(11)))
+                .Creator = fields(12)
+                .Contacts = ""
+                If MyCol.Count > 0 And fields(13) <> "" Then .Contacts = Class5.dbcontact_0.GetContactsFromID(fields(13), ", ", False, False)
+                .Categories = fields(14)
+                .Modifier = fields(16)
+                .RecurrenceType = fields(18)
+                .IsRepeating = Val(fields(18)) > 0
+                .Subject = fields(19)
+                .ReadAccess = fields(20)
+                .HasChildren = ParentKeys.Contains("C_" & CStr(id))
+            End With
+            Return I
+        End Function
+
+        ''' <summary>A new row of the list for a kept task record, at the level of the list top.</summary>
+        Private Function CreateListItem(ByVal index As Short, ByVal MyCol As Collection, ByVal isTopLevel As Boolean) As ListViewItem
+            Dim oItem As New ListViewItem("")
+            oItem.Name = "Task_" & CStr(Arr_Item_Task(index).TaskId)
+            useBackColor = CBool(Class5.smethod_86("Task", "BackColor", CStr(True)))
+            ShowRecord(index, oItem, False)
+            If oItem.SubItems.Count > 1 Then SetItemState(oItem, IIf(isTopLevel, 0, 1), IIf(Arr_Item_Task(index).HasChildren, ExpandState.Collapsed, ExpandState.None))
+            Return oItem
+        End Function
+
+        ''' <summary>Inserts the rows of tasks (a comma list of ids) from a list index on; bChilds refreshes rows already shown.</summary>
+        Public Sub InsertTaskItem(ByVal taskIds As String, ByVal insertAt As Short, ByVal bChilds As Boolean)
+            Dim Strfields As String = "DateCompleted,End,Start,CREATETIME,ModifyTime,Importance,Status,Attachments,Complete,ROWID,Type,Style,Body,Contacts,Categories,Creator,MODIFIER,ModifyAccess,RecurrenceType,Subject,ReadAccess,Parent"
+            Dim records As String = DirectCast(Class5.dbtask_0, WinPIM15.DBDirect).Query("select " & Strfields & " from [main] where ROWID in ('" & Replace(Replace(taskIds, "'", "''"), ",", "','") & "') order by SortValue+0,ROWID")
+            If records = "" Then Exit Sub
+            Dim rows() As String = Split(records, vbNullChar)
+            Dim MyCol As New Collection
+            If HasCategoriesColumn() Then Class5.ExtractFieldToCollection(rows, 13, MyCol)
+            For i As Integer = 0 To UBound(rows)
+                Dim fields() As String = Split(rows(i), Chr(1))
+                Dim parentId As Integer = CInt(Val(fields(21)))
+                If Not My.Forms.frmMain.lvTask.Items.ContainsKey("Task_" & CStr(parentId)) Then parentId = 0
+                AddItemToList(AddTaskRecord(fields, parentId, MyCol), CShort(insertAt + i), bChilds)
+            Next
+        End Sub
+
+        Private Sub InsertTaskItem(ByVal item As WinPIM15.DBTask.Item, ByVal taskId As Integer, ByVal insertAt As Short, ByVal bChilds As Boolean)
+            InsertTaskItem(CStr(taskId), insertAt, bChilds)
+        End Sub
+
+        ''' <summary>Shows the subtasks under a task row (expand), or takes them out of the list.</summary>
+        Public Sub ShowChildren(ByVal parentTaskId As Integer, ByVal expand As Boolean)
+            Dim lv As SortableListView = My.Forms.frmMain.lvTask
+            If Not lv.Items.ContainsKey("Task_" & CStr(parentTaskId)) Then Exit Sub
+            Dim index As Integer = lv.Items("Task_" & CStr(parentTaskId)).Index
+            RemoveItemWithChildren(index)
+            If Not expand Then Exit Sub
+            Dim ids As String = DirectCast(Class5.dbtask_0, WinPIM15.DBDirect).Query("select ROWID from main where Parent=" & CStr(parentTaskId) & " and length(DeletedTime)=0")
+            If ids <> "" Then InsertTaskItem(Replace(ids, vbNullChar, ","), CShort(index + 1), False)
+        End Sub
+
+        ''' <summary>Takes the shown subtasks of a task row out of the list.</summary>
+        Public Sub ChildDelete(ByVal taskId As Integer)
+            Dim lv As SortableListView = My.Forms.frmMain.lvTask
+            If lv.Items.ContainsKey("Task_" & CStr(taskId)) Then RemoveItemWithChildren(lv.Items("Task_" & CStr(taskId)).Index)
+        End Sub
+
+        ''' <summary>Builds the columns of the task list: subject, done check, then Task\ListFields with Task\ColumnsWidth.</summary>
+        Public Sub ResetColumns()
+            Dim lv As SortableListView = My.Forms.frmMain.lvTask
+            Dim keys() As String = Split("4,200," & Class5.smethod_86("Task", "ListFields", "11,6,2,9,22"), ",")
+            Dim widths() As String = Split(Class5.smethod_86("Task", "ColumnsWidth", ""), ",")
+            lv.Columns.Clear()
+            For i As Integer = 0 To UBound(keys)
+                Dim column As ColumnHeader = lv.Columns.Add("C_" & keys(i), GetColumnCaption(keys(i)), GetColumnWidth(keys(i)))
+                If i <= UBound(widths) AndAlso Val(widths(i)) > 0 Then column.Width = CInt(Val(widths(i)))
+                column.ImageKey = GetColKey(keys(i))
+            Next
+        End Sub
+
+        ''' <summary>
+        ''' Fills the task list with the top-level tasks of the task range around onDate (Task\Range:
+        ''' 1 year, 2 month, 3 week) and of the checked states (Task\TaskStatusFilter), done tasks
+        ''' left out with hideDone; keepFocus selects the focused task again.
+        ''' </summary>
+        Public Sub LoadTasks(ByVal onDate As Date, ByVal keepFocus As Boolean, ByVal hideDone As Boolean)
+            Dim lv As SortableListView = My.Forms.frmMain.lvTask
+            Dim focusedKey As String = ""
+            If keepFocus AndAlso lv.FocusedItem IsNot Nothing Then focusedKey = lv.FocusedItem.Name
+            Dim folders As String = ""
+            Class5.GetChildFolders(0, folders, False, Nothing)
+            Dim where As String = "Type<>9 and Parent in (0" & IIf(folders = "", "", "," & folders) & ")"
+            Dim fromDate, toDate As Date
+            Select Case CShort(Val(Class5.smethod_86("Task", "Range", "0")))
+                Case 1
+                    fromDate = DateSerial(Year(onDate), 1, 1)
+                    toDate = DateSerial(Year(onDate), 12, 31)
+                Case 2
+                    fromDate = onDate.AddDays(-onDate.Day + 1)
+                    toDate = fromDate.AddMonths(1).AddDays(-1)
+                Case 3
+                    fromDate = onDate.AddDays(-Weekday(onDate, FirstDayOfWeek.Sunday) + 1)
+                    toDate = fromDate.AddDays(6)
+            End Select
+            If fromDate <> Nothing Then
+                Dim a As String = Class5.smethod_90(fromDate, True)
+                Dim b As String = Class5.smethod_90(toDate.AddDays(1), True)
+                where = where & " and ((Start>='" & a & "' and Start<'" & b & "') or (End>='" & a & "' and End<'" & b & "'))"
+            End If
+            Dim statusFilter As Integer = CInt(Val(Class5.smethod_86("Task", "TaskStatusFilter", "255")))
+            Dim states As String = ""
+            For i As Integer = 0 To 4
+                If Class5.smethod_40(statusFilter, i) And Not (hideDone And i = 2) Then Class5.smethod_47(states, CStr(i), ",", False)
+            Next
+            where = where & " and Status in (" & IIf(states = "", "-1", states) & ")"
+            LoadParentKeys()
+            RefreshTasks(where)
+            UpdateSortImages()
+            If focusedKey <> "" Then Class5.smethod_95(lv, focusedKey)
         End Sub
 
         Public Enum SortField As Integer
