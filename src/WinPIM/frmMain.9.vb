@@ -671,10 +671,10 @@ Partial Class frmMain
             Class5.smethod_113(lvInfo.FocusedItem.Name, itmTmp)
         End If
 
-        Class5.dbnote_0.SetNoteFieldValues(itmTmp)
+        Class5.class13_0.LoadChildren(itmTmp)
         ' The contacts entry and its separator show only when the note has linked contacts.
-        mNoteContacts.Visible = Class5.dbnote_0.GetNoteFieldValue(WinPIM15.DBNote.NoteFields.Contacts) <> ""
-        mNoteContactsSep.Visible = Class5.dbnote_0.GetNoteFieldValue(WinPIM15.DBNote.NoteFields.Contacts) <> ""
+        mNoteContacts.Visible = Class5.class13_0.GetFieldByCol(WinPIM15.DBNote.NoteFields.Contacts) <> ""
+        mNoteContactsSep.Visible = Class5.class13_0.GetFieldByCol(WinPIM15.DBNote.NoteFields.Contacts) <> ""
     End Sub
 
     Private Sub SaveBindChanges(ByVal sender As Object, ByVal e As System.EventArgs)
