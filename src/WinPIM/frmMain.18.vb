@@ -276,7 +276,7 @@ Partial Friend Class frmMain
 
         Dim strSql As String = "select ROWID,Body,Start,End,DateCompleted,Status,Type,Importance,Style,Subject,Complete" & " from main where Parent='" & intParent & "' and length(DeletedTime)=0"
 
-        EClass.ReplaceStar(strSql)
+        Class5.class7_0.AppendFilters(strSql)
 
         Dim s As String = Class5.dbtask_0.Query(strSql & " Order By SortValue")
 
@@ -319,8 +319,8 @@ Partial Friend Class frmMain
                 ' reference, so rows stack down through the recursion.
                 NewButton2(AArray, intLeft + intLevel * 20, intTop, intWidth - intLevel * 20)
 
-                ' Children are listed only under a shown parent whose "C_" key is in EClass.Coll.
-                If EClass.Coll.Contains("C_" & AArray(0)) Then ShowTaskList(AArray(0), intTop, intLeft, intWidth, intLevel + 1)
+                ' Children are listed only under a shown parent whose "C_" key is in Class5.class7_0.ParentKeys.
+                If Class5.class7_0.ParentKeys.Contains("C_" & AArray(0)) Then ShowTaskList(AArray(0), intTop, intLeft, intWidth, intLevel + 1)
             End If
         Next
     End Sub
@@ -379,7 +379,7 @@ Partial Friend Class frmMain
                 If strKey Like "A*" Then
                     Class5.class6_0.ShowAppointment(intIndex, 0, DateSerial(Mid(strKey, 2, 4), Mid(strKey, 6, 2), Mid(strKey, 8, 2)), False)
                 Else
-                    EClass.DisplayLastWindow(intIndex, False)
+                    Class5.class7_0.ShowTask(intIndex, False)
                 End If
         End Select
     End Sub
