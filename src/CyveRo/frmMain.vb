@@ -205,8 +205,8 @@ Partial Friend Class frmMain
                 Class5.smethod_47(lng_3, CStr(CInt(PixelsToTwipsX(lvMail.Columns(i).Width))), ",", False)
             Next
 
-            Dim lng As Integer = lvMail.int_3
-            Dim VOrder As Integer = CInt(lvMail.sortOrder_0)
+            Dim lng As Integer = lvMail.SortColumn
+            Dim VOrder As Integer = CInt(lvMail.SortDirection)
 
             Dim _P As String()
             _P = Split(Class5.dbmail_0.Query("select CC,BCC from main where rowid=" & CStr(int_25)), Chr(1))

@@ -283,10 +283,95 @@ Partial Public Class SortableListView
   End Sub
 
   Public Function GetNativeMessageResult() As Integer
-    Dim result As Integer
-    result = Class5.SendMessageA_1(CInt(Me.Handle), 4146, 0, 0)
-    Return result
+    ' The count that message 4146 (LVM_GETSELECTEDCOUNT) returns, read from the control itself.
+    Return Me.SelectedIndices.Count
   End Function
+
+  Public Sub ClearGroup()
+    ' The group top is measured again by the next UpdateGroupTop, as after a change of view.
+    Me.groupTop = 0
+  End Sub
+
+  Public Sub ApplySort()
+    ' Rows held in itemList are sorted by ApplySortAndSelection; rows added to Items by the
+    ' ListViewItemSorter that the column click set.
+    If Me.VirtualMode Then
+      Me.ApplySortAndSelection()
+    ElseIf Me.ListViewItemSorter IsNot Nothing Then
+      Me.Sort()
+    End If
+  End Sub
+
+  Public Sub TranslateIDFind(ByVal text As String)
+    ' Selects and shows the first item whose text starts with the given text (a letter of lvNav).
+    If Me.Items.Count = 0 Then Exit Sub
+    Dim item As ListViewItem = Me.FindItemWithText(text, False, 0, True)
+    If item Is Nothing Then Exit Sub
+    Me.SelectedIndices.Clear()
+    item.Selected = True
+    Me.FocusedItem = item
+    item.EnsureVisible()
+  End Sub
+
+  Private Sub DrawNavItem(ByVal e As DrawListViewItemEventArgs)
+    ' A letter of the navigation bar, centred; the one under the mouse is highlighted.
+    Dim textColor As Color = Me.ForeColor
+    If Me.mouseX >= 0 AndAlso e.Bounds.Contains(Me.mouseX, Me.mouseY) Then
+      e.Graphics.FillRectangle(SystemBrushes.Highlight, e.Bounds)
+      textColor = SystemColors.HighlightText
+    Else
+      e.DrawBackground()
+    End If
+    TextRenderer.DrawText(e.Graphics, e.Item.Text, Me.Font, e.Bounds, textColor, TextFormatFlags.HorizontalCenter Or TextFormatFlags.VerticalCenter Or TextFormatFlags.SingleLine Or TextFormatFlags.NoPrefix)
+  End Sub
+
+  Private Sub DrawListItem(ByVal e As DrawListViewItemEventArgs)
+    ' The row background (highlighted when selected), the item's image through the image cache, so
+    ' cut items show faded, and its texts: in Details view each sub-item in its column.
+    Dim textColor As Color = e.Item.ForeColor
+    If e.Item.Selected Then
+      e.Graphics.FillRectangle(SystemBrushes.Highlight, e.Bounds)
+      textColor = SystemColors.HighlightText
+    Else
+      e.DrawBackground()
+    End If
+
+    Dim images As ImageList = Me.SmallImageList
+    If Me.View = View.LargeIcon Then images = Me.LargeImageList
+    Dim icon As Rectangle = e.Item.GetBounds(ItemBoundsPortion.Icon)
+    If images IsNot Nothing Then
+      Dim x As Integer = icon.X + (icon.Width - images.ImageSize.Width) \ 2
+      Dim y As Integer = icon.Y + (icon.Height - images.ImageSize.Height) \ 2
+      If e.Item.ImageKey <> "" Then
+        Me.DrawItemImage(e, e.Item.ImageKey, x, y)
+      ElseIf e.Item.ImageIndex >= 0 Then
+        images.Draw(e.Graphics, x, y, e.Item.ImageIndex)
+      End If
+    End If
+
+    Dim flags As TextFormatFlags = TextFormatFlags.NoPrefix Or TextFormatFlags.EndEllipsis
+    If Me.View = View.LargeIcon Then
+      TextRenderer.DrawText(e.Graphics, e.Item.Text, e.Item.Font, e.Item.GetBounds(ItemBoundsPortion.Label), textColor, flags Or TextFormatFlags.HorizontalCenter Or TextFormatFlags.WordBreak)
+    ElseIf Me.View <> View.Details Then
+      TextRenderer.DrawText(e.Graphics, e.Item.Text, e.Item.Font, e.Item.GetBounds(ItemBoundsPortion.Label), textColor, flags Or TextFormatFlags.VerticalCenter Or TextFormatFlags.SingleLine)
+    Else
+      Dim i As Integer
+      For i = 0 To Math.Min(e.Item.SubItems.Count, Me.Columns.Count) - 1
+        Dim cell As Rectangle = e.Item.SubItems(i).Bounds
+        If i = 0 Then cell = e.Item.GetBounds(ItemBoundsPortion.Label)
+        Dim align As TextFormatFlags = TextFormatFlags.Left
+        If Me.Columns(i).TextAlign = HorizontalAlignment.Right Then align = TextFormatFlags.Right
+        If Me.Columns(i).TextAlign = HorizontalAlignment.Center Then align = TextFormatFlags.HorizontalCenter
+        Dim cellColor As Color = textColor
+        Dim cellFont As Font = e.Item.Font
+        If Not e.Item.UseItemStyleForSubItems Then
+          cellFont = e.Item.SubItems(i).Font
+          If Not e.Item.Selected Then cellColor = e.Item.SubItems(i).ForeColor
+        End If
+        TextRenderer.DrawText(e.Graphics, e.Item.SubItems(i).Text, cellFont, cell, cellColor, flags Or align Or TextFormatFlags.VerticalCenter Or TextFormatFlags.SingleLine)
+      Next
+    End If
+  End Sub
 
   Public Sub AddItem(ByVal item As ListViewItem)
     ' New items become reachable only once ApplySortAndSelection sets VirtualListSize.

@@ -156,16 +156,16 @@ Partial Friend Class frmFinder
         ' the same column again flips the direction.
         If (e.Column <> short_1) Then
             short_1 = e.Column
-            If (lvReport.sortOrder_0 = SortOrder.None) Then
-                lvReport.sortOrder_0 = SortOrder.Ascending
+            If (lvReport.SortDirection = SortOrder.None) Then
+                lvReport.SortDirection = SortOrder.Ascending
             End If
-        ElseIf (lvReport.sortOrder_0 = SortOrder.Ascending) Then
-            lvReport.sortOrder_0 = SortOrder.Descending
+        ElseIf (lvReport.SortDirection = SortOrder.Ascending) Then
+            lvReport.SortDirection = SortOrder.Descending
         Else
-            lvReport.sortOrder_0 = SortOrder.Ascending
+            lvReport.SortDirection = SortOrder.Ascending
         End If
         ' A new comparer is assigned on every click, which makes the ListView re-sort.
-        lvReport.ListViewItemSorter = New ListViewItemComparer(e.Column, lvReport.sortOrder_0, lvReport)
+        lvReport.ListViewItemSorter = New ListViewItemComparer(e.Column, lvReport.SortDirection, lvReport)
     End Sub
 
     Private Sub lvReport_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles lvReport.KeyDown

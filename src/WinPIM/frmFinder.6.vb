@@ -327,7 +327,7 @@ Partial Friend Class frmFinder
         dbcontact_0.OpenMap(dbcontact_0.GetField(59), dbcontact_0.GetField(57), dbcontact_0.GetField(56), dbcontact_0.GetField(55), dbcontact_0.GetField(58))
     End Sub
 
-    Private Sub lvReport_Event_0() Handles lvReport.Event_0
+    Private Sub lvReport_Event_0() Handles lvReport.SelectAllRequested
         Call method_52()
     End Sub
 

@@ -128,7 +128,7 @@ Partial Friend Class frmMain
             thread_0 = New Thread(AddressOf v)
             thread_0.Start(sendValue)
         End If
-        method_45(Class8.smethod_1(30131, lvMail.Items.Count, lvMail.method_9(), ""))
+        method_45(Class8.smethod_1(30131, lvMail.Items.Count, lvMail.GetNativeMessageResult(), ""))
 
     End Sub
 

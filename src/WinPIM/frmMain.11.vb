@@ -327,7 +327,7 @@ Partial Friend Class frmMain
 #Region "集成自lvmail"
 
     Private Sub method_207(ByVal sender As Object, ByVal e As System.Windows.Forms.ColumnClickEventArgs) Handles lvMail.ColumnClick
-        Me.method_208(Me.lvMail, e, Me.lvMail.int_3)
+        Me.method_208(Me.lvMail, e, Me.lvMail.SortColumn)
     End Sub
 
     ''' <summary>
@@ -345,16 +345,16 @@ Partial Friend Class frmMain
 
 
             int_25 = columnClickEventArgs_0.Column
-            If gclass0_0.sortOrder_0 = SortOrder.None Then gclass0_0.sortOrder_0 = SortOrder.Ascending
+            If gclass0_0.SortDirection = SortOrder.None Then gclass0_0.SortDirection = SortOrder.Ascending
         Else
-            If gclass0_0.sortOrder_0 <> SortOrder.Ascending Then
-                gclass0_0.sortOrder_0 = SortOrder.Ascending
+            If gclass0_0.SortDirection <> SortOrder.Ascending Then
+                gclass0_0.SortDirection = SortOrder.Ascending
             Else
-                gclass0_0.sortOrder_0 = SortOrder.Descending
+                gclass0_0.SortDirection = SortOrder.Descending
             End If
         End If
         If int_25 < 0 Then int_25 = 0
-        gclass0_0.ListViewItemSorter = New ListViewItemComparer(columnClickEventArgs_0.Column, gclass0_0.sortOrder_0, gclass0_0)
+        gclass0_0.ListViewItemSorter = New ListViewItemComparer(columnClickEventArgs_0.Column, gclass0_0.SortDirection, gclass0_0)
         WinPIM.Class5.smethod_110(gclass0_0, int_25)
         If string_47 <> "" Then
             gclass0_0.Items.Item(string_47).EnsureVisible()
@@ -422,7 +422,7 @@ Partial Friend Class frmMain
                 End If
             End If
         End If
-        Me.method_45(WinPIM.Class8.smethod_1(30131, CStr(Me.lvMail.Items.Count), CStr(Me.lvMail.method_9), ""))
+        Me.method_45(WinPIM.Class8.smethod_1(30131, CStr(Me.lvMail.Items.Count), CStr(Me.lvMail.GetNativeMessageResult), ""))
     End Sub
 #End Region
 
@@ -433,8 +433,8 @@ Partial Friend Class frmMain
         Dim i As Int32
         If Me.lvTask.FocusedItem IsNot Nothing Then string_47 = Me.lvTask.FocusedItem.Name
 
-        If e.Column <> Me.lvTask.int_3 Then
-            Me.lvTask.int_3 = e.Column
+        If e.Column <> Me.lvTask.SortColumn Then
+            Me.lvTask.SortColumn = e.Column
             ' class7_0.SortDirection holds the sort direction: 1 draws the UP icon and 2 draws DOWN. A new
             ' column keeps its direction, and 0 becomes 1.
             If Class5.class7_0.SortDirection = 0 Then
@@ -463,7 +463,7 @@ Partial Friend Class frmMain
                 Case Else
                     Continue For
             End Select
-            If i <> lvTask.int_3 Then
+            If i <> lvTask.SortColumn Then
                 If Me.lvTask.Columns.Item(i).ImageKey = "" Then
                     Continue For
                 Else

@@ -225,14 +225,14 @@ Partial Friend Class frmMain
 	End Sub
 	
 	''' <summary>
-	''' True only for the Enum1 modes const_5, const_8 or const_1, and only when lvTask.method_9 is
+	''' True only for the Enum1 modes const_5, const_8 or const_1, and only when lvTask.GetNativeMessageResult is
 	''' not 1 or the current task's Parent is 1. The caller then reloads with method_5 instead of
 	''' method_43.
 	''' </summary>
 	Private Function method_227() As Boolean
 		Dim isTopLevel As Boolean
 		
-		If lvTask.method_9 = 1 Then
+		If lvTask.GetNativeMessageResult = 1 Then
 			If Class5.dbtask_0.Parent = 1 Then
 				isTopLevel = True
 			End If
@@ -257,7 +257,7 @@ Partial Friend Class frmMain
 		
 		If short_116 = 7 Then
 			Call class7_0.RecordExists(int_12, -1, "")
-		ElseIf lvTask.method_9 > 0 Then 
+		ElseIf lvTask.GetNativeMessageResult > 0 Then 
 			Dim i As Short
 			
 			' Walking from the bottom, the subject comes from the lowest selected task. It is

@@ -180,7 +180,7 @@ Partial Friend Class frmMain
 
         Class5.class9_0.AddItem(Class5.dbmail_0.GetPointer())
 
-        method_45(Class8.smethod_1(30131, lvMail.Items.Count, lvMail.method_9(), ""))
+        method_45(Class8.smethod_1(30131, lvMail.Items.Count, lvMail.GetNativeMessageResult(), ""))
 
     End Sub
 

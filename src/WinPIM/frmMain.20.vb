@@ -255,7 +255,7 @@ Handles lvTime.MouseDown
 
         ' Runs for every mouse button, not only the right one, to refresh the status text with the
         ' item count.
-        method_45(Class8.smethod_1(30131, CStr(lvTime.Items.Count), CStr(lvTime.method_9), ""))
+        method_45(Class8.smethod_1(30131, CStr(lvTime.Items.Count), CStr(lvTime.GetNativeMessageResult), ""))
     End Sub
 
 #End Region

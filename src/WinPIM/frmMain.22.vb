@@ -224,13 +224,13 @@ Partial Class frmMain
         ' The focused row's current category text preselects the dialog.
         If lvMail.FocusedItem.SubItems.Count > i Then cats = lvMail.FocusedItem.SubItems.Item(i).Text
 
-        ' After a confirmed choice, the focused record is written directly. When lvMail.method_9()
+        ' After a confirmed choice, the focused record is written directly. When lvMail.GetNativeMessageResult()
         ' returns 1, the selection-wide update below is skipped.
         If common_0.SelectCategory(Class5.dbmail_0, cats) Then
             Class5.dbmail_0.SetPointer(lvMail.FocusedItem.Tag)
             Class5.dbmail_0.SetField(DBMail.EMailFields.Categories, cats)
             Class5.dbmail_0.Update(lvMail.FocusedItem.Tag, "", Nothing)
-            If lvMail.method_9() = 1 Then Exit Sub
+            If lvMail.GetNativeMessageResult() = 1 Then Exit Sub
         End If
 
         CategoryAdd(cats)
@@ -617,11 +617,11 @@ Partial Class frmMain
         Select Case Class5.short_116
             Case Is < 7
                 ' Renaming is delegated to the tree of the active view.
-                tvTreeView.method_2()
+                tvTreeView.StartNodeEdit()
             Case 11
-                tvInfo.method_2()
+                tvInfo.StartNodeEdit()
             Case 13
-                tvMail.method_2()
+                tvMail.StartNodeEdit()
 
         End Select
     End Sub

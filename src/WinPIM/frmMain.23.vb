@@ -64,7 +64,7 @@ Partial Friend Class frmMain
         If lvListView.FocusedItem IsNot Nothing Then
             lvCodeToId(lvListView.FocusedItem.Name, FocusID)
             Class5.dbcontact_0.ShowRelation(Class5.dbcontact_0.Query("select UID from main where rowid=" & FocusID))
-        ElseIf lvListView.SelectedCount() > 0 Then
+        ElseIf lvListView.GetNativeMessageResult() > 0 Then
             lvCodeToId(lvListView.SelectedItems(0).Name, lvIndex)
             Class5.dbcontact_0.ShowRelation(Class5.dbcontact_0.Query("select UID from main where rowid=" & lvIndex))
         Else
@@ -276,10 +276,10 @@ Partial Friend Class frmMain
     Private Sub lvNav_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles lvNav.MouseClick
         ' The clicked entry jumps the main list. Its selection is cleared so the same entry can be
         ' clicked again.
-        If e.Button = MouseButtons.Left And lvNav.SelectedCount() > 0 Then
+        If e.Button = MouseButtons.Left And lvNav.GetNativeMessageResult() > 0 Then
             lvListView.TranslateIDFind(lvNav.SelectedItems(0).Text)
             ' SelectedCount is used as a Boolean here, so any nonzero count opens the item.
-            If lvListView.SelectedCount() Then lvListView_Click(lvListView.SelectedItems(0))
+            If lvListView.GetNativeMessageResult() Then lvListView_Click(lvListView.SelectedItems(0))
             lvNav.SelectedItems(0).Selected = False
         End If
     End Sub
@@ -292,7 +292,7 @@ Partial Friend Class frmMain
     ''' Hovering clears any selection so lvNav never keeps a highlighted entry.
     ''' </summary>
     Private Sub lvNav_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles lvNav.MouseMove
-        If lvNav.SelectedCount() > 0 Then
+        If lvNav.GetNativeMessageResult() > 0 Then
             lvNav.SelectedItems(0).Selected = False
         End If
     End Sub

@@ -443,21 +443,21 @@ Partial Class frmMain
 
     End Sub
 
-    Private Sub method_429() Handles lvListView.Event_0
+    Private Sub method_429() Handles lvListView.SelectAllRequested
 
-        method_45(Class8.smethod_1(30131, lvListView.Items.Count, lvListView.method_9(), ""))
-
-    End Sub
-
-    Private Sub method_430() Handles lvInfo.Event_0
-
-        method_45(Class8.smethod_1(30131, lvInfo.Items.Count, lvInfo.method_9(), ""))
+        method_45(Class8.smethod_1(30131, lvListView.Items.Count, lvListView.GetNativeMessageResult(), ""))
 
     End Sub
 
-    Private Sub method_431() Handles lvMail.Event_0
+    Private Sub method_430() Handles lvInfo.SelectAllRequested
 
-        method_45(Class8.smethod_1(30131, lvMail.Items.Count, lvMail.method_9(), ""))
+        method_45(Class8.smethod_1(30131, lvInfo.Items.Count, lvInfo.GetNativeMessageResult(), ""))
+
+    End Sub
+
+    Private Sub method_431() Handles lvMail.SelectAllRequested
+
+        method_45(Class8.smethod_1(30131, lvMail.Items.Count, lvMail.GetNativeMessageResult(), ""))
 
     End Sub
 
@@ -561,19 +561,19 @@ Partial Class frmMain
 
         End If
 
-        method_45(Class8.smethod_1(30131, lvTask.Items.Count, lvTask.method_9(), ""))
+        method_45(Class8.smethod_1(30131, lvTask.Items.Count, lvTask.GetNativeMessageResult(), ""))
 
     End Sub
 
-    Private Sub method_433() Handles lvTask.Event_0
+    Private Sub method_433() Handles lvTask.SelectAllRequested
 
-        method_45(Class8.smethod_1(30131, lvTask.Items.Count, lvTask.method_9(), ""))
+        method_45(Class8.smethod_1(30131, lvTask.Items.Count, lvTask.GetNativeMessageResult(), ""))
 
     End Sub
 
-    Private Sub method_434() Handles lvTime.Event_0
+    Private Sub method_434() Handles lvTime.SelectAllRequested
 
-        method_45(Class8.smethod_1(30131, lvTime.Items.Count, lvTime.method_9(), ""))
+        method_45(Class8.smethod_1(30131, lvTime.Items.Count, lvTime.GetNativeMessageResult(), ""))
 
     End Sub
 

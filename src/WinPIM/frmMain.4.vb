@@ -122,8 +122,8 @@ Partial Friend Class frmMain
         End If
         Class5.smethod_87("Memo", sPrefix & "ColumnsWidth", sColumnsWidth)
         Class5.smethod_87("Memo", sPrefix & "ColumnsOrder", sColumnsOrder)
-        Class5.smethod_87("Memo", sPrefix & "SortIndex", lvInfo.int_3)
-        Class5.smethod_87("Memo", sPrefix & "SortOrder", lvInfo.sortOrder_0)
+        Class5.smethod_87("Memo", sPrefix & "SortIndex", lvInfo.SortColumn)
+        Class5.smethod_87("Memo", sPrefix & "SortOrder", lvInfo.SortDirection)
     End Sub
 
     Private Sub SavePanelSize()
@@ -236,7 +236,7 @@ Partial Friend Class frmMain
                 Dim strArray() As String = Split(CStr(lviItem.Tag), "_")
                 method_154(CInt(strArray(0)), False)
             End If
-            method_45(Class8.smethod_1(30131, CStr(lvInfo.Items.Count), CStr(lvInfo.method_9()), ""))
+            method_45(Class8.smethod_1(30131, CStr(lvInfo.Items.Count), CStr(lvInfo.GetNativeMessageResult()), ""))
             Button_33.Enabled = True
             Button_37.Enabled = True
         End If
@@ -470,7 +470,7 @@ Partial Friend Class frmMain
             End If
         End With
         method_32()
-        lvInfo.sortOrder_0 = SortOrder.Descending
+        lvInfo.SortDirection = SortOrder.Descending
         If CBool(Class5.smethod_86("Memo", "ToolTips", 1)) Then
             cTT.SetToolTip(lvInfo, " ")
         Else

@@ -414,7 +414,7 @@ Partial Friend Class frmMain
         End If
 
         ' Runs on every click, including clicks on empty space.
-        MainStatusLabel(Class8.smethod_1(30131, lvListView.Items.Count, lvListView.GetCheckedCount(), ""))
+        MainStatusLabel(Class8.smethod_1(30131, lvListView.Items.Count, lvListView.GetNativeMessageResult(), ""))
 
     End Sub
 

@@ -413,7 +413,7 @@ m2:
     End Sub
 
     Private Sub method_128(ByVal sender As Object, ByVal e As System.Windows.Forms.ColumnClickEventArgs) Handles lvInfo.ColumnClick
-        method_208(lvInfo, e, lvInfo.int_3)
+        method_208(lvInfo, e, lvInfo.SortColumn)
     End Sub
 
     Private Sub method_129(ByVal sender As Object, ByVal e As System.Windows.Forms.ItemDragEventArgs) Handles lvInfo.ItemDrag

@@ -366,7 +366,7 @@ Partial Class frmMain
         SaveSearchHistory(Class5.string_32)
 
         If Class5.gclass0_0 IsNot Nothing Then
-            ShowStatusBarMessage(Class8.smethod_1(30131, Class5.gclass0_0.Items.Count, Class5.gclass0_0.SelectedItemsCount(), ""))
+            ShowStatusBarMessage(Class8.smethod_1(30131, Class5.gclass0_0.Items.Count, Class5.gclass0_0.GetNativeMessageResult(), ""))
         End If
     End Sub
 
@@ -388,7 +388,7 @@ Partial Class frmMain
                 Class5.common_0.PlaySound(WinPIM15.Common.YQSound.Delete, 1)
                 Exit Sub
             End If
-        ElseIf lvInfo.SelectedItemsCount() <> 0 Then
+        ElseIf lvInfo.GetNativeMessageResult() <> 0 Then
             GetSelectedNoteIds(lvInfo, sIds, sFolders, sMsg)
             If sIds <> "" Then
                 Class5.class13_0.Delete(sIds, -1, sMsg)

@@ -177,13 +177,13 @@ Partial Friend Class frmMain
                         If .KeyCode = Keys.Up Then   'up
                             ' The direction is swapped for a descending sort, so Up always moves
                             ' the same way through the list as shown.
-                            If Class5.gclass0_0.sortOrder_0 <> SortOrder.Ascending Then
+                            If Class5.gclass0_0.SortDirection <> SortOrder.Ascending Then
                                 iResult = 1
                             Else
                                 iResult = 0
                             End If
                         Else    'down
-                            If Class5.gclass0_0.sortOrder_0 <> SortOrder.Ascending Then
+                            If Class5.gclass0_0.SortDirection <> SortOrder.Ascending Then
                                 iResult = 0
                             Else
                                 iResult = 1

@@ -141,17 +141,17 @@ next_account:
         ' Clicking the same column flips the order. A new column keeps the current order and only
         ' turns None into Ascending.
         If e.Column = lLastSelected Then
-            If lvItems.CurrentSortOrder = SortOrder.Ascending Then
-                lvItems.CurrentSortOrder = SortOrder.Descending
+            If lvItems.SortDirection = SortOrder.Ascending Then
+                lvItems.SortDirection = SortOrder.Descending
             Else
-                lvItems.CurrentSortOrder = SortOrder.Ascending
+                lvItems.SortDirection = SortOrder.Ascending
             End If
         Else
             lLastSelected = e.Column
-            If lvItems.CurrentSortOrder = SortOrder.None Then lvItems.CurrentSortOrder = SortOrder.Ascending
+            If lvItems.SortDirection = SortOrder.None Then lvItems.SortDirection = SortOrder.Ascending
         End If
 
-        lvItems.ListViewItemSorter = New WinPIM15.ListViewItemComparer(e.Column, lvItems.CurrentSortOrder, lvItems)
+        lvItems.ListViewItemSorter = New WinPIM15.ListViewItemComparer(e.Column, lvItems.SortDirection, lvItems)
         Class5.smethod_110(lvItems, CShort(lLastSelected))
 
         If backupkey <> "" Then

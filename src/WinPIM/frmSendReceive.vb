@@ -423,7 +423,7 @@ Partial Friend Class frmSendReceive
 	Private Sub FillRemoteList(ByVal iMode As Integer, ByVal iMaxCount As Integer)
 		Dim sUIDLList As String
 		Dim iCount As Integer
-		My.Forms.frmRemote.lvItems.BeginLoad()
+		My.Forms.frmRemote.lvItems.BeginBatchUpdate()
 		Dim cIndex As New Collection
 		Dim oItems As System.Windows.Forms.ListView.ListViewItemCollection = My.Forms.frmRemote.lvItems.Items
 		Dim aItems() As System.Windows.Forms.ListViewItem
@@ -516,7 +516,7 @@ Partial Friend Class frmSendReceive
 
 		My.Forms.frmRemote.lvItems.Items.AddRange(aItems)
 		My.Forms.frmRemote.UpdateStatus()
-		My.Forms.frmRemote.lvItems.EndLoad()
+		My.Forms.frmRemote.lvItems.EndBatchUpdate()
 	End Sub
 
 	Private Sub InstallMail(ByVal msData As MemoryStream, ByVal sUIDL As String)
