@@ -5,7 +5,16 @@ Public Class CountedTreeView
     Const TVM_SETEXTENDEDSTYLE = 4396
     Const TVS_EX_DOUBLEBUFFER = 4
 
-    Private Declare Function SendMessageA Lib "User32" (ByVal hWnd As IntPtr, ByVal m As Integer, ByVal wParam As IntPtr, ByVal lParam As IntPtr) As IntPtr
+    ''' <summary>
+    ''' Handles the one message this class sends, TVM_SETEXTENDEDSTYLE for TVS_EX_DOUBLEBUFFER, through
+    ''' the control's own double buffering (user32 is not there under Mono).
+    ''' </summary>
+    Private Function SendMessageA(ByVal hWnd As IntPtr, ByVal m As Integer, ByVal wParam As IntPtr, ByVal lParam As IntPtr) As IntPtr
+        If m = TVM_SETEXTENDEDSTYLE AndAlso (wParam.ToInt32() And TVS_EX_DOUBLEBUFFER) <> 0 Then
+            DoubleBuffered = (lParam.ToInt32() And TVS_EX_DOUBLEBUFFER) <> 0
+        End If
+        Return IntPtr.Zero
+    End Function
 
     Protected Overrides Sub OnHandleCreated(e As System.EventArgs)
         ' The extended style is set before the base handler runs; wParam is the mask of styles to
@@ -115,14 +124,14 @@ Public Class CountedTreeView
         If SelectedNode.Name = e.Node.Name Or e.Node.Checked = True Then
             If e.Node.Name Like "T_*" And e.Node.Name.Length > 2 Then
                 If e.Node.Checked Then
-                    SB = New SolidBrush(My.Forms.MainForm.uiControls.Renderer.ColorTable.RibbonChunkTextArea2)
+                    SB = New SolidBrush(My.Forms.frmMain.RibbonManager_0.Renderer.ColorTable.RibbonChunkTextArea2)
                 Else
                     SB = New SolidBrush(e.Node.BackColor)
                 End If
             ElseIf Me.Focused Then
-                SB = New SolidBrush(My.Forms.MainForm.uiControls.Renderer.ColorTable.RibbonChunkTextArea2)
+                SB = New SolidBrush(My.Forms.frmMain.RibbonManager_0.Renderer.ColorTable.RibbonChunkTextArea2)
             Else
-                SB = New SolidBrush(My.Forms.MainForm.uiControls.Renderer.ColorTable.ScrollButtonDisabledBackground)
+                SB = New SolidBrush(My.Forms.frmMain.RibbonManager_0.Renderer.ColorTable.ScrollButtonDisabledBackground)
             End If
         ElseIf e.Node.BackColor.ToArgb = 0 Then
             SB = New SolidBrush(MyBase.BackColor)
@@ -132,7 +141,7 @@ Public Class CountedTreeView
         e.Graphics.FillRectangle(SB, e.Bounds)
 
         If e.State = TreeNodeStates.Hot Then
-            e.Graphics.DrawRectangle(New Pen(My.Forms.MainForm.uiControls.Renderer.ColorTable.ButtonGroupEdge2), e.Bounds.X + 1, e.Bounds.Y, e.Bounds.Width - 3, e.Bounds.Height - 1)
+            e.Graphics.DrawRectangle(New Pen(My.Forms.frmMain.RibbonManager_0.Renderer.ColorTable.ButtonGroupEdge2), e.Bounds.X + 1, e.Bounds.Y, e.Bounds.Width - 3, e.Bounds.Height - 1)
 
         End If
 
