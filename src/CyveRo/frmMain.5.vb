@@ -473,14 +473,14 @@ Partial Friend Class frmMain
         End With
     End Sub
 
-    Private Sub method_398(ByVal message As String, ByVal percent As Integer) Handles GClass2_0.Event_1
+    Private Sub method_398(ByVal message As String, ByVal percent As Integer) Handles GClass2_0.SyncProgress
         ' Progress of 0 or less is never reported, and its message is dropped as well.
         If percent > 0 Then
             BackgroundWorker_1.ReportProgress(percent, message)
         End If
     End Sub
 
-    Private Sub method_399(ByVal signal As Short, ByVal source As Short, ByVal values As String()) Handles Class10_0.Event_0
+    Private Sub method_399(ByVal signal As Short, ByVal source As Short, ByVal values As String()) Handles Class10_0.Progress
         ' Invoke runs delegate0_0 on the form's thread and blocks until it returns. The source
         ' argument is not passed on.
         Invoke(delegate0_0, signal, values)

@@ -380,7 +380,7 @@ Partial Friend Class frmMain
             GClass2_0.StartSync(Replace(sTaskCmd, "cloud", ""))
         Else
             If InStr(sTaskCmd, "outlook") Then
-                Class14_0.DoSync(1, Replace(sTaskCmd, "outlook", ""))
+                Class14_0.RunSync(1, Replace(sTaskCmd, "outlook", ""))
             End If
             If InStr(sTaskCmd, "folder") Then
                 CFolderSync_0.StartSync(Replace(sTaskCmd, "folder", ""))

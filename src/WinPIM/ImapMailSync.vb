@@ -74,6 +74,53 @@ Class ImapMailSync
     End Sub
 
 
+    Public Sub MoveMessages(ByVal sUniqList As String, ByVal sSockFolder As String, ByVal iParentKey As Short)
+        ' Takes the messages off the server folder: flagged deleted, then purged. The caller keeps
+        ' them in the local Deleted folder.
+        lIMAP_iAccount_Last = iParentKey
+        On Error Resume Next
+        If Not EnsureConnected(sSockFolder) Then Exit Sub
+
+        IMAPS.SetMessageFlags(IMAP_Messages(sUniqList), ImapFlagAction.Add, ImapMessageFlags.Deleted)
+        IMAPS.Purge()
+    End Sub
+
+
+    Public Sub CopyMessages(ByVal sUniqList As String, ByVal sSockFolder As String, ByVal sTargetFolder As String, ByVal iParentKey As Short)
+        ' Copies the messages to the target server folder, then takes them off the source folder
+        ' (the callers delete their local rows). A failed copy leaves the source as it was.
+        lIMAP_iAccount_Last = iParentKey
+        On Error Resume Next
+        If Not EnsureConnected(sSockFolder) Then Exit Sub
+
+        Err.Clear()
+        IMAPS.CopyMessage(IMAP_Messages(sUniqList), sTargetFolder)
+        If Err.Number <> 0 Then Exit Sub
+        IMAPS.SetMessageFlags(IMAP_Messages(sUniqList), ImapFlagAction.Add, ImapMessageFlags.Deleted)
+        IMAPS.Purge()
+    End Sub
+
+
+    Public Sub DownloadMessage(ByVal sUID As String, ByVal lTotalSize As Long, ByVal sFolder As String, ByVal iParentKey As Short, ByVal worker As System.ComponentModel.BackgroundWorker, ByVal lStart As Long)
+        ' Fetches one message into the stream that GetDataStream returns (Nothing when it fails).
+        ' Progress counts the bytes of the whole run against lTotalSize.
+        lIMAP_iAccount_Last = iParentKey
+        msDock_MsgData = Nothing
+        On Error Resume Next
+        If Not EnsureConnected(sFolder) Then Exit Sub
+
+        lDock_MsgSize = lTotalSize
+        lDock_MsgStart = lStart
+        bgw = worker
+        Err.Clear()
+        Dim ms As New MemoryStream
+        IMAPS.GetMessage(sUID, ms)
+        If Err.Number <> 0 Then Exit Sub
+        ms.Position = 0
+        msDock_MsgData = ms
+    End Sub
+
+
     Public Function CreateFolder(ByVal sFolderKey As String, ByVal iParentKey As Short) As Boolean
         lIMAP_iAccount_Last = iParentKey
 

@@ -201,10 +201,10 @@ Partial Friend Class frmMain
 
     Private Sub method_277(ByVal string_5 As String())
         Class10_0 = New ImapMailSync()
-        ' The "header" transaction covers all writes made by method_11.
+        ' The "header" transaction covers all writes made by SyncMessages.
         Class5.dbmail_0.BeginTransaction("header")
         ' Expects three parts, the second convertible to Short and the third to Integer.
-        Class10_0.method_11(string_5(0), CShort(string_5(1)), CInt(string_5(2)), False)
+        Class10_0.SyncMessages(string_5(0), CShort(string_5(1)), CInt(string_5(2)), False)
         Class5.dbmail_0.Commit("header")
     End Sub
 
@@ -229,7 +229,7 @@ Partial Friend Class frmMain
                 ' The first element is compared as a number, and the command data is in the second
                 ' element.
                 Case 9
-                    Class10_0.method_14(string_5(1))
+                    Class10_0.SaveMessage(string_5(1))
                 Case 7
                     ' The UIDs are separated by null characters, and each list item is keyed "C_"
                     ' plus its UID.
@@ -311,7 +311,7 @@ Partial Friend Class frmMain
                         ID = Class5.class9_0.GetFolderName()
                         ' The remote folder call runs first. If it fails, the local row and tree
                         ' node are kept and the error is shown.
-                        If Not class10_1.method_2(ID, Class5.class9_0.GetAccountNumber(Nothing)) Then
+                        If Not class10_1.DeleteFolder(ID, Class5.class9_0.GetAccountNumber(Nothing)) Then
                             MsgBox(Err.Description, MsgBoxStyle.Exclamation)
                             Exit Sub
                         End If

@@ -609,22 +609,22 @@ L0:
     End Sub
 
     ''' <summary>
-    ''' Runs on its own thread with a new Class10 and sets the Rebex IMAP Seen flag, using the
+    ''' Runs on its own thread with a new ImapMailSync and sets the Rebex IMAP Seen flag, using the
     ''' values stored by TimerMail_Tick.
     ''' </summary>
     Private Sub method_358()
         Dim x As New ImapMailSync
-        x.method_3(string_0, string_1, int_1, Rebex.Net.ImapMessageFlags.Seen, short_1)
+        x.SetMessageFlags(string_0, string_1, int_1, Rebex.Net.ImapMessageFlags.Seen, short_1)
     End Sub
 
     Private Sub method_359()
         Dim x As New ImapMailSync
-        x.method_8(string_1, string_0, short_1)
+        x.MoveMessages(string_1, string_0, short_1)
     End Sub
 
     Private Sub method_360()
         Dim x As New ImapMailSync
-        x.method_7(string_1, string_0, string_2, short_1)
+        x.CopyMessages(string_1, string_0, string_2, short_1)
     End Sub
 
     Private Sub Popup_1_BeforePopup(ByVal sender As System.Object, ByVal e As Divelements.SandRibbon.BeforePopupEventArgs) Handles Popup_1.BeforePopup

@@ -93,11 +93,11 @@ Partial Friend Class frmMain
         If CSyncNet_0.bIsBusy Then
             CSyncNet_0.StopSync()
         End If
-        If GClass2_0.bool_0 Then
-            GClass2_0.method_0()
+        If GClass2_0.SyncRunning Then
+            GClass2_0.StopSync()
         End If
-        If Class14_0.bool_1 Then
-            Class14_0.method_29()
+        If Class14_0._isRunning Then
+            Class14_0.Reset()
         End If
         If CFolderSync_0.bIsBusy Then
             CFolderSync_0.StopSync()

@@ -563,11 +563,11 @@ Partial Friend Class frmSendReceive
 			If GetSetting("MailAccount" & iAccount, "Sync" & au(1), CStr(1)) <> 2 Then
 				iFolderId = Class5.dbmail_0.GetFolderId(au(1), sAccountUIDL, CShort(iAccount))
 				Dim sFolder As String = au(1)
-				If Not cIMAPHeader.SyncFolder(sFolder, CShort(aAccounts(iAccountId).iAccount), iFolderId, True) Then
+				If Not cIMAPHeader.SyncMessages(sFolder, CShort(aAccounts(iAccountId).iAccount), iFolderId, True) Then
 					bError = True
 				End If
 
-				Dim sList As String = cIMAPHeader.GetNewMailList()
+				Dim sList As String = cIMAPHeader.GetEntries()
 				If sList <> "" Then
 					au = Split(sList, vbTab)
 					For iPos = 0 To UBound(au) Step 4
@@ -583,8 +583,8 @@ Partial Friend Class frmSendReceive
 						If bCancelSendReceive Then Return
 						ShowStatus(Class8.smethod_1(32054, CStr(iPos / 4 + 1), CStr((UBound(au) + 1) / 4) & ", " & FormatSize(CLng(au(iPos))) & "/" & FormatSize(lTotalSize), ""))
 						cIMAPHeader.DownloadMessage(au(iPos + 1), lTotalSize, sFolder, CShort(iAccount), Nothing, 0)
-						If cIMAPHeader.GetMessageStream() IsNot Nothing Then
-							ms = cIMAPHeader.GetMessageStream()
+						If cIMAPHeader.GetDataStream() IsNot Nothing Then
+							ms = cIMAPHeader.GetDataStream()
 							bWaitInstall = True
 							Me.Invoke(dUpdate, 0, New String() {CStr(1), au(iPos + 2), au(iPos + 1), au(iPos + 3)})
 							Do While bWaitInstall
@@ -595,7 +595,7 @@ Partial Friend Class frmSendReceive
 				End If
 			Else
 				ShowStatus(Class8.smethod_2(32311))
-				If Not cIMAPHeader.SyncFolder(au(1), CShort(aAccounts(iAccountId).iAccount), Class5.dbmail_0.GetFolderId(au(1), sAccountUIDL, CShort(iAccount)), False) Then
+				If Not cIMAPHeader.SyncMessages(au(1), CShort(aAccounts(iAccountId).iAccount), Class5.dbmail_0.GetFolderId(au(1), sAccountUIDL, CShort(iAccount)), False) Then
 					bError = True
 				End If
 			End If
