@@ -1083,6 +1083,251 @@ Namespace WinPIM
 			switchFinished()
 		End Sub
 
+		''' <summary>
+		''' Readies one item type: its database, the direction (SyncAction: 0 both ways, 1 from
+		''' Outlook, 2 to Outlook), the OLSync columns and the organizer rows. Rows not linked to an
+		''' Outlook item go into hash2 (ROWID both as key and value) for syncMainItems. The
+		''' "outlook" transaction is committed by switchFinished.
+		''' </summary>
+		Private Sub prepareSync()
+			Select Case iSyncType
+				Case 1
+					m_rs = Class5.dbcontact_0
+				Case 2
+					m_rs = Class5.dbappointment_0
+				Case 3
+					m_rs = Class5.dbtask_0
+				Case 4
+					m_rs = Class5.dbnote_0
+			End Select
+			enumOperation = CType(CInt(Class5.smethod_86("SyncOutlook", "SyncAction", 0)), SyncDirection)
+			hash.Clear()
+			hash2.Clear()
+			hash3.Clear()
+			bFounded = False
+			m_rs.BeginTransaction("outlook")
+			checkSyncFields()
+			loadMainItems(1)
+
+			Dim linked As New ArrayList(hash3.Values)
+			For Each sRow As String In hash.Values
+				If Not linked.Contains(sRow) And Not hash2.Contains(sRow) Then hash2.Add(sRow, sRow)
+			Next
+		End Sub
+
+		''' <summary>
+		''' The number of Chr(0) fields of one Outlook item string, its EntryID being the last.
+		''' </summary>
+		Private Function getItemWidth() As Integer
+			Select Case iSyncType
+				Case 1
+					Return 43
+				Case 2
+					Return 12
+				Case 3
+					Return 17
+				Case Else
+					Return 3
+			End Select
+		End Function
+
+		''' <summary>
+		''' sChanged holds OLSync values whose Outlook item is gone while the organizer row is kept;
+		''' each row gets a new Outlook item. Notes only come from Outlook (they have no tag).
+		''' </summary>
+		Private Sub syncChangedItems(ByVal sChanged As String)
+			If sChanged = "" Or iSyncType = 4 Then Exit Sub
+			Dim arrID As Object = Split(sChanged, Chr(0))
+			Dim iIdx As Integer
+			For iIdx = 0 To UBound(arrID)
+				If findFromHashtable(hash3, arrID(iIdx)) Then exportItem(hash3(arrID(iIdx)))
+			Next
+		End Sub
+
+		''' <summary>
+		''' sList holds the ROWIDs of organizer rows with no Outlook item yet. A row equal to an
+		''' Outlook item (the same "/" tag, as GetItemPath gives it) is linked to it; the others get
+		''' a new Outlook item.
+		''' </summary>
+		Private Sub syncMainItems(ByVal sList As String)
+			If sList = "" Or iSyncType = 4 Then Exit Sub
+			Dim hashOutlook As New Hashtable
+			Dim arrID As Object = Split(m_strOutlookItemId, Chr(0))
+			Dim iIdx As Integer
+			Dim sTag As String
+			For iIdx = 0 To UBound(arrID)
+				If arrID(iIdx) <> "" Then sTag = GetItemPath(arrID(iIdx))
+				If sTag <> "" AndAlso Not hashOutlook.Contains(sTag) Then hashOutlook.Add(sTag, arrID(iIdx))
+			Next
+
+			arrID = Split(sList, Chr(0))
+			For iIdx = 0 To UBound(arrID)
+				backupCurrentItem(arrID(iIdx))
+				sTag = makeItemTag(True)
+				If hashOutlook.Contains(sTag) Then
+					padOutlookItemTag(hashOutlook(sTag))
+				Else
+					exportItem(arrID(iIdx))
+				End If
+			Next
+		End Sub
+
+		Private Sub exportItem(ByVal sRow As String)
+			backupCurrentItem(sRow)
+			Dim objItem As Object = m_objFolder.Items.Add()
+			writeOutlookItem(objItem)
+			padOutlookItemTag(objItem.EntryID)
+		End Sub
+
+		''' <summary>
+		''' Writes the current organizer record into the Outlook item and saves it. The organizer's
+		''' Chr(0) tag has the layout of the Outlook item string.
+		''' </summary>
+		Private Sub writeOutlookItem(ByVal objItem As Object)
+			Dim objOrg As Object = Split(makeItemTag(False), Chr(0))
+			Dim iPointer As Integer
+			Select Case iSyncType
+				Case 1
+					setOutlookContact(objItem, objOrg, iPointer)
+				Case 2
+					objItem.Subject = objOrg(0)
+					objItem.Start = CDate(objOrg(1))
+					objItem.End = CDate(objOrg(2))
+					objItem.Location = objOrg(3)
+					objItem.ReminderSet = objOrg(4) <> ""
+					If objOrg(4) <> "" Then objItem.ReminderMinutesBeforeStart = CInt(objOrg(4))
+					objItem.Categories = objOrg(5)
+					setOutlookRecurrence(objItem, objOrg, 6)
+					objItem.Body = objOrg(10)
+					objItem.Save()
+				Case 3
+					objItem.Subject = objOrg(0)
+					objItem.Categories = objOrg(1)
+					If objOrg(2) <> "" Then objItem.StartDate = CDate(objOrg(2))
+					If objOrg(3) <> "" Then objItem.DueDate = CDate(objOrg(3))
+					If objOrg(4) <> "" Then objItem.DateCompleted = CDate(objOrg(4))
+					objItem.Importance = CInt(Val(objOrg(5)))
+					objItem.ReminderSet = objOrg(6) <> ""
+					If objOrg(6) <> "" Then objItem.ReminderTime = CDate(objOrg(6))
+					objItem.Complete = (Val(objOrg(7)) = 2)
+					setOutlookRecurrence(objItem, objOrg, 9)
+					objItem.Body = objOrg(15)
+					objItem.Save()
+			End Select
+		End Sub
+
+		''' <summary>
+		''' From the organizer's type (1 daily, 2 weekly, 3 monthly, 4 yearly), end date, day mask
+		''' (already in Outlook's order for weekly) and interval at iPointer.
+		''' </summary>
+		Private Sub setOutlookRecurrence(ByVal objItem As Object, ByRef objOrg As Object, ByVal iPointer As Integer)
+			If Val(objOrg(iPointer)) <= 0 Then
+				If objItem.IsRecurring Then objItem.ClearRecurrencePattern()
+				Exit Sub
+			End If
+			Dim objPattern As Object = objItem.GetRecurrencePattern()
+			Select Case Val(objOrg(iPointer))
+				Case 1
+					objPattern.RecurrenceType = 0
+				Case 2
+					objPattern.RecurrenceType = 1
+					objPattern.DayOfWeekMask = CInt(Val(objOrg(iPointer + 2)))
+				Case 3
+					objPattern.RecurrenceType = IIf(Val(objOrg(iPointer + 2)) = 0, 2, 3)
+				Case 4
+					objPattern.RecurrenceType = IIf(Val(objOrg(iPointer + 2)) = 1, 6, 5)
+			End Select
+			If Val(objOrg(iPointer + 3)) > 0 Then objPattern.Interval = CInt(Val(objOrg(iPointer + 3)))
+			If objOrg(iPointer + 1) <> "" Then objPattern.PatternEndDate = CDate(objOrg(iPointer + 1))
+		End Sub
+
+		''' <summary>
+		''' Handles the Outlook items already linked to an organizer row and returns the others. A
+		''' linked item changed in Outlook updates the row (updateItem); a row changed in the
+		''' organizer only updates the Outlook item, except when syncing from Outlook. bFounded
+		''' tells that every item was linked.
+		''' </summary>
+		Private Function filterOutlookItems(ByVal sItems As String) As String
+			If sItems = "" Then
+				bFounded = True
+				Return ""
+			End If
+			Dim objOrg As Object = Split(sItems, Chr(0))
+			Dim iWidth As Integer = getItemWidth()
+			Dim iPointer As Integer
+			Dim sEntryID As String
+			Dim sStored As String
+			Dim sb As New StringBuilder
+
+			For iPointer = 0 To UBound(objOrg) - iWidth + 1 Step iWidth
+				sEntryID = objOrg(iPointer + iWidth - 1)
+				If findFromHashtable(hash3, sEntryID) Then
+					backupCurrentItem(hash3(sEntryID))
+					sStored = getFieldItem(m_iMaxReverse)
+					If getCurTime(objOrg, iPointer, iWidth - 1) <> sStored Then
+						updateItem(objOrg, iPointer)
+					ElseIf iSyncType <> 4 AndAlso enumOperation <> SyncDirection.ToOutlook Then
+						m_icrc.CalculateBytes(Encoding.Default.GetBytes(makeItemTag(True)))
+						If CStr(m_icrc.Value) <> sStored Then
+							writeOutlookItem(m_nameSpace.GetItemFromID(sEntryID))
+							padOutlookItemTag(sEntryID)
+						End If
+					End If
+				Else
+					If sb.Length <> 0 Then sb.Append(Chr(0))
+					sb.Append(Join(getRange(objOrg, iPointer, iWidth), Chr(0)))
+				End If
+			Next
+
+			bFounded = (sb.Length = 0)
+			Return sb.ToString()
+		End Function
+
+		Private Function getRange(ByRef objOrg As Object, ByVal iPointer As Integer, ByVal iLength As Integer) As String()
+			Dim arrItem(iLength - 1) As String
+			Dim iL As Integer
+			For iL = 0 To iLength - 1
+				arrItem(iL) = objOrg(iPointer + iL)
+			Next
+			Return arrItem
+		End Function
+
+		''' <summary>
+		''' Of the Outlook items not linked yet, one equal to an organizer row (the same "/" tag) is
+		''' linked to that row. The rest are returned for import, except when syncing to Outlook.
+		''' </summary>
+		Private Function findNewItems(ByVal sItems As String) As String
+			Dim objOrg As Object = Split(sItems, Chr(0))
+			Dim iWidth As Integer = getItemWidth()
+			Dim iPointer As Integer
+			Dim sTag As String
+			Dim sb As New StringBuilder
+
+			For iPointer = 0 To UBound(objOrg) - iWidth + 1 Step iWidth
+				sTag = Join(getRange(objOrg, iPointer, iWidth - 1), "/")
+				If iSyncType <> 4 And findFromHashtable(hash, sTag) Then
+					backupCurrentItem(hash(sTag))
+					padOutlookItemTag(objOrg(iPointer + iWidth - 1))
+				ElseIf enumOperation <> SyncDirection.FromOutlook Then
+					If sb.Length <> 0 Then sb.Append(Chr(0))
+					sb.Append(Join(getRange(objOrg, iPointer, iWidth), Chr(0)))
+				End If
+			Next
+			Return sb.ToString()
+		End Function
+
+		''' <summary>
+		''' Adds an organizer record for each Outlook item of sList, linked to it.
+		''' </summary>
+		Private Sub importNewItems(ByVal sList As String)
+			Dim objOrg As Object = Split(sList, Chr(0))
+			Dim iWidth As Integer = getItemWidth()
+			Dim iPointer As Integer
+			For iPointer = 0 To UBound(objOrg) - iWidth + 1 Step iWidth
+				addItem(objOrg, iPointer)
+			Next
+		End Sub
+
 		Private Function getOutlookItems() As String
 			Dim arrID As Object = Split(m_strOutlookItemId, Chr(0))
 			Dim iIdx As Integer
@@ -1364,6 +1609,110 @@ Namespace WinPIM
 				Case 4
 					Return getNoteString(objItem)
 			End Select
+		End Function
+
+		''' <summary>
+		''' Outlook's type, end date, day mask and interval in the organizer's form, Chr(0)
+		''' separated: types 1 to 4 daily, weekly, monthly, yearly; mask 1 for the nth weekday of a
+		''' month or year; four empty fields when the item does not recur.
+		''' </summary>
+		Private Function getRecurrenceString(ByVal objItem As Object) As String
+			Dim strSplit As String = Chr(0)
+			If Not objItem.IsRecurring Then Return New String(strSplit, 3)
+
+			Dim objPattern As Object = objItem.GetRecurrencePattern()
+			Dim iType As Integer
+			Dim iMask As Integer
+			Dim iInterval As Integer = objPattern.Interval
+			Select Case objPattern.RecurrenceType
+				Case 0
+					iType = 1
+				Case 1
+					iType = 2
+					iMask = objPattern.DayOfWeekMask
+				Case 2
+					iType = 3
+				Case 3
+					iType = 3
+					iMask = 1
+				Case 5
+					iType = 4
+				Case 6
+					iType = 4
+					iMask = 1
+			End Select
+			If iInterval = 0 Then iInterval = 1
+			If iType = 4 Then iInterval = 0
+
+			getRecurrenceString = iType & strSplit & getDateString(objPattern.PatternEndDate) & strSplit & iMask & strSplit & iInterval
+		End Function
+
+		''' <summary>
+		''' Outlook's unset date (1/1/4501 or later) gives an empty field.
+		''' </summary>
+		Private Function getDateString(ByVal dTime As Date) As String
+			If dTime.Year >= 4500 Or dTime = Nothing Then Return ""
+			Return Class5.smethod_90(dTime, False)
+		End Function
+
+		Private Function getAppointString(ByVal objItem As Object) As String
+			Dim strSplit As String = Chr(0)
+			Dim sb As New StringBuilder
+
+			With objItem
+				sb.Append(.Subject)
+				sb.Append(strSplit & VB6.Format(.Start, "YYYY-MM-DD HH:NN"))
+				sb.Append(strSplit & VB6.Format(.End, "YYYY-MM-DD HH:NN"))
+				sb.Append(strSplit & .Location)
+				' Minutes before the start, empty without a reminder.
+				If .ReminderSet Then
+					sb.Append(strSplit & .ReminderMinutesBeforeStart)
+				Else
+					sb.Append(strSplit)
+				End If
+				sb.Append(strSplit & sortList(.Categories))
+				sb.Append(strSplit & getRecurrenceString(objItem))
+				sb.Append(strSplit & .Body)
+				sb.Append(strSplit & .EntryID)
+			End With
+
+			Return sb.ToString()
+		End Function
+
+		Private Function getTaskString(ByVal objItem As Object) As String
+			Dim strSplit As String = Chr(0)
+			Dim sb As New StringBuilder
+
+			With objItem
+				sb.Append(.Subject)
+				sb.Append(strSplit & sortList(.Categories))
+				sb.Append(strSplit & getDateString(.StartDate))
+				sb.Append(strSplit & getDateString(.DueDate))
+				sb.Append(strSplit & getDateString(.DateCompleted))
+				sb.Append(strSplit & .Importance)
+				If .ReminderSet Then
+					sb.Append(strSplit & getDateString(.ReminderTime))
+				Else
+					sb.Append(strSplit)
+				End If
+				' Status 2 and 100 percent for a completed task, 0 and 0 otherwise.
+				If .Complete Then
+					sb.Append(strSplit & "2" & strSplit & "100")
+				Else
+					sb.Append(strSplit & "0" & strSplit & "0")
+				End If
+				sb.Append(strSplit & getRecurrenceString(objItem))
+				' The regenerate flag (not kept by Outlook here) and the pattern start.
+				If .IsRecurring Then
+					sb.Append(strSplit & strSplit & getDateString(.GetRecurrencePattern().PatternStartDate))
+				Else
+					sb.Append(strSplit & strSplit)
+				End If
+				sb.Append(strSplit & .Body)
+				sb.Append(strSplit & .EntryID)
+			End With
+
+			Return sb.ToString()
 		End Function
 
 		Private Function getNoteString(ByVal objItem As Object) As String
