@@ -4,12 +4,12 @@ Public Class FolderSearchForm
     Public SelectedItemText As String
 
     Private Sub FolderSearchForm_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        AppState.MhtBuilder.ResourceLoadFormStrings(Me)
+        Class5.common_0.ResourceLoadFormStrings(Me)
         BrowseButton.Height = FolderTextBox.Height
         FindButton.Height = FolderTextBox.Height
         bgSearch.WorkerSupportsCancellation = True
         bgSearch.WorkerReportsProgress = True
-        AppState.ResourceLoadListviewStrings(FolderListView)
+        Class5.common_0.ResourceLoadFormStrings(FolderListView)
         FolderTextBox.Text = "C:\"
     End Sub
 
@@ -19,10 +19,10 @@ Public Class FolderSearchForm
             bgSearch.CancelAsync()
         Else
             If Not IO.Directory.Exists(FolderTextBox.Text) Then
-                MsgBox(ResourceStrings.GetString(41032), MsgBoxStyle.Exclamation)
+                MsgBox(Class8.smethod_2(41032), MsgBoxStyle.Exclamation)
                 Exit Sub
             End If
-            FindButton.Text = ResourceStrings.GetString(46013)
+            FindButton.Text = Class8.smethod_2(46013)
             ' The worker reads this text, so it is locked until the search completes.
             FolderTextBox.ReadOnly = True
             BrowseButton.Enabled = False
@@ -78,19 +78,19 @@ Public Class FolderSearchForm
         Dim oLL As ListViewItem = FolderListView.Items.Add(T(0))
         ' Bytes are shown as whole kilobytes, e.g. 5000 becomes "4 K".
         oLL.SubItems.Add(CStr(CLng(Val(T(1))) \ 1024) + " K")
-        oLL.SubItems.Add(AppState.ChangeDateFormat(T(2)).Date)
+        oLL.SubItems.Add(Class5.smethod_63(T(2)).Date)
         If e.ProgressPercentage = 1 Then
             oLL.SubItems.Add("")
         Else
-            oLL.SubItems.Add(ResourceStrings.GetString(60036))
+            oLL.SubItems.Add(Class8.smethod_2(60036))
         End If
     End Sub
 
     Private Sub bgSearch_RunWorkerCompleted(sender As Object, e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles bgSearch.RunWorkerCompleted
-        FindButton.Text = ResourceStrings.GetString(21902)
+        FindButton.Text = Class8.smethod_2(21902)
         FolderTextBox.ReadOnly = False
         BrowseButton.Enabled = True
-        AppState.ResourceLoadListviewStrings(FolderListView)
+        Class5.common_0.ResourceLoadFormStrings(FolderListView)
     End Sub
 
     Private Sub BrowseButton_Click(sender As Object, e As EventArgs) Handles BrowseButton.Click
@@ -110,14 +110,14 @@ Public Class FolderSearchForm
     End Sub
     Private Sub OpenMenuItem_Click(sender As Object, e As EventArgs) Handles OpenMenuItem.Click
         If FolderListView.SelectedItems.Count = 0 Then Return
-        AppState.OpenExplorer(FolderListView.SelectedItems(0).Text, 0)
+        Class5.smethod_17(FolderListView.SelectedItems(0).Text, 0)
     End Sub
 
     Private Sub FolderContextMenu_Opening(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles FolderContextMenu.Opening
         ' A numeric caption is still the resource id from the designer, so strings load on first
         ' opening.
         If IsNumeric(OpenMenuItem.Text) Then
-            AppState.MhtBuilder.ResourceLoadMenuStrings(Me.FolderContextMenu)
+            Class5.common_0.ResourceLoadMenuStrings(Me.FolderContextMenu)
         End If
         If FolderListView.GetNativeMessageResult() = 0 Then
             e.Cancel = True
