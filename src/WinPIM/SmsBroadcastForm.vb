@@ -429,12 +429,16 @@ Public Class SmsBroadcastForm
     End Sub
 
     Private Sub LinkLabel_LinkClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs)
-        AppState.NetAccount.ShowNetAccount()
+        ' The web account (Sync_Net_User/PWD) that the SMS service also uses.
+        Dim netAccount As New WinPIM15.cSyncNet
+        netAccount.ShowOptions()
         check_account()
     End Sub
 
     Private Sub cmdAccount_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AccountButton.Click
-        AppState.NetAccount.ShowNetAccount()
+        ' The web account (Sync_Net_User/PWD) that the SMS service also uses.
+        Dim netAccount As New WinPIM15.cSyncNet
+        netAccount.ShowOptions()
         check_account()
     End Sub
 
