@@ -410,7 +410,7 @@ Public Class SearchDialog
     End Sub
     Private Sub PopulateStatuses(ByVal isCallField As Boolean)
         ' Call-status fields pass False as the first argument, all other status fields pass True.
-        Dim status As Object = AppState.Contact_Statuses(Not isCallField, False)
+        Dim status As Object = Class5.GetUserList(Not isCallField, False)
         cboValue.Items.Clear()
         ' An empty status array has UBound -1, so it also gets the {null} entry. Exactly one
         ' status gets none.
