@@ -68,7 +68,7 @@ Friend Class frmCloudSync
     End Sub
 
     Private Sub cmdAdd_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdAdd.Click
-        Dim f As New frmCloudAccount
+        Dim f As New WinPIM.CloudAccountForm
         f.ShowDialog()
         RefreshServers()
         f.Dispose()
@@ -76,8 +76,8 @@ Friend Class frmCloudSync
 
     Private Sub cmdEdit_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdEdit.Click
         If lvCloud.SelectedItems.Count = 0 Then Exit Sub
-        Dim f As New frmCloudAccount
-        f.intID = lvCloud.SelectedItems(0).Tag
+        Dim f As New WinPIM.CloudAccountForm
+        f.AccountNumber = lvCloud.SelectedItems(0).Tag
         f.ShowDialog()
         RefreshServers()
         f.Dispose()

@@ -47,15 +47,15 @@ Partial Friend Class frmLogin
 
     Private Sub AddNewServer()
         On Error Resume Next
-        Dim frm As New frmServer
+        Dim frm As New ServerConnectForm
         Dim p As Short
         Dim strDB As String
 
         frm.TopMost = True
         frm.ShowDialog()
 
-        If frm.strDBServer <> "" Then
-            strDB = frm.strDBServer
+        If frm.ServerAddress <> "" Then
+            strDB = frm.ServerAddress
             ' A server given without a port gets ":6512"; a non-numeric port is rejected.
             p = InStr(strDB, ":")
             If p = 0 Then
