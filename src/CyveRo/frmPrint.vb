@@ -404,7 +404,7 @@ lab_preview:
                 chkEmpty.Visible = False
                 chkGrid.Visible = False
                 gbCopies.Visible = False
-                optSelection.Text = Class8.smethod_1(20865, CStr(method_2().method_9()), "", "")
+                optSelection.Text = Class8.smethod_1(20865, CStr(method_2().GetNativeMessageResult()), "", "")
                 optSelection.Checked = True
                 chkPage.Visible = False
                 ' The option frame and list and phone choices show only when int_18 is 0.
