@@ -16,7 +16,7 @@ Friend Class CertificateDialog
     Public bOKClick As Boolean
     Public bAlways As Boolean
 
-    Private WithEvents txtInfo As New TextBox
+    Private txtInfo As New TextBox
     Private WithEvents cmdOK As New Button
     Private WithEvents cmdCancel As New Button
 
