@@ -6,8 +6,7 @@ Imports Divelements.SandRibbon
 Imports Rebex.Mail
 Imports Rebex.Net
 
-
-Namespace CyveRo
+Namespace WinPIM
 Partial Friend Class frmMain
     Inherits Divelements.SandRibbon.RibbonForm
     Implements IMessageFilter

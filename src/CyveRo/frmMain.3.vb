@@ -5,26 +5,13 @@ Imports CyveRo
 Imports Rebex.Mail
 Imports WinPIM15
 
-Namespace CyveRo
+Namespace WinPIM
 Partial Friend Class frmMain
     Inherits RibbonForm
 
     Implements IMessageFilter
 
-    Friend WithEvents ENote As DBNote
-
-    Private bool_2 As Boolean
     Private bool_6 As Boolean
-
-    Private Const int_23 As Integer = 21
-
-    Private d As Boolean
-
-    Public WithEvents lvInfo As WinPIM.SortableListView
-    Public WithEvents tvInfo As WinPIM.CountedTreeView
-    Public WithEvents tvFilter As TreeView
-    Public WithEvents lvPlan As WinPIM.SortableListView
-    Friend WithEvents iCalMenu As ContextMenuStrip
 
     Private Sub DisplayRecips(ByVal sList As String, ByVal pictureID As Integer)
 

@@ -1,66 +1,17 @@
 Imports System.IO
 Imports VB6 = Microsoft.VisualBasic.Compatibility.VB6
 
-Namespace CyveRo
+Namespace WinPIM
 Partial Friend Class frmMain
 	Inherits Divelements.SandRibbon.RibbonForm
 	Implements System.Windows.Forms.IMessageFilter
 
-	Friend WithEvents ECalendar As WinPIM15.DBAppointment
-	Friend WithEvents EContact As WinPIM15.DBContact
-
-	Private short_0 As Short
-
-	Private bool_0 As Boolean
-	Private bool_1 As Boolean
-	Dim string_0 As String
-	Dim int_1 As Integer
-
-	Public dateTime_0 As Date
-	Dim int_2 As Integer
-	Dim dateTime_2 As Date
-	Public bool_8 As Boolean
-	Public bool_9 As Boolean
-
-	Private int_9 As Integer
-
-	Public bool_13 As Boolean '2013.12.13
-	Dim bool_15 As Boolean
 	Dim bool_16 As Boolean
-	Dim pen_0 As System.Drawing.Pen
-	Dim solidBrush_0 As SolidBrush
-	Dim solidBrush_1 As SolidBrush
-	Dim solidBrush_2 As SolidBrush
-	Dim solidBrush_3 As SolidBrush
-	Dim bitmap_0 As Bitmap
-	Dim graphics_0 As Graphics
-	Dim short_4 As Short
 	Public dateTime_5 As Date
-	Dim int_22 As Integer
-	Private bool_19, bool_20 As Boolean
+	Private bool_20 As Boolean
 
 	Public Declare Function GetWindowRect Lib "user32" (ByVal hWnd As Integer, ByRef lpRect As Struct4) As Integer
 	Public Declare Function GetCursorPos Lib "user32" (ByRef lpPoint As Struct3) As Integer
-
-	Public WithEvents lvListView As WinPIM.SortableListView
-	Public WithEvents tvTreeView As WinPIM.CountedTreeView
-	Friend WithEvents RibMain As Divelements.SandRibbon.Ribbon
-	Friend WithEvents PanelClient As System.Windows.Forms.SplitContainer
-	Friend WithEvents dpNav As System.Windows.Forms.MonthCalendar
-	Friend WithEvents mnuDragMove As System.Windows.Forms.ToolStripMenuItem
-	Friend WithEvents mnuDragCopy As System.Windows.Forms.ToolStripMenuItem
-	Friend WithEvents mnuDragMap As System.Windows.Forms.ToolStripMenuItem
-	Friend WithEvents picCal As System.Windows.Forms.PictureBox
-	Public WithEvents lblToday As System.Windows.Forms.Label
-	Friend WithEvents bMonthNext As System.Windows.Forms.Button
-	Friend WithEvents bMonthPre As System.Windows.Forms.Button
-	Friend WithEvents lblMonth As System.Windows.Forms.Label
-	Friend WithEvents FieldsMenu As System.Windows.Forms.ContextMenuStrip
-	Friend WithEvents mFields As System.Windows.Forms.ToolStripMenuItem
-	Friend WithEvents Popup_12 As Divelements.SandRibbon.Popup
-	Friend WithEvents Hyperlink_0 As Divelements.SandRibbon.Hyperlink
-	Friend WithEvents mnuDragAdd As System.Windows.Forms.ToolStripMenuItem
-	Friend WithEvents mnuDragDel As System.Windows.Forms.ToolStripMenuItem
 
 	Private Sub TimerCheck_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles TimerCheck.Tick
 		Dim bool_check As Boolean

@@ -9,10 +9,9 @@ Imports System.Web.HttpUtility
 Imports Microsoft.Win32
 Imports Microsoft.VisualBasic.Compatibility.VB6
 Imports WinPIM15
-Namespace CyveRo
+Namespace WinPIM
 Partial Friend Class frmMain
     Inherits Divelements.SandRibbon.RibbonForm
-
 
 #Region " Move "
     ''' <summary>
@@ -55,7 +54,6 @@ Partial Friend Class frmMain
                 Exit Sub
             End If
             class13_0.SetMapListEntry(ghostNames, targetGroup)
-
 
         ElseIf short_116 = 13 Then
             If tvMail.SelectedNode.Name Like "folder_*" Then

@@ -1,39 +1,11 @@
-Namespace CyveRo
+Namespace WinPIM
 Partial Friend Class frmMain
     Inherits Divelements.SandRibbon.RibbonForm
     Implements IMessageFilter
 
 #Region "主程序"
-    Friend WithEvents dbappointment_0 As WinPIM15.DBAppointment
-    Friend WithEvents dbcontact_0 As WinPIM15.DBContact
-    Friend WithEvents dbmail_0 As WinPIM15.DBMail
-    Private string_2 As String
-    Private bool_7 As Boolean
-    Public bool_10 As Boolean
-    Private bool_11 As Boolean
     Private bool_12 As Boolean
-    Private int_12 As Integer
-    Private int_15 As Integer
-    Private short_6 As Short
 
-    Public WithEvents lvTask As WinPIM.SortableListView
-    Friend WithEvents Button_22 As Divelements.SandRibbon.Button
-    Friend WithEvents Label_2 As Divelements.SandRibbon.Label
-    Friend WithEvents Button_26 As Divelements.SandRibbon.Button
-    Friend WithEvents Button_36 As Divelements.SandRibbon.Button
-    Friend WithEvents Popup_13 As Divelements.SandRibbon.Popup
-    Friend WithEvents MenuItem_62 As Divelements.SandRibbon.MenuItem
-    Friend WithEvents MenuItem_72 As Divelements.SandRibbon.MenuItem
-    Friend WithEvents Popup_17 As Divelements.SandRibbon.Popup
-    Friend WithEvents MenuItem_79 As Divelements.SandRibbon.MenuItem
-    Friend WithEvents mnuTaskContacts As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents mnuTimeContacts As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents mNoteContacts As System.Windows.Forms.ToolStripMenuItem
-    Private WithEvents CSyncNet_0 As WinPIM15.cSyncNet
-    Private WithEvents GClass2_0 As WinPIM.CloudCalendarSync
-    Private WithEvents Class14_0 As WinPIM.OutlookSyncer
-    Private WithEvents CFolderSync_0 As WinPIM15.cFolderSync
-    Private WithEvents BackgroundWorker_1 As System.ComponentModel.BackgroundWorker
 #End Region
 
 #Region "菜单栏相关"

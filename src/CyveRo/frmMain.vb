@@ -1,27 +1,15 @@
 Imports System.Threading
 Imports Microsoft.VisualBasic.Compatibility.VB6
 
-Namespace CyveRo
+Namespace WinPIM
 Partial Friend Class frmMain
     Inherits Divelements.SandRibbon.RibbonForm
     Implements System.Windows.Forms.IMessageFilter
 
 #Region "Variable"
-    Public WithEvents lvMail As WinPIM.SortableListView
-    Public WithEvents tvMail As WinPIM.CountedTreeView
-    Friend WithEvents RibbonManager_0 As Divelements.SandRibbon.RibbonManager
     Friend WithEvents Button_1 As Divelements.SandRibbon.Button
-    Friend WithEvents DragMenu As ContextMenuStrip
-    Friend WithEvents ProgressBar_0 As Divelements.SandRibbon.ProgressBar
-    Friend WithEvents FolderMenu As ContextMenuStrip
 
-    Private WithEvents EMail As WinPIM15.DBMail
-    Private treeNode_0 As TreeNode
     Private treeNode_1 As TreeNode
-    Private int_0 As Integer
-    Private thread_0 As Thread
-    Private int_3 As Integer
-    Private t As Integer
 
 #End Region
 
