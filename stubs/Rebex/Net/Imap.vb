@@ -260,6 +260,16 @@ Namespace Rebex.Net
             Selected().Store(messages.Uids, request, session.Token)
         End Sub
 
+        ''' <summary>Copies the messages of the set from the selected folder into another folder.</summary>
+        Public Sub CopyMessage(ByVal messages As ImapMessageSet, ByVal targetFolder As String)
+            Selected().CopyTo(messages.Uids, client.GetFolder(targetFolder, session.Token), session.Token)
+        End Sub
+
+        ''' <summary>Removes the messages flagged Deleted from the selected folder.</summary>
+        Public Sub Purge()
+            Selected().Expunge(session.Token)
+        End Sub
+
         ''' <summary>Downloads the message with this UID from the selected folder.</summary>
         Public Sub GetMessage(ByVal uniqueId As String, ByVal output As Stream)
             session.BeginTransfer()
