@@ -113,7 +113,7 @@ Partial Friend Class frmMain
 				' The evaluation form is skipped while it is already visible, so ticks cannot
 				' stack dialogs.
 				If int_DemoDisplay > 30 And Not Class5.bool_2 AndAlso Not My.Forms.FrmEvaluation.Visible Then
-					My.Forms.FrmEvaluation.bool_1 = True
+					My.Forms.FrmEvaluation.blnLogout = True
 					My.Forms.FrmEvaluation.ShowDialog()
 				End If
 			Else
