@@ -258,7 +258,7 @@ Partial Friend Class frmMain
                 If "Note_" & Me.lvInfo.FocusedItem.Tag <> Class5.dbmail_0.BindPanel.Tag Then
                     Class5.dbmail_0.BindPanel.Tag = ""
 
-                    method_18(Me.lvInfo.FocusedItem, False)
+                    ShowSelectedInfo(Me.lvInfo.FocusedItem, False)
 
 
                 End If
@@ -266,13 +266,13 @@ Partial Friend Class frmMain
 
             ElseIf Me.lvInfo.Items.Count = 0 Then
                 ' Nothing left to show, so the empty-note page is loaded.
-                method_177("nonote.htm")
+                ShowNoItem("nonote.htm")
 
 
             Else
 
                 Me.lvInfo.Items.Item(0).Selected = True
-                method_18(Me.lvInfo.Items.Item(0), False)
+                ShowSelectedInfo(Me.lvInfo.Items.Item(0), False)
             End If
 
         End If

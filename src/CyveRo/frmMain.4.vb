@@ -366,7 +366,7 @@ Partial Friend Class frmMain
             Class5.dbcontact_0.GetGroupInfo(treeNode_2.Tag, int_23, int_24, treeNode_2.Tag <> 1)
             ' For group 1 the count passed on is forced to 0.
             If treeNode_2.Tag = 1 Then int_24 = 0
-            method_104(treeNode_2.Tag, method_103(treeNode_2.Text), method_103(treeNode_2.FullPath), int_24, int_23, True)
+            method_104(treeNode_2.Tag, StripCount(treeNode_2.Text), StripCount(treeNode_2.FullPath), int_24, int_23, True)
             treeNode_2 = Nothing
         Else
             Dim frmFields_1 As New frmFields
@@ -383,7 +383,7 @@ Partial Friend Class frmMain
     End Sub
 
     Private Sub method_381(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ToolStripDropDownClosedEventArgs) Handles DragMenu.Closed
-        method_64()
+        ClearDropTarget()
     End Sub
     '2005.07.26
     Private Sub method_382(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles DragMenu.Opening
@@ -402,7 +402,7 @@ Partial Friend Class frmMain
             mnuDragAdd.Visible = False
             mnuDragDel.Visible = False
         Else
-            Dim string_0_name As String = method_103(treeNode_0.Text)
+            Dim string_0_name As String = StripCount(treeNode_0.Text)
             mnuDragMove.Text = Class8.smethod_1(11100, string_0_name, "", "")
             mnuDragCopy.Text = Class8.smethod_1(11101, string_0_name, "", "")
             mnuDragMap.Text = Class8.smethod_1(11106, string_0_name, "", "")

@@ -84,13 +84,13 @@ Partial Friend Class frmMain
             Else
                 dbmail_0.Move(ids, targetGroup)
             End If
-            method_23()
+            SearchMail()
 
         Else
             If ids = "" Then
             Else
                 dbcontact_0.Move(ids, targetGroup)
-                method_142()
+                BackSeachToComm()
             End If
             If ghostNames = "" Then
             Else

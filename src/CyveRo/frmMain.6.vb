@@ -85,7 +85,7 @@ Partial Friend Class frmMain
     End Sub
     Private Sub ApplyRule(ByVal sender As Object, ByVal e As System.EventArgs)
         Dim Result As MsgBoxResult
-        Result = MsgBox(Class8.smethod_1(50153, GetFolderName(tvMail.SelectedNode.Text), "", ""), MsgBoxStyle.OkCancel)
+        Result = MsgBox(Class8.smethod_1(50153, StripCount(tvMail.SelectedNode.Text), "", ""), MsgBoxStyle.OkCancel)
         If Result = MsgBoxResult.Ok Then
             ' sender.tag is either one rule number or the comma list carried by the "All" entry.
             oMailRules.doRuleProcess(tvMail.SelectedNode.Tag, sender.tag)
@@ -161,9 +161,9 @@ Partial Friend Class frmMain
     Private Sub dbMail_StatusChanged(ByVal sValue As String) Handles DBMail_0.StatusTextChanged
         '用于邮件列表显示发送、接收等信息
         If sValue = "" Then
-            SetStatusInfo(Class8.smethod_1(30131, CStr(gridMail.Items.Count), CStr(gridMail.GetSelectedCount), ""))
+            SetStatusText(Class8.smethod_1(30131, CStr(gridMail.Items.Count), CStr(gridMail.GetSelectedCount), ""))
         Else
-            SetStatusInfo(sValue)
+            SetStatusText(sValue)
         End If
     End Sub
 #End Region
@@ -287,11 +287,11 @@ Partial Friend Class frmMain
 
 #Region "RIBBON"
     Private Sub mCreateNote_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mCreateNote.Click
-        newWindow(3)
+        CreateDbinfo(3)
     End Sub
 
     Private Sub MenuItem_78_Activate(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem_78.Activate
-        newWindow(3)
+        CreateDbinfo(3)
     End Sub
 
     Private Sub Button_26_Activate(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button_26.Activate
@@ -416,7 +416,7 @@ Partial Friend Class frmMain
 #End Region
 
     Private Sub mNoteSend_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mNoteSend.Click
-        mMailSend_Click(sender, e)
+        method_435(sender, e)
     End Sub
 
     Private Sub mnuTaskContacts_DropDownOpening(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuTaskContacts.DropDownOpening

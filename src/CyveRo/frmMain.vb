@@ -126,12 +126,12 @@ Partial Friend Class frmMain
 
         If boo = False Then
             e.Effect = DragDropEffects.None
-            method_64()
+            ClearDropTarget()
         Else
             e.Effect = DragDropEffects.Move
             If Not treeNode_0 Is Nothing Then
                 ' Moving onto a different node clears the old highlight before the new one is set.
-                If node.Name <> treeNode_0.Name Then method_64()
+                If node.Name <> treeNode_0.Name Then ClearDropTarget()
             End If
             If node.BackColor.ToString <> RibbonManager_0.Renderer.ColorTable.HighlightColor.ToString Then
                 node.BackColor = RibbonManager_0.Renderer.ColorTable.HighlightColor
@@ -149,7 +149,7 @@ Partial Friend Class frmMain
     End Sub
 
     Private Sub method_163(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tvMail.DragLeave
-        method_64()
+        ClearDropTarget()
     End Sub
 
     ''' <summary>

@@ -115,7 +115,7 @@ Partial Friend Class frmMain
         Else
             If bool_4 Then
                 Class5.smethod_95(lvMail, 0)
-                method_44(CInt(lvMail.Items(0).Tag), False)
+                UpdateMailButtons(CInt(lvMail.Items(0).Tag), False)
             End If
         End If
 
@@ -128,7 +128,7 @@ Partial Friend Class frmMain
             thread_0 = New Thread(AddressOf v)
             thread_0.Start(sendValue)
         End If
-        method_45(Class8.smethod_1(30131, lvMail.Items.Count, lvMail.GetNativeMessageResult(), ""))
+        SetStatusText(Class8.smethod_1(30131, lvMail.Items.Count, lvMail.GetNativeMessageResult(), ""))
 
     End Sub
 
@@ -172,7 +172,7 @@ Partial Friend Class frmMain
 
         Me.method_152()
 
-        ' The Tag remembers the page last shown, so the same page is not rebuilt. method_152 above
+        ' The Tag remembers the page last shown, so the same page is not rebuilt. RemoveMouseHover_BindWidow above
         ' still runs every time.
         If Class5.dbmail_0.BindPanel.Tag = pageName Then
             Exit Sub
@@ -182,7 +182,7 @@ Partial Friend Class frmMain
 
         Select Case Class5.short_116
             Case 11
-                method_149()
+                ExitBindView()
             Case 13
                 Class5.dbmail_0.CheckChange_MailNote()
         End Select
@@ -283,18 +283,18 @@ Partial Friend Class frmMain
     Private Sub Button_5_Activate(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button_5.Activate
         ' Values below 7 and exactly 11 use different handlers. Other values do nothing.
         If Class5.short_116 < 7 Then
-            method_82(sender, e)
+            mCancelChange_Click(sender, e)
         ElseIf Class5.short_116 = 11 Then
-            method_155(sender, e)
+            CancelBindChanges(sender, e)
         End If
     End Sub
 
     Private Sub Button_6_Activate(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button_6.Activate
         Select Case Class5.short_116
             Case Is < 7
-                method_83(sender, e)
+                mSaveChange_Click(sender, e)
             Case 11
-                method_156(sender, e)
+                SaveBindChanges(sender, e)
         End Select
     End Sub
 
@@ -364,7 +364,7 @@ Partial Friend Class frmMain
                     If IsDate(aString2(1)) Then
                         If CDate(aString2(1)) = dpNav.SelectionStart Then
                             Class5.smethod_95(lvInfo, ii)
-                            method_18(lvInfo.Items.Item(ii), False)
+                            ShowSelectedInfo(lvInfo.Items.Item(ii), False)
                             Exit For
                         End If
                     End If
@@ -516,7 +516,7 @@ Partial Friend Class frmMain
             End If
 
             lvInfo.FocusedItem.Selected = True
-            method_18(lvInfo.FocusedItem, False)
+            ShowSelectedInfo(lvInfo.FocusedItem, False)
         End If
 
     End Sub

@@ -20,7 +20,7 @@ Implements IMessageFilter
     Private Sub DefaultMonthDayBack(ByRef g As System.Drawing.Graphics, ByRef dAt As Date, ByRef bdef As Boolean)
         Dim rect As Rectangle, rectNext As Rectangle
         Dim iD As Short, iR As Short
-        Call cal_getRect(dAt, rect)
+        Call method_286(dAt, rect)
         ' The blue fill goes first so the items drawn below stay on top of it.
         If bdef = True Then
             g.FillRectangle(Brushes.Blue, rect)
@@ -62,12 +62,12 @@ Implements IMessageFilter
                 Else
 
                     Class5.dbappointment_0.GetBuffer(vcats(0))
-                    If InCurDay(dAt, vcats(0)) Then
-                        If Not Holiday(vcats(0)) Then
+                    If method_260(dAt, vcats(0)) Then
+                        If Not method_261(vcats(0)) Then
                             DefaultMonthDaySubject(g, CStr(vcats(0)), rect.Left, rect.Top, cH - 4, rect.Bottom - rect.Top, True, InCurrentDay(CStr(vcats(0))), InStillDay(CStr(vcats(0))))
                             sSpot(icats) = ",0" & vbTab & vcats(0) & ","
                         Else
-                            DefaultMonthDayForBackImage(g, CStr(vcats(0)), dAt)
+                            method_259(g, CStr(vcats(0)), dAt)
                         End If
 
                     End If
@@ -106,28 +106,28 @@ Implements IMessageFilter
                     Else
 
                         Class5.dbappointment_0.GetBuffer(vcats(i))
-                        If InCurDay(dAt, vcats(i)) Then
+                        If method_260(dAt, vcats(i)) Then
                             ' A holiday takes a row here even though it is drawn as a background
                             ' image, not as a row.
                             iTop = rect.Top + (DrayDefaultMonthDayBack(dAt, CStr(vcats(i))) * typSpots.iSpotGap)
                             If (rect.Bottom - iTop) < typSpots.iDaySpotHeight Then
                                 If Not colDeleted.Contains("DOWN") Then colDeleted.Add(ImageList1.Images("DOWN"), "DOWN")
                                 g.DrawImage(colDeleted("DOWN"), rect.Right - 16 + 1, rect.Bottom - 8 + 1)
-                                If Holiday(CStr(vcats(i))) Then
+                                If method_261(CStr(vcats(i))) Then
                                     ' Only the date parts count, so a holiday starting and ending
                                     ' on the same day gives 0 and no further arrows are drawn.
                                     iDays = CInt(DateDiff(DateInterval.Day, CDate(Class5.dbappointment_0.GetBufferField(DBAppointment.AppointmentFields.StartDate)).Date, CDate(Class5.dbappointment_0.GetBufferField(DBAppointment.AppointmentFields.EndDate)).Date))
                                     For iDay = 1 To iDays
-                                        Call cal_getRect(dAt.AddDays(iDay), rectNext)
+                                        Call method_286(dAt.AddDays(iDay), rectNext)
                                         g.DrawImage(colDeleted("DOWN"), rectNext.Right - 16 + 1, rectNext.Bottom - 8 + 1)
                                     Next
                                 End If
                                 Exit For
                             End If
-                            If Not Holiday(vcats(i)) Then
+                            If Not method_261(vcats(i)) Then
                                 DefaultMonthDaySubject(g, CStr(vcats(i)), rect.Left + 1, iTop, cH - 4, typSpots.iDaySpotHeight, False, InCurrentDay(CStr(vcats(i))), InStillDay(CStr(vcats(i))))
                             Else
-                                DefaultMonthDayForBackImage(g, CStr(vcats(i)), dAt)
+                                method_259(g, CStr(vcats(i)), dAt)
                             End If
                         End If
                     End If

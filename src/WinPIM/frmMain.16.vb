@@ -118,7 +118,7 @@ Partial Friend Class frmMain
     Private Sub method_272() Handles DBMail_0.BindRecordeChange
         ' Record changes refresh the view only in mode 11.
         If Class5.short_116 = 11 Then
-            Call method_81()
+            Call ShowSaveChangeControl()
         End If
     End Sub
 
@@ -136,11 +136,11 @@ Partial Friend Class frmMain
 
         ' An empty list shows the "nomail.htm" page instead of a message.
         If ((lvMail.Items.Count = 0)) Then
-            method_177("nomail.htm")
+            ShowNoItem("nomail.htm")
         Else
             If Not (lvMail.FocusedItem Is Nothing) Then
                 lvMail.FocusedItem.Selected = True
-                method_44(CInt(lvMail.FocusedItem.Tag), False)
+                UpdateMailButtons(CInt(lvMail.FocusedItem.Tag), False)
                 lvMail.FocusedItem.EnsureVisible()
             End If
         End If
@@ -180,7 +180,7 @@ Partial Friend Class frmMain
 
         Class5.class9_0.AddItem(Class5.dbmail_0.GetPointer())
 
-        method_45(Class8.smethod_1(30131, lvMail.Items.Count, lvMail.GetNativeMessageResult(), ""))
+        SetStatusText(Class8.smethod_1(30131, lvMail.Items.Count, lvMail.GetNativeMessageResult(), ""))
 
     End Sub
 
@@ -301,7 +301,7 @@ Partial Friend Class frmMain
                 ' with the folder name in the prompt.
                 If Not tvMail.SelectedNode.Name Like "folder_*" Then
                     Dim Str_Clause As String = " " & Class8.smethod_2(20403)
-                    If Class5.class9_0.Delete(CStr(tvMail.SelectedNode.Tag), -1, method_103(tvMail.SelectedNode.Text) & Str_Clause) Then
+                    If Class5.class9_0.Delete(CStr(tvMail.SelectedNode.Tag), -1, StripCount(tvMail.SelectedNode.Text) & Str_Clause) Then
                         tvMail.SelectedNode.Remove()
                     End If
                 Else
@@ -378,7 +378,7 @@ Partial Friend Class frmMain
 
                 ElseIf Class5.class9_0.Delete(IDList, -1, "") Then
                 End If
-                method_39()
+                UpdateTitle()
             End If
         Else
             ' Outside mode 13 only record int_13 is moved to the Deleted folder.

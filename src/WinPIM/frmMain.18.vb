@@ -230,7 +230,7 @@ Partial Friend Class frmMain
         gfxCal.Clear(SystemColors.Window)
         picCal.Image = bmpCal
         m_CalandarStartDate = Today
-        lblToday.Text = CalendarStartCaption(Today.Date)
+        lblToday.Text = method_264(Today.Date)
 
         If picCal.Height > PanelClient.Panel2.Height Then
             ' The picture is narrowed to leave room for the scroll bar.
@@ -317,7 +317,7 @@ Partial Friend Class frmMain
             If CheckDat = True Then
                 ' Each nesting level indents 20 px and narrows by 20 px. intTop is passed by
                 ' reference, so rows stack down through the recursion.
-                NewButton2(AArray, intLeft + intLevel * 20, intTop, intWidth - intLevel * 20)
+                method_313(AArray, intLeft + intLevel * 20, intTop, intWidth - intLevel * 20)
 
                 ' Children are listed only under a shown parent whose "C_" key is in Class5.class7_0.ParentKeys.
                 If Class5.class7_0.ParentKeys.Contains("C_" & AArray(0)) Then ShowTaskList(AArray(0), intTop, intLeft, intWidth, intLevel + 1)
@@ -335,7 +335,7 @@ Partial Friend Class frmMain
     Private Sub SubAddControls(ByVal ctlCheck As System.Windows.Forms.CheckBox)
         picCal.Controls.Add(ctlCheck)
         ' Checkboxes use MouseClick, while labels use Click.
-        AddHandler ctlCheck.MouseClick, AddressOf NewControl_Check
+        AddHandler ctlCheck.MouseClick, AddressOf method_312
         AddHandler ctlCheck.MouseEnter, AddressOf Cont_MouseEnter
         AddHandler ctlCheck.MouseLeave, AddressOf Cont_MouseLeave
     End Sub

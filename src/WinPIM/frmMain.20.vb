@@ -157,7 +157,7 @@ Handles lvTime.MouseDown
 
         Dim itemId As Integer
 
-        ' A double-click on empty space goes to method_12 with the current date and blank fields.
+        ' A double-click on empty space goes to SaveMemoColumns with the current date and blank fields.
         If item Is Nothing Then
             Class5.class6_0.NewWindow(dateTime_0, "", Date.MinValue, Date.MinValue, 0, "", "", "")
 
@@ -255,7 +255,7 @@ Handles lvTime.MouseDown
 
         ' Runs for every mouse button, not only the right one, to refresh the status text with the
         ' item count.
-        method_45(Class8.smethod_1(30131, CStr(lvTime.Items.Count), CStr(lvTime.GetNativeMessageResult), ""))
+        SetStatusText(Class8.smethod_1(30131, CStr(lvTime.Items.Count), CStr(lvTime.GetNativeMessageResult), ""))
     End Sub
 
 #End Region
@@ -633,7 +633,7 @@ Handles lvTime.MouseDown
 
             Class5.class9_0.RefreshFolderNode(tvMail.SelectedNode)
         End If
-        method_39()
+        UpdateTitle()
     End Sub
 
 #End Region

@@ -92,7 +92,7 @@ Partial Friend Class frmMain
                     Else
                         tvInfo.Dock = DockStyle.Fill
                     End If
-                    method_19()
+                    ResizeMainControl()
                 End If
 
 
@@ -308,7 +308,7 @@ Partial Friend Class frmMain
 
     Private Sub MenuItem_68_Activate(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem_68.Activate
         If smethod_19() Then Exit Sub
-        ' FocusedItem is Nothing when no task has focus. The Tag must convert to Integer.
+        ' ShowItemPreview is Nothing when no task has focus. The Tag must convert to Integer.
         If Not lvTask.FocusedItem Is Nothing Then
             dbtask_0.NewWindow("", "", "", CInt(lvTask.FocusedItem.Tag), "", #12:00:00 PM#, False)
         End If
@@ -431,15 +431,15 @@ Partial Friend Class frmMain
 
 
         Call smethod_80(MenuItem_23)
-        Call method_96(MenuItem_13, 10429, False)
-        Call method_96(MenuItem_14, 10429, False)
-        Call method_96(MenuItem_15, 10429, False)
-        Call method_96(MenuItem_16, 10429, False)
-        Call method_96(MenuItem_17, 10429, False)
-        Call method_96(MenuItem_18, 10429, False)
-        Call method_96(MenuItem_19, 10429, False)
-        Call method_96(MenuItem_20, 10430, False)
-        Call method_96(MenuItem_21, 10430, False)
+        Call ContactInfoEnable(MenuItem_13, 10429, False)
+        Call ContactInfoEnable(MenuItem_14, 10429, False)
+        Call ContactInfoEnable(MenuItem_15, 10429, False)
+        Call ContactInfoEnable(MenuItem_16, 10429, False)
+        Call ContactInfoEnable(MenuItem_17, 10429, False)
+        Call ContactInfoEnable(MenuItem_18, 10429, False)
+        Call ContactInfoEnable(MenuItem_19, 10429, False)
+        Call ContactInfoEnable(MenuItem_20, 10430, False)
+        Call ContactInfoEnable(MenuItem_21, 10430, False)
 
         MenuItem_28.Visible = Class5.bool_11 Or Class5.bool_12
         MenuItem_53.Text = Class8.smethod_1(10488, Class8.smethod_2(30069), "", "")

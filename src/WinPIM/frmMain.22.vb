@@ -540,7 +540,7 @@ Partial Class frmMain
                 'deleting a notebook?
                 If tvInfo.SelectedNode.Name Like "T_*" Then
                     ' ask before deleting the notebook
-                    If MsgBox(Class8.smethod_1(33034, method_103(tvInfo.SelectedNode.Text), "", ""), vbOKCancel) <> vbOK Then Exit Sub
+                    If MsgBox(Class8.smethod_1(33034, StripCount(tvInfo.SelectedNode.Text), "", ""), vbOKCancel) <> vbOK Then Exit Sub
 
                     Dim itemsFound As String
                     ' The notebook node name "T_12" becomes ",12,". The commas on both sides stop

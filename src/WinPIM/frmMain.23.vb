@@ -22,7 +22,7 @@ Partial Friend Class frmMain
         ' Disposing makes My.Forms create a fresh instance on the next open. The edition is
         ' re-read after the dialog closes.
         My.Forms.FrmRegist.Dispose()
-        System_RegistEdition()
+        LoadRegisteredName()
     End Sub
 
     Private Sub MenuItem_38_Activate(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem_38.Activate
@@ -32,7 +32,7 @@ Partial Friend Class frmMain
 
     Private Sub Popup_6_BeforePopup(ByVal sender As Object, ByVal e As Divelements.SandRibbon.BeforePopupEventArgs) Handles Popup_6.BeforePopup
         ' A still-numeric caption is taken as the sign that the ribbon strings are not loaded yet.
-        If IsNumeric(MenuItem_32.Text) Then System_ResourceLoadRibbonStrings(sender)
+        If IsNumeric(MenuItem_32.Text) Then method_389(sender)
 
         ' Demo builds offer the evaluation entry, with text depending on whether the trial has run
         ' out. Full builds hide the check, register and evaluation entries.
@@ -50,7 +50,7 @@ Partial Friend Class frmMain
     End Sub
 
     Private Sub Popup_7_BeforePopup(ByVal sender As Object, ByVal e As Divelements.SandRibbon.BeforePopupEventArgs) Handles Popup_7.BeforePopup
-        If IsNumeric(MenuItem_59.Text) Then System_ResourceLoadRibbonStrings(sender)
+        If IsNumeric(MenuItem_59.Text) Then method_389(sender)
         ' The backup items are usable only when backup is available.
         MenuItem_59.Enabled = g_bBackup
         MenuItem_41.Enabled = g_bBackup
@@ -173,11 +173,11 @@ Partial Friend Class frmMain
                                     Case 4 'Contact
                                         Dim tvKey As String
                                         tvKey = tvTreeView.SelectedNode.Name
-                                        tips = Class5.dbcontact_0.Tips(lvIndex, IIf(tvKey = "C_0" Or tvKey = "Recent" Or tvKey = "search", True, False) Or IsInGroup(lvItem), True, False, False, ttHeader)
+                                        tips = Class5.dbcontact_0.Tips(lvIndex, IIf(tvKey = "C_0" Or tvKey = "Recent" Or tvKey = "search", True, False) Or IsSubItem(lvItem), True, False, False, ttHeader)
                                         cTT.ToolTipTitle = ttHeader
                                     Case 5 'Info
                                         If Not tvInfo.SelectedNode.Name Like "Info*" Then
-                                            tips = Class5.dbnote_0.Tips(lvIndex, CBool(g_strCurCBGNoteFolders <> "") Or IsInGroup(lvItem) Or tvInfo.SelectedNode.Name = "C_0")
+                                            tips = Class5.dbnote_0.Tips(lvIndex, CBool(g_strCurCBGNoteFolders <> "") Or IsSubItem(lvItem) Or tvInfo.SelectedNode.Name = "C_0")
                                             cTT.ToolTipTitle = Class5.dbnote_0.GetField(DBNote.NoteFields.Subject)
                                         Else
                                             e.Cancel = True
@@ -308,11 +308,11 @@ Partial Friend Class frmMain
     End Sub
 
     Private Sub picBarHeader_DragEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles picBarHeader.DragEnter
-        lvListView_DragOver(sender, e)
+        method_282(sender, e)
     End Sub
 
     Private Sub picBarHeader_DragOver(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles picBarHeader.DragOver
-        lvListView_DragOver(sender, e)
+        method_282(sender, e)
     End Sub
 
     Private Sub picBarHeader_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles picBarHeader.MouseDown
@@ -467,7 +467,7 @@ Partial Friend Class frmMain
     End Sub
 
     Private Sub picTitle_DragOver(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles picTitle.DragOver
-        lvListView_DragOver(sender, e)
+        method_282(sender, e)
     End Sub
 
     Private Sub picTitle_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles picTitle.MouseDown
@@ -586,7 +586,7 @@ Partial Friend Class frmMain
                     End If
                 Case 9
                     If Not lvPlan.Focused Then
-                        lvView_DropToDate(lvTask, dt)
+                        method_363(lvTask, dt)
                     Else
                         Dim strIndex As String = lvSelectedKey(lvPlan)
                         lvModuleFunction(strIndex, dt)

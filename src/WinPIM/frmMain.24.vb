@@ -37,7 +37,7 @@ Partial Class frmMain
         With frmFinder
             .Show()
             .TabStrip.SelectedIndex = 5
-            ' The finder's method_12 runs only when the RecycleBin setting is 1. A missing setting
+            ' The finder's SaveMemoColumns runs only when the RecycleBin setting is 1. A missing setting
             ' defaults to -1.
             If Class5.smethod_1("WinPIM", "Setting", "RecycleBin", CStr(-1)) = 1 Then .method_12()
             .txtFind.Focus()
@@ -162,7 +162,7 @@ Partial Class frmMain
         Call AddToList(strSubscribe, strText, ",", False)
         Call Class5.smethod_87("Calendar", "Subscribe", strSubscribe)
 
-        Dim strKey As String = method_171(strText)
+        Dim strKey As String = GetCRC32(strText)
         ' CalendarKeys keeps each key wrapped in double commas. Starting empty and adding k1 then
         ' k2 gives ",,k1,," and then ",,k1,,k2,,".
         If Class5.class6_0.SubscribedCalendars <> "" Then
@@ -207,7 +207,7 @@ Partial Class frmMain
         Dim strFile As String
         For i = 0 To UBound(strSplitSubscribe)
 
-            strKey = method_171(strSplitSubscribe(i))
+            strKey = GetCRC32(strSplitSubscribe(i))
             Dim str_Value As String = Class5.smethod_86("Calendar", strKey, "")
             ' An empty value marks a newly added URL. It is downloaded once, and if the download
             ' fails the URL is removed from the subscription list.
@@ -445,19 +445,19 @@ Partial Class frmMain
 
     Private Sub method_429() Handles lvListView.SelectAllRequested
 
-        method_45(Class8.smethod_1(30131, lvListView.Items.Count, lvListView.GetNativeMessageResult(), ""))
+        SetStatusText(Class8.smethod_1(30131, lvListView.Items.Count, lvListView.GetNativeMessageResult(), ""))
 
     End Sub
 
     Private Sub method_430() Handles lvInfo.SelectAllRequested
 
-        method_45(Class8.smethod_1(30131, lvInfo.Items.Count, lvInfo.GetNativeMessageResult(), ""))
+        SetStatusText(Class8.smethod_1(30131, lvInfo.Items.Count, lvInfo.GetNativeMessageResult(), ""))
 
     End Sub
 
     Private Sub method_431() Handles lvMail.SelectAllRequested
 
-        method_45(Class8.smethod_1(30131, lvMail.Items.Count, lvMail.GetNativeMessageResult(), ""))
+        SetStatusText(Class8.smethod_1(30131, lvMail.Items.Count, lvMail.GetNativeMessageResult(), ""))
 
     End Sub
 
@@ -508,7 +508,7 @@ Partial Class frmMain
 
                 If e.Button = MouseButtons.Right Then
 
-                    If method_87(lvTask, 2, e) Or method_87(lvTask, 9, e) Then
+                    If ValidateMousePointIsMemo(lvTask, 2, e) Or ValidateMousePointIsMemo(lvTask, 9, e) Then
 
                         If Not (Item.Name Like "Mail_*" Or Item.Name Like "Contact_*") Then
                             TaskItemMenu.Show(lvTask, e.X, e.Y)
@@ -561,19 +561,19 @@ Partial Class frmMain
 
         End If
 
-        method_45(Class8.smethod_1(30131, lvTask.Items.Count, lvTask.GetNativeMessageResult(), ""))
+        SetStatusText(Class8.smethod_1(30131, lvTask.Items.Count, lvTask.GetNativeMessageResult(), ""))
 
     End Sub
 
     Private Sub method_433() Handles lvTask.SelectAllRequested
 
-        method_45(Class8.smethod_1(30131, lvTask.Items.Count, lvTask.GetNativeMessageResult(), ""))
+        SetStatusText(Class8.smethod_1(30131, lvTask.Items.Count, lvTask.GetNativeMessageResult(), ""))
 
     End Sub
 
     Private Sub method_434() Handles lvTime.SelectAllRequested
 
-        method_45(Class8.smethod_1(30131, lvTime.Items.Count, lvTime.GetNativeMessageResult(), ""))
+        SetStatusText(Class8.smethod_1(30131, lvTime.Items.Count, lvTime.GetNativeMessageResult(), ""))
 
     End Sub
 

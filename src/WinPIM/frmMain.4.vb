@@ -230,13 +230,13 @@ Partial Friend Class frmMain
                 ' AndAlso keeps BindPanel.Tag from being read when BindPanel is Nothing. The
                 ' reload is skipped when the panel already shows this note, unless bForce is set.
                 If Not bForce And Not Class5.dbmail_0.BindPanel Is Nothing AndAlso Class5.dbmail_0.BindPanel.Tag = "Note_" & lviItem.Tag Then Return
-                method_149()
+                ExitBindView()
                 ' The item tag must start with a numeric id before its first "_". CInt throws on
                 ' anything else.
                 Dim strArray() As String = Split(CStr(lviItem.Tag), "_")
-                method_154(CInt(strArray(0)), False)
+                ShowMailInBindWindow(CInt(strArray(0)), False)
             End If
-            method_45(Class8.smethod_1(30131, CStr(lvInfo.Items.Count), CStr(lvInfo.GetNativeMessageResult()), ""))
+            SetStatusText(Class8.smethod_1(30131, CStr(lvInfo.Items.Count), CStr(lvInfo.GetNativeMessageResult()), ""))
             Button_33.Enabled = True
             Button_37.Enabled = True
         End If
@@ -313,7 +313,7 @@ Partial Friend Class frmMain
                     method_22()
                 Else
                     method_204()
-                    method_23()
+                    SearchMail()
                 End If
             Case 9
                 lvTask.Dock = DockStyle.Fill

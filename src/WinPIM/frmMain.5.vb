@@ -254,7 +254,7 @@ Partial Friend Class frmMain
 
     Public Sub UpdateMailButtons(ByVal count As Integer, Optional ByVal forceRefresh As Boolean = False)
         If btnPreviewPane.Checked Then
-            ShowMailPreview(count, True)
+            ShowMailInBindWindow(count, True)
         End If
         ' A nonzero count And IsWritable (True is -1) enables deletion.
         btnMailDelete.Enabled = count And Class5.bool_3
@@ -373,7 +373,7 @@ Partial Friend Class frmMain
     Private Sub PanelClient_SplitterMoved(ByVal sender As Object, ByVal e As System.Windows.Forms.SplitterEventArgs) Handles PanelClient.SplitterMoved
         ' A non-empty Tag suppresses re-layout while the splitter moves.
         If PanelClient.Tag = "" Then
-            ArrangePanels()
+            ResizeMainControl()
             If Class5.short_116 = 7 Then
                 ArrangeCalendar()
             End If
@@ -419,7 +419,7 @@ Partial Friend Class frmMain
         Dim itemId As Integer
         Class5.smethod_113(item.Name, itemId)
         If btnPreviewPane.Checked And item.ImageKey <> "FOLDER" Then
-            ShowContactPreview(itemId, btnContactCard)
+            ShowBindWindow(itemId, btnContactCard)
         End If
 
     End Sub
@@ -463,7 +463,7 @@ Partial Friend Class frmMain
         Dim dropPoint As New Point(e.X, e.Y)
         ' Drag coordinates are in screen space. The menu needs client coordinates.
         dropPoint = tvTreeView.PointToClient(dropPoint)
-        If dropTargetNode IsNot Nothing Then
+        If treeNode_0 IsNot Nothing Then
             DragMenu.Show(tvTreeView, dropPoint)
         End If
     End Sub
@@ -500,7 +500,7 @@ Partial Friend Class frmMain
                 Else
                     ' A tree node cannot be dropped on itself, on its own parent, on any
                     ' descendant, or on C_1.
-                    If targetNode.FullPath Like draggedNode.FullPath & Class5.treeView_0.PathSeparator & "*" Or targetNode.Name = draggedNode.Parent.Name Or draggedNode.Name = targetNode.Name Then
+                    If targetNode.FullPath Like treeNode_1.FullPath & Class5.treeView_0.PathSeparator & "*" Or targetNode.Name = treeNode_1.Parent.Name Or treeNode_1.Name = targetNode.Name Then
                         canDrop = False
                     Else
                         canDrop = targetNode.Name <> "C_1"
@@ -514,16 +514,16 @@ Partial Friend Class frmMain
         If canDrop Then
             e.Effect = DragDropEffects.Move
 
-            If dropTargetNode IsNot Nothing AndAlso targetNode.Name <> dropTargetNode.Name Then
+            If treeNode_0 IsNot Nothing AndAlso targetNode.Name <> treeNode_0.Name Then
                 ClearDropTarget()
             End If
 
             ' The colour is reset only when it differs, so repeated DragOver events do not repaint
             ' the node.
-            If targetNode.BackColor.ToString <> MainRibbonManager.Renderer.ColorTable.HighlightColor.ToString Then
-                targetNode.BackColor = MainRibbonManager.Renderer.ColorTable.HighlightColor
+            If targetNode.BackColor.ToString <> RibbonManager_0.Renderer.ColorTable.HighlightColor.ToString Then
+                targetNode.BackColor = RibbonManager_0.Renderer.ColorTable.HighlightColor
             End If
-            dropTargetNode = targetNode
+            treeNode_0 = targetNode
 
         Else
             e.Effect = DragDropEffects.None
@@ -531,15 +531,15 @@ Partial Friend Class frmMain
         End If
     End Sub
     Private Sub ClearDropTarget()
-        ' Only the highlight is removed. dropTargetNode keeps its value, and DragDrop tests it.
-        If dropTargetNode Is Nothing Then Exit Sub
-        If dropTargetNode.BackColor.ToArgb = Color.White.ToArgb Then Exit Sub
-        dropTargetNode.BackColor = Color.White
+        ' Only the highlight is removed. treeNode_0 keeps its value, and DragDrop tests it.
+        If treeNode_0 Is Nothing Then Exit Sub
+        If treeNode_0.BackColor.ToArgb = Color.White.ToArgb Then Exit Sub
+        treeNode_0.BackColor = Color.White
 
     End Sub
     Private Sub tvTreeView_ItemDrag(ByVal sender As Object, ByVal e As System.Windows.Forms.ItemDragEventArgs) Handles tvTreeView.ItemDrag
-        draggedNode = CType(e.Item, TreeNode)
-        sender.DoDragDrop(New DataObject("System.Windows.Forms.TreeNode", draggedNode), DragDropEffects.Move)
+        treeNode_1 = CType(e.Item, TreeNode)
+        sender.DoDragDrop(New DataObject("System.Windows.Forms.TreeNode", treeNode_1), DragDropEffects.Move)
     End Sub
 
     Private Sub tvTreeView_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles tvTreeView.KeyDown
@@ -589,7 +589,7 @@ Partial Friend Class frmMain
             Class5.smethod_113(selectedKey, folderId)
             If folderId = 0 Then folderId = 1
             Dim savedLayout As String = CType(lvListView.Tag, String)
-            Dim currentLayout As String = GetColumnLayout()
+            Dim currentLayout As String = GetListColumns()
             ' The database is written only when the layout differs from the one stored in the
             ' list's Tag.
             If savedLayout = currentLayout Then Exit Sub

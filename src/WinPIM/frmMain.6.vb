@@ -291,7 +291,7 @@ Partial Friend Class frmMain
     End Sub
 
     Private Sub lvListView_ItemDrag(sender As Object, e As System.Windows.Forms.ItemDragEventArgs) Handles lvListView.ItemDrag
-        DragDropList(sender)
+        DoDragDrop_Calendar(sender)
     End Sub
 
     Private Sub lvListView_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles lvListView.KeyDown
@@ -317,7 +317,7 @@ Partial Friend Class frmMain
     Private Sub lvListView_KeyUp(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles lvListView.KeyUp
         ' Keeps the focused item in step when moving through the list with the keyboard.
         If lvListView.FocusedItem IsNot Nothing Then
-            FocusedItem(lvListView.FocusedItem)
+            ShowItemPreview(lvListView.FocusedItem)
         End If
     End Sub
 
@@ -376,7 +376,7 @@ Partial Friend Class frmMain
     Private Sub mCancelChange_Click(sender As Object, e As EventArgs)
         ' Cancel re-focuses the current item and hides the controls without calling
         ' SaveBingChanges.
-        FocusedItem(lvListView.FocusedItem)
+        ShowItemPreview(lvListView.FocusedItem)
 
         RibbonChunk_4.Visible = False
     End Sub
@@ -387,7 +387,7 @@ Partial Friend Class frmMain
         lvItem = lvListView.GetItemAt(e.X, e.Y)
 
         If lvItem IsNot Nothing Then
-            FocusedItem(lvItem)
+            ShowItemPreview(lvItem)
 
             If e.Button = MouseButtons.Right Then
                 int_3 = 4
@@ -414,7 +414,7 @@ Partial Friend Class frmMain
         End If
 
         ' Runs on every click, including clicks on empty space.
-        MainStatusLabel(Class8.smethod_1(30131, lvListView.Items.Count, lvListView.GetNativeMessageResult(), ""))
+        SetStatusText(Class8.smethod_1(30131, lvListView.Items.Count, lvListView.GetNativeMessageResult(), ""))
 
     End Sub
 
@@ -437,7 +437,7 @@ Partial Friend Class frmMain
                 If tvTreeView.SelectedNode.Parent IsNot Nothing Then
                     ' Drops the root's text and one separator character. If the two paths are
                     ' "Contacts\Work" and "Contacts", the result is "Work".
-                    nodeV = GetFullPath(tvTreeView.SelectedNode.FullPath).Substring(GetFullPath(tvTreeView.Nodes("C_0").Text).Length + 1)
+                    nodeV = StripCount(tvTreeView.SelectedNode.FullPath).Substring(StripCount(tvTreeView.Nodes("C_0").Text).Length + 1)
                 End If
 
                 Class5.dbcontact_0.Show(contactPointer, False, nodeV, CStr(IIf(tvTreeView.SelectedNode.Name = "search", SearchDBContactCMD, "")))
@@ -556,7 +556,7 @@ Partial Friend Class frmMain
             prefixText = " " & Class8.smethod_2(20403)
             Class5.smethod_113(.SelectedNode.Name, nodeID)
 
-            Class5.class12_0.TryExecute(nodeID, -1, GetFullPath(.SelectedNode.Text) & prefixText)
+            Class5.class12_0.TryExecute(nodeID, -1, StripCount(.SelectedNode.Text) & prefixText)
             If bool_14 = True Then
                 .SelectedNode = GetTreeViewSelectNode(.SelectedNode)
             End If
@@ -772,7 +772,7 @@ Partial Friend Class frmMain
     End Sub
 
     Private Sub mCreateAppointment_Click(sender As Object, e As EventArgs) Handles mCreateAppointment.Click
-        OpenAssign(1)
+        CreateDbinfo(1)
 
     End Sub
 

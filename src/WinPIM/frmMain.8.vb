@@ -32,7 +32,7 @@ Partial Friend Class frmMain
                 RibMain.Minimized = True
             End If
         Else
-            method_19()
+            ResizeMainControl()
             If RibMain.Minimized Then
                 button_51.Image = My.Resources.RibbonDown
             Else
@@ -223,9 +223,9 @@ m5:
         If RibbonChunk_4.Visible Then
             Select Case Class5.short_116
                 Case 11
-                    method_149()
+                    ExitBindView()
                 Case Else
-                    method_148()
+                    RemoveMouseHover_BindWindow()
             End Select
         End If
         Select Case tabselect.Name
@@ -294,7 +294,7 @@ m5:
             Class5.smethod_113(tvInfo.SelectedNode.Name, idx)
             Dim sql As String = "update main set Subject='" & Replace(tmp, "'", "''") & "' where rowid=" & idx
             Class5.dbnote_0.Execute(sql, True)
-            method_39()
+            UpdateTitle()
         End If
     End Sub
 
@@ -312,9 +312,9 @@ m5:
 
     Private Sub method_118(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewCancelEventArgs) Handles tvInfo.BeforeSelect
         If Not tvInfo.SelectedNode Is Nothing Then
-            ' method_12 runs only when the selection leaves a C_, S_ or T_ group for a node
+            ' SaveMemoColumns runs only when the selection leaves a C_, S_ or T_ group for a node
             ' outside it.
-            If (tvInfo.SelectedNode.Name Like "C_*" And Not e.Node.Name Like "C_*") Or (tvInfo.SelectedNode.Name Like "S_*" And Not e.Node.Name Like "S_*") Or (tvInfo.SelectedNode.Name Like "T_*" And Not e.Node.Name Like "T_*") Then method_12()
+            If (tvInfo.SelectedNode.Name Like "C_*" And Not e.Node.Name Like "C_*") Or (tvInfo.SelectedNode.Name Like "S_*" And Not e.Node.Name Like "S_*") Or (tvInfo.SelectedNode.Name Like "T_*" And Not e.Node.Name Like "T_*") Then SaveMemoColumns()
         End If
     End Sub
 
@@ -335,11 +335,11 @@ m5:
     End Sub
 
     Private Sub method_121(ByVal sender As Object, ByVal e As System.EventArgs) Handles tvInfo.DragLeave
-        method_64()
+        ClearDropTarget()
     End Sub
 
     Private Sub method_122(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles tvInfo.DragOver
-        method_63(sender, e)
+        UpdateDropTarget(sender, e)
     End Sub
 
     Private Sub method_123(ByVal sender As Object, ByVal e As System.Windows.Forms.ItemDragEventArgs) Handles tvInfo.ItemDrag
@@ -402,13 +402,13 @@ m2:
     End Sub
 
     Private Sub method_127(ByVal query As String, Optional ByRef selectedIndex As Integer = 0, Optional ByVal resetColumns As Boolean = True)
-        method_149()
+        ExitBindView()
         If Class5.dbmail_0.BindPanel IsNot Nothing Then Class5.dbmail_0.BindPanel.Tag = ""
         ' Columns are rebuilt on request or when none exist, and an empty result shows nonote.htm.
         If resetColumns Or lvInfo.Columns.Count = 0 Then Class5.class13_0.ResetColumns()
         Class5.class13_0.LoadItems(query, selectedIndex)
         If lvInfo.Items.Count = 0 Then
-            method_177("nonote.htm")
+            ShowNoItem("nonote.htm")
         End If
     End Sub
 
@@ -417,7 +417,7 @@ m2:
     End Sub
 
     Private Sub method_129(ByVal sender As Object, ByVal e As System.Windows.Forms.ItemDragEventArgs) Handles lvInfo.ItemDrag
-        method_366(sender)
+        DoDragDrop_Calendar(sender)
     End Sub
 
     Private Sub method_130(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles lvInfo.KeyDown
@@ -437,7 +437,7 @@ m2:
 
     Private Sub method_131(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles lvInfo.KeyUp
         If lvInfo.FocusedItem Is Nothing Then Exit Sub
-        method_18(lvInfo.FocusedItem, False)
+        ShowSelectedInfo(lvInfo.FocusedItem, False)
     End Sub
 
     Private Sub method_132(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles lvInfo.MouseDown
@@ -463,7 +463,7 @@ m2:
             If Not tvInfo.SelectedNode.Parent Is Nothing And tvInfo.SelectedNode.Name Like "C_*" Then
                 ' The path is relative to the root: the root text plus one separator character is
                 ' cut off.
-                folder = method_103(tvInfo.SelectedNode.FullPath).Substring(method_103(tvInfo.Nodes.Item("C_0").Text).Length + 1)
+                folder = StripCount(tvInfo.SelectedNode.FullPath).Substring(StripCount(tvInfo.Nodes.Item("C_0").Text).Length + 1)
             End If
             ' The part of the Tag before the first underscore identifies the note.
             Dim strArr() As String = Split(listitem.Tag, "_")
@@ -496,10 +496,10 @@ m2:
         If Not tvInfo.SelectedNode Is Nothing Then
             If tvInfo.SelectedNode.Name Like "C_*" Then ct = tvInfo.SelectedNode.Tag
             If Not tvInfo.SelectedNode.Parent Is Nothing And tvInfo.SelectedNode.Name Like "C_*" Then
-                folder = method_103(tvInfo.SelectedNode.FullPath).Substring(method_103(tvInfo.Nodes.Item("C_0").Text).Length + 1)
+                folder = StripCount(tvInfo.SelectedNode.FullPath).Substring(StripCount(tvInfo.Nodes.Item("C_0").Text).Length + 1)
             Else
                 ' The root and non-folder nodes fall back to the C_1 folder.
-                folder = method_103(tvInfo.Nodes("C_0").Nodes("C_1").Text)
+                folder = StripCount(tvInfo.Nodes("C_0").Nodes("C_1").Text)
             End If
         Else
             folder = Class8.smethod_2(30117)

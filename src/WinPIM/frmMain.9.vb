@@ -137,7 +137,7 @@ Partial Class frmMain
             Case 11
                 With lvInfo
                     Class5.smethod_95(lvInfo, sFocusedItem)
-                    lvInfo_SelectedIndexChanged(.FocusedItem, False)
+                    ShowSelectedInfo(.FocusedItem, False)
                 End With
 
             ' Codes 6 and above, other than 11, do not move the selection.
@@ -160,7 +160,7 @@ Partial Class frmMain
             End If
         Else
 
-            lvListView_SelectedIndexChanged(lvTag)
+            ShowItemPreview(lvTag)
         End If
 
     End Sub
@@ -284,7 +284,7 @@ Partial Class frmMain
                     tmp = 0
                     Class5.smethod_95(Ltmp, tmp)
 
-                    ShowMail(lvMail.Items(0).Tag, False)
+                    UpdateMailButtons(lvMail.Items(0).Tag, False)
                 End If
 
             Case 11 'note
@@ -328,7 +328,7 @@ Partial Class frmMain
                     ShowErrorNavigateHTML("nonote.htm")
                 Else
                     lvInfo.Items(0).Selected = True
-                    lvInfo_SelectedIndexChanged(lvInfo.Items(0), False)
+                    ShowSelectedInfo(lvInfo.Items(0), False)
                 End If
 
             Case 9
@@ -366,7 +366,7 @@ Partial Class frmMain
         SaveSearchHistory(Class5.string_32)
 
         If Class5.gclass0_0 IsNot Nothing Then
-            ShowStatusBarMessage(Class8.smethod_1(30131, Class5.gclass0_0.Items.Count, Class5.gclass0_0.GetNativeMessageResult(), ""))
+            SetStatusText(Class8.smethod_1(30131, Class5.gclass0_0.Items.Count, Class5.gclass0_0.GetNativeMessageResult(), ""))
         End If
     End Sub
 
@@ -384,7 +384,7 @@ Partial Class frmMain
             If tvInfo.SelectedNode.Name Like "C_*" And tvInfo.SelectedNode.Name <> "C_0" And tvInfo.SelectedNode.Name <> "C_1" Then
                 sText = " " & Class8.smethod_2(20403)
                 Class5.smethod_113(tvInfo.SelectedNode.Name, iFolder)
-                Class5.class13_0.Delete(iFolder, -1, GetNodeCaption(tvInfo.SelectedNode.Text) & sText)
+                Class5.class13_0.Delete(iFolder, -1, StripCount(tvInfo.SelectedNode.Text) & sText)
                 Class5.common_0.PlaySound(WinPIM15.Common.YQSound.Delete, 1)
                 Exit Sub
             End If
@@ -543,7 +543,7 @@ Partial Class frmMain
                     RemoveMouseHover_BindWidow()
                 End If
                 If lvInfo.FocusedItem IsNot Nothing Then
-                    lvInfo_SelectedIndexChanged(lvInfo.FocusedItem, False)
+                    ShowSelectedInfo(lvInfo.FocusedItem, False)
                 End If
 
             Case 13
@@ -553,7 +553,7 @@ Partial Class frmMain
                 End If
                 Class5.dbmail_0.BindPanel.Visible = Button_47.Checked
                 If lvMail.FocusedItem IsNot Nothing Then
-                    ShowMail(lvMail.FocusedItem.Tag, False)
+                    UpdateMailButtons(lvMail.FocusedItem.Tag, False)
                 End If
 
             Case Else
@@ -693,7 +693,7 @@ Partial Class frmMain
 
         Class5.dbmail_0.BindPanel.Tag = ""
         RibbonChunk_4.Visible = False
-        lvInfo_SelectedIndexChanged(lvInfo.FocusedItem, False)
+        ShowSelectedInfo(lvInfo.FocusedItem, False)
     End Sub
 
 End Class

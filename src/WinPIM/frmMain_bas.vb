@@ -139,25 +139,25 @@ Partial Friend Class frmMain
 
     Private Sub mnuFSS_Activate(ByVal sender As System.Object, ByVal e As System.EventArgs)
         If Class5.textBox_0.Focused And Class5.textBox_0.Text <> "" Then
-            method_143(True, True)
+            DoSearch(True, True)
         Else
-            method_105()
+            ShowFinder()
         End If
     End Sub
 
     Private Sub menuItem_94_Activate(ByVal sender As System.Object, ByVal e As System.EventArgs)
         If Class5.textBox_0.Focused And Class5.textBox_0.Text <> "" Then
-            method_143(False, False)
+            DoSearch(False, False)
         Else
-            method_105()
+            ShowFinder()
         End If
     End Sub
 
     Private Sub menuItem_95_Activate(ByVal sender As System.Object, ByVal e As System.EventArgs)
         If Class5.textBox_0.Focused And Class5.textBox_0.Text <> "" Then
-            method_143(False, True)
+            DoSearch(False, True)
         Else
-            method_105()
+            ShowFinder()
         End If
     End Sub
 
@@ -189,7 +189,7 @@ Partial Friend Class frmMain
                                 iResult = 1
                             End If
                         End If
-                        method_138(iResult)
+                        SeekPYOver(iResult)
                 End Select
             End With
         ElseIf e.KeyCode = Keys.Enter Then
@@ -205,7 +205,7 @@ Partial Friend Class frmMain
                         Else
                             nodeGCS = treeNode_3
                         End If
-                        If Not method_145(nodeGCS) Then
+                        If Not FindNextInTreeNode(nodeGCS) Then
                             If nodeGCS.Name <> treeNode_3.Name Then
                                 m20 = nodeGCS.NextNode
                                 If m20 Is Nothing Then
@@ -222,11 +222,11 @@ Partial Friend Class frmMain
                                 Do While Not (m20 Is Nothing)
                                     nodeGCS = m20
                                     Do While Not (m20 Is Nothing)
-                                        If method_145(m20) Then Exit Do
+                                        If FindNextInTreeNode(m20) Then Exit Do
                                         m20 = m20.NextNode
                                     Loop
                                     If Not (m20 Is Nothing) Then
-                                        Call method_45(Class8.smethod_2(50049))
+                                        Call SetStatusText(Class8.smethod_2(50049))
                                         Exit Sub
                                     End If
                                     m20 = nodeGCS.Parent
@@ -236,23 +236,23 @@ Partial Friend Class frmMain
                                     m20 = m20.NextNode
                                 Loop
                             End If
-                            Call method_45(Class8.smethod_2(50050))
+                            Call SetStatusText(Class8.smethod_2(50050))
                             ' After no further match, the state is cleared so the next Enter
                             ' starts again from the root.
                             treeNode_2 = Nothing
                             short_6 = -1
                             Exit Sub
                         Else
-                            Call method_45(Class8.smethod_2(50049))
+                            Call SetStatusText(Class8.smethod_2(50049))
                             If Not treeNode_2 Is Nothing And short_6 >= 0 Then
                                 tvInfo.SelectedNode = treeNode_2
                             End If
                         End If
                     Else
-                        method_143(True, True)
+                        DoSearch(True, True)
                     End If
                 Case Else
-                    method_143(True, True)
+                    DoSearch(True, True)
             End Select
         Else
             Select Case Class5.short_116
@@ -268,7 +268,7 @@ Partial Friend Class frmMain
     End Sub
 
     Private Sub comboBox_0_BeforeDropDown(ByVal sender As Object, ByVal e As System.EventArgs)
-        method_136(comboBox_0)
+        LoadSearchHistory(comboBox_0)
     End Sub
 
     Private Sub comboBox_0_SelectedItemChanged(ByVal sender As System.Object, ByVal e As EventArgs)
