@@ -320,7 +320,7 @@ Partial Friend Class frmMain
         End If
 
         My.Forms.frmOutlookSync.ShowDialog()
-        If My.Forms.frmOutlookSync.bool_0 Then
+        If My.Forms.frmOutlookSync.bOK Then
             If Not BackgroundWorker_1.IsBusy Then
                 BackgroundWorker_1.RunWorkerAsync("outlook")
             End If
