@@ -8,7 +8,7 @@ Imports System.Drawing.Drawing2D
 Imports System.Globalization
 Imports Microsoft.Win32
 
-Namespace CyveRo
+Namespace WinPIM
 Partial Friend Class frmPrint
 	Inherits System.Windows.Forms.Form
 
@@ -177,7 +177,9 @@ ExitFunction:
         ' every print begins on the first page.
         If method_25() = False Then Exit Sub
         bool_0 = False
-        int_16 = 1
+        ' Notes and mails print through the browser, as their preview does.
+        If short_118 = 12 Or short_118 = 13 Then method_16() : Exit Sub
+        mCurrentPage = 1
         int_17 = 1
         PrintDocument_0.Print()
 
@@ -258,7 +260,7 @@ lab_preview:
                 method_16()
             Case Else
                 bool_0 = True
-                int_16 = 1
+                mCurrentPage = 1
                 int_17 = 1
                 PrintPreviewDialog1.Document = PrintDocument_0
                 PrintPreviewDialog1.ShowDialog()
@@ -276,7 +278,7 @@ lab_preview:
         common_0.ResourceLoadFormStrings(Me)
 
         If bool_15 Then
-            FrmMain_0.method_43()
+            frmMain.method_43()
         End If
 
         If short_118 > 3 Then
@@ -317,9 +319,9 @@ lab_preview:
                 fraOption.Visible = False
                 fraRange.Visible = True
                 Dim dateFrom, dateTo As Date
-                If Not FrmMain_0.bool_8 Then
-                    dateFrom = common_0.DateInSameMonth(FrmMain_0.DateTime_0, 1)
-                    dateTo = common_0.DateInSameMonth(FrmMain_0.DateTime_0, -1)
+                If Not frmMain.bool_8 Then
+                    dateFrom = common_0.DateInSameMonth(frmMain.DateTime_0, 1)
+                    dateTo = common_0.DateInSameMonth(frmMain.DateTime_0, -1)
                     '############# calcualte month from,to date.
                     lstStyle.SelectedIndex = 0
                 Else
@@ -327,7 +329,7 @@ lab_preview:
                     ' 1) lands on the week's first day. For example, a Wednesday with Monday as
                     ' first day gives 3, so we go back 2 days to Monday and end on Sunday with
                     ' AddDays(6).
-                    dateFrom = FrmMain_0.DateTime_0.AddDays(-1 * CInt(VB.Weekday(FrmMain_0.DateTime_0, IIf(FrmMain_0.bool_13, short_4, FirstDayOfWeek.Monday)) - 1))
+                    dateFrom = frmMain.DateTime_0.AddDays(-1 * CInt(VB.Weekday(frmMain.DateTime_0, IIf(frmMain.bool_13, short_4, FirstDayOfWeek.Monday)) - 1))
                     dateTo = dateFrom.AddDays(6)
                     lstStyle.SelectedIndex = 1
                 End If
@@ -368,7 +370,7 @@ lab_preview:
                         Else
                             .SelectedIndex = short_118 - 8
                         End If
-                        optAll.Text = Class8.smethod_1(20827, VB6.Format(FrmMain_0.DateTime_0, "long date"), "", "")
+                        optAll.Text = Class8.smethod_1(20827, VB6.Format(frmMain.DateTime_0, "long date"), "", "")
                         method_29(20846)
                     End If
                 End With
@@ -419,7 +421,7 @@ lab_preview:
                 If bool_14 Then
                     lblRecentBook.Text = ""
                 Else
-                    lblRecentBook.Text = Class8.smethod_2(20826) & " " & FC_Clean(FrmMain_0.tvTreeView.SelectedNode.Text)
+                    lblRecentBook.Text = Class8.smethod_2(20826) & " " & Class5.smethod_100(frmMain.tvTreeView.SelectedNode.Text)
                 End If
                 With lstStyle
 
@@ -437,7 +439,7 @@ lab_preview:
                 txtCol.Text = "1"
                 optSelection.Checked = True
                 chkPage.CheckState = System.Windows.Forms.CheckState.Checked
-                chkGrid.CheckState = IIf(GetAppSetting("ListView", "GridLines", False), System.Windows.Forms.CheckState.Checked, System.Windows.Forms.CheckState.Unchecked)
+                chkGrid.CheckState = IIf(Class5.smethod_86("ListView", "GridLines", False), System.Windows.Forms.CheckState.Checked, System.Windows.Forms.CheckState.Unchecked)
 
                 If short_118 = 3 Then
                     tsTabStrip.SelectedIndex = 1
@@ -486,13 +488,13 @@ lab_preview:
 
         End If
 
-        If moduleFile = "" Then moduleFile = string_7 & "PrintMod2.xml"
+        If moduleFile = "" Then moduleFile = Class5.string_29 & "PrintMod2.xml"
 
         ' With no resolver, loading the template file does not fetch DTDs or entities it
         ' references.
-        xmlDocument_0.XmlResolver = Nothing
-        xmlDocument_0.Load(moduleFile)
-        xmlElement_0 = xmlDocument_0.DocumentElement
+        mXmlDoc.XmlResolver = Nothing
+        mXmlDoc.Load(moduleFile)
+        mXmlRoot = mXmlDoc.DocumentElement
         method_30()
 
         ' Setting the saved format index raises cboFormat_SelectedIndexChanged, which refills
@@ -544,7 +546,7 @@ lab_preview:
         Dim itemIndex As Short
         cboFormat.Items.Clear()
 
-        formatNode = xmlElement_0.FirstChild
+        formatNode = mXmlRoot.FirstChild
         Do While formatNode IsNot Nothing
             formatName = formatNode.SelectSingleNode("Format").SelectSingleNode("Name").InnerText
             If formatName <> "" Then
@@ -669,7 +671,7 @@ lab_preview:
     End Sub
 	
 	Private Sub PrintDocument_0_PrintPage(ByVal eventSender As System.Object, ByVal eventArgs As System.Drawing.Printing.PrintPageEventArgs) Handles PrintDocument_0.PrintPage
-        method_7(eventArgs, int_16, False)
+        method_7(eventArgs, mCurrentPage, False)
 
     End Sub
 	

@@ -1,21 +1,12 @@
 Imports System.Text
 Imports System.IO
 
-Namespace CyveRo
+Namespace WinPIM
 Partial Friend Class frmWizard
     Inherits System.Windows.Forms.Form
 
-    Public WithEvents chkUTF8 As System.Windows.Forms.CheckBox
-    Public WithEvents pbProgressBar As System.Windows.Forms.ProgressBar
-    Public WithEvents optAll As System.Windows.Forms.RadioButton
-    Friend WithEvents lsField As System.Windows.Forms.ListView
-
-	Dim m_FILE_SRC As String
-	Dim m_ELEMENT_USED As Integer
-	Dim m_STEP As Boolean
-
     ''' <summary>
-    ''' Builds the whole CSV in memory and then writes it to m_FILE_SRC. When m_STEP is True it
+    ''' Builds the whole CSV in memory and then writes it to string_0. When bool_0 is True it
     ''' exports appointments or tasks, otherwise contacts.
     ''' </summary>
     Private Sub GetValueCSV()
@@ -30,9 +21,9 @@ Partial Friend Class frmWizard
         Dim bAppointment As Boolean
         Dim bTask As Boolean
 
-        If bIsFromInternal = False Then
+        If Class5.bool_14 = False Then
             ' Element 9 reads from the task list; every other element reads from the main list.
-            If m_ELEMENT_USED = 9 Then
+            If int_0 = 9 Then
                 m = frmMain.lvTask
             Else
                 m = frmMain.lvListView
@@ -44,9 +35,9 @@ Partial Friend Class frmWizard
         'Count Record
         nRecord = m.Items.Count
 
-        If m_STEP = True Then
+        If bool_0 = True Then
 
-            If bIsFromInternal = True Then
+            If Class5.bool_14 = True Then
                 ' The finder's tab decides the export: the second tab gives appointments, the
                 ' third gives tasks, and any other tab exports nothing.
                 Select Case frmFinder.TabStrip.SelectedIndex + 1
@@ -108,7 +99,7 @@ Partial Friend Class frmWizard
                 strQuery(13) = "IsBirthday"
 
                 sLine = Join(schema, ",")
-                AppendCSV(sMsg, sLine)
+                method_20(sMsg, sLine)
 
                 Dim AppointmentROWID As String
 
@@ -137,10 +128,10 @@ Partial Friend Class frmWizard
                                 sLine = sLine & ","
                             End If
 
-                            sLine = sLine & ConvertWEB(CStr(vl(nField)))
+                            sLine = sLine & ValueToString(CStr(vl(nField)))
 
                         Next nField
-                        AppendCSV(sMsg, sLine)
+                        method_20(sMsg, sLine)
 
                     Next nRecord
 
@@ -202,7 +193,7 @@ Partial Friend Class frmWizard
                 strQuery(17) = "Parent"
 
                 sLine = Join(schema, ",")
-                AppendCSV(sMsg, sLine)
+                method_20(sMsg, sLine)
 
 
                 sLine = ""
@@ -243,13 +234,13 @@ Partial Friend Class frmWizard
 
                                 Case 0
                                     ' Field 0 starts the line, so it takes no leading comma.
-                                    sLine = ConvertWEB(CStr(vl(nField)))
+                                    sLine = ValueToString(CStr(vl(nField)))
 
                                 Case 7
                                     ' Negative reminder values are written as a plain -1 instead
                                     ' of the stored text.
                                     If vl(nField) >= 0 Then
-                                        sLine = sLine & "," & ConvertWEB(CStr(vl(nField)))
+                                        sLine = sLine & "," & ValueToString(CStr(vl(nField)))
                                     Else
                                         sLine = sLine & ",-1"
                                     End If
@@ -267,13 +258,13 @@ Partial Friend Class frmWizard
                                     End If
 
                                 Case Else
-                                    sLine = sLine & "," & ConvertWEB(CStr(vl(nField)))
+                                    sLine = sLine & "," & ValueToString(CStr(vl(nField)))
 
                             End Select
 
 
                         Next nField
-                        AppendCSV(sMsg, sLine)
+                        method_20(sMsg, sLine)
 
                     Next nRecord
 
@@ -282,7 +273,7 @@ Partial Friend Class frmWizard
             End If
 
         Else
-            sFields_Key = GetSelectedFields()
+            sFields_Key = Orgstr()
 
             If sFields_Key <> "" Then
 
@@ -300,7 +291,7 @@ Partial Friend Class frmWizard
                 Dim xfields() As String
                 xfields = Split(sFields_Value, ",")
 
-                AppendCSV(sMsg, sLine)
+                method_20(sMsg, sLine)
 
                 tp = Split(sFields_Key, ",")
 
@@ -330,12 +321,12 @@ Partial Friend Class frmWizard
                             sLine = sLine & ","
                         End If
 
-                        sLine = sLine & ConvertWEB(WinPIM.Class5.dbcontact_0.FieldString(xfields(nField), ""))
+                        sLine = sLine & ValueToString(WinPIM.Class5.dbcontact_0.FieldString(xfields(nField), ""))
                         nStr = nStr + 1
 
                     Next nField
 
-                    AppendCSV(sMsg, sLine)
+                    method_20(sMsg, sLine)
 
                 Next nRecord
 
@@ -351,9 +342,9 @@ Partial Friend Class frmWizard
         If chkUTF8.Checked Then
             ' Without an encoding argument this writes UTF-8 without a byte order mark; the other
             ' branch uses the system's ANSI code page.
-            File.WriteAllText(m_FILE_SRC, sMsg.ToString)
+            File.WriteAllText(string_0, sMsg.ToString)
         Else
-            File.WriteAllText(m_FILE_SRC, sMsg.ToString, System.Text.Encoding.Default)
+            File.WriteAllText(string_0, sMsg.ToString, System.Text.Encoding.Default)
         End If
 
         m = Nothing

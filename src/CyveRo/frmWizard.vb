@@ -1,43 +1,18 @@
 #If Not PocketPC Then
 Imports System.IO
 Imports System.Threading
-Namespace CyveRo
+Namespace WinPIM
 Partial Friend Class frmWizard
     Inherits System.Windows.Forms.Form
 
-    Public WithEvents chkOne As System.Windows.Forms.CheckBox
-    Public WithEvents txtFileName As System.Windows.Forms.TextBox
-    Public WithEvents pbProgressBar As System.Windows.Forms.ProgressBar
-    Public WithEvents txtTitle As System.Windows.Forms.TextBox
-    Public WithEvents txtBookName As System.Windows.Forms.TextBox
-    Public WithEvents txtBorder As System.Windows.Forms.TextBox
-    Public WithEvents optSelect As System.Windows.Forms.RadioButton
-    Public WithEvents optAll As System.Windows.Forms.RadioButton
-    Friend WithEvents cboStart As WinPIM15.DatePicker
-    Friend WithEvents cboEnd As WinPIM15.DatePicker
-    Public WithEvents WebBrowser1 As System.Windows.Forms.WebBrowser
-    Friend WithEvents lsField As System.Windows.Forms.ListView
-    Friend WithEvents ColumnHeader1 As System.Windows.Forms.ColumnHeader
-    Friend WithEvents lsSourceField As System.Windows.Forms.ListView
-    Friend WithEvents ColumnHeader2 As System.Windows.Forms.ColumnHeader
-    Public WithEvents PanelAction As System.Windows.Forms.Panel
-    Friend WithEvents lstAction As System.Windows.Forms.ListBox
-    Friend WithEvents ColumnHeader3 As System.Windows.Forms.ColumnHeader
-    Public WithEvents ImageList3 As System.Windows.Forms.ImageList
-    Public WithEvents Timer1 As System.Windows.Forms.Timer
-
-    Dim strFileName As String
-    Dim tags() As String
-    Public FileType As Short
-    Dim Firstday As Integer
     Dim BookmarkOpt As Boolean
 
     Private Sub _ProduceICS()
         Dim strcriteria As String
-        ReDim tags(0)
+        ReDim string_2(0)
         Dim int_tag(0) As Integer
         Dim strtemp As String = txtFileName.Text
-        Call q(strtemp)
+        Class5.smethod_4(strtemp)
         Dim str_array() As String
         Dim i_array As Integer
         Dim i_fields() As String
@@ -48,13 +23,13 @@ Partial Friend Class frmWizard
         If bool_14 = False Then
 
             Dim starttime, endtime As Date
-            If Firstday = 9 Or (Firstday = 7 And FrmMain.bool_9) Then
-                starttime = FrmMain.dateTime_0
+            If int_0 = 9 Or (int_0 = 7 And frmMain.bool_9) Then
+                starttime = frmMain.dateTime_0
                 endtime = starttime
 
             Else
-                If Not FrmMain.bool_8 Then
-                    If Not FrmMain.bool_13 Then
+                If Not frmMain.bool_8 Then
+                    If Not frmMain.bool_13 Then
                         starttime = dbappointment_0.FirstDay
                         endtime = starttime.AddDays(41)
                     Else
@@ -62,7 +37,7 @@ Partial Friend Class frmWizard
                         endtime = common_0.DateInSameMonth(dbappointment_0.DrawMonth, -1)
                     End If
                 Else
-                    starttime = FrmMain.dateTime_0.AddDays(-Weekday(FrmMain.dateTime_0, IIf(FrmMain.bool_13, short_4, FirstDayOfWeek.Monday)) + 1)
+                    starttime = frmMain.dateTime_0.AddDays(-Weekday(frmMain.dateTime_0, IIf(frmMain.bool_13, short_4, FirstDayOfWeek.Monday)) + 1)
                     endtime = starttime.AddDays(6)
 
                 End If
@@ -77,9 +52,9 @@ Partial Friend Class frmWizard
                 If Val(str_array(i_array)) > 0 Then
                     If InStr(criteria, "," & Trim(str_array(i_array)) & ",") = 0 Then
                         criteria &= Trim(str_array(i_array)) & ","
-                        ReDim Preserve tags(UBound(tags) + 1)
-                        ReDim Preserve int_tag(UBound(tags))
-                        tags(UBound(tags)) = strtemp & UBound(tags) & IIf(FileType = 5, ".ics", ".vcs")
+                        ReDim Preserve string_2(UBound(string_2) + 1)
+                        ReDim Preserve int_tag(UBound(string_2))
+                        string_2(UBound(string_2)) = strtemp & UBound(string_2) & IIf(short_2 = 5, ".ics", ".vcs")
                         int_tag(UBound(int_tag)) = Trim(str_array(i_array))
                     End If
                 End If
@@ -87,12 +62,12 @@ Partial Friend Class frmWizard
         Else
 
 
-            For int_aa = 0 To FrmFinder.lvReport.Items.Count - 1
-                If (optSelect.Checked And FrmFinder.lvReport.Items(int_aa).Selected) Or optAll.Checked Then
-                    ReDim Preserve tags(UBound(tags) + 1)
-                    ReDim Preserve int_tag(UBound(tags))
-                    tags(UBound(tags)) = strtemp & UBound(tags) & IIf(FileType = 5, ".ics", ".vcs")
-                    int_tag(UBound(int_tag)) = FrmFinder.lvReport.Items(int_aa).Tag
+            For int_aa = 0 To frmFinder.lvReport.Items.Count - 1
+                If (optSelect.Checked And frmFinder.lvReport.Items(int_aa).Selected) Or optAll.Checked Then
+                    ReDim Preserve string_2(UBound(string_2) + 1)
+                    ReDim Preserve int_tag(UBound(string_2))
+                    string_2(UBound(string_2)) = strtemp & UBound(string_2) & IIf(short_2 = 5, ".ics", ".vcs")
+                    int_tag(UBound(int_tag)) = frmFinder.lvReport.Items(int_aa).Tag
 
                 End If
             Next
@@ -100,22 +75,22 @@ Partial Friend Class frmWizard
 
         End If
 skip:
-        pbProgressBar.Maximum = UBound(tags) \ 10 + 1
+        pbProgressBar.Maximum = UBound(string_2) \ 10 + 1
 
-        For i_num = 1 To UBound(tags)
+        For i_num = 1 To UBound(string_2)
 
-            Call Append(strcriteria, "'" & int_tag(i_num) & "'", ",")
+            Class5.smethod_47(strcriteria, "'" & int_tag(i_num) & "'", ",")
         Next
         str_result = dbappointment_0.Query("select Start,End,Subject,Body,ReminderTimeBeforeStart," _
                                            & "Location,Categories,RecurrenceType,DayOfWeekMask,Interval,PatternEndDate,UID" _
                                            & " " & "from main where ROWID in (" & strcriteria & ")")
         str_array = Split(str_result, Chr(0))
-        For i_num = 1 To UBound(tags)
+        For i_num = 1 To UBound(string_2)
 
-            If chkOne.CheckState Then tags(i_num) = txtFileName.Text
+            If chkOne.CheckState Then string_2(i_num) = txtFileName.Text
 
             i_fields = Split(str_array(i_num - 1), Chr(1))
-            dbappointment_0.ExportICS(i_fields, tags(i_num), (chkOne.CheckState = CheckState.Checked And i_num = 1) Or chkOne.CheckState = CheckState.Unchecked, (chkOne.CheckState = CheckState.Checked And i_num = UBound(tags)) Or chkOne.CheckState = CheckState.Unchecked)
+            dbappointment_0.ExportICS(i_fields, string_2(i_num), (chkOne.CheckState = CheckState.Checked And i_num = 1) Or chkOne.CheckState = CheckState.Unchecked, (chkOne.CheckState = CheckState.Checked And i_num = UBound(string_2)) Or chkOne.CheckState = CheckState.Unchecked)
             If i_num / 10 = i_num \ 10 Then pbProgressBar.Value = i_num \ 10 + 1
 
         Next
@@ -128,17 +103,17 @@ skip:
 
         Dim i_num As Short
         Dim aa As Integer
-        If bool_0 Then
-            For aa = 0 To UBound(tags)
-                Dim str_detail As String = common_0.GetFileContent(tags(aa))
-                Call Append(strfile1, str_detail, vbCrLf)
+        If Class5.bool_0 Then
+            For aa = 0 To UBound(string_2)
+                Dim str_detail As String = common_0.GetFileContent(string_2(aa))
+                Class5.smethod_47(strfile1, str_detail, vbCrLf)
             Next
             dbappointment_0.ImportToServer(2, System.Text.Encoding.UTF8.GetBytes(strfile1))
         Else
 
             dbappointment_0.BeginTransaction("import")
-            For i_num = 0 To UBound(tags)
-                dbappointment_0.ImportICS(tags(i_num))
+            For i_num = 0 To UBound(string_2)
+                dbappointment_0.ImportICS(string_2(i_num))
             Next
             dbappointment_0.Commit("import")
         End If
@@ -154,18 +129,18 @@ skip:
     Private Sub _ProduceHTML(ByVal sbHtml As System.Text.StringBuilder, Optional ByVal strTitle As String = "", Optional ByVal blnNoStyle As Boolean = False)
 
 
-        writeln(sbHtml, "")
-        writeln(sbHtml, "")
-        writeln(sbHtml, "")
-        Call writeln(sbHtml, "<meta name=""GENERATOR"" content=""" & My.Application.Info.CompanyName & "--" & Class8.smethod_2(2000) & """>")
+        method_20(sbHtml, "")
+        method_20(sbHtml, "")
+        method_20(sbHtml, "")
+        Call method_20(sbHtml, "<meta name=""GENERATOR"" content=""" & My.Application.Info.CompanyName & "--" & Class8.smethod_2(2000) & """>")
         If strTitle <> "" Then
-            writeln(sbHtml, "<title>" & txtTitle.Text & "</title>")
+            method_20(sbHtml, "<title>" & txtTitle.Text & "</title>")
         End If
         If blnNoStyle Then GoTo 1
-        writeln(sbHtml, "<STYLE type='text/css'> body, table {font-family:'" & Class8.smethod_2(1000) & "'; font-size: 14px; line-height:18px;}</STYLE>")
+        method_20(sbHtml, "<STYLE type='text/css'> body, table {font-family:'" & Class8.smethod_2(1000) & "'; font-size: 14px; line-height:18px;}</STYLE>")
 
 1:
-        Call writeln(sbHtml, "")
+        Call method_20(sbHtml, "")
     End Sub
     Private Sub _ProduceGeneric()
 
@@ -177,20 +152,20 @@ skip:
         Dim clist As New System.Text.StringBuilder()
         Dim obj_list As System.Windows.Forms.ListView
         If bool_14 = False Then
-            obj_list = FrmMain.lvListView
+            obj_list = frmMain.lvListView
         Else
-            obj_list = FrmFinder.lvReport
+            obj_list = frmFinder.lvReport
         End If
-        Call GetIntArray(int_arrange)
-        Call EnableTimeStamp(obj_list)
+        Class5.smethod_118(int_arrange)
+        Class5.smethod_96(obj_list)
         If obj_list.Items.Count <> 0 Then
             Call _ProduceHTML(clist, txtTitle.Text, False)
-            Call writeln(clist, "")
-            Call writeln(clist, "<table border=" & txtBorder.Text & ">")
+            Call method_20(clist, "")
+            Call method_20(clist, "<table border=" & txtBorder.Text & ">")
 
 
-            Call writeln(clist, "<caption align=top>" & txtBookName.Text & "</caption>")
-            Call writeln(clist, "")
+            Call method_20(clist, "<caption align=top>" & txtBookName.Text & "</caption>")
+            Call method_20(clist, "")
 
 
             For i_col = 0 To obj_list.Columns.Count - 1
@@ -199,12 +174,12 @@ skip:
                 Next
                 GoTo skip
 start:
-                Call writeln(clist, "    <td width=""" & (obj_list.Columns(aa).Width / obj_list.Width) * 100 & "%"">" & obj_list.Columns(aa).Text & "</td>")
+                Call method_20(clist, "    <td width=""" & (obj_list.Columns(aa).Width / obj_list.Width) * 100 & "%"">" & obj_list.Columns(aa).Text & "</td>")
 
 skip:
             Next
 
-            Call writeln(clist, "")
+            Call method_20(clist, "")
 
             If optAll.Checked = False Then
                 pbProgressBar.Maximum = obj_list.SelectedItems.Count
@@ -218,7 +193,7 @@ skip:
                 If obj_list.Items(i_row).Selected Or optAll.Checked Then
                     i += 1
                     If i / 10 = i \ 10 Then pbProgressBar.Value = i
-                    Call writeln(clist, "")
+                    Call method_20(clist, "")
                     For aa = 0 To obj_list.Columns.Count - 1
                         i_field(obj_list.Columns.Item(aa).DisplayIndex) = obj_list.Items(i_row).SubItems(aa).Text
                     Next
@@ -229,56 +204,56 @@ skip:
                         Select Case int_arrange(int_5(i_col))
                             Case 7, 8
                                 If Len(j_field) <= 0 Then
-                                    Call writeln(clist, "")
+                                    Call method_20(clist, "")
                                 ElseIf InStr(1, j_field, "maito:", CompareMethod.Text) <> 1 Then
-                                    Call writeln(clist, "    <td><a href=""mailto:" & j_html & """>" & j_html & "</a></td>")
+                                    Call method_20(clist, "    <td><a href=""mailto:" & j_html & """>" & j_html & "</a></td>")
                                 Else
-                                    Call writeln(clist, "    <td><a href=""" & j_html & """>" & j_html & "</a></td>")
+                                    Call method_20(clist, "    <td><a href=""" & j_html & """>" & j_html & "</a></td>")
                                 End If
                             Case 10, 35
                                 If Len(j_field) > 0 Then
                                     If InStr(1, j_field, "http://", CompareMethod.Text) = 1 Then
-                                        Call writeln(clist, "    <td><a href=""" & j_html & """>" & j_html & "</a></td>")
+                                        Call method_20(clist, "    <td><a href=""" & j_html & """>" & j_html & "</a></td>")
                                     Else
-                                        Call writeln(clist, "    <td><a href=""http://" & j_html & """>" & j_html & "</a></td>")
+                                        Call method_20(clist, "    <td><a href=""http://" & j_html & """>" & j_html & "</a></td>")
 
                                     End If
                                 Else
-                                    Call writeln(clist, "")
+                                    Call method_20(clist, "")
                                 End If
                             Case WinPIM15.DBContact.ContactFields.Photo
                                 If InStr(j_field, "TAG_NO") Then
-                                    Call writeln(clist, "")
+                                    Call method_20(clist, "")
                                 Else
-                                    Call writeln(clist, "")
+                                    Call method_20(clist, "")
                                 End If
                             Case Else
                                 If Len(j_field) <= 0 Then
-                                    Call writeln(clist, "")
+                                    Call method_20(clist, "")
                                 Else
-                                    Call writeln(clist, "    <td>" & j_html & "</td>")
+                                    Call method_20(clist, "    <td>" & j_html & "</td>")
                                 End If
                         End Select
                     Next
-                    Call writeln(clist, "")
+                    Call method_20(clist, "")
 
                 End If
             Next
             pbProgressBar.Value = pbProgressBar.Maximum
         End If
-        Call writeln(clist, "")
-        Call writeln(clist, "")
-        Call writeln(clist, "")
-        System.IO.File.WriteAllText(strFileName, clist.ToString)
+        Call method_20(clist, "")
+        Call method_20(clist, "")
+        Call method_20(clist, "")
+        System.IO.File.WriteAllText(string_0, clist.ToString)
     End Sub
     Private Function Orgstr() As String
 
 
         Dim obj_list As System.Windows.Forms.ListView
         If bool_14 = False Then
-            obj_list = FrmMain.lvListView
+            obj_list = frmMain.lvListView
         Else
-            obj_list = FrmFinder.lvReport
+            obj_list = frmFinder.lvReport
         End If
 
         Dim int_len, i_num As Integer

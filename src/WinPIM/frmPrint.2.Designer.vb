@@ -4,7 +4,7 @@ Partial Class frmPrint
 #Region "Windows 窗体设计器生成的代码 "
     <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(frmPrint))
-        Me.ToolTip1 = New System.Windows.Forms.ToolTip
+        Me.toolTip_0 = New System.Windows.Forms.ToolTip
         Me.fraRange = New System.Windows.Forms.GroupBox
         Me.cboEnd = New WinPIM15.DatePicker
         Me.cboStart = New WinPIM15.DatePicker
@@ -35,10 +35,10 @@ Partial Class frmPrint
         Me.imgDemo = New Microsoft.VisualBasic.Compatibility.VB6.PictureBoxArray()
         Me._imgDemo_1 = New System.Windows.Forms.PictureBox
         Me._imgDemo_2 = New System.Windows.Forms.PictureBox
-        Me.PrintDocument1 = New System.Drawing.Printing.PrintDocument
-        Me.PageSetupDialog1 = New System.Windows.Forms.PageSetupDialog
+        Me.PrintDocument_0 = New System.Drawing.Printing.PrintDocument
+        Me.PageSetupDialog_0 = New System.Windows.Forms.PageSetupDialog
         Me.PrintPreviewDialog1 = New System.Windows.Forms.PrintPreviewDialog
-        Me.FontDialog1 = New System.Windows.Forms.FontDialog
+        Me.FontDialog_0 = New System.Windows.Forms.FontDialog
         Me.gbCopies = New System.Windows.Forms.GroupBox
         Me.txtCopies = New System.Windows.Forms.NumericUpDown
         Me.Label6 = New System.Windows.Forms.Label

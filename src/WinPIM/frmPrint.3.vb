@@ -15,9 +15,9 @@ Partial Friend Class frmPrint
     Private Sub method_5(ByRef e As System.Drawing.Printing.PrintPageEventArgs, ByRef pageNo As Int16)
         Dim list As ListView
         If bool_14 Then
-            list = FrmFinder_0.lvReport
+            list = frmFinder.lvReport
         Else
-            list = FrmMain_0.lvListView
+            list = frmMain.lvListView
         End If
         Static z As Int32
         Dim rtbText As RichTextBox

@@ -314,7 +314,7 @@ Partial Friend Class frmPrint
 				End If
 			End Using
 		End If
-		sender.ShowPrintPreviewDialog()
+		If bool_0 Then sender.ShowPrintPreviewDialog() Else sender.Print()
 	End Sub
 
 	Private Sub method_18()

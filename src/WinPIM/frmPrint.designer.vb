@@ -65,7 +65,7 @@ Partial Friend Class frmPrint
 	Private mIsPreview As Boolean
 	Private mPageWidth As Single
 	Private mPageHeight As Single
-	Private mItems() As ItemInfo
+	Private mItems() As Struct9
 	Private mStartDate As Date
 	Private mEndDate As Date
 	Private mXmlDoc As New System.Xml.XmlDocument()

@@ -117,11 +117,11 @@ Partial Class frmPrint
     ''' </summary>
     Private Function method_2() As SortableListView
         If bool_14 Then
-            Return My.Class0.Class2_0.FrmFinder_0.lvReport
+            Return frmFinder.lvReport
         ElseIf short_118 = 12 Then
-            Return My.Class0.Class2_0.FrmMain_0.lvInfo
+            Return frmMain.lvInfo
         Else
-            Return My.Class0.Class2_0.FrmMain_0.lvMail
+            Return frmMain.lvMail
         End If
     End Function
 

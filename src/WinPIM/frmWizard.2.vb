@@ -76,7 +76,7 @@ Partial Friend Class frmWizard
 
 		' The list was just rebuilt, so existing mappings must be matched again against the new
 		' field numbers.
-		MatchFields()
+		mapFields()
 	End Sub
 
 	Private Sub cboYS_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboYS.SelectedIndexChanged
@@ -332,29 +332,29 @@ cmdBrowse_ClickError:
                         Select Case int_0
                             Case 7
                                 If cboImport.SelectedIndex = 0 Then
-                                    If Not ImportMSContact() Then
+                                    If Not method_26() Then
                                         Call MsgBox(Class8.smethod_2(21343), MsgBoxStyle.Exclamation)
                                         Exit Sub
                                     End If
                                 Else
-                                    If Not ImportContact() Then
+                                    If Not method_24() Then
                                         Call MsgBox(Class8.smethod_2(21354), MsgBoxStyle.Exclamation)
                                         Exit Sub
                                     End If
 
                                 End If
                             Case 9
-                                If Not ImportContact() Then
+                                If Not method_24() Then
                                     Call MsgBox(Class8.smethod_2(21354), MsgBoxStyle.Exclamation)
                                     Exit Sub
                                 End If
                             Case 11
-                                If Not ImportNote() Then
+                                If Not method_25() Then
                                     Call MsgBox(Class8.smethod_2(21354), MsgBoxStyle.Exclamation)
                                     Exit Sub
                                 End If
                             Case Else
-                                If Not ImportLarge() Then
+                                If Not method_27() Then
                                     Call MsgBox(Class8.smethod_2(21333), MsgBoxStyle.Exclamation)
                                     Exit Sub
                                 End If
@@ -381,11 +381,11 @@ cmdBrowse_ClickError:
                         Case 1
                             GatherCSVInfo()
                         Case 2
-                            GatherWinPIMInfo()
+                            doImport()
                         Case 4
                             GatherMultiNote()
                          Case 5, 6
-                            GatherNoteInfo()
+                            _ImportICS()
                         Case 9, 10
                             GatherContact()
                     End Select
@@ -416,14 +416,14 @@ cmdBrowse_ClickError:
                     Select Case short_2 '导入|导出
 
                         Case 1 '导出->Excel
-                            ExportExcel()
+                            Export_vCard_Multiple()
                         Case 2 '导出->Winpim
-                            ExportWinPIM()
+                            GetValueCSV()
                         Case 3
                             If int_0 = 7 Then
-                                ExportOWithDate()
+                                method_21()
                             Else
-                                ExportOutlook()
+                                _ProduceGeneric()
                             End If
                         Case 4
                             ' In finder mode the book export is skipped while tab 1 is selected.
@@ -432,7 +432,7 @@ cmdBrowse_ClickError:
                                 If frmFinder.TabStrip.SelectedIndex <> 1 Then ExportBook()
                             End If
                         Case 5, 6
-                            ExportNoteToText()
+                            _ProduceICS()
                         Case 9, 10
                             ExportContact()
 
@@ -449,7 +449,7 @@ cmdBrowse_ClickError:
 					If Class5.smethod_5(txtFileName.Text) Then
 						If MsgBox(Class8.smethod_1(21330, txtFileName.Text, "", ""), MsgBoxStyle.Exclamation Or MsgBoxStyle.YesNo) = MsgBoxResult.No Then Exit Sub
                     End If
-                    If FileNameEnabled(txtFileName.Text) = False Then
+                    If Class5.smethod_6(txtFileName.Text) = False Then
                         Call MsgBox(Class8.smethod_2(21336), MsgBoxStyle.Exclamation) '文件名中含有非法字符
                         Exit Sub
                     End If
@@ -487,7 +487,7 @@ cmdBrowse_ClickError:
                                 cmdNext.Text = Class8.smethod_2(21329)
                             End If
                         Else
-                            If ReadCSV() Then
+                            If loadFields() Then
                                 lsSourceField.Columns.Item(1).AutoResize(System.Windows.Forms.ColumnHeaderAutoResizeStyle.ColumnContent)
                                 lsSourceField.Items.Clear()
                                 Dim i As Short
@@ -504,7 +504,7 @@ cmdBrowse_ClickError:
                                     .Left = lsSourceField.Left + lsSourceField.Items(0).Bounds.Left + _
                                         lsSourceField.Items(0).Bounds.Width - cboYS.Width + 2
                                 End With
-                                MatchFields()
+                                mapFields()
                                 ShowfraPage(3)
                                 cmdNext.Text = Class8.smethod_2(21329)
                             Else
@@ -537,7 +537,7 @@ cmdBrowse_ClickError:
                 End Select
 
             Else
-                StartWizard()
+                View_ImportExportActionSel()
             End If
 
 
@@ -613,7 +613,7 @@ cmdBrowse_ClickError:
                 If (optSelect.Checked = True And .Items(i).Selected = True) Or optAll.Checked = True Then
                     Class5.smethod_113(.Items(i).Name, sTempID)
                     ' This builds a comma separated list of quoted row ids for the IN clause.
-                    AppendString(TempStr, "'" & sTempID & "'", ",", False)
+                    Class5.smethod_47(TempStr, "'" & sTempID & "'", ",", False)
                 End If
             Next i
             TempStr = dbnote_0.Query("select ROWID,Date,Subject,MODIFYTIME,Tag from main where rowid in (" & TempStr & ")")
@@ -629,7 +629,7 @@ cmdBrowse_ClickError:
             For i = 0 To TempStringArr.Length - 1
                 TempStringArr2 = Split(TempStringArr(i), Chr(1))
                 DocTitle = ".mht"
-                TempDate = StringToDate(TempStringArr2(1))
+                TempDate = Class5.smethod_63(TempStringArr2(1))
                 ' A note without a date is named after its subject, or after its position in the
                 ' result when the subject is empty. A dated note is named after its date.
                 If TempDate = #0:00:00# Then
@@ -651,7 +651,7 @@ cmdBrowse_ClickError:
 
                 ' The title derived from the file path is the key for all of this note's entries
                 ' in MiscInfo.xml.
-                strTempStr = NoteTitle(ExportFile)
+                strTempStr = Class5.GetFileName(ExportFile)
 
                 WriteXmlMessage("Title", strTempStr, TempStringArr2(2), xnTempNode)
                 WriteXmlMessage("Modify", strTempStr, TempStringArr2(3), xnTempNode)

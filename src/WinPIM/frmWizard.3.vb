@@ -12,7 +12,7 @@ Partial Friend Class frmWizard
 
         Dim sb As New System.Text.StringBuilder
 
-        method_3(sb, Class8.smethod_2(30111), True)
+        _ProduceHTML(sb, Class8.smethod_2(30111), True)
 
         method_20(sb, "<frameset rows='28,*,20' frameborder=0px framespacing=0px border=0px>")
         method_20(sb, "  <frame name=header src='header.htm' marginwidth=0px marginheight=0px>")
@@ -44,7 +44,7 @@ Partial Friend Class frmWizard
         '输出 header.htm 文件。
         sb = New System.Text.StringBuilder
 
-        method_3(sb, "", True)
+        _ProduceHTML(sb, "", True)
 
         method_20(sb, "<body bgcolor='#0063A5'>")
 
@@ -57,7 +57,7 @@ Partial Friend Class frmWizard
         '输出 footer.htm 文件。
         sb = New System.Text.StringBuilder
 
-        method_3(sb, "", False)
+        _ProduceHTML(sb, "", False)
 
         method_20(sb, "<body bgcolor='#0063A5'>")
         method_20(sb, "<table border=0 cellspacing=0 bordercolor=#111111 width=100% cellpadding=0>")
@@ -118,7 +118,7 @@ Partial Friend Class frmWizard
         Dim sb As New System.Text.StringBuilder
 
 
-        method_3(sb, "", False)
+        _ProduceHTML(sb, "", False)
 
         method_20(sb, "<body bgcolor='#B0C4DE'>")
 
@@ -216,7 +216,7 @@ Partial Friend Class frmWizard
 
         sb = New System.Text.StringBuilder
 
-        method_3(sb, "", False)
+        _ProduceHTML(sb, "", False)
         method_20(sb, "<body>")
         method_20(sb, "<table border=0 cellspacing=2 bordercolor=#111111 width=100% cellpadding=0>")
 
@@ -226,7 +226,7 @@ Partial Friend Class frmWizard
             If strContent = "" Then GoTo jContinue:
 
             method_20(sb, "  <tr>")
-            method_20(sb, "  <td width='100%' colspan='2' bgcolor='#EEEEFF'><a name='" & Day(dtFirstDay.AddDays(i)) & "'></a><b>----- " & VB6.Format(dtFirstDay.AddDays(i), "long date") & " -----</b></td>")
+            method_20(sb, "  <td width='100%' colspan='2' bgcolor='#EEEEFF'><a name='" & DateAndTime.Day(dtFirstDay.AddDays(i)) & "'></a><b>----- " & VB6.Format(dtFirstDay.AddDays(i), "long date") & " -----</b></td>")
             method_20(sb, "  </tr>")
 
             Dim objX As Object = Split(astrContent(i + 1), ",")
@@ -299,7 +299,7 @@ jContinue:
 
         Dim sb As New System.Text.StringBuilder
 
-        method_3(sb, "", False)
+        _ProduceHTML(sb, "", False)
         method_20(sb, "<body bgcolor='#B0C4DE'>")
         method_20(sb, "<table border=0 cellspacing=0 bordercolor=#111111 width=210 cellpadding=0>")
         If strContacts <> "" Then
@@ -402,7 +402,7 @@ jContinue:
             Return Class5.smethod_3(strSection, strKey, strDefault, 1000, strFileName)
         End If
 
-        method_17(strKey)
+        CheckFileName(strKey)
 
         Try
             ' The section name is lowercased, so the XML node names must be lowercase while the

@@ -24,12 +24,12 @@ Partial Friend Class frmWizard
 		Dim i As Integer
 
 		If Class5.bool_14 Then
-			lv = FrmFinder_0.lvReport
+			lv = frmFinder.lvReport
 		Else
-			lv = FrmMain_0.lvListView
+			lv = frmMain.lvListView
 		End If
 
-		strValue = GetDataID
+		strValue = Orgstr()
 		If strValue = "" Then Exit Sub
 		Dim FieldStr As String = "FullName,Gender,Birthday,NickName,CompanyName,Department,JobTitle,BusinessTelephoneNumber," & _
 			"BusinessTelephone2Number,HomeTelephoneNumber,HomeTelephone2Number,MobileTelephoneNumber,MobileTelephone2Number,PagerNumber,BusinessFaxNumber,HomeFaxNumber," & _
@@ -104,6 +104,7 @@ Partial Friend Class frmWizard
 								' looks up when writing, so a saved mapping loads back to the same
 								' choices.
 								lsSourceField.Items(i).Tag = i1
+								lsSourceField.Items(i).SubItems(1).Text = s2
 								Exit For
 							End If
 						Next
@@ -179,7 +180,7 @@ Partial Friend Class frmWizard
 			Dim Col As New Collection
 			Dim TN As TreeNode
 
-			common_0.GetAllNodes(FrmMain_0.tvMail.Nodes, Col)
+			common_0.GetAllNodes(frmMain.tvMail.Nodes, Col)
 			For Each TN In Col
 				' Only nodes with a positive numeric tag are added, except folder_ nodes and the
 				' outbox. The tag becomes the item data.
@@ -193,7 +194,7 @@ Partial Friend Class frmWizard
 		Dim bmp As Bitmap
 		common_0.ResourceLoadFormStrings(Me)
 
-		If bln_WinHeight Then FrmMain_0.method_43()
+		If Class5.bool_15 Then frmMain.method_43()
 
 		Dim blnScan As Boolean = smethod_56(False, 4)
 		cboStart.CanBeEmpty = False
@@ -208,11 +209,11 @@ Partial Friend Class frmWizard
 		If short_2 = 7 Or short_1 = 8 Then
 			short_0 = 1
 			PanelAction.Visible = False
-			method_11((6))
+			ShowfraPage(6)
 			If short_2 = 7 Then
 				txtFolder.Text = smethod_86("Setting", "BackupToFolder", "")
 				chkFiles.CheckState = CShort(smethod_86("Setting", "BackupFiles", 1))
-				chkFiles.Visible = Not boolean_0
+				chkFiles.Visible = Not Class5.IsPortableMode
 			End If
 			cmdBack.Visible = False
 			cmdNext.Text = Class8.smethod_2(20000)
@@ -221,7 +222,7 @@ Partial Friend Class frmWizard
 			If Class5.bool_14 = False Then
 				int_0 = short_116
 			Else
-				Select Case FrmFinder_0.TabStrip.SelectedIndex
+				Select Case frmFinder.TabStrip.SelectedIndex
 					Case 0
 						int_0 = 6
 					Case 1
@@ -423,8 +424,8 @@ Partial Friend Class frmWizard
 			cboYS.Items.Clear()
 
 			If Multi = True Then
-				cboStart.DateValue = common_0.DateInSameMonth(FrmMain_0.dateTime_0, CShort(1))
-				cboEnd.DateValue = common_0.DateInSameMonth(FrmMain_0.dateTime_0, CShort(-1))
+				cboStart.DateValue = common_0.DateInSameMonth(frmMain.dateTime_0, CShort(1))
+				cboEnd.DateValue = common_0.DateInSameMonth(frmMain.dateTime_0, CShort(-1))
 				With cboImport
 					.Items.Add(Class8.smethod_1(21371, Class8.smethod_2(30114), "", ""))
 					.Items.Add(Class8.smethod_1(21371, Class8.smethod_2(30115), "", ""))
@@ -461,7 +462,7 @@ Partial Friend Class frmWizard
 
 	Private Sub frmWizard_FormClosed(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
 		' short_1 must be read for the refresh check before both selections are cleared.
-		If short_1 Then FrmMain_0.method_203()
+		If short_1 Then frmMain.method_203()
 		short_1 = CShort(0)
 		short_2 = CShort(0)
 		Dispose()
@@ -531,7 +532,7 @@ Error1:
 	Private Sub txtFolder_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtFolder.TextChanged
 		Dim folderPath As String = txtFolder.Text
 		smethod_4(folderPath)
-		cmdNext.Enabled = (folderPath <> string_2)
+		cmdNext.Enabled = (folderPath <> Class5.string_2)
 	End Sub
 End Class
 End Namespace

@@ -62,7 +62,7 @@ Partial Friend Class frmWizard
         ' Polls the top visible item and refreshes only when the list has scrolled.
         If aj <> lsSourceField.TopItem.Index Then
             aj = lsSourceField.TopItem.Index
-            lsSubFolder_SelectedIndexChanged(Nothing, Nothing)
+            lsSourceField_SelectedIndexChanged(Nothing, Nothing)
         End If
     End Sub
 

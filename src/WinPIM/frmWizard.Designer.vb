@@ -87,6 +87,7 @@ Namespace WinPIM
     Friend WithEvents lstAction As System.Windows.Forms.ListBox
     Friend WithEvents ColumnHeader3 As System.Windows.Forms.ColumnHeader
     Friend WithEvents ImageList3 As System.Windows.Forms.ImageList
+    Friend WithEvents ColumnHeader_0, ColumnHeader_1, ColumnHeader_2 As System.Windows.Forms.ColumnHeader
 #End Region
     Private mstrFileName As String
     Private mintPage As Short

@@ -7,9 +7,6 @@ Partial Class frmWizard
 
     Inherits System.Windows.Forms.Form
 
-    Private strInputFile As String
-    Private strArray() As String
-    Private intEditID As Integer
     Private bolCloud As Boolean
 
     Private Sub doImport()
@@ -38,7 +35,7 @@ Partial Class frmWizard
             End If
         Next
 
-        If bolPrivateCompImport = False Then
+        If Class5.bool_0 = False Then
             Dim strHeader() As String
             Dim strValues() As String
             Dim bytColumn As Short
@@ -57,14 +54,14 @@ Partial Class frmWizard
             strHeader = Split(strFields, ",")
 
             ' Add a group for imported contacts
-            If intEditID < 7 AndAlso bolGroup = False Then
+            If int_0 < 7 AndAlso bolGroup = False Then
                 Class5.dbcontact_0.Group = getSelectedIDHeuristic()
             End If
 
             ' adjust for privacy setting
-            bolPrivate = CDbl(ReadSettingXML("Setting", "Private", CStr(0))) <> 0
+            bolPrivate = CDbl(Class5.smethod_86("Setting", "Private", CStr(0))) <> 0
 
-            Select Case intEditID
+            Select Case int_0
                 Case 11
                     Class5.dbnote_0.BeginTransaction("import")
                 Case Is < 7
@@ -84,7 +81,7 @@ Partial Class frmWizard
                     End If
             End Select
 
-            Dim parser As New TextFieldParser(strInputFile, Class5.common_0.detectTextEncoding(strInputFile, "", 10000, False))
+            Dim parser As New TextFieldParser(string_0, Class5.common_0.detectTextEncoding(string_0, "", 10000, False))
             parser.TextFieldType = FieldType.Delimited
             parser.SetDelimiters(",")
             parser.HasFieldsEnclosedInQuotes = True
@@ -108,7 +105,7 @@ Partial Class frmWizard
                     strValues = parser.ReadFields()
 
                     ' Check for malformed line.
-                    If strValues.Length <> strArray.Length Then
+                    If strValues.Length <> string_1.Length Then
                         ' do nothing
                     Else
                         Dim strFirstName As String
@@ -123,7 +120,7 @@ Partial Class frmWizard
                         End If
 
                         ' load work variables
-                        Select Case intEditID
+                        Select Case int_0
                             Case 11
                                 Class5.dbnote_0.NewNote()
                                 Class5.dbnote_0.SetField(WinPIM15.DBNote.NoteFields.Type, 3)
@@ -153,8 +150,8 @@ Partial Class frmWizard
                         End Select
 
                         For bytColumn = 0 To CShort(strHeader.Length - 1) Step 2
-                            If intEditID <> 11 Then
-                                If intEditID < 7 Then
+                            If int_0 <> 11 Then
+                                If int_0 < 7 Then
                                     ' contact fields
                                     Select Case strHeader(bytColumn + 1)
                                         Case CStr(WinPIM15.DBContact.ContactFields.Category)
@@ -262,8 +259,8 @@ Partial Class frmWizard
                         Next
 
                         ' save the record
-                        If intEditID <> 11 Then
-                            If intEditID >= 7 Then
+                        If int_0 <> 11 Then
+                            If int_0 >= 7 Then
                                 If cboImport.SelectedIndex <> 0 Then
                                     ' A task is saved only when it has a description or a subject.
                                     If Class5.dbtask_0.GetField(WinPIM15.DBTask.TaskFields.Description) <> "" Or Class5.dbtask_0.GetField(WinPIM15.DBTask.TaskFields.Subject) <> "" Then
@@ -338,7 +335,7 @@ Partial Class frmWizard
             Loop
 
             ' close files and we are all done
-            Select Case intEditID
+            Select Case int_0
                 Case 11
                     Class5.dbnote_0.Commit("import")
                 Case Is < 7
@@ -397,7 +394,7 @@ Partial Class frmWizard
 
             End Select
 
-            If intEditID < 7 Then
+            If int_0 < 7 Then
                 ' The tree is refreshed only when groups came from the file.
                 If bolGroup = True Then
                     ' just update imported groups into the tree
@@ -414,10 +411,10 @@ Partial Class frmWizard
 
             ' The server path re-encodes the whole file as UTF-8 and sends the same column/field
             ' pairs. No local transaction is used.
-            strInput = Class5.common_0.GetFileContent(strInputFile, False)
+            strInput = Class5.common_0.GetFileContent(string_0, False)
             byteArray = System.Text.Encoding.UTF8.GetBytes(strInput)
 
-            Select Case intEditID
+            Select Case int_0
                 Case 11
                     Class5.dbnote_0.ImportToServer(3, byteArray, strFields)
                 Case Is < 7
@@ -495,16 +492,16 @@ Partial Class frmWizard
     End Sub
 
     ''' <summary>
-    ''' Reads only the header line into strArray. Returns False when the file is empty or the read
-    ''' throws, and in that case strArray is left unchanged.
+    ''' Reads only the header line into string_1. Returns False when the file is empty or the read
+    ''' throws, and in that case string_1 is left unchanged.
     ''' </summary>
     Private Function loadFields() As Boolean
         Dim strInput As String
         Dim parser As TextFieldParser
         Dim bolReadFileOK As Boolean
 
-        strInput = strInputFile
-        parser = New TextFieldParser(strInput, Class5.common_0.detectTextEncoding(strInputFile, "", 10000, False))
+        strInput = string_0
+        parser = New TextFieldParser(strInput, Class5.common_0.detectTextEncoding(string_0, "", 10000, False))
         parser.TextFieldType = FieldType.Delimited
         parser.SetDelimiters(",")
 
@@ -512,7 +509,7 @@ Partial Class frmWizard
 
             If parser.EndOfData = False Then
                 ' doImport compares every row's field count against this header.
-                strArray = parser.ReadFields()
+                string_1 = parser.ReadFields()
                 bolReadFileOK = True
             End If
         Catch
