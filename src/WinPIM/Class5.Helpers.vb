@@ -201,9 +201,11 @@ Namespace WinPIM
             Return Trim(name)
         End Function
 
-        ''' <summary>The name is a valid file or folder name.</summary>
+        ''' <summary>The path is a valid file or folder path: no part of it holds a character a name may not hold.</summary>
         Public Function smethod_6(ByVal name As String) As Boolean
-            Return Trim(name) <> "" AndAlso smethod_74(name, "") = Trim(name)
+            Dim parts As String = Replace(Replace(Trim(name & ""), "/", ""), "\", "")
+            If parts Like "[A-Za-z]:*" Then parts = Mid(parts, 3)
+            Return parts <> "" AndAlso smethod_74(parts, "") = parts
         End Function
 
         ''' <summary>A file may be written: it does not exist, or it is not read-only.</summary>
