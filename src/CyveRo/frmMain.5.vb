@@ -461,7 +461,7 @@ Partial Friend Class frmMain
         With New frmCloudSync
             .ShowDialog()
 
-            If .bool_0 Then
+            If .bStart Then
                 If Not BackgroundWorker_1.IsBusy Then
                     BackgroundWorker_1.RunWorkerAsync("cloud")
                 End If
