@@ -292,7 +292,7 @@ Partial Friend Class frmMain
         With New frmFolderSync
 
             .ShowDialog()
-            If .bool_0 Then
+            If .bolOK Then
                 ' RunWorkerAsync throws while the worker is busy, so a sync started during another
                 ' one is dropped. The argument names the kind of sync.
                 If Not BackgroundWorker_1.IsBusy Then
