@@ -46,13 +46,13 @@ Partial Friend Class frmMain
         Dim frmNewMail As New frmMailProp
         ' The preview view with the preview button checked reads the body from the bound file.
         If ShortView = 13 And btnPreview.Checked = True Then
-            frmNewMail.m_sBody = Class5.common_0.GetFileContent(Class5.dbmail_0.BindFile, False)
+            frmNewMail.mstrInfo = Class5.common_0.GetFileContent(Class5.dbmail_0.BindFile, False)
         Else
             If ShortView <> 13 Then
-                Class5.common_0.detectTextEncoding(Class5.dbmail_0.GetBody(m_iAttIndex), frmNewMail.m_sBody, 10000)
+                Class5.common_0.detectTextEncoding(Class5.dbmail_0.GetBody(m_iAttIndex), frmNewMail.mstrInfo, 10000)
             Else
                 ' Needs a focused list item whose Tag holds the mail index.
-                Class5.common_0.detectTextEncoding(Class5.dbmail_0.GetBody(CInt(lvMail.FocusedItem.Tag)), frmNewMail.m_sBody, 10000)
+                Class5.common_0.detectTextEncoding(Class5.dbmail_0.GetBody(CInt(lvMail.FocusedItem.Tag)), frmNewMail.mstrInfo, 10000)
             End If
         End If
         frmNewMail.ShowDialog()
