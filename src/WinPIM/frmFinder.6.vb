@@ -334,10 +334,10 @@ Partial Friend Class frmFinder
     Private Sub mExport_Click(sender As Object, e As EventArgs) Handles mExport.Click
         ' Both wizard values are reset before each showing, so settings from an earlier run do not
         ' carry over.
-        My.Class2_0.FrmWizard_0.short_2 = 0
+        frmWizard.short_2 = 0
 
-        My.Class2_0.FrmWizard_0.short_1 = 0
-        My.Class2_0.FrmWizard_0.ShowDialog()
+        frmWizard.short_1 = 0
+        frmWizard.ShowDialog()
     End Sub
 
     Protected Overrides ReadOnly Property CreateParams As CreateParams

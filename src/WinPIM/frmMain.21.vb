@@ -178,9 +178,9 @@ Partial Friend Class frmMain
         If smethod_56(False, 3) = True Then
             ' Both wizard fields are set before every ShowDialog, so nothing from a previous run
             ' carries over.
-            FrmWizard_0.short_2 = 7
-            FrmWizard_0.short_1 = 0
-            FrmWizard_0.ShowDialog()
+            frmWizard.short_2 = 7
+            frmWizard.short_1 = 0
+            frmWizard.ShowDialog()
         End If
 
     End Sub
@@ -190,9 +190,9 @@ Partial Friend Class frmMain
         If smethod_56(False, 0) = True Then
             ' The flag is cleared first, so method_354 runs only if this wizard run sets it.
             Class5.bool_5 = False
-            FrmWizard_0.short_1 = 8
-            FrmWizard_0.short_2 = 0
-            FrmWizard_0.ShowDialog()
+            frmWizard.short_1 = 8
+            frmWizard.short_2 = 0
+            frmWizard.ShowDialog()
             If Class5.bool_5 = True Then
                 Call method_354("")
             End If

@@ -29,7 +29,7 @@ Partial Friend Class frmMain
 
     Private Sub frmMain_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated
         Class5.bool_14 = False
-        If FrmPrint_0.bool_1 Then FrmPrint_0.Focus()
+        If frmPrint.bool_1 Then frmPrint.Focus()
     End Sub
 
     ''' <summary>
