@@ -178,7 +178,7 @@ ExitFunction:
         If method_25() = False Then Exit Sub
         bool_0 = False
         ' Notes and mails print through the browser, as their preview does.
-        If short_118 = 12 Or short_118 = 13 Then method_16() : Exit Sub
+        If short_118 = 12 Or short_118 = 13 Then method_16(True) : Exit Sub
         mCurrentPage = 1
         int_17 = 1
         PrintDocument_0.Print()

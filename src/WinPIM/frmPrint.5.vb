@@ -174,10 +174,11 @@ Partial Friend Class frmPrint
 
     ''' <summary>
     ''' Prints notes or mails (the one in int_18, else the chosen rows of the list) through the
-    ''' browser: the list as a table, or each item's own text. method_17 prints or previews each
-    ''' page once it is loaded.
+    ''' browser: the list as a table, or each item's own text. method_17 prints (bPrint) or
+    ''' previews each page once it is loaded.
     ''' </summary>
-    Private Sub method_16()
+    Private Sub method_16(Optional ByVal bPrint As Boolean = False)
+        bool_0 = Not bPrint
         Dim lv As SortableListView = method_2()
         Dim strIds As String
         Dim i, j As Integer
