@@ -10,9 +10,6 @@ Partial Friend Class frmMain
 	Public dateTime_5 As Date
 	Private bool_20 As Boolean
 
-	Public Declare Function GetWindowRect Lib "user32" (ByVal hWnd As Integer, ByRef lpRect As Struct4) As Integer
-	Public Declare Function GetCursorPos Lib "user32" (ByRef lpPoint As Struct3) As Integer
-
 	Private Sub TimerCheck_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles TimerCheck.Tick
 		Dim bool_check As Boolean
 		Dim string_multiple As String
@@ -343,19 +340,19 @@ Partial Friend Class frmMain
             ' list is visible with Recent or search selected.
             If lvListView.Visible And (tvTreeView.SelectedNode.Name = "Recent" Or tvTreeView.SelectedNode.Name = "search") Or lvListView.View = View.LargeIcon Then e.Cancel = True
         End If
-        Dim rect_0 As Struct4
-        Dim point_0 As Struct3
+        Dim rect_0 As WindowPlacement
+        Dim point_0 As CursorPosition
         GetCursorPos(point_0) '2013.12.20
         ' The cursor Y is converted to a position relative to the top of the list view, below the
         ' ribbon.
-        Dim y As Integer = point_0.int_1 - Me.Top - DirectCast(RibMain, Control).Top - DirectCast(RibMain, Control).Height - Class5.gclass0_0.Top
+        Dim y As Integer = point_0.Rows - Me.Top - DirectCast(RibMain, Control).Top - DirectCast(RibMain, Control).Height - Class5.gclass0_0.Top
         Dim int_5 As Integer = Class5.SendMessageA_1(Class5.gclass0_0.Handle, &H101F, 0, 0) 'LVM_GETHEADER
         If int_5 <> 0 Then
             GetWindowRect(int_5, rect_0)
         End If
         ' The menu opens only over the column header. If no header handle is returned, rect_0
         ' stays zero, so every y of 0 or more cancels.
-        If y >= (rect_0.int_3 - rect_0.int_1) Then
+        If y >= (rect_0.Height - rect_0.Top) Then
             e.Cancel = True
         End If
     End Sub

@@ -491,12 +491,12 @@ Partial Friend Class frmMain
     Private Sub txtMsg_TextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles txtMsg.TextChanged
         Dim flds() As String
         flds = Split(txtMsg.Text, Chr(9))
-        ' Writing our own id back raises this event again. That second call lands in the string_2
+        ' Writing our own id back raises this event again. That second call lands in the Class5.string_2
         ' case and does nothing, which stops the handler from recursing.
-        txtMsg.Text = string_2 & Chr(9) & string_4 & Chr(9) & bool_2
+        txtMsg.Text = Class5.string_2 & Chr(9) & Class5.string_4 & Chr(9) & bool_2
         ' flds is read from the text captured before it was overwritten.
         Select Case flds(0)
-            Case string_2
+            Case Class5.string_2
                 'do nothing - my message
 
             Case "active"

@@ -22,8 +22,6 @@ Partial Friend Class frmMain
     Private graphics_2 As System.Drawing.Graphics
     Private short_4 As Short
 
-    Private Declare Function GetDoubleClickTime Lib "user32" () As Integer
-
     ''' <summary>
     ''' Hashes the UTF-16 bytes of the text. Hex gives uppercase digits without leading zeros, so
     ''' results can differ in length.
@@ -525,7 +523,7 @@ Partial Friend Class frmMain
         ' The event can arrive on another thread. Invoke runs method_188 on the UI thread and
         ' waits for it to finish.
         If Me.InvokeRequired Then
-            Dim aDelegate As New Delegate6(AddressOf method_188)
+            Dim aDelegate As New Long6Delegate(AddressOf method_188)
             Dim args(2) As Object
             args(0) = itemType
             args(1) = itemKey

@@ -405,7 +405,7 @@ Partial Friend Class frmMain
 		If InvokeRequired Then
 			' Invoke waits for the UI thread, so the change is handled before the database event
 			' returns.
-			Invoke(New Delegate5(AddressOf method_231), New Object(2) {action, (taskIds), flags})
+			Invoke(New Long5Delegate(AddressOf method_231), New Object(2) {action, (taskIds), flags})
 		Else
 			Call method_231(action, (taskIds), flags)
 		End If
@@ -566,15 +566,15 @@ Partial Friend Class frmMain
 	Private Sub method_241()
 		If Not (bool_13) And Not (bool_10) Then
 			PanelPreview.SplitterDistance = PanelCalendarInfo.Height
-		ElseIf struct1_0.int_2 + PanelCalendarInfo.Height >= PanelPreview.Height / 2 Then 
+		ElseIf struct1_0.Build + PanelCalendarInfo.Height >= PanelPreview.Height / 2 Then 
 			PanelPreview.SplitterDistance = PanelPreview.Height / 2
 			
 			With vsAllDay
-				.LargeChange = struct1_0.int_1 * 4
-				.SmallChange = struct1_0.int_1
+				.LargeChange = struct1_0.Minor * 4
+				.SmallChange = struct1_0.Minor
 				' A scroll bar only reaches Maximum - LargeChange + 1, so LargeChange - 1 is added
 				' to let the last all-day row scroll fully into view.
-				.Maximum = struct1_0.int_2 + picTitle.Top + picTitle.Height - PanelPreview.Panel1.Height + .LargeChange - 1
+				.Maximum = struct1_0.Build + picTitle.Top + picTitle.Height - PanelPreview.Panel1.Height + .LargeChange - 1
 				.SetBounds((PanelPreview.Width - .Width), picTitle.Top, .Width, PanelPreview.Panel1.Height - picTitle.Top)
 				.BringToFront()
 				.Visible = True
@@ -582,7 +582,7 @@ Partial Friend Class frmMain
 			
 			picBarHeader.SendToBack()
 		Else
-			PanelPreview.SplitterDistance = struct1_0.int_2 + PanelCalendarInfo.Height + picTitle.Height
+			PanelPreview.SplitterDistance = struct1_0.Build + PanelCalendarInfo.Height + picTitle.Height
 			vsAllDay.Value = 0
 			vsAllDay.Visible = False
 		End If

@@ -26,7 +26,7 @@ Partial Friend Class frmMain
     ' - if a full hour is after end hour then one more line displayed
     Private int_13 As Integer
 
-    Private struct1_0 As Struct1
+    Private struct1_0 As LayoutMetrics
 
     Private f As Date
 
@@ -89,14 +89,14 @@ Partial Friend Class frmMain
     End Sub
 
     'Intersection of two spans
-    Private Function method_245(ByRef span1 As Struct2, ByRef span2 As Struct2) As Boolean
+    Private Function method_245(ByRef span1 As DateRange, ByRef span2 As DateRange) As Boolean
         ' The comparisons are strict, so spans that only touch, with one ending exactly where the
         ' other starts, do not intersect.
-        If span1.dateTime_1 > span2.dateTime_1 And span1.dateTime_1 < span2.dateTime_2 Then
+        If span1.StartDate > span2.StartDate And span1.StartDate < span2.EndDate Then
             method_245 = True
-        ElseIf span1.dateTime_2 > span2.dateTime_1 And span1.dateTime_2 < span2.dateTime_2 Then
+        ElseIf span1.EndDate > span2.StartDate And span1.EndDate < span2.EndDate Then
             method_245 = True
-        ElseIf span1.dateTime_1 <= span2.dateTime_1 And span1.dateTime_2 >= span2.dateTime_2 Then
+        ElseIf span1.StartDate <= span2.StartDate And span1.EndDate >= span2.EndDate Then
             ' This also catches identical spans and spans that enclose span2. If no branch
             ' matches, the result stays False.
             method_245 = True
@@ -129,8 +129,8 @@ Partial Friend Class frmMain
         Dim rect As Rectangle
         If Not toScreen Then
             With My.Forms.frmPrint
-                topY = .int_4 + 2 * struct1_0.int_1 + struct1_0.int_2
-                areaHeight = .int_14 - 2 * struct1_0.int_1 - struct1_0.int_2
+                topY = .int_4 + 2 * struct1_0.Minor + struct1_0.Build
+                areaHeight = .int_14 - 2 * struct1_0.Minor - struct1_0.Build
                 leftX = .int_6
                 bottomY = topY + areaHeight
             End With
@@ -239,7 +239,7 @@ Partial Friend Class frmMain
             With My.Forms.frmPrint
                 leftX = .int_6 + 9 + iTM
                 areaWidth = .int_13 - 9 - iTM - 1
-                top = .int_4 + struct1_0.int_1
+                top = .int_4 + struct1_0.Minor
                 fullWidth = .int_6 + .int_13
             End With
         Else
@@ -300,7 +300,7 @@ Partial Friend Class frmMain
     'Build the day header text for this date
     Private Function method_250(ByRef g As Graphics, ByVal theDate As Date, ByVal maxWidth As Integer) As String
         Dim dateText As String
-        dateText = Day(theDate) & " " & Format(theDate, "MMM")
+        dateText = DateAndTime.Day(theDate) & " " & Format(theDate, "MMM")
 
         Dim headerText As String
         Dim dayWidth As Integer
@@ -308,7 +308,7 @@ Partial Friend Class frmMain
         If Class5.short_116 = 9 Then
             headerText = WeekdayName(Weekday(theDate, CType(Class5.short_4, FirstDayOfWeek)), False, CType(Class5.short_4, FirstDayOfWeek)) & ", " & dateText
         ElseIf Not (bool_8 Or bool_9) Then
-            headerText = Day(theDate)
+            headerText = DateAndTime.Day(theDate)
         Else
             headerText = WeekdayName(Weekday(theDate, CType(Class5.short_4, FirstDayOfWeek)), False, CType(Class5.short_4, FirstDayOfWeek)) & ", " & dateText
             'Shorten the date length if necessary

@@ -120,9 +120,9 @@ Partial Class frmMain
             wrappedSize = g.MeasureString(prefix & startText & itemText, font_0, boxWidth - 6)
             textHeight = CInt(wrappedSize.Height)
 
-            If (textHeight <= struct1_0.int_0) Then
+            If (textHeight <= struct1_0.Major) Then
                 wrapText = False
-                boxHeight = Math.Min(boxHeight, struct1_0.int_0)
+                boxHeight = Math.Min(boxHeight, struct1_0.Major)
             Else
                 itemText = prefix & startText & itemText
                 boxHeight = Math.Min(textHeight + 4, boxHeight)
@@ -406,9 +406,9 @@ Partial Class frmMain
             method_286(day, cellRect)
             slot = method_253(day, itemKey)
             ' Slot n sits n * int_1 below the cell top.
-            barTop = cellRect.Top + slot * struct1_0.int_1
+            barTop = cellRect.Top + slot * struct1_0.Minor
 
-            If (cellRect.Bottom - barTop < struct1_0.int_0) Then
+            If (cellRect.Bottom - barTop < struct1_0.Major) Then
                 Return
             End If
 
@@ -423,7 +423,7 @@ Partial Class frmMain
             End If
 
             segmentCount += 1S
-            barHeight = struct1_0.int_0
+            barHeight = struct1_0.Major
             ' segmentCount = 1 marks the first segment. The end time is shown only on the last row
             ' and only when pastView is not set.
             method_256(g, itemKey, cellRect.Left, barTop, barWidth, barHeight, False, segmentCount = 1, (weekRow = endRow) And Not pastView)

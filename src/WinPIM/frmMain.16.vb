@@ -126,7 +126,7 @@ Partial Friend Class frmMain
         ' DBChange may arrive on a worker thread. Invoke runs method_270 on the UI thread and
         ' waits for it.
         If Me.InvokeRequired Then
-            Me.Invoke(New Delegate7(AddressOf method_270), short_7, string_5, short_8)
+            Me.Invoke(New Long7Delegate(AddressOf method_270), short_7, string_5, short_8)
         Else
             method_270(short_7, string_5, short_8)
         End If
@@ -420,11 +420,11 @@ Partial Friend Class frmMain
             point0 = picCal.PointToClient(point0)
             ' Pointer Y minus the scroll value gives the position inside the visible panel. Within
             ' one row height of the bottom or top edge, the timer scrolls in that direction.
-            If (PanelPreview.Panel2.Height - (point0.Y - vsCalendar.Value) < struct1_0.int_1) And vsCalendar.Value <> vsCalendar.Maximum Then
+            If (PanelPreview.Panel2.Height - (point0.Y - vsCalendar.Value) < struct1_0.Minor) And vsCalendar.Value <> vsCalendar.Maximum Then
                 Timer_0.Tag = "DOWN"
                 Timer_0.Enabled = True
             End If
-            If (point0.Y - vsCalendar.Value < struct1_0.int_1) And (point0.Y - vsCalendar.Value >= 0) And vsCalendar.Value > 0 Then
+            If (point0.Y - vsCalendar.Value < struct1_0.Minor) And (point0.Y - vsCalendar.Value >= 0) And vsCalendar.Value > 0 Then
                 Timer_0.Tag = "UP"
                 Timer_0.Enabled = True
             End If
@@ -519,10 +519,10 @@ Partial Friend Class frmMain
                     If bool_8 Then
                         ' Button_15 fires only when the cell is too short for all comma-separated
                         ' entries, counted as UBound + 1.
-                        If (rect0.Bottom - rect0.Top) < (UBound(Str_Tag) + 1) * struct1_0.int_1 Then Button_15_Activate(sender, e)
+                        If (rect0.Bottom - rect0.Top) < (UBound(Str_Tag) + 1) * struct1_0.Minor Then Button_15_Activate(sender, e)
                     Else
                         ' Outside bool_8 mode one extra row is counted on top of the entries.
-                        If (rect0.Bottom - rect0.Top) < (UBound(Str_Tag) + 2) * struct1_0.int_1 Then Button_15_Activate(sender, e)
+                        If (rect0.Bottom - rect0.Top) < (UBound(Str_Tag) + 2) * struct1_0.Minor Then Button_15_Activate(sender, e)
                     End If
                 End If
             End If
@@ -551,20 +551,20 @@ Partial Friend Class frmMain
             rectangle_0 = method_287(dateTime_6)
             ' Week layout: the rectangle from method_287 loses one row height here, and the shared
             ' step below adds it back to Y.
-            rectangle_0.Height -= (struct1_0.int_1)
+            rectangle_0.Height -= (struct1_0.Minor)
         Else
             Dim intCol As Short, intRow As Short
             method_267(dateTime_6, intCol, intRow)
             ' Month grid: intCol and intRow are 1-based. The cell is inset 2 pixels on each side,
             ' hence width float_1 - 4.
             rectangle_0.X = (int_5 + (intCol - 1) * float_1 + 2)
-            rectangle_0.Y = (int_4 + struct1_0.int_1 + (intRow - 1) * float_0)
+            rectangle_0.Y = (int_4 + struct1_0.Minor + (intRow - 1) * float_0)
             rectangle_0.Width = (float_1 - 4)
             rectangle_0.Height = (float_0 - int_10 - 8)
         End If
 
         ' Both layouts are moved down one row height.
-        rectangle_0.Y += (struct1_0.int_1)
+        rectangle_0.Y += (struct1_0.Minor)
 
     End Sub
 

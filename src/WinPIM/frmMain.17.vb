@@ -49,7 +49,7 @@ Partial Friend Class frmMain
 				Dim textHeight As Integer
 				Dim parts As Object = Split(cellText, ",")
 				' A cell with one item (key number 0 and no inner comma) is hit only over its
-				' title. The title's measured height is at least struct1_0.int_0 and at most the
+				' title. The title's measured height is at least struct1_0.Major and at most the
 				' cell height minus 1.
 				If UBound(parts) = 0 And InStr(1, string_4(cellIndex), ",0" & vbTab) > 0 Then
 					itemKey = method_289(string_4(cellIndex), 0)
@@ -75,7 +75,7 @@ Partial Friend Class frmMain
 					End If
 					textSize = graphics_0.MeasureString(itemTitle, font_0, CInt(float_1 - 7))
 					textHeight = CInt(textSize.Height)
-					textHeight = Math.Max(struct1_0.int_0, textHeight + 2)
+					textHeight = Math.Max(struct1_0.Major, textHeight + 2)
 					textHeight = Math.Min(textHeight, cellRect.Bottom - cellRect.Top - 1)
 					If float_3 >= cellRect.Left And float_3 <= cellRect.Right And float_2 >= cellRect.Top And float_2 <= cellRect.Top + textHeight Then
 						itemIndex = 1
@@ -96,13 +96,13 @@ Partial Friend Class frmMain
 									slot = 3.5F
 							End Select
 							' Row 0 is the day-number band, and row n is item n-1. Example: slot
-							' 2, float_0 = 100, int_4 = 0, struct1_0.int_1 = 16, y = 150 gives
+							' 2, float_0 = 100, int_4 = 0, struct1_0.Minor = 16, y = 150 gives
 							' (150 - 100) \ 16 = 3, which is item 2.
-							itemRow = CShort((float_2 - int_4 - (slot - 1) * float_0) \ struct1_0.int_1)
+							itemRow = CShort((float_2 - int_4 - (slot - 1) * float_0) \ struct1_0.Minor)
 						Else
 							method_267(cellDate, dayCol, weekRow)
 							slot = weekRow
-							itemRow = CShort((float_2 - int_4 - struct1_0.int_1 - (slot - 1) * float_0) \ struct1_0.int_1)
+							itemRow = CShort((float_2 - int_4 - struct1_0.Minor - (slot - 1) * float_0) \ struct1_0.Minor)
 						End If
 					End If
 					If InStr(1, string_4(cellIndex), "," & CStr(itemRow - 1) & vbTab) > 0 And itemRow > 0 Then
@@ -164,9 +164,9 @@ Partial Friend Class frmMain
 		' On a runtime error the function returns whatever was assigned so far, or Nothing if
 		' nothing was.
 		On Error GoTo L0
-		' Week numbers take a left column of struct1_0.int_1 + 10. The setting defaults to "1".
+		' Week numbers take a left column of struct1_0.Minor + 10. The setting defaults to "1".
 		If CBool(Class5.smethod_86("Calendar", "ShowWeekNumbers", CStr(1))) Then
-			weekNumberWidth = struct1_0.int_1 + 10
+			weekNumberWidth = struct1_0.Minor + 10
 		End If
 		Dim dayOffset As Short
 		If x <= weekNumberWidth Then
@@ -185,7 +185,7 @@ Partial Friend Class frmMain
 				Return weekStart.AddDays(6)
 			End If
 		Else
-			row = CShort(Int((y - int_4 - struct1_0.int_1) / float_0) + 1)
+			row = CShort(Int((y - int_4 - struct1_0.Minor) / float_0) + 1)
 			firstDayCol = CShort(Weekday(Class5.common_0.DateInSameMonth(dateTime_1, 1), CType(Class5.short_4, FirstDayOfWeek)))
 			dayOffset = CShort((row - 1) * 7 + col - firstDayCol)
 			' With wholeCell, leading and trailing cells outside the month are also returned.
@@ -194,7 +194,7 @@ Partial Friend Class frmMain
 				If col > 0 And row > 0 Then
 					Return Class5.common_0.DateInSameMonth(dateTime_1, 1).AddDays(dayOffset)
 				End If
-			ElseIf y > int_4 + struct1_0.int_1 And dayOffset >= 0 And dayOffset < Class5.common_0.DaysInMonth(dateTime_1, 0, 0) Then
+			ElseIf y > int_4 + struct1_0.Minor And dayOffset >= 0 And dayOffset < Class5.common_0.DaysInMonth(dateTime_1, 0, 0) Then
 				method_290 = Class5.common_0.DateInSameMonth(dateTime_1, 1).AddDays(dayOffset)
 			End If
 		End If
@@ -320,9 +320,9 @@ L0:
 		outerRect.X = cellRect.X - 1
 		outerRect.Width = cellRect.Width + 1
 		outerRect.Y = cellRect.Y - 1
-		outerRect.Height = cellRect.Y + struct1_0.int_1
-		' Only the header band, of height struct1_0.int_1 - 1, is filled, not the whole cell.
-		g.FillRectangle(IIf(selected, solidBrush_1, solidBrush_2), cellRect.X, cellRect.Y, cellRect.Width, struct1_0.int_1 - 1)
+		outerRect.Height = cellRect.Y + struct1_0.Minor
+		' Only the header band, of height struct1_0.Minor - 1, is filled, not the whole cell.
+		g.FillRectangle(IIf(selected, solidBrush_1, solidBrush_2), cellRect.X, cellRect.Y, cellRect.Width, struct1_0.Minor - 1)
 		Dim lunarFormat As StringFormat
 		Dim numberFormat As New StringFormat
 		numberFormat.Alignment = StringAlignment.Far
@@ -332,8 +332,8 @@ L0:
 		textRect.X = cellRect.X + 2
 		textRect.Y = cellRect.Y + 2
 		textRect.Width = cellRect.Width - 2
-		textRect.Height = struct1_0.int_1
-		g.DrawString(CStr(Day(dayDate)), font_0, solidBrush_0, textRect, numberFormat)
+		textRect.Height = struct1_0.Minor
+		g.DrawString(CStr(DateAndTime.Day(dayDate)), font_0, solidBrush_0, textRect, numberFormat)
 		If Not bool_7 And (Class5.string_6 = "chs" Or Class5.string_6 = "cht") Then
 			' short_5 = 0 hides the lunar date, 1 shows the short form, and any other value shows
 			' the long form.

@@ -246,7 +246,7 @@ Partial Class frmMain
 
         If bChanged Then
             ' Runs on thread_2, so the view refresh is marshalled to the UI thread through Invoke.
-            Dim method As New Delegate1(AddressOf method_424)
+            Dim method As New NoArgDelegate(AddressOf method_424)
             Invoke(method)
         End If
 

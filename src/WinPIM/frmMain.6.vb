@@ -147,7 +147,7 @@ Partial Friend Class frmMain
             .Show()
             .Hide()
             .frmLogin_Initialize()
-            .cboUser.Text = Class5.user_0
+            .cboUser.Text = Class5.string_4
             .TopMost = True
             .ShowDialog()
             ' The result is read before the form is disposed.

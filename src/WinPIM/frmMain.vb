@@ -477,22 +477,37 @@ Partial Friend Class frmMain
     ''' it. Reading it here keeps click timing in step with the user's setting, which a fixed number
     ''' would not.
     ''' </summary>
-    Private Declare Ansi Function GetDoubleClickTime Lib "user32" () As Integer
+    Private Function GetDoubleClickTime() As Integer
+        Return SystemInformation.DoubleClickTime
+    End Function
     ''' <summary>
     ''' Fills lpRect with the outer bounds of the window in screen coordinates, title bar and
-    ''' borders included. Right and Bottom lie one past the last pixel. RECT must keep the Win32
-    ''' layout of four 32-bit integers in the order Left, Top, Right, Bottom, or the values land in
-    ''' the wrong fields. A zero return means the call failed, for example for a handle that no
-    ''' longer names a window. Ansi has no effect here because no string is passed.
+    ''' borders included, in the order Left, Top, Right, Bottom (Width and Height hold the right
+    ''' and bottom edges, which lie one past the last pixel). A zero return means the call failed,
+    ''' for example for a handle that names no control of this program; lpRect is then left as it
+    ''' is.
     ''' </summary>
-    Public Declare Ansi Function GetWindowRect Lib "user32" (ByVal hWnd As Integer, ByRef lpRect As RECT) As Integer
+    Public Function GetWindowRect(ByVal hWnd As Integer, ByRef lpRect As WindowPlacement) As Integer
+        Dim window As Control = Control.FromHandle(New IntPtr(hWnd))
+        If window Is Nothing Then Return 0
+        Dim bounds As Rectangle = window.Bounds
+        If window.Parent IsNot Nothing Then bounds = window.Parent.RectangleToScreen(bounds)
+        lpRect.Left = bounds.Left
+        lpRect.Top = bounds.Top
+        lpRect.Width = bounds.Right
+        lpRect.Height = bounds.Bottom
+        Return 1
+    End Function
     ''' <summary>
     ''' Gives the cursor position in screen coordinates, not client coordinates. It has to go
-    ''' through PointToClient before it is compared with a control's bounds. POINTAPI must be two
-    ''' 32-bit integers, X then Y. A zero return means the call failed, and lpPoint is then not to
-    ''' be relied on.
+    ''' through PointToClient before it is compared with a control's bounds. Columns holds X and
+    ''' Rows holds Y.
     ''' </summary>
-    Public Declare Ansi Function GetCursorPos Lib "user32" (ByRef lpPoint As POINTAPI) As Integer
+    Public Function GetCursorPos(ByRef lpPoint As CursorPosition) As Integer
+        lpPoint.Columns = Cursor.Position.X
+        lpPoint.Rows = Cursor.Position.Y
+        Return 1
+    End Function
 
     ''' <summary>
     ''' Sets an Internet Explorer feature control for WebBrowser controls hosted in this process.
