@@ -143,17 +143,17 @@ Partial Friend Class frmMain
         frmLogin.Dispose()
 
         With frmLogin
-            ' Show followed by Hide loads the form before frmLogin_Initialize runs.
+            ' Show followed by Hide loads the form before FilterDb runs.
             .Show()
             .Hide()
-            .frmLogin_Initialize()
+            .FilterDb()
             .cboUser.Text = Class5.string_4
             .TopMost = True
             .ShowDialog()
             ' The result is read before the form is disposed.
             DBLogin = .isLogin
 
-            If .closeStop Then
+            If .bRestart Then
                 AppRunning(False)
             End If
             frmLogin.Dispose()
