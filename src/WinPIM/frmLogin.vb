@@ -14,27 +14,36 @@ Partial Friend Class frmLogin
     Public strDataFolder As String
     Dim bReopen As Boolean
     Dim intHelpID As Integer
+    ' Set by a login that passed (cmdOK); the main window reads it after the dialog.
+    Public isLogin As Boolean
 
-    Private Declare Function SetForegroundWindow Lib "user32" (ByVal hwnd As Integer) As Integer
+    ''' <summary>Brings the form of the window handle to the front; 0 when the handle is no
+    ''' window of this program.</summary>
+    Private Function SetForegroundWindow(ByVal hwnd As Integer) As Integer
+        Dim target As Control = Control.FromHandle(New IntPtr(hwnd))
+        If target Is Nothing OrElse target.FindForm() Is Nothing Then Return 0
+        target.FindForm().Activate()
+        Return 1
+    End Function
 
     Private Sub AddNewUser()
         ' Read-only mode cannot add users, so the form closes with bRestart set.
-        If G_ReadOnlyMode Then
+        If Class5.G_ReadOnlyMode Then
             bRestart = True
             Me.Close()
         Else
             With My.Forms.frmUser
-                .AddMode = True
+                .bNew = True
                 .TopMost = True
                 .lblAccess.Visible = False
                 .lstAccess.Visible = False
                 .lblLevel.Visible = False
                 .cboLevel.Visible = False
                 .ShowDialog()
-                If .strUserID <> "" Then
-                    cboUser.Items.Add(.strUserID)
+                If .PUSER <> "" Then
+                    cboUser.Items.Add(.PUSER)
                     cboUser.SelectedIndex = cboUser.Items.Count - 1
-                    txtPassword.Text = .strPassword
+                    txtPassword.Text = .Password
                     ' Logs in at once with the new user's password, but only when the form is
                     ' already shown.
                     If Me.Visible Then cmdOK_Click(cmdOK, New System.EventArgs())
@@ -150,7 +159,7 @@ Partial Friend Class frmLogin
 
         Me.Icon = Nothing
         picLogo_Paint()
-        If G_ReadOnlyMode Then
+        If Class5.G_ReadOnlyMode Then
             Me.cmdFolder.Enabled = False
             Me.cboUser.Enabled = False
         End If
@@ -163,7 +172,7 @@ Partial Friend Class frmLogin
 
     Public Sub FilterDb()
         Call Get_MailFolder()
-        If G_ReadOnlyMode Then
+        If Class5.G_ReadOnlyMode Then
             strDataFolder = Class5.string_2
         End If
         Retrieve_DataFolder(strDataFolder)
@@ -183,11 +192,15 @@ Partial Friend Class frmLogin
         Dim b As Boolean
 
         cboUser.Items.Clear()
+        If Class5.user_0 Is Nothing Then Class5.user_0 = New WinPIM15.DBDirect
         Class5.user_0.DataFolder = Class5.string_2
         If Class5.user_0.DataFolder = "" Then
             MsgBox(Class8.smethod_1(20725, Class5.string_2, "", ""), MsgBoxStyle.Exclamation)
             Exit Sub
         End If
+        ' The data folder as the users table took it, with its trailing "\".
+        Class5.string_2 = Class5.user_0.DataFolder
+        If Class5.G_strUserNameDB = "" Then strDataFolder = Class5.string_2
 
         ' The list is tab-separated triples; the third field is a flag, and users whose flag is
         ' true are left out.
@@ -220,7 +233,7 @@ Partial Friend Class frmLogin
     Public Sub Retrieve_DataFolder(ByVal strDB As String)
         ' Cleared first so an account from an earlier location is not kept when a plain folder is
         ' chosen.
-        G_strUserNameDB = ""
+        Class5.G_strUserNameDB = ""
         ' For "account@...:..." entries, the text before the first colon names the account whose
         ' stored server is looked up; the entry is replaced only if that server contains a dot.
         If InStr(strDB, "@") > 0 And InStr(strDB, ":") > 0 Then
@@ -228,8 +241,8 @@ Partial Friend Class frmLogin
             Dim strAccount As String = VB.Left(strDB, n - 1)
             Dim strServer As String = Class5.LookupServer("Get2", strAccount, Class5.StringEncode(Class5.smethod_1("WinPIM", "Setting", "Server_" & strAccount, "")), "", False)
             If InStr(strServer, ".") <> 0 Then
-                G_strUserNameDB = strDB
-                Class5.StringDecode(G_strUserNameDB)
+                Class5.G_strUserNameDB = strDB
+                Class5.StringDecode(Class5.G_strUserNameDB)
                 strDB = strServer
             End If
 
@@ -251,7 +264,7 @@ Partial Friend Class frmLogin
         ' network database.
         If cboUser.Items.Count <> 0 Then
             ShowRecent()
-        ElseIf Class5.user_0.DataFolder <> "" And (DB_Tenant_Exists(Class5.string_2) Or Class5.bool_0) Then
+        ElseIf Class5.user_0.DataFolder <> "" And (Class5.FolderExists(Class5.string_2) Or Class5.bool_0) Then
             'Add first user
             AddNewUser()
         End If
@@ -294,7 +307,7 @@ Partial Friend Class frmLogin
             n = ContextMenuStrip1.Items.Add(s)
             ' The current location is shown bold, whether it matches as a folder or as an account
             ' entry.
-            If s = Me.strDataFolder Or s = G_strUserNameDB Then
+            If s = Me.strDataFolder Or s = Class5.G_strUserNameDB Then
                 n.Font = New Font(n.Font, FontStyle.Bold)
             End If
             AddHandler n.Paint, AddressOf MenuItem1_Paint
@@ -374,12 +387,102 @@ Partial Friend Class frmLogin
     End Sub
 
 
+    ''' <summary>
+    ''' The login: the user and password are checked against the users of the data folder. A
+    ''' login that passes leaves the folder, the user and the opened data files in Class5, keeps
+    ''' (chkSave) or clears the saved password, puts the folder first in the recent list and
+    ''' closes the dialog with isLogin set.
+    ''' </summary>
+    Private Sub cmdOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdOK.Click
+        If Class5.user_0 Is Nothing OrElse Class5.user_0.DataFolder = "" Then
+            MsgBox(Class8.smethod_1(20725, Class5.string_2, "", ""), MsgBoxStyle.Exclamation)
+            Exit Sub
+        End If
+        If cboUser.Text = "" Then
+            MsgBox(Class8.smethod_2(20709), MsgBoxStyle.Exclamation)
+            cboUser.Focus()
+            Exit Sub
+        End If
+        If Class5.user_0.Login(cboUser.Text, txtPassword.Text, "") = -1 Then
+            MsgBox(Class8.smethod_2(30502), MsgBoxStyle.Exclamation)
+            txtPassword.SelectAll()
+            txtPassword.Focus()
+            Exit Sub
+        End If
+        Class5.string_4 = cboUser.Text
+        Class5.gUserPassword = txtPassword.Text
+        Class5.bool_3 = Not Class5.G_ReadOnlyMode
+        ' The users list holds name, rights and group flag; the rights keep the access bits in
+        ' the low byte and the level (cboLevel of frmUser, 1 to 5) in the high byte. Level 5
+        ' administers the users.
+        Class5.gIsAdmin = False
+        Dim users() As String = Split(Class5.user_0.GetUsersList(), vbTab)
+        For i As Integer = 0 To UBound(users) - 2 Step 3
+            If LCase(users(i)) = LCase(Class5.string_4) Then Class5.gIsAdmin = CInt(Val(users(i + 1))) \ 256 >= 5
+        Next i
+
+        ' The data files of the folder; objects of an earlier login are opened again, so
+        ' handlers bound to them stay.
+        If Class5.dbcontact_0 Is Nothing Then Class5.dbcontact_0 = New WinPIM15.DBContact
+        Class5.dbcontact_0.OpenDB(Class5.string_2 & "contacts.wpx")
+        If Class5.dbappointment_0 Is Nothing Then Class5.dbappointment_0 = New WinPIM15.DBAppointment
+        Class5.dbappointment_0.OpenDB(Class5.string_2 & "calendar.wpx")
+        If Class5.dbtask_0 Is Nothing Then Class5.dbtask_0 = New WinPIM15.DBTask
+        Class5.dbtask_0.OpenDB(Class5.string_2 & "tasks.wpx")
+        If Class5.dbnote_0 Is Nothing Then Class5.dbnote_0 = New WinPIM15.DBNote
+        Class5.dbnote_0.OpenDB(Class5.string_2 & "note2_index.wpx")
+        If Class5.dbmail_0 Is Nothing Then Class5.dbmail_0 = New WinPIM15.DBMail
+        Class5.dbmail_0.OpenDB(Class5.string_2 & "mail_index.wpx")
+        If Class5.dbsms Is Nothing Then Class5.dbsms = New WinPIM15.DBSMS
+        Class5.dbsms.OpenDB(Class5.string_2 & "sms.wpx")
+
+        ' The saved password goes under the key GetS256 reads; an unticked box clears it.
+        Class5.smethod_2("WinPIM", "UserPWD", Replace(strDataFolder & vbTab & cboUser.Text & vbTab, vbTab, ""), IIf(chkSave.Checked, Class5.StringEncode(txtPassword.Text), ""))
+        ' The folder goes first in the 12 recent slots, the others follow without repeats.
+        Dim folders As New List(Of String)
+        folders.Add(strDataFolder)
+        For i As Short = 1 To 12
+            Dim s As String = Class5.smethod_1("WinPIM", "RecentDataFolder", "DataFolder" & CStr(i), "")
+            If s <> "" AndAlso LCase(s) <> LCase(strDataFolder) Then folders.Add(s)
+        Next i
+        For i As Short = 1 To 12
+            Class5.smethod_2("WinPIM", "RecentDataFolder", "DataFolder" & CStr(i), If(i <= folders.Count, folders(i - 1), ""))
+        Next i
+        Class5.smethod_2("WinPIM", "RecentDataFolder", "RecentUser", Class5.string_4)
+
+        isLogin = True
+        Me.Close()
+    End Sub
+
+
+    ''' <summary>Menu item 20726: a data folder chosen in the folder dialog. A folder without
+    ''' users asks for its first user (Retrieve_DataFolder).</summary>
+    Private Sub CreateUser()
+        cDlg.Description = Class8.smethod_2(20708)
+        cDlg.SelectedPath = strDataFolder
+        If cDlg.ShowDialog(Me) <> DialogResult.OK Then Exit Sub
+        Retrieve_DataFolder(cDlg.SelectedPath)
+    End Sub
+
+
+    ''' <summary>Selects the single user, or else the user of the last login.</summary>
+    Private Sub ShowRecent()
+        If cboUser.Items.Count <> 1 Then
+            ' A remembered user no longer in the list is ignored.
+            On Error Resume Next
+            cboUser.Text = Class5.smethod_1("WinPIM", "RecentDataFolder", "RecentUser", "")
+        Else
+            cboUser.SelectedIndex = 0
+        End If
+    End Sub
+
+
     Private Sub cboUser_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboUser.SelectedIndexChanged
         txtPassword.Text = ""
         chkSave.Checked = False
 
         ' Saved passwords are keyed by folder, tab, user, tab; finding one also ticks chkSave.
-        txtPassword.Text = GetS256(strDataFolder & vbTab & cboUser.Text & vbTab)
+        txtPassword.Text = Class5.GetS256(strDataFolder & vbTab & cboUser.Text & vbTab)
         If txtPassword.Text = "" Then Exit Sub
         chkSave.Checked = True
 
