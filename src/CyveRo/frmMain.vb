@@ -71,9 +71,9 @@ Partial Friend Class frmMain
             Me.method_175()
 
             If lvMail.Items.Count = 0 Then
-                Me.method_177("nomail.htm")
+                Me.ShowNoItem("nomail.htm")
             End If
-            Me.method_39()
+            Me.UpdateTitle()
         End If
     End Sub
 

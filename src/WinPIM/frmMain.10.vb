@@ -168,7 +168,7 @@ Partial Friend Class frmMain
 
     Private Sub ShowNoItem(ByVal pageName As String)
 
-        Me.method_152()
+        Me.RemoveMouseHover_BindWidow()
 
         ' The Tag remembers the page last shown, so the same page is not rebuilt. RemoveMouseHover_BindWidow above
         ' still runs every time.

@@ -290,7 +290,7 @@ Partial Friend Class frmMain
                 Me.method_115(Me.tvInfo, New TreeViewEventArgs(Me.tvInfo.SelectedNode))
             Case 13
                 Me.method_204()
-                Me.method_23()
+                Me.SearchMail()
                 Me.method_159(Me.tvMail, New System.Windows.Forms.TreeViewEventArgs(Me.tvMail.SelectedNode))
             ' This case is tested after 7, 9, 11 and 13, so it only covers values of 6 and below.
             ' Values 8, 10, 12 and above 13 refresh nothing, but smethod_122 still runs.
@@ -361,7 +361,7 @@ Partial Friend Class frmMain
         End If
     End Sub
     Private Sub method_209(ByVal sender As Object, ByVal e As System.Windows.Forms.ItemDragEventArgs) Handles lvMail.ItemDrag
-        Me.method_366(sender)
+        Me.DoDragDrop_Calendar(sender)
     End Sub
     Private Sub method_210(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles lvMail.KeyDown
 
@@ -374,7 +374,7 @@ Partial Friend Class frmMain
     Private Sub method_211(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles lvMail.KeyUp
 
         If Not Me.lvMail.FocusedItem Is Nothing Then
-            Me.method_44(Me.lvMail.FocusedItem.Tag, False)
+            Me.UpdateMailButtons(Me.lvMail.FocusedItem.Tag, False)
         End If
     End Sub
     Private Sub method_212(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles lvMail.MouseDoubleClick
@@ -394,7 +394,7 @@ Partial Friend Class frmMain
         If Not Me.lvMail.FocusedItem Is Nothing Then
 
             Class5.dbmail_0.CheckChange_MailNote()
-            Me.method_44(Me.lvMail.FocusedItem.Tag, False)
+            Me.UpdateMailButtons(Me.lvMail.FocusedItem.Tag, False)
 
         Else
             ' A right-click on empty space shows ContextMenuStrip1 and returns before the status
@@ -409,8 +409,8 @@ Partial Friend Class frmMain
         If (e.Button = MouseButtons.Right) Then
             ' The second hit test runs only when the first one fails. ItemTag takes priority, then
             ' CategoryMenu, and otherwise MailItemMenu is shown.
-            Dim bool_2 As Boolean = Me.method_87(Me.lvMail, 16, e)
-            If Not bool_2 Then bool_3 = Me.method_87(Me.lvMail, 20, e)
+            Dim bool_2 As Boolean = Me.ValidateMousePointIsMemo(Me.lvMail, 16, e)
+            If Not bool_2 Then bool_3 = Me.ValidateMousePointIsMemo(Me.lvMail, 20, e)
             If bool_2 Then
                 Me.ItemTag.Show(Me.lvMail, e.X, e.Y)
             Else
@@ -422,7 +422,7 @@ Partial Friend Class frmMain
                 End If
             End If
         End If
-        Me.method_45(WinPIM.Class8.smethod_1(30131, CStr(Me.lvMail.Items.Count), CStr(Me.lvMail.GetNativeMessageResult), ""))
+        Me.SetStatusText(WinPIM.Class8.smethod_1(30131, CStr(Me.lvMail.Items.Count), CStr(Me.lvMail.GetNativeMessageResult), ""))
     End Sub
 #End Region
 
@@ -628,7 +628,7 @@ Partial Friend Class frmMain
     End Sub
 
     Private Sub method_219(ByVal sender As Object, ByVal e As System.Windows.Forms.ItemDragEventArgs) Handles lvTask.ItemDrag
-        Me.method_366(sender)
+        Me.DoDragDrop_Calendar(sender)
     End Sub
 
     Private Sub method_220(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles lvTask.KeyDown

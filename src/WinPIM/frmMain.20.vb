@@ -82,7 +82,7 @@ Partial Friend Class frmMain
 
     Private Sub lvTime_ItemDrag(ByVal sender As Object, ByVal e As System.Windows.Forms.ItemDragEventArgs) _
     Handles lvTime.ItemDrag
-        Me.method_366(sender)
+        Me.DoDragDrop_Calendar(sender)
     End Sub
 
 #End Region

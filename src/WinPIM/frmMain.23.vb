@@ -582,7 +582,7 @@ Partial Friend Class frmMain
 
                         DragMenu.Show(dpNav, ptClientCoords)
                     Else
-                        Me.lvView_DropToDate(lvPlan, dt)
+                        Me.method_363(lvPlan, dt)
                     End If
                 Case 9
                     If Not lvPlan.Focused Then

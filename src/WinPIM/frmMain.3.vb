@@ -11,10 +11,15 @@ Partial Friend Class frmMain
 
 #Region " Controls "
 
+    Friend WithEvents Label_1 As Divelements.SandRibbon.Label
     Friend WithEvents Label_2 As Divelements.SandRibbon.Label
     Friend WithEvents Button_25 As Divelements.SandRibbon.Button
     Friend WithEvents Button_26 As Divelements.SandRibbon.Button
     Friend WithEvents Button_27 As Divelements.SandRibbon.Button
+    Friend WithEvents RibbonChunk_0 As Divelements.SandRibbon.RibbonChunk
+    Friend WithEvents RibbonChunk_1 As Divelements.SandRibbon.RibbonChunk
+    Friend WithEvents RibbonChunk_2 As Divelements.SandRibbon.RibbonChunk
+    Friend WithEvents QuickAccessToolBar_0 As Divelements.SandRibbon.QuickAccessToolBar
 
     ''' <summary>
     ''' A NotifyIcon can stay in the notification area after the process ends unless it is hidden or
