@@ -20,7 +20,7 @@ Public Class MapForm
             .Navigate("about:blank")
             .Document.Write("<center>" + Class8.smethod_2(60026) + "<br><img src='" + ToLocalFileUrl(Class5.string_29 + "icons\loading.gif").ToString() + "'></center>")
         End With
-        HashQuery = GetListViewCheckedString(MainForm.lvListView)
+        HashQuery = GetListViewCheckedString(My.Forms.frmMain.lvListView)
         bgGetData.WorkerSupportsCancellation = True
         bgGetData.RunWorkerAsync()
     End Sub

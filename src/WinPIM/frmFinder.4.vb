@@ -195,7 +195,7 @@ CheckDuplicatesOnly:
         ' listed.
         Class5.smethod_2("WinPIM", "Setting", "RecycleBin", CStr(VB.IIf(lvReport.Items.Count <> 0, 1, 0)))
 
-        My.Forms.FrmMain_0.Button_27.Image = VB.IIf(lvReport.Items.Count <> 0, My.Resources.Resources.RecycleBinFull, My.Resources.Resources.RecycleBinEmpty)
+        My.Forms.frmMain.Button_27.Image = VB.IIf(lvReport.Items.Count <> 0, My.Resources.Resources.RecycleBinFull, My.Resources.Resources.RecycleBinEmpty)
     End Sub
 
     Private Sub method_24()

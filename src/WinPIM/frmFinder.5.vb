@@ -10,12 +10,12 @@ Partial Friend Class frmFinder
     Private string_0 As String
 
     Private Sub frmFinder_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        If bool_15 Then My.Forms.FrmMain_0.method_43()
+        If bool_15 Then My.Forms.frmMain.method_43()
         common_0.ResourceLoadFormStrings(Me)
 
         PanelSearch.BackColor = TabPage1.BackColor
 
-        lvReport.SmallImageList = My.Forms.FrmMain_0.ImageList1
+        lvReport.SmallImageList = My.Forms.frmMain.ImageList1
         Class5.dbcontact_0.GetFieldCaption()
         If bool_15 = False Then TabStrip.SelectedIndex = 0
         ' Called directly so the page-dependent setup runs even when SelectedIndex did not change.

@@ -164,11 +164,11 @@ Partial Friend Class frmFinder
     End Sub
 
     Private Sub mGSMMsg_Click(sender As Object, e As EventArgs) Handles mGSMMsg.Click
-        My.Class2_0.FrmMain_0.method_97()
+        My.Forms.frmMain.method_97()
     End Sub
 
     Private Sub mSMSSelect_Click(sender As Object, e As EventArgs) Handles mSMSSelect.Click
-        My.Class2_0.FrmMain_0.method_99()
+        My.Forms.frmMain.method_99()
     End Sub
 
     Private Sub mMailEmpty_Click(sender As Object, e As EventArgs) Handles mMailEmpty.Click
