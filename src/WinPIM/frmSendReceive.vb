@@ -851,7 +851,7 @@ Partial Friend Class frmSendReceive
             ' The last-check time is set only if at least one receiving account (iType 0) exists.
             For i As Integer = 0 To UBound(aAccounts)
                 If (aAccounts(i).iType = 0) Then
-                    My.Forms.frmMain.dtLastCheck = Now
+                    My.Forms.frmMain.dateTime_5 = Now
                     Exit For
                 End If
             Next
