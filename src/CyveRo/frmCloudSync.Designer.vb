@@ -1,4 +1,4 @@
-Namespace CyveRo
+Namespace WinPIM
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class frmCloudSync
     Inherits System.Windows.Forms.Form

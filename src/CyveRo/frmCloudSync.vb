@@ -1,4 +1,4 @@
-Namespace CyveRo
+Namespace WinPIM
 Friend Class frmCloudSync
     Inherits System.Windows.Forms.Form
 
@@ -110,6 +110,16 @@ Friend Class frmCloudSync
 
     Private Sub frmCloudSync_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Me.Load
         Call WindowLayoutLoad(Me)
+    End Sub
+
+    ''' <summary>Puts the language texts on the dialog, lists the cloud accounts and selects the
+    ''' saved sync mode (manual or automatic).</summary>
+    Private Sub WindowLayoutLoad(ByVal frm As frmCloudSync)
+        WinPIM15.Common.ResourceLoadFormStrings(frm)
+        RefreshServers()
+        cboSync.Items.Add(Class8.smethod_2(50503))
+        cboSync.Items.Add(Class8.smethod_2(50504))
+        cboSync.SelectedIndex = CInt(Val(WinPIM.Class5.smethod_86("SyncCloud", "Sync_Auto", 0)))
     End Sub
 End Class
 End Namespace

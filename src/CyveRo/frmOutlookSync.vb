@@ -1,7 +1,7 @@
 Option Strict Off
 Option Explicit On
 
-Namespace CyveRo
+Namespace WinPIM
 Friend Class frmOutlookSync
     Dim SynObj As New WinPIM.OutlookSyncer
     Dim olnp As Object
@@ -23,7 +23,7 @@ Friend Class frmOutlookSync
         Dim item As Integer
         For i = 0 To 3
             If lstItem.Items.Item(i).Checked Then
-                Call SetBit(item, i)
+                Call WinPIM.Class5.smethod_38(item, i)
             End If
         Next i
         WinPIM.Class5.smethod_87("SyncOutlook", "SyncItem", item)
@@ -59,6 +59,56 @@ Friend Class frmOutlookSync
         WinPIM.Class5.smethod_87("SyncOutlook", "Sync_Auto", cboSync.SelectedIndex)
         olnp = Nothing
         olFolder = Nothing
+    End Sub
+
+    ''' <summary>Fills the mail client's folders (none when it cannot be started) and the items,
+    ''' direction and mode last saved.</summary>
+    Private Sub frmOutlookSync_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+        Dim i As Short
+        Dim item As Integer
+        WinPIM15.Common.ResourceLoadFormStrings(Me)
+        ' With errors resumed, a failed start leaves the folder list empty and the form still
+        ' opens.
+        On Error Resume Next
+        olnp = CreateObject("Outlook.Application")
+        olFolder = olnp.GetNamespace("MAPI")
+        ' The folders collection is one-based.
+        For i = 1 To olFolder.Folders.Count
+            cboOutlook.Items.Add(olFolder.Folders(i).Name)
+        Next i
+        If cboOutlook.Items.Count = 1 Then
+            ' With a single folder it is picked whatever was saved.
+            cboOutlook.SelectedIndex = 0
+        Else
+            item = CInt(Val(WinPIM.Class5.smethod_86("SyncOutlook", "OutlookFolder", 0)))
+            If item <> 0 Then cboOutlook.SelectedIndex = item - 1
+        End If
+
+        With lstItem
+            .Columns(0).AutoResize(ColumnHeaderAutoResizeStyle.HeaderSize)
+            .Items.Add(WinPIM.Class8.smethod_2(30110))
+            .Items.Add(WinPIM.Class8.smethod_2(30111))
+            .Items.Add(WinPIM.Class8.smethod_2(30115))
+            .Items.Add(WinPIM.Class8.smethod_2(30117) & WinPIM.Class8.smethod_2(45033))
+            ' 255 as the default means all four entries start checked.
+            item = CInt(Val(WinPIM.Class5.smethod_86("SyncOutlook", "SyncItem", 255)))
+            For i = 0 To 3
+                .Items(i).Checked = WinPIM.Class5.smethod_40(item, i)
+            Next i
+        End With
+
+        Select Case CInt(Val(WinPIM.Class5.smethod_86("SyncOutlook", "SyncAction", 0)))
+            Case 0
+                optSync.Checked = True
+            Case 1
+                optOutlook2CyveRo.Checked = True
+            Case 2
+                optCyveRo2Outlook.Checked = True
+        End Select
+
+        cboSync.Items.Add(WinPIM.Class8.smethod_2(50503))
+        cboSync.Items.Add(WinPIM.Class8.smethod_2(50504))
+        cboSync.SelectedIndex = CInt(Val(WinPIM.Class5.smethod_86("SyncOutlook", "Sync_Auto", 0)))
     End Sub
 
     Private Sub cmdHelp_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdHelp.Click

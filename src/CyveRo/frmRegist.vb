@@ -1,5 +1,5 @@
 Imports VB = Microsoft.VisualBasic
-Namespace CyveRo
+Namespace WinPIM
 Friend Class frmRegist
     Inherits System.Windows.Forms.Form
     Private Sub cmdHelp_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdHelp.Click
@@ -53,7 +53,7 @@ Friend Class frmRegist
         Me.Close()
     End Sub
     Private Sub frmRegist_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
-        common15.ResourceLoadFormStrings(Me)
+        WinPIM15.Common.ResourceLoadFormStrings(Me)
         If WinPIM.Class5.string_6 = "chs" Then
             lblOrder.Visible = True
         End If

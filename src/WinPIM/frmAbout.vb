@@ -78,7 +78,7 @@ errLabel:
         ' Get the small versions to use on the screen
         icoImage.Image = My.Forms.frmMain.Icon.ToBitmap
 
-        If bAlreadyRegistered Then
+        If Class5.bool_2 Then
 
             lblRegister.Text = Class8.smethod_2(20106)
 
@@ -86,7 +86,7 @@ errLabel:
 
             ' Value 2 marks an evaluation copy, whose name comes from Name75. Other copies read
             ' key "1" and fall back to Name71 when it comes back empty.
-            If lJustUpgraded <> 2 Then
+            If Class5.lJustUpgraded <> 2 Then
                 sBuf = Class5.smethod_1("WinPIM", "Register6", "1", "jalvatix[URET]")
                 If sBuf = "" Then
                     ' Labels treat a single & as an access-key marker, so doubling keeps
@@ -100,9 +100,9 @@ errLabel:
             End If
         End If
 
-        lblTitle.Text = GetAppTitle() & " (" & f_GetVersion() & ")"
+        lblTitle.Text = My.Application.Info.Title & " (" & f_GetVersion() & ")"
 
-        Select Case lJustUpgraded
+        Select Case Class5.lJustUpgraded
             Case 1 ' Just upgraded to new version
                 lblTitle.Text = lblTitle.Text & " " & Class8.smethod_2(20119)
             Case 2 ' Evaluation version

@@ -35,10 +35,10 @@ Friend Class frmEvaluation
         If optBusiness.Checked = True Then
             Edition = 2
         End If
-        blnFreeEdition = (Edition = 0)
+        Dim blnFreeEdition As Boolean = (Edition = 0)
         Class5.smethod_2("WinPIM", "Setting", "UseEdition", Edition) 'エディションをiniファイルに保存する。
-        ' The message holds three tab-separated fields; the last is blnFreeEdition as text.
-        frmMain.txtMsg.Text = strStatus1 & vbTab & strStatus2 & vbTab & blnFreeEdition
+        ' The message holds three tab-separated fields: version, user, and blnFreeEdition as text.
+        frmMain.txtMsg.Text = Class5.sAppVersion & vbTab & Class5.string_4 & vbTab & blnFreeEdition
         Me.Close() 'フォームを閉じる
     End Sub
 
@@ -59,7 +59,7 @@ Friend Class frmEvaluation
     '■Remarks
     ' 
     Private Sub cmdOrder_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdOrder.Click
-        Common.ShowOrderPage(Me)
+        WinPIM15.Common.ShowOrderPage(Me)
     End Sub
 
     '■ cmdQuit_Click
@@ -104,7 +104,7 @@ Friend Class frmEvaluation
 
         Class5.common_0.ResourceLoadFormStrings(Me)
         '残り日数
-        Dim egg As Integer = Common.GetRemainingDays()
+        Dim egg As Integer = WinPIM15.Common.GetRemainingDays()
         lblUses.Text = Class8.smethod_1(22407, egg, "", "")
 
         'iniファイルから使用するエディションを取得
@@ -146,7 +146,7 @@ Friend Class frmEvaluation
     '■Remarks
     ' 
     Private Sub llblCompare_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles llblCompare.LinkClicked
-        Common.OpenCompareTable()
+        WinPIM15.Common.OpenCompareTable()
     End Sub
 End Class
 End Namespace

@@ -66,12 +66,40 @@ Partial Friend Class frmFax
         SendFax()
     End Sub
 
+    ''' <summary>Hands the fax to the fax program chosen in the options (Program\FaxProgram):
+    ''' WinFax, or the Windows fax service, which also takes the cover page and the note.</summary>
+    Private Sub SendFax()
+        Try
+            If Class5.smethod_86("Program", "FaxProgram", "") = "Symantec WinFax" OrElse Not Class5.CanCreateObject("FaxComEx.FaxDocument") Then
+                Dim oWinFax As Object = CreateObject("WinFax.SDKSend")
+                oWinFax.SetNumber(txtNumber.Text)
+                oWinFax.SetTo(txtName.Text)
+                oWinFax.SetSubject(txtSubject.Text)
+                If txtFile.Text <> "" Then oWinFax.AddAttachmentFile(txtFile.Text)
+                oWinFax.Send(0)
+            Else
+                Dim oFax As Object = CreateObject("FaxComEx.FaxDocument")
+                oFax.Body = txtFile.Text
+                oFax.DocumentName = IIf(txtSubject.Text <> "", txtSubject.Text, GetFileName(txtFile.Text))
+                oFax.CoverPage = cboCover.Text
+                oFax.Subject = txtSubject.Text
+                oFax.Note = txtNote.Text
+                oFax.Recipients.Add(txtNumber.Text, txtName.Text)
+                oFax.Submit("")
+            End If
+        Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation)
+            Exit Sub
+        End Try
+        Me.Close()
+    End Sub
+
     Private Sub frmFax_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
         Me.Icon = Nothing
         Class5.common_0.ResourceLoadFormStrings(Me)
         cmdCover.Height = cboCover.Height
         cmdFile.Height = txtFile.Height
-        txtName.Text = gContactHelper.CombineNames(Class5.dbcontact_0.GetField(DBContact.ContactFields.cwztxm), Class5.dbcontact_0.GetField(DBContact.ContactFields.cwzt))
+        txtName.Text = Class5.CombineNames(Class5.dbcontact_0.GetField(DBContact.ContactFields.cwztxm), Class5.dbcontact_0.GetField(DBContact.ContactFields.cwzt))
         GetCoverfilesByFileSystem()
     End Sub
 
@@ -87,7 +115,7 @@ Partial Friend Class frmFax
 
         ' there is no registry of fax, use file system instead.
         strShellDir = Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData)
-        AddBackslash(strShellDir)
+        Class5.smethod_4(strShellDir)
         If FolderExists(strShellDir & "Microsoft\Windows NT\MSFax\Common Coverpages") Then
             strCoverDir = strShellDir & "Microsoft\Windows NT\MSFax\Common Coverpages"
 

@@ -54,11 +54,11 @@ Friend Class frmFields
                 Class5.smethod_87("Task", "ListFields", strList)
                 Class5.smethod_87("Task", "ColumnsWidth", "")
                 Class5.class7_0.ResetColumns()
-                Class5.class7_0.LoadTasks(My.Forms.FrmMain_0.dateTime_0, False, False)
+                Class5.class7_0.LoadTasks(My.Forms.frmMain.dateTime_0, False, False)
             Case 11
                 ' This "S_*" test must match the one in frmFields_Load, or the diary and memo
                 ' lists would read and write different keys.
-                If My.Forms.FrmMain_0.tvInfo.SelectedNode.Name Like "S_*" Then
+                If My.Forms.frmMain.tvInfo.SelectedNode.Name Like "S_*" Then
                     Class5.smethod_87("Memo", "DiaryListFields", strList)
                     Class5.smethod_87("Memo", "DiaryColumnsWidth", "")
                 Else
@@ -66,10 +66,10 @@ Friend Class frmFields
                     Class5.smethod_87("Memo", "ColumnsWidth", "")
                 End If
                 Class5.class13_0.ResetColumns()
-                Class5.smethod_87("Memo", "SelectedNodeKey", My.Forms.FrmMain_0.tvInfo.SelectedNode.Name)
-                My.Forms.FrmMain_0.method_203()
+                Class5.smethod_87("Memo", "SelectedNodeKey", My.Forms.frmMain.tvInfo.SelectedNode.Name)
+                My.Forms.frmMain.method_203()
             Case 13
-                Class5.dbmail_0.Execute("update main set CC='" & strList & "' where rowid=" & My.Forms.FrmMain_0.tvMail.SelectedNode.Tag, True)
+                Class5.dbmail_0.Execute("update main set CC='" & strList & "' where rowid=" & My.Forms.frmMain.tvMail.SelectedNode.Tag, True)
         End Select
         ' Only OK sets this flag, so it stays False when the dialog is cancelled.
         bool_0 = True
@@ -143,7 +143,7 @@ Friend Class frmFields
                 AddToSourceList(Class8.smethod_2(30077), 16)
                 AddToSourceList(Class8.smethod_2(33405), 17)
                 AddToSourceList(Class8.smethod_2(33406), 18)
-                If My.Forms.FrmMain_0.tvInfo.SelectedNode.Name Like "S_*" Then
+                If My.Forms.frmMain.tvInfo.SelectedNode.Name Like "S_*" Then
                     strFields = Class5.smethod_86("Memo", "DiaryListFields", CStr(21) & "," & CStr(20))
                 Else
                     strFields = Class5.smethod_86("Memo", "ListFields", CStr(14) & "," & CStr(13))
@@ -176,8 +176,8 @@ Friend Class frmFields
                 AddToSourceList(Class8.smethod_2(33025), 6)
                 ' For mail, the chosen fields come from the columns lvMail currently shows, not
                 ' from a saved setting.
-                For li = 0 To My.Forms.FrmMain_0.lvMail.Columns.Count - 1
-                    Class5.smethod_113((My.Forms.FrmMain_0.lvMail.Columns(li).Name), intField)
+                For li = 0 To My.Forms.frmMain.lvMail.Columns.Count - 1
+                    Class5.smethod_113((My.Forms.frmMain.lvMail.Columns(li).Name), intField)
                     For li2 = 0 To lstSource.Items.Count - 1
                         If lstSource.Items(li2).Tag = intField Then
                             lstSource.Items(li2).Checked = True

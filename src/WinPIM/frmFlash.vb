@@ -17,7 +17,7 @@ Friend Class frmFlash
         Me.TransparencyKey = colBack
         Class5.common_0.ResourceLoadFormStrings(Me)
         Cursor = System.Windows.Forms.Cursors.WaitCursor
-        If Not bolShowShare Then
+        If Class5.bool_2 Then
 
         
             lblRegister.Text = Class8.smethod_2(20105)
@@ -25,19 +25,19 @@ Friend Class frmFlash
             If Reg = "" Then
                 ' Ampersands are doubled so the label shows them instead of treating them as
                 ' mnemonic prefixes.
-                lblRegName.Text = Replace(strRegName, "&", "&&")
+                lblRegName.Text = Replace(Class5.NameU, "&", "&&")
             Else
                 lblRegName.Text = Replace(Reg, "&", "&&")
             End If
             lblRegName.Visible = True
-            If g_Licence1 = 1 Then
+            If Class5.g_Licence1 = 1 Then
                 lblEdition.Text = Class8.smethod_2(20119)
             Else
                 lblEdition.Text = Class8.smethod_2(20120)
             End If
         Else
             lblRegister.Text = Class8.smethod_2(20106)
-            If Not bolShowFee Then
+            If Class5.gEdition <> 0 Then
                 lblEdition.Text = Class8.smethod_2(20118)
             Else
                 lblEdition.Text = Class8.smethod_2(22413)

@@ -53,9 +53,9 @@ Partial Public Class frmFolderSync
             strPath = Class5.smethod_1("WinPIM", "RecentDataFolder", "DataFolder" & CStr(i), "")
             If (strPath <> "") And (strPath <> Class5.user_0.DataFolder) Then
                 bolSW = True
-                If gRunMode = 1 Then
+                If Class5.g_Licence1 = 1 Then
                     ' True for a drive-relative path such as "C:data". These paths and network
-                    ' drives are not offered when gRunMode is 1.
+                    ' drives are not offered when the licence kind is 1.
                     bolDrive = CBool((InStr(strPath, ":") <> 0) And (InStr(strPath, ":\") = 0))
 
                     If GetDriveType(strPath) = IO.DriveType.Network Or bolDrive Then
@@ -124,7 +124,7 @@ Partial Public Class frmFolderSync
         ' FormClosed saves the checks by row index, so the add order above fixes what each saved
         ' index means. Reordering those rows would remap existing settings.
         For j = 0 To 4
-            lstA.Items(j).Checked = GetDataFromInt(iSyncInfo, CShort(j))
+            lstA.Items(j).Checked = Class5.smethod_40(iSyncInfo, CShort(j))
         Next
 
         lstA = Nothing
@@ -164,7 +164,7 @@ Partial Public Class frmFolderSync
 
                 ' The trailing backslash makes the path match gUser.DataFolder and the list
                 ' entries.
-                If Right(strPath, 1) <> "\" Then
+                If Strings.Right(strPath, 1) <> "\" Then
                     strPath &= "\"
                 End If
 
@@ -181,6 +181,34 @@ Partial Public Class frmFolderSync
         End With
 
     End Sub
+
+    ''' <summary>A chosen folder lists the users of its data, and a single user is chosen.</summary>
+    Private Sub cboPath_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs)
+        ' Any error below is skipped rather than shown.
+        On Error Resume Next
+        Dim strPath As String = cboPath.Text
+        If strPath = "" Then Exit Sub
+        Class5.smethod_4(strPath)
+        If Class5.g_Licence1 = 1 AndAlso GetDriveType(strPath) = IO.DriveType.Network Then
+            MsgBox(Class8.smethod_2(20716), MsgBoxStyle.OkOnly Or MsgBoxStyle.Information Or MsgBoxStyle.MsgBoxHelp)
+            Exit Sub
+        End If
+        Dim DB As New WinPIM15.DBDirect
+        DB.OpenDB(strPath & "contacts.wpx")
+        SetUserItems(DB.GetUsersList(), cboUser)
+        If cboUser.Items.Count = 1 Then cboUser.SelectedIndex = 0
+        DB.CloseDB()
+    End Sub
+
+    ''' <summary>The kind of drive a folder is on; a UNC path is on the network.</summary>
+    Private Function GetDriveType(ByVal path As String) As IO.DriveType
+        If path.StartsWith("\\") Then Return IO.DriveType.Network
+        Try
+            Return New IO.DriveInfo(IO.Path.GetPathRoot(path)).DriveType
+        Catch ex As Exception
+            Return IO.DriveType.Unknown
+        End Try
+    End Function
 
     Private Sub SetUserItems( _
         ByRef strInfo As String, _
@@ -216,16 +244,16 @@ Partial Public Class frmFolderSync
 
                 strPath = cboPath.Text
 
-                FixPath(strPath)
+                Class5.smethod_4(strPath)
 
                 DB.OpenDB(strPath & "contacts.wpx")
 
                 ' Settings are written only after a successful login. Sync_Folder stores the combo
-                ' text, not the path as changed by FixPath.
+                ' text, not the path as changed by smethod_4.
                 If DB.Login(cboUser.Text, txtPass.Text, "") <> -1 Then
                     Class5.smethod_87("SyncFolder", "Sync_Folder", cboPath.Text)
                     Class5.smethod_87("SyncFolder", "Sync_User", cboUser.Text)
-                    Class5.smethod_87("SyncFolder", "Sync_PWD", EncryptPassword(txtPass.Text))
+                    Class5.smethod_87("SyncFolder", "Sync_PWD", Class5.StringEncode(txtPass.Text))
                     Class5.smethod_87("SyncFolder", "Sync_Auto", CObj(Me.cboSync.SelectedIndex))
 
                     DB.CloseDB()

@@ -20,9 +20,9 @@ Public Class frmMoveable
     End Sub
     Private Sub cmdGo_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdGo.Click
         Dim lngCopiedFiles As Integer
-        If EmptyReaderError() Then Exit Sub
+        If Class5.smethod_19() Then Exit Sub
         Dim TargetDrive As String
-        Dim bolNotTransportable As Boolean = Not IsTransportable(False, 3)
+        Dim bolNotTransportable As Boolean = Not Class5.smethod_56(False, 3)
         If bolNotTransportable Then
             If MsgBox(TextFormatter(Class8.smethod_2(50408), Class8.smethod_2(21339), "", "") & Chr(13) & Chr(10) & Class8.smethod_2(50410), MsgBoxStyle.OkCancel + MsgBoxStyle.Exclamation) = MsgBoxResult.Cancel Then Exit Sub
         End If
@@ -51,17 +51,17 @@ Public Class frmMoveable
         cmdGo.Enabled = False
         ' The True passes fill lngTotalFiles before it becomes the progress maximum. The same
         ' folders must be passed again below with False, or the bar will not reach its end.
-        FileSysDialog(Class5.string_2, True, True, lngTotalFiles)
-        ' Shared folders are skipped when common data is used or the data is not transportable.
-        If Not (Class5.IsPortableMode Or bolNotTransportable) Then FileSysDialog(strSharedPrefix, False, True, lngTotalFiles)
-        If Not (Class5.IsPortableMode Or bolNotTransportable) Then FileSysDialog(strSharedPrefix & "attach", False, True, lngTotalFiles)
-        If Not (Class5.IsPortableMode Or bolNotTransportable) Then FileSysDialog(strSharedPrefix & "photo", False, True, lngTotalFiles)
+        FileSysDialog(Class5.string_29, True, True, lngTotalFiles)
+        ' Data folders are skipped in portable mode or when the user may not take the data.
+        If Not (Class5.IsPortableMode Or bolNotTransportable) Then FileSysDialog(Class5.string_2, False, True, lngTotalFiles)
+        If Not (Class5.IsPortableMode Or bolNotTransportable) Then FileSysDialog(Class5.string_2 & "attach", False, True, lngTotalFiles)
+        If Not (Class5.IsPortableMode Or bolNotTransportable) Then FileSysDialog(Class5.string_2 & "photo", False, True, lngTotalFiles)
 
         pb.Visible = True
         pb.Maximum = lngTotalFiles
         strTargetDataFolder = TargetDrive
-        FileSysDialog(Class5.string_2, True, False, lngCopiedFiles)
-        ' The main data goes to the WinPIM folder. The shared folders below go to its Data
+        FileSysDialog(Class5.string_29, True, False, lngCopiedFiles)
+        ' The program goes to the WinPIM folder. The data folders below go to its Data
         ' subfolder, which matches LocalDataFolder in the INI file.
         strTargetDataFolder = TargetDrive & "Data"
         If Not Class5.smethod_5(strTargetDataFolder) Then
@@ -69,9 +69,9 @@ Public Class frmMoveable
         End If
         strTargetDataFolder = strTargetDataFolder & "\"
 
-        If Not (Class5.IsPortableMode Or bolNotTransportable) Then FileSysDialog(strSharedPrefix, False, False, lngCopiedFiles)
-        If Not (Class5.IsPortableMode Or bolNotTransportable) Then FileSysDialog(strSharedPrefix & "attach", False, False, lngCopiedFiles)
-        If Not (Class5.IsPortableMode Or bolNotTransportable) Then FileSysDialog(strSharedPrefix & "photo", False, False, lngCopiedFiles)
+        If Not (Class5.IsPortableMode Or bolNotTransportable) Then FileSysDialog(Class5.string_2, False, False, lngCopiedFiles)
+        If Not (Class5.IsPortableMode Or bolNotTransportable) Then FileSysDialog(Class5.string_2 & "attach", False, False, lngCopiedFiles)
+        If Not (Class5.IsPortableMode Or bolNotTransportable) Then FileSysDialog(Class5.string_2 & "photo", False, False, lngCopiedFiles)
 
         'Save INI file
         Class5.common_0.SaveSettingEx(TargetDrive & "winpim.ini", "Setting", "UseINI", CStr(1))
@@ -132,6 +132,28 @@ L:              cboDisc.Items.RemoveAt(j)
 
         Catch
         End Try
+    End Sub
+
+    ''' <summary>Counts (countOnly) or copies the files of a folder, with its subfolders when asked,
+    ''' into strTargetDataFolder: a folder named with a closing "\" into it, another into its own
+    ''' subfolder there. count grows by one a file; a copied file moves the progress bar.</summary>
+    Private Sub FileSysDialog(ByVal folder As String, ByVal withSubfolders As Boolean, ByVal countOnly As Boolean, ByRef count As Integer, Optional ByVal target As String = Nothing)
+        If target Is Nothing Then target = (strTargetDataFolder & Mid(folder, InStrRev(folder, "\") + 1)).TrimEnd("\"c)
+        If Not Directory.Exists(folder) Then Exit Sub
+        If Not countOnly Then Directory.CreateDirectory(target)
+        For Each f As String In Directory.GetFiles(folder)
+            count += 1
+            If Not countOnly Then
+                File.Copy(f, target & "\" & Path.GetFileName(f), True)
+                pb.Value = Math.Min(count, pb.Maximum)
+                Application.DoEvents()
+            End If
+        Next
+        If withSubfolders Then
+            For Each d As String In Directory.GetDirectories(folder)
+                FileSysDialog(d, True, countOnly, count, target & "\" & Path.GetFileName(d))
+            Next
+        End If
     End Sub
 
 

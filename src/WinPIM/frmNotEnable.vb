@@ -5,34 +5,34 @@ Partial Public Class frmNotEnable
         Class5.common_0.ResourceLoadFormStrings(Me)
         ' Default 1 leaves the box checked when no setting exists.
         chkHide.Checked = CBool(Class5.smethod_86("Setting", "HideFunctions", 1))
-        ' When bm115 is True the box is forced off here and again before saving, so the stored
+        ' In the free edition the box is forced off here and again before saving, so the stored
         ' value is then False.
-        If bm115 = True Then chkHide.Checked = False
+        If Class5.gEdition = 0 Then chkHide.Checked = False
         LoadList()
-        AutoSizeLVColumn(lvFunctions)
+        Class5.smethod_43(lvFunctions)
     End Sub
 
     Private Sub cmdClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdClose.Click
-        If bm115 = True Then chkHide.Checked = False
+        If Class5.gEdition = 0 Then chkHide.Checked = False
         Class5.smethod_87("Setting", "HideFunctions", chkHide.Checked)
-        HideFunctionsChecked = Not chkHide.Checked
+        Class5.bool_12 = Not chkHide.Checked
         Me.Close()
     End Sub
 
 
     Private Sub cmdRefresh_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdRefresh.Click
-        If CheckAvailability("Outlook.Application") Then
+        If Class5.CanCreateObject("Outlook.Application") Then
             SaveSetting("WinPIM", "Setting", "OutlookInstalled", "YES")
             ' These flags are only set True; a failed check keeps an earlier True.
             Class5.bOutlookInstalled = True
         Else
             SaveSetting("WinPIM", "Setting", "OutlookInstalled", "NO")
-            num211 = CShort(num211 + 1)
+            Class5.iMissingComponents += 1
         End If
 
-        If CheckAvailability("Word.Application") = False Then
+        If Class5.CanCreateObject("Word.Application") = False Then
             SaveSetting("WinPIM", "Setting", "WordInstalled", "NO")
-            num211 = CShort(num211 + 1)
+            Class5.iMissingComponents += 1
         Else
             SaveSetting("WinPIM", "Setting", "WordInstalled", "YES")
             Class5.bWordInstalled = True
@@ -41,16 +41,39 @@ Partial Public Class frmNotEnable
     End Sub
 
     Private Sub chkHide_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkHide.CheckedChanged
-        ' Focused limits the prompt to user clicks; the assignments in Load and below raise this
-        ' event unfocused, and setting False never re-enters this branch.
+        ' Only an administrator hides functions. Focused limits the check to user clicks; the
+        ' assignments in Load and below raise this event unfocused, and setting False never
+        ' re-enters this branch.
         If chkHide.Checked And chkHide.Focused Then
-            If RequestPwd() Then
+            If Not Class5.gIsAdmin Then
                 chkHide.Checked = False
                 Exit Sub
             End If
         End If
     End Sub
 
-
+    ''' <summary>Lists the functions that are off because their component is missing.</summary>
+    Private Sub LoadList()
+        ' A failing resource read skips to the next statement, so the list fills partly.
+        On Error Resume Next
+        lvFunctions.Items.Clear()
+        Dim lvi As ListViewItem
+        If Not Class5.bOutlookInstalled Then
+            lvi = lvFunctions.Items.Add(Class8.smethod_2(10473))
+            lvi.SubItems.Add(Class8.smethod_2(33706))
+        End If
+        If Not Class5.bWordInstalled Then
+            lvi = lvFunctions.Items.Add(Class8.smethod_2(10465))
+            lvi.SubItems.Add(Class8.smethod_2(33707))
+        End If
+        If Not Class5.bool_11 Then
+            lvi = lvFunctions.Items.Add(Class8.smethod_1(33712, "QQ", "", ""))
+            lvi.SubItems.Add(Class8.smethod_1(33713, "QQ", "", ""))
+        End If
+        If Class5.gEdition = 0 Then
+            lvi = lvFunctions.Items.Add(Class8.smethod_2(33714))
+            lvi.SubItems.Add(Class8.smethod_2(33715))
+        End If
+    End Sub
 End Class
 End Namespace

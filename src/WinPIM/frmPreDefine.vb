@@ -30,9 +30,9 @@ Public Class frmPreDefine
         Next
         Dim str As String = Nothing
         For i = 1 To clcNew.Count
-            SaveStr(str, CStr(clcNew(i)), vbTab, False)
+            Class5.smethod_47(str, CStr(clcNew(i)), vbTab, False)
         Next
-        SaveOptionInfo("Fields", "Items_" & int_0, str)
+        Class5.smethod_87("Fields", "Items_" & int_0, str)
         Me.Close()
     End Sub
 End Class

@@ -14,7 +14,7 @@ Friend Class frmProp
 
     Private Sub addCommand_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles addCommand.Click
         Dim Index As Short = addCommand.GetIndex(sender)
-        ' Any move marks the column list as changed, so OK rewrites ListViewFields and the ini
+        ' Any move marks the column list as changed, so OK rewrites the column order and the ini
         ' value.
         BZChanged = True
         Call 添加字段(souList, desList, Index)
@@ -40,8 +40,8 @@ Friend Class frmProp
         Dim sCompany As String
         Dim SelSql As String
 
-        ' The photo comes from the main form, not from txtPicture.
-        sPhoto = My.Forms.frmMain.获取照片路径()
+        ' The photo chosen in this dialog.
+        sPhoto = txtPicture.Tag & ""
         ' A checked box stores 22 and a clear one stores 0, the same values cmdOK writes and Load
         ' tests.
         sCompany = IIf(chkCompany.CheckState, 22S, 0)
@@ -51,6 +51,14 @@ Friend Class frmProp
         ' ROWID appears in SelSql gets the same photo and company value.
         Class5.dbcontact_0.Execute("update [main] set Photo='" & Replace(sPhoto, "'", "''") & "',CustomField5='" & sCompany & "' where ROWID in (" & SelSql & ")", True)
         MsgBox(Class8.smethod_2(21414), MsgBoxStyle.Information)
+    End Sub
+
+    ''' <summary>The contacts of a folder and of the folders under it, as a select of their
+    ''' ROWIDs.</summary>
+    Private Sub GetContactRange(ByVal db As DBContact, ByVal folderId As Integer, ByRef SelSql As String)
+        Dim ids As String = ""
+        Class5.GetCategoryIds(db, folderId, ids)
+        SelSql = "select ROWID from main where Type<>9 and Parent in (" & ids & ")"
     End Sub
 
     Private Sub cmdCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdCancel.Click
@@ -65,8 +73,8 @@ Friend Class frmProp
             Me.Close()
             Exit Sub
         End If
-        ' List type 11 means a note. Load uses the same test, so both sides must branch alike.
-        If nListType <> 11 Then
+        ' Module 11 means a note. Load uses the same test, so both sides must branch alike.
+        If Class5.short_116 <> 11 Then
             With Class5.dbcontact_0
                 .SetPointer(CStr(Mark))
                 .SetField(DBContact.ContactFields.contacts_Comments, txtBZ.Text)
@@ -97,14 +105,14 @@ Friend Class frmProp
                         Next i
                     End If
                     If .Items.Count = 0 Then
-                        ListViewFields = Nothing
+                        Class5.ColumnOrder = Nothing
                     Else
-                        ' ListViewFields follows desList order. An empty list leaves it Nothing,
-                        ' which the load path tests with IsArrayEmpty.
-                        ReDim ListViewFields(0 To .Items.Count - 1)
+                        ' ColumnOrder follows desList order. An empty list leaves it Nothing,
+                        ' which the load path tests.
+                        ReDim Class5.ColumnOrder(0 To .Items.Count - 1)
                         For i = 0 To .Items.Count - 1
                             sTemp = sTemp & .Items(i).Tag & ","
-                            ListViewFields(i) = .Items(i).Tag
+                            Class5.ColumnOrder(i) = .Items(i).Tag
                         Next i
                     End If
                 End With
@@ -114,7 +122,7 @@ Friend Class frmProp
                     ' "3,7". An empty list saves "".
                     sTemp = Strings.Left(sTemp, Len(sTemp) - 1)
                 End If
-                SaveIniValue("ListView", "ListView", sTemp)
+                Class5.smethod_87("ListView", "ListView", sTemp)
             End If
         Else
             Class5.dbnote_0.SetPointer(CStr(Mark))
@@ -166,7 +174,7 @@ Friend Class frmProp
         With txtPicture
             .Tag = sFile
             ToolTip1.SetToolTip(txtPicture, sFile)
-            .Text = CommonFileName(sFile)
+            .Text = Class5.GetFileName(sFile)
         End With
     End Sub
 
@@ -174,7 +182,7 @@ Friend Class frmProp
     ''' ItemCheck fires before the check state changes, so CheckedIndices still counts the item
     ''' being unchecked. A count above 1 means another item stays checked.
     ''' </summary>
-    Private Sub desList_ItemCheck(ByVal sender As Object, ByVal e As System.Windows.Forms.ItemCheckEventArgs)
+    Private Sub desList_ItemCheck(ByVal sender As Object, ByVal e As System.Windows.Forms.ItemCheckEventArgs) Handles desList.ItemCheck
         If desList.Items.Count > 0 Then
             removeCommand(1).Enabled = True
             If e.NewValue <> System.Windows.Forms.CheckState.Checked Then
@@ -208,7 +216,7 @@ Friend Class frmProp
             .Items.Add(Class8.smethod_2(10927))
         End With
 
-        If nListType <> 11 Then
+        If Class5.short_116 <> 11 Then
             Dim i As Short
             Dim j As Short
 
@@ -243,10 +251,10 @@ Friend Class frmProp
             Next
             ' Checks each saved column in souList, matching on the field number in Tag. The first
             ' match wins.
-            If Not IsArrayEmpty(ListViewFields) Then
-                For i = 0 To UBound(ListViewFields)
+            If Class5.ColumnOrder IsNot Nothing Then
+                For i = 0 To UBound(Class5.ColumnOrder)
                     For j = 0 To souList.Items.Count - 1
-                        If souList.Items(j).Tag = ListViewFields(i) Then
+                        If souList.Items(j).Tag = Class5.ColumnOrder(i) Then
                             souList.Items(j).Checked = True
                             Exit For
                         End If
@@ -257,9 +265,9 @@ Friend Class frmProp
             Call 添加字段(souList, desList, 0)
             chkCompany.CheckState = IIf(Val(Class5.dbcontact_0.GetField(DBContact.ContactFields.contacts_Company)) = 22, 1, 0)
 
-            Call FillColumn(souList)
-            Call FillColumn(desList)
-            Call FillColumn(lvOrder)
+            Call Class5.smethod_43(souList)
+            Call Class5.smethod_43(desList)
+            Call Class5.smethod_43(lvOrder)
         Else
             ' Removes the higher index first so that removing it does not shift the other one.
             tsTabStrip.TabPages.RemoveAt(2)
@@ -341,7 +349,7 @@ Friend Class frmProp
         ' rows, because LoadFieldOrder adds every default that is not already listed, so Items(3)
         ' always exists.
         For i = 0 To 3
-            Call CommonStringAppend(sTemp, CStr(lvOrder.Items(i).Tag), ",", False)
+            Call Class5.smethod_47(sTemp, CStr(lvOrder.Items(i).Tag), ",", False)
         Next
         GetFieldOrder = sTemp
     End Function

@@ -110,7 +110,7 @@ Friend Class frmSpam
         If chkUseFilter.CheckState Then
             ' Saves the level as the option index plus one, so 0 stays free to mean filtering is
             ' off.
-            SaveSetting("Mail", "Spam", Switch(optFilter(0).Checked, 1, optFilter(1).Checked, 2, optFilter(2).Checked, 3, optFilter(3).Checked, 4))
+            SaveSetting("Mail", "Spam", Interaction.Switch(optFilter(0).Checked, 1, optFilter(1).Checked, 2, optFilter(2).Checked, 3, optFilter(3).Checked, 4))
         Else
             SaveSetting("Mail", "Spam", 0)
         End If
@@ -131,7 +131,7 @@ Friend Class frmSpam
       Dim Str As String
 
         For n = 0 To listBox.Items.Count - 1
-            Add_substr(Str, GetItemString(listBox, n), ",", False)
+            Class5.smethod_47(Str, GetItemString(listBox, n), ",", False)
         Next n
         Class5.common_0.InfoDB.SetField(Field, "," & Str & ",")
 
@@ -163,15 +163,15 @@ Friend Class frmSpam
       SQL = "CREATE TABLE Main (ROWID INTEGER PRIMARY KEY, Token TEXT, RATE TEXT)"
 
         ' The database is closed before its file is deleted and rebuilt with an index on Token.
-        BayesDB.CloseDB()
-        Class5.smethod_126(DataPath & "Bayes.dat")
-        BayesDB.CreateDB(DataPath & "Bayes.dat", SQL)
-        BayesDB.Execute("create index IF NOT EXISTS idxT1 on Main(Token)", (False))
+        Class5.dbmail_0.BayesDB.CloseDB()
+        Class5.smethod_126(Class5.string_2 & "Bayes.dat")
+        Class5.dbmail_0.BayesDB.CreateDB(Class5.string_2 & "Bayes.dat", SQL)
+        Class5.dbmail_0.BayesDB.Execute("create index IF NOT EXISTS idxT1 on Main(Token)", (False))
 
-        BayesDB.CreateUser("Bayes", 1287, "", False, "")
-        BayesDB.Login("Bayes", "", "")
+        Class5.dbmail_0.BayesDB.CreateUser("Bayes", 1287, "", False, "")
+        Class5.dbmail_0.BayesDB.Login("Bayes", "", "")
 
-        ReopenDB()
+        Class5.dbmail_0.ReopenDB()
         MsgBox(Class8.smethod_2(33319), MsgBoxStyle.Information)
 
     End Sub

@@ -356,7 +356,7 @@ goon:
             Select Case style
                 Case 0 To 13, 16
                     xmlWriter.WriteStartElement("Style_" & style)
-                    xmlWriter.WriteElementString("BackColor", Class5.smethod_86("Calendar", "T_" & style, styleColors.GetBackColor(style, False).ToString()))
+                    xmlWriter.WriteElementString("BackColor", Class5.smethod_86("Calendar", "T_" & style, System.Drawing.ColorTranslator.ToOle(Class5.dbappointment_0.GetColorHSL(style, False)).ToString()))
                     xmlWriter.WriteElementString("ForeColor", Class5.smethod_86("Calendar", "FT_" & style, -2147483630))
                     ' Icon is written only for styles 1 to 13. Its fallback is the style number
                     ' for 1 and 2, and 0 for the rest.
@@ -466,9 +466,9 @@ goon:
         Dim xmllist As XmlNodeList
         Dim index As Integer
 
-        ' The database connection is opened before the list is filled, because Import writes
-        ' through the database objects. On failure no list is built.
-        If OpenConnection(False, 0) = False Then Return False
+        ' Import writes through the database objects, so a user who may not change the data gets
+        ' a message and no list.
+        If Class5.smethod_56(False, 0) = False Then Return False
 
         lvItems.Items.Clear()
 
@@ -510,7 +510,7 @@ goon:
                 lvItems.Items(index).Checked = True
             Next index
 
-            FillColumnsWidth(lvItems)
+            Class5.smethod_43(lvItems)
 
             Return True
         End If
@@ -532,7 +532,7 @@ goon:
             lvItems.Items(index).Checked = True
         Next index
 
-        FillColumnsWidth(lvItems)
+        Class5.smethod_43(lvItems)
     End Sub
 
     Private Sub cmdBack_Click(sender As Object, e As EventArgs) Handles cmdBack.Click

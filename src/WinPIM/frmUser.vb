@@ -22,6 +22,64 @@ Partial Friend Class frmUser
         AddHandler tvGroup.AfterSelect, AddressOf tvGroup_AfterSelect
     End Sub
 
+    ''' <summary>Fills the levels, the access rights and the groups, and lists the users of
+    ''' all groups; a first user (bNew) is made as a new user.</summary>
+    Private Sub frmUser_Load(ByVal sender As Object, ByVal e As System.EventArgs)
+        Dim i As Short
+        Class5.common_0.ResourceLoadFormStrings(Me)
+        ' Levels 1 to 5; 5 administers the users, and a first user gets it.
+        For i = 1 To 5
+            cboLevel.Items.Add(CStr(i))
+        Next
+        cboLevel.SelectedIndex = 4
+        ' One access right for each kind of data, kept as bits 0 to 4, all granted at first.
+        For Each id As Integer In New Integer() {30110, 30111, 30115, 30117, 10414}
+            lstAccess.Items.Add(Class8.smethod_2(id)).Checked = True
+        Next
+        ' The tree: all accounts, then one node a group.
+        Dim users() As String = Class5.GetUserList(True, False)
+        tvGroup.Nodes.Add("All", Class8.smethod_2(21111))
+        For Each name As String In Class5.GetUserList(True, True)
+            If Array.IndexOf(users, name) < 0 Then tvGroup.Nodes.Add("U_" & name, name, "GROUP", "GROUP")
+        Next
+        If bNew Then optNew.Checked = True
+        tvGroup.SelectedNode = tvGroup.Nodes("All")
+    End Sub
+
+    ''' <summary>Lists the users and groups under All, or the members of the chosen group, with
+    ''' their level.</summary>
+    Private Sub tvGroup_AfterSelect(ByVal sender As Object, ByVal e As TreeViewEventArgs)
+        Dim row As String
+        Dim fields() As String
+        lvUser.Items.Clear()
+        For Each row In Split(Class5.user_0.Query("select name,Rights,IsGroup,Groups from users order by ROWID"), Chr(0))
+            fields = Split(row, Chr(1))
+            If UBound(fields) < 3 Then Continue For
+            If e.Node.Name = "All" OrElse InStr(fields(3), "," & e.Node.Text & ",") > 0 Then
+                With lvUser.Items.Add(fields(0))
+                    .ImageKey = IIf(Val(fields(2)) <> 0, "GROUP", "USER")
+                    .SubItems.Add(CStr(CInt(Val(fields(1))) \ 256))
+                End With
+            End If
+        Next
+        If lvUser.Items.Count > 0 Then
+            lvUser.Items(0).Selected = True
+            lvUser.Items(0).Focused = True
+            lvUser_MouseUp(lvUser, Nothing)
+        End If
+    End Sub
+
+    ''' <summary>The rights of the account being made or changed: the level (1 to 5) in the high
+    ''' byte, the checked access rights as bits 0 to 4 of the low byte.</summary>
+    Private Function GetAccessRights() As Integer
+        Dim rights As Integer
+        Dim i As Short
+        For i = 0 To 4
+            If lstAccess.Items(i).Checked Then Class5.smethod_38(rights, i)
+        Next
+        Return (cboLevel.SelectedIndex + 1) * 256 + rights
+    End Function
+
     Private Sub CreateUser()
         Dim strUser As String
         ' Tabs are stripped because GetUsersList separates its fields with Chr(9), and a tab
