@@ -13,7 +13,7 @@ Partial Friend Class frmMain
 
     Private bool_6 As Boolean
 
-    Private Sub DisplayRecips(ByVal sList As String, ByVal pictureID As Integer)
+    Friend Sub DisplayRecips(ByVal sList As String, ByVal pictureID As Integer)
 
         Dim note As DBNote = Class5.dbnote_0
 

@@ -281,18 +281,18 @@ Partial Friend Class frmMain
     Private Sub Button_5_Activate(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button_5.Activate
         ' Values below 7 and exactly 11 use different handlers. Other values do nothing.
         If Class5.short_116 < 7 Then
-            mCancelChange_Click(sender, e)
+            mSaveChange_Click(sender, e)
         ElseIf Class5.short_116 = 11 Then
-            CancelBindChanges(sender, e)
+            SaveBindChanges(sender, e)
         End If
     End Sub
 
     Private Sub Button_6_Activate(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button_6.Activate
         Select Case Class5.short_116
             Case Is < 7
-                mSaveChange_Click(sender, e)
+                mCancelChange_Click(sender, e)
             Case 11
-                SaveBindChanges(sender, e)
+                CancelBindChanges(sender, e)
         End Select
     End Sub
 
