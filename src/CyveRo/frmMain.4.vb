@@ -205,7 +205,7 @@ Partial Friend Class frmMain
 		Dim string_news As String
 		Dim mywclient As System.Net.WebClient
 		mywclient = New System.Net.WebClient()
-		string_news = mywclient.DownloadString("http://news.example/news.xml")
+		string_news = mywclient.DownloadString(Class5.smethod_1("WinPIM", "Setting", "NewsUrl", "http://news.example/news.xml"))
 		string_news = Replace(string_news, vbCrLf, "")
 		Class5.smethod_87("Setting", "News", string_news)
 	End Sub
