@@ -7,11 +7,14 @@ Public Class MapForm
     Dim DataCount As Int32
     Dim HashQuery As String
     Dim WithEvents bgGetData As New System.ComponentModel.BackgroundWorker
+    ' The geocode cache (table Map: address key, longitude, latitude) in map.wpx of the data folder.
+    Dim DirectQuery As New WinPIM15.DBDirect
 
     Private Sub MapForm_FormClosed(sender As Object, e As FormClosedEventArgs) Handles MyBase.FormClosed
         If bgGetData.IsBusy Then
             bgGetData.CancelAsync()
         End If
+        DirectQuery.CloseDB()
     End Sub
 
     Private Sub MapForm_Load(sender As Object, e As EventArgs) Handles MyBase.Load
@@ -20,7 +23,9 @@ Public Class MapForm
             .Navigate("about:blank")
             .Document.Write("<center>" + Class8.smethod_2(60026) + "<br><img src='" + ToLocalFileUrl(Class5.string_29 + "icons\loading.gif").ToString() + "'></center>")
         End With
-        HashQuery = GetListViewCheckedString(My.Forms.frmMain.lvListView)
+        HashQuery = Class5.smethod_49(My.Forms.frmMain.lvListView)
+        DirectQuery.OpenDB(Class5.string_2 & "map.wpx")
+        DirectQuery.Execute("CREATE TABLE IF NOT EXISTS Map (Value TEXT, x TEXT, y TEXT)")
         bgGetData.WorkerSupportsCancellation = True
         bgGetData.RunWorkerAsync()
     End Sub
@@ -126,7 +131,7 @@ Public Class MapForm
                 strAddrAll = Replace(strAddrAll, Chr(13) + Chr(10), ", ")
                 strHashKey = GetCRC32(strAddrAll, True)
                 If (Not hshAddress.ContainsKey(strHashKey)) Then
-                    strAddressMem = g_FrmFormat.GetList(SplitArray(10), SplitArray(11))
+                    strAddressMem = Class5.class12_0.ComposeDisplayName(SplitArray(10), SplitArray(11))
                     strAddressMem = Replace(strAddressMem, """", " ")
                     strAddressMem = Replace(strAddressMem, "\n", " ").Trim
                     hshAddress.Add(strHashKey, strAddressMem + "\n" + strAddrAll)
