@@ -169,18 +169,33 @@ Namespace WinPIM15
                 ReDim bytes(CInt(Math.Min(stream.Length, maxBytes)) - 1)
                 stream.Read(bytes, 0, bytes.Length)
             End Using
-            Dim result As Encoding = Encoding.Default
-            If bytes.Length >= 3 AndAlso bytes(0) = &HEF AndAlso bytes(1) = &HBB AndAlso bytes(2) = &HBF Then
-                result = Encoding.UTF8
-            ElseIf bytes.Length >= 2 AndAlso bytes(0) = &HFF AndAlso bytes(1) = &HFE Then
-                result = Encoding.Unicode
-            ElseIf bytes.Length >= 2 AndAlso bytes(0) = &HFE AndAlso bytes(1) = &HFF Then
-                result = Encoding.BigEndianUnicode
-            ElseIf IsUtf8(bytes) Then
-                result = Encoding.UTF8
-            End If
+            Dim result As Encoding = EncodingOf(bytes)
             charset = result.WebName
             Return result
+        End Function
+
+        ''' <summary>
+        ''' The encoding of downloaded or stored text (found from its first maxBytes as for a file);
+        ''' text gets the whole text, without its byte order mark. The flag is accepted as the
+        ''' callers pass it.
+        ''' </summary>
+        Public Shared Function detectTextEncoding(ByVal bytes() As Byte, ByRef text As String, Optional ByVal maxBytes As Integer = 10000, Optional ByVal flag As Boolean = False) As Encoding
+            If bytes Is Nothing Then bytes = New Byte() {}
+            Dim head(Math.Min(bytes.Length, maxBytes) - 1) As Byte
+            Array.Copy(bytes, head, head.Length)
+            Dim result As Encoding = EncodingOf(head)
+            Dim mark() As Byte = result.GetPreamble()
+            Dim skip As Integer = If(head.Take(mark.Length).SequenceEqual(mark), mark.Length, 0)
+            text = result.GetString(bytes, skip, bytes.Length - skip)
+            Return result
+        End Function
+
+        Private Shared Function EncodingOf(ByVal bytes() As Byte) As Encoding
+            If bytes.Length >= 3 AndAlso bytes(0) = &HEF AndAlso bytes(1) = &HBB AndAlso bytes(2) = &HBF Then Return Encoding.UTF8
+            If bytes.Length >= 2 AndAlso bytes(0) = &HFF AndAlso bytes(1) = &HFE Then Return Encoding.Unicode
+            If bytes.Length >= 2 AndAlso bytes(0) = &HFE AndAlso bytes(1) = &HFF Then Return Encoding.BigEndianUnicode
+            If IsUtf8(bytes) Then Return Encoding.UTF8
+            Return Encoding.Default
         End Function
 
         ' Valid UTF-8 with at least one multi-byte character; a sequence cut at the end counts.

@@ -175,6 +175,7 @@ Namespace WinPIM15
                 folderPath = ""
                 usersOfFolder = False
                 If value Is Nothing OrElse value.Trim() = "" Then Exit Property
+                value = ServerFolder(value)
                 If Not (value.EndsWith("\") Or value.EndsWith("/")) Then value &= "\"
                 Try
                     Directory.CreateDirectory(LocalPath(value))

@@ -39,7 +39,7 @@ Namespace WinPIM15
             CodePage = 13
             ItemType = 13
             mail_AccountType = 13
-            efDelivery_Report = 14
+            efPOP3Status = 14
             mail_Account = 14
             Mailbox = 14
             LibraryName = 15
@@ -53,7 +53,7 @@ Namespace WinPIM15
             Flag = 20
             FlagStatus = 20
             Status = 20
-            efPOP3Status = 22
+            efDelivery_Report = 22
             mail_PicsList = 23
             mail_Struct = 24
             Modifier = 24
@@ -112,7 +112,7 @@ Namespace WinPIM15
         Public Shared Function GetUIDL(ByVal account As Integer) As String
             Dim db As DBMail = CType(Opened(GetType(DBMail)), DBMail)
             db.Execute("CREATE TABLE IF NOT EXISTS uidl (Account INTEGER PRIMARY KEY, List TEXT)")
-            Dim mails As String = db.Query("select UID from main where Account='" & account & "' and UID<>''").Replace(ChrW(0), vbTab)
+            Dim mails As String = db.Query("select UID from main where URL='" & account & "' and UID<>''").Replace(ChrW(0), vbTab)
             Return db.Query("select List from uidl where Account=" & account) & vbTab & mails
         End Function
 
