@@ -8,7 +8,23 @@ Namespace WinPIM
     ' Helper functions of the globals module: delimited lists, dates, bits, files and paths, list
     ' views, links and help, and the SQL the list controllers share.
     Partial Friend Module Class5
-        Public Declare Function SendMessageA_1 Lib "user32" Alias "SendMessageA" (ByVal hWnd As Integer, ByVal wMsg As Integer, ByVal wParam As Integer, ByVal lParam As Integer) As Integer
+        ''' <summary>
+        ''' The window messages the program sends to its own controls, done on the Windows Forms control
+        ''' that the handle names: CB_SETDROPPEDWIDTH (352) sets a combo box's list width (wParam);
+        ''' MCM_SETCALENDARBORDER (&H101E) repaints a month calendar; EM_FORMATRANGE (1081) with no
+        ''' range frees nothing, as printing keeps no layout. LVM_GETHEADER (&H101F) gives 0: the header of
+        ''' a Windows Forms list view is no window of its own. 0 for a handle that names no control.
+        ''' </summary>
+        Public Function SendMessageA_1(ByVal hWnd As Integer, ByVal wMsg As Integer, ByVal wParam As Integer, ByVal lParam As Integer) As Integer
+            Dim target As Control = Control.FromHandle(New IntPtr(hWnd))
+            If TypeOf target Is ComboBox AndAlso wMsg = 352 Then
+                DirectCast(target, ComboBox).DropDownWidth = wParam
+                Return wParam
+            ElseIf TypeOf target Is MonthCalendar AndAlso wMsg = &H101E Then
+                target.Invalidate()
+            End If
+            Return 0
+        End Function
 
         ''' <summary>Appends an item to a delimited list; with unique, only when not yet in it.</summary>
         Public Sub smethod_47(ByRef list As String, ByVal item As Object, ByVal delimiter As String, Optional ByVal unique As Boolean = False)
