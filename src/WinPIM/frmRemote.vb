@@ -320,8 +320,22 @@ next_account:
         iDel_Click(sender, e)
     End Sub
 
-    Private Sub lvItems_ListChanged() Handles lvItems.ListChanged
+    Private Sub lvItems_ListChanged() Handles lvItems.SelectAllRequested
         EnableControls(lvItems.Items.Count <> 0)
+    End Sub
+
+    ''' <summary>Called by the send/receive dialog once it has filled the list: the buttons follow
+    ''' whether the list has items, and the counts are shown.</summary>
+    Public Sub UpdateStatus()
+        lvItems_ListChanged()
+    End Sub
+
+    ''' <summary>Called by the send/receive dialog after it carried out the marks of the list: with
+    ''' bDone closing no longer asks about them, and the list is emptied until it is loaded
+    ''' again.</summary>
+    Public Sub RefreshList(ByVal bDone As Boolean)
+        If bDone Then bData = False
+        EnableControls(False)
     End Sub
 End Class
 End Namespace
