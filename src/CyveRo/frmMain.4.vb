@@ -158,7 +158,7 @@ Partial Friend Class frmMain
 		' once.
 		If CBool(Class5.smethod_86("Mail", "CheckMail", 0)) AndAlso DateAndTime.DateDiff(DateInterval.Minute, dateTime_5, DateAndTime.Now) >= Class5.smethod_86("Mail", "CheckMailInernal", 30) Then
 			dateTime_5 = DateAndTime.Now
-			If Not My.Forms.FrmSendReceive.bool_0 Then method_276("*", True, True, True)
+			If Not My.Forms.FrmSendReceive.bBusy Then method_276("*", True, True, True)
 		End If
 
 		' The news download starts once per process, on a background thread, so the tick does not

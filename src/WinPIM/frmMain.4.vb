@@ -66,8 +66,8 @@ Partial Friend Class frmMain
             bool_4 = False
             thread_0.Abort()
         End If
-        If My.Forms.FrmSendReceive.bool_0 Then
-            My.Forms.FrmSendReceive.method_17()
+        If My.Forms.FrmSendReceive.bBusy Then
+            My.Forms.FrmSendReceive.cmdStop_Click()
             Label_3.Visible = False
         End If
         If Class5.bool_18 Then
