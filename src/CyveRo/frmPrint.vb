@@ -157,9 +157,9 @@ ExitFunction:
 	End Sub
 	
 	Private Sub method_23(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
-        FrmPrintModule_0.string_0 = cboFormat.Text
-        FrmPrintModule_0.ShowDialog()
-        FrmPrintModule_0.Dispose()
+        frmPrintModule.string_0 = cboFormat.Text
+        frmPrintModule.ShowDialog()
+        frmPrintModule.Dispose()
 	End Sub
 
     Private Sub cmdOK_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdOK.Click
@@ -692,9 +692,9 @@ lab_preview:
 	End Sub
 
 	Private Sub cmdEditModule_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdEditModule.Click
-        FrmPrintModule_0.string_0 = cboFormat.Text
-        FrmPrintModule_0.ShowDialog()
-        FrmPrintModule_0.Dispose()
+        frmPrintModule.string_0 = cboFormat.Text
+        frmPrintModule.ShowDialog()
+        frmPrintModule.Dispose()
 
 		' Reloads so the combo reflects edits made in the template dialog.
 		method_27()
