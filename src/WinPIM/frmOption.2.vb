@@ -34,7 +34,7 @@ Partial Friend Class frmOption
 		' trigger the last-item action.
 		If Not Me.ActiveControl Is Nothing Then
 			If Me.ActiveControl.Name = "cboCountry" Then
-				If cboCountry.SelectedIndex = cboCountry.Items.Count - 1 Then expand_Renamed(Me, 51)
+				If cboCountry.SelectedIndex = cboCountry.Items.Count - 1 Then Class5.smethod_15(Me, 51)
 			End If
 		End If
 	End Sub
@@ -122,7 +122,7 @@ Partial Friend Class frmOption
 	End Sub
 
 	Private Sub cmdFax_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdFax.Click
-		expand_Renamed(Me, 1010)
+		Class5.smethod_15(Me, 1010)
 	End Sub
 
 	Private Sub cmdFile_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdFile.Click
@@ -137,14 +137,14 @@ Partial Friend Class frmOption
 	Private Sub cmdFolder_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdFolder.Click
 		Dim strTemp As String
 		Dim strPath As String
-		strPath = Class5.smethod_86("Setting", "BackupFolder", g_strUserFolder & "backup")
+		strPath = Class5.smethod_86("Setting", "BackupFolder", Class5.string_2 & "backup")
 		FolderBrowserDialog_0.SelectedPath = strPath
 		If FolderBrowserDialog_0.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
 			strTemp = FolderBrowserDialog_0.SelectedPath
 			' Nothing is written if the folder did not change. Picking the default folder stores
 			' an empty value, so reads fall back to the default path.
 			If strTemp <> strPath Then
-				If strTemp <> g_strUserFolder & "backup" Then
+				If strTemp <> Class5.string_2 & "backup" Then
 					Class5.smethod_87("Setting", "BackupFolder", strTemp)
 				Else
 					Class5.smethod_87("Setting", "BackupFolder", "")
@@ -161,12 +161,12 @@ Partial Friend Class frmOption
 		FontDialog_0.ShowEffects = False
 		If FontDialog_0.ShowDialog() <> System.Windows.Forms.DialogResult.None Then
 			txtFontName(Index).Text = FontDialog_0.Font.Name
-			txtFontSize(Index).Text = CStr(RoundValue(FontDialog_0.Font.SizeInPoints))
+			txtFontSize(Index).Text = CStr(Int(FontDialog_0.Font.SizeInPoints))
 		End If
 	End Sub
 
 	Private Sub cmdNew_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdNew.Click
-		objSMail.MailAccount(0)
+		Class5.dbmail_0.MailAccount(0)
 		AccountShow()
 	End Sub
 
@@ -194,7 +194,7 @@ Partial Friend Class frmOption
 				If Val(Class5.smethod_86("MailAccount" & i, "Type", "")) = 1 Then Call FrmMain.ShowaMail(i, "")
 			End If
 		Loop 
-		autoReSize_Renamed(lvAccount)
+		Class5.smethod_43(lvAccount)
 	End Sub
 
 	Private Sub cmdOpen_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdOpen.Click
@@ -202,7 +202,7 @@ Partial Friend Class frmOption
 		' With no focused row, the first account is opened.
 		If lvAccount.FocusedItem Is Nothing Then lvAccount.Items(0).Focused = True
 		With lvAccount.FocusedItem
-			objSMail.MailAccount(CShort(.Tag))
+			Class5.dbmail_0.MailAccount(CShort(.Tag))
 			' After the account dialog closes, the row is refreshed from the INI, including the
 			' default suffix.
 			.Text = Class5.smethod_86("MailAccount" & .Tag, "From", "")
@@ -271,9 +271,9 @@ Partial Friend Class frmOption
 
 	Private Sub showBackup()
 		Dim strBackup As String
-		strBackup = Class5.smethod_86("Setting", "BackupFolder", g_strUserFolder & "backup")
+		strBackup = Class5.smethod_86("Setting", "BackupFolder", Class5.string_2 & "backup")
 		' The default folder is shown in short form as "\backup", with no tooltip.
-		If strBackup = g_strUserFolder & "backup" Then
+		If strBackup = Class5.string_2 & "backup" Then
 			txtBackup.Text = "\backup"
 		Else
 			txtBackup.Text = strBackup
@@ -327,8 +327,8 @@ Partial Friend Class frmOption
 				'show Type
 				Dim ICount As Integer
 				ICount = CInt(Val(Mid(nodeX.Name, 3)))
-				nodeX.BackColor = objSceldule.GetColorTypeTask((ICount), 0, 1, Class5.string_29)
-				nodeX.ForeColor = objSceldule.GetForeColorTypeTask((ICount), 0, 1, Class5.string_29)
+				nodeX.BackColor = Class5.class7_0.GetSubItemColor((ICount), 0, 1, Class5.string_29)
+				nodeX.ForeColor = Class5.class7_0.GetItemColor((ICount), 0, 1, Class5.string_29)
 			End If
 		Next nodeX
 	End Sub

@@ -15,7 +15,7 @@ Partial Friend Class frmOption
     Inherits System.Windows.Forms.Form
 
     ''' <summary>
-    ''' Saves every page of the dialog in one pass, then sets bCh and closes. None of the values are
+    ''' Saves every page of the dialog in one pass, then sets bool_0 and closes. None of the values are
     ''' validated beyond the time swap and the 32 cap on tips.
     ''' </summary>
     Private Sub OK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK.Click
@@ -147,7 +147,7 @@ Partial Friend Class frmOption
         savesetting("Notice", "Task", txtTaskLead.Text)
         savesetting("Notice", "Birthday", txtBirLead.Text)
         ' Switch returns Nothing when none of the three options is checked.
-        savesetting("Notice", "NoticeMode", Switch(optRun(0).Checked, 0, optRun(1).Checked, 1, optRun(2).Checked, 2))
+        savesetting("Notice", "NoticeMode", VB.Switch(optRun(0).Checked, 0, optRun(1).Checked, 1, optRun(2).Checked, 2))
         SaveSetting("Notice", "AppointmentReminder", chkAppReminder.CheckState)
         SaveSetting("Notice", "TaskReminder", chkTaskReminder.CheckState)
 
@@ -232,7 +232,7 @@ Partial Friend Class frmOption
 
 
         'common setting
-        g_DefaultView = cboViewMode.SelectedIndex
+        Dim g_DefaultView As Integer = cboViewMode.SelectedIndex
         ' Caps the value at 32. Non-numeric text has a Val of 0 and is saved unchanged.
         If Val(txtTips.Text) > 32 Then
             txtTips.Text = CStr(32)
@@ -259,10 +259,21 @@ Partial Friend Class frmOption
 
         Class5.common_0.UpdateSettings()
         ' Set only after every setting above has been written.
-        bCh = True
+        bool_0 = True
         Me.Close()
     End Sub
 
+
+    ''' <summary>
+    ''' Makes ext open with the program: ext names progId, which carries the description, the icon
+    ''' (a file in the program folder) and the open command.
+    ''' </summary>
+    Private Sub AssociateExt(ByVal ext As String, ByVal progId As String, ByVal description As String, ByVal iconFile As String)
+        SetRegistryKeyAndValue(HKEY_CLASSES_ROOT, ext, "", progId)
+        SetRegistryKeyAndValue(HKEY_CLASSES_ROOT, progId, "", description)
+        SetRegistryKeyAndValue(HKEY_CLASSES_ROOT, progId & "\DefaultIcon", "", Class5.string_29 & iconFile)
+        SetRegistryKeyAndValue(HKEY_CLASSES_ROOT, progId & "\shell\open\command", "", Chr(34) & Class5.string_29 & "WinPIM.exe" & Chr(34) & " " & Chr(34) & "%1" & Chr(34))
+    End Sub
 
     ''' <summary>
     ''' Registers WinPIM under Software\Clients\&lt;stype&gt; in HKLM. Any exception silently ends
@@ -426,7 +437,7 @@ Partial Friend Class frmOption
     End Sub
     ''' <summary>
     ''' Fills the editors from the selected node and decides what may be edited. Style and name are
-    ''' editable only for T_ nodes that pass IsNode(True, 0).
+    ''' editable only for T_ nodes while the data may be changed (smethod_56).
     ''' </summary>
     Private Sub tvType_AfterSelect(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles tvType.AfterSelect
         Dim node As TreeNode
@@ -456,7 +467,7 @@ Partial Friend Class frmOption
         lblPre.Enabled = True
         txtPre.ReadOnly = False
         If node.Name Like "T_*" Then
-            If IsNode(True, 0) Then
+            If Class5.smethod_56(True, 0) Then
                 Select Case CInt(Val(Mid(node.Name, 3)))
                     ' Types 1 and 2 take a style but keep a fixed name.
                     Case 1, 2
@@ -504,10 +515,10 @@ Partial Friend Class frmOption
             colorTaskFore.DefaultColor = tvTask.ForeColor
         Else
             iTag = CInt(Val(Mid(tvTask.SelectedNode.Name, 3)))
-            colorTaskFore.DefaultColor = g_TaskTypes.GetTaskColor(CShort(iTag), 0, 1, Class5.string_4)
+            colorTaskFore.DefaultColor = Class5.class7_0.GetItemColor(CShort(iTag), 0, 1, Class5.string_4)
         End If
         If node.Name Like "T_*" Then
-            If IsNode(True, 0) Then
+            If Class5.smethod_56(True, 0) Then
                 ' The first two task nodes keep fixed names. This check is by position in the
                 ' tree, not by the type number in the name.
                 If node.Index > 1 Then
