@@ -35,6 +35,55 @@ Friend Class frmRule
 		txtName.Focus()
 	End Sub
 	
+	''' <summary>Adds a rule in the slot after the last stored one and focuses it; it stays new
+	''' (state 1) until it is saved.</summary>
+	Private Sub NewRule()
+		Dim I As Short = 1
+		Do While Class5.smethod_86("Mail", "Rule" & CStr(I), "") <> ""
+			I = I + 1
+		Loop
+		iActiveIndex = 1
+		Dim item As ListViewItem = lvRule.Items.Add("C_" & I, "", "")
+		lvRule.FocusedItem = item
+		item.Selected = True
+		SetControlStatus()
+	End Sub
+
+	''' <summary>Drops the edits: a new rule that was never saved goes, a stored one is shown again
+	''' as saved.</summary>
+	Private Sub cmdCancel_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+		Dim index As Integer
+		If iActiveIndex = 1 AndAlso Not lvRule.FocusedItem Is Nothing Then
+			Class5.smethod_113(lvRule.FocusedItem.Name, index)
+			If Class5.smethod_86("Mail", "Rule" & index, "") = "" Then lvRule.Items.Remove(lvRule.FocusedItem)
+		End If
+		If iActiveIndex = 2 AndAlso oldSelectIndex < lvRule.Items.Count Then lvRule.FocusedItem = lvRule.Items(oldSelectIndex)
+		iActiveIndex = 0
+		SetControlStatus()
+		If lvRule.Items.Count = 0 Then
+			ViewRule(0)
+		ElseIf lvRule.FocusedItem Is Nothing Then
+			ShowRule(lvRule.Items(0))
+		Else
+			ShowRule(lvRule.FocusedItem)
+		End If
+	End Sub
+
+	''' <summary>The name of the mail folder with this UID ("" when there is none): its caption,
+	''' or for a standard folder without one its kind (spam, drafts, deleted).</summary>
+	Private Function GetCmdName(ByVal uid As String) As String
+		Dim row As String
+		Dim fields() As String
+		For Each row In Split(Class5.dbmail_0.Query("select UID,Subject,Note from main where Type=9 and Length(DeletedTime)=0"), vbNullChar)
+			fields = Split(row, Chr(1))
+			If UBound(fields) >= 2 AndAlso fields(0) = uid AndAlso uid <> "" Then
+				If fields(1) <> "" Then Return fields(1)
+				Return fields(2)
+			End If
+		Next
+		Return ""
+	End Function
+
 	Private Sub cmdRemove_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdRemove.Click
 		
 		Dim index As Integer
@@ -44,7 +93,7 @@ Friend Class frmRule
 		If MsgBox(Class8.smethod_2(21909), MsgBoxStyle.OkCancel) <> MsgBoxResult.Ok Then Exit Sub
 		
 		
-		GetI(lvRule.FocusedItem.Name, index)
+		Class5.smethod_113(lvRule.FocusedItem.Name, index)
 		' Writes "//" instead of deleting the key, so Load_Rule still reads the rules numbered
 		' after this one.
 		Class5.smethod_87("Mail", "Rule" & index, "//")
@@ -122,7 +171,7 @@ Friend Class frmRule
 		End If
 		
 		
-		GetI(lvRule.FocusedItem.Name, index)
+		Class5.smethod_113(lvRule.FocusedItem.Name, index)
 		
 		data = ""
 		For I = 0 To lvCondition.Items.Count - 1
@@ -167,8 +216,8 @@ Friend Class frmRule
 			End Select
 		End If
 		
-		' Settings are refreshed only when a rule was saved or removed and bStartup is set.
-		If menuChanged And bStartup Then
+		' Settings are refreshed only when a rule was saved or removed and the main window is up.
+		If menuChanged And Class5.bool_15 Then
             Class5.common_0.UpdateSettings()
 		End If
 		
@@ -186,7 +235,7 @@ Friend Class frmRule
 		
 		Call ViewRule(0)
 		
-		Call FormatListView(lvRule)
+		Call Class5.smethod_43(lvRule)
 		
 		Call Load_Rule()
 
@@ -312,7 +361,7 @@ Friend Class frmRule
 					' gives an empty name, the action is left unticked. Forward shows its stored
 					' address.
 					If lvAction.Items.Item(Action(0)).Index < 2 Then
-						folderName = oMail.GetCmdName(Action(1))
+						folderName = GetCmdName(Action(1))
 						If folderName = "" Then
 							.Checked = False
 						Else
@@ -545,7 +594,7 @@ Exit_Sub:
         If (iActiveIndex < 2) Then
             lvRule.FocusedItem = lvItem
 
-            GetI(lvItem.Name, get_i)
+            Class5.smethod_113(lvItem.Name, get_i)
 
             ViewRule(CShort(get_i))
         Else

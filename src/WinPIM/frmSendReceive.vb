@@ -106,8 +106,295 @@ Partial Friend Class frmSendReceive
 	Dim ms As MemoryStream
 
 	Dim bDialUp As Boolean
+	' A run is going on (from SendReceiveMail until the dialog closes).
+	Public bBusy As Boolean
 
 #End Region
+
+	''' <summary>
+	''' Sends and receives the mail of the accounts whose address matches Mail (a Like pattern,
+	''' "*" for all): with bUpdate the outbox mail of each, with bReceive its new mail (one row for
+	''' each shown folder of an IMAP account). SyncMode 1 to 3 works for the list of server mail
+	''' (frmRemote): 1 lists the headers of all mail, 2 those of new mail, 3 carries out the marks
+	''' set there. The work runs on its own thread; the dialog shows each account's row.
+	''' </summary>
+	Public Sub SendReceiveMail(ByVal Mail As String, Optional ByVal bUpdate As Boolean = False, Optional ByVal bReceive As Boolean = False, Optional ByVal SyncMode As Short = 0)
+		Dim j As Integer
+		Dim nAccount As Integer
+		On Error Resume Next
+
+		' The worker thread reports through Me.Invoke, which needs a window handle. Reading it
+		' creates it, so a run also works while the dialog is not shown.
+		If Me.Handle = IntPtr.Zero Then Me.CreateHandle()
+
+		bReplace = SyncMode > 0 And SyncMode < 3
+		bBusy = True
+		cmdStop.Enabled = True
+
+		bCancelSendReceive = False
+		If bReceive Then
+			If bUpdate = True Then
+				Me.Text = Class8.smethod_2(32008)
+			Else
+				Me.Text = Class8.smethod_2(32056)
+			End If
+		End If
+
+		Mail = LCase(Mail)
+
+		lvAccounts.Items.Clear()
+
+		' Accounts are read as MailAccount1, MailAccount2 and so on; the first section with an
+		' empty Mail value ends the scan.
+		Do
+			j = j + 1
+			If GetSetting("MailAccount" & j, "Mail", "") = "" Then Exit Do
+
+			If GetSetting("MailAccount" & j, "Deleted", "") <> "" Then
+				' A deleted account keeps its number.
+			ElseIf LCase(GetSetting("MailAccount" & j, "Mail", "")) Like Mail Then
+
+				' IMAP accounts (Type 1) get one row for each tab-separated ShowFolders entry whose
+				' Sync setting is above 0; a missing Sync setting counts as 1.
+				If bReceive Then
+					If GetSetting("MailAccount" & j, "Type", 0) = 1 Then
+						Dim aFolders() As String = Split(GetSetting("MailAccount" & j, "ShowFolders", ""), vbTab)
+						For i As Integer = 0 To UBound(aFolders)
+							If GetSetting("MailAccount" & j, "Sync" & aFolders(i), 1) > 0 Then
+								AddAccountRow(LCase(GetSetting("MailAccount" & j, "Mail", "")) & "," & aFolders(i), Class8.smethod_2(32058) & " " & GetSetting("MailAccount" & j, "From", "") & "/" & aFolders(i), CStr(j), 0)
+							End If
+						Next
+					Else
+						AddAccountRow(LCase(GetSetting("MailAccount" & j, "Mail", "")), Class8.smethod_2(32058) & " " & GetSetting("MailAccount" & j, "From", ""), CStr(j), 0)
+					End If
+				End If
+
+				' A sending row holds the outbox ROWIDs in its Tag and their size in SubItems(1).Tag.
+				If bUpdate Then
+					Dim iMailSize As Integer = 0
+					Dim sIds As String = FindOutboxMails(LCase(GetSetting("MailAccount" & j, "Mail", "")), iMailSize)
+					If sIds <> "" Then
+						AddAccountRow("C_" & j, Class8.smethod_2(32050) & " " & GetSetting("MailAccount" & j, "From", ""), sIds, iMailSize)
+					End If
+				End If
+			End If
+		Loop
+
+		Class5.smethod_43(lvAccounts)
+
+		' A run for the list of server mail reads that list's marks: key and mark of each row.
+		If SyncMode <> 0 Then
+			With My.Forms.frmRemote
+				ReDim aRemoteItems(.lvItems.Items.Count - 1)
+				For j = 0 To .lvItems.Items.Count - 1
+					aRemoteItems(j).sKey = .lvItems.Items(j).Name
+					aRemoteItems(j).sAction = .lvItems.Items(j).Text
+				Next j
+				.sServerInfo.Visible = True
+			End With
+			bDialUp = True
+		End If
+
+		' aAccounts(i) and lvAccounts.Items(i) describe the same row: ReceiveAll and the row
+		' updates go by that index, so nothing may reorder the rows after this point.
+		ReDim aAccounts(lvAccounts.Items.Count - 1)
+		For j = 0 To lvAccounts.Items.Count - 1
+			aAccounts(j).sKey = lvAccounts.Items(j).Name
+			aAccounts(j).iType = CInt(lvAccounts.Items(j).SubItems(1).Tag)
+			If aAccounts(j).iType = 0 Then
+				aAccounts(j).iAccount = CInt(lvAccounts.Items(j).Tag)
+			Else
+				aAccounts(j).sName = CStr(lvAccounts.Items(j).Tag)
+				Class5.smethod_113(lvAccounts.Items(j).Name, nAccount)
+				aAccounts(j).iAccount = nAccount
+			End If
+		Next j
+
+		' With no rows there is nothing to do, so the dialog closes at once.
+		If lvAccounts.Items.Count = 0 Then
+			bBusy = False
+			Me.Close()
+		Else
+			' This opens the "receive" transaction, which FormClosed commits. It also sets
+			' dUpdate, so it must run before the thread starts.
+			PrepareTransfer()
+			tReceive = New Thread(AddressOf ReceiveAll)
+			tReceive.Priority = ThreadPriority.BelowNormal
+			tReceive.Start(SyncMode)
+		End If
+	End Sub
+
+	''' <summary>A row of the account list: Tag the account number (receiving) or the outbox ROWIDs
+	''' (sending), SubItems(1).Tag 0 or the size to send.</summary>
+	Private Sub AddAccountRow(ByVal sKey As String, ByVal sText As String, ByVal sTag As String, ByVal iSendSize As Integer)
+		With lvAccounts.Items.Add(sKey, sText, "")
+			.Tag = sTag
+			.SubItems.Add("")
+			.SubItems(1).Tag = CStr(iSendSize)
+		End With
+	End Sub
+
+	''' <summary>
+	''' Carries out on the window's thread what the worker reports (see UpdateDelegate): "" alone
+	''' sets the progress bar to iProgress; 1 stores a received mail (ROWID to update or 0, UIDL,
+	''' IMAP flags) and lets the worker go on; 2 sets an account row's icon and text; 3 puts a
+	''' message's headers into the list of server mail; 4 shows a status text; 5 removes rows
+	''' (comma-separated keys) from that list and 6 sets a row's mark, colour and icon; 9 shows the
+	''' folder being read; 10 starts a listing of headers; 11 asks how many of many messages to
+	''' take.
+	''' </summary>
+	Private Sub UpdateProgress(ByVal iProgress As Integer, ByVal e As String())
+		Dim oItem As ListViewItem
+		On Error Resume Next
+		Select Case e(0)
+			Case ""
+				pbMail.Value = Math.Max(0, Math.Min(pbMail.Maximum, iProgress))
+			Case "1"
+				SaveReceivedMail(CInt(Val(e(1))), e(2), e(3))
+				bWaitInstall = False
+			Case "2"
+				oItem = lvAccounts.Items(CInt(e(1)))
+				oItem.ImageKey = e(2)
+				oItem.SubItems(1).Text = e(3)
+				oItem.EnsureVisible()
+			Case "3"
+				oItem = My.Forms.frmRemote.lvItems.Items("U" & aMessages(CInt(e(2))).sUIDL)
+				If Not oItem Is Nothing Then
+					Dim sUIDL As String = ""
+					Class5.dbmail_0.NewMail()
+					Class5.dbmail_0.ImportMailBody(System.Text.Encoding.Default.GetBytes(e(1)), False, sUIDL)
+					oItem.SubItems(1).Text = Class5.dbmail_0.GetField(DBMail.EMailFields.From)
+					oItem.SubItems(2).Text = Class5.dbmail_0.GetField(DBMail.EMailFields.Subject)
+					oItem.SubItems(3).Tag = CDate(Class5.dbmail_0.GetField(DBMail.EMailFields.efReceivedDate))
+					oItem.SubItems(3).Text = Class5.smethod_90(oItem.SubItems(3).Tag, False)
+				End If
+			Case "4"
+				lblStatus.Text = e(1)
+			Case "5"
+				For Each sKey As String In Split(e(1), ",")
+					If sKey <> "" Then My.Forms.frmRemote.lvItems.Items.RemoveByKey(sKey)
+				Next
+			Case "6"
+				oItem = My.Forms.frmRemote.lvItems.Items(e(1))
+				If Not oItem Is Nothing Then
+					oItem.Text = e(2)
+					oItem.ForeColor = ColorTranslator.FromOle(CInt(e(3)))
+					oItem.ImageKey = e(4)
+				End If
+			Case CStr(PB_INIT)
+				pbMail.Value = 0
+				lblStatus.Text = e(1)
+			Case CStr(PB_INIT_COUNT)
+				pbMail.Value = 0
+				FillRemoteList(CInt(e(1)), CInt(e(2)))
+			Case CStr(PB_INIT_VALUE)
+				Using frm As New frmReceivePOP3Options
+					frm.m_sPop3ServerName = e(1)
+					frm.m_iPOP3ServerPort = CInt(e(2))
+					frm.ShowDialog(Me)
+					iInitValue = frm.m_iPOP3RecevieHistory
+				End Using
+		End Select
+	End Sub
+
+	''' <summary>Stops the run: the worker ends after its current step, and the row in work is
+	''' marked as stopped.</summary>
+	Private Sub cmdStop_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+		bCancelSendReceive = True
+		cmdStop.Enabled = False
+		If iAccountId < lvAccounts.Items.Count Then lvAccounts.Items(iAccountId).ImageKey = "STOP"
+	End Sub
+
+	''' <summary>The end of a run, on the window's thread: Stop is off, and the dialog closes
+	''' unless an account failed and errors are to be shown.</summary>
+	Private Sub TransferDone()
+		Dim bFailed As Boolean
+		cmdStop.Enabled = False
+		For Each oItem As ListViewItem In lvAccounts.Items
+			If oItem.ImageKey = "ERROR" Then bFailed = True
+		Next
+		If Not bFailed Or chkShow.Checked Then Me.Close()
+	End Sub
+
+	''' <summary>Logs a client in to an account's server with its login (the address when it has
+	''' none) and its stored password; a failure marks the account's run as failed.</summary>
+	Private Function LoginAccount(ByVal iAccount As Integer, ByVal oClient As Object) As Boolean
+		Dim sUser As String = GetSetting("MailAccount" & iAccount, "User", "")
+		Dim sPassword As String = GetSetting("MailAccount" & iAccount, "PWD", "")
+		If sUser = "" Then sUser = GetSetting("MailAccount" & iAccount, "Mail", "")
+		LoginAccount = LoginWithFallback(oClient, sUser, Class5.StringDecode(sPassword))
+		If Not LoginAccount Then bError = True
+	End Function
+
+	''' <summary>
+	''' Sends the outbox mail of the current sending row (its ROWIDs) through the account's
+	''' outgoing server, which is logged in to when the account has a password; the row then
+	''' shows done or the error.
+	''' </summary>
+	Private Sub SendAccount(ByVal iAccount As Integer)
+		Dim sServer As String = GetSetting("MailAccount" & iAccount, "SMTP", "")
+		Dim aIds() As String = Split(aAccounts(iAccountId).sName, ",")
+		bSentError = False
+		iTotalSize = 0
+		lSentSize = 0
+		lTotalSize = aAccounts(iAccountId).iType
+		ShowStatus(Class8.smethod_1(32030, sServer, "", ""))
+		Try
+			SMTPS.Disconnect()
+			If GetSetting("MailAccount" & iAccount, "SMTPSSL", "0") = 0 Then
+				SMTPS.Connect(sServer, CInt(GetSetting("MailAccount" & iAccount, "SMTPPort", "25")))
+			Else
+				Dim oTls As New TlsParameters
+				oTls.CertificateVerifier = New CertificateVerifier
+				SMTPS.Connect(sServer, CInt(GetSetting("MailAccount" & iAccount, "SMTPPort", "465")), oTls, SmtpSecurity.Secure)
+			End If
+			If GetSetting("MailAccount" & iAccount, "PWD", "") <> "" AndAlso Not LoginAccount(iAccount, SMTPS) Then bSentError = True
+			For i As Integer = 0 To UBound(aIds)
+				If bCancelSendReceive Or bSentError Then Exit For
+				ShowStatus(Class8.smethod_1(32054, CStr(i + 1), CStr(UBound(aIds) + 1), ""))
+				iTransferId = CInt(aIds(i))
+				SendMailItem(iAccount)
+			Next
+			SMTPS.Disconnect()
+		Catch ex As Exception
+			bSentError = True
+			sLastResponse = ex.Message
+		End Try
+		If bSentError Then
+			Me.Invoke(dUpdate, 0, New String() {CStr(2), CStr(iAccountId), "ERROR", sLastResponse})
+		ElseIf Not bCancelSendReceive Then
+			Me.Invoke(dUpdate, 100, New String() {CStr(2), CStr(iAccountId), "DONE", Class8.smethod_2(32049)})
+		End If
+	End Sub
+
+	Private Sub SMTPS_TransferProgress(ByVal sender As Object, ByVal e As Rebex.Net.SmtpTransferProgressEventArgs)
+		If bCancelSendReceive Or lTotalSize <= 0 Then Return
+		lSentSize = lSentSize + e.BytesSinceLastEvent
+		Me.Invoke(dUpdate, CInt(Math.Min(100, lSentSize / lTotalSize * 100)), New String() {""})
+	End Sub
+
+	''' <summary>The main window's sign that mail is being received.</summary>
+	Private Sub ShowStatusWindow(ByVal bShow As Boolean)
+		If Class5.IsMainRunning(0) <> 0 Then My.Forms.frmMain.Label_3.Visible = bShow
+	End Sub
+
+	''' <summary>After a run the main window shows what came in: the unread counts of its mail
+	''' folders, and the open mail folder read again.</summary>
+	Private Sub OnSendReceiveClosed()
+		If Class5.IsMainRunning(0) = 0 Then Exit Sub
+		With My.Forms.frmMain.tvMail
+			Dim cNodes As New Collection
+			Class5.common_0.GetAllNodes(.Nodes, cNodes)
+			For Each oNode As TreeNode In cNodes
+				Class5.class9_0.RefreshFolderNode(oNode)
+			Next
+			If Class5.short_116 = 13 AndAlso Not .SelectedNode Is Nothing Then
+				Dim oSelected As TreeNode = .SelectedNode
+				.SelectedNode = Nothing
+				.SelectedNode = oSelected
+			End If
+		End With
+	End Sub
 
 	''' <summary>
 	''' Tries the default login first, then each method the server reports. Returns False, the
@@ -509,7 +796,7 @@ Partial Friend Class frmSendReceive
 					oItem.SubItems(1).Text = aCols(1)
 					oItem.SubItems(2).Text = aCols(2)
 					oItem.SubItems(3).Text = aCols(3)
-					oItem.SubItems(3).Tag = GetDateValue(aCols(3))
+					oItem.SubItems(3).Tag = Class5.smethod_63(aCols(3))
 				Next
 			End If
 		End If
@@ -823,7 +1110,7 @@ Partial Friend Class frmSendReceive
             If bShutDownProcedure Then
                 bShutDownProcedure = False
                 pbMail.Value = 0
-                StopTransfer("*", True, False, 0)
+                SendReceiveMail("*", True, False, 0)
                 bCancel = True
             End If
         Else
@@ -855,7 +1142,7 @@ Partial Friend Class frmSendReceive
                     Exit For
                 End If
             Next
-            My.Forms.frmMain.lblReceiving.Visible = False
+            ShowStatusWindow(False)
         End If
 
         If bDialUp Then
@@ -874,6 +1161,7 @@ Partial Friend Class frmSendReceive
         Class5.dbmail_0.Commit("receive")
 
         DBMail.IsBusy = False
+        bBusy = False
 		OnSendReceiveClosed()
 	End Sub
 
@@ -1007,7 +1295,7 @@ lbl_ERROR:
         On Error Resume Next
         For i As Short = 0 To UBound(aAccounts)
             If (bCancelSendReceive) Then
-                Return
+                Exit For
             End If
             iAccountId = i
             lSentSize = 0
@@ -1046,7 +1334,7 @@ lbl_ERROR:
             End If
         Next
 
-
+        Me.Invoke(New MethodInvoker(AddressOf TransferDone))
     End Sub
 
     Private Sub SMTPS_ResponseRead(ByVal sender As Object, ByVal e As Rebex.Net.SmtpResponseReadEventArgs) Handles SMTPS.ResponseRead
@@ -1055,7 +1343,7 @@ lbl_ERROR:
 
     Private Sub frmSendReceive_Shown(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Shown
 
-		SetupListView(lvAccounts)
+		Class5.smethod_43(lvAccounts)
 
 
 	End Sub

@@ -159,19 +159,21 @@ Friend Class frmSpam
     End Sub
     Private Sub cmdStudy_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdStudy.Click
       Dim SQL As String
+      ' The word statistics of the spam filter, which opens the file at each check.
+      Dim BayesDB As New WinPIM15.DBDirect
 
       SQL = "CREATE TABLE Main (ROWID INTEGER PRIMARY KEY, Token TEXT, RATE TEXT)"
 
         ' The database is closed before its file is deleted and rebuilt with an index on Token.
-        Class5.dbmail_0.BayesDB.CloseDB()
+        BayesDB.CloseDB()
         Class5.smethod_126(Class5.string_2 & "Bayes.dat")
-        Class5.dbmail_0.BayesDB.CreateDB(Class5.string_2 & "Bayes.dat", SQL)
-        Class5.dbmail_0.BayesDB.Execute("create index IF NOT EXISTS idxT1 on Main(Token)", (False))
+        BayesDB.CreateDB(Class5.string_2 & "Bayes.dat", SQL)
+        BayesDB.Execute("create index IF NOT EXISTS idxT1 on Main(Token)", (False))
 
-        Class5.dbmail_0.BayesDB.CreateUser("Bayes", 1287, "", False, "")
-        Class5.dbmail_0.BayesDB.Login("Bayes", "", "")
+        BayesDB.CreateUser("Bayes", 1287, "", False, "")
+        BayesDB.Login("Bayes", "", "")
 
-        Class5.dbmail_0.ReopenDB()
+        BayesDB.CloseDB()
         MsgBox(Class8.smethod_2(33319), MsgBoxStyle.Information)
 
     End Sub
