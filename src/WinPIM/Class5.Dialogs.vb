@@ -14,12 +14,5 @@ Namespace WinPIM
         ' Upgrade state of the licence: 1 just upgraded to this version, 2 evaluation copy. Set
         ' by the licence check only.
         Public lJustUpgraded As Integer
-
-        ''' <summary>The name a contact is shown under: its name, or its company when it has no
-        ''' name.</summary>
-        Public Function CombineNames(ByVal name As Object, ByVal company As Object) As String
-            If Trim(CStr(name & "")) <> "" Then Return CStr(name)
-            Return CStr(company & "")
-        End Function
     End Module
 End Namespace
