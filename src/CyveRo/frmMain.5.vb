@@ -502,7 +502,7 @@ Partial Friend Class frmMain
             Case "active"
                 If bool_17 Then
                     ' If method_73 returns False the handler exits and the window stays as it is.
-                    If Not method_73() Then
+                    If Not DBLogin() Then
                         Exit Sub
                     End If
                     bool_17 = False
@@ -549,7 +549,7 @@ Partial Friend Class frmMain
 
             Case "search"
                 If bool_17 Then
-                    If Not method_73() Then
+                    If Not DBLogin() Then
                         Exit Sub
                     End If
                 End If

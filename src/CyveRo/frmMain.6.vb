@@ -255,18 +255,8 @@ Partial Friend Class frmMain
     End Sub
 
     Private Function CanSMS() As Boolean
-        ' Returns True when WMI lists at least one POTS modem, or else when at least one serial
-        ' port exists.
-        Dim objWMIService As Object = GetObject("winmgmts:{impersonationLevel=impersonate}")
-        Dim colItems As Object = objWMIService.InstancesOf("Win32_POTSModem")
-        If Not CBool(colItems.Count) Then
-            If My.Computer.Ports.SerialPortNames.Count <= 0 Then
-                colItems = Nothing
-                Return False
-            End If
-            Return True
-        End If
-        Return True
+        ' Returns True when at least one serial port exists (a modem sits on one).
+        Return My.Computer.Ports.SerialPortNames.Count > 0
     End Function
 
     Private Sub BackgroundWorker_0_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BackgroundWorker_0.RunWorkerCompleted

@@ -519,7 +519,7 @@ Partial Friend Class frmMain
 
     End Sub
 
-    Private Sub ENote_DBChange(ByVal itemType As Short, ByVal itemKey As String, ByVal changeType As Short) Handles ENote.DBChange
+    Private Sub ENote_DBChange(ByVal itemType As Short, ByVal itemKey As String, ByVal changeType As Short) Handles DBNote_0.DBChange
         ' The event can arrive on another thread. Invoke runs method_188 on the UI thread and
         ' waits for it to finish.
         If Me.InvokeRequired Then

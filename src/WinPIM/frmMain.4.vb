@@ -295,7 +295,7 @@ Partial Friend Class frmMain
                 If bool_0 Then
                     method_51()
                 Else
-                    method_34()
+                    InitContactTree()
                 End If
             Case 11
                 If bool_3 Then

@@ -55,8 +55,8 @@ Partial Friend Class frmMain
     End Sub
 
     Private Sub InitContactTree()
-        ' ResetViews clears contactsLoaded so the tree is rebuilt.
-        If contactsLoaded Then Exit Sub
+        ' ResetViews clears bool_0 so the tree is rebuilt.
+        If bool_0 Then Exit Sub
         tvTreeView.Dock = DockStyle.Fill
         tvTreeView.TreeViewNodeSorter = New WinPIM15.TreeViewSorter
         tvTreeView.Nodes.Clear()
@@ -92,7 +92,7 @@ Partial Friend Class frmMain
         lvListView.ShowGroups = mnuListGroup.Checked
         mnuListGroupHideIndex.Checked = Class5.smethod_86("Contact", "ListGroupHideIndex", 0)
 
-        contactsLoaded = True
+        bool_0 = True
     End Sub
 
     Private Sub RefreshFieldCaptions()
@@ -128,50 +128,49 @@ Partial Friend Class frmMain
         Const newNameKey As String = "Name75"
         Const oldNameKey As String = "Name71"
         Const registerSection As String = "Register6"
-        RegisteredName = Class5.smethod_1("WinPIM", registerSection, newNameKey, "")
-        If RegisteredName = "" Then
-            RegisteredName = Class5.smethod_1("WinPIM", registerSection, oldNameKey, "")
+        Class5.NameU = Class5.smethod_1("WinPIM", registerSection, newNameKey, "")
+        If Class5.NameU = "" Then
+            Class5.NameU = Class5.smethod_1("WinPIM", registerSection, oldNameKey, "")
         End If
-        If RegisteredName = "" Then Exit Sub
+        If Class5.NameU = "" Then Exit Sub
 
         Dim position As Short
         ' When no such character is found, the loop ends with position at Len+1.
-        For position = 1 To Len(RegisteredName)
-            If Asc(Mid(RegisteredName, position, 1)) < 0 Then
+        For position = 1 To Len(Class5.NameU)
+            If Asc(Mid(Class5.NameU, position, 1)) < 0 Then
                 Exit For
             End If
         Next
         ' The name is left unprefixed when it already contains a character with a negative Asc
         ' code.
-        If position <= Len(RegisteredName) Then Exit Sub
+        If position <= Len(Class5.NameU) Then Exit Sub
 
         Dim languageMark As String = Class8.smethod_2(2000)
         If Asc(Strings.Left(languageMark, 1)) < 0 Then
             If Len(languageMark) > 2 Then
-                RegisteredName = Mid(languageMark, 3, 1) & RegisteredName
+                Class5.NameU = Mid(languageMark, 3, 1) & Class5.NameU
             Else
-                RegisteredName = "@" & RegisteredName
+                Class5.NameU = "@" & Class5.NameU
             End If
         End If
 
     End Sub
 
     Public Sub ResetViews()
-        calendarLoaded = False
-        contactsLoaded = False
-        tasksLoaded = False
-        memoLoaded = False
-        notesLoaded = False
-        mailLoaded = False
-        journalLoaded = False
+        bool_1 = False
+        bool_0 = False
+        bool_2 = False
+        bool_3 = False
+        bool_4 = False
         Class5.short_116 = -1
 
-        ' The call is needed for its side effects: it sets StartupView and may write the Calendar
-        ' settings.
+        ' The start module: GetStartupViewMode also sets StartupView and may write the Calendar
+        ' settings. Contacts open in the list view mode last used.
         Dim viewMode As Int16 = GetStartupViewMode()
         If viewMode <= 6 Then
             viewMode = Class5.smethod_86("ListView", "ViewMode", "1")
         End If
+        method_15(viewMode)
 
     End Sub
 
@@ -200,11 +199,11 @@ Partial Friend Class frmMain
         ' first switches the calendar to today view.
         Select Case StartupView
             Case 0
-                Return ReadSetting("ListView", "ViewMode", 1)
+                Return Class5.smethod_86("ListView", "ViewMode", 1)
             Case 1
-                WriteSetting("Calendar", "TodayView", True)
-                WriteSetting("Calendar", "DayView", False)
-                WriteSetting("Calendar", "WeekView", False)
+                Class5.smethod_87("Calendar", "TodayView", True)
+                Class5.smethod_87("Calendar", "DayView", False)
+                Class5.smethod_87("Calendar", "WeekView", False)
                 Return 7
             Case 2
                 Return 7

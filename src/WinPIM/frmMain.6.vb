@@ -344,7 +344,7 @@ Partial Friend Class frmMain
 
     End Sub
 
-    Private Sub EContact_BindRecordeChange() Handles EContact.BindRecordeChange
+    Private Sub EContact_BindRecordeChange() Handles DBContact_0.BindRecordeChange
         ShowSaveChangeControl()
     End Sub
 
