@@ -88,9 +88,9 @@ Partial Friend Class frmMain
         If Class5.bool_0 Then
             Class5.smethod_87("Contact", "ListGroup", 0)
         End If
-        mnuListGroup.Checked = Class5.smethod_86("Contact", "ListGroup", 1)
-        lvListView.ShowGroups = mnuListGroup.Checked
-        mnuListGroupHideIndex.Checked = Class5.smethod_86("Contact", "ListGroupHideIndex", 0)
+        MenuItem_71.Checked = Class5.smethod_86("Contact", "ListGroup", 1)
+        lvListView.ShowGroups = MenuItem_71.Checked
+        MenuItem_72.Checked = Class5.smethod_86("Contact", "ListGroupHideIndex", 0)
 
         bool_0 = True
     End Sub
@@ -252,20 +252,20 @@ Partial Friend Class frmMain
     End Sub
 
     Public Sub UpdateMailButtons(ByVal count As Integer, Optional ByVal forceRefresh As Boolean = False)
-        If btnPreviewPane.Checked Then
+        If Button_47.Checked Then
             ShowMailInBindWindow(count, True)
         End If
         ' A nonzero count And IsWritable (True is -1) enables deletion.
-        btnMailDelete.Enabled = count And Class5.bool_3
+        Button_42.Enabled = count And Class5.bool_3
         Dim isReceived As Boolean
         ' Reply and forward are blocked in the outbox and drafts folders. A mail folder must be
         ' selected.
         isReceived = (InStr(tvMail.SelectedNode.Name, "outbox") = 0) And (InStr(tvMail.SelectedNode.Name, "drafts") = 0)
-        btnReply.Enabled = isReceived And (count > 0) And Class5.bool_3
-        btnReplyAll.Enabled = isReceived And (count > 0) And Class5.bool_3
-        btnForward.Enabled = isReceived And (count > 0) And Class5.bool_3
-        mnuRedirect.Enabled = isReceived And (count > 0) And Class5.bool_3
-        btnSendReceive.Enabled = True
+        Button_7.Enabled = isReceived And (count > 0) And Class5.bool_3
+        Button_8.Enabled = isReceived And (count > 0) And Class5.bool_3
+        Button_9.Enabled = isReceived And (count > 0) And Class5.bool_3
+        MenuItem_0.Enabled = isReceived And (count > 0) And Class5.bool_3
+        Button_10.Enabled = True
 
     End Sub
 
@@ -274,12 +274,12 @@ Partial Friend Class frmMain
         text = Replace(text, "&", "&&")
         Dim canvas As Graphics = Me.CreateGraphics
         Dim textFont As Font = Me.Font
-        Dim available As Integer = lblStatus.ParentItem.Bounds.Width - lblStatus.Bounds.Left
+        Dim available As Integer = Label_1.ParentItem.Bounds.Width - Label_1.Bounds.Left
         ' If the label starts past its parent's right edge, the old text is kept.
         If available <= 0 Then Exit Sub
 
         If canvas.MeasureString(text, textFont).Width <= available Then
-            lblStatus.Text = text
+            Label_1.Text = text
             Exit Sub
         End If
 
@@ -298,7 +298,7 @@ Partial Friend Class frmMain
             End If
         Loop Until canvas.MeasureString(text, textFont).Width < available OrElse text.Length <= 1
 
-        lblStatus.Text = text
+        Label_1.Text = text
 
     End Sub
 
@@ -417,7 +417,7 @@ Partial Friend Class frmMain
 
         Dim itemId As Integer
         Class5.smethod_113(item.Name, itemId)
-        If btnPreviewPane.Checked And item.ImageKey <> "FOLDER" Then
+        If Button_47.Checked And item.ImageKey <> "FOLDER" Then
             ShowBindWindow(itemId, btnContactCard)
         End If
 
