@@ -254,7 +254,10 @@ Namespace WinPIM15
             If asNew Or folder = GetMailFolderPointer(MailFolder.Drafts) Or folder = GetMailFolderPointer(MailFolder.Outbox) Or folder = GetModuleGroup() Then
                 w = New MailWindow(Me, If(asNew, 0, id), True)
                 If asNew Then w.LoadFrom(id, True)
-                If folder = GetModuleGroup() Then w.SaveFolder = folder
+                If folder = GetModuleGroup() Then
+                    w.SaveFolder = folder
+                    w.SendButton.Visible = False
+                End If
             Else
                 w = New MailWindow(Me, id, False)
                 If CInt(Val(QueryValue("select UnRead from main where ROWID=@p0", id))) <> 0 Then
@@ -349,7 +352,7 @@ Namespace WinPIM15
             Dim actions As New Dictionary(Of Integer, Action) From {
                 {32011, Sub()
                             Dim w As New MailWindow(Me, 0, True) With {.SaveFolder = GetModuleGroup()}
-                            w.Bar.Controls(w.Bar.Controls.Count - 1).Visible = False
+                            w.SendButton.Visible = False
                             w.Show()
                         End Sub},
                 {10419, Sub() If selected() > 0 Then Show(selected())},

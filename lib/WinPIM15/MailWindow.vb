@@ -18,6 +18,7 @@ Namespace WinPIM15
         Public ReadOnly Attachments As New ListBox With {.Height = 60}
         Public ReadOnly From As New ComboBox
         Public MeetingStart, MeetingEnd As DatePicker
+        Public SendButton As Button
         ''' <summary>The folder Save keeps the mail in (the drafts, or the templates).</summary>
         Public SaveFolder As Integer
         ''' <summary>The mail this one answers, and the Status bit sending sets on it (1 replied, 2 forwarded).</summary>
@@ -57,7 +58,7 @@ Namespace WinPIM15
                 SaveFolder = db.GetMailFolderPointer(DBMail.MailFolder.Drafts)
                 AddHandler Saving, AddressOf OnSaving
                 AddHandler Saved, AddressOf OnSaved
-                AddButton(30421, Sub() Send())
+                SendButton = AddButton(30421, Sub() Send())
                 If id > 0 Then LoadFrom(id, True)
             Else
                 Bar.Controls.Clear()
@@ -127,6 +128,10 @@ Namespace WinPIM15
             built = DBMail.BuildMessage(From.Text, CStr(Value(3)), CStr(Value(4)), CStr(Value(5)), CStr(Value(1)), Body.Text, files, invitation)
             Value(2) = From.Text
             Value(14) = LCase(Regex.Match(From.Text, "[\w.+-]+@[\w.-]+").Value)
+            ' The send and receive sends no mail that a later version of the program wrote.
+            With If(Reflection.Assembly.GetEntryAssembly(), Reflection.Assembly.GetExecutingAssembly()).GetName().Version
+                Value(23) = .Major & "." & .Minor & "." & .Build
+            End With
             Value(6) = Now
             Value(7) = built.Length
             Value(8) = 0
