@@ -41,8 +41,7 @@ Partial Friend Class frmMain
     ''' <summary>
     ''' The main window after a login: the data files opened at login raise their events here, the
     ''' window (only at start, bReload False) and the ribbon take their saved state, the start module
-    ''' opens, the components of this computer are probed in the background and, at start, the
-    ''' command line is carried out.
+    ''' opens and, at start, the command line is carried out.
     ''' </summary>
     Private Sub method_9(ByVal bReload As Boolean)
         DBAppointment_0 = Class5.dbappointment_0
@@ -68,7 +67,6 @@ Partial Friend Class frmMain
 
         ResetViews()
         UpdateTitle()
-        If Not BackgroundWorker_0.IsBusy Then BackgroundWorker_0.RunWorkerAsync()
         If Not bReload Then HandleCommandLine()
     End Sub
 
