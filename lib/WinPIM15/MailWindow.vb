@@ -1,5 +1,4 @@
 Imports System.IO
-Imports System.Text
 Imports System.Text.RegularExpressions
 
 Namespace WinPIM15
@@ -13,7 +12,6 @@ Namespace WinPIM15
     Public Class MailWindow
         Inherits ItemWindow
 
-        Public ReadOnly Compose As Boolean
         Public ReadOnly Body As New TextBox With {.Multiline = True, .Height = 260, .ScrollBars = ScrollBars.Vertical}
         Public ReadOnly Attachments As New ListBox With {.Height = 60}
         Public ReadOnly From As New ComboBox
@@ -33,7 +31,6 @@ Namespace WinPIM15
         Public Sub New(ByVal db As DBMail, ByVal id As Integer, ByVal compose As Boolean, Optional ByVal message As String = "")
             MyBase.New(db, id, 10414)
             Mail = db
-            Me.Compose = compose
             Dim table As TableLayoutPanel = Page(30100)
             If compose Then
                 AddLine(table, New Label With {.Text = db.FieldDefineName(2), .AutoSize = True}, From)
