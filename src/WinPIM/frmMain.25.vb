@@ -58,19 +58,19 @@ Partial Friend Class frmMain
         frmNewMail.ShowDialog()
     End Sub
 
-    Private Sub NoteDB_OnPrint(ByVal iPrint As Integer) Handles NoteDB.OnPrint
-        PrintItems(12, iPrint)
+    Private Sub NoteDB_OnPrint(ByVal iPrint As Integer) Handles DBNote_0.OnPrint
+        method_439(12, iPrint)
     End Sub
 
-    Private Sub mnuShowLinkedItems_Activate(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuShowLinkedItems.Activate
+    Private Sub mnuShowLinkedItems_Activate(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem_90.Activate
         ' Stores 0 while the item shows checked and 1 otherwise; anything reading this setting
         ' must use the same mapping.
-        RegSetting("Mail", _
-                   "ShowLinkedItems", IIf(mnuShowLinkedItems.Checked, 0, 1))
+        Class5.smethod_87("Mail", _
+                   "ShowLinkedItems", IIf(MenuItem_90.Checked, 0, 1))
         Class5.dbmail_0.BindPanelShowRelatedItems()
     End Sub
 
-    Private Sub mnuMailNewMeeting_Activate(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuMailNewMeeting.Activate
+    Private Sub mnuMailNewMeeting_Activate(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem_91.Activate
         Dim EndDate As Date
         Dim StartDate As Date
         If dpNav.Visible = True Then
@@ -91,13 +91,13 @@ Partial Friend Class frmMain
         ' Arguments are unused, so Nothing is passed.
         mnuMailNewMeeting_Activate(Nothing, Nothing)
     End Sub
-    Private Sub popToday_BeforePopup(ByVal sender As System.Object, ByVal e As Divelements.SandRibbon.BeforePopupEventArgs) Handles popToday.BeforePopup
+    Private Sub popToday_BeforePopup(ByVal sender As System.Object, ByVal e As Divelements.SandRibbon.BeforePopupEventArgs) Handles Popup_19.BeforePopup
         Dim ipop As Divelements.SandRibbon.Menu
         Dim lr As Integer
         Dim mi2 As Divelements.SandRibbon.MenuItem
-        ipop = mnuTodayDays.Items.Item(0)
+        ipop = MenuItem_92.Items.Item(0)
         ' The 1 to 15 day items are only added while the menu text is still numeric.
-        If IsNumeric(mnuTodayDays.Text) Then
+        If IsNumeric(MenuItem_92.Text) Then
             Class5.common_0.ResourceLoadRibbonStrings(sender.Items(0))
             For lr = 1 To 15
                 mi2 = New Divelements.SandRibbon.MenuItem
@@ -114,25 +114,25 @@ Partial Friend Class frmMain
             mi2.Checked = CShort(Class5.smethod_86("Setting", "TodayDays", 5)) = _
                 lr + 1
         Next
-        mnuShowNoDueTasks.Checked = _
+        MenuItem_93.Checked = _
             CBool(Class5.smethod_86("Task", "ShowNoDueTasks", True))
     End Sub
 
     Private Sub MenuToday_Days_Activate(ByVal sender As Object, ByVal e As System.EventArgs)
         ' The item text is the day count from 1 to 15.
-        RegSetting("Setting", "TodayDays", sender.Text)
+        Class5.smethod_87("Setting", "TodayDays", sender.Text)
         ' The overview only reloads if it is present.
-        If m_bHasMBox Then
-            MBoxLoad()
+        If bool_10 Then
+            CalendarPreview()
         End If
     End Sub
 
-    Private Sub mnuShowNoDueTasks_Activate(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuShowNoDueTasks.Activate
+    Private Sub mnuShowNoDueTasks_Activate(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem_93.Activate
         ' Comparing with False inverts the check mark, which is then saved as the new setting.
-        mnuShowNoDueTasks.Checked = mnuShowNoDueTasks.Checked = False
-        RegSetting("Task", "ShowNoDueTasks", mnuShowNoDueTasks.Checked)
-        If m_bHasMBox Then
-            MBoxLoad()
+        MenuItem_93.Checked = MenuItem_93.Checked = False
+        Class5.smethod_87("Task", "ShowNoDueTasks", MenuItem_93.Checked)
+        If bool_10 Then
+            CalendarPreview()
         End If
     End Sub
 
