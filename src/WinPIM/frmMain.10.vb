@@ -348,7 +348,7 @@ Partial Friend Class frmMain
                 If tvInfo.Nodes.Find("S_" & VB6.Format(dpNav.SelectionStart, "YYYYMM"), True).Length = 0 Then
                     Exit Sub
                 End If
-                Dim aTreeNode As TreeNode = tvInfo.Nodes.Find("S_" & VB6.Format(dpNav.SelectionStart, "YYYYMM"), True).Item(0)
+                Dim aTreeNode As TreeNode = tvInfo.Nodes.Find("S_" & VB6.Format(dpNav.SelectionStart, "YYYYMM"), True)(0)
                 ' 按下 nodedateselect 時，有可能是 searchtext 主動帶入事件
                 If Not tvInfo.SelectedNode.Name = aTreeNode.Name Then
                     tvInfo.SelectedNode = aTreeNode
@@ -498,7 +498,7 @@ Partial Friend Class frmMain
             If lvInfo.Items.ContainsKey("C_" & ArrID(ii)) = False Then
 
                 If tvInfo.Nodes.Find("C_" & ArrID(ii), True).Length Then
-                    tvInfo.Nodes.Find("C_" & ArrID(ii), True).Item(0).Remove()
+                    tvInfo.Nodes.Find("C_" & ArrID(ii), True)(0).Remove()
                 End If
             Else
                 lvInfo.Items.RemoveByKey("C_" & ArrID(ii))

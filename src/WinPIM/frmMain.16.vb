@@ -189,7 +189,7 @@ Partial Friend Class frmMain
     End Sub
 
     Private Sub Button_12_Activate(sender As Object, e As System.EventArgs) Handles Button_12.Activate
-        My.Forms.FrmRemote_0.Show()
+        My.Forms.frmRemote.Show()
     End Sub
     Private Sub Button_40_Activate(sender As Object, e As System.EventArgs) Handles Button_40.Activate
         Class5.dbmail_0.NewWindow("", 0, False)

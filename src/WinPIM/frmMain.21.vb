@@ -20,11 +20,11 @@ Partial Friend Class frmMain
         If bool_0 = False Then
             dbcontact_0.GetFieldCaption()
         End If
-        FrmOption_0.ShowDialog()
+        frmOption.ShowDialog()
         ' The result flag is read before Dispose, so it comes from the dialog instance that was
         ' just shown.
-        Dim open As Boolean = FrmOption_0.bool_0
-        FrmOption_0.Dispose()
+        Dim open As Boolean = frmOption.bool_0
+        frmOption.Dispose()
 
         If open = True Then
 
@@ -167,8 +167,8 @@ Partial Friend Class frmMain
 
     Private Sub Button_44_Activate(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_44.Activate
 
-        FrmRule_0.ShowDialog()
-        FrmRule_0.Dispose()
+        frmRule.ShowDialog()
+        frmRule.Dispose()
 
     End Sub
 
@@ -208,8 +208,8 @@ Partial Friend Class frmMain
 
     Private Sub MenuItem_42_Activate(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem_42.Activate
 
-        FrmUser_0.ShowDialog()
-        FrmUser_0.Dispose()
+        frmUser.ShowDialog()
+        frmUser.Dispose()
 
     End Sub
 
@@ -382,8 +382,8 @@ Partial Friend Class frmMain
 
     Private Sub MenuItem_63_Activate(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem_63.Activate
 
-        FrmSpam_0.ShowDialog()
-        FrmSpam_0.Dispose()
+        frmSpam.ShowDialog()
+        frmSpam.Dispose()
 
     End Sub
 
