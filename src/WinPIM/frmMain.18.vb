@@ -117,7 +117,7 @@ Partial Friend Class frmMain
         ' The new week view is chosen while the WeekDefault setting is 0, which is also its
         ' default.
         blCal_Week_New = GetSetting("Calendar", "WeekDefault", 0) = 0
-        ActivateButton(7)
+        method_15(7)
     End Sub
 
     Private Sub Button_13_Activate(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button_13.Activate
@@ -126,7 +126,7 @@ Partial Friend Class frmMain
         blCal_Week = False
         intCalChanged = -1
         blCal_Week_New = False
-        ActivateButton(7)
+        method_15(7)
     End Sub
 
     Private Sub InitCaldendar()
@@ -350,17 +350,17 @@ Partial Friend Class frmMain
                 Class5.dbmail_0.NewWindow("", 0, False)
 
             Case "Mail"
-                ActivateButton(13)
+                method_15(13)
 
             ' A count label opens the same folder as its caption.
             Case "InBox", "InBoxNumber"
-                ActivateButton(13)
+                method_15(13)
                 tvMail.SelectedNode = tvMail.Nodes.Find("inbox", True)(0)
             Case "Drafts", "DraftsNumber"
-                ActivateButton(13)
+                method_15(13)
                 tvMail.SelectedNode = tvMail.Nodes.Find("drafts", True)(0)
             Case "OutBox", "OutBoxNumber"
-                ActivateButton(13)
+                method_15(13)
                 tvMail.SelectedNode = tvMail.Nodes.Find("outbox", True)(0)
 
             Case "NewAppointment"
@@ -368,9 +368,9 @@ Partial Friend Class frmMain
             Case "NewTask"
                 Class5.dbtask_0.NewWindow("", "", "", 0, "", #12:00:00 PM#, False)
             Case "Calendar"
-                ActivateButton(7)
+                method_15(7)
             Case "Task"
-                ActivateButton(9)
+                method_15(9)
             Case Else
                 strKey = sender.Tag
                 GetSortValue(strKey, intIndex)

@@ -635,7 +635,7 @@ Partial Friend Class frmMain
         ' The current view is reset so it no longer equals 7 when SwitchView(7) runs.
         Class5.short_116 = -1
         blnCalendarDayTail = False
-        SwitchView(7)
+        method_15(7)
     End Sub
 
     Private Sub Popup_9_BeforePopup(ByVal sender As Object, ByVal e As Divelements.SandRibbon.BeforePopupEventArgs) Handles Popup_9.BeforePopup
