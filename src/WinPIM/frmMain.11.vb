@@ -43,27 +43,27 @@ Partial Friend Class frmMain
             Case "TasksAll", "ShowTasks", "ShowInProgressTasks", "ShowDoneTasks", "ShowWaitingTasks", "ShowDeferredTasks"
                 ' int_16 starts at zero on every call, so the saved TaskStatusFilter depends only
                 ' on the current check state of the five status nodes, at positions 0 to 4.
-                If Not Me.method_197(tvFilter.Nodes.Find("ShowTasks", True)(0)) Then
+                If Not Me.IsViewCheckButton2(tvFilter.Nodes.Find("ShowTasks", True)(0)) Then
                     WinPIM.Class5.smethod_39(int_16, 0)
                 Else
                     WinPIM.Class5.smethod_38(int_16, 0)
                 End If
-                If Me.method_197(tvFilter.Nodes.Find("ShowInProgressTasks", True)(0)) Then
+                If Me.IsViewCheckButton2(tvFilter.Nodes.Find("ShowInProgressTasks", True)(0)) Then
                     WinPIM.Class5.smethod_38(int_16, 1)
                 Else
                     WinPIM.Class5.smethod_39(int_16, 1)
                 End If
-                If Me.method_197(tvFilter.Nodes.Find("ShowDoneTasks", True)(0)) Then
+                If Me.IsViewCheckButton2(tvFilter.Nodes.Find("ShowDoneTasks", True)(0)) Then
                     WinPIM.Class5.smethod_38(int_16, 2)
                 Else
                     WinPIM.Class5.smethod_39(int_16, 2)
                 End If
-                If Me.method_197(tvFilter.Nodes.Find("ShowWaitingTasks", True)(0)) Then
+                If Me.IsViewCheckButton2(tvFilter.Nodes.Find("ShowWaitingTasks", True)(0)) Then
                     WinPIM.Class5.smethod_38(int_16, 3)
                 Else
                     WinPIM.Class5.smethod_39(int_16, 3)
                 End If
-                If Not Me.method_197(tvFilter.Nodes.Find("ShowDeferredTasks", True)(0)) Then
+                If Not Me.IsViewCheckButton2(tvFilter.Nodes.Find("ShowDeferredTasks", True)(0)) Then
                     WinPIM.Class5.smethod_39(int_16, 4)
                 Else
                     WinPIM.Class5.smethod_38(int_16, 4)
@@ -74,7 +74,7 @@ Partial Friend Class frmMain
                 Me.method_201(True)
 
             Case "ShowTasksInCalendar"
-                bool_11 = Me.method_197(treeNode_4)
+                bool_11 = Me.IsViewCheckButton2(treeNode_4)
                 WinPIM.Class5.smethod_87("Calendar", treeNode_4.Name, bool_11)
                 WinPIM.Class5.smethod_87("Calendar", "ShowDoneTasksInCalendar", bool_11)
                 WinPIM.Class5.smethod_87("Calendar", "ShowNotDoneTasksInCalendar", bool_11)
@@ -92,27 +92,27 @@ Partial Friend Class frmMain
                 Me.method_203()
 
             Case "ShowDiaryInCalendar"
-                bool_11 = Me.method_197(treeNode_4)
+                bool_11 = Me.IsViewCheckButton2(treeNode_4)
                 WinPIM.Class5.smethod_87("Calendar", treeNode_4.Name, bool_11)
                 Me.method_203()
 
             Case "ShowDoneTasksInCalendar"
-                WinPIM.Class5.smethod_87("Calendar", treeNode_4.Name, Me.method_197(treeNode_4))
-                WinPIM.Class5.smethod_87("Calendar", "ShowNotDoneTasksInCalendar", Me.method_197(tvFilter.Nodes.Find("ShowNotDoneTasksInCalendar", True)(0)))
+                WinPIM.Class5.smethod_87("Calendar", treeNode_4.Name, Me.IsViewCheckButton2(treeNode_4))
+                WinPIM.Class5.smethod_87("Calendar", "ShowNotDoneTasksInCalendar", Me.IsViewCheckButton2(tvFilter.Nodes.Find("ShowNotDoneTasksInCalendar", True)(0)))
                 ' The parent is saved as shown if its icon is anything other than CHECK_0. A
                 ' partly checked parent therefore still counts as on.
                 WinPIM.Class5.smethod_87("Calendar", "ShowTasksInCalendar", Not (tvFilter.Nodes.Find("ShowTasksInCalendar", True)(0).ImageKey = "CHECK_0"))
                 Me.method_203()
 
             Case "ShowNotDoneTasksInCalendar"
-                WinPIM.Class5.smethod_87("Calendar", treeNode_4.Name, Me.method_197(treeNode_4))
-                WinPIM.Class5.smethod_87("Calendar", "ShowDoneTasksInCalendar", Me.method_197(tvFilter.Nodes.Find("ShowDoneTasksInCalendar", True)(0)))
+                WinPIM.Class5.smethod_87("Calendar", treeNode_4.Name, Me.IsViewCheckButton2(treeNode_4))
+                WinPIM.Class5.smethod_87("Calendar", "ShowDoneTasksInCalendar", Me.IsViewCheckButton2(tvFilter.Nodes.Find("ShowDoneTasksInCalendar", True)(0)))
                 WinPIM.Class5.smethod_87("Calendar", "ShowTasksInCalendar", Not (tvFilter.Nodes.Find("ShowTasksInCalendar", True)(0).ImageKey = "CHECK_0"))
                 Me.method_203()
 
             Case "ShowInStart", "ShowInDue"
-                WinPIM.Class5.smethod_87("Calendar", "ShowInStart", Me.method_197(tvFilter.Nodes.Find("ShowInStart", True)(0)))
-                WinPIM.Class5.smethod_87("Calendar", "ShowInDue", Me.method_197(tvFilter.Nodes.Find("ShowInDue", True)(0)))
+                WinPIM.Class5.smethod_87("Calendar", "ShowInStart", Me.IsViewCheckButton2(tvFilter.Nodes.Find("ShowInStart", True)(0)))
+                WinPIM.Class5.smethod_87("Calendar", "ShowInDue", Me.IsViewCheckButton2(tvFilter.Nodes.Find("ShowInDue", True)(0)))
                 ' Start and due placement only matter while not-done tasks are drawn, so the
                 ' calendar is redrawn only in that case.
                 If tvFilter.Nodes.Find("ShowNotDoneTasksInCalendar", True)(0).ImageKey <> "CHECK_0" Then
@@ -125,24 +125,24 @@ Partial Friend Class frmMain
                     Class5.common_0.GetAllNodes(tvFilter.Nodes, collection_1)
 
                     For Each treeNode_6 In collection_1
-                        If treeNode_6.Name Like "MailServer*" Then WinPIM.Class5.smethod_87("Mail", treeNode_6.Name, Me.method_197(treeNode_6))
+                        If treeNode_6.Name Like "MailServer*" Then WinPIM.Class5.smethod_87("Mail", treeNode_6.Name, Me.IsViewCheckButton2(treeNode_6))
                     Next
                 Else
                     ' These checks run in a fixed order and the last checked node wins. If several
                     ' are checked, MailHasAttach (4) beats MailNotReply (3), which beats
                     ' MailNotRead (2), which beats MailAllMails (1). If none is checked, 0 is
                     ' saved.
-                    If Me.method_197(tvFilter.Nodes.Find("MailAllMails", True)(0)) Then
+                    If Me.IsViewCheckButton2(tvFilter.Nodes.Find("MailAllMails", True)(0)) Then
                         short_4 = 1
                     End If
-                    If Me.method_197(tvFilter.Nodes.Find("MailNotRead", True)(0)) Then
+                    If Me.IsViewCheckButton2(tvFilter.Nodes.Find("MailNotRead", True)(0)) Then
                         short_4 = 2
                     End If
-                    If Me.method_197(tvFilter.Nodes.Find("MailNotReply", True)(0)) Then
+                    If Me.IsViewCheckButton2(tvFilter.Nodes.Find("MailNotReply", True)(0)) Then
                         short_4 = 3
 
                     End If
-                    If Me.method_197(tvFilter.Nodes.Find("MailHasAttach", True)(0)) Then
+                    If Me.IsViewCheckButton2(tvFilter.Nodes.Find("MailHasAttach", True)(0)) Then
                         short_4 = 4
 
                     End If
@@ -159,7 +159,7 @@ Partial Friend Class frmMain
                     Me.method_201(True)
                 End If
                 If treeNode_4.Name Like "User_*" Or treeNode_4.Name = "UsersAll" Or treeNode_4.Name Like "URL_*" Then
-                    If Me.method_197(tvFilter.Nodes.Find("UsersAll", True)(0)) Then
+                    If Me.IsViewCheckButton2(tvFilter.Nodes.Find("UsersAll", True)(0)) Then
                         ' An empty string means no user filter. It is used when UsersAll is
                         ' checked, whatever its children show.
                         str_8 = ""
@@ -172,7 +172,7 @@ Partial Friend Class frmMain
                         str_10 = ",,"
                         treeNode_5 = tvFilter.Nodes.Find("UsersAll", True)(0).FirstNode
                         Do Until treeNode_5 Is Nothing
-                            If Me.method_197(treeNode_5) Then
+                            If Me.IsViewCheckButton2(treeNode_5) Then
                                 ' User_ nodes contribute their display text. Other children, such
                                 ' as URL_ nodes, contribute their name without its first four
                                 ' characters.
@@ -198,7 +198,7 @@ Partial Friend Class frmMain
                     End If
                 End If
                 If treeNode_4.Name Like "Cat_*" Or treeNode_4.Name = "CatAll" Then
-                    If Me.method_197(tvFilter.Nodes.Find("CatAll", True)(0)) Then
+                    If Me.IsViewCheckButton2(tvFilter.Nodes.Find("CatAll", True)(0)) Then
                         str_8 = ""
                     Else
                         ' Category names lose their four-character "Cat_" prefix and are wrapped
@@ -206,7 +206,7 @@ Partial Friend Class frmMain
                         str_8 = ","
                         treeNode_5 = tvFilter.Nodes.Find("CatAll", True)(0).FirstNode
                         Do Until treeNode_5 Is Nothing
-                            If Me.method_197(treeNode_5) Then
+                            If Me.IsViewCheckButton2(treeNode_5) Then
 
                                 str_8 = str_8 & Mid(treeNode_5.Name, 5) & ","
                             End If
@@ -233,7 +233,7 @@ Partial Friend Class frmMain
                     ' the stored per-account flags always match the tree.
                     For Each mozillaTree As TreeNode In treeNode_4.Parent.Nodes
                         If mozillaTree.Name Like "MailServer*" Then
-                            WinPIM.Class5.smethod_87("Mail", mozillaTree.Name, Me.method_197(mozillaTree))
+                            WinPIM.Class5.smethod_87("Mail", mozillaTree.Name, Me.IsViewCheckButton2(mozillaTree))
                         End If
                     Next
                     Me.method_175()

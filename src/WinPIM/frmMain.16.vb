@@ -5,7 +5,7 @@ Partial Friend Class frmMain
     Inherits Divelements.SandRibbon.RibbonForm
     Implements IMessageFilter
 
-    Dim class10_1 As ImapMailSync
+    Dim class10_1 As New ImapMailSync
 
     'Mail
     Dim string_0 As String

@@ -23,7 +23,7 @@ Partial Friend Class frmMain
     Private int_21 As Integer
     Private int_22 As Integer
     Private comboBox_0 As Divelements.SandRibbon.ComboBox
-    Private WithEvents BackgroundWorker_1 As System.ComponentModel.BackgroundWorker
+    Private WithEvents BackgroundWorker_1 As New System.ComponentModel.BackgroundWorker With {.WorkerReportsProgress = True, .WorkerSupportsCancellation = True}
     Private h As String
     Private i As Boolean
 
