@@ -310,7 +310,7 @@ Partial Friend Class frmMain
         Else
             ' int_22 is set just before a message box that has a help button.
             int_22 = helpId
-            MsgBox(Class8.smethod_1(30416, fileName, string_29, ""), vbCritical + MsgBoxStyle.Question + vbMsgBoxHelpButton)
+            MsgBox(Class8.smethod_1(30416, fileName, string_29, ""), vbCritical + MsgBoxStyle.Question + MsgBoxStyle.MsgBoxHelp)
         End If
     End Sub
 
@@ -575,7 +575,7 @@ Partial Friend Class frmMain
             Case "end"
                 bool_20 = True
                 int_22 = 260
-                MsgBox(Class8.smethod_2(30405), vbCritical + MsgBoxStyle.Question + vbMsgBoxHelpButton)
+                MsgBox(Class8.smethod_2(30405), vbCritical + MsgBoxStyle.Question + MsgBoxStyle.MsgBoxHelp)
 
         End Select
 

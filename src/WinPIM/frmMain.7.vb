@@ -21,8 +21,8 @@ Partial Friend Class frmMain
 			For i = 0 To Class5.gclass0_0.Items.Count - 1
 				' Only selected items with an empty Tag are collected.
 				If Class5.gclass0_0.Items(i).Tag = "" And Class5.gclass0_0.Items(i).Selected Then
-					Call GetRowID(Class5.gclass0_0.Items(i).Name, nRowID)
-					Call AddDelimited(sList, CStr(nRowID), ",", False)
+					Call Class5.smethod_113(Class5.gclass0_0.Items(i).Name, nRowID)
+					Call Class5.smethod_47(sList, CStr(nRowID), ",", False)
 				End If
 			Next
 		End If
