@@ -9,10 +9,10 @@ Partial Friend Class frmMain
 
     ''' <summary>
     ''' The start before the main window shows: a command line for a copy already running on the
-    ''' same data folder is handed to it; the language and the registered name are read; the
-    ''' splash shows while that is done; the data folder and user are chosen and opened through
-    ''' the login dialog; an unregistered copy shows the evaluation form, and leaving it with
-    ''' Quit ends the program. False ends the program.
+    ''' same data folder is handed to it; the language and the registered name are read and the
+    ''' splash shows them; the data folder and user are chosen and opened through the login dialog;
+    ''' an unregistered copy shows the evaluation form, and leaving it otherwise than with its
+    ''' Continue button ends the program. False ends the program.
     ''' </summary>
     Private Function method_46() As Boolean
         If Command() <> "" AndAlso ForwardToRunningInstance() Then Return False
