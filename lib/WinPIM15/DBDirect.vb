@@ -521,7 +521,7 @@ Namespace WinPIM15
                 If Not layoutDefaults.TryGetValue(columnNames(i), v(i)) Then v(i) = ""
             Next
             Dim p As Integer = FieldIndex("Parent")
-            If p > 0 Then v(p) = CStr(groupID)
+            If p > 0 AndAlso groupID > 0 Then v(p) = CStr(groupID)
             Return v
         End Function
 

@@ -135,9 +135,12 @@ Namespace WinPIM15
             Return InsertRow(row)
         End Function
 
-        ''' <summary>The ROWID of a standard folder, made when missing.</summary>
+        ''' <summary>The ROWID of a standard folder, made when missing; its Note names its kind (the rules dialog reads it).</summary>
         Public Function GetMailFolderPointer(ByVal folder As MailFolder) As Integer
-            Return StandardFolder(folder, Choose(folder + 1, "Inbox", "Outbox", "Sent", "Drafts", "Deleted", "Junk").ToString(), "Subject")
+            Dim id As Integer = StandardFolder(folder, Choose(folder + 1, "Inbox", "Outbox", "Sent", "Drafts", "Deleted", "Junk").ToString(), "Subject")
+            Dim kind As String = Choose(folder + 1, "inbox", "outbox", "sent", "drafts", "deleted", "spam").ToString()
+            ExecuteParams("update main set Note=@p1 where ROWID=@p0 and Note<>@p1", id, kind)
+            Return id
         End Function
 
         Public Sub NewMail()
