@@ -37,11 +37,12 @@ Partial Friend Class frmMain
         'Fill Selection Treeview 
         tvFilter.Nodes.Clear()
 
-        If sStartItem = 13 Then
+        If WinPIM.Class5.short_116 = 13 Then
             'Mailbox
             Node = tvFilter.Nodes.Add("MailAllAccounts", Class8.smethod_2(30920))
             Node.Tag = "CHECKBOX2"
             s1 = ReadMailFolderPath(0)
+            j = 1
 
             Do Until WinPIM.Class5.smethod_86("MailAccount" & j, "Mail", "") = ""
                 If WinPIM.Class5.smethod_86("MailAccount" & j, "Deleted", "") = "" Then
@@ -58,7 +59,7 @@ Partial Friend Class frmMain
                             If InStr(s1, "," & ChildNode.Text & ",") <> InStrRev(s1, "," & ChildNode.Text & ",") Then ChildNode.Text &= " (" & WinPIM.Class5.smethod_86("MailAccount" & j, "Mail", "") & ")"
                         End If
                         ChildNode.Tag = "CHECKBOX"
-                        SetBind(tvFilter.Nodes.Find(NodeKey, True)(0), WinPIM.Class5.smethod_86("Mail", NodeKey, True), False)
+                        method_174(tvFilter.Nodes.Find(NodeKey, True)(0), WinPIM.Class5.smethod_86("Mail", NodeKey, True), False)
                         u += 1
                     End If
                 End If
@@ -95,7 +96,7 @@ Partial Friend Class frmMain
             If WinPIM.Class5.smethod_86("Mail", "ExpandFilter", 1) Then Node.Expand()
         End If
 
-        If sStartItem = 9 Then
+        If WinPIM.Class5.short_116 = 9 Then
             'Tasks
             Node = tvFilter.Nodes.Add("TasksRange", Class8.smethod_2(30904), "OPTION_1", "OPTION_1")
             ChildNode = Node.Nodes.Add("TasksRange_0", Class8.smethod_2(30900)) : ChildNode.Tag = "OPTION"
@@ -107,7 +108,7 @@ Partial Friend Class frmMain
             ' range nodes exist.
             SetRange()
             ' A stored range with no matching node fails the Find and leaves no range checked.
-            SetBind(tvFilter.Nodes.Find("TasksRange_" & WinPIM.Class5.smethod_86("Task", "Range", 0), True)(0), True, False)
+            method_174(tvFilter.Nodes.Find("TasksRange_" & WinPIM.Class5.smethod_86("Task", "Range", 0), True)(0), True, False)
             If WinPIM.Class5.smethod_86("Task", "ExpandRange", 1) Then Node.Expand()
 
             Node = tvFilter.Nodes.Add("TasksAll", Class8.smethod_2(30905))
@@ -125,44 +126,44 @@ Partial Friend Class frmMain
             ChildNode.Tag = "CHECKBOX"
             ChildNode = Node.Nodes.Add("ShowDeferredTasks", Class8.smethod_2(22009), IIf(WinPIM.Class5.smethod_40(iStatus, 4), "CHECK_1", "CHECK_0"), IIf(WinPIM.Class5.smethod_40(iStatus, 4), "CHECK_1", "CHECK_0"))
             ChildNode.Tag = "CHECKBOX"
-            SetStatus(Node)
+            UpdateSearchGroupImage(Node)
             If WinPIM.Class5.smethod_86("Task", "ExpandState", 1) Then Node.Expand()
         End If
 
         'Users
-        If sStartItem <> 13 Then
-            If ibIsNET Then
+        If WinPIM.Class5.short_116 <> 13 Then
+            If WinPIM.Class5.bool_0 Then
                 ' Each query is "database" & Tab & "SQL", and queries are separated by vbCr.
                 ' Results are read back by position, so index 2 exists only when the calendar
                 ' query is added for 7.
                 tUsers = iUsersDB & vbTab & "select Name from [users] where Name<>'' and IsGroup='0'"
                 tUsers &= vbCr & iTasksDB & vbTab & "select Name from Categories where Name<>''"
-                If sStartItem = 7 Then
+                If WinPIM.Class5.short_116 = 7 Then
                     tUsers &= vbCr & iCalendarDB & vbTab & "select Name from Categories where Name<>''"
                 End If
 
                 strArr1 = WinPIM.Class5.common_0.QueryJoin(tUsers)
                 s1 = strArr1(0)
                 s3 = strArr1(1)
-                If sStartItem = 7 Then
+                If WinPIM.Class5.short_116 = 7 Then
                     s2 = strArr1(2)
                 End If
             End If
             ' s1 is never assigned when ibIsNET is False. Nothing compares equal to "", so that
             ' case falls back to the Exchange scan.
             If s1 = "" Then
-                strArr = ScanExchangeUser(True, False)
+                strArr = WinPIM.Class5.GetUserList(True, False)
             Else
                 strArr = Split(s1, Chr(0))
                 Array.Sort(strArr)
             End If
             ' At least two users are needed. A single user gets no Users node here.
             If UBound(strArr) > 0 Then
-                Node = tvFilter.Nodes.Add("UsersAll", Class8.smethod_2(IIf(sStartItem = 9, 30906S, 50150)), "CHECK_0", "CHECK_0")
+                Node = tvFilter.Nodes.Add("UsersAll", Class8.smethod_2(IIf(WinPIM.Class5.short_116 = 9, 30906S, 50150)), "CHECK_0", "CHECK_0")
                 Node.Tag = "CHECKBOX2"
                 For j = 0 To UBound(strArr)
                     ChildNode = Node.Nodes.Add("User_" & strArr(j), strArr(j), "CHECK_0", "CHECK_0")
-                    If Not strArr(j) = WinPIM.Class5.string_4 And sStartItem = 7 Then
+                    If Not strArr(j) = WinPIM.Class5.string_4 And WinPIM.Class5.short_116 = 7 Then
                         ' A custom color is applied only when the stored value differs from the
                         ' default passed in.
                         If WinPIM.Class5.smethod_86("Calendar", "U_" & strArr(j), &H8000000F) <> &H8000000F Then ChildNode.BackColor = System.Drawing.ColorTranslator.FromOle(WinPIM.Class5.smethod_86("Calendar", "U_" & strArr(j), &H8000000F))
@@ -172,10 +173,10 @@ Partial Friend Class frmMain
                 Next
 
                 Dim tt As String
-                If sStartItem = 9 Then
-                    tt = cTaskPath.gUser
+                If WinPIM.Class5.short_116 = 9 Then
+                    tt = WinPIM.Class5.class7_0.UserFilter
                 Else
-                    tt = cMailPath.gUser
+                    tt = WinPIM.Class5.class6_0.SharedUsers
                 End If
 
                 ' In a single-line If, both statements after Then are conditional, so bind is True
@@ -189,17 +190,17 @@ Partial Friend Class frmMain
                         ' unassigned. Empty entries from the ",," split then fall through the
                         ' Nothing check.
                         ChildNode = tvFilter.Nodes.Find("User_" & strArr(j), True)(0)
-                        If Not ChildNode Is Nothing Then SetBind(ChildNode, True, False)
+                        If Not ChildNode Is Nothing Then method_174(ChildNode, True, False)
                     Next
                 Else
-                    SetBind(Node, True, False)
+                    method_174(Node, True, False)
                 End If
 
-                If WinPIM.Class5.smethod_86(IIf(sStartItem = 9, "Task", "Calendar"), "ExpandUser", 1) Then Node.Expand()
+                If WinPIM.Class5.smethod_86(IIf(WinPIM.Class5.short_116 = 9, "Task", "Calendar"), "ExpandUser", 1) Then Node.Expand()
             End If
         End If
 
-        If sStartItem = 7 Then
+        If WinPIM.Class5.short_116 = 7 Then
             Dim tt As String
             tt = WinPIM.Class5.smethod_86("Calendar", "Subscribe", "")
             ' With no subscriptions, the subscription block is skipped and building continues with
@@ -214,18 +215,18 @@ Partial Friend Class frmMain
 
                 ChildNode = Node.Nodes.Add("User_" & WinPIM.Class5.string_4, WinPIM.Class5.string_4, "CHECK_0", "CHECK_0")
                 ChildNode.Tag = "CHECKBOX"
-                If cMailPath.gUser = "" Then cMailPath.gUser = ",," & WinPIM.Class5.string_4 & ",,"
-                If InStr(cMailPath.gUser, "," & WinPIM.Class5.string_4 & ",") Then SetBind(ChildNode, True, False)
+                If WinPIM.Class5.class6_0.SharedUsers = "" Then WinPIM.Class5.class6_0.SharedUsers = ",," & WinPIM.Class5.string_4 & ",,"
+                If InStr(WinPIM.Class5.class6_0.SharedUsers, "," & WinPIM.Class5.string_4 & ",") Then method_174(ChildNode, True, False)
             Else
                 Node = tvFilter.Nodes.Find("UsersAll", True)(0)
             End If
 
             ' bind is read once before the loop. With no saved selection, every subscribed
             ' calendar is appended, giving for example ",,keyA,,keyB,,".
-            bind = (cMailPath.sUser = "")
+            bind = (WinPIM.Class5.class6_0.SubscribedCalendars = "")
             strArr = Split(tt, ",")
             For j = 0 To UBound(strArr)
-                NodeKey = fURL(strArr(j))
+                NodeKey = GetCRC32(strArr(j))
                 strArr1 = Split(WinPIM.Class5.smethod_86("Calendar", NodeKey, ""), vbTab)
                 ' Each stored entry needs at least three tab-separated fields. A short or unnamed
                 ' entry is widened to five fields, seeded with the URL as both name fields and
@@ -239,12 +240,12 @@ Partial Friend Class frmMain
                 ChildNode = Node.Nodes.Add("URL_" & NodeKey, strArr1(1), "CHECK_0", "CHECK_0")
                 ChildNode.Tag = "CHECKBOX"
                 If bind Then
-                    If cMailPath.sUser = "" Then cMailPath.sUser = ",,"
-                    cMailPath.sUser &= NodeKey & ",,"
+                    If WinPIM.Class5.class6_0.SubscribedCalendars = "" Then WinPIM.Class5.class6_0.SubscribedCalendars = ",,"
+                    WinPIM.Class5.class6_0.SubscribedCalendars &= NodeKey & ",,"
                 End If
             Next
 
-            tt = cMailPath.sUser
+            tt = WinPIM.Class5.class6_0.SubscribedCalendars
             If tt = "" Then GoTo L5
 
             ' Splitting the ",,"-delimited list on single commas yields empty entries, which are
@@ -254,44 +255,44 @@ Partial Friend Class frmMain
                 If strArr(j) = "" Then Continue For
                 ChildNode = Nothing
                 ChildNode = tvFilter.Nodes.Find("URL_" & strArr(j), True)(0)
-                If Not ChildNode Is Nothing Then SetBind(ChildNode, True, False)
+                If Not ChildNode Is Nothing Then method_174(ChildNode, True, False)
             Next
 L5:
-            If WinPIM.Class5.smethod_86(IIf(sStartItem = 9, "Task", "Calendar"), "ExpandUser", 1) Then Node.Expand()
+            If WinPIM.Class5.smethod_86(IIf(WinPIM.Class5.short_116 = 9, "Task", "Calendar"), "ExpandUser", 1) Then Node.Expand()
         End If
 L0:
-        If sStartItem = 9 Or sStartItem = 7 Then
+        If WinPIM.Class5.short_116 = 9 Or WinPIM.Class5.short_116 = 7 Then
             Node = tvFilter.Nodes.Add("CatAll", Class8.smethod_2(30907), "CHECK_0", "CHECK_0")
             Node.Tag = "CHECKBOX2"
             ChildNode = Node.Nodes.Add("Cat_", Class8.smethod_2(30703))
             ChildNode.Tag = "CHECKBOX"
-            Select Case sStartItem
+            Select Case WinPIM.Class5.short_116
                 Case 7 'Calendar
                     If s2 = "" Then
-                        strArr = Split(cAppointments.Categories & "," & cTasks.Categories, ",")
+                        strArr = Split(WinPIM.Class5.dbappointment_0.Categories & "," & WinPIM.Class5.dbtask_0.Categories, ",")
                     Else
                         ' s2 holds the calendar categories and s3 the task categories, both
                         ' Chr(0)-separated, so joining them with Chr(0) merges the lists.
                         strArr = Split(s2.Trim & Chr(0) & s3.Trim, Chr(0))
                     End If
-                    s6 = cMailPath
+                    s6 = WinPIM.Class5.class6_0
                     s = "Calendar"
 
                 Case 9 'Task
                     If s3 = "" Then
-                        strArr = Split(cTasks.Categories, ",")
+                        strArr = Split(WinPIM.Class5.dbtask_0.Categories, ",")
                     Else
                         strArr = Split(s3.Trim, Chr(0))
                     End If
-                    s6 = cTaskPath
+                    s6 = WinPIM.Class5.class7_0
                     s = "Task"
 
             End Select
 
-            sCat = s6.CatFilter
+            sCat = s6.CategoryFilter
             ' With no categories at all, only the All node is checked.
             If strArr(0) = "" And strArr.Length <= 1 Then
-                SetBind(Node, True, False)
+                method_174(Node, True, False)
             Else
                 Array.Sort(strArr)
                 For j = 0 To UBound(strArr)
@@ -305,33 +306,33 @@ L0:
                     End If
                 Next
 
-                If sStartItem = 9 Then sCat = cTaskPath.CatFilter Else sCat = cMailPath.CatFilter
+                If WinPIM.Class5.short_116 = 9 Then sCat = WinPIM.Class5.class7_0.CategoryFilter Else sCat = WinPIM.Class5.class6_0.CategoryFilter
                 ' A blank filter means all categories. Setting u to 1 keeps the check at L6 from
                 ' clearing it again.
-                If sCat = "" Then u = 1 : SetBind(Node, True, False) : GoTo L6
+                If sCat = "" Then u = 1 : method_174(Node, True, False) : GoTo L6
                 strArr = Split(sCat, ",")
                 For j = 0 To UBound(strArr)
                     ChildNode = Nothing
                     If strArr(j) = "" Then Continue For
                     ChildNode = tvFilter.Nodes.Find("Cat_" & strArr(j).ToLower, True)(0)
-                    If Not ChildNode Is Nothing Then u += 1 : SetBind(ChildNode, True, False)
+                    If Not ChildNode Is Nothing Then u += 1 : method_174(ChildNode, True, False)
                 Next
                 ' The uncategorized node is checked only when the filter contains ",,", an empty
                 ' entry. InStr returns a position, and any nonzero position counts as True.
-                SetBind(tvFilter.Nodes.Find("Cat_", True)(0), InStr(sCat, ",,"), False)
+                method_174(tvFilter.Nodes.Find("Cat_", True)(0), InStr(sCat, ",,"), False)
                 If InStr(sCat, ",,") Then u += 1
 L6:
                 ' u is still 0 on entry here, because the mail block that counts accounts runs
                 ' only for 13. If none of the saved categories still exist, the filter is cleared
                 ' and All is checked.
-                If u = 0 Then s6.CatFilter = "" : SetBind(Node, True, False)
+                If u = 0 Then s6.CategoryFilter = "" : method_174(Node, True, False)
             End If
 
             If WinPIM.Class5.smethod_86(s, "ExpandCat", 1) Then Node.Expand()
         End If
 
 
-        If sStartItem = 7 Then
+        If WinPIM.Class5.short_116 = 7 Then
             Node = tvFilter.Nodes.Add("ShowTasksInCalendar", Class8.smethod_2(30910))
             If bNoImg Then
                 Node.ImageKey = "CHECK_0"
@@ -356,12 +357,12 @@ L6:
             ' Child settings are restored only while the parent is checked. bNoImg forces the
             ' parent unchecked.
             If Node.ImageKey = "CHECK_1" Then
-                SetBind(tvFilter.Nodes.Find("ShowDoneTasksInCalendar", True)(0), WinPIM.Class5.smethod_86("Calendar", "ShowDoneTasksInCalendar", 1), False)
-                SetBind(tvFilter.Nodes.Find("ShowNotDoneTasksInCalendar", True)(0), WinPIM.Class5.smethod_86("Calendar", "ShowNotDoneTasksInCalendar", 1), False)
+                method_174(tvFilter.Nodes.Find("ShowDoneTasksInCalendar", True)(0), WinPIM.Class5.smethod_86("Calendar", "ShowDoneTasksInCalendar", 1), False)
+                method_174(tvFilter.Nodes.Find("ShowNotDoneTasksInCalendar", True)(0), WinPIM.Class5.smethod_86("Calendar", "ShowNotDoneTasksInCalendar", 1), False)
                 If WinPIM.Class5.smethod_86("Calendar", "ShowInStart", 0) Then
-                    SetBind(tvFilter.Nodes.Find("ShowInStart", True)(0), True, False)
+                    method_174(tvFilter.Nodes.Find("ShowInStart", True)(0), True, False)
                 Else
-                    SetBind(tvFilter.Nodes.Find("ShowInDue", True)(0), True, False)
+                    method_174(tvFilter.Nodes.Find("ShowInDue", True)(0), True, False)
                 End If
 
             End If
