@@ -357,7 +357,7 @@ Partial Friend Class frmMain
 			If bool_10 Then
 				Call method_302()
 			ElseIf CBool(smethod_86("Calendar", "ShowTasksInCalendar", 1)) Then 
-				Call method_170()
+				Call FillTree()
 				Call method_203()
 			End If
 		Else

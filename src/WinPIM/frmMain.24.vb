@@ -254,7 +254,7 @@ Partial Class frmMain
 
     Private Sub method_424()
 
-        method_170()
+        FillTree()
         method_203()
 
     End Sub
@@ -331,11 +331,11 @@ Partial Class frmMain
 
         AppointmentDB.Execute("delete from main where URL='" & Replace(strURL, "'", "''") & "'", False)
 
-        ' Both downloader caches are cleared so method_170 rebuilds them without the deleted
+        ' Both downloader caches are cleared so FillTree rebuilds them without the deleted
         ' calendar.
         Class5.class6_0.SharedUsers = ""
         Class5.class6_0.SubscribedCalendars = ""
-        method_170()
+        FillTree()
         method_203()
 
     End Sub

@@ -308,7 +308,7 @@ Partial Friend Class frmMain
                 ' Panel1 for task and calendar.
                 tvFilter.Parent = PanelFilter.Panel2
                 tvFilter.Dock = DockStyle.Fill
-                method_170()
+                FillTree()
                 If Not bool_4 Then
                     method_22()
                 Else
@@ -322,7 +322,7 @@ Partial Friend Class frmMain
                 End If
                 tvFilter.Parent = PanelFilter.Panel1
                 tvFilter.Dock = DockStyle.Fill
-                method_170()
+                FillTree()
                 method_201(True)
                 If Not bool_2 Then
                     ' The flag is set here so grid and tooltip setup runs once, until
@@ -343,7 +343,7 @@ Partial Friend Class frmMain
                 End If
                 tvFilter.Parent = PanelFilter.Panel1
                 tvFilter.Dock = DockStyle.Fill
-                method_170()
+                FillTree()
                 lvPlan.Columns(0).Text = Class8.smethod_2(30113)
                 method_350()
         End Select
