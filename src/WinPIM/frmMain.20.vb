@@ -157,7 +157,7 @@ Handles lvTime.MouseDown
 
         Dim itemId As Integer
 
-        ' A double-click on empty space goes to SaveMemoColumns with the current date and blank fields.
+        ' A double-click on empty space goes to method_12 with the current date and blank fields.
         If item Is Nothing Then
             Class5.class6_0.NewWindow(dateTime_0, "", Date.MinValue, Date.MinValue, 0, "", "", "")
 

@@ -308,7 +308,7 @@ Partial Friend Class frmMain
 
     Private Sub MenuItem_68_Activate(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem_68.Activate
         If smethod_19() Then Exit Sub
-        ' ShowItemPreview is Nothing when no task has focus. The Tag must convert to Integer.
+        ' FocusedItem is Nothing when no task has focus. The Tag must convert to Integer.
         If Not lvTask.FocusedItem Is Nothing Then
             dbtask_0.NewWindow("", "", "", CInt(lvTask.FocusedItem.Tag), "", #12:00:00 PM#, False)
         End If

@@ -37,7 +37,7 @@ Partial Class frmMain
         With frmFinder
             .Show()
             .TabStrip.SelectedIndex = 5
-            ' The finder's SaveMemoColumns runs only when the RecycleBin setting is 1. A missing setting
+            ' The finder's method_12 runs only when the RecycleBin setting is 1. A missing setting
             ' defaults to -1.
             If Class5.smethod_1("WinPIM", "Setting", "RecycleBin", CStr(-1)) = 1 Then .method_12()
             .txtFind.Focus()
