@@ -200,11 +200,10 @@ Partial Friend Class frmMain
     End Sub
 
     Private Sub frmMain_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
-        ' The probe of Outlook, Word, modem, fax, SMS and QQ runs once the window is up, so the
-        ' start is not held up by it.
-        If Not BackgroundWorker_0.IsBusy Then
-            BackgroundWorker_0.RunWorkerAsync()
-        End If
+        ' The window comes up after the login dialog; it takes the focus, and the list of the
+        ' open module gets the keys (focusing it before the window shows has no effect).
+        Me.Activate()
+        If Not Class5.gclass0_0 Is Nothing Then Class5.gclass0_0.Focus()
     End Sub
 
 #End Region
