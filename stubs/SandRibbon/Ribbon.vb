@@ -70,6 +70,13 @@ Namespace Divelements.SandRibbon
         Public Property ApplicationToolTip As SuperToolTip
         Public Property Manager As RibbonManager
         Public Property ToolBarPosition As ToolBarPosition
+
+        ''' <summary>The renderer the ribbon is drawn with (its manager's).</summary>
+        Public ReadOnly Property Renderer As Rendering.RibbonRenderer
+            Get
+                Return Rendering.RibbonRenderer.Current
+            End Get
+        End Property
         Public ReadOnly Property HelpButton As New Button()
 
         Public Property HelpText As String
