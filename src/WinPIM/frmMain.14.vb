@@ -32,7 +32,7 @@ Implements IMessageFilter
         Dim sCats As String, iTop As Integer
         Dim iDay As Integer, iDays As Integer
 
-        sCats = UserActivity.GetCatsInDate(dAt, fSdt)
+        sCats = Class5.class6_0.GetCombinedDayList(dAt, dateTime_1)
 
         If sCats <> "" Then
             vcats = Split(sCats, ",")
@@ -52,20 +52,20 @@ Implements IMessageFilter
                     icat = 1
                 End If
 
-                Call getIndex(dAt, iD, iR)
+                Call method_267(dAt, iD, iR)
                 ' Rows are 1-based and a week has 7 days, e.g. row 2, day 3 gives slot 10.
                 icats = ((iR - 1) * 7) + iD
                 If icat <> 1 Then
-                    DefaultMonthDaySubject(g, CStr(vcats(0)), rect.Left, rect.Top, cH - 4, rect.Bottom - rect.Top, True, False, False)
+                    method_256(g, CStr(vcats(0)), rect.Left, rect.Top, float_1 - 4, rect.Bottom - rect.Top, True, False, False)
                     ' This replaces whatever the slot held with row 0 for this id.
-                    sSpot(icats) = ",0" & vbTab & vcats(0) & ","
+                    string_4(icats) = ",0" & vbTab & vcats(0) & ","
                 Else
 
                     Class5.dbappointment_0.GetBuffer(vcats(0))
                     If method_260(dAt, vcats(0)) Then
                         If Not method_261(vcats(0)) Then
-                            DefaultMonthDaySubject(g, CStr(vcats(0)), rect.Left, rect.Top, cH - 4, rect.Bottom - rect.Top, True, InCurrentDay(CStr(vcats(0))), InStillDay(CStr(vcats(0))))
-                            sSpot(icats) = ",0" & vbTab & vcats(0) & ","
+                            method_256(g, CStr(vcats(0)), rect.Left, rect.Top, float_1 - 4, rect.Bottom - rect.Top, True, InCurrentDay(CStr(vcats(0))), InStillDay(CStr(vcats(0))))
+                            string_4(icats) = ",0" & vbTab & vcats(0) & ","
                         Else
                             method_259(g, CStr(vcats(0)), dAt)
                         End If
@@ -92,40 +92,40 @@ Implements IMessageFilter
 
                     End If
                     If icat <> 1 Then
-                        iTop = rect.Top + (DrayDefaultMonthDayBack(dAt, CStr(vcats(i))) * typSpots.iSpotGap)
+                        iTop = rect.Top + (DrayDefaultMonthDayBack(dAt, CStr(vcats(i))) * struct1_0.Minor)
                         ' When less than one spot height is left, a down arrow goes in the
                         ' bottom-right corner and the loop stops. Later items are neither drawn
                         ' nor given a row.
-                        If (rect.Bottom - iTop) < typSpots.iDaySpotHeight Then
+                        If (rect.Bottom - iTop) < struct1_0.Major Then
                             ' The arrow image is cached in colDeleted under "DOWN".
-                            If Not colDeleted.Contains("DOWN") Then colDeleted.Add(ImageList1.Images("DOWN"), "DOWN")
-                            g.DrawImage(colDeleted("DOWN"), rect.Right - 16 + 1, rect.Bottom - 8 + 1)
+                            If Not collection_0.Contains("DOWN") Then collection_0.Add(ImageList1.Images("DOWN"), "DOWN")
+                            g.DrawImage(collection_0("DOWN"), rect.Right - 16 + 1, rect.Bottom - 8 + 1)
                             Exit For
                         End If
-                        DefaultMonthDaySubject(g, CStr(vcats(i)), rect.Left, iTop, cH - 4, typSpots.iDaySpotHeight, False, False, False)
+                        method_256(g, CStr(vcats(i)), rect.Left, iTop, float_1 - 4, struct1_0.Major, False, False, False)
                     Else
 
                         Class5.dbappointment_0.GetBuffer(vcats(i))
                         If method_260(dAt, vcats(i)) Then
                             ' A holiday takes a row here even though it is drawn as a background
                             ' image, not as a row.
-                            iTop = rect.Top + (DrayDefaultMonthDayBack(dAt, CStr(vcats(i))) * typSpots.iSpotGap)
-                            If (rect.Bottom - iTop) < typSpots.iDaySpotHeight Then
-                                If Not colDeleted.Contains("DOWN") Then colDeleted.Add(ImageList1.Images("DOWN"), "DOWN")
-                                g.DrawImage(colDeleted("DOWN"), rect.Right - 16 + 1, rect.Bottom - 8 + 1)
+                            iTop = rect.Top + (DrayDefaultMonthDayBack(dAt, CStr(vcats(i))) * struct1_0.Minor)
+                            If (rect.Bottom - iTop) < struct1_0.Major Then
+                                If Not collection_0.Contains("DOWN") Then collection_0.Add(ImageList1.Images("DOWN"), "DOWN")
+                                g.DrawImage(collection_0("DOWN"), rect.Right - 16 + 1, rect.Bottom - 8 + 1)
                                 If method_261(CStr(vcats(i))) Then
                                     ' Only the date parts count, so a holiday starting and ending
                                     ' on the same day gives 0 and no further arrows are drawn.
                                     iDays = CInt(DateDiff(DateInterval.Day, CDate(Class5.dbappointment_0.GetBufferField(DBAppointment.AppointmentFields.StartDate)).Date, CDate(Class5.dbappointment_0.GetBufferField(DBAppointment.AppointmentFields.EndDate)).Date))
                                     For iDay = 1 To iDays
                                         Call method_286(dAt.AddDays(iDay), rectNext)
-                                        g.DrawImage(colDeleted("DOWN"), rectNext.Right - 16 + 1, rectNext.Bottom - 8 + 1)
+                                        g.DrawImage(collection_0("DOWN"), rectNext.Right - 16 + 1, rectNext.Bottom - 8 + 1)
                                     Next
                                 End If
                                 Exit For
                             End If
                             If Not method_261(vcats(i)) Then
-                                DefaultMonthDaySubject(g, CStr(vcats(i)), rect.Left + 1, iTop, cH - 4, typSpots.iDaySpotHeight, False, InCurrentDay(CStr(vcats(i))), InStillDay(CStr(vcats(i))))
+                                method_256(g, CStr(vcats(i)), rect.Left + 1, iTop, float_1 - 4, struct1_0.Major, False, InCurrentDay(CStr(vcats(i))), InStillDay(CStr(vcats(i))))
                             Else
                                 method_259(g, CStr(vcats(i)), dAt)
                             End If
@@ -145,15 +145,15 @@ Implements IMessageFilter
     ''' </summary>
     Private Function DrayDefaultMonthDayBack(ByVal dt As Date, ByVal strID As String) As Short
         Dim iD As Short, iR As Short, iL As Short, iC As Short
-        Call getIndex(dt, iL, iR)
+        Call method_267(dt, iL, iR)
 
         iD = ((iR - 1) * 7) + iL
 
-        Do While InStr(1, sSpot(iD), "," & iC & vbTab & strID & ",") = 0
+        Do While InStr(1, string_4(iD), "," & iC & vbTab & strID & ",") = 0
             ' The leading comma keeps row 1 from matching inside "11<tab>".
-            If InStr(1, sSpot(iD), "," & iC & vbTab) = 0 Then
-                If sSpot(iD) = "" Then sSpot(iD) = ","
-                sSpot(iD) = sSpot(iD) & iC & vbTab & strID & ","
+            If InStr(1, string_4(iD), "," & iC & vbTab) = 0 Then
+                If string_4(iD) = "" Then string_4(iD) = ","
+                string_4(iD) = string_4(iD) & iC & vbTab & strID & ","
                 Exit Do
             End If
             iC = iC + 1
@@ -168,7 +168,7 @@ Implements IMessageFilter
     ''' </summary>
     Private Function InCurrentDay(ByVal strID As String) As Boolean
         InCurrentDay = False
-        If UserActivity.GetItemFromToolLook() Then
+        If Class5.class6_0.IsMultiDayAppointment() Then
             If InStr(strID, " ") <> 0 Then Exit Function
             InCurrentDay = True
         End If
@@ -178,7 +178,7 @@ Implements IMessageFilter
     ''' </summary>
     Private Function InStillDay(ByVal strID As String) As Boolean
         InStillDay = False
-        If UserActivity.GetItemFromToolLook() Then
+        If Class5.class6_0.IsMultiDayAppointment() Then
             If InStr(strID, "  ") = 0 Then Exit Function
             InStillDay = True
         End If

@@ -404,7 +404,7 @@ Partial Class frmMain
         ' when the bar no longer fits in the cell.
         Do
             method_286(day, cellRect)
-            slot = method_253(day, itemKey)
+            slot = DrayDefaultMonthDayBack(day, itemKey)
             ' Slot n sits n * int_1 below the cell top.
             barTop = cellRect.Top + slot * struct1_0.Minor
 
