@@ -14,7 +14,7 @@ Implements IMessageFilter
     Private typSpots As SpotLayout
 
     ''' <summary>
-    ''' Paints one month-view day cell and records in sSpot which row each item takes, so later
+    ''' Paints one month-view day cell and records in string_4 which row each item takes, so later
     ''' lookups can map a row back to its item.
     ''' </summary>
     Private Sub DefaultMonthDayBack(ByRef g As System.Drawing.Graphics, ByRef dAt As Date, ByRef bdef As Boolean)
@@ -97,7 +97,7 @@ Implements IMessageFilter
                         ' bottom-right corner and the loop stops. Later items are neither drawn
                         ' nor given a row.
                         If (rect.Bottom - iTop) < struct1_0.Major Then
-                            ' The arrow image is cached in colDeleted under "DOWN".
+                            ' The arrow image is cached in collection_0 under "DOWN".
                             If Not collection_0.Contains("DOWN") Then collection_0.Add(ImageList1.Images("DOWN"), "DOWN")
                             g.DrawImage(collection_0("DOWN"), rect.Right - 16 + 1, rect.Bottom - 8 + 1)
                             Exit For
