@@ -155,7 +155,7 @@ Partial Friend Class frmMain
 
 #Region "数据消息2"
     Private Sub dbmail_onPrint(ByVal iValue As Integer) Handles DBMail_0.OnPrint
-        PrintPreview(13, iValue)
+        method_439(13, iValue)
     End Sub
 
     Private Sub dbMail_StatusChanged(ByVal sValue As String) Handles DBMail_0.StatusTextChanged

@@ -262,7 +262,7 @@ Partial Friend Class frmMain
                     Calendar_SetCalView_SelectWeek()
                 Else
                     Calendar_SetCalView()
-                    frmMain_Resize(graphics, True, True, True, True)
+                    method_238(graphics_0, True, True, True, True)
                 End If
             End If
         End If
