@@ -37,9 +37,9 @@ Partial Class frmMain
         With frmFinder
             .Show()
             .TabStrip.SelectedIndex = 5
-            ' The finder's method_12 runs only when the RecycleBin setting is 1. A missing setting
-            ' defaults to -1.
-            If Class5.smethod_1("WinPIM", "Setting", "RecycleBin", CStr(-1)) = 1 Then .method_12()
+            ' The finder's search (setFindValue) runs only when the RecycleBin setting is 1. A
+            ' missing setting defaults to -1.
+            If Class5.smethod_1("WinPIM", "Setting", "RecycleBin", CStr(-1)) = 1 Then .setFindValue()
             .txtFind.Focus()
         End With
 
