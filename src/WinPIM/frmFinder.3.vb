@@ -17,18 +17,18 @@ Partial Friend Class frmFinder
 
   Private object_0 As Object
 
-  Private Sub mnuPrint_Click()
+  Private Sub method_0()
 
     ' Maps tabs 1 to 5 to list types 0, 8, 9, 12 and 13. Tab 2 (index 1) gives 1+7=8.
     Select Case TabStrip.SelectedIndex + 1
       Case 1
-        itemC_LVType = 0
+        Class5.short_118 = 0
       Case 2, 3
-        itemC_LVType = TabStrip.SelectedIndex + 7
+        Class5.short_118 = TabStrip.SelectedIndex + 7
       Case 4
-        itemC_LVType = 12
+        Class5.short_118 = 12
       Case 5
-        itemC_LVType = 13
+        Class5.short_118 = 13
     End Select
 
     My.Forms.frmPrint.ShowDialog()
@@ -37,12 +37,12 @@ Partial Friend Class frmFinder
 	End Sub
 
 	Private Sub mnuLocate_Click()
-		If sSelectSource("", "") Then
+		If Class5.smethod_56(False, 0) Then
 			Me.Show()
 		End If
 	End Sub
 
-	Private Sub Sub_lvSource(ByVal DoList As Object, ByVal FieldID As Integer)
+	Private Sub method_3(ByVal DoList As Object, ByVal FieldID As Integer)
 		Dim Mval As System.Type = DoList.GetType
 		Dim vFieldID As Short = DoList.Tag
 
@@ -51,20 +51,20 @@ Partial Friend Class frmFinder
 		Mval.InvokeMember("Visible", Reflection.BindingFlags.SetProperty, Nothing, DoList, New Object() {Not (dbcontact_0.GetField(CType(vFieldID, WinPIM15.DBContact.ContactFields)) = "")})
 
 		' Phone and e-mail lines stay hidden unless private or company details are requested.
-		If FieldID = CONTACT_PHONE And (Not (FindPrivate Or FindCompany)) Then
+		If FieldID = CONTACT_PHONE And (Not (bool_8 Or bool_12)) Then
 			Mval.InvokeMember("Visible", Reflection.BindingFlags.SetProperty, Nothing, DoList, New Object() {False})
 		End If
-		If FieldID = CONTACT_EMAIL And (Not (FindPrivate Or FindCompany)) Then
+		If FieldID = CONTACT_EMAIL And (Not (bool_9 Or bool_12)) Then
 			Mval.InvokeMember("Visible", Reflection.BindingFlags.SetProperty, Nothing, DoList, New Object() {False})
 		End If
-		Mval.InvokeMember("Text", Reflection.BindingFlags.SetProperty, Nothing, DoList, New Object() {CreateOrganization(FieldID, dbcontact_0.FieldDefineName(vFieldID)) & ": " & dbcontact_0.GetField(CType(vFieldID, WinPIM15.DBContact.ContactFields))})
+		Mval.InvokeMember("Text", Reflection.BindingFlags.SetProperty, Nothing, DoList, New Object() {Class8.smethod_1(FieldID, dbcontact_0.FieldDefineName(vFieldID)) & ": " & dbcontact_0.GetField(CType(vFieldID, WinPIM15.DBContact.ContactFields))})
 	End Sub
 
 	Private Sub mnuCopy_Click(ByVal CategoryName As String)
 		Dim imported_ID As String
 
-    imported_ID = GetSelectedID(lvReport)
-    CopyToCategory(CategoryName, imported_ID)
+    imported_ID = Class5.smethod_49(lvReport)
+    method_43(Class5.dbcontact_0, CategoryName, imported_ID)
 	End Sub
 
   Private Sub cboFields_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboFields.SelectedIndexChanged
@@ -190,7 +190,7 @@ End Sub
     Dim TmpVar As Object
     Dim NewCount As Short
 
-    TmpVar = GetTaskVariable(Not tmpBool, False)
+    TmpVar = Class5.GetUserList(True, tmpBool)
     With cboValue
       .Items.Clear()
       ' A blank choice is added unless the list holds exactly one entry.
@@ -292,7 +292,7 @@ End Sub
             Case Else
               cboType.Visible = False
           End Select
-          ' A hidden cboType is forced to 3 so fFindingString still compares the full yyyymmdd
+          ' A hidden cboType is forced to 3 so method_13 still compares the full yyyymmdd
           ' date.
           If Not cboType.Visible Then cboType.SelectedIndex = 3
         Case 4
@@ -323,7 +323,7 @@ End Sub
 	''' part compared (0 year, 1 month, 2 mmdd, 3 yyyymmdd), and the value typed in txtFind is
 	''' formatted the same way so the two strings compare.
 	''' </summary>
-	Private Function fFindingString(ByRef object_1 As Object) As String
+	Private Function method_13(ByRef object_1 As Object) As String
 		Dim tmpCategory1 As String
 		Dim tmpCategory2 As String
 
@@ -378,7 +378,7 @@ End Sub
 			End Select
 		End If
 
-		fFindingString = tmpCategory1
+		method_13 = tmpCategory1
 	End Function
 
 	''' <summary>
@@ -400,7 +400,7 @@ End Sub
       tmpObj = Class5.dbmail_0
       ' recID must hold a comma-separated list of folder IDs after this call, since it is placed
       ' straight into the in-clause.
-      GetAllQuery(tmpObj, CInt(txtGroup.Tag), recID)
+      Class5.GetCategoryIds(tmpObj, CInt(txtGroup.Tag), recID)
       Class5.dbmail_0 = tmpObj
       tmpQuery = "Parent in (" & recID & ")"
 		Else '全部
@@ -414,7 +414,7 @@ End Sub
 		DoMailGroupQuery = "'" & Replace(tmpBuff, vbNullChar, "','") & "'"
 	End Function
 
-	Private Sub GetNTMonth(ByVal TmpNum As Short, ByRef TmpSDate As String, ByRef TmpEDate As String)
+	Private Sub method_19(ByVal TmpNum As Short, ByRef TmpSDate As String, ByRef TmpEDate As String)
 		'公曆日12/23
 		'農曆月28/30
 		Select Case TmpNum

@@ -30,7 +30,7 @@ Partial Friend Class frmFinder
         lvReport.Items.Clear()
         ' The sort column is 2 on tab 5 and 1 on all other tabs. The same choice is applied again
         ' after the search.
-        method_35(lvReport, New System.Windows.Forms.ColumnClickEventArgs(lvReport.Columns(VB.IIf(TabStrip.SelectedIndex + 1 = 5, 2, 1)).Index))
+        lvReport_ColumnClick(lvReport, New System.Windows.Forms.ColumnClickEventArgs(lvReport.Columns(VB.IIf(TabStrip.SelectedIndex + 1 = 5, 2, 1)).Index))
 CheckDuplicatesOnly:
         ' Quotes are doubled for use inside an SQL string literal, so O'Brien becomes O''Brien.
         string_4 = Replace(txtFind.Text, "'", "''")
@@ -312,7 +312,7 @@ CheckDuplicatesOnly:
         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
 
         lvReport.Sort()
-        method_35(lvReport, New System.Windows.Forms.ColumnClickEventArgs(lvReport.Columns(VB.IIf(TabStrip.SelectedIndex + 1 = 5, 2, 1)).Index))
+        lvReport_ColumnClick(lvReport, New System.Windows.Forms.ColumnClickEventArgs(lvReport.Columns(VB.IIf(TabStrip.SelectedIndex + 1 = 5, 2, 1)).Index))
         ' An empty result shows a message and skips focusing the list and enabling subset search
         ' and sum. method_29 and method_52 run in both cases.
         If lvReport.Items.Count > 0 Then

@@ -132,7 +132,7 @@ Partial Friend Class frmFinder
         With txtGroup
             .Width = cmdGroup.Left - .Left - 10
         End With
-        method_10()
+        Class5.smethod_43(lvReport)
     End Sub
 
     Private Sub method_34(ByVal ctl As Control)
@@ -148,7 +148,7 @@ Partial Friend Class frmFinder
         DBTask_0 = Nothing
         DBNote_0 = Nothing
         DBMail_0 = Nothing
-        SettingWithFinder(False)
+        bool_14 = False
     End Sub
 
     Private Sub lvReport_ColumnClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ColumnClickEventArgs) Handles lvReport.ColumnClick

@@ -41,7 +41,7 @@ Partial Friend Class frmFinder
 
 
         If TabStrip.SelectedIndex = 0 Then
-            Call smethod_77(mTemplateMerge) : Call smethod_79(mMailModule)
+            Call ModuleMenuEnable(mTemplateMerge) : Call ModuleMenuLoad(mMailModule)
 
             Call method_3(mDialSP, 10429)
             Call method_3(mDialSP2, 10429)
@@ -112,7 +112,7 @@ Partial Friend Class frmFinder
 
 
     Private Sub mTemplateNew_Click(sender As Object, e As EventArgs) Handles mTemplateNew.Click
-        Call smethod_73()
+        Call TemplateNew()
     End Sub
 
     Private Sub mTemplateEdit_Click(sender As Object, e As EventArgs) Handles mTemplateEdit.Click
@@ -121,54 +121,54 @@ Partial Friend Class frmFinder
 
         ' Any result other than Cancel passes the chosen .dot file on.
         If OpenFileDialog_0.ShowDialog <> DialogResult.Cancel Then
-            Call smethod_83(OpenFileDialog_0.FileName)
+            Call TemplateOpen(OpenFileDialog_0.FileName)
         End If
     End Sub
 
     Private Sub mDialSP_Click(sender As Object, e As EventArgs) Handles mDialSP.Click
         ' Every dial item shares this body. Only sender.Tag, read late-bound as a field index,
         ' decides which number is dialed.
-        cModem_0.DialPhone(dbcontact_0.GetField(sender.Tag), dbcontact_0.GetPointer)
+        cModem.DialPhone(dbcontact_0.GetField(sender.Tag), dbcontact_0.GetPointer)
     End Sub
 
     Private Sub mDialSP2_Click(sender As Object, e As EventArgs) Handles mDialSP2.Click
-        cModem_0.DialPhone(dbcontact_0.GetField(sender.Tag), dbcontact_0.GetPointer)
+        cModem.DialPhone(dbcontact_0.GetField(sender.Tag), dbcontact_0.GetPointer)
     End Sub
 
     Private Sub mDialHP_Click(sender As Object, e As EventArgs) Handles mDialHP.Click
-        cModem_0.DialPhone(dbcontact_0.GetField(sender.Tag), dbcontact_0.GetPointer)
+        cModem.DialPhone(dbcontact_0.GetField(sender.Tag), dbcontact_0.GetPointer)
     End Sub
 
     Private Sub mDialHP2_Click(sender As Object, e As EventArgs) Handles mDialHP2.Click
-        cModem_0.DialPhone(dbcontact_0.GetField(sender.Tag), dbcontact_0.GetPointer)
+        cModem.DialPhone(dbcontact_0.GetField(sender.Tag), dbcontact_0.GetPointer)
     End Sub
 
     Private Sub mDialMP_Click(sender As Object, e As EventArgs) Handles mDialMP.Click
-        cModem_0.DialPhone(dbcontact_0.GetField(sender.Tag), dbcontact_0.GetPointer)
+        cModem.DialPhone(dbcontact_0.GetField(sender.Tag), dbcontact_0.GetPointer)
     End Sub
 
     Private Sub mDialBP_Click(sender As Object, e As EventArgs) Handles mDialBP.Click
-        cModem_0.DialPhone(dbcontact_0.GetField(sender.Tag), dbcontact_0.GetPointer)
+        cModem.DialPhone(dbcontact_0.GetField(sender.Tag), dbcontact_0.GetPointer)
     End Sub
 
     Private Sub mDialMP2_Click(sender As Object, e As EventArgs) Handles mDialMP2.Click
-        cModem_0.DialPhone(dbcontact_0.GetField(sender.Tag), dbcontact_0.GetPointer)
+        cModem.DialPhone(dbcontact_0.GetField(sender.Tag), dbcontact_0.GetPointer)
     End Sub
 
     Private Sub mFaxS_Click(sender As Object, e As EventArgs) Handles mFaxS.Click
-        Call smethod_69(dbcontact_0.GetField(sender.Tag))
+        Call StartFax(dbcontact_0.GetField(sender.Tag))
     End Sub
 
     Private Sub mFaxH_Click(sender As Object, e As EventArgs) Handles mFaxH.Click
-        Call smethod_69(dbcontact_0.GetField(sender.Tag))
+        Call StartFax(dbcontact_0.GetField(sender.Tag))
     End Sub
 
     Private Sub mGSMMsg_Click(sender As Object, e As EventArgs) Handles mGSMMsg.Click
-        My.Forms.frmMain.method_97()
+        My.Forms.frmMain.SMSsendContact()
     End Sub
 
     Private Sub mSMSSelect_Click(sender As Object, e As EventArgs) Handles mSMSSelect.Click
-        My.Forms.frmMain.method_99()
+        My.Forms.frmMain.BatchSMS()
     End Sub
 
     Private Sub mMailEmpty_Click(sender As Object, e As EventArgs) Handles mMailEmpty.Click
@@ -176,11 +176,11 @@ Partial Friend Class frmFinder
     End Sub
 
     Private Sub mMailSelect_Click(sender As Object, e As EventArgs) Handles mMailSelect.Click
-        Call smethod_71(False)
+        Call TempMailList(False)
     End Sub
 
     Private Sub mCopyMail_Click(sender As Object, e As EventArgs) Handles mCopyMail.Click
-        Call smethod_72()
+        Call CopyMailToClipboard()
     End Sub
 
     Private Sub mWWWS_Click(sender As Object, e As EventArgs) Handles mWWWS.Click
