@@ -297,7 +297,7 @@ Partial Friend Class frmMain
             Case Is <= 6
                 treeNode_4 = Me.tvTreeView.SelectedNode
                 If treeNode_4.Name <> "C_0" And treeNode_4.Name <> "Recent" Then
-                    Me.method_68()
+                    Me.SaveFolderColumns()
                 End If
                 Me.method_51()
                 If Me.tvTreeView.SelectedNode.Tag <> "" Then

@@ -12,7 +12,7 @@ Partial Friend Class frmMain
         On Error Resume Next
         If bool_0 Then
             method_43()
-            method_68()
+            SaveFolderColumns()
             lvListView.Columns.Clear()
             bool_0 = False
             Class5.smethod_87("Contact", "SelectedNodeKey", tvTreeView.SelectedNode.Name)

@@ -68,7 +68,7 @@ Partial Friend Class frmMain
         node = tvTreeView.Nodes.Item("C_0").Nodes.Add("C_1", "", "CONTACT", "CONTACT")
         node.Tag = CStr(1)
 
-        LoadContactFolders()
+        method_51()
         Dim selectedKey As String = Class5.smethod_86("Contact", "SelectedNodeKey", "")
         ' An empty or unknown saved key falls back to the root folder.
         If tvTreeView.Nodes.Find(selectedKey, True).Length = 0 OrElse selectedKey = "" Then
@@ -233,7 +233,7 @@ Partial Friend Class frmMain
         Next
 
         ' ColumnOrder is filled here and must be current before the loop below reads it.
-        ReadColumnOrder(lvListView)
+        GetColumnOrder(lvListView)
 
 
         Dim columnList As String
@@ -570,7 +570,7 @@ Partial Friend Class frmMain
 
         If Not clickedNode.Name Like "C_*" Then
             Dim popupLocation As New System.Drawing.Point(e.X, e.Y)
-            PopupContacts.ShowStandalone(tvTreeView, popupLocation, False)
+            ContextPopup_0.ShowStandalone(tvTreeView, popupLocation, False)
         Else
             FolderMenu.Show(tvTreeView, e.X, e.Y)
         End If

@@ -582,7 +582,7 @@ Partial Friend Class frmMain
             Case 2
                 ModifyCountOfRecycleBin(argument)
                 RecycleBoxCount()
-                TreeCount()
+                method_51()
 
             Case 1, 3
                 If bool_19 Then Exit Sub
@@ -610,7 +610,7 @@ Partial Friend Class frmMain
                             TreeNodeText(tvTreeView.Nodes("C_0"), 1)
                         End If
                     Else
-                        TreeCount()
+                        method_51()
                     End If
                 Else
                     Class5.class12_0.RefreshItems(newFiles)
@@ -619,7 +619,7 @@ Partial Friend Class frmMain
 
             Case 4
                 ModifyCountOfRecycleBin(argument)
-                TreeCount()
+                method_51()
 
         End Select
 
