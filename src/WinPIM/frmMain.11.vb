@@ -277,7 +277,7 @@ Partial Friend Class frmMain
         Select Case WinPIM.Class5.short_116
             Case 7
                 If Me.bool_10 Then
-                    Me.method_302()
+                    Me.CalendarPreview()
                 Else
                     Me.method_238(Me.graphics_0, True, True, True, False)
                 End If

@@ -284,7 +284,7 @@ Partial Friend Class frmMain
 	Private Sub method_230()
 		On Error Resume Next
 		If short_116 = 7 And bool_10 Then
-			Call method_302()
+			Call CalendarPreview()
 			Exit Sub
 		End If
 		
@@ -355,7 +355,7 @@ Partial Friend Class frmMain
 		
 		If short_116 = 7 Then
 			If bool_10 Then
-				Call method_302()
+				Call CalendarPreview()
 			ElseIf CBool(smethod_86("Calendar", "ShowTasksInCalendar", 1)) Then 
 				Call FillTree()
 				Call method_203()

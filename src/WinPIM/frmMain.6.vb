@@ -168,10 +168,10 @@ Partial Friend Class frmMain
 
         Select Case Class5.short_116
             Case 11
-                FileOpen(sender, e)
+                FolderCreate_Note(sender, e)
                 Return
             Case 13
-                FileSave(sender, e)
+                FolderCreate_Mail(sender, e)
                 Return
         End Select
 
