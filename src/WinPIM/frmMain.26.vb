@@ -25,8 +25,8 @@ Partial Friend Class frmMain
 
     Private Sub Button_50_Activate(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button_50.Activate
         ' Stops a send/receive that is running, as closing the program does.
-        If My.Forms.FrmSendReceive.bool_0 Then
-            My.Forms.FrmSendReceive.method_17()
+        If My.Forms.FrmSendReceive.bBusy Then
+            My.Forms.FrmSendReceive.cmdStop_Click()
             Label_3.Visible = False
         End If
     End Sub

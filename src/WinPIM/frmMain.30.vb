@@ -42,7 +42,7 @@ Partial Friend Class frmMain
     Private Sub method_276(ByVal sMail As String, ByVal bSend As Boolean, ByVal bReceive As Boolean, ByVal bAuto As Boolean)
         If Class5.CheckMailAccount() Then Exit Sub
         If Not bAuto Then My.Forms.FrmSendReceive.Show()
-        If My.Forms.FrmSendReceive.bool_0 Then Exit Sub
+        If My.Forms.FrmSendReceive.bBusy Then Exit Sub
         My.Forms.FrmSendReceive.SendReceiveMail(sMail, bSend, bReceive, 0)
     End Sub
 
