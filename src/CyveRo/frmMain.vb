@@ -68,7 +68,7 @@ Partial Friend Class frmMain
 
             int_0 = CInt(Val(tn.Tag))
 
-            Me.method_175()
+            Me.SearchMail()
 
             If lvMail.Items.Count = 0 Then
                 Me.ShowNoItem("nomail.htm")

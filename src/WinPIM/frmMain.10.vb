@@ -123,7 +123,7 @@ Partial Friend Class frmMain
             sendValue(1) = Class5.class9_0.GetAccountNumber(Nothing)
             ' Val yields 0 when the Tag is not numeric.
             sendValue(2) = Val(tvMail.SelectedNode.Tag)
-            thread_0 = New Thread(AddressOf v)
+            thread_0 = New Thread(AddressOf method_277)
             thread_0.Start(sendValue)
         End If
         SetStatusText(Class8.smethod_1(30131, lvMail.Items.Count, lvMail.GetNativeMessageResult(), ""))

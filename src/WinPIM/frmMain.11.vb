@@ -148,7 +148,7 @@ Partial Friend Class frmMain
                     End If
                     WinPIM.Class5.smethod_87("Mail", "MailFilter", short_4)
                 End If
-                Me.method_175()
+                Me.SearchMail()
 
             Case Else
                 If treeNode_4.Name Like "TasksRange_*" Then
@@ -224,7 +224,7 @@ Partial Friend Class frmMain
                             Me.method_201(True)
                         Case 13
                             WinPIM.Class5.class9_0.CategoryFilter = str_8
-                            Me.method_175()
+                            Me.SearchMail()
                     End Select
 
                 End If
@@ -236,7 +236,7 @@ Partial Friend Class frmMain
                             WinPIM.Class5.smethod_87("Mail", mozillaTree.Name, Me.IsViewCheckButton2(mozillaTree))
                         End If
                     Next
-                    Me.method_175()
+                    Me.SearchMail()
                 End If
         End Select
 
