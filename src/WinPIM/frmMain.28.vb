@@ -61,23 +61,6 @@ Partial Friend Class frmMain
     End Sub
 
     ''' <summary>
-    ''' The display names (From) of the mail accounts, each between commas, so that a name used by
-    ''' two accounts can be found twice.
-    ''' </summary>
-    Private Function ReadMailFolderPath(ByVal iAccount As Integer) As String
-        Dim names As String = ","
-        ' Accounts are numbered from 1 (MailAccount1, ...); the first empty Mail ends the list.
-        Do
-            iAccount += 1
-            If Class5.smethod_86("MailAccount" & iAccount, "Mail", "") = "" Then Exit Do
-            If Class5.smethod_86("MailAccount" & iAccount, "Deleted", "") = "" Then
-                names = names & Class5.smethod_86("MailAccount" & iAccount, "From", "") & ","
-            End If
-        Loop
-        Return names
-    End Function
-
-    ''' <summary>
     ''' The range nodes 1 to 3 of the task filter show the year, the month and the week around
     ''' today, the periods the task list uses for them (TaskListController.LoadTasks).
     ''' </summary>

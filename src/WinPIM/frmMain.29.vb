@@ -396,7 +396,7 @@ Partial Friend Class frmMain
         If itemKey Like "T_*" Then
             key = "Task_" & itemId
             text = Class5.dbtask_0.Query("select Subject from main where ROWID=" & itemId)
-            imageKey = "TASK"
+            imageKey = "Task"
         ElseIf itemKey Like "M_*" Then
             key = "Mail_" & itemId
             text = Class5.dbmail_0.Query("select Subject from main where ROWID=" & itemId)
