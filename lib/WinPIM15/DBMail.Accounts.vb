@@ -109,6 +109,8 @@ Namespace WinPIM15
                 SetAccountValue(account, flags(i), If(checks(i).Checked, "1", "0"))
             Next
             SetAccountValue(account, "Type", CStr(kind.SelectedIndex))
+            If Val(boxes(3).Text) = 0 Then SetAccountValue(account, "POPPort", If(kind.SelectedIndex = 1, If(checks(0).Checked, "993", "143"), If(checks(0).Checked, "995", "110")))
+            If Val(boxes(7).Text) = 0 Then SetAccountValue(account, "SMTPPort", If(checks(2).Checked, "465", "25"))
         End Sub
 
         ''' <summary>
@@ -119,7 +121,8 @@ Namespace WinPIM15
             Dim host As String = AccountValue(account, "POP3")
             If host = "" Then Return False
             Dim secure As Boolean = Val(AccountValue(account, "POPSSL", "0")) <> 0
-            Dim port As Integer = CInt(Val(AccountValue(account, "POPPort", If(secure, "993", "143"))))
+            Dim port As Integer = CInt(Val(AccountValue(account, "POPPort")))
+            If port = 0 Then port = If(secure, 993, 143)
             Dim user As String = AccountValue(account, "User")
             If user = "" Then user = AccountValue(account, "Mail")
             Try
@@ -136,8 +139,9 @@ Namespace WinPIM15
             End Try
         End Function
 
-        ''' <summary>The date of a message on an IMAP server (when the server got it), in the stored form.</summary>
+        ''' <summary>The date of a message on an IMAP server (when the server got it), in the stored form; "" when it was not fetched.</summary>
         Public Function GetMsgDate(ByVal message As Rebex.Net.ImapMessageInfo) As String
+            If message.ReceivedDate = New Date Then Return ""
             Return message.ReceivedDate.ToString(DateFormat, CultureInfo.InvariantCulture)
         End Function
 
