@@ -16,7 +16,7 @@ Namespace WinPIM15
             Subject = 1
             mail_Subject = 1
             From = 2
-            FromAddress = 2
+            FromAddress = 14
             Sender = 2
             efFolder = 2
             mail_From = 2

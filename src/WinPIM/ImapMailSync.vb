@@ -196,7 +196,7 @@ Class ImapMailSync
 
         On Error Resume Next
 
-        sIDs_Local = Class5.dbmail_0.Query("select ROWID,UID,Status,UnRead,TaskTag,Folder from main where length(DeletedTime)=0 and Account=" & Class5.dbmail_0.MailAccountID(lIMAP_iAccount_Last, "") & " and Parent='" & lSaveFolderKey & "'")
+        sIDs_Local = Class5.dbmail_0.Query("select ROWID,UID,Status,UnRead,TaskTag,Folder from main where length(DeletedTime)=0 and Account='" & Class5.dbmail_0.MailAccountID(lIMAP_iAccount_Last, "") & "' and Parent='" & lSaveFolderKey & "'")
 
         sUniqueIDs_Local = ""
 
