@@ -1,7 +1,10 @@
 Namespace WinPIM15
-    ''' <summary>Field ids the search window compares with (frmFinder imports them).</summary>
+    ''' <summary>
+    ''' The caption ids that mark a group of contact menu items (frmFinder imports them): the phone
+    ''' numbers (shown for dialling) and the fax numbers.
+    ''' </summary>
     Public NotInheritable Class Constants
-        Public Const CONTACT_PHONE As Integer = DBContact.ContactFields.e_BizPhone
-        Public Const CONTACT_EMAIL As Integer = DBContact.ContactFields.e_EMail1Address
+        Public Const CONTACT_PHONE As Integer = 10429
+        Public Const CONTACT_EMAIL As Integer = 10430
     End Class
 End Namespace
