@@ -10,122 +10,112 @@ Partial Friend Class frmMain
     Private mailCheckerThread As System.Threading.Thread
     Private dateToday As Date
 
-    Public m_CalandarStartDate As Date
-
-    Public blCal_New As Boolean
-    Public blCal_Week As Boolean
-    Public blCal_Week_New As Boolean
-    Public blMailNotRead As Boolean
-
     Private lblCaption As Label
-
-    Private bmpCal As Bitmap
-    Private gfxCal As Graphics
 
     Private Coll As Collection
 
     Private Sub PreviewCalendarRemind(ByRef intKeyCode As Integer)
         ' The new day calendar takes no keys here, and the new week calendar does its own
         ' navigation.
-        If blCal_New Then Exit Sub
-        If blCal_Week_New Then
+        If bool_9 Then Exit Sub
+        If bool_13 Then
             MoveWeekCalendar(intKeyCode)
             Exit Sub
         End If
 
         On Error Resume Next
         Dim DatGoDate As Date
-        If Not blCal_Week Then
+        If Not bool_8 Then
             ' Windows key codes: 33/34 PageUp/PageDown, 35/36 End/Home, 37 to 40 Left, Up, Right,
             ' Down.
             Select Case intKeyCode
                 Case 33
-                    DatGoDate = DateAdd(DateInterval.Month, -1, m_CalandarStartDate)
+                    DatGoDate = DateAdd(DateInterval.Month, -1, dateTime_0)
                 Case 34
-                    DatGoDate = DateAdd(DateInterval.Month, 1, m_CalandarStartDate)
+                    DatGoDate = DateAdd(DateInterval.Month, 1, dateTime_0)
                 Case 35
-                    DatGoDate = Class5.common_0.DateInSameMonth(m_CalandarStartDate, -1)
+                    DatGoDate = Class5.common_0.DateInSameMonth(dateTime_0, -1)
                 Case 36
-                    DatGoDate = Class5.common_0.DateInSameMonth(m_CalandarStartDate, 1)
+                    DatGoDate = Class5.common_0.DateInSameMonth(dateTime_0, 1)
                 Case 37
-                    DatGoDate = m_CalandarStartDate.AddDays(-1)
+                    DatGoDate = dateTime_0.AddDays(-1)
                 Case 38
-                    DatGoDate = m_CalandarStartDate.AddDays(-7)
+                    DatGoDate = dateTime_0.AddDays(-7)
                 Case 39
-                    DatGoDate = m_CalandarStartDate.AddDays(1)
+                    DatGoDate = dateTime_0.AddDays(1)
                 Case 40
-                    DatGoDate = m_CalandarStartDate.AddDays(7)
+                    DatGoDate = dateTime_0.AddDays(7)
                 Case Else
-                    DatGoDate = m_CalandarStartDate
+                    DatGoDate = dateTime_0
             End Select
 
             '判断是否直接移动到另一天
-            If Not CalendarCond(DatGoDate) Then
+            If Not method_299(DatGoDate) Then
                 '不直接跳到该日期
-                m_CalandarStartDate = DatGoDate
-                ToolHome_Activate()
+                dateTime_0 = DatGoDate
+                method_298()
             Else
-                DayCalendarPreview(DatGoDate, 0)
+                method_262(DatGoDate, 0)
             End If
         Else
             ' Monday of the shown week, because Weekday with Monday first returns 1 to 7. A
             ' Wednesday returns 3, so two days are subtracted.
-            Dim CalWeekStartDate As Date = m_CalandarStartDate.AddDays(-Weekday(m_CalandarStartDate, FirstDayOfWeek.Monday) + 1)
+            Dim CalWeekStartDate As Date = dateTime_0.AddDays(-Weekday(dateTime_0, FirstDayOfWeek.Monday) + 1)
             Select Case intKeyCode
                 Case 33
-                    DatGoDate = m_CalandarStartDate.AddDays(-7)
+                    DatGoDate = dateTime_0.AddDays(-7)
                 Case 34
-                    DatGoDate = m_CalandarStartDate.AddDays(7)
+                    DatGoDate = dateTime_0.AddDays(7)
                 Case 35
                     DatGoDate = CalWeekStartDate.AddDays(6)
                 Case 36
                     DatGoDate = CalWeekStartDate
                 Case 37
-                    DatGoDate = m_CalandarStartDate.AddDays(-3)
+                    DatGoDate = dateTime_0.AddDays(-3)
                     ' Left steps back three days, or four when the day is Monday to Wednesday or a
                     ' Sunday. Monday goes to the previous Thursday and Thursday goes to Monday.
-                    If (Weekday(m_CalandarStartDate, FirstDayOfWeek.Monday) = 7 Or Weekday(m_CalandarStartDate, FirstDayOfWeek.Monday) < 4) Then DatGoDate = DatGoDate.AddDays(-1)
+                    If (Weekday(dateTime_0, FirstDayOfWeek.Monday) = 7 Or Weekday(dateTime_0, FirstDayOfWeek.Monday) < 4) Then DatGoDate = DatGoDate.AddDays(-1)
                 Case 38
-                    DatGoDate = m_CalandarStartDate.AddDays(-1)
+                    DatGoDate = dateTime_0.AddDays(-1)
                 Case 39
-                    DatGoDate = m_CalandarStartDate.AddDays(3)
+                    DatGoDate = dateTime_0.AddDays(3)
                     ' Right steps forward three days, or four from Thursday to Saturday. Thursday
                     ' goes to the next Monday and Monday goes to Thursday.
-                    If (Weekday(m_CalandarStartDate, FirstDayOfWeek.Monday) > 3 And Weekday(m_CalandarStartDate, FirstDayOfWeek.Monday) < 7) Then DatGoDate = DatGoDate.AddDays(1)
+                    If (Weekday(dateTime_0, FirstDayOfWeek.Monday) > 3 And Weekday(dateTime_0, FirstDayOfWeek.Monday) < 7) Then DatGoDate = DatGoDate.AddDays(1)
                 Case 40
-                    DatGoDate = m_CalandarStartDate.AddDays(1)
+                    DatGoDate = dateTime_0.AddDays(1)
                 Case Else
-                    DatGoDate = m_CalandarStartDate
+                    DatGoDate = dateTime_0
             End Select
 
             ' A target outside the shown Monday-to-Sunday week redraws the whole week from the new
             ' date. Inside the week, only the detail pane changes.
             If DatGoDate < CalWeekStartDate Or DatGoDate > CalWeekStartDate.AddDays(6) Then
-                m_CalandarStartDate = DatGoDate
-                WeekCalendarPreview(gfxCal, True, True)
+                dateTime_0 = DatGoDate
+                method_292(graphics_0, True, True)
             Else
-                DetailCalendarPreview(DatGoDate)
+                method_293(DatGoDate)
             End If
         End If
     End Sub
 
     Private Sub Button_14_Activate(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button_14.Activate
-        blMailNotRead = False
-        blCal_New = False
-        blCal_Week = True
-        intCalChanged = -1
+        bool_10 = False
+        bool_9 = False
+        bool_8 = True
+        Class5.short_116 = -1
         ' The new week view is chosen while the WeekDefault setting is 0, which is also its
         ' default.
-        blCal_Week_New = GetSetting("Calendar", "WeekDefault", 0) = 0
+        bool_13 = GetSetting("Calendar", "WeekDefault", 0) = 0
         method_15(7)
     End Sub
 
     Private Sub Button_13_Activate(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button_13.Activate
-        blMailNotRead = False
-        blCal_New = False
-        blCal_Week = False
-        intCalChanged = -1
-        blCal_Week_New = False
+        bool_10 = False
+        bool_9 = False
+        bool_8 = False
+        Class5.short_116 = -1
+        bool_13 = False
         method_15(7)
     End Sub
 
@@ -146,10 +136,10 @@ Partial Friend Class frmMain
 
         InitCaldendar()
 
-        blCal_Week_New = False
+        bool_13 = False
 
         picCal.SetBounds(0, 0, PanelClient.Panel2.Width, PanelClient.Panel2.Height)
-        gfxCal = picCal.CreateGraphics()
+        graphics_0 = picCal.CreateGraphics()
 
         Class5.class6_0.GetDaysInfo(Today)
         P = 20
@@ -213,7 +203,7 @@ Partial Friend Class frmMain
         SetCalendarPreview2(30115, "Task", iHight, P, iWidth, True, True, True)
 
         iHight = iHight + lblCaption.Height + 5
-        ShowTask(iHight, P, iWidth)
+        ShowTaskList(0, iHight, P, iWidth, 0)
 
         If picCal.Height < iHight + 10 Then SetCalendarPicBox(iHight + 10)
 
@@ -225,11 +215,11 @@ Partial Friend Class frmMain
         DrawRect(X1, Y1, X3 + CInt((picCal.ClientRectangle.Width - 60) * 0.6) + 10, picCal.Height - 20)
         ' The bitmap is made only after the final height is known, so it covers rows added by
         ' SetCalendarPicBox.
-        bmpCal = New Bitmap(picCal.Width, picCal.Height)
-        gfxCal = Graphics.FromImage(bmpCal)
-        gfxCal.Clear(SystemColors.Window)
-        picCal.Image = bmpCal
-        m_CalandarStartDate = Today
+        bitmap_0 = New Bitmap(picCal.Width, picCal.Height)
+        graphics_0 = Graphics.FromImage(bitmap_0)
+        graphics_0.Clear(SystemColors.Window)
+        picCal.Image = bitmap_0
+        dateTime_0 = Today
         lblToday.Text = method_264(Today.Date)
 
         If picCal.Height > PanelClient.Panel2.Height Then
@@ -301,14 +291,14 @@ Partial Friend Class frmMain
             ' Tasks without status 2 show when they have no start date or start within TodayDays.
             ' Status 2 tasks show only when their DateCompleted is today.
             If AArray(5) <> 2 Then
-                DatStart = SmallDate(AArray(2))
+                DatStart = Class5.smethod_63(AArray(2))
                 If DatStart <> Nothing Then
                     CheckDat = DatStart <= Today.AddDays(intDays)
                 Else
                     CheckDat = True
                 End If
             Else
-                DatStart = SmallDate(AArray(4))
+                DatStart = Class5.smethod_63(AArray(4))
                 If DatStart <> Nothing Then
                     CheckDat = DatStart = Today
                 End If
@@ -373,7 +363,7 @@ Partial Friend Class frmMain
                 method_15(9)
             Case Else
                 strKey = sender.Tag
-                GetSortValue(strKey, intIndex)
+                Class5.smethod_113(strKey, intIndex)
                 ' Keys starting with "A" carry the date in characters 2 to 9 as year, month and
                 ' day.
                 If strKey Like "A*" Then

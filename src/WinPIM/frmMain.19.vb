@@ -86,7 +86,7 @@ Partial Friend Class frmMain
 
     Private Sub method_313(ByRef row As Object, ByVal xPos As Short, ByRef yPos As Integer, ByVal itemWidth As Short)
         Dim taskBox As New System.Windows.Forms.CheckBox
-        method_308(taskBox)
+        SubAddControls(taskBox)
         font_0 = picCal.Font
         Dim caption As String = Class5.smethod_64(CType(row(9), String), row(1))
         ' A Status of 2 means the task is done. It drives the strikeout, the check mark and the
@@ -192,7 +192,7 @@ Partial Friend Class frmMain
     ' These routines adds a ToDo-label for the calendar
     Private Sub method_315(ByVal contactRowId As Integer, ByVal xPos As Short, ByRef yPos As Integer, ByVal itemWidth As Short)
         Dim contactBox As New System.Windows.Forms.CheckBox
-        method_308(contactBox)
+        SubAddControls(contactBox)
         font_0 = picCal.Font
 
         Dim caption As String = Class8.smethod_2(30110) & ": " & Class5.smethod_64(Class5.class12_0.GetRecordField(DBContact.ContactFields.FirstName), Class5.class12_0.GetRecordField(DBContact.ContactFields.LastName))
@@ -239,7 +239,7 @@ Partial Friend Class frmMain
 
     Private Sub method_316(ByVal mailRowId As Integer, ByVal xPos As Short, ByRef yPos As Integer, ByVal itemWidth As Short)
         Dim mailBox As New System.Windows.Forms.CheckBox
-        method_308(mailBox)
+        SubAddControls(mailBox)
         font_0 = picCal.Font
         Dim caption As String = Class8.smethod_2(10414) & ": " & Class5.class9_0.GetFieldByCol(DBMail.EMailFields.Sender)
         Dim dueDate As Date

@@ -350,7 +350,7 @@ Partial Friend Class frmMain
                                         Return False
                                     End If
                             End Select
-                            Me.method_300(keyData)
+                            Me.PreviewCalendarRemind(keyData)
                             ' Returning True removes the message so no control handles it again.
                             Return True
                         End If
