@@ -304,7 +304,7 @@ Partial Friend Class frmMain
     End Sub
 
     Private Sub picBarHeader_DragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles picBarHeader.DragDrop
-        lvPlan_DragDrop(sender, e, True)
+        method_323(sender, e, True)
     End Sub
 
     Private Sub picBarHeader_DragEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles picBarHeader.DragEnter
@@ -318,21 +318,21 @@ Partial Friend Class frmMain
     Private Sub picBarHeader_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles picBarHeader.MouseDown
         If e.Clicks = 2 Then
             If e.Button = MouseButtons.Left Then
-                Me.picBarHeader_DblClick(sender, e, True)
+                Me.method_324(sender, e, True)
             End If
         Else
-            picBarHeader_MouseDown(sender, e, True)
+            method_327(sender, e, True)
             ' After a single click the all-day scroll bar takes focus when it is shown.
             If vsAllDay.Visible Then vsAllDay.Focus()
         End If
     End Sub
 
     Private Sub picBarHeader_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles picBarHeader.MouseMove
-        picBarHeader_MouseMove(sender, e, True)
+        method_328(sender, e, True)
     End Sub
 
     Private Sub picBarHeader_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles picBarHeader.MouseUp
-        picBarHeader_MouseUp(sender, e, True)
+        method_329(sender, e, True)
     End Sub
 
     Private Sub vsCalendar_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles vsCalendar.ValueChanged
@@ -463,7 +463,7 @@ Partial Friend Class frmMain
     End Sub
 
     Private Sub picTitle_DragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles picTitle.DragDrop
-        lvPlan_DragDrop(sender, e, True)
+        method_323(sender, e, True)
     End Sub
 
     Private Sub picTitle_DragOver(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles picTitle.DragOver
@@ -473,15 +473,15 @@ Partial Friend Class frmMain
     Private Sub picTitle_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles picTitle.MouseDown
         If e.Clicks = 2 Then
             If e.Button = MouseButtons.Left Then
-                Me.picBarHeader_DblClick(sender, e, True)
+                Me.method_324(sender, e, True)
             End If
         Else
-            picBarHeader_MouseDown(sender, e, True)
+            method_327(sender, e, True)
         End If
     End Sub
 
     Private Sub picTitle_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles picTitle.MouseUp
-        picBarHeader_MouseUp(sender, e, True)
+        method_329(sender, e, True)
     End Sub
 
     Private Sub mContactTagToday_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mContactTagToday.Click
