@@ -374,7 +374,7 @@ Partial Friend Class frmMain
 			End Select
 			
 			If action = 2 Then
-				Call method_92()
+				Call RecycleBoxCount()
 			End If
 		End If
 	End Sub
