@@ -215,7 +215,7 @@ Partial Friend Class frmMain
         End Select
         ' Modem, fax, SMS and QQ are probed again on every run. Their results are written back but
         ' never read as a cache here.
-        If oModem.GetModemList Is Nothing Then
+        If WinPIM15.cModem.GetModemList Is Nothing Then
             SaveSetting("CyveRo", "Setting", "CanDial", 0)
             iMissingComponents += 1
         Else

@@ -742,7 +742,7 @@ Partial Friend Class frmMain
     Private Sub mTemplateEdit_Click(sender As Object, e As EventArgs) Handles mTemplateEdit.Click
         Dim DotOpenFileDialog As OpenFileDialog = New OpenFileDialog
         DotOpenFileDialog.Filter = "*.dot|*.dot"
-        DotOpenFileDialog.InitialDirectory = TemplatePath
+        DotOpenFileDialog.InitialDirectory = Class5.string_2
         DotOpenFileDialog.ShowDialog()
 
         Dim fileName As String = DotOpenFileDialog.FileName

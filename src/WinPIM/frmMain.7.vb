@@ -132,34 +132,34 @@ Partial Friend Class frmMain
 	' -- direct dialing
 	Private Sub mDialSP_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mDialSP.Click
 		' -- business phone direct dialing
-		cModem.DialPhone(Class5.dbcontact_0.GetField(sender.Tag), Class5.dbcontact_0.GetPointer)
+		WinPIM15.cModem.DialPhone(Class5.dbcontact_0.GetField(sender.Tag), Class5.dbcontact_0.GetPointer)
 	End Sub
 	Private Sub mDialSP2_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mDialSP2.Click
 		' -- business phone2 direct dialing
-		cModem.DialPhone(Class5.dbcontact_0.GetField(sender.Tag), Class5.dbcontact_0.GetPointer)
+		WinPIM15.cModem.DialPhone(Class5.dbcontact_0.GetField(sender.Tag), Class5.dbcontact_0.GetPointer)
 	End Sub
 	
 	Private Sub mDialHP_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mDialHP.Click
 		' -- home phone direct dialing
-		cModem.DialPhone(Class5.dbcontact_0.GetField(sender.Tag), Class5.dbcontact_0.GetPointer)
+		WinPIM15.cModem.DialPhone(Class5.dbcontact_0.GetField(sender.Tag), Class5.dbcontact_0.GetPointer)
 	End Sub
 	Private Sub mDialHP2_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mDialHP2.Click
 		' -- home phone direct dialing
-		cModem.DialPhone(Class5.dbcontact_0.GetField(sender.Tag), Class5.dbcontact_0.GetPointer)
+		WinPIM15.cModem.DialPhone(Class5.dbcontact_0.GetField(sender.Tag), Class5.dbcontact_0.GetPointer)
 	End Sub
 	
 	Private Sub mDialMP_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mDialMP.Click
 		' -- mobile phone direct dialing
-		cModem.DialPhone(Class5.dbcontact_0.GetField(sender.Tag), Class5.dbcontact_0.GetPointer)
+		WinPIM15.cModem.DialPhone(Class5.dbcontact_0.GetField(sender.Tag), Class5.dbcontact_0.GetPointer)
 	End Sub
 	Private Sub mDialMP2_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mDialMP2.Click
 		' -- mobile phone direct dialing
-		cModem.DialPhone(Class5.dbcontact_0.GetField(sender.Tag), Class5.dbcontact_0.GetPointer)
+		WinPIM15.cModem.DialPhone(Class5.dbcontact_0.GetField(sender.Tag), Class5.dbcontact_0.GetPointer)
 	End Sub
 	
 	Private Sub mDialBP_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mDialBP.Click
 		' -- business fax direct dialing
-		cModem.DialPhone(Class5.dbcontact_0.GetField(sender.Tag), Class5.dbcontact_0.GetPointer)
+		WinPIM15.cModem.DialPhone(Class5.dbcontact_0.GetField(sender.Tag), Class5.dbcontact_0.GetPointer)
 	End Sub
 	
 	Private Sub mFaxS_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mFaxS.Click

@@ -283,7 +283,7 @@ Partial Friend Class frmOption
         End If
 
         If Class5.bool_8 Or Class5.bool_12 Then
-            vModemList = cModem.GetModemList()
+            vModemList = WinPIM15.cModem.GetModemList()
             For Loop_Renamed = 0 To UBound(vModemList)
                 cboModem.Items.Add(vModemList(Loop_Renamed))
 
