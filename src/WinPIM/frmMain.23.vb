@@ -14,7 +14,7 @@ Partial Friend Class frmMain
     End Sub
 
     Private Sub MenuItem_36_Activate(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem_36.Activate
-        AboutCheckEditions(Me)
+        WinPIM15.Common.OpenCompareTable()
     End Sub
 
     Private Sub MenuItem_37_Activate(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem_37.Activate
@@ -36,8 +36,8 @@ Partial Friend Class frmMain
 
         ' Demo builds offer the evaluation entry, with text depending on whether the trial has run
         ' out. Full builds hide the check, register and evaluation entries.
-        If b_REISDEMO Then
-            If Not g_bTrialExpired Then
+        If Not Class5.bool_2 Then
+            If WinPIM15.Common.GetRemainingDays() < 30 Then
                 MenuItem_47.Text = Class8.smethod_2(22416)
             Else
                 MenuItem_47.Text = Class8.smethod_2(22415)
@@ -52,8 +52,8 @@ Partial Friend Class frmMain
     Private Sub Popup_7_BeforePopup(ByVal sender As Object, ByVal e As Divelements.SandRibbon.BeforePopupEventArgs) Handles Popup_7.BeforePopup
         If IsNumeric(MenuItem_59.Text) Then method_389(sender)
         ' The backup items are usable only when backup is available.
-        MenuItem_59.Enabled = g_bBackup
-        MenuItem_41.Enabled = g_bBackup
+        MenuItem_59.Enabled = Not Class5.bool_0
+        MenuItem_41.Enabled = Not Class5.bool_0
     End Sub
 
     Private Sub Button_30_Activate(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button_30.Activate
@@ -62,10 +62,10 @@ Partial Friend Class frmMain
         ' The focused item wins over the first selected one. With neither, an empty string is
         ' passed.
         If lvListView.FocusedItem IsNot Nothing Then
-            lvCodeToId(lvListView.FocusedItem.Name, FocusID)
+            Class5.smethod_113(lvListView.FocusedItem.Name, FocusID)
             Class5.dbcontact_0.ShowRelation(Class5.dbcontact_0.Query("select UID from main where rowid=" & FocusID))
         ElseIf lvListView.GetNativeMessageResult() > 0 Then
-            lvCodeToId(lvListView.SelectedItems(0).Name, lvIndex)
+            Class5.smethod_113(lvListView.SelectedItems(0).Name, lvIndex)
             Class5.dbcontact_0.ShowRelation(Class5.dbcontact_0.Query("select UID from main where rowid=" & lvIndex))
         Else
             Class5.dbcontact_0.ShowRelation("")
@@ -73,29 +73,29 @@ Partial Friend Class frmMain
     End Sub
 
     Private Sub MenuItem_45_Activate(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem_45.Activate
-        System_UpdatelncPlan()
+        MenuItem_3_Activate(sender, e)
     End Sub
 
     Private Sub Popup_8_BeforePopup(ByVal sender As Object, ByVal e As Divelements.SandRibbon.BeforePopupEventArgs) Handles Popup_8.BeforePopup
         If IsNumeric(MenuItem_46.Text) Then
             Class5.common_0.ResourceLoadRibbonStrings(sender.Items(0))
         End If
-        MenuItem_46.Checked = g_bOtherDays
+        MenuItem_46.Checked = bool_11
     End Sub
 
     Private Sub MenuItem_46_Activate(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem_46.Activate
         MenuItem_46.Checked = Not MenuItem_46.Checked
-        g_bOtherDays = MenuItem_46.Checked
-        Class5.smethod_87("Setting", "OtherDays", g_bOtherDays)
+        bool_11 = MenuItem_46.Checked
+        Class5.smethod_87("Setting", "OtherDays", bool_11)
         ' The custom view is rebuilt only when none of the fixed week, work-week or day views is
         ' active.
-        If Not (g_bViewWeek7 Or g_bViewWorkWeek5 Or g_bViewDay1) Then
-            SetCustomView_IsDone()
+        If Not (bool_8 Or bool_10 Or bool_9) Then
+            method_298()
         End If
     End Sub
 
     Private Sub Button_31_Activate(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button_31.Activate
-        Calendar_MoveTo(3)
+        ChangeWinView(3)
     End Sub
 
     Private Sub cTT_Popup(ByVal sender As Object, ByVal e As System.Windows.Forms.PopupEventArgs) Handles cTT.Popup
@@ -117,9 +117,9 @@ Partial Friend Class frmMain
             Case "lvListView", "lvPlan", "lvTask", "lvMail", "lvInfo"
                 lvList = CType(e.AssociatedControl, ListView)
                 With lvList
-                    lvItem = (CType(.HitTest(fX, fY), ListViewHitTestInfo)).Item
+                    lvItem = (CType(.HitTest(float_3, float_2), ListViewHitTestInfo)).Item
                     If Not lvItem Is Nothing Then
-                        lvSub = (CType(.HitTest(fX, fY), ListViewHitTestInfo)).SubItem
+                        lvSub = (CType(.HitTest(float_3, float_2), ListViewHitTestInfo)).SubItem
                         If Not lvSub Is Nothing Then
                             ' A subitem whose name has no underscore shows its own text or name
                             ' rather than the item's tip.
@@ -158,7 +158,7 @@ Partial Friend Class frmMain
                             ' happens only when the pointer moves to another item, so the tip data
                             ' is not reloaded on every popup.
                             If cTT.Tag <> lvType & lvItem.Name Then
-                                lvNameToIndex(lvItem.Name, lvIndex)
+                                Class5.smethod_113(lvItem.Name, lvIndex)
                                 cTT.Tag = lvType & lvItem.Name
                                 Select Case lvType
                                     Case 1 'Calendar
@@ -177,7 +177,7 @@ Partial Friend Class frmMain
                                         cTT.ToolTipTitle = ttHeader
                                     Case 5 'Info
                                         If Not tvInfo.SelectedNode.Name Like "Info*" Then
-                                            tips = Class5.dbnote_0.Tips(lvIndex, CBool(g_strCurCBGNoteFolders <> "") Or IsSubItem(lvItem) Or tvInfo.SelectedNode.Name = "C_0")
+                                            tips = Class5.dbnote_0.Tips(lvIndex, CBool(Class5.string_32 <> "") Or IsSubItem(lvItem) Or tvInfo.SelectedNode.Name = "C_0")
                                             cTT.ToolTipTitle = Class5.dbnote_0.GetField(DBNote.NoteFields.Subject)
                                         Else
                                             e.Cancel = True
@@ -228,7 +228,7 @@ Partial Friend Class frmMain
     End Sub
 
     Private Sub MenuItem_71_Activate(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem_71.Activate
-        If g_bPrintPreView Then Exit Sub
+        If Application.OpenForms("frmPrint") IsNot Nothing Then Exit Sub
         MenuItem_71.Checked = Not MenuItem_71.Checked
         lvNav.Visible = MenuItem_71.Checked
         ' A call with Nothing for e toggles the view without saving the setting.
@@ -258,10 +258,10 @@ Partial Friend Class frmMain
 
         If Class5.short_116 = 7 Then
             If picCal.Visible Then
-                If g_bViewWorkWeek5 Then
-                    Calendar_SetCalView_SelectWeek()
+                If bool_10 Then
+                    CalendarPreview()
                 Else
-                    Calendar_SetCalView()
+                    InitCaldendar()
                     method_238(graphics_0, True, True, True, True)
                 End If
             End If
@@ -279,7 +279,7 @@ Partial Friend Class frmMain
         If e.Button = MouseButtons.Left And lvNav.GetNativeMessageResult() > 0 Then
             lvListView.TranslateIDFind(lvNav.SelectedItems(0).Text)
             ' SelectedCount is used as a Boolean here, so any nonzero count opens the item.
-            If lvListView.GetNativeMessageResult() Then lvListView_Click(lvListView.SelectedItems(0))
+            If lvListView.GetNativeMessageResult() Then ShowItemPreview(lvListView.SelectedItems(0))
             lvNav.SelectedItems(0).Selected = False
         End If
     End Sub
@@ -345,7 +345,7 @@ Partial Friend Class frmMain
             Exit Sub
         End If
         picCal.Top = -vsCalendar.Value
-        If Not blnCalendarDayTail Then Exit Sub
+        If Not bool_13 Then Exit Sub
         ' All of picCal's child controls are removed on every scroll and the jump buttons are
         ' rebuilt. So the Find calls below only see buttons made earlier in this same pass, which
         ' keeps one button per day and direction.
@@ -418,25 +418,25 @@ Partial Friend Class frmMain
             ' size the time column.
             Dim Fmt As New Date(ticks:=432000000000)
             Dim sHeight As SizeF = .MeasureString(
-                Fmt.ToShortTimeString, font_CALENDAR_DAY_HEAD)
+                Fmt.ToShortTimeString, font_0)
             Dim iTextLen As Integer = CInt(sHeight.Width)
-            intCalTimeColumnWidth = 9 + iTextLen
-            If Not g_bViewDay1 Then
+            columnLeft = 9 + iTextLen
+            If Not bool_9 Then
                 ' The area right of the time column is split into 7 equal day columns by integer
                 ' division.
-                Dim scNext As Single = (picCal.Width - intCalTimeColumnWidth) \ 7
+                Dim scNext As Single = (picCal.Width - columnLeft) \ 7
 
                 Dim w As Integer = 6
                 ' Walk columns from the right until the rectangle's centre lies past a column's
                 ' left edge. Example: width 730, time column 30, step 100, centre 250 stops at w =
                 ' 2 and returns 314, the last 16 pixels of that column. A centre inside the time
                 ' column returns 0.
-                While rect.X + (rect.Width / 2) <= intCalTimeColumnWidth + scNext * w
+                While rect.X + (rect.Width / 2) <= columnLeft + scNext * w
 
                     w -= 1
                     If w < 0 Then Exit Function
                 End While
-                Return (w + 1) * scNext - 16 + intCalTimeColumnWidth
+                Return (w + 1) * scNext - 16 + columnLeft
             End If
             Return picCal.Width - 16
         End With
@@ -444,9 +444,9 @@ Partial Friend Class frmMain
 
     Private Sub Timer_0_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles Timer_0.Tick
         If Timer_0.Tag = "UP" Then
-            CalendarDayTail(vsCalendar.Value - stepTimer.intStep)
+            CalendarDayTail(vsCalendar.Value - struct1_0.Minor)
         Else
-            CalendarDayTail(vsCalendar.Value + stepTimer.intStep)
+            CalendarDayTail(vsCalendar.Value + struct1_0.Minor)
         End If
         ' The timer fires once per start and moves by one step.
         Timer_0.Enabled = False
@@ -485,78 +485,78 @@ Partial Friend Class frmMain
     End Sub
 
     Private Sub mContactTagToday_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mContactTagToday.Click
-        lvTaskMenu_Click(Today.Date, 0, False, False)
+        method_223(Today.Date, 0, False, False)
     End Sub
 
     Private Sub mContactTagTommorow_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mContactTagTommorow.Click
-        lvTaskMenu_Click(Today.Date.AddDays(1), 0, False, False)
+        method_223(Today.Date.AddDays(1), 0, False, False)
     End Sub
 
     Private Sub mContactTagThisWeek_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mContactTagThisWeek.Click
         ' Weekday returns 1 for the configured first day, so this is the second day of the current
         ' week. Example: Sunday first and today Wednesday gives Weekday 4, so two days back,
         ' Monday.
-        lvTaskMenu_Click(Today.AddDays(-Weekday(Today, Class5.short_4) + 2), 4, False, False)
+        method_223(Today.AddDays(-Weekday(Today, Class5.short_4) + 2), 4, False, False)
     End Sub
 
     Private Sub mContactTagNextWeek_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mContactTagNextWeek.Click
         ' The same day one week later.
-        lvTaskMenu_Click(Today.AddDays(-Weekday(Today, Class5.short_4) + 2 + 7), 4, False, False)
+        method_223(Today.AddDays(-Weekday(Today, Class5.short_4) + 2 + 7), 4, False, False)
     End Sub
 
     Private Sub mContactTagNoDate_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mContactTagNoDate.Click
-        lvTaskMenu_Click(Nothing, 0, False, False)
+        method_223(Nothing, 0, False, False)
     End Sub
 
     Private Sub mContactTagDone_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mContactTagDone.Click
         ' Done uses today's date with the third flag set. Clear passes Nothing with the fourth
         ' flag set.
-        lvTaskMenu_Click(Today, 0, True, False)
+        method_223(Today, 0, True, False)
     End Sub
 
     Private Sub mContactTagClear_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mContactTagClear.Click
-        lvTaskMenu_Click(Nothing, 0, False, True)
+        method_223(Nothing, 0, False, True)
     End Sub
 
     Private Sub mContactTagCustomize_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mContactTagCustomize.Click
         Dim iDate As Date = Class5.dbappointment_0.SelectDate(Nothing, "")
         ' A Nothing date counts as no choice, and the item is left unchanged.
         If iDate = Nothing Then Exit Sub
-        lvTaskMenu_Click(iDate, 0, False, False)
+        method_223(iDate, 0, False, False)
     End Sub
 
     Private Sub mMailTagToday_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mMailTagToday.Click
-        lvTaskMenu_Click(Today.Date, 0, False, False)
+        method_223(Today.Date, 0, False, False)
     End Sub
 
     Private Sub mMailTagTommorow_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mMailTagTommorow.Click
-        lvTaskMenu_Click(Today.Date.AddDays(1), 0, False, False)
+        method_223(Today.Date.AddDays(1), 0, False, False)
     End Sub
 
     Private Sub mMailTagThisWeek_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mMailTagThisWeek.Click
-        lvTaskMenu_Click(Today.AddDays(-Weekday(Today, Class5.short_4) + 2), 4, False, False)
+        method_223(Today.AddDays(-Weekday(Today, Class5.short_4) + 2), 4, False, False)
     End Sub
 
     Private Sub mMailTagNextWeek_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mMailTagNextWeek.Click
-        lvTaskMenu_Click(Today.AddDays(-Weekday(Today, Class5.short_4) + 2 + 7), 4, False, False)
+        method_223(Today.AddDays(-Weekday(Today, Class5.short_4) + 2 + 7), 4, False, False)
     End Sub
 
     Private Sub mMailTagNoDate_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mMailTagNoDate.Click
-        lvTaskMenu_Click(Nothing, 0, False, False)
+        method_223(Nothing, 0, False, False)
     End Sub
 
     Private Sub mMailTagDone_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mMailTagDone.Click
-        lvTaskMenu_Click(Today, 0, True, False)
+        method_223(Today, 0, True, False)
     End Sub
 
     Private Sub mMailTagClear_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mMailTagClear.Click
-        lvTaskMenu_Click(Nothing, 0, False, True)
+        method_223(Nothing, 0, False, True)
     End Sub
 
     Private Sub mMailTagCustomize_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mMailTagCustomize.Click
         Dim iDate As Date = Class5.dbappointment_0.SelectDate(Nothing, "")
         If iDate = Nothing Then Exit Sub
-        lvTaskMenu_Click(iDate, 0, False, False)
+        method_223(iDate, 0, False, False)
     End Sub
 
     Private Sub MenuItem_47_Activate(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem_47.Activate
@@ -577,8 +577,8 @@ Partial Friend Class frmMain
                     ' menu state are stored first for that menu's handlers.
                     If Not lvPlan.Focused Then
 
-                        CalDateInfo = dt
-                        bDragMenuDone = False
+                        dateTime_2 = dt
+                        bool_14 = False
 
                         DragMenu.Show(dpNav, ptClientCoords)
                     Else
@@ -588,7 +588,7 @@ Partial Friend Class frmMain
                     If Not lvPlan.Focused Then
                         method_363(lvTask, dt)
                     Else
-                        Dim strIndex As String = lvSelectedKey(lvPlan)
+                        Dim strIndex As String = Class5.smethod_49(lvPlan)
                         lvModuleFunction(strIndex, dt)
                     End If
             End Select
@@ -629,12 +629,12 @@ Partial Friend Class frmMain
     End Sub
 
     Private Sub MenuItem_48_Activate(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem_48.Activate
-        g_bViewDay1 = False
-        g_bViewWorkWeek5 = False
-        g_bViewWeek7 = True
+        bool_9 = False
+        bool_10 = False
+        bool_8 = True
         ' The current view is reset so it no longer equals 7 when SwitchView(7) runs.
         Class5.short_116 = -1
-        blnCalendarDayTail = False
+        bool_13 = False
         method_15(7)
     End Sub
 
