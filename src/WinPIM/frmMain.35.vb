@@ -15,7 +15,14 @@ Partial Friend Class frmMain
     Private Structure CalendarSpot
         Dim Bounds As Rectangle
         Dim Key As String
+        ' The column of the day (from 0), and whether it is a caption rather than an item.
+        Dim HKCUDay As Integer
+        Dim IsHead As Boolean
     End Structure
+
+    ' The timed items of the column calendar from index 1, for the jump buttons of the days whose
+    ' items are scrolled out of sight (vsCalendar.ValueChanged).
+    Private MCalBounds(0) As CalendarSpot
 
     ' The bitmaps of picTitle (graphics_2 draws on it) and picBarHeader.
     Private bitmap_title As Bitmap
@@ -520,10 +527,17 @@ Partial Friend Class frmMain
                     Dim spot As CalendarSpot
                     spot.Key = ids(a)
                     spot.Bounds = New Rectangle(boxLeft, boxTop, boxWidth, boxHeight)
+                    spot.HKCUDay = day
                     timedSpots.Add(spot)
                 End If
             Next
         Next
+        If onScreen Then
+            ReDim MCalBounds(timedSpots.Count)
+            For day = 0 To timedSpots.Count - 1
+                MCalBounds(day + 1) = timedSpots(day)
+            Next
+        End If
     End Sub
 
     ''' <summary>
