@@ -64,24 +64,24 @@ Partial Class frmMain
                     End If
 
                     If .lvListView.Focused Then
-                        Class5.class12_0.TryExecute(GetSelectedTags(lvListView), -1, "")
+                        Class5.class12_0.TryExecute(Class5.smethod_49(lvListView), -1, "")
                     End If
 
                 End With
 
             Case 13
                 If tvMail.Focused Then
-                    mailManager.DeleteMails(CStr(treeNode_1.Tag), 1, "")
+                    Class5.class9_0.Delete(CStr(treeNode_1.Tag), 1, "")
                 End If
                 If lvMail.Focused Then
-                    mailManager.DeleteMails(GetSelectedTags(lvMail), -1, "")
+                    Class5.class9_0.Delete(Class5.smethod_49(lvMail), -1, "")
                 End If
             Case 11
                 If tvInfo.Focused Then
-                    Call noteManager.DeleteNotes(CStr(treeNode_1.Tag), 1, "")
+                    Call Class5.class13_0.Delete(CStr(treeNode_1.Tag), 1, "")
                 End If
                 If lvInfo.Focused Then
-                    Call noteManager.DeleteNotes(GetSelectedTags(lvInfo), -1, "")
+                    Call Class5.class13_0.Delete(Class5.smethod_49(lvInfo), -1, "")
                 End If
             Case 9
                 Dim i As Integer
@@ -90,9 +90,9 @@ Partial Class frmMain
                 ' one delete call. Empty lists are not sent.
                 For i = lvTask.Items.Count - 1 To 0 Step -1
                     If lvTask.Items(i).Selected Then
-                        If lvTask.Items(i).Name Like "Task_*" Then AddToList(sTask, CStr(lvTask.Items(i).Tag), ",", False)
-                        If lvTask.Items(i).Name Like "Contact_*" Then AddToList(sContact, CStr(lvTask.Items(i).Tag), ",", False)
-                        If lvTask.Items(i).Name Like "Mail_*" Then AddToList(sEmail, CStr(lvTask.Items(i).Tag), ",", False)
+                        If lvTask.Items(i).Name Like "Task_*" Then Class5.smethod_47(sTask, CStr(lvTask.Items(i).Tag), ",", False)
+                        If lvTask.Items(i).Name Like "Contact_*" Then Class5.smethod_47(sContact, CStr(lvTask.Items(i).Tag), ",", False)
+                        If lvTask.Items(i).Name Like "Mail_*" Then Class5.smethod_47(sEmail, CStr(lvTask.Items(i).Tag), ",", False)
                     End If
                 Next
                 If sTask = "" Then
@@ -105,7 +105,7 @@ Partial Class frmMain
                 End If
                 If sEmail = "" Then
                 Else
-                    mailManager.DeleteMails(sEmail, -1, "")
+                    Class5.class9_0.Delete(sEmail, -1, "")
                 End If
                 Call method_203()
                 Exit Select
@@ -114,13 +114,13 @@ Partial Class frmMain
             Case 7
                 Select Case int_3
                     Case 2
-                        Call TaskDB.Delete(int_2, False)
+                        Call Class5.dbtask_0.Delete(int_2, False)
                     Case 3
                         Call Class5.dbmail_0.Delete(int_2)
                     Case 4
                         Call Class5.dbcontact_0.Delete(int_2, False)
                     Case Else
-                        Call AppointmentDB.Delete(int_2, Date.MinValue, False)
+                        Call Class5.dbappointment_0.Delete(int_2, Date.MinValue, False)
                 End Select
                 Exit Select
 
@@ -159,7 +159,7 @@ Partial Class frmMain
         ' counts as already subscribed.
         If InStr(strSubscribe, strText, CompareMethod.Text) Then Return
 
-        Call AddToList(strSubscribe, strText, ",", False)
+        Call Class5.smethod_47(strSubscribe, strText, ",", False)
         Call Class5.smethod_87("Calendar", "Subscribe", strSubscribe)
 
         Dim strKey As String = GetCRC32(strText)
@@ -309,7 +309,7 @@ Partial Class frmMain
 
         ' The style is also written to every appointment row with this calendar's URL. Quotes are
         ' doubled to keep the URL inside the SQL literal.
-        AppointmentDB.Execute("update main set Style=" & sender.tag & " where URL='" & Replace(strSplit(2), "'", "''") & "'", False)
+        Class5.dbappointment_0.Execute("update main set Style=" & sender.tag & " where URL='" & Replace(strSplit(2), "'", "''") & "'", False)
 
         method_203()
 
@@ -329,7 +329,7 @@ Partial Class frmMain
         Class5.RemoveItem(strIniFile, strURL, ",")
         Class5.smethod_87("Calendar", "Subscribe", strIniFile)
 
-        AppointmentDB.Execute("delete from main where URL='" & Replace(strURL, "'", "''") & "'", False)
+        Class5.dbappointment_0.Execute("delete from main where URL='" & Replace(strURL, "'", "''") & "'", False)
 
         ' Both downloader caches are cleared so FillTree rebuilds them without the deleted
         ' calendar.
@@ -366,7 +366,7 @@ Partial Class frmMain
         Else
             Dim iItemID As Integer
             If lvInfo.FocusedItem Is Nothing Then Return
-            GetIdFromName(lvInfo.FocusedItem.Name, iItemID)
+            Class5.smethod_113(lvInfo.FocusedItem.Name, iItemID)
             Class5.dbnote_0.Share(CStr(iItemID))
         End If
 
@@ -378,7 +378,7 @@ Partial Class frmMain
         Else
             Dim iItemID As Integer
             If lvMail.FocusedItem Is Nothing Then Return
-            GetIdFromName(lvMail.FocusedItem.Name, iItemID)
+            Class5.smethod_113(lvMail.FocusedItem.Name, iItemID)
             Class5.dbmail_0.Share(CStr(iItemID))
         End If
 
@@ -388,7 +388,7 @@ Partial Class frmMain
 
         method_389(sender)
 
-        MenuItem_51.Visible = IsAdvancedMode Or IsDeveloperMode
+        MenuItem_51.Visible = Class5.gIsAdmin Or Class5.bool_12
 
     End Sub
 
@@ -597,7 +597,7 @@ Partial Class frmMain
 
     Private Sub Button_36_Activate(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button_36.Activate
 
-        method_98("")
+        Class5.dbsms.NewSMS("", False)
 
     End Sub
 
