@@ -265,7 +265,7 @@ Partial Friend Class frmMain
 
     Private Sub method_385(ByVal sender As Object, ByVal e As System.EventArgs) Handles NotifyIcon_0.BalloonTipClicked
         If Not WindowState = FormWindowState.Minimized Then
-            smethod_20()
+            Class5.smethod_122()
         End If
     End Sub
 
@@ -582,7 +582,7 @@ Partial Friend Class frmMain
     End Sub
 
     Private Sub MenuItem_32_Activate(ByVal sender As Object, ByVal e As EventArgs) Handles MenuItem_32.Activate
-        method_8()
+        Class5.smethod_15(Me, 10)
     End Sub
 
     Private Sub MenuItem_33_Activate(ByVal sender As Object, ByVal e As EventArgs) Handles MenuItem_33.Activate
@@ -590,7 +590,7 @@ Partial Friend Class frmMain
     End Sub
 
     Private Sub MenuItem_34_Activate(ByVal sender As Object, ByVal e As EventArgs) Handles MenuItem_34.Activate
-        method_7()
+        Sync_Net_CheckClick()
     End Sub
 
 End Class

@@ -329,7 +329,7 @@ Partial Class frmMain
             Exit Sub
         End If
 
-        DBNote_ON()
+        ExitBindView()
         Dim tnnew As TreeNode
         Dim tnparent As TreeNode
         Dim noteId As Integer
@@ -524,7 +524,7 @@ Partial Class frmMain
     End Sub
 
     Private Sub mFolderProp_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mFolderProp.Click
-        CallToolStripMenuItem116()
+        mContactProp_Click(sender, e)
     End Sub
 
     Private Sub mFolderDelete_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mFolderDelete.Click
@@ -585,7 +585,7 @@ Partial Class frmMain
 
                     Dim tn1 As TreeNode
                     ' The node to reselect is the next sibling, then the previous one, then the
-                    ' parent. It is saved to settings before DBInfo_ON(True) rebuilds the tree
+                    ' parent. It is saved to settings before method_205(True) rebuilds the tree
                     ' from them.
                     If tvInfo.SelectedNode.NextNode Is Nothing Then
                         If Not tvInfo.SelectedNode.PrevNode Is Nothing Then
@@ -598,13 +598,13 @@ Partial Class frmMain
                     End If
 
                     Class5.smethod_87("Memo", "SelectedNodeKey", tn1.Name)
-                    DBInfo_ON(True)
+                    method_205(True)
                 Else
-                    mNoteDelete_Click(sender, e)
+                    mNoteDel_Click(sender, e)
                 End If
 
             Case 13
-                mMailDelete_Click(sender, e)
+                mMailDel_Click(sender, e)
 
         End Select
     End Sub
