@@ -301,12 +301,17 @@ Partial Friend Class frmMain
     End Sub
 
     Private Sub mContactProp_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mContactProp.Click, mNoteProp.Click
-        ' Reloads the folder tree of the view.
+        ' The properties of the folder shown, of contacts or of notes; mail folders have none.
+        Dim tree As TreeView
         If Class5.short_116 = 11 Then
-            method_205(True)
+            tree = tvInfo
+        ElseIf Class5.short_116 <= 6 Then
+            tree = tvTreeView
         Else
-            method_51()
+            Exit Sub
         End If
+        If tree.SelectedNode Is Nothing OrElse Not tree.SelectedNode.Name Like "C_*" Then Exit Sub
+        ShowFolderProperties(CInt(Val(tree.SelectedNode.Tag & "")))
     End Sub
 
 #End Region

@@ -27,5 +27,84 @@ Partial Friend Class frmMain
 
 #End Region
 
+#Region "Session and dialogs"
+
+    ' The window is locked: showing it again (another copy's "active" or "search") asks for the
+    ' login first. Nothing locks it yet.
+    Private bool_17 As Boolean
+    ' Runs the IMAP folder sync's progress on the form's thread (Class10_0.Progress, method_278).
+    Private delegate0_0 As Action(Of Short, String()) = Sub(signal As Short, values As String()) method_278(signal, values)
+
+    ''' <summary>
+    ''' Before a dialog reads or changes the data (print, wizard, closing the contacts): the unsaved
+    ''' edit of the item panel is saved or dropped, as the user answers (ExitBindView).
+    ''' </summary>
+    Public Sub method_43()
+        ExitBindView()
+    End Sub
+
+    ''' <summary>
+    ''' Signs in again (the other version's RestartSession): the other windows close, the main
+    ''' window saves its modules and hides, and the login dialog opens; a login shows the main window
+    ''' again on the data of that login, leaving the dialog ends the program. userId is accepted as
+    ''' the callers pass it.
+    ''' </summary>
+    Private Sub method_354(Optional ByVal userId As String = "")
+        On Error Resume Next
+        Dim others As New List(Of Form)
+        For Each openForm As Form In Application.OpenForms
+            If Not openForm Is Me Then others.Add(openForm)
+        Next
+        For Each openForm As Form In others
+            openForm.Close()
+            openForm.Dispose()
+        Next
+        Me.Hide()
+        SaveAndCloseModules()
+        If Not DBLogin() Then
+            Class5.smethod_21(False)
+            Exit Sub
+        End If
+        method_9(True)
+        Me.Show()
+    End Sub
+
+    ''' <summary>
+    ''' The properties of a folder of contacts or notes (frmProp: its note, picture, colour, access
+    ''' and, for contacts, its columns). The folder tree is read again after, and a contact
+    ''' folder's list when its columns changed.
+    ''' </summary>
+    Private Sub ShowFolderProperties(ByVal folderId As Integer)
+        If folderId = 0 Then folderId = 1
+        Dim dialog As New frmProp
+        dialog.Mark = folderId
+        dialog.ShowDialog(Me)
+        Dim changed As Boolean = dialog.changed
+        dialog.Dispose()
+        If Class5.short_116 = 11 Then
+            method_205(True)
+        Else
+            method_51()
+            If changed AndAlso tvTreeView.SelectedNode IsNot Nothing Then method_56(tvTreeView, New TreeViewEventArgs(tvTreeView.SelectedNode))
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' The fields of a contact folder (the Fields menu in the contacts): the folder's properties,
+    ''' where its columns are chosen. The name, path and counts are accepted as the caller passes
+    ''' them.
+    ''' </summary>
+    Private Sub method_104(ByVal folderId As Integer, ByVal folderName As String, ByVal folderPath As String, ByVal count1 As Integer, ByVal count2 As Integer, ByVal showColumns As Boolean)
+        ShowFolderProperties(folderId)
+    End Sub
+
+    ''' <summary>The server folder of an IMAP folder node's name ("folder_account\path"): the path.</summary>
+    Private Function smethod_98(ByVal nodeName As String) As String
+        If Not nodeName Like "folder_*" OrElse InStr(nodeName, "\") = 0 Then Return ""
+        Return Mid(nodeName, InStr(nodeName, "\") + 1)
+    End Function
+
+#End Region
+
 End Class
 End Namespace
