@@ -260,7 +260,7 @@ Partial Friend Class frmMain
                     ' The list is refreshed only when the text changed since the last refresh.
                     ' Keys that do not change the text cause no extra work.
                     If Not (h = Class5.textBox_0.Text) Then
-                        method_139()
+                        Class5.gclass0_0.TranslateIDFind(Class5.textBox_0.Text)
                         h = Class5.textBox_0.Text
                     End If
             End Select
