@@ -106,5 +106,28 @@ Partial Friend Class frmMain
 
 #End Region
 
+#Region "Contact ribbon menu"
+
+    ''' <summary>
+    ''' The mail-merge templates under a ribbon menu item (the contacts' merge menu on the ribbon):
+    ''' the entries of the list menu's merge item (Class5.ModuleMenuEnable), each picking that
+    ''' entry; the item is enabled when there is one.
+    ''' </summary>
+    Private Sub smethod_78(ByVal menuOwner As Divelements.SandRibbon.MenuItem)
+        Class5.ModuleMenuEnable(mTemplateMerge)
+        Dim menu As Divelements.SandRibbon.Menu = CType(menuOwner.Items(0), Divelements.SandRibbon.Menu)
+        menu.Items.Clear()
+        For Each entry As ToolStripItem In mTemplateMerge.DropDownItems
+            Dim item As New Divelements.SandRibbon.MenuItem
+            item.Text = entry.Text
+            item.Tag = entry
+            AddHandler item.Activate, Sub(sender As Object, e As EventArgs) CType(CType(sender, Divelements.SandRibbon.MenuItem).Tag, ToolStripItem).PerformClick()
+            menu.Items.Add(item)
+        Next
+        menuOwner.Enabled = menu.Items.Count > 0
+    End Sub
+
+#End Region
+
 End Class
 End Namespace
