@@ -8,6 +8,8 @@ Partial Friend Class frmMain
     Private ribbonTab_0 As Divelements.SandRibbon.RibbonTab
     ' The window is hidden in the tray.
     Private g_bInTray As Boolean
+    ' The ribbon's button that minimizes and restores it (BTNCloseCalr1_Activate).
+    Private button_51 As Divelements.SandRibbon.Button
 
     ''' <summary>
     ''' Shows a module: up to 6 contacts, 7 calendar, 9 tasks, 11 notes, 13 mail. The outgoing
@@ -16,6 +18,8 @@ Partial Friend Class frmMain
     ''' </summary>
     Public Sub method_15(ByVal view As Short)
         Dim section, tabName As String, tabIndex As Short
+        ' The search box is made before the first module shows.
+        If comboBox_0 Is Nothing Then InitRibbonSearch()
         ' View 0 is never saved on leaving.
         If Class5.short_116 > 0 Then SavePanelSize()
         ' bool_6 forces a full rebuild even when the view is unchanged.
@@ -260,6 +264,35 @@ Partial Friend Class frmMain
         SetStatusText(Class8.smethod_2(30119))
         If Not Class5.gclass0_0 Is Nothing Then Class5.gclass0_0.Focus()
         Class5.smethod_122()
+    End Sub
+
+    ''' <summary>
+    ''' The ribbon's own items that the designer does not make, on its quick access bar: the search
+    ''' box (comboBox_0, whose text box is Class5.textBox_0) with its history, the search button
+    ''' (mnuFSS_Activate) with the popup of the search kinds (popup_20), and the button that
+    ''' minimizes and restores the ribbon (button_51).
+    ''' </summary>
+    Private Sub InitRibbonSearch()
+        comboBox_0 = New Divelements.SandRibbon.ComboBox
+        AddHandler comboBox_0.TextBoxKeyUp, AddressOf comboBox_0_TextBoxKeyUp
+        AddHandler comboBox_0.BeforeDropDown, AddressOf comboBox_0_BeforeDropDown
+        AddHandler comboBox_0.SelectedItemChanged, AddressOf comboBox_0_SelectedItemChanged
+        Class5.textBox_0 = comboBox_0.TextBox
+
+        popup_20 = New Divelements.SandRibbon.Popup
+        AddHandler popup_20.BeforePopup, AddressOf popup_20_BeforePopup
+        Dim searchButton As New Divelements.SandRibbon.Button
+        searchButton.Image = My.Resources.Search16
+        searchButton.PopupWidget = popup_20
+        AddHandler searchButton.Activate, AddressOf mnuFSS_Activate
+
+        button_51 = New Divelements.SandRibbon.Button
+        button_51.Image = IIf(RibMain.Minimized, My.Resources.RibbonDown, My.Resources.RibbonUp)
+        AddHandler button_51.Activate, AddressOf BTNCloseCalr1_Activate
+
+        QuickAccessToolBar_0.Items.Add(comboBox_0)
+        QuickAccessToolBar_0.Items.Add(searchButton)
+        QuickAccessToolBar_0.Items.Add(button_51)
     End Sub
 
 End Class
