@@ -384,7 +384,7 @@ Namespace WinPIM15
 
         Private Shared Function ModuleDB(ByVal moduleId As Integer) As DBDirect
             Select Case moduleId
-                Case 30111 : Return DBDirect.Opened(GetType(DBAppointment))
+                Case 30111, 30114 : Return DBDirect.Opened(GetType(DBAppointment))
                 Case 30115 : Return DBDirect.Opened(GetType(DBTask))
                 Case 30117 : Return DBDirect.Opened(GetType(DBNote))
                 Case 10414 : Return DBDirect.Opened(GetType(DBMail))
