@@ -221,8 +221,8 @@ Partial Friend Class frmMain
         If lvListView.Columns.Count = 0 Then Exit Sub
 
         Class5.smethod_87("ListView", "ViewMode", lvListView.View)
-        Class5.smethod_87("ListView", "ListView", listViewState(1))
-        Class5.smethod_87("ListView", "SortOrder", ListSorter.SortOrder)
+        Class5.smethod_87("ListView", "ListView", object_0(1))
+        Class5.smethod_87("ListView", "SortOrder", lvListView.SortDirection)
 
         Dim index As Short
         For index = 0 To lvListView.Columns.Count - 1
@@ -374,7 +374,7 @@ Partial Friend Class frmMain
         If PanelClient.Tag = "" Then
             ResizeMainControl()
             If Class5.short_116 = 7 Then
-                ArrangeCalendar()
+                RedrawCalendar()
             End If
         End If
     End Sub
@@ -418,7 +418,7 @@ Partial Friend Class frmMain
         Dim itemId As Integer
         Class5.smethod_113(item.Name, itemId)
         If Button_47.Checked And item.ImageKey <> "FOLDER" Then
-            ShowBindWindow(itemId, btnContactCard)
+            ShowBindWindow(itemId, Button_31)
         End If
 
     End Sub
@@ -433,7 +433,7 @@ Partial Friend Class frmMain
 
 
     Private Sub tvTreeView_AfterLabelEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.NodeLabelEditEventArgs) Handles tvTreeView.AfterLabelEdit
-        btnDelete.Enabled = True
+        Button_42.Enabled = True
         Dim newLabel As String = e.Label
         ' An empty label means the edit was cancelled or left unchanged, so nothing is written.
         ' The delete button is still re-enabled.
@@ -449,7 +449,7 @@ Partial Friend Class frmMain
 
     Private Sub tvTreeView_BeforeLabelEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.NodeLabelEditEventArgs) Handles tvTreeView.BeforeLabelEdit
         ' Delete stays disabled while a label is being edited.
-        btnDelete.Enabled = False
+        Button_42.Enabled = False
     End Sub
 
     Private Sub tvTreeView_BeforeSelect(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewCancelEventArgs) Handles tvTreeView.BeforeSelect

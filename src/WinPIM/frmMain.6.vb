@@ -104,7 +104,7 @@ Partial Friend Class frmMain
 
             cnt = 1
 
-            If SortList(Class5.ColumnOrder) = False Then
+            If (UBound(Class5.ColumnOrder) < 0) = False Then
                 For Index = 0 To UBound(Class5.ColumnOrder)
                     Caption = Class5.dbcontact_0.FieldDefineName(Class5.ColumnOrder(Index))
 
@@ -154,7 +154,7 @@ Partial Friend Class frmMain
             DBLogin = .isLogin
 
             If .bRestart Then
-                AppRunning(False)
+                Class5.smethod_21(False)
             End If
             frmLogin.Dispose()
         End With
@@ -175,13 +175,13 @@ Partial Friend Class frmMain
                 Return
         End Select
 
-        If CanModify = False Then
+        If Class5.bool_3 = False Then
             Exit Sub
         End If
 
         ' With full permission and a non-root node selected, this button saves the item being
         ' edited instead of creating a new one.
-        If IsFullPermission AndAlso tvTreeView.SelectedNode.Parent IsNot Nothing Then
+        If Class5.gIsAdmin AndAlso tvTreeView.SelectedNode.Parent IsNot Nothing Then
             SaveEditingItem()
             Exit Sub
         End If
@@ -252,7 +252,7 @@ Partial Friend Class frmMain
         If Class5.short_116 = 11 Then Exit Sub
 
         lvListView.ClearGroup()
-        If Not IsFullPermission Then
+        If Not Class5.gIsAdmin Then
             ' Without full permission, the details view is grouped only while sorted on the first
             ' column.
             lvListView.ShowGroups = lvListView.SortColumn = 0
@@ -263,7 +263,7 @@ Partial Friend Class frmMain
 
     Private Sub Button_45_Activate(sender As Object, e As EventArgs) Handles Button_45.Activate
         lvListView.ClearGroup()
-        If Not IsFullPermission Then
+        If Not Class5.gIsAdmin Then
             lvListView.ShowGroups = True
         End If
         lvListView.View = View.LargeIcon
@@ -274,7 +274,7 @@ Partial Friend Class frmMain
         ' Without full permission, sorting on the first column switches grouping on if the setting
         ' allows it. Any other column switches it off. Both go through the menu handler so its
         ' check mark stays in step.
-        If Not IsFullPermission Then
+        If Not Class5.gIsAdmin Then
             If e.Column = 0 Then
                 If Not MenuItem_71.Checked And Class5.smethod_86("Contact", "ListGroup", True) Then
                     MenuItem_71_Activate(MenuItem_71, Nothing)
@@ -287,7 +287,7 @@ Partial Friend Class frmMain
             End If
         End If
 
-        ColSortList(lvListView, e, lvListView.SortColumn)
+        method_208(lvListView, e, lvListView.SortColumn)
     End Sub
 
     Private Sub lvListView_ItemDrag(sender As Object, e As System.Windows.Forms.ItemDragEventArgs) Handles lvListView.ItemDrag
@@ -349,7 +349,7 @@ Partial Friend Class frmMain
     End Sub
 
     Public Sub ShowSaveChangeControl()
-        If CanModify = False Then Exit Sub
+        If Class5.bool_3 = False Then Exit Sub
         ' The save and cancel controls are shown once, when the first change arrives, and stay
         ' visible until saved or cancelled.
         If Not RibbonChunk_4.Visible Then
@@ -440,7 +440,7 @@ Partial Friend Class frmMain
                     nodeV = StripCount(tvTreeView.SelectedNode.FullPath).Substring(StripCount(tvTreeView.Nodes("C_0").Text).Length + 1)
                 End If
 
-                Class5.dbcontact_0.Show(contactPointer, False, nodeV, CStr(IIf(tvTreeView.SelectedNode.Name = "search", SearchDBContactCMD, "")))
+                Class5.dbcontact_0.Show(contactPointer, False, nodeV, CStr(IIf(tvTreeView.SelectedNode.Name = "search", Class5.string_32, "")))
 
             End If
         End If
@@ -507,7 +507,7 @@ Partial Friend Class frmMain
 
         searchCmd = ""
         If Class5.short_116 < 7 Then
-            If tvTreeView.SelectedNode.Name = "search" Then searchCmd = SearchDBContactCMD
+            If tvTreeView.SelectedNode.Name = "search" Then searchCmd = Class5.string_32
         End If
 
         Class5.dbcontact_0.Show(Pointer, False, "", searchCmd)
@@ -516,7 +516,7 @@ Partial Friend Class frmMain
     Private Sub mContactDel_Click(sender As Object, e As EventArgs) Handles mContactDel.Click
         Dim Pointer As String
 
-        UpdateFocusedItem()
+        ExitBindView()
 
         Dim pointerString As String
 
@@ -604,7 +604,7 @@ Partial Friend Class frmMain
 
                         ' This adds one to the count on the folder named in the first record and
                         ' one on the root, instead of doing a full recount.
-                        If Not IsFullPermission Then
+                        If Not Class5.gIsAdmin Then
                             cnt = Split(argument, vbTab)
                             TreeNodeText(tvTreeView.Nodes.Find("C_" & cnt(1), True)(0), 1)
                             TreeNodeText(tvTreeView.Nodes("C_0"), 1)
@@ -645,9 +645,9 @@ Partial Friend Class frmMain
             values = Split(aString(cnt), vbTab)
             If CDbl(values(1)) = cid Or flag Then
                 If values.Length <= 2 Then
-                    AppendText(GetTreeCount, values(0), ",", False)
+                    Class5.smethod_47(GetTreeCount, values(0), ",", False)
                 ElseIf Val(values(2)) <> 9 Then
-                    AppendText(GetTreeCount, values(0), ",", False)
+                    Class5.smethod_47(GetTreeCount, values(0), ",", False)
                 End If
             End If
         Next cnt
@@ -668,7 +668,7 @@ Partial Friend Class frmMain
             values = Split(aString(cnt), vbTab)
             If values.Length > 2 Then
                 If Val(values(2)) = 9 Then
-                    AppendText(GetTreeCountIsRecylebin, values(0), ",", False)
+                    Class5.smethod_47(GetTreeCountIsRecylebin, values(0), ",", False)
                 End If
             End If
         Next cnt
@@ -730,7 +730,7 @@ Partial Friend Class frmMain
                 End If
             End If
         Next
-        TMRLIST()
+        BackSeachToComm()
         lvListView.EndUpdate()
         Class5.class12_0.ShowSelectedItems()
     End Sub
@@ -759,8 +759,8 @@ Partial Friend Class frmMain
 
         If Class5.short_116 = 7 Then
             aPointer = int_14
-        ElseIf GetListSelectedItem(Class5.gclass0_0) IsNot Nothing Then
-            Class5.smethod_113(GetListSelectedItem(Class5.gclass0_0).Name, aPointer)
+        ElseIf Class5.gclass0_0.FocusedItem IsNot Nothing Then
+            Class5.smethod_113(Class5.gclass0_0.FocusedItem.Name, aPointer)
 
         End If
 

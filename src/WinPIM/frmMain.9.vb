@@ -151,7 +151,7 @@ Partial Class frmMain
     Private Sub BackSeachToComm()
         Dim lvTag As ListViewItem
 
-        lvTag = GetListViewTag(lvListView)
+        lvTag = lvListView.FocusedItem
         If lvTag Is Nothing Then
             If Button_47.Checked Then
                 Class5.dbcontact_0.BindWindowsChangeView(-1)
@@ -193,9 +193,9 @@ Partial Class frmMain
 
         Select Case Class5.short_116
             Case Is <= 6
-                ClearAllListView()
+                lvListView.Items.Clear()
 
-                sCondt = GetSearchCondt(30110, Class5.string_32, "")
+                sCondt = Class5.common_0.InAllFields(30110, Class5.string_32, "")
 
                 If tvTreeView.Nodes.ContainsKey("search") Then
                     searchNode = tvTreeView.Nodes("search")
@@ -261,7 +261,7 @@ Partial Class frmMain
                         ' The database object goes through tmp and is assigned back after the
                         ' call, so MailDB holds whatever the call leaves in that reference.
                         tmp = Class5.dbmail_0
-                        GetAllSubNodeValue(tmp, oldParent, sAddErrFlag)
+                        Class5.GetCategoryIds(tmp, oldParent, sAddErrFlag)
                         Class5.dbmail_0 = tmp
                     End If
                     sIds = Class5.dbmail_0.Query("select ROWID from main where Parent in (" & sAddErrFlag & ")")
@@ -275,10 +275,10 @@ Partial Class frmMain
                 End If
 
                 ' A mail matches if its body contains the text or the header condition matches.
-                Class5.class9_0.ShowData(sCondt & " and (ROWID in ('" & Replace(sIds, Chr(0), "','") & "') or (" & GetSearchCondt(10414, Class5.string_32, "") & "))")
+                Class5.class9_0.ShowData(sCondt & " and (ROWID in ('" & Replace(sIds, Chr(0), "','") & "') or (" & Class5.common_0.InAllFields(10414, Class5.string_32, "") & "))")
 
                 If lvMail.Items.Count = 0 Then
-                    ShowErrorNavigateHTML("nomail.htm")
+                    ShowNoItem("nomail.htm")
                 Else
                     Ltmp = lvMail
                     tmp = 0
@@ -316,24 +316,24 @@ Partial Class frmMain
                         sNoteParents = "'" & oldParent & "'"
                     Else
                         tmp = Class5.dbnote_0
-                        GetAllSubNodeValue(tmp, oldParent, sNoteParents)
+                        Class5.GetCategoryIds(tmp, oldParent, sNoteParents)
                         Class5.dbnote_0 = tmp
                     End If
-                    ShowNote(GetSearchCondt(30117, Class5.string_32, "") & " and Parent in (" & sNoteParents & ")", 0, True)
+                    method_127(Class5.common_0.InAllFields(30117, Class5.string_32, "") & " and Parent in (" & sNoteParents & ")", 0, True)
                 Else
-                    ShowNote(GetSearchCondt(30117, Class5.string_32, ""), 0, True)
+                    method_127(Class5.common_0.InAllFields(30117, Class5.string_32, ""), 0, True)
                 End If
 
                 If lvInfo.Items.Count = 0 Then
-                    ShowErrorNavigateHTML("nonote.htm")
+                    ShowNoItem("nonote.htm")
                 Else
                     lvInfo.Items(0).Selected = True
                     ShowSelectedInfo(lvInfo.Items(0), False)
                 End If
 
             Case 9
-                Dim sTaskCondt As String = GetSearchCondt(30115, Class5.string_32, "")
-                GetAllSubNodeValue(0, sTaskIds, False, Nothing)
+                Dim sTaskCondt As String = Class5.common_0.InAllFields(30115, Class5.string_32, "")
+                Class5.GetChildFolders(0, sTaskIds, False, Nothing)
                 If sTaskIds <> "" Then
                     sTaskCondt = sTaskCondt & " and Parent in (" & sTaskIds & ")"
                 End If
@@ -351,12 +351,12 @@ Partial Class frmMain
                     .Columns(1).Width = (.Width - .Columns(0).Width) * 2 / 3
                 End With
                 Ltmp = lvTime
-                InitListView(Ltmp)
+                Class5.smethod_43(Ltmp)
                 lvTime.Dock = DockStyle.Fill
                 lvTime.Visible = True
                 lvTime.BringToFront()
 
-                Class5.class6_0.LoadAppointments(GetSearchCondt(30114, Class5.string_32, ""))
+                Class5.class6_0.LoadAppointments(Class5.common_0.InAllFields(30114, Class5.string_32, ""))
         End Select
 
         Class5.gclass0_0.BackColor = System.Drawing.ColorTranslator.FromOle(&HFFFFFF)
@@ -487,7 +487,7 @@ Partial Class frmMain
             ' Outside the notes module the note is taken from int_15, and it is removed from view
             ' only if the delete succeeds.
             If Class5.class13_0.Delete(int_15, -1, "") Then
-                Removenote()
+                RedrawCalendar()
             End If
         End If
     End Sub
