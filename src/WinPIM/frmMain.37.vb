@@ -129,5 +129,85 @@ Partial Friend Class frmMain
 
 #End Region
 
+#Region "List and tree helpers"
+
+    ''' <summary>
+    ''' The contact tree's node to go on with: with no node the selected one; else, after that node
+    ''' goes, its next sibling, else the one before it, else its parent.
+    ''' </summary>
+    Private Function GetTreeViewSelectNode(ByVal node As TreeNode) As TreeNode
+        If node Is Nothing Then Return tvTreeView.SelectedNode
+        If node.NextNode IsNot Nothing Then Return node.NextNode
+        If node.PrevNode IsNot Nothing Then Return node.PrevNode
+        Return node.Parent
+    End Function
+
+    ''' <summary>
+    ''' The rows selected in the contact list: the contacts' ids, the names of the rows that only
+    ''' link a contact into the folder ("C_folder_id", for ContactManager.RemoveLinked), and the text
+    ''' that names them in the delete question (the first one's name, "..." when there are more).
+    ''' </summary>
+    Private Sub GetListViewSelectNode(ByVal list As ListView, ByRef ids As String, ByRef linked As String, ByRef caption As String)
+        ids = ""
+        linked = ""
+        caption = ""
+        For Each item As ListViewItem In list.SelectedItems
+            If IsSubItem(item) Then
+                Class5.smethod_47(linked, item.Name, ",", False)
+            Else
+                Dim id As Integer
+                Class5.smethod_113(item.Name, id)
+                Class5.smethod_47(ids, CStr(id), ",", False)
+            End If
+            If caption = "" Then
+                caption = item.Text
+            ElseIf Not caption.EndsWith(", ...") Then
+                caption &= ", ..."
+            End If
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' The rows selected in the note list: the notes' ids (a row that links a note into the folder,
+    ''' "C_id_folder", stands for its note), no folders (the note list holds none), and the text
+    ''' that names them in the delete question (the first one's subject, "..." when there are
+    ''' more).
+    ''' </summary>
+    Private Sub GetSelectedNoteIds(ByVal list As ListView, ByRef ids As String, ByRef folders As String, ByRef caption As String)
+        ids = ""
+        folders = ""
+        caption = ""
+        For Each item As ListViewItem In list.SelectedItems
+            Dim parts() As String = Split(item.Name, "_")
+            If parts.Length < 2 Then Continue For
+            Class5.smethod_47(ids, CStr(CInt(Val(parts(1)))), ",", True)
+            If caption = "" Then
+                caption = item.Text
+            ElseIf Not caption.EndsWith(", ...") Then
+                caption &= ", ..."
+            End If
+        Next
+    End Sub
+
+    ''' <summary>A contact deleted from the calendar or the task list leaves it: the calendar is drawn again, the task list read again.</summary>
+    Private Sub ClearEditContact()
+        If Class5.short_116 = 7 Then
+            RedrawCalendar()
+        Else
+            method_203()
+        End If
+    End Sub
+
+    ''' <summary>A folder name being edited in the contact tree is ended and kept (True); False when no name is being edited.</summary>
+    Private Function SaveEditingItem() As Boolean
+        If tvTreeView.SelectedNode IsNot Nothing AndAlso tvTreeView.SelectedNode.IsEditing Then
+            tvTreeView.SelectedNode.EndEdit(False)
+            Return True
+        End If
+        Return False
+    End Function
+
+#End Region
+
 End Class
 End Namespace
