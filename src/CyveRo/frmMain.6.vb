@@ -22,7 +22,7 @@ Partial Friend Class frmMain
         End If
         ' Re-reads the stored value, default 1, so the check mark follows the setting each time
         ' the popup opens.
-        MenuItem_62.Checked = ReadSettingValue("Setting", "RecycleConfirm", 1)
+        MenuItem_62.Checked = WinPIM.Class5.smethod_86("Setting", "RecycleConfirm", 1)
     End Sub
     Private Sub MenuItem_66_Activate(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem_66.Activate
         WinPIM.Class5.dbcontact_0.NewWindow(False, "", "", False, 1, "", "", False)
@@ -161,7 +161,7 @@ Partial Friend Class frmMain
     Private Sub dbMail_StatusChanged(ByVal sValue As String) Handles DBMail_0.StatusTextChanged
         '用于邮件列表显示发送、接收等信息
         If sValue = "" Then
-            SetStatusText(Class8.smethod_1(30131, CStr(gridMail.Items.Count), CStr(gridMail.GetSelectedCount), ""))
+            SetStatusText(Class8.smethod_1(30131, CStr(lvMail.Items.Count), CStr(lvMail.GetNativeMessageResult()), ""))
         Else
             SetStatusText(sValue)
         End If
@@ -400,7 +400,7 @@ Partial Friend Class frmMain
         If e.Cancelled Then Exit Sub
         Label_2.Visible = False
         If WinPIM.Class5.short_116 = 13 Then Exit Sub
-        RefreshView()
+        method_203()
     End Sub
 
 #End Region
@@ -471,7 +471,7 @@ Partial Friend Class frmMain
         For iSerial = 0 To UBound(sContacts)
             ' Fields within a row are separated by Chr(1).
             sContactsName = Split(sContacts(iSerial), Chr(1))
-            sContactName = oContactFormat.GetDisplayName(sContactsName(1), sContactsName(2))
+            sContactName = WinPIM.Class5.class12_0.ComposeDisplayName(sContactsName(1), sContactsName(2))
             aMailItem = mnuParent.DropDownItems.Add(Class8.smethod_1(30430, sContactName, "", ""))
             ' The name prefix ("open", "mailto", "qq") tells doContactClick which action to take.
             ' The Tag carries the ROWID, the addresses or the QQ number.
@@ -542,12 +542,12 @@ Partial Friend Class frmMain
         Dim iDBID As Integer
         ' In view 11 the UID comes from the focused item's Name; otherwise int_15 is used.
         If WinPIM.Class5.short_116 = 11 Then
-            GetUid(lvInfo.FocusedItem.Name, iDBID)
+            WinPIM.Class5.smethod_113(lvInfo.FocusedItem.Name, iDBID)
         Else
             iDBID = int_15
 
         End If
-        WinPIM.Class5.dbnote_0.WaitUid(iDBID)
+        WinPIM.Class5.dbnote_0.SetPointer(CStr(iDBID))
         doContactList(mNoteContacts, WinPIM.Class5.dbnote_0.GetField(22))
     End Sub
 End Class
