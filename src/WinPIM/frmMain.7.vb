@@ -336,16 +336,16 @@ Partial Friend Class frmMain
 				' info box instead.
 				If tvInfo.SelectedNode.Name Like "C_*" Then
 				Else
-					MsgBox(Class8.smethod_2(30116) & Class8.smethod_2(30194) & vbCrLf & vbCrLf & Class8.smethod_1(30195, Class8.smethod_2(30200), "", "") & tvInfo.SelectedNode.Text & vbCrLf & Class8.smethod_2(30197) & dbNote.GetInfo("WinPIMInfo", "Version", ""), MsgBoxStyle.Information)
+					MsgBox(Class8.smethod_2(30116) & Class8.smethod_2(30194) & vbCrLf & vbCrLf & Class8.smethod_1(30195, Class8.smethod_2(30200), "", "") & tvInfo.SelectedNode.Text & vbCrLf & Class8.smethod_2(30197) & Class5.dbnote_0.GetInfo("WinPIMInfo", "Version", ""), MsgBoxStyle.Information)
 					Exit Sub
 				End If
 				With tvInfo.SelectedNode
 					If .Tag <> "" Then
 						If IsNumeric(.Tag) Then
-							dbNote.GetGroupInfo(CInt(.Tag), nTotal, nUnread, .Tag <> 1)
+							Class5.dbnote_0.GetGroupInfo(CInt(.Tag), nTotal, nUnread, .Tag <> 1)
 							' Group 1 never reports unread items.
 							If .Tag = 1 Then nUnread = 0
-							ShowGroupStatus(CInt(.Tag), StripCount(.Text), StripCount(.FullPath), nUnread, nTotal, False)
+							method_104(CInt(.Tag), StripCount(.Text), StripCount(.FullPath), nUnread, nTotal, False)
 						End If
 					End If
 				End With
@@ -353,9 +353,9 @@ Partial Friend Class frmMain
 				With tvTreeView.SelectedNode
 					If .Tag <> "" Then
 						If IsNumeric(.Tag) Then
-							dbContact.GetGroupInfo(CInt(.Tag), nTotal, nUnread, .Tag <> 1)
+							Class5.dbcontact_0.GetGroupInfo(CInt(.Tag), nTotal, nUnread, .Tag <> 1)
 							If .Tag = 1 Then nUnread = 0
-							ShowGroupStatus(CInt(.Tag), StripCount(.Text), StripCount(.FullPath), nUnread, nTotal, False)
+							method_104(CInt(.Tag), StripCount(.Text), StripCount(.FullPath), nUnread, nTotal, False)
 						End If
 					End If
 				End With
@@ -418,13 +418,13 @@ Partial Friend Class frmMain
 						' The folder name is appended only when txtGroup holds no path yet.
 						If InStr(.txtGroup.Text, "\") Then
 						Else
-							.txtGroup.Text = .txtGroup.Text & "\" & cMail.FolderName(tvMail.SelectedNode.Text)
+							.txtGroup.Text = .txtGroup.Text & "\" & StripCount(tvMail.SelectedNode.Text)
 						End If
 						.txtGroup.Tag = tvMail.SelectedNode.Tag
 					End If
 				Case Else
 					.TabStrip.SelectedIndex = 0
-					oNode = GetContactGroupNode(Nothing)
+					oNode = GetTreeViewSelectNode(Nothing)
 					' Recent and search nodes are replaced by the root node "C_0", which must
 					' exist in tvTreeView.
 					If oNode.Name = "Recent" Or oNode.Name = "search" Then
