@@ -301,17 +301,9 @@ Partial Friend Class frmMain
     End Sub
 
     Private Sub mContactProp_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mContactProp.Click, mNoteProp.Click
-        ' The properties of the folder shown, of contacts or of notes; mail folders have none.
-        Dim tree As TreeView
-        If Class5.short_116 = 11 Then
-            tree = tvInfo
-        ElseIf Class5.short_116 <= 6 Then
-            tree = tvTreeView
-        Else
-            Exit Sub
-        End If
-        If tree.SelectedNode Is Nothing OrElse Not tree.SelectedNode.Name Like "C_*" Then Exit Sub
-        ShowFolderProperties(CInt(Val(tree.SelectedNode.Tag & "")))
+        ' The properties of the folder shown, of contacts or of notes, with its counts
+        ' (UpdateGroupStatus); mail folders have none.
+        If Class5.short_116 = 11 Or Class5.short_116 <= 6 Then UpdateGroupStatus()
     End Sub
 
 #End Region

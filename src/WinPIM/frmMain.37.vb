@@ -71,13 +71,22 @@ Partial Friend Class frmMain
 
     ''' <summary>
     ''' The properties of a folder of contacts or notes (frmProp: its note, picture, colour, access
-    ''' and, for contacts, its columns). The folder tree is read again after, and a contact
-    ''' folder's list when its columns changed.
+    ''' and, for contacts, its columns), its name as the title, its path and its item count (the
+    ''' unread ones in brackets) at the top; with showColumns it opens on the columns. The folder
+    ''' tree is read again after, and a contact folder's list when its columns changed.
     ''' </summary>
-    Private Sub ShowFolderProperties(ByVal folderId As Integer)
+    Private Sub ShowFolderProperties(ByVal folderId As Integer, Optional ByVal folderName As String = "", Optional ByVal folderPath As String = "", Optional ByVal unread As Integer = 0, Optional ByVal total As Integer = -1, Optional ByVal showColumns As Boolean = False)
         If folderId = 0 Then folderId = 1
         Dim dialog As New frmProp
         dialog.Mark = folderId
+        If folderName <> "" Then dialog.Text = folderName
+        dialog.lblLocation.Text = folderPath
+        If total >= 0 Then
+            dialog.lblInclude.Text = CStr(total) & IIf(unread > 0, " (" & unread & ")", "")
+        Else
+            dialog.lblInclude.Text = ""
+        End If
+        If showColumns And Class5.short_116 <> 11 Then dialog.tsTabStrip.SelectedIndex = 2
         dialog.ShowDialog(Me)
         Dim changed As Boolean = dialog.changed
         dialog.Dispose()
@@ -90,12 +99,12 @@ Partial Friend Class frmMain
     End Sub
 
     ''' <summary>
-    ''' The fields of a contact folder (the Fields menu in the contacts): the folder's properties,
-    ''' where its columns are chosen. The name, path and counts are accepted as the caller passes
-    ''' them.
+    ''' A folder's properties with its counts (the other version's PopUpGroup; UpdateGroupStatus's
+    ''' ShowGroupStatus): name, path, unread and total items; with showColumns on the columns (the
+    ''' contacts' Fields menu).
     ''' </summary>
-    Private Sub method_104(ByVal folderId As Integer, ByVal folderName As String, ByVal folderPath As String, ByVal count1 As Integer, ByVal count2 As Integer, ByVal showColumns As Boolean)
-        ShowFolderProperties(folderId)
+    Private Sub method_104(ByVal folderId As Integer, ByVal folderName As String, ByVal folderPath As String, ByVal unread As Integer, ByVal total As Integer, ByVal showColumns As Boolean)
+        ShowFolderProperties(folderId, folderName, folderPath, unread, total, showColumns)
     End Sub
 
     ''' <summary>The server folder of an IMAP folder node's name ("folder_account\path"): the path.</summary>
