@@ -182,7 +182,7 @@ Partial Friend Class frmMain
 		
 		Dim sTo As String
 		Dim sNumbers As String
-		sTo = cContact.stripnumbers(Class5.dbcontact_0.GetField(WinPIM15.DBContact.ContactFields.e_FullName), Class5.dbcontact_0.GetField(WinPIM15.DBContact.ContactFields.e_Company))
+		sTo = Class5.class12_0.ComposeDisplayName(Class5.dbcontact_0.GetField(WinPIM15.DBContact.ContactFields.e_FullName), Class5.dbcontact_0.GetField(WinPIM15.DBContact.ContactFields.e_Company))
 		
 		' Builds "Name<number>" entries joined by commas, e.g. "Ann<123>,Ann<456>".
 		If Class5.dbcontact_0.GetField(WinPIM15.DBContact.ContactFields.e_BizPhone) <> "" Then sNumbers = sTo & "<" & Class5.dbcontact_0.GetField(WinPIM15.DBContact.ContactFields.e_BizPhone) & ">"
@@ -201,7 +201,7 @@ Partial Friend Class frmMain
 		Dim sCMD As String
 		
 		' When ExecExternal handles the send, the external messenger is not started.
-		If ExecExternal("send" & Chr(1) & sNumbers, 1) Then Exit Sub
+		If Class5.dbsms.NewSMS(sNumbers, False) IsNot Nothing Then Exit Sub
 		
 		sCMD = "-f" & gsMailAddress & vbTab & "-u" & gsMailName & vbTab & "-p" & CheckPassword(gsMailPassword) & vbTab & "-d" & sNumbers
 		' Spaces are replaced by "&nbsp" so values keep together on the Shell command line; the
@@ -221,13 +221,13 @@ Partial Friend Class frmMain
 		Dim asplit() As String
 		Dim i As Short
 		
-		If bAction Then
+		If Class5.bool_14 Then
 			slist = frmFinder.lvReport
 		Else
 			slist = lvListView
 		End If
 		
-		sReturn = getListView(slist)
+		sReturn = Class5.smethod_49(slist)
 		If sReturn <> "" Then
 			' Each ROWID is quoted, e.g. "3,7" becomes "'3','7'".
 			sReturn = "'" & Replace(sReturn, ",", "','") & "'"
