@@ -232,5 +232,28 @@ Partial Friend Class frmMain
 
 #End Region
 
+#Region "Called by other forms"
+
+    ''' <summary>After an import brought contact groups (frmWizard): the contact folder tree is built again with its counts.</summary>
+    Public Sub cmdRefresh1_Click()
+        method_51()
+    End Sub
+
+    ''' <summary>
+    ''' An IMAP account the options list (frmOption): when the mail tree is built, the account's
+    ''' node shows its server folders (method_26); an account not in the tree yet makes the tree
+    ''' again (method_22).
+    ''' </summary>
+    Public Sub ShowaMail(ByVal account As Integer, ByVal selectKey As String)
+        If tvMail.Nodes.Count = 0 Then Exit Sub
+        If tvMail.Nodes.ContainsKey("folder_" & account) Then
+            method_26(CShort(account), selectKey)
+        Else
+            method_22()
+        End If
+    End Sub
+
+#End Region
+
 End Class
 End Namespace
