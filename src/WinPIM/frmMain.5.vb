@@ -326,9 +326,9 @@ Partial Friend Class frmMain
 
     Private Sub CopyDefaultFile(ByVal fileName As String)
         ' An existing user copy is never overwritten. A missing default file is a no-op.
-        If Class5.FolderExists((UserDataPath & fileName)) = True Then Exit Sub
-        If Class5.FolderExists((Class5.string_2 & fileName)) = False Then Exit Sub
-        My.Computer.FileSystem.CopyFile(Class5.string_2 & fileName, UserDataPath & fileName)
+        If Class5.smethod_5((Class5.string_2 & fileName)) = True Then Exit Sub
+        If Class5.smethod_5((Class5.string_29 & fileName)) = False Then Exit Sub
+        My.Computer.FileSystem.CopyFile(Class5.string_29 & fileName, Class5.string_2 & fileName)
     End Sub
 
     Private Function ForwardToRunningInstance() As Boolean

@@ -203,7 +203,7 @@ Partial Friend Class frmMain
 		' When ExecExternal handles the send, the external messenger is not started.
 		If Class5.dbsms.NewSMS(sNumbers, False) IsNot Nothing Then Exit Sub
 		
-		sCMD = "-f" & gsMailAddress & vbTab & "-u" & gsMailName & vbTab & "-p" & CheckPassword(gsMailPassword) & vbTab & "-d" & sNumbers
+		sCMD = "-f" & Class5.smethod_86("Setting", "Sync_Net_User", "") & vbTab & "-u" & Class5.string_4 & vbTab & "-p" & Class5.StringDecode(Class5.smethod_86("Setting", "Sync_Net_PWD", "")) & vbTab & "-d" & sNumbers
 		' Spaces are replaced by "&nbsp" so values keep together on the Shell command line; the
 		' arguments themselves are split by tabs.
 		sCMD = Replace(sCMD, " ", "&nbsp")
