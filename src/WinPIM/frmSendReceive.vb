@@ -1290,7 +1290,7 @@ lbl_ERROR:
 		End If
 	End Sub
 
-    Private Sub ReceiveAll(ByVal iMode As Integer)
+    Private Sub ReceiveAll(ByVal iMode As Object)
 
         On Error Resume Next
         For i As Short = 0 To UBound(aAccounts)
