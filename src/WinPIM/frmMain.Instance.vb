@@ -22,7 +22,7 @@ Namespace WinPIM
             If target Is Nothing Then Return 0
             Select Case wMsg
                 Case 13
-                    lParam = Left(target.Text, Math.Max(wParam - 1, 0))
+                    lParam = Strings.Left(target.Text, Math.Max(wParam - 1, 0))
                     Return Len(lParam)
                 Case 12
                     target.Text = lParam
@@ -33,7 +33,7 @@ Namespace WinPIM
 
         Private Function TrimNulls(ByVal text As String) As String
             Dim cut As Integer = InStr(text, vbNullChar)
-            If cut > 0 Then Return Left(text, cut - 1)
+            If cut > 0 Then Return Strings.Left(text, cut - 1)
             Return text
         End Function
     End Class
