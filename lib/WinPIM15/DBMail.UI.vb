@@ -95,7 +95,7 @@ Namespace WinPIM15
         Friend Function HeadText(ByVal message As String) As String
             Dim lines As New List(Of String)
             Dim names() As String = {"from", "to", "cc", "date", "subject"}
-            Dim fields() As Integer = {2, 3, 4, 6, 1}
+            Dim fields() As Integer = {1, 2, 3, 10, 5}
             For i As Integer = 0 To 4
                 Dim value As String = HeaderOf(message, names(i))
                 If value <> "" Then lines.Add(FieldDefineName(fields(i)) & ": " & value)
@@ -217,7 +217,7 @@ Namespace WinPIM15
             args = args & ""
             Dim mailto As Boolean = args.StartsWith("mailto:", StringComparison.OrdinalIgnoreCase)
             If mailto Then
-                w.Value(3) = Uri.UnescapeDataString(Split(args.Substring(7), "?")(0))
+                w.Value(2) = Uri.UnescapeDataString(Split(args.Substring(7), "?")(0))
                 args = If(args.Contains("?"), args.Substring(args.IndexOf("?") + 1), "")
             End If
             Dim start, finish As Date
@@ -227,10 +227,10 @@ Namespace WinPIM15
                 Dim value As String = pair.Substring(cut + 1)
                 If mailto Then value = Uri.UnescapeDataString(value)
                 Select Case pair.Substring(0, cut).ToLower()
-                    Case "to" : w.Value(3) = value
-                    Case "cc" : w.Value(4) = value
-                    Case "bcc" : w.Value(5) = value
-                    Case "subject" : w.Value(1) = value
+                    Case "to" : w.Value(2) = value
+                    Case "cc" : w.Value(3) = value
+                    Case "bcc" : w.Value(4) = value
+                    Case "subject" : w.Value(5) = value
                     Case "body" : w.Body.Text = value
                     Case "attach" : w.AddAttachments(Split(value, ChrW(0)))
                     Case "start" : start = CDate(value)
@@ -284,19 +284,19 @@ Namespace WinPIM15
             Dim h = Function(name As String) HeaderOf(message, name)
             Dim w As New MailWindow(Me, 0, True) With {.Original = id, .OriginalFlag = If(forward, 2, 1)}
             Dim prefix As String = If(forward, "Fw: ", "Re: ")
-            w.Value(1) = If(h("subject").StartsWith(prefix.Trim(), StringComparison.OrdinalIgnoreCase), h("subject"), prefix & h("subject"))
+            w.Value(5) = If(h("subject").StartsWith(prefix.Trim(), StringComparison.OrdinalIgnoreCase), h("subject"), prefix & h("subject"))
             If forward Then
                 w.AddAttachments(SaveParts(message))
             Else
-                w.Value(3) = If(h("reply-to") <> "", h("reply-to"), h("from"))
+                w.Value(2) = If(h("reply-to") <> "", h("reply-to"), h("from"))
                 If all Then
                     Dim own As String = LCase(String.Join(";", AccountAddresses()))
                     Dim others As New List(Of String)
                     For Each entry As String In (h("to") & "," & h("cc")).Split(","c, ";"c)
                         Dim address As String = Regex.Match(entry, "[\w.+-]+@[\w.-]+").Value
-                        If address <> "" AndAlso Not own.Contains(LCase(address)) AndAlso Not LCase(CStr(w.Value(3))).Contains(LCase(address)) Then others.Add(entry.Trim())
+                        If address <> "" AndAlso Not own.Contains(LCase(address)) AndAlso Not LCase(CStr(w.Value(2))).Contains(LCase(address)) Then others.Add(entry.Trim())
                     Next
-                    w.Value(4) = String.Join("; ", others)
+                    w.Value(3) = String.Join("; ", others)
                 End If
             End If
             Dim quoted As New StringBuilder(vbCrLf & vbCrLf & h("date") & ", " & h("from") & ":" & vbCrLf)

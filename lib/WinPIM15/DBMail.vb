@@ -11,55 +11,55 @@ Namespace WinPIM15
     Partial Public Class DBMail
         Inherits DBDirect
 
-        ''' <summary>Column positions of main in mail_index.wpx, under every name the callers use.</summary>
+        ''' <summary>Column positions of main in mail_index.wpx (the numbers of the mail list's fields and the rule codes), under every name the callers use.</summary>
         Public Enum EMailFields
-            Subject = 1
-            mail_Subject = 1
-            From = 2
-            FromAddress = 14
-            Sender = 2
-            efFolder = 2
-            mail_From = 2
-            mail_To = 3
-            mail_CC = 4
-            efReceivedDate = 6
-            mail_ReceivedTimeString = 6
-            efSize = 7
-            mail_Length = 7
-            efUnRead = 8
-            NotRead = 8
-            mail_UnRead = 8
-            Attachments = 9
-            efFlags = 10
-            Forward_Replied = 10
-            mail_Status = 10
-            Priority = 11
+            From = 1
+            Sender = 1
+            efFolder = 1
+            mail_From = 1
+            mail_To = 2
+            mail_CC = 3
+            Subject = 5
+            mail_Subject = 5
+            efFlags = 6
+            Forward_Replied = 6
+            mail_Status = 6
+            FromAddress = 7
+            efPOP3Status = 7
+            mail_Account = 7
+            Mailbox = 7
+            Attachments = 8
+            Priority = 9
+            efReceivedDate = 10
+            mail_ReceivedTimeString = 10
+            efSize = 11
+            mail_Length = 11
             Folder = 12
             efAccount = 12
             CodePage = 13
             ItemType = 13
             mail_AccountType = 13
-            efPOP3Status = 14
-            mail_Account = 14
-            Mailbox = 14
+            efUnRead = 14
+            NotRead = 14
+            mail_UnRead = 14
             LibraryName = 15
             mail_Folder = 15
-            mail_UniqueID = 16
-            efFolder2 = 17
-            Style = 17
-            Categories = 18
-            FlagDate = 19
-            TaskDate = 19
-            Flag = 20
-            FlagStatus = 20
-            Status = 20
-            efDelivery_Report = 22
-            mail_PicsList = 23
-            mail_Struct = 24
-            Modifier = 24
-            CreateTime = 25
-            ModifyTime = 26
-            ReadAccess = 27
+            FlagDate = 16
+            TaskDate = 16
+            Flag = 17
+            FlagStatus = 17
+            Status = 17
+            efFolder2 = 18
+            Style = 18
+            efDelivery_Report = 19
+            Categories = 20
+            ModifyTime = 22
+            CreateTime = 23
+            mail_PicsList = 24
+            mail_Struct = 25
+            Modifier = 25
+            ReadAccess = 26
+            mail_UniqueID = 28
         End Enum
 
         ''' <summary>The standard folders.</summary>
@@ -78,8 +78,8 @@ Namespace WinPIM15
 
         Protected Overrides ReadOnly Property Layout As String
             Get
-                Return "Subject MailFrom MailTo CC BCC Received:D Size:I UnRead:I Attachments Status:I Priority:I Parent:I Type:I Account Folder UID " &
-                    "Style:I Categories TaskDate:D TaskTag:I Note URL Creator Modifier CREATETIME:D MODIFYTIME:D ReadAccess ModifyAccess DeletedTime:D"
+                Return "MailFrom MailTo CC BCC Subject Status:I Account Attachments Priority:I Received:D Size:I Parent:I Type:I UnRead:I Folder " &
+                    "TaskDate:D TaskTag:I Style:I URL Categories Note MODIFYTIME:D CREATETIME:D Creator Modifier ReadAccess ModifyAccess UID DeletedTime:D"
             End Get
         End Property
 

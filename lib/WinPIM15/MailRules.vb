@@ -3,10 +3,9 @@ Namespace WinPIM15
     ''' The mail rules of the user (the object the program holds as oMailRules), as the rules
     ''' dialog (frmRule) stores them in the user's settings: Mail\Rule&lt;n&gt; is the name, then
     ''' "code,value" for each condition and action, all tab-separated; a removed rule is "//".
-    ''' Conditions, all of which must hold (a code is the mail column that the same caption names
-    ''' in the mail lists): 1 the sender, 5 the subject, 2 the recipients, 3 the copy recipients
-    ''' contain the value (case aside); 11 the mail is larger than the value in KB; 8 the mail has
-    ''' attachments. Actions: move and copy (the value is the UID of the target folder: one of the
+    ''' Conditions, all of which must hold (a code is the mail column, as EMailFields numbers it):
+    ''' 1 the sender, 5 the subject, 2 the recipients, 3 the copy recipients contain the value
+    ''' (case aside); 11 the mail is larger than the value in KB; 8 the mail has attachments. Actions: move and copy (the value is the UID of the target folder: one of the
     ''' user's, or the drafts, deleted or spam folder), forward (to the address of the value, by a
     ''' mail put in the outbox).
     ''' </summary>
@@ -31,23 +30,16 @@ Namespace WinPIM15
             For i As Integer = 1 To UBound(rule)
                 Dim code As String = Split(rule(i), ",")(0)
                 Dim value As String = Mid(rule(i), Len(code) + 2)
-                Dim field As DBMail.EMailFields
-                Select Case code
-                    Case "1" : field = DBMail.EMailFields.From
-                    Case "5" : field = DBMail.EMailFields.Subject
-                    Case "2" : field = DBMail.EMailFields.mail_To
-                    Case "3" : field = DBMail.EMailFields.mail_CC
-                    Case "11"
-                        If CDbl(db.GetField(DBMail.EMailFields.efSize)) <= Val(value) * 1024 Then Return False
-                        Continue For
-                    Case "8"
-                        If CStr(db.GetField(DBMail.EMailFields.Attachments)) = "" Then Return False
-                        Continue For
+                If Not IsNumeric(code) Then Continue For
+                Dim field As DBMail.EMailFields = CType(CInt(code), DBMail.EMailFields)
+                Select Case field
+                    Case DBMail.EMailFields.efSize
+                        If CDbl(db.GetField(field)) <= Val(value) * 1024 Then Return False
+                    Case DBMail.EMailFields.Attachments
+                        If CStr(db.GetField(field)) = "" Then Return False
                     Case Else
-                        If IsNumeric(code) Then Return False
-                        Continue For
+                        If InStr(CStr(db.GetField(field)), value, CompareMethod.Text) = 0 Then Return False
                 End Select
-                If InStr(CStr(db.GetField(field)), value, CompareMethod.Text) = 0 Then Return False
             Next
             Return True
         End Function
@@ -71,8 +63,8 @@ Namespace WinPIM15
                     Case "forward"
                         Dim message As String = db.MessageOf(id)
                         Using w As New MailWindow(db, 0, True) With {.Original = id, .OriginalFlag = 2}
-                            w.Value(1) = "Fw: " & CStr(db.GetField(DBMail.EMailFields.Subject))
-                            w.Value(3) = value
+                            w.Value(DBMail.EMailFields.Subject) = "Fw: " & CStr(db.GetField(DBMail.EMailFields.Subject))
+                            w.Value(DBMail.EMailFields.mail_To) = value
                             w.Body.Text = DBMail.MessageText(message)
                             w.AddAttachments(db.SaveParts(message))
                             w.Send()

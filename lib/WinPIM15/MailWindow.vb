@@ -33,13 +33,13 @@ Namespace WinPIM15
             Mail = db
             Dim table As TableLayoutPanel = Page(30100)
             If compose Then
-                AddLine(table, New Label With {.Text = db.FieldDefineName(2), .AutoSize = True}, From)
+                AddLine(table, New Label With {.Text = db.FieldDefineName(1), .AutoSize = True}, From)
                 From.Items.AddRange(db.AccountAddresses().ToArray())
-                From.Text = If(id > 0, CStr(Value(2)), If(From.Items.Count > 0, CStr(From.Items(0)), ""))
-                For Each f As Integer In New Integer() {3, 4, 5, 1}
+                From.Text = If(id > 0, CStr(Value(1)), If(From.Items.Count > 0, CStr(From.Items(0)), ""))
+                For Each f As Integer In New Integer() {2, 3, 4, 5}
                     AddField(table, f)
                 Next
-                Dim attach As New LinkLabel With {.Text = db.FieldDefineName(9), .AutoSize = True}
+                Dim attach As New LinkLabel With {.Text = db.FieldDefineName(8), .AutoSize = True}
                 AddHandler attach.LinkClicked, Sub()
                                                    Using dialog As New OpenFileDialog With {.Multiselect = True}
                                                        If dialog.ShowDialog() = DialogResult.OK Then AddAttachments(dialog.FileNames)
@@ -67,7 +67,7 @@ Namespace WinPIM15
                 Me.Message = If(id > 0, db.MessageOf(id), message)
                 Dim head As New TextBox With {.Multiline = True, .ReadOnly = True, .Height = 90, .Text = db.HeadText(Me.Message)}
                 AddLine(table, New Label, head)
-                AddLine(table, New Label With {.Text = db.FieldDefineName(9), .AutoSize = True}, Attachments)
+                AddLine(table, New Label With {.Text = db.FieldDefineName(8), .AutoSize = True}, Attachments)
                 Body.ReadOnly = True
                 Body.Text = DBMail.MessageText(Me.Message)
                 AddLine(table, New Label, Body)
@@ -90,10 +90,10 @@ Namespace WinPIM15
         Public Sub LoadFrom(ByVal id As Integer, ByVal recipients As Boolean)
             Dim row() As String = DB.LoadRow(id)
             If row Is Nothing Then Return
-            For Each f As Integer In If(recipients, New Integer() {1, 3, 4, 5}, New Integer() {1})
+            For Each f As Integer In If(recipients, New Integer() {5, 2, 3, 4}, New Integer() {5})
                 Value(f) = DBDirect.ValueAt(row, f)
             Next
-            If recipients Then From.Text = DBDirect.ValueAt(row, 2)
+            If recipients Then From.Text = DBDirect.ValueAt(row, 1)
             Dim text As String = Mail.MessageOf(id)
             Body.Text = DBMail.MessageText(text)
             AddAttachments(Mail.SaveParts(text))
@@ -119,20 +119,20 @@ Namespace WinPIM15
         End Function
 
         Private Sub OnSaving(ByVal w As ItemWindow)
-            Dim recipients As String = CStr(Value(3)) & ";" & CStr(Value(4))
+            Dim recipients As String = CStr(Value(2)) & ";" & CStr(Value(3))
             Dim invitation As String = ""
-            If MeetingStart IsNot Nothing Then invitation = DBMail.Invitation(From.Text, recipients, CStr(Value(1)), Body.Text, MeetingStart.Value, MeetingEnd.Value)
-            built = DBMail.BuildMessage(From.Text, CStr(Value(3)), CStr(Value(4)), CStr(Value(5)), CStr(Value(1)), Body.Text, files, invitation)
-            Value(2) = From.Text
-            Value(14) = LCase(Regex.Match(From.Text, "[\w.+-]+@[\w.-]+").Value)
+            If MeetingStart IsNot Nothing Then invitation = DBMail.Invitation(From.Text, recipients, CStr(Value(5)), Body.Text, MeetingStart.Value, MeetingEnd.Value)
+            built = DBMail.BuildMessage(From.Text, CStr(Value(2)), CStr(Value(3)), CStr(Value(4)), CStr(Value(5)), Body.Text, files, invitation)
+            Value(1) = From.Text
+            Value(7) = LCase(Regex.Match(From.Text, "[\w.+-]+@[\w.-]+").Value)
             ' The send and receive sends no mail that a later version of the program wrote.
             With If(Reflection.Assembly.GetEntryAssembly(), Reflection.Assembly.GetExecutingAssembly()).GetName().Version
-                Value(23) = .Major & "." & .Minor & "." & .Build
+                Value(24) = .Major & "." & .Minor & "." & .Build
             End With
-            Value(6) = Now
-            Value(7) = built.Length
-            Value(8) = 0
-            Value(9) = String.Join("?", Attachments.Items.Cast(Of String)())
+            Value(10) = Now
+            Value(11) = built.Length
+            Value(14) = 0
+            Value(8) = String.Join("?", Attachments.Items.Cast(Of String)())
             Value(12) = If(sending, Mail.GetMailFolderPointer(DBMail.MailFolder.Outbox), SaveFolder)
         End Sub
 
@@ -144,7 +144,7 @@ Namespace WinPIM15
                 Dim appointment As New DBAppointment.Item()
                 appointment.SetField(DBAppointment.AppointmentFields.StartTime, MeetingStart.Value)
                 appointment.SetField(DBAppointment.AppointmentFields.EndTime, MeetingEnd.Value)
-                appointment.SetField(DBAppointment.AppointmentFields.Subject, Value(1))
+                appointment.SetField(DBAppointment.AppointmentFields.Subject, Value(5))
                 appointment.SetField(DBAppointment.AppointmentFields.Notes, Body.Text)
                 appointment.Save()
             End If

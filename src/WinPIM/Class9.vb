@@ -17,7 +17,7 @@ Namespace WinPIM
         Private _outboxShown As Boolean
         Private _calendarEntries As New List(Of KeyValuePair(Of Date, Integer))
 
-        Private Shared ReadOnly DefaultColumns As String = "11,9,2,1,6,7,19"
+        Private Shared ReadOnly DefaultColumns As String = "9,8,1,5,10,11,16"
 
         ''' <summary>The categories the mail list is limited to (",id,id,"), saved as Mail\CatFilter.</summary>
         Public Property CategoryFilter As String
