@@ -10,30 +10,30 @@ Namespace WinPIM15
 
         ''' <summary>Column positions of main in note2_index.wpx, under every name the callers use.</summary>
         Public Enum NoteFields
-            Note = 1
-            Notes_BodyText = 1
-            Subject = 2
-            DateStart = 3
+            Subject = 1
+            Note = 2
+            Notes_BodyText = 2
+            Notes_Attachments = 3
             Notes_Color = 6
             Type = 8
             CodePage = 8
             Group = 9
-            Notes_Attachments = 11
             NoteText = 12
-            ClassName = 18
-            Notes_ReadAccess = 18
-            DBNOTE_MAP_LIST = 18
-            ProgID = 20
-            Notes_ModifyAccess = 20
-            DBNOTE_PARENT = 20
+            ClassName = 17
+            Notes_ReadAccess = 17
+            DBNOTE_MAP_LIST = 17
+            ProgID = 18
+            Notes_ModifyAccess = 18
+            DBNOTE_PARENT = 18
+            DateStart = 20
             Folder = 21
             Contacts = 22
         End Enum
 
         Protected Overrides ReadOnly Property Layout As String
             Get
-                Return "BodyText Subject Date:D Start:D Tag Left MapList Type:I Parent:I:1 CREATETIME:D Attachments Body CompanyName " &
-                    "BusinessAddressCountry Creator MODIFIER MODIFYTIME:D READACCESS UID ModifyAccess Categories Contacts DeletedTime:D"
+                Return "Subject BodyText Attachments Start:D CompanyName Left MapList Type:I Parent:I:1 BusinessAddressCountry Categories Body " &
+                    "MODIFYTIME:D CREATETIME:D Creator MODIFIER READACCESS ModifyAccess UID Date:D Tag Contacts DeletedTime:D"
             End Get
         End Property
 

@@ -12,13 +12,13 @@ Namespace WinPIM15
             StartDate = 1
             DueDate = 2
             DateTime_Renamed = 2
-            Body = 3
-            Description = 3
-            Subject = 4
-            cfTaskSubject = 4
-            Attachments = 5
-            Location = 6
-            ReminderDate = 6
+            Subject = 3
+            cfTaskSubject = 3
+            Body = 4
+            Description = 4
+            Location = 5
+            ReminderDate = 5
+            Attachments = 6
             Reminder = 7
             Contacts = 8
             Status = 9
@@ -32,21 +32,21 @@ Namespace WinPIM15
             RecurrenceInterval = 16
             RecurrenceDays = 17
             RecurrenceEnd = 18
-            Parent = 20
-            ParentUID = 20
+            Parent = 21
+            ParentUID = 21
+            DeletedTime = 23
             CreateTime = 25
-            ReadAccess = 27
-            Ownership = 27
-            Access = 28
-            DeletedTime = 29
+            ReadAccess = 28
+            Ownership = 28
+            Access = 29
             UID = 30
         End Enum
 
         Protected Overrides ReadOnly Property Layout As String
             Get
-                Return "Start:D End:D Body Subject Attachments Location Reminder:I:-1 Contacts Status:I Complete:I " &
-                    "Importance:I DateCompleted:D Style:I Type:I RecurrenceType:I Interval:I DayOfWeekMask:I PatternEndDate:D Regenerate:I Parent:I " &
-                    "SortValue Categories Creator MODIFIER CREATETIME:D ModifyTime:D ReadAccess ModifyAccess DeletedTime:D UID"
+                Return "Start:D End:D Subject Body Location Attachments Reminder:I:-1 Contacts Status:I Complete:I " &
+                    "Importance:I DateCompleted:D Style:I Type:I RecurrenceType:I Interval:I DayOfWeekMask:I PatternEndDate:D Regenerate:I SortValue " &
+                    "Parent:I Categories DeletedTime:D ModifyTime:D CREATETIME:D Creator MODIFIER ReadAccess ModifyAccess UID"
             End Get
         End Property
 
