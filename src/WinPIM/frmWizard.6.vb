@@ -193,8 +193,8 @@ Partial Friend Class frmWizard
             Class5.dbnote_0.SetField(WinPIM15.DBNote.NoteFields.Subject, method_29("Title", strKey, Path.GetFileNameWithoutExtension(strFile), xmlInfo, ""))
             dtDate = Class5.smethod_63(method_29("Date", strKey, "", xmlInfo, ""))
             If dtDate <> Nothing Then Class5.dbnote_0.SetField(WinPIM15.DBNote.NoteFields.DateStart, dtDate)
-            ' Column 5 of the notes is the Tag that ExportBook writes out.
-            Class5.dbnote_0.SetField(5, method_29("Tag", strKey, "", xmlInfo, ""))
+            ' The Tag column of the notes (21) holds the Tag that ExportBook writes out.
+            Class5.dbnote_0.SetField(WinPIM15.DBNote.NoteFields.Folder, method_29("Tag", strKey, "", xmlInfo, ""))
             Class5.dbnote_0.AddNote(strText, False)
         Next
         Class5.dbnote_0.Commit("import")
