@@ -40,7 +40,7 @@ Namespace WinPIM15
             Dim w As ItemWindow = AppointmentWindow(0)
             Dim f() As String = ImportICS(file, False)
             If f IsNot Nothing Then
-                Dim map As Integer() = {1, 2, 4, 8, 18, 13, 15, 14, 16, 3, 5}
+                Dim map As Integer() = {1, 2, 5, 8, 18, 13, 15, 14, 16, 3, 4}
                 For i As Integer = 0 To map.Length - 1
                     w.Value(map(i)) = ToValue(map(i), f(i))
                 Next

@@ -22,33 +22,33 @@ Namespace WinPIM15
             End_Time = 2
             DateEnd = 2
             Subject = 3
-            Notes = 4
-            TipField = 4
-            Location = 5
-            Priority = 6
+            Location = 4
+            Notes = 5
+            TipField = 5
+            AlarmTime = 6
+            ReminderDate = 6
             AttachField = 7
             Reminder = 8
             AlarmDistance = 8
             Contacts = 9
             Attendees = 9
-            AlarmTime = 10
-            ReminderDate = 10
+            Priority = 12
             RecurrenceType = 13
             is_repeating = 13
             RepeatDistance = 14
             RepeatRange = 15
-            URL = 20
-            AppointmentFlag = 21
-            Ownership = 25
+            AppointmentFlag = 22
+            Ownership = 24
+            Access = 25
             UID = 26
-            Access = 27
+            URL = 28
         End Enum
 
         Protected Overrides ReadOnly Property Layout As String
             Get
-                Return "Start:D End:D Subject Body Location Style:I Attachments ReminderTimeBeforeStart:I:-1 Contacts ReminderTime " &
-                    "Type:I Parent:I RecurrenceType:I Interval:I DayOfWeekMask:I PatternEndDate:D ExceptList Categories Except URL " &
-                    "Creator Modifier CREATETIME:D MODIFYTIME:D ReadAccess UID ModifyAccess DeletedTime:D"
+                Return "Start:D End:D Subject Location Body ReminderTime Attachments ReminderTimeBeforeStart:I:-1 Contacts IsBirthday " &
+                    "Type:I Style:I RecurrenceType:I Interval:I DayOfWeekMask:I PatternEndDate:D ExceptList Categories Except " &
+                    "MODIFYTIME:D CREATETIME:D Creator Modifier ReadAccess ModifyAccess UID Parent:I URL DeletedTime:D"
             End Get
         End Property
 
@@ -333,7 +333,7 @@ Namespace WinPIM15
                             result = f
                     If save And f(0) <> "" Then
                         Dim row() As String = NewValues()
-                        Dim map As Integer() = {1, 2, 4, 8, 18, 13, 15, 14, 16, 3, 5, -1, -1, 26, -1, 17}
+                        Dim map As Integer() = {1, 2, 5, 8, 18, 13, 15, 14, 16, 3, 4, -1, -1, 26, -1, 17}
                         For i As Integer = 0 To map.Length - 1
                             If map(i) > 0 Then row(map(i)) = f(i)
                         Next

@@ -272,7 +272,7 @@ Namespace WinPIM
 				.SetField(1, CDate(objOrg(iPointer + 1)))
 				'End local
 				.SetField(2, CDate(objOrg(iPointer + 2)))
-				'Location
+				'Body
 				.SetField(5, objOrg(iPointer + 3))
 
 				'AllDayEvent
@@ -700,7 +700,7 @@ Namespace WinPIM
 				strResult = strResult & strSplit & VB6.Format(.GetField(1), "YYYY-MM-DD HH:NN")
 				'End local
 				strResult = strResult & strSplit & VB6.Format(.GetField(2), "YYYY-MM-DD HH:NN")
-				'Location
+				'Body
 				strResult = strResult & strSplit & .GetField(5)
 
 				'AllDayEvent
@@ -1193,12 +1193,12 @@ Namespace WinPIM
 					objItem.Subject = objOrg(0)
 					objItem.Start = CDate(objOrg(1))
 					objItem.End = CDate(objOrg(2))
-					objItem.Location = objOrg(3)
+					objItem.Location = objOrg(10)
 					objItem.ReminderSet = objOrg(4) <> ""
 					If objOrg(4) <> "" Then objItem.ReminderMinutesBeforeStart = CInt(objOrg(4))
 					objItem.Categories = objOrg(5)
 					setOutlookRecurrence(objItem, objOrg, 6)
-					objItem.Body = objOrg(10)
+					objItem.Body = objOrg(3)
 					objItem.Save()
 				Case 3
 					objItem.Subject = objOrg(0)
@@ -1663,7 +1663,7 @@ Namespace WinPIM
 				sb.Append(.Subject)
 				sb.Append(strSplit & VB6.Format(.Start, "YYYY-MM-DD HH:NN"))
 				sb.Append(strSplit & VB6.Format(.End, "YYYY-MM-DD HH:NN"))
-				sb.Append(strSplit & .Location)
+				sb.Append(strSplit & .Body)
 				' Minutes before the start, empty without a reminder.
 				If .ReminderSet Then
 					sb.Append(strSplit & .ReminderMinutesBeforeStart)
@@ -1672,7 +1672,7 @@ Namespace WinPIM
 				End If
 				sb.Append(strSplit & sortList(.Categories))
 				sb.Append(strSplit & getRecurrenceString(objItem))
-				sb.Append(strSplit & .Body)
+				sb.Append(strSplit & .Location)
 				sb.Append(strSplit & .EntryID)
 			End With
 
