@@ -143,9 +143,8 @@ Partial Friend Class frmMain
         frmLogin.Dispose()
 
         With frmLogin
-            ' Show followed by Hide loads the form before FilterDb runs.
-            .Show()
-            .Hide()
+            ' The form loads when it shows (a form shown and hidden before ShowDialog is disabled by
+            ' Mono's ShowDialog, which disables every open form).
             .FilterDb()
             .cboUser.Text = Class5.string_4
             .TopMost = True
