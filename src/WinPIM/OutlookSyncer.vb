@@ -1201,7 +1201,7 @@ Namespace WinPIM
 					objItem.Body = objOrg(3)
 					objItem.Save()
 				Case 3
-					objItem.Subject = objOrg(0)
+					objItem.Body = objOrg(0)
 					objItem.Categories = objOrg(1)
 					If objOrg(2) <> "" Then objItem.StartDate = CDate(objOrg(2))
 					If objOrg(3) <> "" Then objItem.DueDate = CDate(objOrg(3))
@@ -1211,7 +1211,7 @@ Namespace WinPIM
 					If objOrg(6) <> "" Then objItem.ReminderTime = CDate(objOrg(6))
 					objItem.Complete = (Val(objOrg(7)) = 2)
 					setOutlookRecurrence(objItem, objOrg, 9)
-					objItem.Body = objOrg(15)
+					objItem.Subject = objOrg(15)
 					objItem.Save()
 			End Select
 		End Sub
@@ -1684,7 +1684,7 @@ Namespace WinPIM
 			Dim sb As New StringBuilder
 
 			With objItem
-				sb.Append(.Subject)
+				sb.Append(.Body)
 				sb.Append(strSplit & sortList(.Categories))
 				sb.Append(strSplit & getDateString(.StartDate))
 				sb.Append(strSplit & getDateString(.DueDate))
@@ -1708,7 +1708,7 @@ Namespace WinPIM
 				Else
 					sb.Append(strSplit & strSplit)
 				End If
-				sb.Append(strSplit & .Body)
+				sb.Append(strSplit & .Subject)
 				sb.Append(strSplit & .EntryID)
 			End With
 
