@@ -41,7 +41,8 @@ Partial Friend Class frmMain
     ''' <summary>
     ''' The main window after a login: the data files opened at login raise their events here, the
     ''' window (only at start, bReload False) and the ribbon take their saved state, the start module
-    ''' opens and, at start, the command line is carried out.
+    ''' opens and, at start, the command line is carried out and the check of the programs and
+    ''' devices the functions need (BackgroundWorker_0) begins.
     ''' </summary>
     Private Sub method_9(ByVal bReload As Boolean)
         DBAppointment_0 = Class5.dbappointment_0
@@ -68,6 +69,7 @@ Partial Friend Class frmMain
         ResetViews()
         UpdateTitle()
         If Not bReload Then HandleCommandLine()
+        If Not bReload Then BackgroundWorker_0.RunWorkerAsync()
     End Sub
 
     ''' <summary>

@@ -122,7 +122,11 @@ Namespace Divelements.SandRibbon
         Protected Overridable Sub Apply(ByVal item As ToolStripItem)
             item.Text = _text
             If _image IsNot Nothing OrElse item.Image IsNot Nothing Then item.Image = _image
-            item.Available = _visible
+            ' A strip shown already lays out again when an item comes or goes (Mono's does not by itself).
+            If item.Available <> _visible Then
+                item.Available = _visible
+                If item.Owner IsNot Nothing Then item.Owner.PerformLayout()
+            End If
             item.Enabled = _enabled
             item.ToolTipText = If(_toolTip Is Nothing, Nothing, _toolTip.ToString())
         End Sub
