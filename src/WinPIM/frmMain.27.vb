@@ -199,9 +199,9 @@ Partial Friend Class frmMain
         ' And binds tighter than Or, so the diary setting only affects notes. Calendar and task
         ' modules always show the panel.
         PanelCalendar.Visible = flags(4) And CBool(Class5.smethod_86("Memo", "ShowDiaryCalendar", 0)) Or flags(7) Or flags(3)
-        ' Reads as flags(7) Or (flags(3) And Not bool_10), so the today view hides the filter panel
-        ' but the task module does not.
-        PanelFilter.Visible = flags(7) Or flags(3) And Not bool_10
+        ' Reads as flags(7) Or flags(5) Or (flags(3) And Not bool_10), so the today view hides the
+        ' filter panel but the task module does not; in mail it holds the folder tree tvMail.
+        PanelFilter.Visible = flags(7) Or flags(5) Or flags(3) And Not bool_10
         If Not Class5.gclass0_0 Is Nothing Then
             If Class5.gclass0_0.Items.Count <> 0 Then
                 If Class5.gclass0_0.FocusedItem Is Nothing Then
