@@ -88,7 +88,7 @@ Namespace WinPIM
         Public bool_16 As Boolean
         ' The main window is up: its timer runs the licence check, and dialogs opened from it
         ' refresh it first.
-        Public bool_15 As Boolean = True
+        Public bool_15 As Boolean
         ' The mail list shows a search among deleted items.
         Public bool_21 As Boolean
         ' Components found on this computer: e-mail, phone dialer, fax, SMS, instant messenger,

@@ -42,7 +42,8 @@ Partial Friend Class frmMain
     ''' The main window after a login: the data files opened at login raise their events here, the
     ''' window (only at start, bReload False) and the ribbon take their saved state, the start module
     ''' opens and, at start, the command line is carried out and the check of the programs and
-    ''' devices the functions need (BackgroundWorker_0) begins.
+    ''' devices the functions need (BackgroundWorker_0) begins; from then on the main window is up
+    ''' (Class5.bool_15) and its timer runs its checks.
     ''' </summary>
     Private Sub method_9(ByVal bReload As Boolean)
         DBAppointment_0 = Class5.dbappointment_0
@@ -70,6 +71,7 @@ Partial Friend Class frmMain
         UpdateTitle()
         If Not bReload Then HandleCommandLine()
         If Not bReload Then BackgroundWorker_0.RunWorkerAsync()
+        Class5.bool_15 = True
     End Sub
 
     ''' <summary>
