@@ -1,0 +1,46 @@
+Imports System.IO
+Imports System.Reflection
+Imports WinPIM
+
+''' <summary>
+''' The program as the job tests use it: a new data folder with its first user, logged in through
+''' the login dialog's own code, and the main window set up by its own start (method_9), not shown.
+''' One session serves all job tests, as one program serves all jobs.
+''' </summary>
+Friend Module ProgramSession
+    Private window As frmMain
+    Public Folder As String
+
+    Public Const User As String = "admin"
+    Public Const Password As String = "pw"
+
+    ''' <summary>The main window after a login to a new data folder (made at the first call).</summary>
+    Public Function Main() As frmMain
+        If window IsNot Nothing Then Return window
+        Folder = Path.Combine(Path.GetTempPath(), "pim" & Guid.NewGuid().ToString("N")) & "/"
+        Directory.CreateDirectory(Folder)
+        ' The first user of a new folder, an administrator (level 5), as frmUser makes it.
+        Dim users As New WinPIM15.DBDirect
+        users.DataFolder = Folder
+        users.CreateUser(User, 5 * 256 + 255, Password, False, "")
+        users.CloseDB()
+
+        Dim login As New frmLogin
+        login.Retrieve_DataFolder(Folder)
+        login.cboUser.Text = User
+        login.txtPassword.Text = Password
+        Invoke(login, "cmdOK_Click", login.cmdOK, EventArgs.Empty)
+        If Not login.isLogin Then Throw New InvalidOperationException("login refused")
+
+        window = My.Forms.frmMain
+        Invoke(window, "method_9", False)
+        Return window
+    End Function
+
+    ''' <summary>Calls a member of the program that only its own form or its event calls (a button's
+    ''' PerformClick does nothing on a form that is not shown).</summary>
+    Public Function Invoke(ByVal target As Object, ByVal name As String, ByVal ParamArray args() As Object) As Object
+        Dim m As MethodInfo = target.GetType().GetMethod(name, BindingFlags.Instance Or BindingFlags.Static Or BindingFlags.Public Or BindingFlags.NonPublic)
+        Return m.Invoke(target, args)
+    End Function
+End Module
