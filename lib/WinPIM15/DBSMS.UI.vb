@@ -1,5 +1,5 @@
 Namespace WinPIM15
-    ''' <summary>The window of a short message: drafts and templates are saved, sent messages wait in the outbox for the SMS service.</summary>
+    ''' <summary>The window of a short message: drafts and templates are saved, a sent message goes to the web SMS service, and waits in the outbox when it does not answer.</summary>
     Partial Public Class DBSMS
         Private Function MessageWindow(ByVal id As Integer) As ItemWindow
             Dim w As New ItemWindow(Me, id, 10452)
@@ -11,6 +11,13 @@ Namespace WinPIM15
                                    w.Value(6) = GetMailFolderPointer(MailFolder.Outbox)
                                    w.Value(4) = 0
                                    w.Save()
+                                   ' The web SMS service sends it; a message it answers for goes to Sent with its status (1 sent, 2 failed).
+                                   Dim status As String = Split(DoMethod("send", "uid" & ChrW(1) & w.Value(8) & ChrW(0) & "numbers" & ChrW(1) & w.Value(1) & ChrW(0) & "text" & ChrW(1) & w.Value(2)) & ",", ",")(1)
+                                   If status <> "" Then
+                                       w.Value(6) = GetMailFolderPointer(MailFolder.Sent)
+                                       w.Value(4) = CInt(Val(status))
+                                       w.Save()
+                                   End If
                                    w.Close()
                                End Sub)
             Return w
