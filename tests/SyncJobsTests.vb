@@ -1,0 +1,125 @@
+Imports System.IO
+Imports System.Windows.Forms
+Imports WinPIM
+Imports WinPIM15
+Imports Xunit
+
+''' <summary>The jobs of the contact actions (dial, fax, SMS, web, map, share), the options, users,
+''' sessions, the network server and the syncs, through the main window of the one program session.</summary>
+Public Class SyncJobsTests
+
+    ' A contact of the session's data folder, made current as a click in the list makes it.
+    Private Shared Function AddContact(ByVal ParamArray fields() As Object) As Integer
+        With Class5.dbcontact_0
+            .NewContact()
+            For i As Integer = 0 To fields.Length - 1 Step 2
+                .SetField(fields(i), fields(i + 1))
+            Next
+            Dim id As Integer = .AddContact()
+            .SetPointer(id)
+            Return id
+        End With
+    End Function
+
+    Private Shared Function UserSetting(ByVal section As String, ByVal key As String, ByVal value As String) As String
+        Class5.smethod_87(section, key, value)
+        Return value
+    End Function
+
+    <Fact>
+    Public Sub DialingAContactPhoneDialsTheModemWithTheOutsideLineAndKeepsTheCallAsANote()
+        Dim main As frmMain = ProgramSession.Main()
+        Dim id As Integer = AddContact(DBContact.ContactFields.FullName, "Dial Lee", DBContact.ContactFields.e_BizPhone, "555-0100")
+        UserSetting("Program", "DialerOutLine", "0,")
+        ProgramSession.Invoke(main, "mDialSP_Click", main.mDialSP, EventArgs.Empty)
+        Assert.Equal("0,555-0100", Devices.Modem.Dialed.Last())
+        Dim uid As String = Class5.dbcontact_0.Query("select UID from main where ROWID=" & id)
+        Assert.Equal("555-0100", Class5.dbnote_0.Query("select Subject from main where Contacts='" & uid & "'"))
+    End Sub
+
+    <Fact>
+    Public Sub FaxGoesToTheFaxServiceOrToWinFaxAsTheOptionsChoose()
+        Dim main As frmMain = ProgramSession.Main()
+        AddContact(DBContact.ContactFields.FullName, "Fax Wu", DBContact.ContactFields.Company, "Acme", 30, "555-0199")
+        For Each program As String In {"", "Symantec WinFax"}
+            UserSetting("Program", "FaxProgram", program)
+            Dim fax As New frmFax
+            fax.txtNumber.Text = Class5.dbcontact_0.GetField(main.mFaxS.Tag)
+            ProgramSession.Invoke(fax, "frmFax_Load", fax, EventArgs.Empty)
+            fax.txtSubject.Text = "Offer"
+            fax.txtFile.Text = "/tmp/offer.pdf"
+            ProgramSession.Invoke(fax, "SendFax")
+            fax.Dispose()
+        Next
+        Dim sent As FaxComEx.FaxDocument = FaxComEx.FaxDocument.Sent.Last()
+        Assert.Equal("555-0199", sent.Recipients(1).FaxNumber)
+        Assert.Equal("/tmp/offer.pdf", sent.Body)
+        Assert.Equal("Offer", sent.Subject)
+        Dim other As Global.WinFax.SDKSend = Global.WinFax.SDKSend.Sent.Last()
+        Assert.Equal("555-0199", other.Number)
+        Assert.Contains("Fax Wu", other.To)
+        Assert.Equal("/tmp/offer.pdf", other.Attachments.Single())
+    End Sub
+
+    ' The window of this kind the job opened last (item windows are shown, not modal).
+    Private Shared Function OpenWindow(Of T As Form)() As T
+        Return Application.OpenForms.OfType(Of T)().Last()
+    End Function
+
+    Private Shared Sub ClickButton(ByVal window As Control, ByVal textId As Integer)
+        For Each c As Control In window.Controls
+            If TypeOf c Is Button AndAlso c.Text = Class8.smethod_2(textId) Then
+                CType(c, Button).PerformClick()
+                Return
+            End If
+            ClickButton(c, textId)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub SmsToAContactAndToTheSelectedContactsGoesToThePaidWebSmsService()
+        Dim main As frmMain = ProgramSession.Main()
+        Const Service As String = "http://127.0.0.1:8788/"
+        Dim account As String = "sms" & Guid.NewGuid().ToString("N")
+        UserSetting("Setting", "Sms_Net_Server", Service)
+        UserSetting("Setting", "Sync_Net_User", account)
+        UserSetting("Setting", "Sync_Net_PWD", Class5.StringEncode("pw"))
+        Dim first As Integer = AddContact(DBContact.ContactFields.FullName, "Sam One", DBContact.ContactFields.e_MobilePhone, "13900000001", 43, "13900000011")
+        Dim second As Integer = AddContact(DBContact.ContactFields.Company, "Two Ltd", DBContact.ContactFields.e_MobilePhone, "13900000002", 43, "13900000002")
+
+        ' The selected contacts of the list: each mobile number once, a contact without name by its company.
+        ProgramSession.Invoke(main, "MenuItem_31_Activate", main, EventArgs.Empty)
+        Assert.NotEqual(IntPtr.Zero, main.lvListView.Handle)
+        For Each item As ListViewItem In main.lvListView.Items
+            Dim id As Integer
+            Class5.smethod_113(item.Name, id)
+            item.Selected = id = first Or id = second
+        Next
+        ProgramSession.Invoke(main, "mSMSSelect_Click", main.mSMSSelect, EventArgs.Empty)
+        Assert.Equal("Sam One<13900000001>,Sam One<13900000011>,Two Ltd<13900000002>", CType(OpenWindow(Of ItemWindow)().Value(1), String))
+        OpenWindow(Of ItemWindow)().Close()
+
+        ' The current contact: its business and mobile numbers; sent while the account is unpaid, it waits in the outbox.
+        Class5.dbcontact_0.SetPointer(first)
+        Class5.dbcontact_0.SetField(DBContact.ContactFields.e_BizPhone, "010-1")
+        ProgramSession.Invoke(main, "mGSMMsg_Click", main.mGSMMsg, EventArgs.Empty)
+        Dim message As ItemWindow = OpenWindow(Of ItemWindow)()
+        Assert.Equal("Sam One<010-1>,Sam One<13900000001>", CType(message.Value(1), String))
+        message.Value(2) = "Hello"
+        ClickButton(message, 30421)
+        Dim outbox As String = Class5.dbsms.GetMailFolderPointer(DBSMS.MailFolder.Outbox)
+        Assert.Equal(outbox & ChrW(1) & "0", Class5.dbsms.Query("select Parent,Status from main where Message='Hello'"))
+
+        ' Paid (the test's own call), the service sends it and it goes to Sent.
+        Using client As New Net.WebClient
+            client.UploadString(Service & "credit?user=" & account & "&password=pw", "5")
+        End Using
+        ProgramSession.Invoke(main, "mGSMMsg_Click", main.mGSMMsg, EventArgs.Empty)
+        message = OpenWindow(Of ItemWindow)()
+        message.Value(2) = "Paid"
+        ClickButton(message, 30421)
+        Dim sent As String = Class5.dbsms.GetMailFolderPointer(DBSMS.MailFolder.Sent)
+        Assert.Equal(sent & ChrW(1) & "1", Class5.dbsms.Query("select Parent,Status from main where Message='Paid'"))
+        Assert.Contains("balance" & ChrW(1) & "3", Class5.dbsms.DoMethod("query", "data=balance"))
+    End Sub
+End Class
