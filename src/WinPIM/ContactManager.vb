@@ -648,7 +648,6 @@ Friend Class ContactManager
                 item = list.Items.Add(key, "", imageKey)
             End If
             item.Text = ComposeDisplayName(values(1), values(2))
-            item.Tag = values(0)
             item.ImageKey = imageKey
             If item.Text <> "" Then SetSortKey(item)
             FillSubItems(item, values, columnMap)
