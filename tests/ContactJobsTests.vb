@@ -21,15 +21,26 @@ Public Class ContactJobsTests
         Return Application.OpenForms.OfType(Of ItemWindow)().Last()
     End Function
 
+    ' A contact made with the ribbon's new contact button and its window's Save; its row selected.
+    Private Shared Function AddContact(ByVal main As frmMain, ByVal name As String, Optional ByVal company As String = "") As ListViewItem
+        ProgramSession.Invoke(main, "Button_0_Activate", main.Button_0, EventArgs.Empty)
+        Dim w As ItemWindow = LastWindow()
+        w.Box(DBContact.ContactFields.FullName).Text = name
+        w.Box(DBContact.ContactFields.Company).Text = company
+        Dim item As ListViewItem = main.lvListView.Items("C_" & w.Save())
+        w.Close()
+        For Each row As ListViewItem In main.lvListView.Items
+            row.Selected = row Is item
+        Next
+        item.Focused = True
+        Return item
+    End Function
+
     <Fact>
     Public Sub ContactIsCreatedOpenedEditedInPlaceAndShownOnItsTabs()
         Dim main As frmMain = Contacts()
-        ProgramSession.Invoke(main, "Button_0_Activate", main.Button_0, EventArgs.Empty)
-        Dim w As ItemWindow = LastWindow()
-        w.Box(DBContact.ContactFields.FullName).Text = "Ann Lee"
-        Dim id As Integer = w.Save()
-        w.Close()
-        Dim item As ListViewItem = main.lvListView.Items("C_" & id)
+        Dim item As ListViewItem = AddContact(main, "Ann Lee")
+        Dim id As Integer = CInt(Mid(item.Name, 3))
         Assert.Equal("Ann Lee", item.Text)
 
         ' A double click on the row opens the contact.
@@ -52,5 +63,24 @@ Public Class ContactJobsTests
         ProgramSession.Invoke(main, "Button_3_Activate", main.Button_3, EventArgs.Empty)
         Assert.True(main.Button_3.Checked)
         Assert.Equal(1, pane.Controls.OfType(Of TabControl)().Single().SelectedIndex)
+    End Sub
+
+    <Fact>
+    Public Sub NewContactOfTheSameCompanyAndItemsLinkedToAContact()
+        Dim main As frmMain = Contacts()
+        Dim item As ListViewItem = AddContact(main, "Bob Ray", "Acme")
+        ProgramSession.Invoke(main, "mCreateSameCompany_Click", Nothing, EventArgs.Empty)
+        Assert.Equal("Acme", LastWindow().Value(DBContact.ContactFields.Company))
+        LastWindow().Close()
+
+        ' An appointment, a task and a note that name the contact.
+        Dim uid As String = Class5.dbcontact_0.Query("select UID from main where ROWID=" & Mid(item.Name, 3))
+        For Each handler As String In {"mCreateAppointment_Click", "mCreateTask_Click", "mCreateNote_Click"}
+            ProgramSession.Invoke(main, handler, Nothing, EventArgs.Empty)
+            Dim w As ItemWindow = LastWindow()
+            w.Save()
+            w.Close()
+            Assert.Equal(uid, w.DB.Query("select Contacts from main where ROWID=" & w.ID))
+        Next
     End Sub
 End Class
