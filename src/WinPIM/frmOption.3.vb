@@ -159,7 +159,7 @@ Partial Friend Class frmOption
         ' When the browser box shows the VR(21656) entry, an empty string is stored instead of
         ' that text.
         SaveSetting("Program", "Browser", IIf(cboFile.Item(2).Text = Class8.smethod_2(21656), "", cboFile.Item(2).Text))
-        SaveSetting("Program", "FaxProgram", cboFax.SelectedText)
+        SaveSetting("Program", "FaxProgram", cboFax.Text)
         ' Registry and file-type registration run only while lstAssocations is enabled. The
         ' preferences above are already saved by the time this block starts.
         If lstAssocations.Enabled Then
