@@ -8,6 +8,17 @@ Imports Xunit
 ''' sessions, the network server and the syncs, through the main window of the one program session.</summary>
 Public Class SyncJobsTests
 
+    ' The program's window. Other tests open and close data files of their own, and an item of the
+    ' library reads the last opened file of its class: the program's files are that again.
+    Private Shared Function Session() As frmMain
+        Dim window As frmMain = ProgramSession.Main()
+        Dim opened As IDictionary = GetType(DBDirect).GetField("lastOpened", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).GetValue(Nothing)
+        For Each db As DBDirect In New DBDirect() {Class5.dbcontact_0, Class5.dbappointment_0, Class5.dbtask_0, Class5.dbnote_0, Class5.dbmail_0, Class5.dbsms}
+            opened(db.GetType()) = db
+        Next
+        Return window
+    End Function
+
     ' A contact of the session's data folder, made current as a click in the list makes it.
     Private Shared Function AddContact(ByVal ParamArray fields() As Object) As Integer
         With Class5.dbcontact_0
@@ -21,6 +32,14 @@ Public Class SyncJobsTests
         End With
     End Function
 
+    ' The check of the programs and devices the functions need, which the main window starts.
+    Private Shared Sub WaitForTheComponentCheck(ByVal main As frmMain)
+        Dim worker As System.ComponentModel.BackgroundWorker = ProgramSession.Invoke(main, "get_BackgroundWorker_0")
+        Do While worker.IsBusy
+            Application.DoEvents()
+        Loop
+    End Sub
+
     Private Shared Function UserSetting(ByVal section As String, ByVal key As String, ByVal value As String) As String
         Class5.smethod_87(section, key, value)
         Return value
@@ -28,7 +47,7 @@ Public Class SyncJobsTests
 
     <Fact>
     Public Sub DialingAContactPhoneDialsTheModemWithTheOutsideLineAndKeepsTheCallAsANote()
-        Dim main As frmMain = ProgramSession.Main()
+        Dim main As frmMain = Session()
         Dim id As Integer = AddContact(DBContact.ContactFields.FullName, "Dial Lee", DBContact.ContactFields.e_BizPhone, "555-0100")
         UserSetting("Program", "DialerOutLine", "0,")
         ProgramSession.Invoke(main, "mDialSP_Click", main.mDialSP, EventArgs.Empty)
@@ -39,7 +58,7 @@ Public Class SyncJobsTests
 
     <Fact>
     Public Sub FaxGoesToTheFaxServiceOrToWinFaxAsTheOptionsChoose()
-        Dim main As frmMain = ProgramSession.Main()
+        Dim main As frmMain = Session()
         AddContact(DBContact.ContactFields.FullName, "Fax Wu", DBContact.ContactFields.Company, "Acme", 30, "555-0199")
         For Each program As String In {"", "Symantec WinFax"}
             UserSetting("Program", "FaxProgram", program)
@@ -78,7 +97,7 @@ Public Class SyncJobsTests
 
     <Fact>
     Public Sub SmsToAContactAndToTheSelectedContactsGoesToThePaidWebSmsService()
-        Dim main As frmMain = ProgramSession.Main()
+        Dim main As frmMain = Session()
         Const Service As String = "http://127.0.0.1:8788/"
         Dim account As String = "sms" & Guid.NewGuid().ToString("N")
         UserSetting("Setting", "Sms_Net_Server", Service)
@@ -121,5 +140,33 @@ Public Class SyncJobsTests
         Dim sent As String = Class5.dbsms.GetMailFolderPointer(DBSMS.MailFolder.Sent)
         Assert.Equal(sent & ChrW(1) & "1", Class5.dbsms.Query("select Parent,Status from main where Message='Paid'"))
         Assert.Contains("balance" & ChrW(1) & "3", Class5.dbsms.DoMethod("query", "data=balance"))
+    End Sub
+
+    <Fact>
+    Public Sub OptionsKeepWhatTheDialogSavesForTheNextOpening()
+        Dim main As frmMain = Session()
+        WaitForTheComponentCheck(main)
+        Dim options As New frmOption
+        ProgramSession.Invoke(options, "frmOption_Load", options, EventArgs.Empty)
+        options.chkTray.Checked = True
+        options.chkClose.Checked = True
+        options.txtOutLine.Text = "9,"
+        options.cboFax.SelectedItem = "Symantec WinFax"
+        options.cboFile(2).Text = "/usr/bin/browser"
+        options.cboFirstDay.SelectedIndex = 2
+        ProgramSession.Invoke(options, "OK_Click", options.OK, EventArgs.Empty)
+        Assert.True(options.bool_0)
+        options.Dispose()
+
+        Dim again As New frmOption
+        ProgramSession.Invoke(again, "frmOption_Load", again, EventArgs.Empty)
+        Assert.True(again.chkTray.Checked)
+        Assert.True(again.chkClose.Checked)
+        Assert.Equal("9,", again.txtOutLine.Text)
+        Assert.Equal("Symantec WinFax", again.cboFax.Text)
+        Assert.Equal("/usr/bin/browser", again.cboFile(2).Text)
+        Assert.Equal(2, again.cboFirstDay.SelectedIndex)
+        Assert.Equal(3, CInt(Class5.short_4))
+        again.Dispose()
     End Sub
 End Class
