@@ -6,10 +6,18 @@ Imports Xunit
 ''' <summary>The contact jobs through the main window: contacts, folders, the recycle bin, relations, columns and views.</summary>
 Public Class ContactJobsTests
 
+    ' The main window on a module (a ribbon tab: method_15 selects it, its change comes back to method_15).
+    Private Shared Function Open(ByVal view As Short) As frmMain
+        Dim main As frmMain = ProgramSession.Main()
+        ' The language the start (method_46) sets; the tab change does nothing without one.
+        If Class5.string_6 = "" Then Class5.string_6 = "enu"
+        ProgramSession.Invoke(main, "method_15", view)
+        Return main
+    End Function
+
     ' The main window on the contacts module, its root folder selected.
     Private Shared Function Contacts() As frmMain
-        Dim main As frmMain = ProgramSession.Main()
-        ProgramSession.Invoke(main, "method_15", CShort(1))
+        Dim main As frmMain = Open(1)
         main.tvTreeView.SelectedNode = main.tvTreeView.Nodes("C_0")
         ' The window is not shown, so selecting the node raised no AfterSelect: the list is filled as it does.
         ProgramSession.Invoke(main, "RefreshContactList")
@@ -82,5 +90,35 @@ Public Class ContactJobsTests
             w.Close()
             Assert.Equal(uid, w.DB.Query("select Contacts from main where ROWID=" & w.ID))
         Next
+    End Sub
+
+    <Fact>
+    Public Sub FolderIsCreatedRenamedAndTakesAContactCutFromTheList()
+        Dim main As frmMain = Contacts()
+        ProgramSession.Invoke(main, "Button_1_Activate", main.Button_1, EventArgs.Empty)
+        Dim folder As TreeNode = main.tvTreeView.SelectedNode
+        Dim folderId As Integer = CInt(folder.Tag)
+        Assert.Same(main.tvTreeView.Nodes("C_0"), folder.Parent)
+        ProgramSession.Invoke(main, "tvTreeView_AfterLabelEdit", main.tvTreeView, New NodeLabelEditEventArgs(folder, "Friends"))
+        Assert.Equal("Friends" & ChrW(1) & "9", Class5.dbcontact_0.Query("select FullName,Type from main where ROWID=" & folderId))
+
+        ' A contact of the root cut and pasted into the folder moves there.
+        main.tvTreeView.SelectedNode = main.tvTreeView.Nodes("C_0")
+        ProgramSession.Invoke(main, "RefreshContactList")
+        Dim item As ListViewItem = AddContact(main, "Cy Young")
+        ProgramSession.Invoke(main, "mContactCut_Click", Nothing, EventArgs.Empty)
+        main.tvTreeView.SelectedNode = folder
+        ProgramSession.Invoke(main, "mFolderPaste_Click", Nothing, EventArgs.Empty)
+        Assert.Equal(CStr(folderId), Class5.dbcontact_0.Query("select Parent from main where ROWID=" & Mid(item.Name, 3)))
+        ProgramSession.Invoke(main, "RefreshContactList")
+        Assert.Equal({item.Name}, main.lvListView.Items.Cast(Of ListViewItem)().Select(Function(row) row.Name).ToArray())
+
+        ' A note folder.
+        Open(11)
+        main.tvInfo.SelectedNode = main.tvInfo.Nodes("C_0")
+        ProgramSession.Invoke(main, "Button_1_Activate", main.Button_1, EventArgs.Empty)
+        folder = main.tvInfo.SelectedNode
+        Assert.Same(main.tvInfo.Nodes("C_0"), folder.Parent)
+        Assert.Equal("9" & ChrW(1) & "1", Class5.dbnote_0.Query("select Type,Parent from main where ROWID=" & CInt(folder.Tag)))
     End Sub
 End Class
