@@ -308,6 +308,8 @@ Partial Friend Class frmMain
                 ' Panel1 for task and calendar.
                 tvFilter.Parent = PanelFilter.Panel2
                 tvFilter.Dock = DockStyle.Fill
+                ' The folder tree and the mail list fill their panels, as the other lists do.
+                tvMail.Dock = DockStyle.Fill : lvMail.Dock = DockStyle.Fill
                 FillTree()
                 If Not bool_4 Then
                     method_22()
