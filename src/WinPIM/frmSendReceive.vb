@@ -1182,7 +1182,9 @@ Partial Friend Class frmSendReceive
 
 		Dim body() As Byte = ms.ToArray()
 
-		Dim sUIDL As String
+		' The mail keeps the server's UIDL (POP3) or UID (IMAP) that EMail brings, which the next
+		' run and the IMAP folder sync compare with the server's.
+		Dim sUIDL As String = EMail
         Class5.dbmail_0.ImportMailBody(body, (UBound(au) = 1), sUIDL)
 		' Errors raised before this line are not handled here and reach the caller; later ones
 		' jump to lbl_ERROR, and the function returns False.
@@ -1231,7 +1233,8 @@ Partial Friend Class frmSendReceive
         End If
 
 
-        Class5.dbmail_0.SetField(DBMail.EMailFields.efPOP3Status, EMail)
+        ' The account column holds the account's address, the key the mail list filters by.
+        Class5.dbmail_0.SetField(DBMail.EMailFields.efPOP3Status, au(0))
 
         If (iTransferId = 0) Then
             Class5.dbmail_0.AddMail(sUIDL, body)
