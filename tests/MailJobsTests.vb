@@ -1,0 +1,134 @@
+Imports System.Text
+Imports System.Windows.Forms
+Imports WinPIM
+Imports WinPIM15
+Imports Xunit
+
+''' <summary>
+''' The mail jobs through the main window's own handlers: writing and answering mail, the mail
+''' list, send and receive with this machine's mail servers (.ci/mail-servers: POP3 10110, IMAP
+''' 10143, SMTP 10025, user test), mail on the server, IMAP folders, the spam filter, the accounts
+''' of the Options dialog, templates and mail to contacts.
+''' </summary>
+Public Class MailJobsTests
+
+    ' The main window on the mail module (a ribbon tab: method_15 selects it, its change comes back to method_15).
+    Private Shared Function Mail() As frmMain
+        Dim main As frmMain = ProgramSession.Main()
+        ' The library's tests open data files of their own; the program's files are the ones in use
+        ' again (the user's settings and new items go by the files opened last).
+        Dim files() As String = {"contacts.wpx", "calendar.wpx", "tasks.wpx", "note2_index.wpx", "mail_index.wpx", "sms.wpx"}
+        Dim dbs() As DBDirect = {Class5.dbcontact_0, Class5.dbappointment_0, Class5.dbtask_0, Class5.dbnote_0, Class5.dbmail_0, Class5.dbsms}
+        For i As Integer = 0 To files.Length - 1
+            dbs(i).OpenDB(Class5.string_2 & files(i))
+        Next
+        ' The language the start (method_46) sets; the tab change does nothing without one.
+        If Class5.string_6 = "" Then Class5.string_6 = "enu"
+        ProgramSession.Invoke(main, "method_15", CShort(13))
+        Return main
+    End Function
+
+    ' An account as the Options dialog's account editor writes it, on this machine's mail servers.
+    Private Shared Sub Account(ByVal n As Integer, ByVal address As String, ByVal imap As Boolean)
+        Dim values(,) As String = {{"From", "Test " & n}, {"Mail", address}, {"Type", If(imap, "1", "0")}, {"POP3", "127.0.0.1"}, {"POPPort", If(imap, "10143", "10110")},
+            {"POPSSL", "0"}, {"Leave", "0"}, {"User", "test"}, {"PWD", Class5.StringEncode("secret")}, {"SMTP", "127.0.0.1"}, {"SMTPPort", "10025"}, {"SMTPSSL", "0"}, {"Deleted", ""}}
+        For i As Integer = 0 To values.GetUpperBound(0)
+            Class5.smethod_87("MailAccount" & n, values(i, 0), values(i, 1))
+        Next
+    End Sub
+
+    ' A handler of the main window's send and receive (the per-account menu item as sender), waiting until the run ended.
+    Private Shared Sub SendReceive(ByVal main As frmMain, ByVal handler As String, Optional ByVal sender As Object = Nothing)
+        ProgramSession.Invoke(main, handler, sender, EventArgs.Empty)
+        Dim until As Date = Now.AddSeconds(60)
+        Do While My.Forms.FrmSendReceive.bBusy And Now < until
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        Loop
+    End Sub
+
+    ' A folder of the mail tree picked as its click does (the window is not shown, so no AfterSelect comes).
+    Private Shared Sub ShowFolder(ByVal main As frmMain, ByVal key As String)
+        main.tvMail.SelectedNode = main.tvMail.Nodes.Find(key, True)(0)
+        ProgramSession.Invoke(main, "method_159", main.tvMail, New TreeViewEventArgs(main.tvMail.SelectedNode))
+    End Sub
+
+    ' The list item of a mail, selected and focused as a click leaves it.
+    Private Shared Function Pick(ByVal main As frmMain, ByVal id As Integer) As ListViewItem
+        Dim item As ListViewItem = main.lvMail.Items.Cast(Of ListViewItem)().First(Function(i) CInt(i.Tag) = id)
+        For Each other As ListViewItem In main.lvMail.Items
+            other.Selected = other Is item
+        Next
+        main.lvMail.FocusedItem = item
+        Return item
+    End Function
+
+    ' A mail as received into a folder of account 1 (its address in the account column).
+    Private Shared Function Received(ByVal folder As DBMail.MailFolder, ByVal from As String, ByVal subject As String, ByVal text As String) As Integer
+        Dim body() As Byte = Encoding.UTF8.GetBytes("From: " & from & vbCrLf & "To: Test 1 <test@localhost>" & vbCrLf & "Subject: " & subject & vbCrLf &
+            "Date: Tue, 15 Dec 2026 09:00:00 +0000" & vbCrLf & vbCrLf & text)
+        Class5.dbmail_0.NewMail()
+        Class5.dbmail_0.Group = Class5.dbmail_0.GetMailFolderPointer(folder)
+        Class5.dbmail_0.ImportMailBody(body, False, "")
+        Class5.dbmail_0.SetField(DBMail.EMailFields.mail_Account, "test@localhost")
+        Class5.dbmail_0.SetField(DBMail.EMailFields.efUnRead, 1)
+        Return Class5.dbmail_0.AddMail("", body)
+    End Function
+
+    ' The mail window the main window opened last.
+    Private Shared Function LastMailWindow() As MailWindow
+        Return Application.OpenForms.OfType(Of MailWindow)().Last()
+    End Function
+
+    <Fact>
+    Public Sub Job09_NewMailGoesToTheOutboxAndReplyForwardMeetingAndOpenStartFromTheList()
+        Dim main As frmMain = Mail()
+        Account(1, "test@localhost", False)
+        ProgramSession.Invoke(main, "Button_40_Activate", Nothing, EventArgs.Empty)
+        Dim compose As MailWindow = LastMailWindow()
+        compose.Value(DBMail.EMailFields.mail_To) = "bob@example.org"
+        compose.Value(DBMail.EMailFields.Subject) = "Agenda"
+        compose.Body.Text = "Points"
+        Dim sent As Integer = compose.Send()
+        Assert.Equal(CStr(Class5.dbmail_0.GetMailFolderPointer(DBMail.MailFolder.Outbox)) & ChrW(1) & "test@localhost",
+                     Class5.dbmail_0.Query("select Parent,Account from main where ROWID=" & sent))
+
+        Dim original As Integer = Received(DBMail.MailFolder.Inbox, "Carol <carol@example.org>", "Plan", "Line one")
+        ShowFolder(main, "inbox")
+        Pick(main, original)
+        ProgramSession.Invoke(main, "Button_7_Activate", Nothing, EventArgs.Empty)
+        Assert.Equal("Re: Plan", LastMailWindow().Value(DBMail.EMailFields.Subject))
+        Assert.Equal("Carol <carol@example.org>", LastMailWindow().Value(DBMail.EMailFields.mail_To))
+        ProgramSession.Invoke(main, "Button_9_Activate", Nothing, EventArgs.Empty)
+        Assert.Equal("Fw: Plan", LastMailWindow().Value(DBMail.EMailFields.Subject))
+        ProgramSession.Invoke(main, "MenuItem_0_Activate", Nothing, EventArgs.Empty)
+        Assert.Equal("Plan.eml", LastMailWindow().Attachments.Items(0))
+        ProgramSession.Invoke(main, "mnuMailNewMeeting_Activate", Nothing, EventArgs.Empty)
+        Assert.NotNull(LastMailWindow().MeetingStart)
+        ProgramSession.Invoke(main, "mMailOpen_Click", Nothing, EventArgs.Empty)
+        Assert.Contains("Line one", LastMailWindow().Body.Text)
+        Assert.Equal("0", Class5.dbmail_0.Query("select UnRead from main where ROWID=" & original))
+    End Sub
+
+    <Fact>
+    Public Sub Job11_SendAndReceiveSendsTheOutboxBySmtpAndBringsTheMailByPop3IntoTheInbox()
+        Dim main As frmMain = Mail()
+        Account(1, "test@localhost", False)
+        Dim subject As String = "Hello " & Guid.NewGuid().ToString("N")
+        ProgramSession.Invoke(main, "Button_40_Activate", Nothing, EventArgs.Empty)
+        Dim compose As MailWindow = LastMailWindow()
+        compose.Value(DBMail.EMailFields.mail_To) = "test@localhost"
+        compose.Value(DBMail.EMailFields.Subject) = subject
+        compose.Body.Text = "First line"
+        Dim sent As Integer = compose.Send()
+        SendReceive(main, "Button_10_Activate")
+        Assert.Equal(CStr(Class5.dbmail_0.GetMailFolderPointer(DBMail.MailFolder.Sent)) & ChrW(1) & "0", Class5.dbmail_0.Query("select Parent,UnRead from main where ROWID=" & sent))
+
+        SendReceive(main, "MenuItem_30_Activate")
+        Dim id As String = Class5.dbmail_0.Query("select ROWID from main where Subject='" & subject & "' and ROWID<>" & sent)
+        Assert.Equal(CStr(Class5.dbmail_0.GetMailFolderPointer(DBMail.MailFolder.Inbox)) & ChrW(1) & "test@localhost" & ChrW(1) & "1",
+                     Class5.dbmail_0.Query("select Parent,Account,UnRead from main where ROWID=" & id))
+        ShowFolder(main, "inbox")
+        Assert.Contains(main.lvMail.Items.Cast(Of ListViewItem)(), Function(i) CStr(i.Tag) = id)
+    End Sub
+End Class
