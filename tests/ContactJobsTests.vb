@@ -9,6 +9,10 @@ Public Class ContactJobsTests
     ' The main window on a module (a ribbon tab: method_15 selects it, its change comes back to method_15).
     Private Shared Function Open(ByVal view As Short) As frmMain
         Dim main As frmMain = ProgramSession.Main()
+        ' Other tests open and close data files of their own: the session's are opened again, as the
+        ' login opens them, so records (New Item) use them.
+        Class5.dbcontact_0.OpenDB(ProgramSession.Folder & "contacts.wpx")
+        Class5.dbnote_0.OpenDB(ProgramSession.Folder & "note2_index.wpx")
         ' The language the start (method_46) sets; the tab change does nothing without one.
         If Class5.string_6 = "" Then Class5.string_6 = "enu"
         ProgramSession.Invoke(main, "method_15", view)
@@ -19,6 +23,8 @@ Public Class ContactJobsTests
     Private Shared Function Contacts() As frmMain
         Dim main As frmMain = Open(1)
         main.tvTreeView.SelectedNode = main.tvTreeView.Nodes("C_0")
+        ' The list's selection is read from its window (Mono has none before it is made).
+        main.lvListView.Handle.ToInt32()
         ' The window is not shown, so selecting the node raised no AfterSelect: the list is filled as it does.
         ProgramSession.Invoke(main, "RefreshContactList")
         Return main
@@ -120,5 +126,34 @@ Public Class ContactJobsTests
         folder = main.tvInfo.SelectedNode
         Assert.Same(main.tvInfo.Nodes("C_0"), folder.Parent)
         Assert.Equal("9" & ChrW(1) & "1", Class5.dbnote_0.Query("select Type,Parent from main where ROWID=" & CInt(folder.Tag)))
+    End Sub
+
+    <Fact>
+    Public Sub ContactGoesToTheRecycleBinComesBackAndIsDeletedPermanently()
+        Dim main As frmMain = Contacts()
+        ' Without the recycle bin menu's confirmation (Setting\RecycleConfirm), no question is asked.
+        Class5.smethod_87("Setting", "RecycleConfirm", False)
+        Dim item As ListViewItem = AddContact(main, "Dee Fox")
+        Dim id As String = Mid(item.Name, 3)
+        ProgramSession.Invoke(main, "Button_42_Activate", main.Button_42, EventArgs.Empty)
+        Assert.False(main.lvListView.Items.ContainsKey(item.Name))
+        Assert.NotEqual("", Class5.dbcontact_0.Query("select DeletedTime from main where ROWID=" & id))
+
+        ' The recycle bin window lists it; its Restore brings it back.
+        ProgramSession.Invoke(main, "Button_27_Activate", main.Button_27, EventArgs.Empty)
+        Dim bin As frmFinder = My.Forms.frmFinder
+        Dim row As ListViewItem = bin.lvReport.Items.Cast(Of ListViewItem)().Single(Function(r) r.Text = "Dee Fox")
+        row.Selected = True
+        ProgramSession.Invoke(bin, "mRecycle_Click", Nothing, EventArgs.Empty)
+        bin.Close()
+        Assert.Equal("", Class5.dbcontact_0.Query("select DeletedTime from main where ROWID=" & id))
+
+        ' Delete permanently (the recycle bin menu's second item).
+        ProgramSession.Invoke(main, "RefreshContactList")
+        AddContact(main, "Eve Gray")
+        Dim other As String = Mid(main.lvListView.FocusedItem.Name, 3)
+        ProgramSession.Invoke(main, "MenuItem_70_Activate", Nothing, EventArgs.Empty)
+        Assert.Equal("", Class5.dbcontact_0.Query("select ROWID from main where ROWID=" & other))
+        Assert.False(Class5.bSpecialMode)
     End Sub
 End Class

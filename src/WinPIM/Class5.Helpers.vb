@@ -489,14 +489,16 @@ Namespace WinPIM
             Next
         End Sub
 
-        ''' <summary>Deletes items of a data file after the user agrees (caption names them): items
-        ''' already in the recycle bin are removed, the others moved there. True when deleted.</summary>
+        ''' <summary>Deletes items of a data file (a folder with its contents), after the user agrees
+        ''' (caption names them) when Setting\RecycleConfirm is on: items already in the recycle bin,
+        ''' or all with bSpecialMode (delete permanently), are removed, the others moved there; the
+        ''' data file raises the change. True when deleted.</summary>
         Public Function CanOpenFolder(ByVal ids As String, ByVal parentId As Integer, ByVal db As Object, ByVal caption As String) As Boolean
             If ids = "" OrElse smethod_19() Then Return False
-            If MsgBox(Class8.smethod_1(30184, caption, "", ""), MsgBoxStyle.YesNo Or MsgBoxStyle.Question) <> MsgBoxResult.Yes Then Return False
-            Dim list As String = "'" & Replace(Replace(ids, "'", "''"), ",", "','") & "'"
-            db.Execute("delete from main where ROWID in (" & list & ") and length(DeletedTime)>0", True)
-            db.Execute("update main set DeletedTime='" & smethod_90(Now, False) & "' where ROWID in (" & list & ")", True)
+            If CBool(smethod_86("Setting", "RecycleConfirm", 1)) AndAlso MsgBox(Class8.smethod_1(30184, caption, "", ""), MsgBoxStyle.YesNo Or MsgBoxStyle.Question) <> MsgBoxResult.Yes Then Return False
+            For Each id As String In Split(Replace(ids, "'", ""), ",")
+                If Val(id) > 0 Then db.Delete(CInt(Val(id)), bSpecialMode OrElse db.Query("select length(DeletedTime)>0 from main where ROWID=" & CInt(Val(id))) = "1")
+            Next
             common_0.PlaySound(WinPIM15.Common.YQSound.OPTYPE_DEL, 1)
             Return True
         End Function

@@ -82,6 +82,8 @@ Namespace WinPIM
         Public bool_3 As Boolean
         ' The search/report window drives export and print instead of the main window.
         Public bool_14 As Boolean
+        ' Set while the recycle bin menu's delete permanently runs the delete (CanOpenFolder).
+        Public bSpecialMode As Boolean
         ' The wizard changed the data (import, new login): the main window reloads.
         Public bool_5 As Boolean
         ' The search window is open.

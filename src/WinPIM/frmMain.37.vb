@@ -223,8 +223,6 @@ Partial Friend Class frmMain
     ' The program runs for the first time: the component check counts 50 more (its button shows)
     ' and the sync worker syncs nothing. Nothing tells a first start yet.
     Private bFirstStart As Boolean
-    ' Set while MenuItem_70 runs the delete (Button_42); no delete reads it yet.
-    Private bSpecialMode As Boolean
     ' The news link of the status bar (Hyperlink_0) opens sNewsUrl unless bMagicBoolean is set.
     ' Nothing fills the link yet.
     Private bMagicBoolean As Boolean
