@@ -55,6 +55,8 @@ Public Class MailJobsTests
 
     ' The list item of a mail, selected and focused as a click leaves it.
     Private Shared Function Pick(ByVal main As frmMain, ByVal id As Integer) As ListViewItem
+        ' The list's selection is read from its window (Mono has none before it is made).
+        main.lvMail.Handle.ToInt32()
         Dim item As ListViewItem = main.lvMail.Items.Cast(Of ListViewItem)().First(Function(i) CInt(i.Tag) = id)
         For Each other As ListViewItem In main.lvMail.Items
             other.Selected = other Is item
@@ -130,5 +132,55 @@ Public Class MailJobsTests
                      Class5.dbmail_0.Query("select Parent,Account,UnRead from main where ROWID=" & id))
         ShowFolder(main, "inbox")
         Assert.Contains(main.lvMail.Items.Cast(Of ListViewItem)(), Function(i) CStr(i.Tag) = id)
+    End Sub
+    <Fact>
+    Public Sub Job10_MailIsMarkedReadAndUnreadFilteredByItsStateGivenACategoryAndDeletedFromTheList()
+        Dim main As frmMain = Mail()
+        Account(1, "test@localhost", False)
+        Dim unread As Integer = Received(DBMail.MailFolder.Inbox, "Ann <ann@example.org>", "Unread one", "text")
+        Dim read As Integer = Received(DBMail.MailFolder.Inbox, "Ann <ann@example.org>", "Read one", "text")
+        Class5.dbmail_0.Execute("update main set UnRead=0 where ROWID=" & read)
+        ShowFolder(main, "inbox")
+        Assert.Equal(DockStyle.Fill, main.lvMail.Dock)
+        Assert.True(Pick(main, unread).Font.Bold)
+        ProgramSession.Invoke(main, "mMailRead_Click", Nothing, EventArgs.Empty)
+        Assert.Equal("0", Class5.dbmail_0.Query("select UnRead from main where ROWID=" & unread))
+        Assert.False(Pick(main, unread).Font.Bold)
+        ProgramSession.Invoke(main, "mMailUnRead_Click", Nothing, EventArgs.Empty)
+        Assert.Equal("1", Class5.dbmail_0.Query("select UnRead from main where ROWID=" & unread))
+        ' Shown in the reading pane (a click on the list), it is marked read when the mark-read time is up.
+        main.UpdateMailButtons(unread, False)
+        Assert.True(main.TimerMail.Enabled)
+        ProgramSession.Invoke(main, "TimerMail_Tick", main.TimerMail, EventArgs.Empty)
+        Assert.Equal("0", Class5.dbmail_0.Query("select UnRead from main where ROWID=" & unread))
+        Class5.dbmail_0.Execute("update main set UnRead=1 where ROWID=" & unread)
+
+        ' The filter of unread mail (its option in the filter tree, as its click sets it).
+        Dim notRead As TreeNode = main.tvFilter.Nodes.Find("MailNotRead", True)(0)
+        ProgramSession.Invoke(main, "method_174", notRead, True, False)
+        ProgramSession.Invoke(main, "method_200", notRead)
+        Dim shown As List(Of String) = main.lvMail.Items.Cast(Of ListViewItem)().Select(Function(i) CStr(i.Tag)).ToList()
+        Assert.Contains(CStr(unread), shown)
+        Assert.DoesNotContain(CStr(read), shown)
+        Dim all As TreeNode = main.tvFilter.Nodes.Find("MailAllMails", True)(0)
+        ProgramSession.Invoke(main, "method_174", all, True, False)
+        ProgramSession.Invoke(main, "method_200", all)
+        Assert.Contains(main.lvMail.Items.Cast(Of ListViewItem)(), Function(i) CInt(i.Tag) = read)
+
+        ' A category of the category menu.
+        Class5.dbmail_0.AddCategories("Work")
+        Pick(main, read)
+        ProgramSession.Invoke(main, "CategoryMenu_Opening", main.CategoryMenu, New System.ComponentModel.CancelEventArgs)
+        main.CategoryMenu.Items.Cast(Of ToolStripItem)().Last(Function(i) i.Text = "Work").PerformClick()
+        Assert.Equal("," & Class5.dbmail_0.Query("select ROWID from Categories where Name='Work'") & ",", Class5.dbmail_0.Query("select Categories from main where ROWID=" & read))
+
+        ' Deleting moves the mail to the deleted folder; there the folder's Empty takes it away.
+        Class5.smethod_87("Setting", "RecycleConfirm", "0")
+        Pick(main, read)
+        ProgramSession.Invoke(main, "method_280")
+        Assert.Equal(CStr(Class5.dbmail_0.GetMailFolderPointer(DBMail.MailFolder.Deleted)), Class5.dbmail_0.Query("select Parent from main where ROWID=" & read))
+        ShowFolder(main, "deleted")
+        ProgramSession.Invoke(main, "mFolderEmpty_Click", Nothing, EventArgs.Empty)
+        Assert.Equal("", Class5.dbmail_0.Query("select ROWID from main where length(DeletedTime)=0 and ROWID=" & read))
     End Sub
 End Class
