@@ -156,4 +156,21 @@ Public Class ContactJobsTests
         Assert.Equal("", Class5.dbcontact_0.Query("select ROWID from main where ROWID=" & other))
         Assert.False(Class5.bSpecialMode)
     End Sub
+
+    <Fact>
+    Public Sub RelationsOfAContactListTheItemsLinkedToIt()
+        Dim main As frmMain = Contacts()
+        AddContact(main, "Gil Hart")
+        ProgramSession.Invoke(main, "mCreateTask_Click", Nothing, EventArgs.Empty)
+        Dim task As ItemWindow = LastWindow()
+        task.Value(DBTask.TaskFields.Subject) = "Call Gil"
+        task.Save()
+        task.Close()
+
+        ProgramSession.Invoke(main, "Button_30_Activate", main.Button_30, EventArgs.Empty)
+        Dim relations As Form = Application.OpenForms.Cast(Of Form)().Last()
+        Dim rows As ListView = relations.Controls.OfType(Of ListView)().Single()
+        Assert.Equal({"Call Gil"}, rows.Items.Cast(Of ListViewItem)().Select(Function(row) row.Text).ToArray())
+        relations.Close()
+    End Sub
 End Class
