@@ -173,4 +173,32 @@ Public Class ContactJobsTests
         Assert.Equal({"Call Gil"}, rows.Items.Cast(Of ListViewItem)().Select(Function(row) row.Text).ToArray())
         relations.Close()
     End Sub
+
+    <Fact>
+    Public Sub ListColumnsAreChosenInTheFieldsDialogFromTheMenuOverTheListHeader()
+        ' The Fields menu opens over the list's header, not over its rows.
+        Dim main As frmMain = Contacts()
+        AddContact(main, "Ida Kerr")
+        Dim header As Boolean
+        For Each y As Integer In {3, main.lvListView.TopItem.Bounds.Bottom - 2}
+            Cursor.Position = main.lvListView.PointToScreen(New Drawing.Point(20, y))
+            Dim e As New System.ComponentModel.CancelEventArgs
+            ProgramSession.Invoke(main, "FieldsMenu_Opening", main.FieldsMenu, e)
+            Assert.Equal(header, e.Cancel)
+            header = True
+        Next
+
+        ' The task list's columns: % is added in frmFields.
+        main = Open(9)
+        Dim saved As String = Class5.smethod_86("Task", "ListFields", "")
+        Dim dialog As New frmFields
+        dialog.Show()
+        dialog.lstSource.Items.Cast(Of ListViewItem)().Single(Function(field) field.Text = "%").Checked = True
+        dialog._cmdAdd_0.PerformClick()
+        dialog.cmdOK.PerformClick()
+        Assert.Contains("%", main.lvTask.Columns.Cast(Of ColumnHeader)().Select(Function(column) column.Text))
+        Assert.EndsWith(",10", CStr(Class5.smethod_86("Task", "ListFields", "")))
+        Class5.smethod_87("Task", "ListFields", saved)
+        Class5.class7_0.ResetColumns()
+    End Sub
 End Class

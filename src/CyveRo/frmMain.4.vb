@@ -343,15 +343,16 @@ Partial Friend Class frmMain
         Dim rect_0 As WindowPlacement
         Dim point_0 As CursorPosition
         GetCursorPos(point_0) '2013.12.20
-        ' The cursor Y is converted to a position relative to the top of the list view, below the
-        ' ribbon.
-        Dim y As Integer = point_0.Rows - Me.Top - DirectCast(RibMain, Control).Top - DirectCast(RibMain, Control).Height - Class5.gclass0_0.Top
+        ' The cursor Y relative to the top of the list view.
+        Dim y As Integer = Class5.gclass0_0.PointToClient(New Point(point_0.Columns, point_0.Rows)).Y
         Dim int_5 As Integer = Class5.SendMessageA_1(Class5.gclass0_0.Handle, &H101F, 0, 0) 'LVM_GETHEADER
         If int_5 <> 0 Then
             GetWindowRect(int_5, rect_0)
         End If
-        ' The menu opens only over the column header. If no header handle is returned, rect_0
-        ' stays zero, so every y of 0 or more cancels.
+        ' A header that is no window of its own (no handle comes back) ends where the first row
+        ' shown begins; a list without rows is all header.
+        If int_5 = 0 And Not e.Cancel Then rect_0.Height = If(Class5.gclass0_0.TopItem Is Nothing, Class5.gclass0_0.Height, Class5.gclass0_0.TopItem.Bounds.Top)
+        ' The menu opens only over the column header.
         If y >= (rect_0.Height - rect_0.Top) Then
             e.Cancel = True
         End If
