@@ -645,9 +645,10 @@ Namespace WinPIM15
             OpenPage("http://www.organizer.example/compare.htm")
         End Sub
 
-        Private Shared Sub OpenPage(ByVal url As String)
+        ''' <summary>Opens a web page in the browser of the options (Program\Browser), else in the system's.</summary>
+        Friend Shared Sub OpenPage(ByVal url As String)
             Try
-                Process.Start(url)
+                If UserSetting("Program", "Browser", "") <> "" Then Process.Start(UserSetting("Program", "Browser", ""), url) Else Process.Start(url)
             Catch ex As Exception
                 MsgBox(ex.Message, MsgBoxStyle.Exclamation)
             End Try

@@ -194,11 +194,7 @@ Namespace WinPIM15
                 If Trim(part & "") <> "" Then parts.Add(Trim(part & ""))
             Next
             If parts.Count = 0 Then Return
-            Try
-                Process.Start("https://www.openstreetmap.org/search?query=" & Uri.EscapeDataString(String.Join(", ", parts)))
-            Catch ex As Exception
-                MsgBox(ex.Message, MsgBoxStyle.Exclamation)
-            End Try
+            Common.OpenPage("https://www.openstreetmap.org/search?query=" & Uri.EscapeDataString(String.Join(", ", parts)))
         End Sub
 
         ''' <summary>

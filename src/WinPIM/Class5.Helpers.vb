@@ -362,7 +362,12 @@ Namespace WinPIM
             If kind = 2 AndAlso Not address.Contains("://") Then address = "http://" & address
             If kind = 0 AndAlso Not address.Contains(":") Then address = "http://" & address
             Try
-                Process.Start(address)
+                ' A web page opens in the browser of the options (Program\Browser), else in the system's.
+                If smethod_86("Program", "Browser", "") <> "" AndAlso LCase(address) Like "http*://*" Then
+                    Process.Start(smethod_86("Program", "Browser", ""), address)
+                Else
+                    Process.Start(address)
+                End If
             Catch ex As Exception
                 MsgBox(ex.Message, MsgBoxStyle.Exclamation)
             End Try
