@@ -319,7 +319,7 @@ Partial Friend Class frmFinder
         dbcontact_0.OpenMap(dbcontact_0.GetField(15), dbcontact_0.GetField(13), dbcontact_0.GetField(12), dbcontact_0.GetField(11), dbcontact_0.GetField(14))
     End Sub
 
-    Private Sub mMapCompany_DisplayStyleChanged(sender As Object, e As EventArgs) Handles mMapCompany.DisplayStyleChanged
+    Private Sub mMapCompany_DisplayStyleChanged(sender As Object, e As EventArgs) Handles mMapCompany.Click
         dbcontact_0.OpenMap(dbcontact_0.GetField(27), dbcontact_0.GetField(25), dbcontact_0.GetField(24), dbcontact_0.GetField(23), dbcontact_0.GetField(26))
     End Sub
 

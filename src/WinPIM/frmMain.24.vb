@@ -396,19 +396,19 @@ Partial Class frmMain
 
         ' Uses the home address fields of the current ContactDB record. The company and other
         ' handlers differ only in the field set.
-        Class5.dbcontact_0.OpenMap(Class5.dbcontact_0.GetField(DBContact.ContactFields.Home_Street), Class5.dbcontact_0.GetField(DBContact.ContactFields.Home_City), Class5.dbcontact_0.GetField(DBContact.ContactFields.Home_PostalCode), Class5.dbcontact_0.GetField(DBContact.ContactFields.Home_State), Class5.dbcontact_0.GetField(DBContact.ContactFields.Home_Country))
+        Class5.dbcontact_0.OpenMap(Class5.dbcontact_0.GetField(DBContact.ContactFields.Home_Street), Class5.dbcontact_0.GetField(DBContact.ContactFields.Home_City), Class5.dbcontact_0.GetField(DBContact.ContactFields.Home_State), Class5.dbcontact_0.GetField(DBContact.ContactFields.Home_Country), Class5.dbcontact_0.GetField(DBContact.ContactFields.Home_PostalCode))
 
     End Sub
 
     Private Sub MenuItem_54_Activate(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem_54.Activate
 
-        Class5.dbcontact_0.OpenMap(Class5.dbcontact_0.GetField(DBContact.ContactFields.Company_Street), Class5.dbcontact_0.GetField(DBContact.ContactFields.Company_City), Class5.dbcontact_0.GetField(DBContact.ContactFields.Company_PostalCode), Class5.dbcontact_0.GetField(DBContact.ContactFields.Company_State), Class5.dbcontact_0.GetField(DBContact.ContactFields.Company_Country))
+        Class5.dbcontact_0.OpenMap(Class5.dbcontact_0.GetField(DBContact.ContactFields.Company_Street), Class5.dbcontact_0.GetField(DBContact.ContactFields.Company_City), Class5.dbcontact_0.GetField(DBContact.ContactFields.Company_State), Class5.dbcontact_0.GetField(DBContact.ContactFields.Company_Country), Class5.dbcontact_0.GetField(DBContact.ContactFields.Company_PostalCode))
 
     End Sub
 
     Private Sub MenuItem_55_Activate(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem_55.Activate
 
-        Class5.dbcontact_0.OpenMap(Class5.dbcontact_0.GetField(DBContact.ContactFields.Other_Street), Class5.dbcontact_0.GetField(DBContact.ContactFields.Other_City), Class5.dbcontact_0.GetField(DBContact.ContactFields.Other_PostalCode), Class5.dbcontact_0.GetField(DBContact.ContactFields.Other_State), Class5.dbcontact_0.GetField(DBContact.ContactFields.Other_Country))
+        Class5.dbcontact_0.OpenMap(Class5.dbcontact_0.GetField(DBContact.ContactFields.Other_Street), Class5.dbcontact_0.GetField(DBContact.ContactFields.Other_City), Class5.dbcontact_0.GetField(DBContact.ContactFields.Other_State), Class5.dbcontact_0.GetField(DBContact.ContactFields.Other_Country), Class5.dbcontact_0.GetField(DBContact.ContactFields.Other_PostalCode))
 
     End Sub
 
