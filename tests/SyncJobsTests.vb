@@ -16,6 +16,8 @@ Public Class SyncJobsTests
         For Each db As DBDirect In New DBDirect() {Class5.dbcontact_0, Class5.dbappointment_0, Class5.dbtask_0, Class5.dbnote_0, Class5.dbmail_0, Class5.dbsms}
             opened(db.GetType()) = db
         Next
+        ' Their logins change the session's user, whose settings the library reads.
+        Class5.dbcontact_0.Login(ProgramSession.User, ProgramSession.Password, "")
         Return window
     End Function
 
@@ -107,6 +109,8 @@ Public Class SyncJobsTests
         Dim second As Integer = AddContact(DBContact.ContactFields.Company, "Two Ltd", DBContact.ContactFields.e_MobilePhone, "13900000002", 43, "13900000002")
 
         ' The selected contacts of the list: each mobile number once, a contact without name by its company.
+        If Class5.string_6 = "" Then Class5.string_6 = "enu"
+        ProgramSession.Invoke(main, "method_15", CShort(1))
         ProgramSession.Invoke(main, "MenuItem_31_Activate", main, EventArgs.Empty)
         Assert.NotEqual(IntPtr.Zero, main.lvListView.Handle)
         For Each item As ListViewItem In main.lvListView.Items
@@ -168,5 +172,45 @@ Public Class SyncJobsTests
         Assert.Equal(2, again.cboFirstDay.SelectedIndex)
         Assert.Equal(3, CInt(Class5.short_4))
         again.Dispose()
+    End Sub
+
+    ' The addresses the browser of the options gets when a job runs (a script that keeps them).
+    Private Shared Function Browsed(ByVal job As Action) As String
+        Dim log As String = Path.GetTempFileName()
+        Dim browser As String = log & ".sh"
+        File.WriteAllText(browser, "#!/bin/sh" & vbLf & "echo ""$1"" >> '" & log & "'" & vbLf)
+        Process.Start("chmod", "+x " & browser).WaitForExit()
+        UserSetting("Program", "Browser", browser)
+        job()
+        For i As Integer = 1 To 100
+            If File.ReadAllText(log) <> "" Then Exit For
+            Threading.Thread.Sleep(50)
+        Next
+        Return File.ReadAllText(log).Trim()
+    End Function
+
+    <Fact>
+    Public Sub WebPageOfAContactOpensInTheBrowserOfTheOptions()
+        Dim main As frmMain = Session()
+        AddContact(DBContact.ContactFields.FullName, "Web Ho", DBContact.ContactFields.e_CompWebPage, "www.acme.example")
+        Assert.Equal("http://www.acme.example", Browsed(Sub() ProgramSession.Invoke(main, "mWWWS_Click", main.mWWWS, EventArgs.Empty)))
+    End Sub
+
+    <Fact>
+    Public Sub MapOfAContactAddressSearchesTheAddressInItsOrder()
+        Dim main As frmMain = Session()
+        AddContact(DBContact.ContactFields.FullName, "Map Li", DBContact.ContactFields.Home_Street, "1 Main St", DBContact.ContactFields.Home_City, "Springfield",
+                   DBContact.ContactFields.Home_State, "IL", DBContact.ContactFields.Home_PostalCode, "62701", DBContact.ContactFields.Home_Country, "USA")
+        Dim url As String = Browsed(Sub() ProgramSession.Invoke(main, "MenuItem_53_Activate", main, EventArgs.Empty))
+        Assert.Equal("1 Main St, Springfield, IL, 62701, USA", Uri.UnescapeDataString(Split(url, "query=")(1)))
+    End Sub
+
+    <Fact>
+    Public Sub WebSiteOpensInTheBrowserAndTheNewsComeFromTheNewsService()
+        Dim main As frmMain = Session()
+        Assert.Equal("http://www.vendor.example", Browsed(Sub() ProgramSession.Invoke(main, "MenuItem_33_Activate", main, EventArgs.Empty)))
+        Class5.smethod_2("WinPIM", "Setting", "NewsUrl", "http://127.0.0.1:8787/news.xml")
+        ProgramSession.Invoke(main, "method_377")
+        Assert.Contains("<Document lang=""eng"">", Class5.smethod_86("Setting", "News", ""))
     End Sub
 End Class
