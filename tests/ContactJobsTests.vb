@@ -201,4 +201,41 @@ Public Class ContactJobsTests
         Class5.smethod_87("Task", "ListFields", saved)
         Class5.class7_0.ResetColumns()
     End Sub
+
+    <Fact>
+    Public Sub ListViewsReadingPaneAndSkinOfTheMainWindow()
+        Dim main As frmMain = Contacts()
+        ProgramSession.Invoke(main, "Button_45_Activate", main.Button_45, EventArgs.Empty)
+        Assert.Equal(View.LargeIcon, main.lvListView.View)
+        ProgramSession.Invoke(main, "Button_46_Activate", main.Button_46, EventArgs.Empty)
+        Assert.Equal(View.Details, main.lvListView.View)
+
+        ' The index beside the list, kept in Contact\ListGroup.
+        Dim grouped As Boolean = main.MenuItem_71.Checked
+        ProgramSession.Invoke(main, "MenuItem_71_Activate", main.MenuItem_71, EventArgs.Empty)
+        Assert.Equal(Not grouped, main.lvListView.ShowGroups)
+        Assert.Equal(Not grouped, CBool(Class5.smethod_86("Contact", "ListGroup", grouped)))
+        ProgramSession.Invoke(main, "MenuItem_71_Activate", main.MenuItem_71, EventArgs.Empty)
+
+        ' The reading pane off and on again, at the right and at the bottom; the recycle bin's
+        ' confirmation is another setting.
+        Dim confirm As String = CStr(Class5.smethod_86("Setting", "RecycleConfirm", 1))
+        For Each shown As Boolean In {False, True}
+            ProgramSession.Invoke(main, "Button_47_Activate", main.Button_47, EventArgs.Empty)
+            Assert.Equal(Not shown, main.PanelPreview.Panel2Collapsed)
+            Assert.Equal(confirm, CStr(Class5.smethod_86("Setting", "RecycleConfirm", 1)))
+        Next
+        ProgramSession.Invoke(main, "MenuItem_64_Activate", Nothing, EventArgs.Empty)
+        Assert.Equal(Orientation.Vertical, main.PanelPreview.Orientation)
+        ProgramSession.Invoke(main, "MenuItem_65_Activate", Nothing, EventArgs.Empty)
+        Assert.Equal(Orientation.Horizontal, main.PanelPreview.Orientation)
+
+        ' The next skin, which the main window takes again when it starts.
+        ProgramSession.Invoke(main, "Button_25_Activate", main.Button_25, EventArgs.Empty)
+        Dim skin As Integer = main.RibbonManager_0.Renderer.ColorScheme
+        Assert.Equal(CStr(skin), CStr(Class5.smethod_86("Setting", "ColorScheme", "")))
+        main.RibbonManager_0.Renderer.ColorScheme = 0
+        ProgramSession.Invoke(main, "method_9", True)
+        Assert.Equal(skin, CInt(main.RibbonManager_0.Renderer.ColorScheme))
+    End Sub
 End Class

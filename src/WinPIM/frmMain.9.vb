@@ -560,7 +560,7 @@ Partial Class frmMain
                 RemoveMouseHover_BindWindow()
 
                 PanelPreview.Panel2Collapsed = Not Button_47.Checked
-                MenuItem_62_Activate(sender, e)
+                PanelPreview_Resize(sender, e)
 
                 InitContactPanel()
                 Class5.dbcontact_0.BindPanel.Visible = Button_47.Checked

@@ -66,6 +66,9 @@ Partial Friend Class frmMain
         End If
         RibMain.Minimized = CBool(Class5.smethod_1("WinPIM", "Setting", "RibbonMinimized", False))
         RibMain.ToolBarPosition = Val(Class5.smethod_1("WinPIM", "Setting", "RibbonToolBarPosition", RibMain.ToolBarPosition))
+        ' The skin the user picked (Button_25).
+        RibbonManager_0.Renderer.ColorScheme = Val(Class5.smethod_86("Setting", "ColorScheme", RibbonManager_0.Renderer.ColorScheme))
+        method_380()
 
         ResetViews()
         UpdateTitle()
