@@ -131,6 +131,10 @@ Partial Friend Class frmMain
         Dim accountNode As TreeNode = tvMail.Nodes("folder_" & account)
         If accountNode Is Nothing Then Exit Sub
         accountNode.Nodes.Clear()
+        ' The folders picked to be shown (ShowFolders) have their rows, made when missing.
+        For Each folder As String In Split(Class5.smethod_86("MailAccount" & account, "ShowFolders", ""), vbTab)
+            If folder <> "" Then Class5.dbmail_0.GetFolderId(folder, "", account)
+        Next
         Dim rows As String = Class5.dbmail_0.Query("select ROWID,Folder from main where length(DeletedTime)=0 and Type=9 and Account='" & CStr(account) & "' order by Folder")
         If rows <> "" Then
             For Each row As String In Split(rows, vbNullChar)
