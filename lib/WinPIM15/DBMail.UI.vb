@@ -413,6 +413,8 @@ Namespace WinPIM15
             If isMail Then
                 Dim unread As String = QueryValue("select UnRead from main where ROWID=@p0", id)
                 If unread = "" Then Return ""
+                ' The mail shown is the current record (the mark-read timer asks whether it is IMAP).
+                SetPointer(id)
                 Dim message As String = MessageOf(id)
                 Dim target As String = Common.GetTempFileName("mail" & id & ".eml", True)
                 File.WriteAllBytes(target, GetBody(id))

@@ -42,7 +42,6 @@ Namespace WinPIM15
             efUnRead = 14
             NotRead = 14
             mail_UnRead = 14
-            LibraryName = 15
             mail_Folder = 15
             FlagDate = 16
             TaskDate = 16
@@ -60,6 +59,7 @@ Namespace WinPIM15
             Modifier = 25
             ReadAccess = 26
             mail_UniqueID = 28
+            LibraryName = 28
         End Enum
 
         ''' <summary>The standard folders.</summary>
