@@ -52,9 +52,10 @@ Namespace Rebex.Net
         Recent = 32
     End Enum
 
+    ''' <summary>The program passes 0 for adding a flag (the mark-read timer).</summary>
     Public Enum ImapFlagAction
-        Add = 1
-        Remove = 2
+        Add = 0
+        Remove = 1
     End Enum
 
     Public Enum ImapTransferState
