@@ -183,4 +183,65 @@ Public Class MailJobsTests
         ProgramSession.Invoke(main, "mFolderEmpty_Click", Nothing, EventArgs.Empty)
         Assert.Equal("", Class5.dbmail_0.Query("select ROWID from main where length(DeletedTime)=0 and ROWID=" & read))
     End Sub
+    ' The server folders of the IMAP test account and the seen state of its INBOX messages, as this machine's IMAP server has them.
+    Private Shared Function ServerState(ByVal account As Integer, ByRef seen As Dictionary(Of String, Boolean)) As List(Of String)
+        Dim client As New Rebex.Net.Imap
+        Assert.True(DBMail.IMAPLogin(client, account))
+        Dim folders As List(Of String) = client.GetFolderList().Cast(Of Rebex.Net.ImapFolder)().Select(Function(f) f.Name).ToList()
+        client.SelectFolder("INBOX")
+        seen = New Dictionary(Of String, Boolean)
+        For Each message As Rebex.Net.ImapMessageInfo In client.GetMessageList(CType(10, Rebex.Net.ImapListFields))
+            seen(message.UniqueId) = message.IsSeen
+        Next
+        client.Disconnect()
+        Return folders
+    End Function
+
+    <Fact>
+    Public Sub Job13_ImapAccountShowsItsServerFoldersReceivesIntoThemOnceSetsTheSeenFlagAndMakesFolders()
+        Dim main As frmMain = Mail()
+        Account(1, "test@localhost", False)
+        Account(2, "imap@localhost", True)
+        ' The folders the account's IMAP folder list keeps (ShowFolders), then the tree as the Options dialog refreshes it.
+        Class5.smethod_87("MailAccount2", "ShowFolders", "INBOX")
+        main.ShowaMail(2, "")
+        Assert.Equal("INBOX", main.tvMail.Nodes("folder_2").Nodes("folder_2\INBOX").Text)
+
+        Dim subject As String = "Imap " & Guid.NewGuid().ToString("N")
+        ProgramSession.Invoke(main, "Button_40_Activate", Nothing, EventArgs.Empty)
+        LastMailWindow().Value(DBMail.EMailFields.mail_To) = "test@localhost"
+        LastMailWindow().Value(DBMail.EMailFields.Subject) = subject
+        LastMailWindow().Send()
+        SendReceive(main, "MenuItem_1_Activate")
+        Dim imapOnly As New Divelements.SandRibbon.MenuItem With {.Tag = "imap@localhost"}
+        SendReceive(main, "Ribbon_OnMButtonClick", imapOnly)
+        SendReceive(main, "Ribbon_OnMButtonClick", imapOnly)
+        Dim folder As String = CStr(main.tvMail.Nodes.Find("folder_2\INBOX", True)(0).Tag)
+        Dim rows() As String = Split(Class5.dbmail_0.Query("select ROWID,UID,Type,UnRead,Account from main where Parent=" & folder & " and Subject='" & subject & "'"), ChrW(0))
+        Assert.Single(rows)
+        Dim fields() As String = Split(rows(0), ChrW(1))
+        Assert.Equal({"12", "1", "imap@localhost"}, fields.Skip(2).ToArray())
+
+        ' Read in the reading pane until the mark-read time is up: the server's message gets its seen flag.
+        ShowFolder(main, "folder_2\INBOX")
+        Pick(main, CInt(fields(0)))
+        main.UpdateMailButtons(CInt(fields(0)), False)
+        ProgramSession.Invoke(main, "TimerMail_Tick", main.TimerMail, EventArgs.Empty)
+        Dim seen As Dictionary(Of String, Boolean) = Nothing
+        Dim until As Date = Now.AddSeconds(10)
+        Do
+            Threading.Thread.Sleep(100)
+            ServerState(2, seen)
+        Loop Until seen(fields(1)) Or Now > until
+        Assert.True(seen(fields(1)))
+
+        ' A new folder under the account, named in the tree, is made on the server.
+        Dim name As String = "Projects" & Guid.NewGuid().ToString("N").Substring(0, 6)
+        main.tvMail.SelectedNode = main.tvMail.Nodes("folder_2")
+        ProgramSession.Invoke(main, "FolderCreate_Mail", Nothing, EventArgs.Empty)
+        Dim made As TreeNode = main.tvMail.SelectedNode
+        ProgramSession.Invoke(main, "tvMail_AfterLabelEdit", main.tvMail, New NodeLabelEditEventArgs(made, name))
+        Assert.Equal("folder_2\" & name, made.Name)
+        Assert.Contains(name, ServerState(2, seen))
+    End Sub
 End Class
