@@ -89,8 +89,21 @@ Namespace WinPIM15
         Private Shared Function Connect(ByVal path As String) As SQLiteConnection
             Dim c As New SQLiteConnection("Data Source=" & LocalPath(path) & ";Version=3;")
             c.Open()
+            c.BindFunction(New SQLiteFunctionAttribute("Format$", 2, FunctionType.Scalar), New FormatFunction())
             Return c
         End Function
+
+        ''' <summary>Format$(value, pattern) in the program's SQL: a stored date as Visual Basic formats
+        ''' it (the finder's 'yyyy', 'mm', 'mmdd', 'yyyymmdd'); "" for a value that is no date.</summary>
+        Private Class FormatFunction
+            Inherits SQLiteFunction
+
+            Public Overrides Function Invoke(ByVal args() As Object) As Object
+                Dim d As Date
+                If Not Date.TryParse(Convert.ToString(args(0), CultureInfo.InvariantCulture), CultureInfo.InvariantCulture, DateTimeStyles.None, d) Then Return ""
+                Return d.ToString(Convert.ToString(args(1)).Replace("m"c, "M"c), CultureInfo.InvariantCulture)
+            End Function
+        End Class
 
         ''' <summary>Opens the data file, creating it and its tables when they are missing.</summary>
         Public Sub OpenDB(ByVal path As String)
