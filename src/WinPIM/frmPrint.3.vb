@@ -203,7 +203,7 @@ Partial Friend Class frmPrint
             If Me.chkIndex.CheckState <> System.Windows.Forms.CheckState.Unchecked Then
                 ' The heading is the pinyin of the first character only. An empty result adds no
                 ' heading.
-                Dim str As String = Me.cPinYin_0.GetPY(Strings.Left(strName, 1), False)
+                Dim str As String = Me.m_PinYin.GetPY(Strings.Left(strName, 1), False)
                 If (Not str = "") And (Not str = strIndex) Then
                     strIndex = str
                     .SelectionAlignment = HorizontalAlignment.Center
