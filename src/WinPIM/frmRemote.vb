@@ -87,7 +87,7 @@ Friend Class frmRemote
         ' Only account slots 0 to 999 are scanned.
         For i = 0 To 999
             Account = Class5.smethod_86("MailAccount" & i, "Mail", "")
-            If Class5.smethod_86("MailAccount" & i, "Deleted", "") = "" Then
+            If Account <> "" And Class5.smethod_86("MailAccount" & i, "Deleted", "") = "" Then
                 If Class5.smethod_86("MailAccount" & i, "Type", "0") = "1" Then GoTo next_account
                 ' full name
                 iAccount.Items.Add(Class5.smethod_86("MailAccount" & i, "From", "") & " (" & Account & ")")
@@ -330,12 +330,12 @@ next_account:
         lvItems_ListChanged()
     End Sub
 
-    ''' <summary>Called by the send/receive dialog after it carried out the marks of the list: with
-    ''' bDone closing no longer asks about them, and the list is emptied until it is loaded
-    ''' again.</summary>
+    ''' <summary>Called by the send/receive dialog after it listed the server's mail anew: with
+    ''' bDone closing no longer asks about marks, and the buttons follow whether the list has
+    ''' items.</summary>
     Public Sub RefreshList(ByVal bDone As Boolean)
         If bDone Then bData = False
-        EnableControls(False)
+        EnableControls(lvItems.Items.Count <> 0)
     End Sub
 End Class
 End Namespace
