@@ -244,4 +244,62 @@ Public Class MailJobsTests
         Assert.Equal("folder_2\" & name, made.Name)
         Assert.Contains(name, ServerState(2, seen))
     End Sub
+    ' Sends mails with these subjects from account 1 to its own mailbox (new mail, then the send menu item).
+    Private Shared Sub SendToServer(ByVal main As frmMain, ByVal ParamArray subjects() As String)
+        For Each subject As String In subjects
+            ProgramSession.Invoke(main, "Button_40_Activate", Nothing, EventArgs.Empty)
+            LastMailWindow().Value(DBMail.EMailFields.mail_To) = "test@localhost"
+            LastMailWindow().Value(DBMail.EMailFields.Subject) = subject
+            LastMailWindow().Send()
+        Next
+        SendReceive(main, "MenuItem_1_Activate")
+    End Sub
+
+    ' A run of the server mail window's buttons, waiting until the send and receive dialog is done.
+    Private Shared Sub RunRemote(ByVal remote As frmRemote, ByVal handler As String, ByVal button As ToolStripItem)
+        ProgramSession.Invoke(remote, handler, button, EventArgs.Empty)
+        Dim until As Date = Now.AddSeconds(60)
+        Do While My.Forms.FrmSendReceive.bBusy And Now < until
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        Loop
+    End Sub
+
+    ' The row of the server mail window's list with this subject (Nothing when not listed).
+    Private Shared Function RemoteRow(ByVal remote As frmRemote, ByVal subject As String) As ListViewItem
+        Return remote.lvItems.Items.Cast(Of ListViewItem)().FirstOrDefault(Function(i) i.SubItems(2).Text = subject)
+    End Function
+
+    <Fact>
+    Public Sub Job12_ServerMailIsListedThenReceivedOrDeletedOnTheServerAsMarked()
+        Dim main As frmMain = Mail()
+        Account(1, "test@localhost", False)
+        Class5.smethod_87("MailAccount1", "Leave", "1")
+        Dim keep As String = "Keep " & Guid.NewGuid().ToString("N")
+        Dim drop As String = "Drop " & Guid.NewGuid().ToString("N")
+        SendToServer(main, keep, drop)
+
+        ProgramSession.Invoke(main, "Button_12_Activate", Nothing, EventArgs.Empty)
+        Dim remote As frmRemote = My.Forms.frmRemote
+        Assert.Equal("Test 1 (test@localhost)", remote.iAccount.Text)
+        RunRemote(remote, "iAll_Click", remote.iAll)
+        Assert.Equal("33105", RemoteRow(remote, keep).Text)
+        ' Marks: the one to receive (a copy stays on the server), the other to delete on the server.
+        For Each item As ListViewItem In remote.lvItems.Items
+            item.Selected = item Is RemoteRow(remote, keep)
+        Next
+        ProgramSession.Invoke(remote, "iReceive_Click", remote.iReceive, EventArgs.Empty)
+        For Each item As ListViewItem In remote.lvItems.Items
+            item.Selected = item Is RemoteRow(remote, drop)
+        Next
+        ProgramSession.Invoke(remote, "iDel_Click", remote.iDel, EventArgs.Empty)
+        RunRemote(remote, "iRun_Click", remote.iRun)
+        Assert.Equal(CStr(Class5.dbmail_0.GetMailFolderPointer(DBMail.MailFolder.Inbox)), Class5.dbmail_0.Query("select Parent from main where Subject='" & keep & "' and Account='test@localhost' and Parent<>" & Class5.dbmail_0.GetMailFolderPointer(DBMail.MailFolder.Sent)))
+
+        ' Listed again: the received one is kept on the server as received, the other is gone.
+        RunRemote(remote, "iAll_Click", remote.iAll)
+        Assert.Equal("33107", RemoteRow(remote, keep).Text)
+        Assert.Null(RemoteRow(remote, drop))
+        remote.Close()
+    End Sub
 End Class
