@@ -204,7 +204,13 @@ Public Class ContactJobsTests
 
     <Fact>
     Public Sub ListViewsReadingPaneAndSkinOfTheMainWindow()
+        ' The new-items chunk and the views chunk go with the module shown, from notes back to contacts.
+        Open(11)
         Dim main As frmMain = Contacts()
+        Assert.Contains(main.RibbonChunk_0, main.TabContacts.Chunks)
+        Assert.Contains(main.RibbonChunk_14, main.TabContacts.Chunks)
+        Assert.DoesNotContain(main.RibbonChunk_0, main.TabNote.Chunks)
+
         ProgramSession.Invoke(main, "Button_45_Activate", main.Button_45, EventArgs.Empty)
         Assert.Equal(View.LargeIcon, main.lvListView.View)
         ProgramSession.Invoke(main, "Button_46_Activate", main.Button_46, EventArgs.Empty)
@@ -216,6 +222,15 @@ Public Class ContactJobsTests
         Assert.Equal(Not grouped, main.lvListView.ShowGroups)
         Assert.Equal(Not grouped, CBool(Class5.smethod_86("Contact", "ListGroup", grouped)))
         ProgramSession.Invoke(main, "MenuItem_71_Activate", main.MenuItem_71, EventArgs.Empty)
+        ' A letter of the index goes to the first contact it begins.
+        AddContact(main, "Abe Ames")
+        AddContact(main, "Zoe Zane")
+        main.lvNav.Handle.ToInt32()
+        ' The window is not laid out (no program folder in this session): the list gets a size.
+        main.lvListView.Size = New Drawing.Size(400, 300)
+        main.lvNav.Items.Cast(Of ListViewItem)().Single(Function(letter) letter.Text = "A").Selected = True
+        ProgramSession.Invoke(main, "lvNav_MouseClick", main.lvNav, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
+        Assert.StartsWith("A", main.lvListView.FocusedItem.Text)
 
         ' The reading pane off and on again, at the right and at the bottom; the recycle bin's
         ' confirmation is another setting.

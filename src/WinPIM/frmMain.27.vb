@@ -55,6 +55,11 @@ Partial Friend Class frmMain
         If flags(0) Or flags(4) Then
             If Not ribbonTab_0.Chunks.Contains(RibbonChunk_4) Then ribbonTab_0.Chunks.Add(RibbonChunk_4)
         End If
+        ' So does the views chunk (large icons, details and the reading pane) for contacts, notes
+        ' and mail.
+        If flags(0) Or flags(4) Or flags(5) Then
+            If Not ribbonTab_0.Chunks.Contains(RibbonChunk_14) Then ribbonTab_0.Chunks.Add(RibbonChunk_14)
+        End If
 
         ' When the target tab is not the one shown, only the tab is switched. short_116 keeps its
         ' old value and the tab change (method_111) comes back here.

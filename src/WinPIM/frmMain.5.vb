@@ -90,6 +90,13 @@ Partial Friend Class frmMain
         End If
         MenuItem_71.Checked = Class5.smethod_86("Contact", "ListGroup", 1)
         lvListView.ShowGroups = MenuItem_71.Checked
+        ' The index beside the list: # and A to Z, filled once.
+        If lvNav.Items.Count = 0 Then
+            lvNav.Items.Add("#")
+            For letter As Integer = Asc("A") To Asc("Z")
+                lvNav.Items.Add(Chr(letter))
+            Next
+        End If
         MenuItem_72.Checked = Class5.smethod_86("Contact", "ListGroupHideIndex", 0)
 
         bool_0 = True

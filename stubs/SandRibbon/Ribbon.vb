@@ -235,6 +235,11 @@ Namespace Divelements.SandRibbon
         Public Property Manager As RibbonManager
 
         Private Sub ChunksChanged()
+            ' A chunk belongs to one tab: put in this one, it leaves the tab that showed it.
+            For Each c As RibbonChunk In _chunks.OfType(Of RibbonChunk)().ToList()
+                Dim other As RibbonTab = TryCast(c.Panel.Parent, RibbonTab)
+                If other IsNot Nothing AndAlso other IsNot Me Then other.Chunks.Remove(c)
+            Next
             SuspendLayout()
             Controls.Clear()
             For Each c As RibbonChunk In _chunks.OfType(Of RibbonChunk)()
