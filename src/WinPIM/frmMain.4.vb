@@ -280,6 +280,7 @@ Partial Friend Class frmMain
                     lblToday.Text = method_264(Today.Date)
                 End If
                 PanelCalendarInfo.SetBounds(0, 0, PanelPreview.Width, lblToday.Height + 8)
+                method_241()
                 bool_7 = False
                 ' Column 1 gets two thirds of the width left after column 0, rounded to an
                 ' integer. For example, 410 - 100 = 310 gives 207.
