@@ -621,7 +621,14 @@ Partial Class frmMain
             If lvInfo.FocusedItem Is Nothing Then Exit Sub
 
             If lvInfo.FocusedItem.Name Like "C_*" Then
-                If Button_47.Checked Then Class5.dbmail_0.Forward(0, Class5.dbmail_0.BindFile, True)
+                If Button_47.Checked Then
+                    Class5.dbmail_0.Forward(0, Class5.dbmail_0.BindFile, True)
+                Else
+                    ' In the list the focused note goes as its file.
+                    Dim iItemID As Integer
+                    Class5.smethod_113(lvInfo.FocusedItem.Name, iItemID)
+                    Class5.dbmail_0.Forward(0, Class5.dbnote_0.NoteFile(False, iItemID, "", False), True)
+                End If
             End If
 
             Exit Sub
