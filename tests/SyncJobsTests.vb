@@ -213,4 +213,29 @@ Public Class SyncJobsTests
         ProgramSession.Invoke(main, "method_377")
         Assert.Contains("<Document lang=""eng"">", Class5.smethod_86("Setting", "News", ""))
     End Sub
+
+    <Fact>
+    Public Sub NoteIsSharedAndForwardedByAMailThatCarriesIt()
+        Dim main As frmMain = Session()
+        If Class5.string_6 = "" Then Class5.string_6 = "enu"
+        ProgramSession.Invoke(main, "method_15", CShort(11))
+        Class5.dbnote_0.NewNote()
+        Class5.dbnote_0.SetField(DBNote.NoteFields.Subject, "Shared note")
+        Dim id As Integer = Class5.dbnote_0.AddNote("The note's text")
+        ' The note's folder (the standard one) picked in the tree lists it.
+        main.tvInfo.SelectedNode = main.tvInfo.Nodes.Find("C_1", True).Single()
+        ProgramSession.Invoke(main, "MenuItem_31_Activate", main, EventArgs.Empty)
+        Assert.NotEqual(IntPtr.Zero, main.lvInfo.Handle)
+        main.lvInfo.FocusedItem = main.lvInfo.Items("C_" & id)
+        ' From the list (the reading pane off): the focused note goes as its file.
+        main.Button_47.Checked = False
+        For Each button As String In {"Button_33_Activate", "Button_37_Activate"}
+            ProgramSession.Invoke(main, button, main, EventArgs.Empty)
+            Dim mail As MailWindow = OpenWindow(Of MailWindow)()
+            Assert.Equal("note" & id & ".mht", mail.Attachments.Items(0))
+            Assert.Equal("The note's text", File.ReadAllText(Path.Combine(Path.GetTempPath(), "note" & id & ".mht")))
+            mail.Close()
+        Next
+        main.Button_47.Checked = True
+    End Sub
 End Class
