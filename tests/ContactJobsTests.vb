@@ -107,6 +107,10 @@ Public Class ContactJobsTests
         Assert.Same(main.tvTreeView.Nodes("C_0"), folder.Parent)
         ProgramSession.Invoke(main, "tvTreeView_AfterLabelEdit", main.tvTreeView, New NodeLabelEditEventArgs(folder, "Friends"))
         Assert.Equal("Friends" & ChrW(1) & "9", Class5.dbcontact_0.Query("select FullName,Type from main where ROWID=" & folderId))
+        ' A folder in it.
+        ProgramSession.Invoke(main, "Button_1_Activate", main.Button_1, EventArgs.Empty)
+        Assert.Same(folder, main.tvTreeView.SelectedNode.Parent)
+        Assert.Equal(CStr(folderId), Class5.dbcontact_0.Query("select Parent from main where ROWID=" & CInt(main.tvTreeView.SelectedNode.Tag)))
 
         ' A contact of the root cut and pasted into the folder moves there.
         main.tvTreeView.SelectedNode = main.tvTreeView.Nodes("C_0")

@@ -78,6 +78,9 @@ Namespace WinPIM
         ' Password of the signed-in user and whether that user is an administrator.
         Public gUserPassword As String = ""
         Public gIsAdmin As Boolean
+        ' Full permission of the contact list (frmMain: folders under a folder, grouping, counts);
+        ' nothing sets it, so the list works as without it.
+        Public IsFullPermission As Boolean
         ' The current user may write: else edit commands are off and the title says so.
         Public bool_3 As Boolean
         ' The search/report window drives export and print instead of the main window.

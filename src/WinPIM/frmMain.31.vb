@@ -205,6 +205,8 @@ Partial Friend Class frmMain
         Class5.smethod_113(nodex.Name, folderId)
         ' An id of 0 falls back to row 1, the folder of new contacts.
         If folderId = 0 Then folderId = 1
+        ' New contacts go to the folder picked (CountTreeCount lists those of the folder shown).
+        Class5.dbcontact_0.Group = folderId
 
         ' Slots 2 to 5 of the layout hold the widths, the sort direction, the sort column and the
         ' column order.

@@ -180,7 +180,7 @@ Partial Friend Class frmMain
 
         ' With full permission and a non-root node selected, this button saves the item being
         ' edited instead of creating a new one.
-        If Class5.gIsAdmin AndAlso tvTreeView.SelectedNode.Parent IsNot Nothing Then
+        If Class5.IsFullPermission AndAlso tvTreeView.SelectedNode.Parent IsNot Nothing Then
             SaveEditingItem()
             Exit Sub
         End If
@@ -251,7 +251,7 @@ Partial Friend Class frmMain
         If Class5.short_116 = 11 Then Exit Sub
 
         lvListView.ClearGroup()
-        If Not Class5.gIsAdmin Then
+        If Not Class5.IsFullPermission Then
             ' Without full permission, the details view is grouped only while sorted on the first
             ' column.
             lvListView.ShowGroups = lvListView.SortColumn = 0
@@ -262,7 +262,7 @@ Partial Friend Class frmMain
 
     Private Sub Button_45_Activate(sender As Object, e As EventArgs) Handles Button_45.Activate
         lvListView.ClearGroup()
-        If Not Class5.gIsAdmin Then
+        If Not Class5.IsFullPermission Then
             lvListView.ShowGroups = True
         End If
         lvListView.View = View.LargeIcon
@@ -273,7 +273,7 @@ Partial Friend Class frmMain
         ' Without full permission, sorting on the first column switches grouping on if the setting
         ' allows it. Any other column switches it off. Both go through the menu handler so its
         ' check mark stays in step.
-        If Not Class5.gIsAdmin Then
+        If Not Class5.IsFullPermission Then
             If e.Column = 0 Then
                 If Not MenuItem_71.Checked And Class5.smethod_86("Contact", "ListGroup", True) Then
                     MenuItem_71_Activate(MenuItem_71, Nothing)
@@ -603,7 +603,7 @@ Partial Friend Class frmMain
 
                         ' This adds one to the count on the folder named in the first record and
                         ' one on the root, instead of doing a full recount.
-                        If Not Class5.gIsAdmin Then
+                        If Not Class5.IsFullPermission Then
                             cnt = Split(argument, vbTab)
                             TreeNodeText(tvTreeView.Nodes.Find("C_" & cnt(1), True)(0), 1)
                             TreeNodeText(tvTreeView.Nodes("C_0"), 1)
