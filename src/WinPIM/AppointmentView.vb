@@ -641,7 +641,7 @@ Partial Friend Class AppointmentView
 
     ''' <summary>An entry with attendees counts as a meeting (category 2).</summary>
     Private Function IsNowKey(ByVal attendees As String) As Boolean
-        Return Replace(attendees & "", ",", "").Trim() <> ""
+        Return Trim(Replace(attendees & "", ",", "")) <> ""
     End Function
 
     ''' <summary>The names of the contact ids of a comma list, from the names LoadAppointments gathered.</summary>
