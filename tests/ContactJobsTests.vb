@@ -151,6 +151,7 @@ Public Class ContactJobsTests
         ProgramSession.Invoke(bin, "mRecycle_Click", Nothing, EventArgs.Empty)
         bin.Close()
         Assert.Equal("", Class5.dbcontact_0.Query("select DeletedTime from main where ROWID=" & id))
+        Assert.True(main.lvListView.Items.ContainsKey(item.Name))
 
         ' Delete permanently (the recycle bin menu's second item).
         ProgramSession.Invoke(main, "RefreshContactList")

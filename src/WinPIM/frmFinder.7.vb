@@ -295,6 +295,8 @@ Partial Friend Class frmFinder
         method_45()
         method_23()
         method_52()
+        ' The main window lists the items and folders brought back.
+        My.Forms.frmMain.method_203()
     End Sub
 
     ''' <summary>Empties the recycle bin: every row listed is deleted for good, after the same
