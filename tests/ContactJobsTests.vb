@@ -236,6 +236,13 @@ Public Class ContactJobsTests
         main.lvNav.Items.Cast(Of ListViewItem)().Single(Function(letter) letter.Text = "A").Selected = True
         ProgramSession.Invoke(main, "lvNav_MouseClick", main.lvNav, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
         Assert.StartsWith("A", main.lvListView.FocusedItem.Text)
+        ' The reading pane opens on the brief card (Button_31), as the module shows it first.
+        main.RibbonChunk_3.Visible = False
+        ProgramSession.Invoke(main, "ShowItemPreview", main.lvListView.FocusedItem)
+        Assert.True(main.Button_31.Checked)
+        Dim card As TabControl = Class5.dbcontact_0.BindPanel.Controls.OfType(Of TabControl)().Single()
+        Assert.Equal(3, card.SelectedIndex)
+        Assert.StartsWith(main.lvListView.FocusedItem.Text, card.SelectedTab.Controls(0).Text)
 
         ' The reading pane off and on again, at the right and at the bottom; the recycle bin's
         ' confirmation is another setting.

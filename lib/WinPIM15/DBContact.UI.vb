@@ -133,14 +133,20 @@ Namespace WinPIM15
             Return BindPanel
         End Function
 
-        ''' <summary>Shows a contact in the reading pane (the ribbon button and searched text are accepted as the callers pass them).</summary>
+        ''' <summary>Shows a contact in the reading pane, on its card when the ribbon's card button passed
+        ''' is checked (the searched text is accepted as the callers pass it).</summary>
         Public Sub ShowInBindWindow(ByVal id As Integer, ByVal button As Object, Optional ByVal search As String = "")
             BindPanel.Open(id)
+            If button IsNot Nothing AndAlso CBool(button.Checked) Then BindWindowsChangeView(3)
             ShowCard()
         End Sub
 
+        ''' <summary>The card page: the contact's name, then its tool tip.</summary>
         Private Sub ShowCard()
-            If pane.Pages.SelectedIndex = 3 Then paneCard.Text = If(pane.ID > 0, Tips(pane.ID, True, True, True), "")
+            If pane.Pages.SelectedIndex <> 3 Then Return
+            Dim name As String = ""
+            Dim text As String = If(pane.ID > 0, Tips(pane.ID, True, True, True, False, name), "")
+            paneCard.Text = Trim(name & vbCrLf & text)
         End Sub
 
         ''' <summary>Shows a page of the contact in the pane: 0 general, 1 details, 2 photo, 3 the card; -1 empties it.</summary>
