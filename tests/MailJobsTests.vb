@@ -127,9 +127,8 @@ Public Class MailJobsTests
         Assert.Equal(CStr(Class5.dbmail_0.GetMailFolderPointer(DBMail.MailFolder.Sent)) & ChrW(1) & "0", Class5.dbmail_0.Query("select Parent,UnRead from main where ROWID=" & sent))
 
         SendReceive(main, "MenuItem_30_Activate")
-        Dim id As String = Class5.dbmail_0.Query("select ROWID from main where Subject='" & subject & "' and ROWID<>" & sent)
-        Assert.Equal(CStr(Class5.dbmail_0.GetMailFolderPointer(DBMail.MailFolder.Inbox)) & ChrW(1) & "test@localhost" & ChrW(1) & "1",
-                     Class5.dbmail_0.Query("select Parent,Account,UnRead from main where ROWID=" & id))
+        Dim id As String = Class5.dbmail_0.Query("select ROWID from main where Subject='" & subject & "' and Parent=" & Class5.dbmail_0.GetMailFolderPointer(DBMail.MailFolder.Inbox))
+        Assert.Equal("test@localhost" & ChrW(1) & "1", Class5.dbmail_0.Query("select Account,UnRead from main where ROWID=" & id))
         ShowFolder(main, "inbox")
         Assert.Contains(main.lvMail.Items.Cast(Of ListViewItem)(), Function(i) CStr(i.Tag) = id)
     End Sub
@@ -243,6 +242,7 @@ Public Class MailJobsTests
         ProgramSession.Invoke(main, "tvMail_AfterLabelEdit", main.tvMail, New NodeLabelEditEventArgs(made, name))
         Assert.Equal("folder_2\" & name, made.Name)
         Assert.Contains(name, ServerState(2, seen))
+        Class5.smethod_87("MailAccount2", "Deleted", "1")
     End Sub
     ' Sends mails with these subjects from account 1 to its own mailbox (new mail, then the send menu item).
     Private Shared Sub SendToServer(ByVal main As frmMain, ByVal ParamArray subjects() As String)
@@ -301,5 +301,41 @@ Public Class MailJobsTests
         Assert.Equal("33107", RemoteRow(remote, keep).Text)
         Assert.Null(RemoteRow(remote, drop))
         remote.Close()
+    End Sub
+    <Fact>
+    Public Sub Job15_SpamOptionsBlockASenderWhoseMailThenGoesToJunkAndMarkingAndTrustingSendersFromTheList()
+        Dim main As frmMain = Mail()
+        Account(1, "test@localhost", False)
+        Account(2, "boss@spam.biz", False)
+        ' The spam options: filter on at level 2, a blocked domain.
+        Using options As New frmSpam
+            ProgramSession.Invoke(options, "frmSpam_Load", options, EventArgs.Empty)
+            options.chkUseFilter.Checked = True
+            options.optFilter(1).Checked = True
+            options.lstBlack.Items.Add("spam.biz")
+            ProgramSession.Invoke(options, "OK_Click", options.OK, EventArgs.Empty)
+        End Using
+        Assert.Equal("2", Class5.smethod_86("Mail", "Spam", ""))
+
+        ' A mail from the blocked domain, received by account 1, goes to the junk folder.
+        Dim subject As String = "Offer " & Guid.NewGuid().ToString("N")
+        ProgramSession.Invoke(main, "Button_40_Activate", Nothing, EventArgs.Empty)
+        LastMailWindow().From.Text = "Test 2 <boss@spam.biz>"
+        LastMailWindow().Value(DBMail.EMailFields.mail_To) = "test@localhost"
+        LastMailWindow().Value(DBMail.EMailFields.Subject) = subject
+        LastMailWindow().Send()
+        SendReceive(main, "MenuItem_1_Activate")
+        Class5.smethod_87("MailAccount2", "Deleted", "1")
+        SendReceive(main, "Ribbon_OnMButtonClick", New Divelements.SandRibbon.MenuItem With {.Tag = "test@localhost"})
+        Assert.Equal(CStr(Class5.dbmail_0.GetMailFolderPointer(DBMail.MailFolder.Junk)), Class5.dbmail_0.Query("select Parent from main where Subject='" & subject & "' and Account='test@localhost'"))
+
+        ' From the list: a mail marked as spam moves to the junk folder; its sender made a trusted one.
+        Dim listed As Integer = Received(DBMail.MailFolder.Inbox, "Dan <dan@example.net>", "Hi", "text")
+        ShowFolder(main, "inbox")
+        Pick(main, listed)
+        ProgramSession.Invoke(main, "MenuItem_73_Activate", Nothing, EventArgs.Empty)
+        Assert.Contains(",dan@example.net,", Class5.common_0.InfoDB.Query("select WhiteList from main where ROWID=4"))
+        ProgramSession.Invoke(main, "Button_43_Activate", Nothing, EventArgs.Empty)
+        Assert.Equal(CStr(Class5.dbmail_0.GetMailFolderPointer(DBMail.MailFolder.Junk)), Class5.dbmail_0.Query("select Parent from main where ROWID=" & listed))
     End Sub
 End Class
