@@ -338,4 +338,40 @@ Public Class MailJobsTests
         ProgramSession.Invoke(main, "Button_43_Activate", Nothing, EventArgs.Empty)
         Assert.Equal(CStr(Class5.dbmail_0.GetMailFolderPointer(DBMail.MailFolder.Junk)), Class5.dbmail_0.Query("select Parent from main where ROWID=" & listed))
     End Sub
+    <Fact>
+    Public Sub Job16_OptionsListTheAccountsMakeOneTheDefaultSenderAndRegisterTheMailClientAndFileTypes()
+        Dim main As frmMain = Mail()
+        Account(1, "test@localhost", False)
+        Account(2, "imap@localhost", True)
+        Dim options As New frmOption
+        ProgramSession.Invoke(options, "frmOption_Load", options, EventArgs.Empty)
+        Assert.Equal({"test@localhost", "imap@localhost"}, options.lvAccount.Items.Cast(Of ListViewItem)().Select(Function(i) i.SubItems(1).Text).ToArray())
+        ' The IMAP account got its node in the mail tree.
+        Assert.True(main.tvMail.Nodes.ContainsKey("folder_2"))
+
+        ' The second account made the default: marked in the list, the sender a new mail starts with.
+        options.lvAccount.Handle.ToInt32()
+        options.lvAccount.Items(1).Focused = True
+        ProgramSession.Invoke(options, "cmdDefault_Click", options.cmdDefault, EventArgs.Empty)
+        Assert.Equal("Test 2 30201", options.lvAccount.Items(1).Text)
+        ProgramSession.Invoke(main, "Button_40_Activate", Nothing, EventArgs.Empty)
+        Assert.Equal("Test 2 <imap@localhost>", LastMailWindow().From.Text)
+        LastMailWindow().Close()
+
+        ' The program as the default mail client, with the file types ticked.
+        options.chkDefaultMail.Checked = True
+        For Each item As ListViewItem In options.lstAssocations.Items
+            item.Checked = True
+        Next
+        ProgramSession.Invoke(options, "OK_Click", options.OK, EventArgs.Empty)
+        Dim value As String = ""
+        Assert.True(Class5.RegQueryString(&H80000002, "SOFTWARE\Clients\Mail", "", value))
+        Assert.Equal("WinPIM", value)
+        Assert.True(Class5.RegQueryString(&H80000000, "mailto\shell\open\command", "", value))
+        Assert.Equal(Chr(34) & Class5.string_29 & "WinPIM.exe" & Chr(34) & " %1", value)
+        Assert.True(Class5.RegQueryString(&H80000000, ".EML", "", value))
+        Assert.Equal("WinPIM.File.eml", value)
+        Class5.smethod_87("MailAccount2", "Deleted", "1")
+        Class5.smethod_87("MailAccount2", "Default", "")
+    End Sub
 End Class
