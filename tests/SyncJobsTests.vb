@@ -238,4 +238,52 @@ Public Class SyncJobsTests
         Next
         main.Button_47.Checked = True
     End Sub
+    ' A new data folder of another user with a contact of its own (the other computer's data).
+    Private Shared Function OtherDataFolder(ByVal user As String, ByVal password As String, ByVal contact As String) As String
+        Dim folder As String = Path.Combine(Path.GetTempPath(), "pimother" & Guid.NewGuid().ToString("N")) & "/"
+        Directory.CreateDirectory(folder)
+        Dim users As New DBDirect
+        users.DataFolder = folder
+        users.CreateUser(user, 5 * 256 + 255, password, False, "")
+        users.CloseDB()
+        Dim contacts As New DBContact
+        contacts.OpenDB(folder & "contacts.wpx")
+        contacts.Login(user, password, "")
+        contacts.NewContact()
+        contacts.SetField(DBContact.ContactFields.FullName, contact)
+        contacts.AddContact()
+        contacts.CloseDB()
+        Return folder
+    End Function
+
+    ' A sync the main window's worker runs, as the menu starts it after its dialog.
+    Private Shared Sub RunSync(ByVal main As frmMain, ByVal kind As String)
+        Dim worker As System.ComponentModel.BackgroundWorker = ProgramSession.Invoke(main, "get_BackgroundWorker_1")
+        worker.RunWorkerAsync(kind)
+        Do While worker.IsBusy
+            Application.DoEvents()
+        Loop
+    End Sub
+
+    <Fact>
+    Public Sub FolderSyncBringsTheOtherDataFolderItemsHereAndOursThere()
+        Dim other As String = OtherDataFolder("bob", "pw2", "There Folder")
+        Dim main As frmMain = Session()
+        AddContact(DBContact.ContactFields.FullName, "Here Folder")
+        Dim dialog As New frmFolderSync
+        ProgramSession.Invoke(dialog, "frmFolderSync_Load", dialog, EventArgs.Empty)
+        dialog.cboPath.Items.Add(other)
+        dialog.cboPath.Text = other
+        Assert.Equal("bob", dialog.cboUser.Text)
+        dialog.txtPass.Text = "pw2"
+        ProgramSession.Invoke(dialog, "cmdStart_Click", dialog.cmdStart, EventArgs.Empty)
+        Assert.True(dialog.bolOK)
+        dialog.Dispose()
+        RunSync(main, "folder")
+        Assert.Equal("1", Class5.dbcontact_0.Query("select count(*) from main where FullName='There Folder'"))
+        Dim there As New DBContact
+        there.OpenDB(other & "contacts.wpx")
+        Assert.Equal("1", there.Query("select count(*) from main where FullName='Here Folder'"))
+        there.CloseDB()
+    End Sub
 End Class
