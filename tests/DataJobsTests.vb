@@ -1,0 +1,85 @@
+Imports System.Windows.Forms
+Imports Microsoft.VisualBasic.Compatibility
+Imports WinPIM
+Imports WinPIM15
+Imports Xunit
+
+''' <summary>The data jobs through the main window: search and the find window, print, the import and
+''' export wizard, backup and restore, settings templates.</summary>
+Public Class DataJobsTests
+
+    ' The main window on the contacts module, the list filled from the root folder.
+    Private Shared Function Contacts() As frmMain
+        Dim main As frmMain = ProgramSession.Main()
+        For Each file As KeyValuePair(Of DBDirect, String) In New Dictionary(Of DBDirect, String) From {{Class5.dbcontact_0, "contacts.wpx"}, {Class5.dbappointment_0, "calendar.wpx"}, {Class5.dbtask_0, "tasks.wpx"}, {Class5.dbnote_0, "note2_index.wpx"}}
+            file.Key.OpenDB(ProgramSession.Folder & file.Value)
+        Next
+        If Class5.string_6 = "" Then Class5.string_6 = "enu"
+        ProgramSession.Invoke(main, "method_15", CShort(1))
+        main.tvTreeView.SelectedNode = main.tvTreeView.Nodes("C_0")
+        main.lvListView.Handle.ToInt32()
+        ProgramSession.Invoke(main, "RefreshContactList")
+        Return main
+    End Function
+
+    ' A contact made with the ribbon's new contact button and its window's Save; its ROWID.
+    Private Shared Function AddContact(ByVal main As frmMain, ByVal name As String, ByVal company As String) As Integer
+        ProgramSession.Invoke(main, "Button_0_Activate", main.Button_0, EventArgs.Empty)
+        Dim w As ItemWindow = Application.OpenForms.OfType(Of ItemWindow)().Last()
+        w.Box(DBContact.ContactFields.FullName).Text = name
+        w.Box(DBContact.ContactFields.Company).Text = company
+        Dim id As Integer = w.Save()
+        w.Close()
+        Return id
+    End Function
+
+    ' The texts of a list's rows.
+    Private Shared Function Rows(ByVal list As ListView) As String()
+        Return list.Items.Cast(Of ListViewItem)().Select(Function(row) row.Text).OrderBy(Function(t) t).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub QuickSearchAndTheFindWindowWithItsSubsetAndSum()
+        Dim main As frmMain = Contacts()
+        AddContact(main, "Quinn Vale", "Vale 12 EUR")
+        AddContact(main, "Quinn Roe", "Roe 30 EUR")
+        AddContact(main, "Rex Moss", "Moss")
+
+        ' The search box: Enter lists the contacts with the text in any field, and keeps it in the history.
+        Class5.textBox_0.Text = "quinn"
+        ProgramSession.Invoke(main, "comboBox_0_TextBoxKeyUp", Class5.textBox_0, New KeyEventArgs(Keys.Enter))
+        Assert.Equal({"Quinn Roe", "Quinn Vale"}, Rows(main.lvListView))
+        Assert.Contains("quinn", CStr(Class5.smethod_86("Contact", "Search", "")))
+
+        ' The find window: all fields, then the subset of those found, then the sum of a column.
+        ProgramSession.Invoke(main, "ShowFinder")
+        Dim finder As frmFinder = My.Forms.frmFinder
+        finder.cboFields.SelectedIndex = finder.cboFields.Items.Cast(Of Object)().ToList().FindIndex(Function(i) VB6.GetItemData(finder.cboFields, finder.cboFields.Items.IndexOf(i)) = -99)
+        finder.txtFind.Text = "quinn"
+        ProgramSession.Invoke(finder, "cmdFind_Click", finder.cmdFind, EventArgs.Empty)
+        Assert.Equal({"Quinn Roe", "Quinn Vale"}, Rows(finder.lvReport))
+        finder.txtFind.Text = "vale"
+        ProgramSession.Invoke(finder, "cmdFindSubset_Click", finder.cmdFindSubset, EventArgs.Empty)
+        Assert.Equal({"Quinn Vale"}, Rows(finder.lvReport))
+
+        finder.txtFind.Text = "quinn"
+        ProgramSession.Invoke(finder, "cmdFind_Click", finder.cmdFind, EventArgs.Empty)
+        ProgramSession.Invoke(finder, "cmdStatistic_Click", finder.cmdStatistic, EventArgs.Empty)
+        Assert.True(finder.fraStatistic.Visible)
+        finder.cboStatField.SelectedIndex = finder.cboStatField.Items.Cast(Of Object)().ToList().FindIndex(Function(i) finder.lvReport.Columns(VB6.GetItemData(finder.cboStatField, finder.cboStatField.Items.IndexOf(i))).Text = Class5.dbcontact_0.FieldDefineName(DBContact.ContactFields.Company))
+        finder.txtStatTag.Text = "* EUR"
+        ' The result's text (rows, values, the pattern with the sum) from a language file of the test's own.
+        Dim folder As String = IO.Path.Combine(Application.StartupPath, "Language", "tst")
+        IO.Directory.CreateDirectory(folder)
+        IO.File.WriteAllLines(IO.Path.Combine(folder, "Language.ini"), {"21927=%1;%2;%3"})
+        Try
+            Language.LanguageCode = "tst"
+            ProgramSession.Invoke(finder, "cmdSum_Click", finder.cmdSum, EventArgs.Empty)
+        Finally
+            Language.LanguageCode = ""
+            IO.Directory.Delete(IO.Path.Combine(Application.StartupPath, "Language"), True)
+        End Try
+        Assert.Equal("2;2;42 EUR", finder.txtResult.Text)
+        finder.Close()
+    End Sub
+End Class
