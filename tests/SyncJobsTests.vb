@@ -259,10 +259,16 @@ Public Class SyncJobsTests
     ' A sync the main window's worker runs, as the menu starts it after its dialog.
     Private Shared Sub RunSync(ByVal main As frmMain, ByVal kind As String)
         Dim worker As System.ComponentModel.BackgroundWorker = ProgramSession.Invoke(main, "get_BackgroundWorker_1")
+        Dim failure As Exception = Nothing
+        Dim completed As System.ComponentModel.RunWorkerCompletedEventHandler = Sub(sender, e) failure = e.Error
+        AddHandler worker.RunWorkerCompleted, completed
         worker.RunWorkerAsync(kind)
         Do While worker.IsBusy
             Application.DoEvents()
         Loop
+        Application.DoEvents()
+        RemoveHandler worker.RunWorkerCompleted, completed
+        If failure IsNot Nothing Then Throw New Exception(kind & " sync", failure)
     End Sub
 
     <Fact>
@@ -285,5 +291,36 @@ Public Class SyncJobsTests
         there.OpenDB(other & "contacts.wpx")
         Assert.Equal("1", there.Query("select count(*) from main where FullName='Here Folder'"))
         there.CloseDB()
+    End Sub
+    <Fact>
+    Public Sub OutlookSyncBringsOutlookContactsHereAndOursToOutlook()
+        Dim main As frmMain = Session()
+        Dim name As String = "Ol" & Guid.NewGuid().ToString("N").Substring(0, 8)
+        Dim contacts As Outlook.Items = New Outlook.Application().GetNamespace("MAPI").Folders(1).Folders(2).Items
+        Dim theirs As Outlook.ContactItem = contacts.Add()
+        theirs.FirstName = "Ann"
+        theirs.LastName = name
+        theirs.Save()
+        AddContact(DBContact.ContactFields.FullName, "Bea " & name)
+        Dim dialog As New frmOutlookSync
+        ProgramSession.Invoke(dialog, "frmOutlookSync_Load", dialog, EventArgs.Empty)
+        Assert.Equal("Personal Folders", dialog.cboOutlook.Text)
+        For i As Integer = 0 To 3
+            dialog.lstItem.Items(i).Checked = i = 0
+        Next
+        dialog.optSync.Checked = True
+        dialog.optAll.Checked = True
+        ProgramSession.Invoke(dialog, "cmdStart_Click", dialog.cmdStart, EventArgs.Empty)
+        Assert.True(dialog.bOK)
+        dialog.Dispose()
+        ' A sync of all items takes Outlook's new items; the next, of the changes since, sends ours.
+        RunSync(main, "outlook")
+        Assert.Equal("1", Class5.dbcontact_0.Query("select count(*) from main where FullName='Ann " & name & "'"))
+        RunSync(main, "outlook")
+        Dim ours As Integer
+        For i As Integer = 1 To contacts.Count
+            If CType(contacts(i), Outlook.ContactItem).LastName = name AndAlso contacts(i).FirstName = "Bea" Then ours += 1
+        Next
+        Assert.Equal(1, ours)
     End Sub
 End Class

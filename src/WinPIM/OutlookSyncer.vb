@@ -526,7 +526,7 @@ Namespace WinPIM
 		Private Sub padOutlookItemTag(ByVal sString As String)
 			m_icrc.CalculateBytes(Encoding.Default.GetBytes(makeItemTag(True)))
 			If getFieldItem(m_iMaxOrg) = sString Then
-				If getFieldItem(m_iMaxReverse) <> m_icrc.Value Then
+				If getFieldItem(m_iMaxReverse) <> CStr(m_icrc.Value) Then
 					m_rs.Execute("update main set OLSyncTag='" & m_icrc.Value & "' where ROWID='" & getMainPointer() & "'", True)
 				End If
 			Else
