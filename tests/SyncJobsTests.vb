@@ -257,12 +257,12 @@ Public Class SyncJobsTests
     End Function
 
     ' A sync the main window's worker runs, as the menu starts it after its dialog.
-    Private Shared Sub RunSync(ByVal main As frmMain, ByVal kind As String)
+    Private Shared Sub RunSync(ByVal main As frmMain, ByVal kind As String, Optional ByVal command As String = "")
         Dim worker As System.ComponentModel.BackgroundWorker = ProgramSession.Invoke(main, "get_BackgroundWorker_1")
         Dim failure As Exception = Nothing
         Dim completed As System.ComponentModel.RunWorkerCompletedEventHandler = Sub(sender, e) failure = e.Error
         AddHandler worker.RunWorkerCompleted, completed
-        worker.RunWorkerAsync(kind)
+        If command = "" Then worker.RunWorkerAsync(kind) Else ProgramSession.Invoke(main, command, main, EventArgs.Empty)
         Do While worker.IsBusy
             Application.DoEvents()
         Loop
@@ -322,5 +322,31 @@ Public Class SyncJobsTests
             If CType(contacts(i), Outlook.ContactItem).LastName = name AndAlso contacts(i).FirstName = "Bea" Then ours += 1
         Next
         Assert.Equal(1, ours)
+    End Sub
+    ' What the web sync service answers another device of the account that posts these items.
+    Private Shared Function WebSyncService(ByVal account As String, ByVal ParamArray contacts() As String) As String
+        Dim request As String = "<sync user=""" & account & """ password=""pw"" kind=""contacts.wpx"" since=""0"">"
+        For Each contact As String In contacts
+            request &= "<item uid=""" & Guid.NewGuid().ToString("N") & """ changed=""2026-12-15 08:00:00"" folder=""""><f n=""FullName"">" & contact & "</f></item>"
+        Next
+        Using client As New Net.WebClient
+            Return client.UploadString("http://127.0.0.1:8786/sync", request & "</sync>")
+        End Using
+    End Function
+
+    <Fact>
+    Public Sub WebSyncBringsTheAccountItemsFromTheServiceAndSendsOurs()
+        Dim main As frmMain = Session()
+        Dim account As String = "web" & Guid.NewGuid().ToString("N")
+        UserSetting("Setting", "Sync_Net_Server", "http://127.0.0.1:8786/")
+        UserSetting("Setting", "Sync_Net_User", account)
+        UserSetting("Setting", "Sync_Net_PWD", Class5.StringEncode("pw"))
+        WebSyncService(account, "Web There")
+        AddContact(DBContact.ContactFields.FullName, "Web Here")
+        RunSync(main, "web", "Button_49_Activate")
+        Assert.Equal("1", Class5.dbcontact_0.Query("select count(*) from main where FullName='Web There'"))
+        Assert.Contains("Web Here", WebSyncService(account))
+        ' The web account page of the account.
+        Assert.Equal("http://www.organizer.example?name=" & account, Browsed(Sub() ProgramSession.Invoke(main, "Button_48_Activate", main, EventArgs.Empty)))
     End Sub
 End Class
