@@ -82,4 +82,57 @@ Public Class DataJobsTests
         Assert.Equal("2;2;42 EUR", finder.txtResult.Text)
         finder.Close()
     End Sub
+
+    ' The print dialog as the File menu's print opens it for the module shown (method_352 without
+    ' its ShowDialog), printing through a controller that draws the pages into bitmaps; the pages.
+    Private Shared Function Print(ByVal main As frmMain, ByVal style As Integer, Optional ByVal copies As Integer = 1) As Drawing.Printing.PreviewPageInfo()
+        ProgramSession.Invoke(main, "method_353")
+        Dim dialog As frmPrint = My.Forms.frmPrint
+        dialog.Show()
+        ' With no printer the dialog would stop at a message: the CUPS queue of .ci/print-server.
+        Assert.NotEqual("", dialog.cboPrinter.Text)
+        Assert.True(dialog.PrintDocument_0.PrinterSettings.IsValid)
+        dialog.lstStyle.SelectedIndex = style
+        dialog.txtCopies.Value = copies
+        Dim pages As New Drawing.Printing.PreviewPrintController
+        dialog.PrintDocument_0.PrintController = pages
+        ProgramSession.Invoke(dialog, "cmdOK_Click", dialog.cmdOK, EventArgs.Empty)
+        dialog.Close()
+        dialog.Dispose()
+        Return pages.GetPreviewPageInfo()
+    End Function
+
+    ' The share of a page's pixels that are not white.
+    Private Shared Function Inked(ByVal page As Drawing.Printing.PreviewPageInfo) As Double
+        Dim picture As New Drawing.Bitmap(page.Image)
+        Dim dark As Integer
+        For x As Integer = 0 To picture.Width - 1 Step 4
+            For y As Integer = 0 To picture.Height - 1 Step 4
+                If picture.GetPixel(x, y).GetBrightness() < 0.5 Then dark += 1
+            Next
+        Next
+        Return dark / ((picture.Width \ 4) * (picture.Height \ 4))
+    End Function
+
+    <Fact>
+    Public Sub PrintOfTheContactListAndCardsAndOfTheCalendarMonth()
+        Dim main As frmMain = Contacts()
+        AddContact(main, "Pia Stone", "Stone Ltd")
+        ProgramSession.Invoke(main, "RefreshContactList")
+        For Each row As ListViewItem In main.lvListView.Items
+            row.Selected = True
+        Next
+        ' The contact list (style 0) and the cards (style 1) of the rows selected.
+        For Each style As Integer In {0, 1}
+            Dim pages As Drawing.Printing.PreviewPageInfo() = Print(main, style)
+            Assert.NotEmpty(pages)
+            Assert.True(Inked(pages(0)) > 0)
+        Next
+
+        ' The calendar module prints its month, in two copies.
+        ProgramSession.Invoke(main, "method_15", CShort(7))
+        Dim month As Drawing.Printing.PreviewPageInfo() = Print(main, 0, 2)
+        Assert.Equal(2, month.Length)
+        Assert.True(Inked(month(1)) > 0)
+    End Sub
 End Class
