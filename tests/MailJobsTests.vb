@@ -374,4 +374,52 @@ Public Class MailJobsTests
         Class5.smethod_87("MailAccount2", "Deleted", "1")
         Class5.smethod_87("MailAccount2", "Default", "")
     End Sub
+    ' A contact with an address, made with the contact module's new button and its window's Save; its row.
+    Private Shared Function AddContact(ByVal main As frmMain, ByVal name As String, ByVal address As String) As ListViewItem
+        ProgramSession.Invoke(main, "Button_0_Activate", main.Button_0, EventArgs.Empty)
+        Dim w As ItemWindow = Application.OpenForms.OfType(Of ItemWindow)().Last()
+        w.Box(DBContact.ContactFields.FullName).Text = name
+        w.Box(DBContact.ContactFields.e_EMail1Address).Text = address
+        Dim item As ListViewItem = main.lvListView.Items("C_" & w.Save())
+        w.Close()
+        Return item
+    End Function
+
+    <Fact>
+    Public Sub Job17_TemplateIsMadeInTheTemplateListAndMailsGoToOneOrTheSelectedContacts()
+        Dim main As frmMain = Mail()
+        Account(1, "test@localhost", False)
+        ' A template made in the template list (its New), saved among the templates.
+        ProgramSession.Invoke(main, "mMailModuleNew_Click", Nothing, EventArgs.Empty)
+        Dim list As Form = Application.OpenForms.Cast(Of Form)().Last(Function(f) f.Text = Language.smethod_2(10463))
+        list.Controls.OfType(Of FlowLayoutPanel)().First().Controls.OfType(Of Button)().First(Function(b) b.Text = Language.smethod_2(32011)).PerformClick()
+        Dim template As MailWindow = LastMailWindow()
+        Dim subject As String = "Invitation " & Guid.NewGuid().ToString("N")
+        template.Value(DBMail.EMailFields.Subject) = subject
+        template.Body.Text = "Dear guest"
+        Dim templateId As Integer = template.Save()
+        template.Close()
+        list.Close()
+        Assert.Equal(CStr(Class5.dbmail_0.GetModuleGroup()), Class5.dbmail_0.Query("select Parent from main where ROWID=" & templateId))
+
+        ' In the contacts: a mail from the template to a contact, a mail to the contact, a mail to the selected contacts.
+        If Class5.string_6 = "" Then Class5.string_6 = "enu"
+        ProgramSession.Invoke(main, "method_15", CShort(1))
+        main.tvTreeView.SelectedNode = main.tvTreeView.Nodes("C_0")
+        main.lvListView.Handle.ToInt32()
+        ProgramSession.Invoke(main, "RefreshContactList")
+        Dim ann As ListViewItem = AddContact(main, "Ann Lee", "ann@example.org")
+        Dim bob As ListViewItem = AddContact(main, "Bob Ray", "bob@example.org")
+        Class5.dbcontact_0.SetPointer(CInt(Mid(ann.Name, 3)))
+        ProgramSession.Invoke(main, "ContactItemMenu_Opening", main.ContactItemMenu, New System.ComponentModel.CancelEventArgs)
+        main.mMailModule.DropDownItems.Cast(Of ToolStripItem)().First(Function(i) i.Text = subject).PerformClick()
+        Assert.Equal("Ann Lee <ann@example.org>", LastMailWindow().Value(DBMail.EMailFields.mail_To))
+        Assert.Equal("Dear guest", LastMailWindow().Body.Text)
+        ProgramSession.Invoke(main, "mMailEmpty_Click", Nothing, EventArgs.Empty)
+        Assert.Equal("Ann Lee <ann@example.org>", LastMailWindow().Value(DBMail.EMailFields.mail_To))
+        ann.Selected = True
+        bob.Selected = True
+        ProgramSession.Invoke(main, "mMailSelect_Click", Nothing, EventArgs.Empty)
+        Assert.Equal("Ann Lee <ann@example.org>; Bob Ray <bob@example.org>", LastMailWindow().Value(DBMail.EMailFields.mail_To))
+    End Sub
 End Class

@@ -361,6 +361,11 @@ Namespace WinPIM
             If kind = 1 AndAlso Not address.ToLower().StartsWith("mailto:") Then address = "mailto:" & address
             If kind = 2 AndAlso Not address.Contains("://") Then address = "http://" & address
             If kind = 0 AndAlso Not address.Contains(":") Then address = "http://" & address
+            ' A mail is written in the program's own mail window unless the options name another mail program (Program\EMail).
+            If kind = 1 AndAlso smethod_86("Program", "EMail", Class8.smethod_2(2000)) = Class8.smethod_2(2000) Then
+                dbmail_0.NewWindow(address)
+                Return
+            End If
             Try
                 ' A web page opens in the browser of the options (Program\Browser), else in the system's.
                 If smethod_86("Program", "Browser", "") <> "" AndAlso LCase(address) Like "http*://*" Then
