@@ -349,4 +349,62 @@ Public Class SyncJobsTests
         ' The web account page of the account.
         Assert.Equal("http://www.organizer.example?name=" & account, Browsed(Sub() ProgramSession.Invoke(main, "Button_48_Activate", main, EventArgs.Empty)))
     End Sub
+    ' The CalDAV/CardDAV server .ci/dav-server starts (radicale), with its user's calendar and address book.
+    Private Const Dav As String = "http://127.0.0.1:5232/dav/"
+
+    ' A request to the DAV server as another device of the user makes it.
+    Private Shared Function DavRequest(ByVal method As String, ByVal url As String, Optional ByVal body As String = "", Optional ByVal type As String = "") As String
+        Using client As New Net.WebClient
+            client.Credentials = New Net.NetworkCredential("dav", "secret")
+            client.Encoding = Text.Encoding.UTF8
+            If type <> "" Then client.Headers(Net.HttpRequestHeader.ContentType) = type
+            Return If(method = "GET", client.DownloadString(url), client.UploadString(url, method, body))
+        End Using
+    End Function
+
+    ' An account added through the cloud accounts' dialog.
+    Private Shared Sub AddCloudAccount(ByVal type As Integer, ByVal url As String, ByVal calendar As Boolean, ByVal contacts As Boolean)
+        ' Shown (not modal), as its boxes count only while visible.
+        Dim account As New CloudAccountForm
+        account.Show()
+        account.CboType.SelectedIndex = type
+        account.TxtUser.Text = "dav"
+        account.txtPwd.Text = "secret"
+        account.TxtUrl.Text = url
+        account.ChkCalendar.Checked = calendar
+        account.ChkContacts.Checked = contacts
+        ProgramSession.Invoke(account, "CmdOk_Click", account.CmdOk, EventArgs.Empty)
+        account.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub CloudSyncBringsTheServerCalendarAndContactsHereAndSendsOurs()
+        Dim main As frmMain = Session()
+        Dim name As String = "Dav" & Guid.NewGuid().ToString("N").Substring(0, 8)
+        ' Another device puts an event and a card on the server.
+        DavRequest("PUT", Dav & "calendar/" & name & ".ics", "BEGIN:VCALENDAR" & vbCrLf & "VERSION:2.0" & vbCrLf & "PRODID:-//test//EN" & vbCrLf & "BEGIN:VEVENT" & vbCrLf & "UID:" & name & vbCrLf &
+            "DTSTAMP:20261215T080000Z" & vbCrLf & "DTSTART:20261220T090000Z" & vbCrLf & "DTEND:20261220T100000Z" & vbCrLf & "SUMMARY:Event there " & name & vbCrLf & "END:VEVENT" & vbCrLf & "END:VCALENDAR" & vbCrLf, "text/calendar")
+        DavRequest("PUT", Dav & "contacts/" & name & ".vcf", "BEGIN:VCARD" & vbCrLf & "VERSION:3.0" & vbCrLf & "UID:" & name & vbCrLf & "FN:Card There " & name & vbCrLf & "N:There " & name & ";Card;;;" & vbCrLf & "END:VCARD" & vbCrLf, "text/vcard")
+        AddContact(DBContact.ContactFields.FullName, "Card Here " & name)
+        Class5.dbappointment_0.NewAppointment()
+        Class5.dbappointment_0.SetField(DBAppointment.AppointmentFields.Subject, "Event here " & name)
+        Class5.dbappointment_0.SetField(DBAppointment.AppointmentFields.StartDate, #12/21/2026 9:00:00 AM#)
+        Class5.dbappointment_0.SetField(DBAppointment.AppointmentFields.EndDate, #12/21/2026 10:00:00 AM#)
+        Class5.dbappointment_0.AddAppointment()
+
+        ' A CalDAV account for the calendar and a CardDAV one for the contacts, at the addresses typed in.
+        AddCloudAccount(5, Dav & "calendar/", True, False)
+        AddCloudAccount(4, Dav & "contacts/", False, True)
+        Dim dialog As New frmCloudSync
+        ProgramSession.Invoke(dialog, "frmCloudSync_Load", dialog, EventArgs.Empty)
+        ProgramSession.Invoke(dialog, "cmdStart_Click", dialog.cmdStart, EventArgs.Empty)
+        Assert.True(dialog.bStart)
+        dialog.Dispose()
+        RunSync(main, "cloud")
+
+        Assert.Equal("1", Class5.dbappointment_0.Query("select count(*) from main where Subject='Event there " & name & "'"))
+        Assert.Equal("1", Class5.dbcontact_0.Query("select count(*) from main where FullName='Card There " & name & "'"))
+        Assert.Contains("Event here " & name, DavRequest("GET", Dav & "calendar/"))
+        Assert.Contains("Card Here " & name, DavRequest("GET", Dav & "contacts/"))
+    End Sub
 End Class

@@ -355,6 +355,7 @@ Public Class CardDavSync
             serializer = New XmlSerializer(GetType(System.Xml.XmlElement))
             serializer = New XmlSerializer(GetType(System.Xml.XmlElement))
             result = CType(serializer.Deserialize(response.GetResponseStream()), XmlElement)
+            response.Close()
             Return result
         Catch ex As Exception
             ReportProgress(ex.Message, -1)
@@ -385,6 +386,7 @@ Public Class CardDavSync
             If Not (response.StatusCode = HttpStatusCode.OK Or response.StatusCode = HttpStatusCode.Created Or response.StatusCode = HttpStatusCode.NoContent) Then
                 Return False
             End If
+            response.Close()
         Catch ex As Exception
             RaiseEvent Progress(ex.Message, -1)
             Return False
@@ -1117,8 +1119,9 @@ CardComplete:
                 request.Method = "GET"
                 response = CType(request.GetResponse(), HttpWebResponse)
                 If response.StatusCode = HttpStatusCode.OK Then
-                    Dim reader As New StreamReader(response.GetResponseStream())
-                    Return reader.ReadToEnd
+                    Using reader As New StreamReader(response.GetResponseStream())
+                        Return reader.ReadToEnd
+                    End Using
                 End If
             Catch
             End Try

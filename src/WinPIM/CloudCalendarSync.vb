@@ -694,6 +694,7 @@ Public Class CloudCalendarSync
             serializer = New XmlSerializer(GetType(Xml.XmlElement))
             serializer = New XmlSerializer(GetType(Xml.XmlElement))
             Dim xmlresult As Xml.XmlElement = serializer.Deserialize(objResponse.GetResponseStream)
+            objResponse.Close()
 
             Return xmlresult
         Catch ex As Exception
@@ -738,6 +739,7 @@ Public Class CloudCalendarSync
             If objResponse.StatusCode = Net.HttpStatusCode.OK Or objResponse.StatusCode = Net.HttpStatusCode.Created Then
                 Dim reader As New IO.StreamReader(objResponse.GetResponseStream)
                 Dim strdata As String = reader.ReadToEnd
+                objResponse.Close()
                 Return strdata
             Else
                 Return ""
@@ -1585,6 +1587,7 @@ Public Class CloudCalendarSync
             If objResponse.StatusCode = Net.HttpStatusCode.OK Then
                 Dim reader As New IO.StreamReader(objResponse.GetResponseStream)
                 Dim strdata As String = reader.ReadToEnd
+                objResponse.Close()
                 Return strdata
 
             End If
