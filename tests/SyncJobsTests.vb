@@ -323,6 +323,36 @@ Public Class SyncJobsTests
         Next
         Assert.Equal(1, ours)
     End Sub
+    <Fact>
+    Public Sub OutlookSyncOneWayTakesNothingBackAndAnItemDeletedInOutlookGoesFromHere()
+        Dim main As frmMain = Session()
+        Dim name As String = "Ow" & Guid.NewGuid().ToString("N").Substring(0, 8)
+        Dim contacts As Outlook.Items = New Outlook.Application().GetNamespace("MAPI").Folders(1).Folders(2).Items
+        Dim theirs As Outlook.ContactItem = contacts.Add()
+        theirs.FirstName = "Out"
+        theirs.LastName = name
+        theirs.Save()
+        AddContact(DBContact.ContactFields.FullName, "Mine " & name)
+        UserSetting("SyncOutlook", "SyncItem", "1")
+        UserSetting("SyncOutlook", "LastSync", "")
+        ' From the program to Outlook: ours goes there, Outlook's stays there.
+        UserSetting("SyncOutlook", "SyncAction", "2")
+        RunSync(main, "outlook")
+        RunSync(main, "outlook")
+        Assert.Equal("0", Class5.dbcontact_0.Query("select count(*) from main where FullName='Out " & name & "'"))
+        Dim mine As Outlook.ContactItem = Nothing
+        For i As Integer = 1 To contacts.Count
+            If CType(contacts(i), Outlook.ContactItem).LastName = name AndAlso contacts(i).FirstName = "Mine" Then mine = contacts(i)
+        Next
+        Assert.NotNull(mine)
+        ' From Outlook: the item deleted there goes from here, and Outlook's comes in.
+        mine.Delete()
+        UserSetting("SyncOutlook", "SyncAction", "1")
+        RunSync(main, "outlook")
+        Assert.Equal("0", Class5.dbcontact_0.Query("select count(*) from main where FullName='Mine " & name & "' and DeletedTime=''"))
+        Assert.Equal("1", Class5.dbcontact_0.Query("select count(*) from main where FullName='Out " & name & "'"))
+    End Sub
+
     ' What the web sync service answers another device of the account that posts these items.
     Private Shared Function WebSyncService(ByVal account As String, ByVal ParamArray contacts() As String) As String
         Dim request As String = "<sync user=""" & account & """ password=""pw"" kind=""contacts.wpx"" since=""0"">"
