@@ -273,9 +273,10 @@ Public Class SyncJobsTests
 
     <Fact>
     Public Sub FolderSyncBringsTheOtherDataFolderItemsHereAndOursThere()
-        Dim other As String = OtherDataFolder("bob", "pw2", "There Folder")
+        Dim name As String = Guid.NewGuid().ToString("N").Substring(0, 8)
+        Dim other As String = OtherDataFolder("bob", "pw2", "There " & name)
         Dim main As frmMain = Session()
-        AddContact(DBContact.ContactFields.FullName, "Here Folder")
+        AddContact(DBContact.ContactFields.FullName, "Here " & name)
         Dim dialog As New frmFolderSync
         ProgramSession.Invoke(dialog, "frmFolderSync_Load", dialog, EventArgs.Empty)
         dialog.cboPath.Items.Add(other)
@@ -286,10 +287,10 @@ Public Class SyncJobsTests
         Assert.True(dialog.bolOK)
         dialog.Dispose()
         RunSync(main, "folder")
-        Assert.Equal("1", Class5.dbcontact_0.Query("select count(*) from main where FullName='There Folder'"))
+        Assert.Equal("1", Class5.dbcontact_0.Query("select count(*) from main where FullName='There " & name & "'"))
         Dim there As New DBContact
         there.OpenDB(other & "contacts.wpx")
-        Assert.Equal("1", there.Query("select count(*) from main where FullName='Here Folder'"))
+        Assert.Equal("1", there.Query("select count(*) from main where FullName='Here " & name & "'"))
         there.CloseDB()
     End Sub
     <Fact>
@@ -371,11 +372,11 @@ Public Class SyncJobsTests
         UserSetting("Setting", "Sync_Net_Server", "http://127.0.0.1:8786/")
         UserSetting("Setting", "Sync_Net_User", account)
         UserSetting("Setting", "Sync_Net_PWD", Class5.StringEncode("pw"))
-        WebSyncService(account, "Web There")
-        AddContact(DBContact.ContactFields.FullName, "Web Here")
+        WebSyncService(account, "There " & account)
+        AddContact(DBContact.ContactFields.FullName, "Here " & account)
         RunSync(main, "web", "Button_49_Activate")
-        Assert.Equal("1", Class5.dbcontact_0.Query("select count(*) from main where FullName='Web There'"))
-        Assert.Contains("Web Here", WebSyncService(account))
+        Assert.Equal("1", Class5.dbcontact_0.Query("select count(*) from main where FullName='There " & account & "'"))
+        Assert.Contains("Here " & account, WebSyncService(account))
         ' The web account page of the account.
         Assert.Equal("http://www.organizer.example?name=" & account, Browsed(Sub() ProgramSession.Invoke(main, "Button_48_Activate", main, EventArgs.Empty)))
     End Sub
