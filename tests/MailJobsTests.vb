@@ -422,4 +422,76 @@ Public Class MailJobsTests
         ProgramSession.Invoke(main, "mMailSelect_Click", Nothing, EventArgs.Empty)
         Assert.Equal("Ann Lee <ann@example.org>; Bob Ray <bob@example.org>", LastMailWindow().Value(DBMail.EMailFields.mail_To))
     End Sub
+
+    <Fact>
+    Public Sub Job14_RuleIsMadeInTheRulesDialogAndAppliedToTheFolderFromTheRuleMenu()
+        Dim main As frmMain = Mail()
+        Account(1, "test@localhost", False)
+        ' A folder of the user, made in the mail tree and named.
+        main.tvMail.SelectedNode = main.tvMail.Nodes("folder")
+        ProgramSession.Invoke(main, "FolderCreate_Mail", Nothing, EventArgs.Empty)
+        Dim name As String = "Bills" & Guid.NewGuid().ToString("N").Substring(0, 6)
+        ProgramSession.Invoke(main, "tvMail_AfterLabelEdit", main.tvMail, New NodeLabelEditEventArgs(main.tvMail.SelectedNode, name))
+        Dim folder As String = CStr(main.tvMail.SelectedNode.Tag)
+        Dim marker As String = Guid.NewGuid().ToString("N")
+        Dim bill As Integer = Received(DBMail.MailFolder.Inbox, "Shop <shop@example.org>", "Invoice " & marker, "text")
+        Dim other As Integer = Received(DBMail.MailFolder.Inbox, "Ann <ann@example.org>", "Lunch", "text")
+
+        ' The rules dialog: a new rule, the subject condition as its input box sets it, the move action to the folder picked in its folder menu.
+        Dim dialog As New frmRule
+        dialog.lvRule.Handle.ToInt32()
+        ProgramSession.Invoke(dialog, "frmRule_Load", dialog, EventArgs.Empty)
+        ProgramSession.Invoke(dialog, "cmdNew_Click", dialog.cmdNew, EventArgs.Empty)
+        dialog.txtName.Text = "Rule " & marker
+        dialog.lvCondition.Items("C_5").Tag = marker
+        dialog.lvCondition.Items("C_5").Checked = True
+        GetType(frmRule).GetField("popupItem", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).SetValue(dialog, dialog.lvAction.Items("move"))
+        ProgramSession.Invoke(dialog, "mMailFolder_Opening", dialog.mMailFolder, New System.ComponentModel.CancelEventArgs)
+        dialog.mMailFolder.Items.Cast(Of ToolStripItem)().First(Function(i) i.Text = name).PerformClick()
+        ProgramSession.Invoke(dialog, "cmdSave_Click", dialog.cmdSave, EventArgs.Empty)
+        ProgramSession.Invoke(dialog, "frmRule_FormClosing", dialog, New FormClosingEventArgs(CloseReason.UserClosing, False))
+        dialog.Dispose()
+
+        ' Opened again, the dialog shows the stored rule with its condition and folder.
+        dialog = New frmRule
+        dialog.lvRule.Handle.ToInt32()
+        ProgramSession.Invoke(dialog, "frmRule_Load", dialog, EventArgs.Empty)
+        Dim row As ListViewItem = dialog.lvRule.Items.Cast(Of ListViewItem)().First(Function(i) i.Text = "Rule " & marker)
+        ProgramSession.Invoke(dialog, "ShowRule", row)
+        Assert.Equal("Rule " & marker, dialog.txtName.Text)
+        Assert.True(dialog.lvCondition.Items("C_5").Checked)
+        Assert.True(dialog.lvAction.Items("move").Checked)
+        dialog.Dispose()
+
+        ' The rule menu of the inbox lists the rule; its item applies it (what the menu's confirmation runs).
+        ShowFolder(main, "inbox")
+        ProgramSession.Invoke(main, "Popup_17_BeforePopup", main.Popup_17, Nothing)
+        Dim item As Divelements.SandRibbon.MenuItem = CType(main.Popup_17.Items(0), Divelements.SandRibbon.Menu).Items.Cast(Of Divelements.SandRibbon.MenuItem)().First(Function(i) i.Text = "Rule " & marker)
+        Class5.oMailRules.doRuleProcess(main.tvMail.SelectedNode.Tag, item.Tag)
+        Assert.Equal(folder, Class5.dbmail_0.Query("select Parent from main where ROWID=" & bill))
+        Assert.Equal(CStr(Class5.dbmail_0.GetMailFolderPointer(DBMail.MailFolder.Inbox)), Class5.dbmail_0.Query("select Parent from main where ROWID=" & other))
+    End Sub
+
+    <Fact>
+    Public Sub Job14_RemovedRuleIsLeftOutOfTheDialogAndTheRuleMenuWhoseAllEntryListsTheRulesAfterIt()
+        Dim main As frmMain = Mail()
+        Dim n As Integer = 1
+        Do While Class5.smethod_86("Mail", "Rule" & n, "") <> ""
+            n += 1
+        Loop
+        ' A removed rule keeps its slot as "//" (the dialog's Remove), the rules after it stay.
+        Class5.smethod_87("Mail", "Rule" & n, "//")
+        Class5.smethod_87("Mail", "Rule" & (n + 1), "After" & vbTab & "5,x" & vbTab & "move,folder:5")
+        Dim dialog As New frmRule
+        ProgramSession.Invoke(dialog, "frmRule_Load", dialog, EventArgs.Empty)
+        Dim listed As List(Of String) = dialog.lvRule.Items.Cast(Of ListViewItem)().Select(Function(i) i.Name).ToList()
+        dialog.Dispose()
+        Assert.DoesNotContain("C_" & n, listed)
+        Assert.Contains("C_" & (n + 1), listed)
+
+        ProgramSession.Invoke(main, "Popup_17_BeforePopup", main.Popup_17, Nothing)
+        Dim items As List(Of Divelements.SandRibbon.MenuItem) = CType(main.Popup_17.Items(0), Divelements.SandRibbon.Menu).Items.Cast(Of Divelements.SandRibbon.MenuItem)().ToList()
+        Assert.Equal(CStr(n + 1), CStr(items.Last().Tag))
+        Assert.Equal(items.Skip(1).Select(Function(i) CStr(i.Tag)), Split(CStr(items(0).Tag), ","))
+    End Sub
 End Class
