@@ -38,7 +38,8 @@ Namespace WinPIM15
         Public Shared Sub ResourceLoadFormStrings(ByVal form As Object)
             Dim control As Control = TryCast(form, Control)
             If control Is Nothing Then Return
-            control.Text = Translate(control.Text)
+            ' A browser has no caption: setting its Text throws.
+            If Not TypeOf control Is WebBrowserBase Then control.Text = Translate(control.Text)
             For Each child As Control In control.Controls
                 ResourceLoadFormStrings(child)
             Next

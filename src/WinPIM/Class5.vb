@@ -57,8 +57,8 @@ Namespace WinPIM
         ' First day of the week (FirstDayOfWeek value) and the lunar date display (0 off).
         Public short_4 As Short = FirstDayOfWeek.Sunday
         Public short_5 As Short
-        ' Field id printed and exported as the name.
-        Public short_23 As Short
+        ' Field id printed and exported as the name: the name column of the contact list.
+        Public short_23 As Short = WinPIM15.DBContact.ContactFields.FullName
         ' Field order of the contact print (ReDim by frmPrint).
         Public int_5() As Integer
         ' Data folder and program folder, each with a trailing "\".
