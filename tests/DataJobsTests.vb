@@ -135,4 +135,35 @@ Public Class DataJobsTests
         Assert.Equal(2, month.Length)
         Assert.True(Inked(month(1)) > 0)
     End Sub
+
+    ' The import and export wizard as the File menu opens it (MenuItem_59 without its ShowDialog):
+    ' the action of the given item data chosen, the file named, then Next until the last page.
+    Private Shared Function Wizard(ByVal action As Integer, ByVal file As String) As frmWizard
+        Dim w As frmWizard = My.Forms.frmWizard
+        w.short_1 = 0
+        w.short_2 = 0
+        w.Show()
+        w.lstAction.SelectedIndex = Enumerable.Range(0, w.lstAction.Items.Count).First(Function(i) VB6.GetItemData(w.lstAction, i) = action)
+        For [step] As Integer = 1 To 6
+            ProgramSession.Invoke(w, "cmdNext_Click", w.cmdNext, EventArgs.Empty)
+            If w.txtFileName.Text = "" Then w.txtFileName.Text = file
+            If w.cmdCancel.Text = Class8.smethod_2(20002) Then Exit For
+        Next
+        Assert.Equal(Class8.smethod_2(20002), w.cmdCancel.Text)
+        Return w
+    End Function
+
+    <Fact>
+    Public Sub ContactsAreExportedToCsvAndImportedFromIt()
+        Dim main As frmMain = Contacts()
+        AddContact(main, "Ora Penn", "Penn Works")
+        ProgramSession.Invoke(main, "RefreshContactList")
+        Dim file As String = IO.Path.Combine(ProgramSession.Folder, "contacts.csv")
+        Wizard(2, file).Close()
+        Assert.Contains("Penn Works", IO.File.ReadAllText(file))
+
+        ' The import of that file (its columns mapped to the fields of the same names) adds the contact again.
+        Wizard(-2, file).Close()
+        Assert.Equal("2", Class5.dbcontact_0.Query("select count(*) from main where FullName='Ora Penn' and CompanyName='Penn Works' and DeletedTime=''"))
+    End Sub
 End Class
