@@ -166,4 +166,48 @@ Public Class DataJobsTests
         Wizard(-2, file).Close()
         Assert.Equal("2", Class5.dbcontact_0.Query("select count(*) from main where FullName='Ora Penn' and CompanyName='Penn Works' and DeletedTime=''"))
     End Sub
+
+    ' The wizard on its backup (7) or restore (8) page, as the File menu's backup and restore open it.
+    Private Shared Function BackupWizard(ByVal backup As Boolean, ByVal folder As String) As frmWizard
+        Dim w As frmWizard = My.Forms.frmWizard
+        w.short_2 = If(backup, 7S, 0S)
+        w.short_1 = If(backup, 0S, 8S)
+        w.Show()
+        If folder <> "" Then w.txtFolder.Text = folder
+        Return w
+    End Function
+
+    <Fact>
+    Public Sub DataIsBackedUpAndRestored()
+        Dim main As frmMain = Contacts()
+        AddContact(main, "Bea Backup", "")
+        Dim folder As String = IO.Path.Combine(IO.Path.GetTempPath(), "bak" & Guid.NewGuid().ToString("N"))
+        IO.Directory.CreateDirectory(folder)
+
+        ' Backup (MenuItem_40): the data files copied to the folder, which the wizard offers next time.
+        Assert.True(Class5.smethod_56(False, 3))
+        Dim w As frmWizard = BackupWizard(True, folder)
+        ProgramSession.Invoke(w, "cmdNext_Click", w.cmdNext, EventArgs.Empty)
+        Assert.True(IO.File.Exists(IO.Path.Combine(folder, "contacts.wpx")))
+        Assert.Equal(folder, BackupWizard(True, "").txtFolder.Text)
+        My.Forms.frmWizard.Close()
+
+        ' A contact made after it is gone once the backup is restored (MenuItem_41): the OK of the
+        ' wizard's question logs every user out and copies the backup back, then the main window
+        ' logs on again (method_354: the modules saved, the login dialog, the main window set up).
+        Dim later As Integer = AddContact(main, "Cy After", "")
+        w = BackupWizard(False, folder)
+        Class5.user_0.Logout()
+        ProgramSession.Invoke(w, "PasswordSelect", False, Class5.user_0.GetUsersList())
+        ProgramSession.Invoke(main, "SaveAndCloseModules")
+        Dim login As New frmLogin
+        login.Retrieve_DataFolder(ProgramSession.Folder)
+        login.cboUser.Text = ProgramSession.User
+        login.txtPassword.Text = ProgramSession.Password
+        ProgramSession.Invoke(login, "cmdOK_Click", login.cmdOK, EventArgs.Empty)
+        Assert.True(login.isLogin)
+        ProgramSession.Invoke(main, "method_9", True)
+        Assert.Equal("1", Class5.dbcontact_0.Query("select count(*) from main where FullName='Bea Backup'"))
+        Assert.Equal("", Class5.dbcontact_0.Query("select ROWID from main where ROWID=" & later))
+    End Sub
 End Class
