@@ -494,4 +494,40 @@ Public Class MailJobsTests
         Assert.Equal(CStr(n + 1), CStr(items.Last().Tag))
         Assert.Equal(items.Skip(1).Select(Function(i) CStr(i.Tag)), Split(CStr(items(0).Tag), ","))
     End Sub
+
+    <Fact>
+    Public Sub Job18_MergeTemplateIsMadeInWordListedInTheMergeMenusToMakeADocumentFromAndOpenedToEdit()
+        Dim main As frmMain = ProgramSession.Main()
+        If Class5.string_6 = "" Then Class5.string_6 = "enu"
+        ProgramSession.Invoke(main, "method_15", CShort(1))
+        ' The documents the Word stand-in was asked to make or open.
+        Dim documents As IList = CType(Type.GetType("Word.Documents, Com").GetField("List", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).GetValue(Nothing), IList)
+        Dim count As Integer = documents.Count
+        ProgramSession.Invoke(main, "MenuItem_10_Activate", Nothing, EventArgs.Empty)
+        Assert.Equal(count + 1, documents.Count)
+        Assert.Null(documents(count).Template)
+
+        ' A template saved from Word in the data folder: listed in the ribbon's merge menu and the contact menu, each making a document from it.
+        Dim name As String = "Letter" & Guid.NewGuid().ToString("N").Substring(0, 6)
+        Dim file As String = Class5.string_2 & name & ".dot"
+        IO.File.WriteAllText(file, "Dear")
+        ProgramSession.Invoke(main, "Popup_4_BeforePopup", main.Popup_4, Nothing)
+        Dim merge As Divelements.SandRibbon.MenuItem = CType(main.MenuItem_12.Items(0), Divelements.SandRibbon.Menu).Items.Cast(Of Divelements.SandRibbon.MenuItem)().First(Function(i) i.Text = name)
+        ProgramSession.Invoke(merge, "PerformActivate")
+        Assert.Equal(file, documents(documents.Count - 1).Template)
+        ProgramSession.Invoke(main, "ContactItemMenu_Opening", main.ContactItemMenu, New System.ComponentModel.CancelEventArgs)
+        count = documents.Count
+        main.mTemplateMerge.DropDownItems.Cast(Of ToolStripItem)().First(Function(i) i.Text = name).PerformClick()
+        Assert.Equal(count + 1, documents.Count)
+        Assert.Equal(file, documents(count).Template)
+
+        ' Edit: the template the file dialog picks is opened in Word.
+        Class5.TemplateOpen(file)
+        Assert.Equal(file, documents(documents.Count - 1).FullName)
+        ' Without a template the merge menus are empty and off.
+        IO.File.Delete(file)
+        ProgramSession.Invoke(main, "Popup_4_BeforePopup", main.Popup_4, Nothing)
+        Assert.False(main.MenuItem_12.Enabled)
+        Assert.False(main.mTemplateMerge.Enabled)
+    End Sub
 End Class

@@ -1,7 +1,7 @@
 ' Stand-in for Microsoft Word, reached by CreateObject("Word.Application") (the probe for Word in
 ' the main window's background check, and the mail-merge templates, *.dot, that are made or opened
 ' in Word). There is no Word here: a plain host that keeps the list of documents it was asked to
-' make or open, so the code can run.
+' make or open (one list, as the one Word left open on the desktop), so the code can run.
 Imports System.Runtime.InteropServices
 
 Namespace Word
@@ -20,7 +20,7 @@ Namespace Word
 
     Public Class Documents
 
-        Friend ReadOnly List As New List(Of Document)
+        Friend Shared ReadOnly List As New List(Of Document)
 
         Public ReadOnly Property Count As Integer
             Get
