@@ -442,12 +442,13 @@ goon:
 
         For index = 0 To 19
             xmlWriter.WriteStartElement(acustomfield(index))
-            xmlWriter.WriteAttributeString("Type", Class5.smethod_86("Fields", "Type_" & index, 0))
+            xmlWriter.WriteAttributeString("Type", Class5.smethod_86("Fields", "Type_" & index + 1, 0))
             xmlWriter.WriteElementString("Name", Class5.dbcontact_0.FieldDefineName(astrindex(index)))
 
-            ' A "Values" list is written only for fields whose stored type is 2.
-            If Class5.smethod_86("Fields", "Type_" & index, 0) = 2 Then
-                xmlWriter.WriteElementString("Values", Replace(Class5.smethod_86("Fields", "Items_" & index, ""), Chr(9), "\,"))
+            ' A "Values" list is written only for fields whose stored type is 2. The type and list of
+            ' CUSTOMFIELD_n are stored under Type_n and Items_n.
+            If Class5.smethod_86("Fields", "Type_" & index + 1, 0) = 2 Then
+                xmlWriter.WriteElementString("Values", Replace(Class5.smethod_86("Fields", "Items_" & index + 1, ""), Chr(9), "\,"))
             End If
             xmlWriter.WriteEndElement()
         Next index
