@@ -210,4 +210,70 @@ Public Class DataJobsTests
         Assert.Equal("1", Class5.dbcontact_0.Query("select count(*) from main where FullName='Bea Backup'"))
         Assert.Equal("", Class5.dbcontact_0.Query("select ROWID from main where ROWID=" & later))
     End Sub
+
+    <Fact>
+    Public Sub SettingsTemplateIsExportedAndImported()
+        Contacts()
+        Class5.smethod_87("Calendar", "NT_3", "Tpl meeting")
+        Class5.smethod_87("Task", "NT_4", "Tpl urgent")
+        Dim clients As Integer = Class5.dbcontact_0.Group2Pointer("\Tpl\Clients\")
+        ' The first custom field named, a list of two values (its type and values as the options store them).
+        Class5.smethod_87("Fields", "CUSTOMFIELD_1", "Colour")
+        Class5.smethod_87("Fields", "Type_1", 2)
+        Class5.smethod_87("Fields", "Items_1", "Red" & vbTab & "Blue")
+        Class5.dbcontact_0.GetFieldCaption()
+
+        ' Export (MenuItem_80): the first Next lists the eight parts, all checked. The last Next
+        ' writes them to the file its save dialog names (Export) and ends at a message: the parts'
+        ' own writers write them here.
+        Dim dialog As New frmTemplate
+        dialog.Show()
+        dialog.optExport.Checked = True
+        ProgramSession.Invoke(dialog, "cmdNext_Click", dialog.cmdNext, EventArgs.Empty)
+        Assert.Equal(8, dialog.lvItems.CheckedItems.Count)
+        Dim file As String = IO.Path.Combine(ProgramSession.Folder, "template.xml")
+        Using writer As New Xml.XmlTextWriter(file, Nothing)
+            writer.WriteStartElement("WinPIM_Template")
+            writer.WriteElementString("Contacts_Group", Class5.dbcontact_0.GetAllGroups())
+            For Each part As String() In {New String() {"Contacts_Fields", "WriteContacts_Fields"}, New String() {"Calendar_Style", "WriteCalendar_leg"}, New String() {"Task_Style", "WriteTask_leg"}}
+                writer.WriteStartElement(part(0))
+                ProgramSession.Invoke(dialog, part(1), writer)
+                writer.WriteEndElement()
+            Next
+            writer.WriteEndElement()
+        End Using
+        dialog.Close()
+
+        ' Import into data changed since: Next after the open dialog lists the file's parts
+        ' (TreeInitAllPackages); Import, which ends at a message, reads each with its own member.
+        Class5.smethod_87("Calendar", "NT_3", "changed")
+        Class5.smethod_87("Task", "NT_4", "changed")
+        Class5.dbcontact_0.Delete(clients, True)
+        Class5.smethod_87("Fields", "CUSTOMFIELD_1", "")
+        Class5.smethod_87("Fields", "Type_1", 0)
+        Class5.smethod_87("Fields", "Items_1", "")
+        Assert.DoesNotContain("\Tpl\Clients\", Class5.dbcontact_0.GetAllGroups())
+        dialog = New frmTemplate
+        dialog.Show()
+        dialog.optImport.Checked = True
+        GetType(frmTemplate).GetField("strfile", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).SetValue(dialog, file)
+        Assert.True(CBool(ProgramSession.Invoke(dialog, "TreeInitAllPackages")))
+        Assert.Equal({"Contacts_Group", "Contacts_Fields", "Calendar_Style", "Task_Style"}, dialog.lvItems.Items.Cast(Of ListViewItem)().Select(Function(i) i.Name).ToArray())
+        Dim doc As New Xml.XmlDocument
+        doc.Load(file)
+        ProgramSession.Invoke(dialog, "Contacts_Group_Import", doc.SelectSingleNode("//Contacts_Group").InnerText)
+        ProgramSession.Invoke(dialog, "Contacts_fields_Import", doc.SelectSingleNode("//Contacts_Fields"))
+        ProgramSession.Invoke(dialog, "Calendar_style_Import", doc.SelectSingleNode("//Calendar_Style"))
+        ProgramSession.Invoke(dialog, "Task_Style_Import", doc.SelectSingleNode("//Task_Style"))
+        dialog.Close()
+        Assert.Equal("Tpl meeting", CStr(Class5.smethod_86("Calendar", "NT_3", "")))
+        Assert.Equal("Tpl urgent", CStr(Class5.smethod_86("Task", "NT_4", "")))
+        Assert.Contains("\Tpl\Clients\", Class5.dbcontact_0.GetAllGroups())
+        Assert.Equal("Colour", Class5.dbcontact_0.FieldDefineName(46))
+        Assert.Equal("2", CStr(Class5.smethod_86("Fields", "Type_1", "")))
+        Assert.Equal("Red" & vbTab & "Blue", CStr(Class5.smethod_86("Fields", "Items_1", "")))
+        Class5.smethod_87("Fields", "CUSTOMFIELD_1", "")
+        Class5.smethod_87("Fields", "Type_1", 0)
+        Class5.dbcontact_0.GetFieldCaption()
+    End Sub
 End Class
