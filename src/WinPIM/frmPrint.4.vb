@@ -133,21 +133,12 @@ Partial Friend Class frmPrint
 					db.SetPointer(ab)
 					item = Nothing
 					item.string_1 = method_15(db, fieldNote, fieldContact, fieldSubject)
+					' The texts of the columns before the last, joined by tabs.
 					If Class5.short_118 = 9 Then
-						Select Case col
-							Case 1
-								text = Class5.smethod_66(CDate(Class5.dbtask_0.GetField(CType(1, WinPIM15.DBTask.TaskFields))))
-							Case 2
-								text = Class5.smethod_66(CDate(Class5.dbtask_0.GetField(CType(2, WinPIM15.DBTask.TaskFields))))
-						End Select
+						text = Class5.smethod_66(CDate(Class5.dbtask_0.GetField(CType(1, WinPIM15.DBTask.TaskFields)))) & vbTab & Class5.smethod_66(CDate(Class5.dbtask_0.GetField(CType(2, WinPIM15.DBTask.TaskFields))))
 						item.color_0 = Class5.class7_0.GetItemColor(CShort(Class5.dbtask_0.GetField(CType(13, WinPIM15.DBTask.TaskFields))), CShort(Class5.dbtask_0.GetField(CType(9, WinPIM15.DBTask.TaskFields))), CShort(Class5.dbtask_0.GetField(CType(11, WinPIM15.DBTask.TaskFields))), CStr(Class5.dbtask_0.GetField(CType(26, WinPIM15.DBTask.TaskFields))))
 					ElseIf Class5.bool_14 Then
-						Select Case col
-							Case 1
-								text = Class5.smethod_66(CDate(Class5.dbappointment_0.GetField(CType(1, WinPIM15.DBAppointment.AppointmentFields))))
-							Case 2
-								text = Class5.dbappointment_0.DisplayTime(CDate(Class5.dbappointment_0.GetField(CType(1, WinPIM15.DBAppointment.AppointmentFields))), CDate(Class5.dbappointment_0.GetField(CType(2, WinPIM15.DBAppointment.AppointmentFields))), "", False)
-						End Select
+						text = Class5.smethod_66(CDate(Class5.dbappointment_0.GetField(CType(1, WinPIM15.DBAppointment.AppointmentFields)))) & vbTab & Class5.dbappointment_0.DisplayTime(CDate(Class5.dbappointment_0.GetField(CType(1, WinPIM15.DBAppointment.AppointmentFields))), CDate(Class5.dbappointment_0.GetField(CType(2, WinPIM15.DBAppointment.AppointmentFields))), "", False)
 					Else
 						text = Class5.dbappointment_0.DisplayTime(CDate(Class5.dbappointment_0.GetField(CType(1, WinPIM15.DBAppointment.AppointmentFields))), CDate(Class5.dbappointment_0.GetField(CType(2, WinPIM15.DBAppointment.AppointmentFields))), "", False)
 					End If
@@ -191,7 +182,7 @@ Partial Friend Class frmPrint
 					If col = colCount Then
 						text = item.string_1
 					Else
-						text = item.string_0
+						text = Split(item.string_0, vbTab)(col - 1)
 					End If
 					If lv.Name = "lvTime" And chkPage.CheckState = CheckState.Unchecked Then
 						text = ""
