@@ -85,9 +85,9 @@ Public Class DataJobsTests
 
     ' The print dialog as the File menu's print opens it for the module shown (method_352 without
     ' its ShowDialog), printing through a controller that draws the pages into bitmaps; the pages.
-    Private Shared Function Print(ByVal main As frmMain, ByVal style As Integer, Optional ByVal copies As Integer = 1) As Drawing.Printing.PreviewPageInfo()
+    Private Shared Function Print(ByVal main As frmMain, ByVal style As Integer, Optional ByVal copies As Integer = 1, Optional ByRef dialog As frmPrint = Nothing) As Drawing.Printing.PreviewPageInfo()
         ProgramSession.Invoke(main, "method_353")
-        Dim dialog As frmPrint = My.Forms.frmPrint
+        dialog = My.Forms.frmPrint
         dialog.Show()
         ' With no printer the dialog would stop at a message: the CUPS queue of .ci/print-server.
         Assert.NotEqual("", dialog.cboPrinter.Text)
@@ -100,6 +100,11 @@ Public Class DataJobsTests
         dialog.Close()
         dialog.Dispose()
         Return pages.GetPreviewPageInfo()
+    End Function
+
+    ' A private field of the print dialog.
+    Private Shared Function Field(ByVal dialog As frmPrint, ByVal name As String) As Object
+        Return GetType(frmPrint).GetField(name, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public).GetValue(dialog)
     End Function
 
     ' The share of a page's pixels that are not white.
@@ -115,7 +120,7 @@ Public Class DataJobsTests
     End Function
 
     <Fact>
-    Public Sub PrintOfTheContactListAndCardsAndOfTheCalendarMonth()
+    Public Sub PrintOfContactsTheCalendarMonthAndTasks()
         Dim main As frmMain = Contacts()
         AddContact(main, "Pia Stone", "Stone Ltd")
         ProgramSession.Invoke(main, "RefreshContactList")
@@ -134,6 +139,29 @@ Public Class DataJobsTests
         Dim month As Drawing.Printing.PreviewPageInfo() = Print(main, 0, 2)
         Assert.Equal(2, month.Length)
         Assert.True(Inked(month(1)) > 0)
+
+        ' The task list (style 1) prints a task's start date in its first column.
+        ProgramSession.Invoke(main, "method_15", CShort(9))
+        ProgramSession.Invoke(main, "Button_38_Activate", main.Button_38, EventArgs.Empty)
+        Dim task As ItemWindow = Application.OpenForms.OfType(Of ItemWindow)().Last()
+        task.Value(DBTask.TaskFields.Subject) = "Print task"
+        task.Value(DBTask.TaskFields.StartDate) = New Date(2027, 3, 10)
+        task.Save()
+        task.Close()
+        For Each row As ListViewItem In main.lvTask.Items
+            row.Selected = row.Text = "Print task"
+        Next
+        Dim dialog As frmPrint = Nothing
+        Dim page As New Drawing.Bitmap(Print(main, 1, 1, dialog).Single().Image)
+        Dim edges() As Integer = Field(dialog, "int_15")
+        Dim top As Integer = CInt(Field(dialog, "short_3")) + dialog.int_3 + CInt(Field(dialog, "int_9"))
+        Dim dark As Integer
+        For x As Integer = edges(1) + 2 To edges(2) - 2
+            For y As Integer = top + 2 To top + CType(Field(dialog, "ad"), Integer())(1) - 6
+                If page.GetPixel(x, y).GetBrightness() < 0.7 Then dark += 1
+            Next
+        Next
+        Assert.True(dark > 0)
     End Sub
 
     ' The import and export wizard as the File menu opens it (MenuItem_59 without its ShowDialog):
