@@ -467,8 +467,10 @@ Public Class MailJobsTests
         ShowFolder(main, "inbox")
         ProgramSession.Invoke(main, "Popup_17_BeforePopup", main.Popup_17, Nothing)
         Dim item As Divelements.SandRibbon.MenuItem = CType(main.Popup_17.Items(0), Divelements.SandRibbon.Menu).Items.Cast(Of Divelements.SandRibbon.MenuItem)().First(Function(i) i.Text = "Rule " & marker)
+        Assert.Contains(main.lvMail.Items.Cast(Of ListViewItem)(), Function(i) CInt(i.Tag) = bill)
         Class5.oMailRules.doRuleProcess(main.tvMail.SelectedNode.Tag, item.Tag)
         Assert.Equal(folder, Class5.dbmail_0.Query("select Parent from main where ROWID=" & bill))
+        Assert.DoesNotContain(main.lvMail.Items.Cast(Of ListViewItem)(), Function(i) CInt(i.Tag) = bill)
         Assert.Equal(CStr(Class5.dbmail_0.GetMailFolderPointer(DBMail.MailFolder.Inbox)), Class5.dbmail_0.Query("select Parent from main where ROWID=" & other))
     End Sub
 
