@@ -385,6 +385,11 @@ Public Class MailJobsTests
         Return item
     End Function
 
+    ' The entry of a ribbon menu (a popup or a menu item holding one menu) with this text.
+    Private Shared Function RibbonItem(ByVal owner As Object, ByVal text As String) As Divelements.SandRibbon.MenuItem
+        Return CType(owner.Items(0), Divelements.SandRibbon.Menu).Items.Cast(Of Divelements.SandRibbon.MenuItem)().First(Function(i) i.Text = text)
+    End Function
+
     <Fact>
     Public Sub Job17_TemplateIsMadeInTheTemplateListAndMailsGoToOneOrTheSelectedContacts()
         Dim main As frmMain = Mail()
@@ -415,6 +420,15 @@ Public Class MailJobsTests
         main.mMailModule.DropDownItems.Cast(Of ToolStripItem)().First(Function(i) i.Text = subject).PerformClick()
         Assert.Equal("Ann Lee <ann@example.org>", LastMailWindow().Value(DBMail.EMailFields.mail_To))
         Assert.Equal("Dear guest", LastMailWindow().Body.Text)
+        ' The same from the ribbon's contact menu; from the new mail button's menu of the mail module the mail goes to no one.
+        ProgramSession.Invoke(main, "Popup_5_BeforePopup", main.Popup_5, Nothing)
+        ProgramSession.Invoke(RibbonItem(main.MenuItem_23, subject), "PerformActivate")
+        Assert.Equal("Ann Lee <ann@example.org>", LastMailWindow().Value(DBMail.EMailFields.mail_To))
+        ProgramSession.Invoke(main, "method_15", CShort(13))
+        ProgramSession.Invoke(main, "Popup_12_BeforePopup", main.Popup_12, Nothing)
+        ProgramSession.Invoke(RibbonItem(main.Popup_12, subject), "PerformActivate")
+        Assert.Equal(subject & "|", LastMailWindow().Value(DBMail.EMailFields.Subject) & "|" & LastMailWindow().Value(DBMail.EMailFields.mail_To))
+        ProgramSession.Invoke(main, "method_15", CShort(1))
         ProgramSession.Invoke(main, "mMailEmpty_Click", Nothing, EventArgs.Empty)
         Assert.Equal("Ann Lee <ann@example.org>", LastMailWindow().Value(DBMail.EMailFields.mail_To))
         ann.Selected = True
@@ -466,7 +480,7 @@ Public Class MailJobsTests
         ' The rule menu of the inbox lists the rule; its item applies it (what the menu's confirmation runs).
         ShowFolder(main, "inbox")
         ProgramSession.Invoke(main, "Popup_17_BeforePopup", main.Popup_17, Nothing)
-        Dim item As Divelements.SandRibbon.MenuItem = CType(main.Popup_17.Items(0), Divelements.SandRibbon.Menu).Items.Cast(Of Divelements.SandRibbon.MenuItem)().First(Function(i) i.Text = "Rule " & marker)
+        Dim item As Divelements.SandRibbon.MenuItem = RibbonItem(main.Popup_17, "Rule " & marker)
         Assert.Contains(main.lvMail.Items.Cast(Of ListViewItem)(), Function(i) CInt(i.Tag) = bill)
         Class5.oMailRules.doRuleProcess(main.tvMail.SelectedNode.Tag, item.Tag)
         Assert.Equal(folder, Class5.dbmail_0.Query("select Parent from main where ROWID=" & bill))
@@ -514,8 +528,7 @@ Public Class MailJobsTests
         Dim file As String = Class5.string_2 & name & ".dot"
         IO.File.WriteAllText(file, "Dear")
         ProgramSession.Invoke(main, "Popup_4_BeforePopup", main.Popup_4, Nothing)
-        Dim merge As Divelements.SandRibbon.MenuItem = CType(main.MenuItem_12.Items(0), Divelements.SandRibbon.Menu).Items.Cast(Of Divelements.SandRibbon.MenuItem)().First(Function(i) i.Text = name)
-        ProgramSession.Invoke(merge, "PerformActivate")
+        ProgramSession.Invoke(RibbonItem(main.MenuItem_12, name), "PerformActivate")
         Assert.Equal(file, documents(documents.Count - 1).Template)
         ProgramSession.Invoke(main, "ContactItemMenu_Opening", main.ContactItemMenu, New System.ComponentModel.CancelEventArgs)
         count = documents.Count

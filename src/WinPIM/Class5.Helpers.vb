@@ -423,25 +423,22 @@ Namespace WinPIM
             End Try
         End Function
 
-        ''' <summary>Puts the mail accounts under a "new mail" menu item, one entry each, with the
-        ''' account number in Tag; picking one starts the same new mail as the item itself.</summary>
+        ''' <summary>Lists the mail templates in a ribbon menu (the new mail button's, the contact's),
+        ''' before its last item (the template list), as ModuleMenuLoad the contact menu; picking one
+        ''' writes a mail from it, in the contacts to the current contact.</summary>
         Public Sub smethod_80(ByVal menuOwner As Object)
             Dim menu As Object = menuOwner.Items(0)
-            Dim first As Object = menu.Items(0)
             Do While menu.Items.Count > 1
-                menu.Items.RemoveAt(1)
+                menu.Items.RemoveAt(0)
             Loop
-            Dim i As Integer
-            Do Until smethod_86("MailAccount" & i, "Mail", "") = ""
-                If smethod_86("MailAccount" & i, "Deleted", "") = "" Then
-                    Dim entry As New Divelements.SandRibbon.MenuItem
-                    entry.Text = smethod_86("MailAccount" & i, "From", "") & " (" & smethod_86("MailAccount" & i, "Mail", "") & ")"
-                    entry.Tag = i
-                    AddHandler entry.Activate, Sub(sender As Object, e As EventArgs) first.PerformClick()
-                    menu.Items.Add(entry)
-                End If
-                i += 1
-            Loop
+            For Each row As String In Split(dbmail_0.Query("select ROWID,Subject from main where Parent=" & dbmail_0.GetModuleGroup() & " and length(DeletedTime)=0 order by Subject"), vbNullChar)
+                If row = "" Then Continue For
+                Dim entry As New Divelements.SandRibbon.MenuItem With {.Text = Split(row, Chr(1))(1), .Tag = CInt(Split(row, Chr(1))(0))}
+                AddHandler entry.Activate, Sub(sender As Object, e As EventArgs)
+                                               If short_116 < 7 Then TemplateMail_Click(sender, e) Else dbmail_0.NewWindow("", sender.Tag)
+                                           End Sub
+                menu.Items.Insert(menu.Items.Count - 1, entry)
+            Next
         End Sub
 
         ''' <summary>The SQL condition for a category filter (",id,id,"): rows in any of them.</summary>
