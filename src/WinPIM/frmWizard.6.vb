@@ -93,7 +93,7 @@ Partial Friend Class frmWizard
                 Dim strValue As String = Mid(strLine, iColon + 1)
                 Dim strParts() As String = Split(Replace(strValue, "\;", vbNullChar), ";")
                 For i = 0 To UBound(strParts)
-                    strParts(i) = Replace(Replace(Replace(Replace(strParts(i), vbNullChar, ";"), "\n", vbCrLf), "\N", vbCrLf), "\,", ",").Replace("\\", "\")
+                    strParts(i) = Replace(Replace(Replace(Replace(Replace(strParts(i), vbNullChar, ";"), "\n", vbCrLf), "\N", vbCrLf), "\,", ","), "\\", "\")
                 Next
                 If strProp = "BEGIN" And UCase(strValue) = "VCARD" Then
                     colCard = New Collection
