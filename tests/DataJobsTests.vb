@@ -166,7 +166,7 @@ Public Class DataJobsTests
 
     ' The import and export wizard as the File menu opens it (MenuItem_59 without its ShowDialog):
     ' the action of the given item data chosen, the file named, then Next until the last page.
-    Private Shared Function Wizard(ByVal action As Integer, ByVal file As String) As frmWizard
+    Private Shared Function Wizard(ByVal action As Integer, ByVal file As String, Optional ByVal one As Boolean = False) As frmWizard
         Dim w As frmWizard = My.Forms.frmWizard
         w.short_1 = 0
         w.short_2 = 0
@@ -174,7 +174,12 @@ Public Class DataJobsTests
         w.lstAction.SelectedIndex = Enumerable.Range(0, w.lstAction.Items.Count).First(Function(i) VB6.GetItemData(w.lstAction, i) = action)
         For [step] As Integer = 1 To 6
             ProgramSession.Invoke(w, "cmdNext_Click", w.cmdNext, EventArgs.Empty)
-            If w.txtFileName.Text = "" Then w.txtFileName.Text = file
+            ' The file its file dialog picks (an import's list of files too).
+            If w.txtFileName.Text = "" Then
+                w.txtFileName.Text = file
+                GetType(frmWizard).GetField("string_2", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).SetValue(w, New String() {file})
+            End If
+            w.chkOne.Checked = one
             If w.cmdCancel.Text = Class8.smethod_2(20002) Then Exit For
         Next
         Assert.Equal(Class8.smethod_2(20002), w.cmdCancel.Text)
@@ -195,6 +200,31 @@ Public Class DataJobsTests
         Assert.Equal("2", Class5.dbcontact_0.Query("select count(*) from main where FullName='Ora Penn' and CompanyName='Penn Works' and DeletedTime=''"))
     End Sub
 
+    <Fact>
+    Public Sub ContactsGoThroughAVCardFileAndTheCalendarBecomesAWebSite()
+        ' Contacts to one vCard file (the wizard's one-file choice), and the file imported again.
+        Dim main As frmMain = Contacts()
+        AddContact(main, "Vic Card", "Card Co")
+        ProgramSession.Invoke(main, "RefreshContactList")
+        For Each row As ListViewItem In main.lvListView.Items
+            row.Selected = row.Text = "Vic Card"
+        Next
+        Dim file As String = IO.Path.Combine(ProgramSession.Folder, "cards.vcf")
+        Wizard(1, file, True).Close()
+        Assert.Contains("FN:Vic Card", IO.File.ReadAllText(file))
+        Wizard(-1, file).Close()
+        Assert.Equal("2", Class5.dbcontact_0.Query("select count(*) from main where FullName='Vic Card' and CompanyName='Card Co' and DeletedTime=''"))
+
+        ' The calendar as a web site: the page named, its frames beside it.
+        ProgramSession.Invoke(main, "method_15", CShort(7))
+        file = IO.Path.Combine(ProgramSession.Folder, "site.htm")
+        Wizard(3, file).Close()
+        Assert.Contains("header.htm", IO.File.ReadAllText(file))
+        For Each frame As String In {"header.htm", "footer.htm", "contacts.htm", "m" & Today.ToString("yyyyMM") & ".htm"}
+            Assert.True(IO.File.Exists(Class5.smethod_10(IO.Path.GetDirectoryName(file)) & frame), frame)
+        Next
+    End Sub
+
     ' The wizard on its backup (7) or restore (8) page, as the File menu's backup and restore open it.
     Private Shared Function BackupWizard(ByVal backup As Boolean, ByVal folder As String) As frmWizard
         Dim w As frmWizard = My.Forms.frmWizard
@@ -209,7 +239,8 @@ Public Class DataJobsTests
     Public Sub DataIsBackedUpAndRestored()
         Dim main As frmMain = Contacts()
         AddContact(main, "Bea Backup", "")
-        Dim folder As String = IO.Path.Combine(IO.Path.GetTempPath(), "bak" & Guid.NewGuid().ToString("N"))
+        ' The folder with its separator, so the program's "\" joins are not needed (the tests run without MONO_IOMAP).
+        Dim folder As String = IO.Path.Combine(IO.Path.GetTempPath(), "bak" & Guid.NewGuid().ToString("N")) & "/"
         IO.Directory.CreateDirectory(folder)
 
         ' Backup (MenuItem_40): the data files copied to the folder, which the wizard offers next time.
