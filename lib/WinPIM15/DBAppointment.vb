@@ -225,6 +225,17 @@ Namespace WinPIM15
             Return InsertRow(row)
         End Function
 
+        ''' <summary>Moves the appointment to start at newStart (keeping its time of day when dateOnly), its length kept.</summary>
+        Public Overloads Sub Move(ByVal id As Integer, ByVal newStart As Date, Optional ByVal dateOnly As Boolean = False)
+            Dim row() As String = LoadRow(id)
+            If row Is Nothing Then Exit Sub
+            Dim first As Date = CDate(ToValue(1, row(1))), last As Date = CDate(ToValue(2, row(2)))
+            If dateOnly Then newStart = newStart.Date + first.TimeOfDay
+            SetValue(row, 1, newStart)
+            SetValue(row, 2, newStart + (last - first))
+            UpdateRow(id, row)
+        End Sub
+
         ''' <summary>Deletes the appointment, or with a date only that occurrence of a repeating one (added to ExceptList).</summary>
         Public Overloads Sub Delete(ByVal id As Integer, ByVal occurrence As Date, Optional ByVal permanent As Boolean = False)
             If occurrence = New Date Then

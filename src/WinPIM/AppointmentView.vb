@@ -656,18 +656,18 @@ Partial Friend Class AppointmentView
     ''' <summary>
     ''' The back colour of a category. With category Nothing it is that of the buffered entry: its
     ''' owner's colour (U_) when one is set, else its type's (T_). With builtIn it is the colour a
-    ''' type has before the user sets one.
+    ''' type has before the user sets one, as the options show it (DBAppointment.GetColorHSL).
     ''' </summary>
     Public Function GetLabelColor(Optional ByVal category As Object = Nothing, Optional ByVal builtIn As Boolean = False) As Color
         Const DefaultBack As Integer = &H80000005
-        If builtIn Then Return ColorTranslator.FromOle(DefaultBack)
+        If builtIn Then Return Class5.dbappointment_0.GetColorHSL(CInt(category), False)
         If category Is Nothing Then
             Dim flag As String = CStr(Class5.dbappointment_0.GetBufferField(AppointmentFields.AppointmentFlag))
             Dim ownerColor As Integer = CInt(Class5.smethod_86("Calendar", "U_" & flag, DefaultBack))
             If flag <> Class5.string_4 And flag <> "" And ownerColor <> DefaultBack Then Return ColorTranslator.FromOle(ownerColor)
             category = GetAutoCategory(True)
         End If
-        Return ColorTranslator.FromOle(CInt(Class5.smethod_86("Calendar", "T_" & CInt(category), DefaultBack)))
+        Return ColorTranslator.FromOle(CInt(Class5.smethod_86("Calendar", "T_" & CInt(category), ColorTranslator.ToOle(GetLabelColor(category, True)))))
     End Function
 
     ''' <summary>Opens the window of a new appointment (in the folder, when one is given).</summary>

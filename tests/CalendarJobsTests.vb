@@ -1,0 +1,96 @@
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports WinPIM
+Imports WinPIM15
+Imports Xunit
+
+''' <summary>The calendar, task and note jobs through the main window: appointments and the calendar's
+''' views, tasks, follow-up flags, notes and diary, subscribed calendars, the today view, reminders.</summary>
+Public Class CalendarJobsTests
+
+    ' The main window on a module (7 calendar, 9 tasks, 11 notes) as its ribbon tab opens it.
+    Private Shared Function OpenModule(ByVal view As Short) As frmMain
+        Dim main As frmMain = ProgramSession.Main()
+        ' The start names the language before the login (method_46); the tab change and the layout wait for it.
+        If Class5.string_6 = "" Then Class5.string_6 = "enu"
+        ProgramSession.Invoke(main, "method_15", view)
+        Return main
+    End Function
+
+    ' A field of the main window that its mouse handlers set or its drawing fills.
+    Private Shared Property Field(ByVal main As frmMain, ByVal name As String) As Object
+        Get
+            Return GetType(frmMain).GetField(name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).GetValue(main)
+        End Get
+        Set(ByVal value As Object)
+            GetType(frmMain).GetField(name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).SetValue(main, value)
+        End Set
+    End Property
+
+    ' The item window the main window opened last.
+    Private Shared Function LastWindow() As ItemWindow
+        Return Application.OpenForms.OfType(Of ItemWindow)().Last()
+    End Function
+
+    ' The window a new button opened, filled with field, value pairs and saved; its ROWID.
+    Private Shared Function SaveNew(ByVal main As frmMain, ByVal button As String, ByVal ParamArray fields() As Object) As Integer
+        ProgramSession.Invoke(main, button, Nothing, EventArgs.Empty)
+        Dim w As ItemWindow = LastWindow()
+        For i As Integer = 0 To fields.Length - 1 Step 2
+            w.Value(fields(i)) = fields(i + 1)
+        Next
+        Dim id As Integer = w.Save()
+        w.Close()
+        Return id
+    End Function
+
+    ' The appointments and other items the month or week view drew, cell by cell.
+    Private Shared Function Drawn(ByVal main As frmMain) As String
+        Return String.Join("", CType(Field(main, "string_4"), String()))
+    End Function
+
+    <Fact>
+    Public Sub AppointmentIsMadeEditedCopiedAndMovedInTheCalendarViews()
+        Dim main As frmMain = OpenModule(7)
+        ProgramSession.Invoke(main, "Button_13_Activate", Nothing, EventArgs.Empty)
+        ' Go to a date (the date the picker of the ribbon's further options gives).
+        Dim day As New Date(2027, 3, 10)
+        ProgramSession.Invoke(main, "method_355", day)
+        Assert.Equal(day, main.dpNav.SelectionStart)
+        Assert.Equal(day.ToString("y"), main.lblMonth.Text)
+
+        ' A new appointment on that day, drawn in the month.
+        Dim id As Integer = SaveNew(main, "Button_41_Activate", DBAppointment.AppointmentFields.Subject, "Dentist",
+                                    DBAppointment.AppointmentFields.StartTime, day.AddHours(10), DBAppointment.AppointmentFields.EndTime, day.AddHours(11))
+        Assert.Contains(vbTab & id & ",", Drawn(main))
+
+        ' The week and day views, and its edit from the week's menu (the item the right click hit).
+        ProgramSession.Invoke(main, "Button_14_Activate", Nothing, EventArgs.Empty)
+        Field(main, "int_9") = id
+        ProgramSession.Invoke(main, "mnuTimeEdit_Click", Nothing, EventArgs.Empty)
+        Assert.Equal(id, LastWindow().ID)
+        LastWindow().Value(DBAppointment.AppointmentFields.Subject) = "Dentist again"
+        LastWindow().Save()
+        LastWindow().Close()
+        ProgramSession.Invoke(main, "Button_15_Activate", Nothing, EventArgs.Empty)
+        Assert.Equal(Format(day, "long date"), main.lblMonth.Text)
+
+        ' Dragged onto other days of the month: copied to one, moved to another.
+        ProgramSession.Invoke(main, "Button_13_Activate", Nothing, EventArgs.Empty)
+        Field(main, "int_2") = id
+        Field(main, "int_3") = 1
+        Field(main, "dateTime_2") = day.AddDays(1)
+        ProgramSession.Invoke(main, "mnuDragCopy_Click", Nothing, EventArgs.Empty)
+        Field(main, "dateTime_2") = day.AddDays(2)
+        ProgramSession.Invoke(main, "mnuDragMove_Click", Nothing, EventArgs.Empty)
+        Assert.Equal("2027-03-11" & ChrW(0) & "2027-03-12",
+                     Class5.dbappointment_0.Query("select substr(Start,1,10) from main where Subject='Dentist again' order by Start"))
+        Assert.Contains(vbTab & id & ",", Drawn(main))
+
+        ' Back to today, and the next month.
+        ProgramSession.Invoke(main, "Button_18_Activate", Nothing, EventArgs.Empty)
+        Assert.Equal(Today, main.dpNav.SelectionStart)
+        ProgramSession.Invoke(main, "bMonthNext_Click", Nothing, EventArgs.Empty)
+        Assert.Equal(Today.AddMonths(1).ToString("y"), main.lblMonth.Text)
+    End Sub
+End Class
