@@ -93,4 +93,50 @@ Public Class CalendarJobsTests
         ProgramSession.Invoke(main, "bMonthNext_Click", Nothing, EventArgs.Empty)
         Assert.Equal(Today.AddMonths(1).ToString("y"), main.lblMonth.Text)
     End Sub
+    ' The task list row of a task, focused as a click leaves it.
+    Private Shared Sub FocusTask(ByVal main As frmMain, ByVal id As Integer)
+        ' The list's selection is read from its window (Mono has none before it is made).
+        main.lvTask.Handle.ToInt32()
+        For Each row As ListViewItem In main.lvTask.Items
+            row.Selected = row.Name = "Task_" & id
+        Next
+        main.lvTask.FocusedItem = main.lvTask.Items("Task_" & id)
+    End Sub
+
+    <Fact>
+    Public Sub TaskIsMadeWithSubtasksIndentedOutdentedFoldedAndDone()
+        Dim main As frmMain = OpenModule(9)
+        SaveNew(main, "Button_38_Activate", DBTask.TaskFields.Subject, "Plan the trip")
+        SaveNew(main, "Button_38_Activate", DBTask.TaskFields.Subject, "Book a hotel")
+        Dim parentOf = Function(id As Integer) CInt(Class5.dbtask_0.Query("select Parent from main where ROWID=" & id))
+
+        ' The lower row is indented under the row above at its level; then a subtask of that one, and one at the same level.
+        Dim trip As Integer = CInt(main.lvTask.Items(0).Tag), hotel As Integer = CInt(main.lvTask.Items(1).Tag)
+        FocusTask(main, hotel)
+        ProgramSession.Invoke(main, "Button_20_Activate", Nothing, EventArgs.Empty)
+        Assert.Equal(trip, parentOf(hotel))
+        FocusTask(main, trip)
+        Dim train As Integer = SaveNew(main, "MenuItem_68_Activate", DBTask.TaskFields.Subject, "Buy the tickets")
+        Assert.Equal(trip, parentOf(train))
+        FocusTask(main, train)
+        Dim bags As Integer = SaveNew(main, "MenuItem_67_Activate", DBTask.TaskFields.Subject, "Pack")
+        Assert.Equal(trip, parentOf(bags))
+
+        ' Folded and unfolded.
+        ProgramSession.Invoke(main, "Button_35_Activate", Nothing, EventArgs.Empty)
+        Assert.False(main.lvTask.Items.ContainsKey("Task_" & train))
+        ProgramSession.Invoke(main, "Button_24_Activate", Nothing, EventArgs.Empty)
+        Assert.True(main.lvTask.Items.ContainsKey("Task_" & train))
+
+        ' Outdented to the top, edited from the menu and marked done.
+        FocusTask(main, hotel)
+        ProgramSession.Invoke(main, "Button_19_Activate", Nothing, EventArgs.Empty)
+        Assert.Equal(0, parentOf(hotel))
+        FocusTask(main, hotel)
+        ProgramSession.Invoke(main, "mnuTaskEdit_Click", Nothing, EventArgs.Empty)
+        Assert.Equal(hotel, LastWindow().ID)
+        LastWindow().Close()
+        ProgramSession.Invoke(main, "Button_11_Activate", Nothing, EventArgs.Empty)
+        Assert.Equal("2", Class5.dbtask_0.Query("select Status from main where ROWID=" & hotel))
+    End Sub
 End Class

@@ -62,7 +62,7 @@ Namespace WinPIM
         End Function
 
         Public Function SetItemState(ByRef index As Integer, ByRef level As Integer, ByRef State As ExpandState) As Boolean
-            Return SetItemState(My.Forms.frmMain.lvTask.Items(index), level, State)
+            Return SetItemState((My.Forms.frmMain.lvTask.Items(index)), level, State)
         End Function
 
         Public Function SetItemState(ByRef Obj As ListViewItem, ByRef level As Integer, ByRef State As ExpandState) As Boolean
