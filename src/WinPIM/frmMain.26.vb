@@ -191,9 +191,11 @@ Partial Friend Class frmMain
             If sender Is mTrayOpen Then
                 Me.WindowState = FormWindowState.Normal
             ElseIf CBool(Class5.smethod_86("Setting", "ToTray", 0)) Then
+                ' First: Mono makes the window again for it, which resizes it (back from the tray
+                ' once g_bInTray is set).
+                Me.ShowInTaskbar = False
                 g_bInTray = True
                 NotifyIcon_0.Visible = True
-                Me.ShowInTaskbar = False
                 Me.Hide()
             End If
         End If
