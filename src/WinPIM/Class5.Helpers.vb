@@ -370,6 +370,9 @@ Namespace WinPIM
                 ' A web page opens in the browser of the options (Program\Browser), else in the system's.
                 If smethod_86("Program", "Browser", "") <> "" AndAlso LCase(address) Like "http*://*" Then
                     Process.Start(smethod_86("Program", "Browser", ""), address)
+                ElseIf kind = 1 AndAlso smethod_86("Program", "EMail", "") <> "" AndAlso smethod_86("Program", "EMail", "") <> Class8.smethod_2(21656) Then
+                    ' Another mail program the options name; the system's (21656) is the system's handler.
+                    Process.Start(smethod_86("Program", "EMail", ""), """" & address & """")
                 Else
                     Process.Start(address)
                 End If
