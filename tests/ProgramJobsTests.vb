@@ -1,0 +1,210 @@
+Imports System.IO
+Imports System.Windows.Forms
+Imports WinPIM
+Imports WinPIM15
+Imports Xunit
+
+''' <summary>The jobs of the program itself (users, log off, the network server, the tray, the portable
+''' copy, registration and licence, the missing components, refresh) through the main window of the
+''' one program session.</summary>
+Public Class ProgramJobsTests
+
+    ' The program's window. Other tests open and close data files of their own, and an item of the
+    ' library reads the last opened file of its class: the program's files are that again.
+    Private Shared Function Session() As frmMain
+        Dim window As frmMain = ProgramSession.Main()
+        Dim opened As IDictionary = GetType(DBDirect).GetField("lastOpened", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).GetValue(Nothing)
+        For Each db As DBDirect In New DBDirect() {Class5.dbcontact_0, Class5.dbappointment_0, Class5.dbtask_0, Class5.dbnote_0, Class5.dbmail_0, Class5.dbsms}
+            opened(db.GetType()) = db
+        Next
+        ' Their logins change the session's user, whose settings the library reads.
+        Class5.dbcontact_0.Login(ProgramSession.User, ProgramSession.Password, "")
+        Return window
+    End Function
+
+    ' A contact of the session's data folder, made current as a click in the list makes it.
+    Private Shared Function AddContact(ByVal ParamArray fields() As Object) As Integer
+        With Class5.dbcontact_0
+            .NewContact()
+            For i As Integer = 0 To fields.Length - 1 Step 2
+                .SetField(fields(i), fields(i + 1))
+            Next
+            Dim id As Integer = .AddContact()
+            .SetPointer(id)
+            Return id
+        End With
+    End Function
+
+    Private Shared Function UserSetting(ByVal section As String, ByVal key As String, ByVal value As String) As String
+        Class5.smethod_87(section, key, value)
+        Return value
+    End Function
+
+    ' The user dialog as it loads when shown (its tree made, whose AfterSelect lists the users).
+    Private Shared Function UserDialog() As frmUser
+        Dim dialog As New frmUser
+        Assert.NotEqual(IntPtr.Zero, dialog.tvGroup.Handle)
+        Assert.NotEqual(IntPtr.Zero, dialog.lvUser.Handle)
+        ProgramSession.Invoke(dialog, "frmUser_Load", dialog, EventArgs.Empty)
+        Return dialog
+    End Function
+
+    ' The user dialog's Next: page 0 picks what to do, page 1 makes the change.
+    Private Shared Sub UserDialogNext(ByVal dialog As frmUser)
+        ProgramSession.Invoke(dialog, "cmdNext_Click", dialog.cmdNext, EventArgs.Empty)
+    End Sub
+
+    <Fact>
+    Public Sub UserIsMadeAndChangedInTheUserDialogAndTheFreeEditionLimitsTheUsers()
+        Session()
+        Dim name As String = "u" & Guid.NewGuid().ToString("N").Substring(0, 8)
+        Dim dialog As frmUser = UserDialog()
+        dialog.optNew.Checked = True
+        UserDialogNext(dialog)
+        dialog.txtName.Text = name
+        dialog.txtPassword.Text = "secret"
+        dialog.txtVerify.Text = "secret"
+        dialog.txtEMail.Text = name & "@example.org"
+        UserDialogNext(dialog)
+        Assert.NotEqual(-1, New DBDirect With {.DataFolder = ProgramSession.Folder}.Login(name, "secret"))
+        dialog.Dispose()
+
+        ' Changed: a new password and address; the level stays the one the edition allows (5).
+        dialog = UserDialog()
+        dialog.lvUser.FocusedItem = dialog.lvUser.Items.Cast(Of ListViewItem).Single(Function(i) i.Text = name)
+        dialog.optChange.Checked = True
+        UserDialogNext(dialog)
+        Assert.Equal(name & "@example.org", dialog.txtEMail.Text)
+        dialog.txtPassword.Text = "other"
+        dialog.txtVerify.Text = "other"
+        dialog.txtEMail.Text = "new@example.org"
+        UserDialogNext(dialog)
+        dialog.Dispose()
+        Assert.Equal("new@example.org" & ChrW(1) & CStr(5 * 256 + 31), Class5.user_0.Query("select email,Rights from users where name='" & name & "'"))
+        Assert.NotEqual(-1, New DBDirect With {.DataFolder = ProgramSession.Folder}.Login(name, "other"))
+
+        ' The free edition keeps to the users it has: the dialog stays on its first page.
+        Dim edition As String = Class5.smethod_1("WinPIM", "Setting", "UseEdition", "1")
+        Class5.smethod_2("WinPIM", "Setting", "UseEdition", "0")
+        Try
+            dialog = UserDialog()
+            dialog.optNew.Checked = True
+            UserDialogNext(dialog)
+            Assert.False(dialog.cmdBack.Enabled)
+            dialog.Dispose()
+        Finally
+            Class5.smethod_2("WinPIM", "Setting", "UseEdition", edition)
+        End Try
+    End Sub
+
+    ' What log off does around its login dialog (method_354): the modules saved, a login through
+    ' the dialog's own OK, the main window set up again.
+    Private Shared Sub LogOffAndOn(ByVal main As frmMain, ByVal folder As String, ByVal user As String, ByVal password As String)
+        ProgramSession.Invoke(main, "SaveAndCloseModules")
+        ' A folder without users, or a wrong login, would stop at the dialog's messages.
+        Assert.NotEqual(-1, New DBDirect With {.DataFolder = folder}.Login(user, password))
+        Dim login As New frmLogin
+        login.Retrieve_DataFolder(folder)
+        login.cboUser.Text = user
+        login.txtPassword.Text = password
+        ProgramSession.Invoke(login, "cmdOK_Click", login.cmdOK, EventArgs.Empty)
+        Assert.True(login.isLogin)
+        ProgramSession.Invoke(main, "method_9", True)
+    End Sub
+
+    <Fact>
+    Public Sub LogOffSavesTheModulesAndTheLoginSwitchesTheMainWindowToAnotherUser()
+        Dim main As frmMain = Session()
+        Dim other As String = "o" & Guid.NewGuid().ToString("N").Substring(0, 8)
+        Class5.user_0.CreateUser(other, 5 * 256 + 31, "pw2", False, "")
+        If Class5.string_6 = "" Then Class5.string_6 = "enu"
+        ProgramSession.Invoke(main, "method_15", CShort(1))
+        Dim node As String = main.tvTreeView.SelectedNode.Name
+        Try
+            LogOffAndOn(main, ProgramSession.Folder, other, "pw2")
+            Assert.Equal(other, Class5.string_4)
+            Assert.Equal("", Class5.smethod_86("Contact", "SelectedNodeKey", ""))
+        Finally
+            LogOffAndOn(main, ProgramSession.Folder, ProgramSession.User, ProgramSession.Password)
+        End Try
+        Assert.Equal(ProgramSession.User, Class5.string_4)
+        Assert.Equal(node, Class5.smethod_86("Contact", "SelectedNodeKey", ""))
+    End Sub
+
+    <Fact>
+    Public Sub NetworkServerOfTheLoginIsItsStandInFolderAndTheFirewallLetsTheProgramThrough()
+        Dim main As frmMain = Session()
+        Dim port As String = CStr(New Random().Next(20000, 60000))
+        Dim server As New DBDirect With {.DataFolder = "127.0.0.1:" & port}
+        server.CreateUser("net", 5 * 256 + 31, "pw3", False, "")
+        server.CloseDB()
+        Dim dialog As New ServerConnectForm
+        dialog.IpOption.Checked = True
+        dialog.IpTextBox.Text = "127.0.0.1"
+        dialog.PortTextBox.Text = port
+        ProgramSession.Invoke(dialog, "cmdOK_Click", dialog.cmdOK, EventArgs.Empty)
+        Assert.Equal("127.0.0.1:" & port, dialog.ServerAddress)
+        Assert.Contains(New HNetCfg.FwMgr().LocalPolicy.CurrentProfile.AuthorizedApplications.List, Function(a) a.ProcessImageFileName.EndsWith("winpim.exe"))
+        Try
+            LogOffAndOn(main, dialog.ServerAddress, "net", "pw3")
+            Assert.True(Class5.bool_0)
+            Assert.Equal("net", Class5.string_4)
+            Assert.StartsWith(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData), "WinPIM", "Server", "127.0.0.1_" & port), Class5.user_0.DataFolder)
+        Finally
+            LogOffAndOn(main, ProgramSession.Folder, ProgramSession.User, ProgramSession.Password)
+        End Try
+        Assert.False(Class5.bool_0)
+    End Sub
+
+    <Fact>
+    Public Sub MinimisedToTheTrayAndCloseMinimisesAsTheOptionsSay()
+        Dim main As frmMain = Session()
+        Dim inTray As Reflection.FieldInfo = GetType(frmMain).GetField("g_bInTray", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        UserSetting("Setting", "ToTray", "1")
+        UserSetting("Setting", "Close2Min", "1")
+        Try
+            ' Minimised by the window manager (Xvfb runs none), the window gets its Resize.
+            main.WindowState = FormWindowState.Minimized
+            ProgramSession.Invoke(main, "frmMain_Resize", main, EventArgs.Empty)
+            Assert.True(main.NotifyIcon_0.Visible)
+            Assert.False(main.ShowInTaskbar)
+            Assert.True(inTray.GetValue(main))
+
+            main.WindowState = FormWindowState.Normal
+            Dim closing As New FormClosingEventArgs(CloseReason.UserClosing, False)
+            ProgramSession.Invoke(main, "frmMain_FormClosing", main, closing)
+            Assert.True(closing.Cancel)
+            Assert.Equal(FormWindowState.Minimized, main.WindowState)
+        Finally
+            UserSetting("Setting", "ToTray", "0")
+            UserSetting("Setting", "Close2Min", "0")
+            ' Back from the tray as its Open does, without showing the session's window (a window
+            ' that has shown waits for X on the thread that made it when a later test hides a part).
+            inTray.SetValue(main, False)
+            main.NotifyIcon_0.Visible = False
+            main.ShowInTaskbar = True
+            main.WindowState = FormWindowState.Normal
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub MailAddressOfAContactGoesToTheMailProgramOfTheOptions()
+        Dim main As frmMain = Session()
+        AddContact(DBContact.ContactFields.FullName, "Mail Ma", DBContact.ContactFields.e_EMail1Address, "ma@example.org")
+        ' A mail program that keeps the address it gets.
+        Dim log As String = Path.GetTempFileName()
+        File.WriteAllText(log & ".sh", "#!/bin/sh" & vbLf & "echo ""$1"" >> '" & log & "'" & vbLf)
+        Process.Start("chmod", "+x " & log & ".sh").WaitForExit()
+        UserSetting("Program", "EMail", log & ".sh")
+        Try
+            ProgramSession.Invoke(main, "mMailEmpty_Click", main, EventArgs.Empty)
+            For i As Integer = 1 To 100
+                If File.ReadAllText(log) <> "" Then Exit For
+                Threading.Thread.Sleep(50)
+            Next
+            Assert.Matches("^mailto:.*<ma@example.org>$", File.ReadAllText(log).Trim())
+        Finally
+            UserSetting("Program", "EMail", Class8.smethod_2(2000))
+        End Try
+    End Sub
+End Class
