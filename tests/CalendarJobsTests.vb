@@ -8,9 +8,14 @@ Imports Xunit
 ''' views, tasks, follow-up flags, notes and diary, subscribed calendars, the today view, reminders.</summary>
 Public Class CalendarJobsTests
 
-    ' The main window on a module (7 calendar, 9 tasks, 11 notes) as its ribbon tab opens it.
+    ' The main window on a module (1 contacts, 7 calendar, 9 tasks, 11 notes) as its ribbon tab opens it.
     Private Shared Function OpenModule(ByVal view As Short) As frmMain
         Dim main As frmMain = ProgramSession.Main()
+        ' Other tests open data files of their own: the session's are opened again, as the login opens them.
+        Dim files As New Dictionary(Of DBDirect, String) From {{Class5.dbcontact_0, "contacts.wpx"}, {Class5.dbappointment_0, "calendar.wpx"}, {Class5.dbtask_0, "tasks.wpx"}, {Class5.dbnote_0, "note2_index.wpx"}}
+        For Each file As KeyValuePair(Of DBDirect, String) In files
+            file.Key.OpenDB(ProgramSession.Folder & file.Value)
+        Next
         ' The start names the language before the login (method_46); the tab change and the layout wait for it.
         If Class5.string_6 = "" Then Class5.string_6 = "enu"
         ProgramSession.Invoke(main, "method_15", view)
@@ -138,5 +143,25 @@ Public Class CalendarJobsTests
         LastWindow().Close()
         ProgramSession.Invoke(main, "Button_11_Activate", Nothing, EventArgs.Empty)
         Assert.Equal("2", Class5.dbtask_0.Query("select Status from main where ROWID=" & hotel))
+    End Sub
+    <Fact>
+    Public Sub ContactIsFlaggedForTomorrowThenDoneThenCleared()
+        Dim main As frmMain = OpenModule(1)
+        main.tvTreeView.SelectedNode = main.tvTreeView.Nodes("C_0")
+        main.lvListView.Handle.ToInt32()
+        Dim id As Integer = SaveNew(main, "Button_0_Activate", DBContact.ContactFields.FullName, "Flag Person")
+        ProgramSession.Invoke(main, "RefreshContactList")
+        For Each row As ListViewItem In main.lvListView.Items
+            row.Selected = row.Name = "C_" & id
+        Next
+        main.lvListView.FocusedItem = main.lvListView.Items("C_" & id)
+        Dim flag = Function() Class5.dbcontact_0.Query("select substr(TaskDate,1,10)||' '||TaskTag from main where ROWID=" & id)
+
+        ProgramSession.Invoke(main, "mContactTagTommorow_Click", Nothing, EventArgs.Empty)
+        Assert.Equal(Today.AddDays(1).ToString("yyyy-MM-dd") & " 1", flag())
+        ProgramSession.Invoke(main, "mContactTagDone_Click", Nothing, EventArgs.Empty)
+        Assert.Equal(Today.ToString("yyyy-MM-dd") & " 2", flag())
+        ProgramSession.Invoke(main, "mContactTagClear_Click", Nothing, EventArgs.Empty)
+        Assert.EndsWith(" 0", flag())
     End Sub
 End Class
