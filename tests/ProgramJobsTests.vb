@@ -207,4 +207,53 @@ Public Class ProgramJobsTests
             UserSetting("Program", "EMail", Class8.smethod_2(2000))
         End Try
     End Sub
+
+    ' The check of the programs and devices the functions need, which the main window starts.
+    Private Shared Sub WaitForTheComponentCheck(ByVal main As frmMain)
+        Dim worker As System.ComponentModel.BackgroundWorker = ProgramSession.Invoke(main, "get_BackgroundWorker_0")
+        Do While worker.IsBusy
+            Application.DoEvents()
+        Loop
+    End Sub
+
+    Private Shared Function Listed(ByVal dialog As frmNotEnable) As String()
+        Return dialog.lvFunctions.Items.Cast(Of ListViewItem).Select(Function(i) i.Text).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub MissingComponentsAreCountedListedAndFoundAgainAndTheFreeEditionListsItsLimits()
+        Dim main As frmMain = Session()
+        WaitForTheComponentCheck(main)
+        ' No modem, fax service, serial port or messenger here: the status bar counts them.
+        Assert.True(main.Button_26.Visible)
+        Assert.Equal(Class8.smethod_1(33701, CStr(Class5.iMissingComponents), "", ""), main.Button_26.Text)
+        Dim dialog As New frmNotEnable
+        ProgramSession.Invoke(dialog, "frmNotEnable_Load", dialog, EventArgs.Empty)
+        Assert.Contains(Class8.smethod_1(33712, "QQ", "", ""), Listed(dialog))
+        ' Outlook, once missing, is found again (its stand-in) and leaves the list.
+        Class5.bOutlookInstalled = False
+        ProgramSession.Invoke(dialog, "cmdRefresh_Click", dialog.cmdRefresh, EventArgs.Empty)
+        Assert.True(Class5.bOutlookInstalled)
+        Assert.Equal("YES", Class5.smethod_1("WinPIM", "Setting", "OutlookInstalled", ""))
+        Assert.DoesNotContain(Class8.smethod_2(10473), Listed(dialog))
+        ' The functions of missing components shown again.
+        dialog.chkHide.Checked = False
+        ProgramSession.Invoke(dialog, "cmdClose_Click", dialog.cmdClose, EventArgs.Empty)
+        Assert.True(Class5.bool_12)
+        Assert.False(CBool(Class5.smethod_86("Setting", "HideFunctions", 1)))
+
+        ' The free edition lists what it lacks and never hides the functions.
+        Dim edition As String = Class5.smethod_1("WinPIM", "Setting", "UseEdition", "1")
+        Class5.smethod_87("Setting", "HideFunctions", True)
+        Class5.smethod_2("WinPIM", "Setting", "UseEdition", "0")
+        Try
+            dialog = New frmNotEnable
+            ProgramSession.Invoke(dialog, "frmNotEnable_Load", dialog, EventArgs.Empty)
+            Assert.False(dialog.chkHide.Checked)
+            Assert.Contains(Class8.smethod_2(33714), Listed(dialog))
+        Finally
+            Class5.smethod_2("WinPIM", "Setting", "UseEdition", edition)
+            Class5.bool_12 = False
+        End Try
+    End Sub
 End Class
