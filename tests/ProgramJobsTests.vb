@@ -256,4 +256,24 @@ Public Class ProgramJobsTests
             Class5.bool_12 = False
         End Try
     End Sub
+
+    <Fact>
+    Public Sub RefreshShowsAContactAnotherCopyOfTheProgramAddedToTheDataFolder()
+        Dim main As frmMain = Session()
+        If Class5.string_6 = "" Then Class5.string_6 = "enu"
+        ProgramSession.Invoke(main, "method_15", CShort(1))
+        main.tvTreeView.SelectedNode = main.tvTreeView.Nodes("C_0")
+        main.lvListView.Handle.ToInt32()
+        ProgramSession.Invoke(main, "RefreshContactList")
+        ' Another copy on the same data folder adds a contact: this copy's list knows nothing of it.
+        Dim other As New DBContact
+        other.OpenDB(ProgramSession.Folder & "contacts.wpx")
+        other.NewContact()
+        other.SetField(DBContact.ContactFields.FullName, "Fresh Fu")
+        Dim id As Integer = other.AddContact()
+        other.CloseDB()
+        Assert.False(main.lvListView.Items.ContainsKey("C_" & id))
+        ProgramSession.Invoke(main, "MenuItem_31_Activate", main, EventArgs.Empty)
+        Assert.True(main.lvListView.Items.ContainsKey("C_" & id))
+    End Sub
 End Class
