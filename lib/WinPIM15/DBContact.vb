@@ -258,6 +258,9 @@ Namespace WinPIM15
             For i As Integer = 1 To 72
                 If Not (i = 38 Or i = 41 Or i = 42 Or i = 50 Or (i >= 52 And i <= 54)) Then ids.Add(i)
             Next
+            ' A search (b2) also offers the follow-up, categories, times, creator, modifier and
+            ' access fields, and the zodiac sign (201), which the find window handles.
+            If b2 Then ids.AddRange({73, 78, 80, 81, 82, 83, 84, 85, 201})
             Return SortByCaption(ids)
         End Function
 
