@@ -83,6 +83,36 @@ Public Class DataJobsTests
         finder.Close()
     End Sub
 
+    <Fact>
+    Public Sub FindWindowSearchesBirthdaysByZodiacSignAcrossTheYearEnd()
+        Dim main As frmMain = Contacts()
+        Class5.smethod_87("Setting", "Zodiac", 1)
+        For Each contact As Object() In {New Object() {"Zed Cap", New Date(1990, 12, 30)}, New Object() {"Zed Jan", New Date(1991, 1, 10)}, New Object() {"Zed Can", New Date(1990, 6, 25)}}
+            ProgramSession.Invoke(main, "Button_0_Activate", main.Button_0, EventArgs.Empty)
+            Dim w As ItemWindow = Application.OpenForms.OfType(Of ItemWindow)().Last()
+            w.Box(DBContact.ContactFields.FullName).Text = contact(0)
+            w.Value(DBContact.ContactFields.Birthday) = contact(1)
+            w.Save()
+            w.Close()
+        Next
+        ' The sign (field 201, offered with the Zodiac setting on): Capricorn (index 9) runs from
+        ' 22 December to 20 January; "not" (the second logic) takes the rest of the year.
+        ProgramSession.Invoke(main, "ShowFinder")
+        Dim finder As frmFinder = My.Forms.frmFinder
+        finder.cboFields.SelectedIndex = Enumerable.Range(0, finder.cboFields.Items.Count).First(Function(i) VB6.GetItemData(finder.cboFields, i) = 201)
+        Dim found As New List(Of String())
+        For Each logic As Integer In {0, 1}
+            finder.cboLogic.SelectedIndex = logic
+            finder.cboValue.SelectedIndex = 9
+            ProgramSession.Invoke(finder, "cmdFind_Click", finder.cmdFind, EventArgs.Empty)
+            found.Add(Rows(finder.lvReport).Where(Function(name) name.StartsWith("Zed")).ToArray())
+        Next
+        finder.Close()
+        Class5.smethod_87("Setting", "Zodiac", 0)
+        Assert.Equal({"Zed Cap", "Zed Jan"}, found(0))
+        Assert.Equal({"Zed Can"}, found(1))
+    End Sub
+
     ' The print dialog as the File menu's print opens it for the module shown (method_352 without
     ' its ShowDialog), printing through a controller that draws the pages into bitmaps; the pages.
     Private Shared Function Print(ByVal main As frmMain, ByVal style As Integer, Optional ByVal copies As Integer = 1, Optional ByRef dialog As frmPrint = Nothing) As Drawing.Printing.PreviewPageInfo()
