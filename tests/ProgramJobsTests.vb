@@ -276,4 +276,57 @@ Public Class ProgramJobsTests
         ProgramSession.Invoke(main, "MenuItem_31_Activate", main, EventArgs.Empty)
         Assert.True(main.lvListView.Items.ContainsKey("C_" & id))
     End Sub
+
+    ' The evaluation dialog as it loads when shown.
+    Private Shared Function EvaluationDialog() As frmEvaluation
+        Dim dialog As New frmEvaluation
+        ProgramSession.Invoke(dialog, "frmEvaluation_Load", dialog, EventArgs.Empty)
+        Return dialog
+    End Function
+
+    <Fact>
+    Public Sub EvaluationChoosesTheEditionAndTheTrialEndsInTheFreeEditionWhatTheRegistrationDialogSaves()
+        Dim main As frmMain = Session()
+        Dim edition As String = Class5.smethod_1("WinPIM", "Setting", "UseEdition", "1")
+        Dim info As InfoTable = Common.objCommon.InfoDB
+        Dim used As String = info.Query("select CompanyName from main where ROWID=1")
+        Try
+            ' In the trial: the days used, the edition in use; another edition chosen.
+            Dim dialog As frmEvaluation = EvaluationDialog()
+            Assert.Equal(Class8.smethod_1(22407, Common.GetRemainingDays(), "", ""), dialog.lblUses.Text)
+            Assert.True(dialog.optPersonal.Checked)
+            dialog.optBusiness.Checked = True
+            ProgramSession.Invoke(dialog, "cmdEvaluate_Click", dialog.cmdEvaluate, EventArgs.Empty)
+            Assert.True(dialog.blnUserOperated)
+            Assert.Equal("2", Class5.smethod_1("WinPIM", "Setting", "UseEdition", ""))
+            ProgramSession.Invoke(main, "Popup_6_BeforePopup", main.Popup_6, Nothing)
+            Assert.True(main.MenuItem_47.Visible)
+            Assert.Equal(Class8.smethod_2(22416), main.MenuItem_47.Text)
+
+            ' A name and key as the registration dialog saves them register nothing by themselves.
+            Class5.smethod_2("WinPIM", "Register6", "Name71", "Reg Ro")
+            Class5.smethod_2("WinPIM", "Register6", "SN11", "0123456789")
+            ProgramSession.Invoke(main, "LoadRegisteredName")
+            Assert.Equal("Reg Ro", Class5.NameU)
+            Assert.Equal("", Class5.string_0)
+
+            ' Thirty days used: the trial has ended, only the free edition is left.
+            info.Execute("update main set CompanyName=30 where ROWID=1")
+            dialog = EvaluationDialog()
+            Assert.True(dialog.optFree.Checked)
+            Assert.False(dialog.optPersonal.Enabled)
+            Assert.False(dialog.optBusiness.Enabled)
+            ProgramSession.Invoke(dialog, "cmdEvaluate_Click", dialog.cmdEvaluate, EventArgs.Empty)
+            Assert.Equal("0", Class5.smethod_1("WinPIM", "Setting", "UseEdition", ""))
+            ProgramSession.Invoke(main, "Popup_6_BeforePopup", main.Popup_6, Nothing)
+            Assert.True(main.MenuItem_47.Visible)
+            Assert.Equal(Class8.smethod_2(22415), main.MenuItem_47.Text)
+        Finally
+            info.Execute("update main set CompanyName='" & used & "' where ROWID=1")
+            Class5.smethod_2("WinPIM", "Register6", "Name71", "")
+            Class5.smethod_2("WinPIM", "Register6", "SN11", "")
+            Class5.NameU = ""
+            Class5.smethod_2("WinPIM", "Setting", "UseEdition", edition)
+        End Try
+    End Sub
 End Class
