@@ -329,4 +329,30 @@ Public Class ProgramJobsTests
             Class5.smethod_2("WinPIM", "Setting", "UseEdition", edition)
         End Try
     End Sub
+
+    <Fact>
+    Public Sub LicenceCheckOfTheTimerKeepsATrialCopyRunningAndCountsNoLicenceForATypedKey()
+        Dim main As frmMain = Session()
+        Dim info As InfoTable = Common.objCommon.InfoDB
+        ' In the trial (thirty days used at most: after them the check nags with its dialog).
+        Assert.True(Val(info.Query("select CompanyName from main where ROWID=1")) <= 30)
+        Dim machines As String = info.Query("select BusinessAddressCountry from main where ROWID=1")
+        UserSetting("Setting", "Reminder", "0")
+        UserSetting("Mail", "CheckMail", "0")
+        Class5.smethod_2("WinPIM", "Register6", "Name71", "Reg Ro")
+        Class5.smethod_2("WinPIM", "Register6", "SN11", "0123456789")
+        Try
+            ' Some ten ticks: four in ten run the evaluation and expiry check.
+            For i As Integer = 1 To 10
+                ProgramSession.Invoke(main, "TimerCheck_Tick", main, EventArgs.Empty)
+            Next
+            ' The window is not closed, and a key nothing has checked counts as no licence in use.
+            Assert.False(GetType(frmMain).GetField("bool_20", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(main))
+            Assert.Equal(machines, info.Query("select BusinessAddressCountry from main where ROWID=1"))
+            Assert.Equal("0123456789", Class5.smethod_1("WinPIM", "Register6", "SN11", ""))
+        Finally
+            Class5.smethod_2("WinPIM", "Register6", "Name71", "")
+            Class5.smethod_2("WinPIM", "Register6", "SN11", "")
+        End Try
+    End Sub
 End Class
