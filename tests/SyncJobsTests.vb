@@ -262,12 +262,16 @@ Public Class SyncJobsTests
         Dim failure As Exception = Nothing
         Dim completed As System.ComponentModel.RunWorkerCompletedEventHandler = Sub(sender, e) failure = e.Error
         AddHandler worker.RunWorkerCompleted, completed
+        ' The worker reports to this thread's window messages, as to the program's (not to the test runner's threads).
+        Dim runner As Threading.SynchronizationContext = Threading.SynchronizationContext.Current
+        Threading.SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
         If command = "" Then worker.RunWorkerAsync(kind) Else ProgramSession.Invoke(main, command, main, EventArgs.Empty)
         Do While worker.IsBusy
             Application.DoEvents()
         Loop
         Application.DoEvents()
         RemoveHandler worker.RunWorkerCompleted, completed
+        Threading.SynchronizationContext.SetSynchronizationContext(runner)
         If failure IsNot Nothing Then Throw New Exception(kind & " sync", failure)
     End Sub
 
@@ -293,6 +297,39 @@ Public Class SyncJobsTests
         Assert.Equal("1", there.Query("select count(*) from main where FullName='Here " & name & "'"))
         there.CloseDB()
     End Sub
+    ' A contact's company changed through the library, as its window saves it.
+    Private Shared Sub ChangeCompany(ByVal contacts As DBContact, ByVal name As String, ByVal company As String)
+        contacts.SetPointer(CInt(contacts.Query("select ROWID from main where FullName='" & name & "'")))
+        contacts.SetField(DBContact.ContactFields.Company, company)
+        contacts.Update()
+    End Sub
+
+    <Fact>
+    Public Sub FolderSyncKeepsTheLaterChangeOfAnItemChangedInBothFolders()
+        Dim name As String = "Both " & Guid.NewGuid().ToString("N").Substring(0, 8)
+        Dim other As String = OtherDataFolder("cy", "pw3", name)
+        Dim main As frmMain = Session()
+        UserSetting("SyncFolder", "Sync_Folder", other)
+        UserSetting("SyncFolder", "Sync_Items", "1")
+        RunSync(main, "folder")
+        ' Changed there, then here a second later: here's change wins in both folders.
+        Dim there As New DBContact
+        there.OpenDB(other & "contacts.wpx")
+        there.Login("cy", "pw3", "")
+        ChangeCompany(there, name, "There Ltd")
+        Threading.Thread.Sleep(1100)
+        Dim here As New DBContact
+        here.OpenDB(ProgramSession.Folder & "contacts.wpx")
+        here.Login(ProgramSession.User, ProgramSession.Password, "")
+        ChangeCompany(here, name, "Here Ltd")
+        here.CloseDB()
+        Session()
+        RunSync(main, "folder")
+        Assert.Equal("Here Ltd", Class5.dbcontact_0.Query("select CompanyName from main where FullName='" & name & "'"))
+        Assert.Equal("Here Ltd", there.Query("select CompanyName from main where FullName='" & name & "'"))
+        there.CloseDB()
+    End Sub
+
     <Fact>
     Public Sub OutlookSyncBringsOutlookContactsHereAndOursToOutlook()
         Dim main As frmMain = Session()
