@@ -309,6 +309,11 @@ Public Class ProgramJobsTests
             ProgramSession.Invoke(main, "LoadRegisteredName")
             Assert.Equal("Reg Ro", Class5.NameU)
             Assert.Equal("", Class5.string_0)
+            Dim about As New frmAbout
+            ProgramSession.Invoke(about, "frmAbout_Load", about, EventArgs.Empty)
+            Assert.StartsWith(Class8.smethod_2(20105), about.lblRegister.Text)
+            Assert.Equal("WinPIM (" & ProgramSession.Invoke(about, "f_GetVersion") & ")", about.lblTitle.Text)
+            about.Dispose()
 
             ' Thirty days used: the trial has ended, only the free edition is left.
             info.Execute("update main set CompanyName=30 where ROWID=1")
