@@ -402,13 +402,20 @@ Public Class SyncJobsTests
         End Using
     End Function
 
+    ' The web sync options of a new account (nothing taken from the service yet).
+    Private Shared Sub WebAccount(ByVal account As String, ByVal password As String)
+        UserSetting("Setting", "Sync_Net_Server", "http://127.0.0.1:8786/")
+        UserSetting("Setting", "Sync_Net_User", account)
+        UserSetting("Setting", "Sync_Net_PWD", Class5.StringEncode(password))
+        UserSetting("Setting", "Sync_Net_Rev0", "0")
+        UserSetting("Setting", "Sync_Net_Time0", "")
+    End Sub
+
     <Fact>
     Public Sub WebSyncBringsTheAccountItemsFromTheServiceAndSendsOurs()
         Dim main As frmMain = Session()
         Dim account As String = "web" & Guid.NewGuid().ToString("N")
-        UserSetting("Setting", "Sync_Net_Server", "http://127.0.0.1:8786/")
-        UserSetting("Setting", "Sync_Net_User", account)
-        UserSetting("Setting", "Sync_Net_PWD", Class5.StringEncode("pw"))
+        WebAccount(account, "pw")
         WebSyncService(account, "There " & account)
         AddContact(DBContact.ContactFields.FullName, "Here " & account)
         RunSync(main, "web", "Button_49_Activate")
@@ -417,6 +424,19 @@ Public Class SyncJobsTests
         ' The web account page of the account.
         Assert.Equal("http://www.organizer.example?name=" & account, Browsed(Sub() ProgramSession.Invoke(main, "Button_48_Activate", main, EventArgs.Empty)))
     End Sub
+    <Fact>
+    Public Sub WebSyncWithAWrongPasswordTakesNothingAndTheRightOneCatchesUp()
+        Dim main As frmMain = Session()
+        Dim account As String = "web" & Guid.NewGuid().ToString("N")
+        WebSyncService(account, "Early " & account)
+        WebAccount(account, "wrong")
+        RunSync(main, "web", "Button_49_Activate")
+        Assert.Equal("0", Class5.dbcontact_0.Query("select count(*) from main where FullName='Early " & account & "'"))
+        UserSetting("Setting", "Sync_Net_PWD", Class5.StringEncode("pw"))
+        RunSync(main, "web", "Button_49_Activate")
+        Assert.Equal("1", Class5.dbcontact_0.Query("select count(*) from main where FullName='Early " & account & "'"))
+    End Sub
+
     ' The CalDAV/CardDAV server .ci/dav-server starts (radicale), with its user's calendar and address book.
     Private Const Dav As String = "http://127.0.0.1:5232/dav/"
 
@@ -445,24 +465,37 @@ Public Class SyncJobsTests
         account.Dispose()
     End Sub
 
+    ' An event and a card another device puts on the DAV server (again: changed).
+    Private Shared Sub PutOnDav(ByVal uid As String, ByVal summary As String, ByVal fullName As String)
+        DavRequest("PUT", Dav & "calendar/" & uid & ".ics", "BEGIN:VCALENDAR" & vbCrLf & "VERSION:2.0" & vbCrLf & "PRODID:-//test//EN" & vbCrLf & "BEGIN:VEVENT" & vbCrLf & "UID:" & uid & vbCrLf &
+            "DTSTAMP:20261215T080000Z" & vbCrLf & "DTSTART:20261220T090000Z" & vbCrLf & "DTEND:20261220T100000Z" & vbCrLf & "SUMMARY:" & summary & vbCrLf & "END:VEVENT" & vbCrLf & "END:VCALENDAR" & vbCrLf, "text/calendar")
+        DavRequest("PUT", Dav & "contacts/" & uid & ".vcf", "BEGIN:VCARD" & vbCrLf & "VERSION:3.0" & vbCrLf & "UID:" & uid & vbCrLf & "FN:" & fullName & vbCrLf & "N:" & fullName & ";;;;" & vbCrLf & "END:VCARD" & vbCrLf, "text/vcard")
+    End Sub
+
+    ' A CalDAV account for the calendar and a CardDAV one for the contacts, at the addresses typed
+    ' in the account dialog (once for the session: another pair would link the same items again).
+    Private Shared Sub DavAccounts()
+        If Class5.smethod_86("SyncCloud", "MailAccount1User", "") <> "" Then Return
+        AddCloudAccount(5, Dav & "calendar/", True, False)
+        AddCloudAccount(4, Dav & "contacts/", False, True)
+    End Sub
+
+    Private Shared Function Count(ByVal db As DBDirect, ByVal field As String, ByVal value As String) As String
+        Return db.Query("select count(*) from main where " & field & "='" & value & "' and ifnull(DeletedTime,'')=''")
+    End Function
+
     <Fact>
     Public Sub CloudSyncBringsTheServerCalendarAndContactsHereAndSendsOurs()
         Dim main As frmMain = Session()
         Dim name As String = "Dav" & Guid.NewGuid().ToString("N").Substring(0, 8)
-        ' Another device puts an event and a card on the server.
-        DavRequest("PUT", Dav & "calendar/" & name & ".ics", "BEGIN:VCALENDAR" & vbCrLf & "VERSION:2.0" & vbCrLf & "PRODID:-//test//EN" & vbCrLf & "BEGIN:VEVENT" & vbCrLf & "UID:" & name & vbCrLf &
-            "DTSTAMP:20261215T080000Z" & vbCrLf & "DTSTART:20261220T090000Z" & vbCrLf & "DTEND:20261220T100000Z" & vbCrLf & "SUMMARY:Event there " & name & vbCrLf & "END:VEVENT" & vbCrLf & "END:VCALENDAR" & vbCrLf, "text/calendar")
-        DavRequest("PUT", Dav & "contacts/" & name & ".vcf", "BEGIN:VCARD" & vbCrLf & "VERSION:3.0" & vbCrLf & "UID:" & name & vbCrLf & "FN:Card There " & name & vbCrLf & "N:There " & name & ";Card;;;" & vbCrLf & "END:VCARD" & vbCrLf, "text/vcard")
+        PutOnDav(name, "Event there " & name, "Card There " & name)
         AddContact(DBContact.ContactFields.FullName, "Card Here " & name)
         Class5.dbappointment_0.NewAppointment()
         Class5.dbappointment_0.SetField(DBAppointment.AppointmentFields.Subject, "Event here " & name)
         Class5.dbappointment_0.SetField(DBAppointment.AppointmentFields.StartDate, #12/21/2026 9:00:00 AM#)
         Class5.dbappointment_0.SetField(DBAppointment.AppointmentFields.EndDate, #12/21/2026 10:00:00 AM#)
         Class5.dbappointment_0.AddAppointment()
-
-        ' A CalDAV account for the calendar and a CardDAV one for the contacts, at the addresses typed in.
-        AddCloudAccount(5, Dav & "calendar/", True, False)
-        AddCloudAccount(4, Dav & "contacts/", False, True)
+        DavAccounts()
         Dim dialog As New frmCloudSync
         ProgramSession.Invoke(dialog, "frmCloudSync_Load", dialog, EventArgs.Empty)
         ProgramSession.Invoke(dialog, "cmdStart_Click", dialog.cmdStart, EventArgs.Empty)
@@ -470,9 +503,26 @@ Public Class SyncJobsTests
         dialog.Dispose()
         RunSync(main, "cloud")
 
-        Assert.Equal("1", Class5.dbappointment_0.Query("select count(*) from main where Subject='Event there " & name & "'"))
-        Assert.Equal("1", Class5.dbcontact_0.Query("select count(*) from main where FullName='Card There " & name & "'"))
+        Assert.Equal("1", Count(Class5.dbappointment_0, "Subject", "Event there " & name))
+        Assert.Equal("1", Count(Class5.dbcontact_0, "FullName", "Card There " & name))
         Assert.Contains("Event here " & name, DavRequest("GET", Dav & "calendar/"))
         Assert.Contains("Card Here " & name, DavRequest("GET", Dav & "contacts/"))
+    End Sub
+
+    <Fact>
+    Public Sub CloudSyncTakesTheServerChangeAndDeletionOfItemsSyncedBefore()
+        Dim main As frmMain = Session()
+        Dim name As String = "Dav" & Guid.NewGuid().ToString("N").Substring(0, 8)
+        PutOnDav(name, "Event " & name, "Card " & name)
+        DavAccounts()
+        RunSync(main, "cloud")
+        Assert.Equal("1", Count(Class5.dbcontact_0, "FullName", "Card " & name))
+        ' Another device renames the card and deletes the event.
+        PutOnDav(name, "Event " & name, "Renamed " & name)
+        DavRequest("DELETE", Dav & "calendar/" & name & ".ics")
+        RunSync(main, "cloud")
+        Assert.Equal("1", Count(Class5.dbcontact_0, "FullName", "Renamed " & name))
+        Assert.Equal("0", Count(Class5.dbcontact_0, "FullName", "Card " & name))
+        Assert.Equal("0", Count(Class5.dbappointment_0, "Subject", "Event " & name))
     End Sub
 End Class
