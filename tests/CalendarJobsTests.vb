@@ -164,4 +164,38 @@ Public Class CalendarJobsTests
         ProgramSession.Invoke(main, "mContactTagClear_Click", Nothing, EventArgs.Empty)
         Assert.EndsWith(" 0", flag())
     End Sub
+    <Fact>
+    Public Sub NoteIsMadeOpenedTaggedAndKeptInTheDiary()
+        Dim main As frmMain = OpenModule(11)
+        ' The notes folder, where a new note goes.
+        Dim folder As TreeNode = main.tvInfo.Nodes("C_0").Nodes("C_1")
+        main.tvInfo.SelectedNode = folder
+        main.lvInfo.Handle.ToInt32()
+        Dim id As Integer = SaveNew(main, "Button_39_Activate", DBNote.NoteFields.Subject, "Shopping", DBNote.NoteFields.Note, "Milk")
+        ProgramSession.Invoke(main, "method_205", False)
+        ProgramSession.Invoke(main, "method_115", main.tvInfo, New TreeViewEventArgs(folder))
+        ' The notes listed, by the id their row's Tag begins with.
+        Dim listed = Function() main.lvInfo.Items.Cast(Of ListViewItem)().Select(Function(row) Split(CStr(row.Tag), "_")(0)).ToArray()
+        Dim item As ListViewItem = main.lvInfo.Items(Array.IndexOf(listed(), CStr(id)))
+
+        ' A double click on its row opens it; its tags (as the note keeps them, ",a,b,") make a tag's node, which lists it.
+        Dim p As Drawing.Point = item.Bounds.Location + New Drawing.Size(3, 3)
+        ProgramSession.Invoke(main, "method_132", main.lvInfo, New MouseEventArgs(MouseButtons.Left, 2, p.X, p.Y, 0))
+        Assert.Equal(id, LastWindow().ID)
+        Class5.dbnote_0.Execute("update main set Tag=',errands,' where ROWID=" & id, True)
+        LastWindow().Close()
+        ProgramSession.Invoke(main, "method_205", False)
+        main.tvInfo.SelectedNode = main.tvInfo.Nodes("T_").Nodes(0)
+        ProgramSession.Invoke(main, "method_115", main.tvInfo, New TreeViewEventArgs(main.tvInfo.SelectedNode))
+        Assert.Equal({CStr(id)}, listed())
+
+        ' A note made in the diary is dated today and listed under its month.
+        main.tvInfo.SelectedNode = main.tvInfo.Nodes("S_")
+        Dim entry As Integer = SaveNew(main, "Button_39_Activate", DBNote.NoteFields.Subject, "Today's entry")
+        ProgramSession.Invoke(main, "method_205", False)
+        Dim month As TreeNode = main.tvInfo.Nodes.Find("S_" & Today.ToString("yyyyMM"), True).Single()
+        main.tvInfo.SelectedNode = month
+        ProgramSession.Invoke(main, "method_115", main.tvInfo, New TreeViewEventArgs(month))
+        Assert.Contains(CStr(entry), listed())
+    End Sub
 End Class
