@@ -198,4 +198,27 @@ Public Class CalendarJobsTests
         ProgramSession.Invoke(main, "method_115", main.tvInfo, New TreeViewEventArgs(month))
         Assert.Contains(CStr(entry), listed())
     End Sub
+    <Fact>
+    Public Sub InternetCalendarIsSubscribedAndShownAsAFilterNode()
+        Dim main As frmMain = OpenModule(7)
+        ' The calendar served by a file address; the URL the subscribe box takes (Button_32_Activate
+        ' asks for it in a dialog) is stored as it stores it, and its refresh runs as its thread does.
+        Dim file As String = IO.Path.Combine(ProgramSession.Folder, "holidays.ics")
+        IO.File.WriteAllText(file, "BEGIN:VCALENDAR" & vbCrLf & "VERSION:2.0" & vbCrLf & "X-WR-CALNAME:Holidays" & vbCrLf &
+            "BEGIN:VEVENT" & vbCrLf & "UID:ny2027@test" & vbCrLf & "DTSTART;VALUE=DATE:20270101" & vbCrLf & "DTEND;VALUE=DATE:20270102" & vbCrLf &
+            "SUMMARY:New Year" & vbCrLf & "END:VEVENT" & vbCrLf & "END:VCALENDAR" & vbCrLf)
+        Dim url As String = New Uri(file).AbsoluteUri
+        Class5.smethod_87("Calendar", "Subscribe", url)
+        Dim key As String = CStr(ProgramSession.Invoke(main, "GetCRC32", url))
+        Class5.smethod_87("Calendar", key, "")
+        ProgramSession.Invoke(main, "method_423")
+
+        Assert.Equal("New Year", Class5.dbappointment_0.Query("select Subject from main where URL='" & url & "'"))
+        Assert.Equal({"Holidays", url}, Split(Class5.smethod_86("Calendar", key, ""), vbTab).Skip(1).Take(2).ToArray())
+        Assert.Equal("Holidays", main.tvFilter.Nodes.Find("URL_" & key, True).Single().Text)
+        ' Its day is drawn in the month.
+        ProgramSession.Invoke(main, "Button_13_Activate", Nothing, EventArgs.Empty)
+        ProgramSession.Invoke(main, "method_355", New Date(2027, 1, 1))
+        Assert.Contains(vbTab & Class5.dbappointment_0.Query("select ROWID from main where URL='" & url & "'") & ",", Drawn(main))
+    End Sub
 End Class
