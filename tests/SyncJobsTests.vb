@@ -438,7 +438,7 @@ Public Class SyncJobsTests
     End Sub
 
     ' The CalDAV/CardDAV server .ci/dav-server starts (radicale), with its user's calendar and address book.
-    Private Const Dav As String = "http://127.0.0.1:5232/dav/"
+    Private Const Dav As String = "http://127.0.0.1:10232/dav/"
 
     ' A request to the DAV server as another device of the user makes it.
     Private Shared Function DavRequest(ByVal method As String, ByVal url As String, Optional ByVal body As String = "", Optional ByVal type As String = "") As String
