@@ -330,11 +330,20 @@ Public Class SyncJobsTests
         there.CloseDB()
     End Sub
 
+    ' Outlook's contacts. Its stand-in keeps its store in the user's folder from run to run: the
+    ' session starts with an empty one, as with a new Outlook profile.
+    Private Shared outlookStarted As Boolean
+    Private Shared Function OutlookContacts() As Outlook.Items
+        If Not outlookStarted Then File.Delete(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "OutlookStandIn.xml"))
+        outlookStarted = True
+        Return New Outlook.Application().GetNamespace("MAPI").Folders(1).Folders(2).Items
+    End Function
+
     <Fact>
     Public Sub OutlookSyncBringsOutlookContactsHereAndOursToOutlook()
         Dim main As frmMain = Session()
         Dim name As String = "Ol" & Guid.NewGuid().ToString("N").Substring(0, 8)
-        Dim contacts As Outlook.Items = New Outlook.Application().GetNamespace("MAPI").Folders(1).Folders(2).Items
+        Dim contacts As Outlook.Items = OutlookContacts()
         Dim theirs As Outlook.ContactItem = contacts.Add()
         theirs.FirstName = "Ann"
         theirs.LastName = name
@@ -365,7 +374,7 @@ Public Class SyncJobsTests
     Public Sub OutlookSyncOneWayTakesNothingBackAndAnItemDeletedInOutlookGoesFromHere()
         Dim main As frmMain = Session()
         Dim name As String = "Ow" & Guid.NewGuid().ToString("N").Substring(0, 8)
-        Dim contacts As Outlook.Items = New Outlook.Application().GetNamespace("MAPI").Folders(1).Folders(2).Items
+        Dim contacts As Outlook.Items = OutlookContacts()
         Dim theirs As Outlook.ContactItem = contacts.Add()
         theirs.FirstName = "Out"
         theirs.LastName = name
