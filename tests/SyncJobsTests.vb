@@ -297,6 +297,7 @@ Public Class SyncJobsTests
         Assert.Equal("1", there.Query("select count(*) from main where FullName='Here " & name & "'"))
         there.CloseDB()
     End Sub
+
     ' A contact's company changed through the library, as its window saves it.
     Private Shared Sub ChangeCompany(ByVal contacts As DBContact, ByVal name As String, ByVal company As String)
         contacts.SetPointer(CInt(contacts.Query("select ROWID from main where FullName='" & name & "'")))
