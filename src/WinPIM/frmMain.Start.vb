@@ -134,7 +134,8 @@ Partial Friend Class frmMain
         Dim openForms(Application.OpenForms.Count - 1) As Form
         CType(Application.OpenForms, ICollection).CopyTo(openForms, 0)
         For Each f As Form In openForms
-            If f.Name <> "frmMain" Then
+            ' The reading pane's item window sits in the main window and stays with it.
+            If f.Name <> "frmMain" AndAlso f.TopLevel Then
                 ' If the count is unchanged after Close, that form refused to close, so the whole
                 ' exit is cancelled.
                 Dim nCount As Integer = Application.OpenForms.Count
