@@ -160,21 +160,31 @@ Public Class ProgramJobsTests
     Public Sub MinimisedToTheTrayAndCloseMinimisesAsTheOptionsSay()
         Dim main As frmMain = Session()
         Dim inTray As Reflection.FieldInfo = GetType(frmMain).GetField("g_bInTray", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        ' Xvfb runs no window manager: Mono asks X the state of a window that has shown (another
+        ' test may have shown it), else it keeps the state given.
+        Dim shown As Reflection.FieldInfo = GetType(Form).GetField("shown_raised", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        Dim wasShown As Object = shown.GetValue(main)
+        Dim wasVisible As Boolean = main.Visible
+        shown.SetValue(main, False)
         UserSetting("Setting", "ToTray", "1")
         UserSetting("Setting", "Close2Min", "1")
         Try
-            ' Minimised by the window manager (Xvfb runs none), the window gets its Resize.
+            ' Minimised by the window manager, the window gets its Resize.
             main.WindowState = FormWindowState.Minimized
             ProgramSession.Invoke(main, "frmMain_Resize", main, EventArgs.Empty)
             Assert.True(main.NotifyIcon_0.Visible)
             Assert.False(main.ShowInTaskbar)
             Assert.True(inTray.GetValue(main))
 
+            ' Closed, the window minimises and keeps its reading pane.
+            Dim pane As ItemWindow = Class5.dbcontact_0.BindPanel
+            Assert.NotEqual(IntPtr.Zero, pane.Handle)
             main.WindowState = FormWindowState.Normal
             Dim closing As New FormClosingEventArgs(CloseReason.UserClosing, False)
             ProgramSession.Invoke(main, "frmMain_FormClosing", main, closing)
             Assert.True(closing.Cancel)
             Assert.Equal(FormWindowState.Minimized, main.WindowState)
+            Assert.False(pane.IsDisposed)
         Finally
             UserSetting("Setting", "ToTray", "0")
             UserSetting("Setting", "Close2Min", "0")
@@ -184,6 +194,8 @@ Public Class ProgramJobsTests
             main.NotifyIcon_0.Visible = False
             main.ShowInTaskbar = True
             main.WindowState = FormWindowState.Normal
+            shown.SetValue(main, wasShown)
+            main.Visible = wasVisible
         End Try
     End Sub
 
