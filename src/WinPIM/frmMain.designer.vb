@@ -3144,6 +3144,8 @@ Partial Friend Class frmMain
         Me.lvTime.AllowDrop = True
         Me.lvTime.BackColor = System.Drawing.SystemColors.Window
         Me.lvTime.BorderStyle = System.Windows.Forms.BorderStyle.None
+        ' The columns of the appointments listed (a search): time, label, attendees, address.
+        Me.lvTime.Columns.AddRange(New System.Windows.Forms.ColumnHeader() {New System.Windows.Forms.ColumnHeader, New System.Windows.Forms.ColumnHeader, New System.Windows.Forms.ColumnHeader, New System.Windows.Forms.ColumnHeader})
         Me.lvTime.ForeColor = System.Drawing.SystemColors.WindowText
         Me.lvTime.FullRowSelect = True
         Me.lvTime.Location = New System.Drawing.Point(348, 39)
