@@ -50,6 +50,26 @@ Public Class DataJobsTests
         ProgramSession.Invoke(main, "comboBox_0_TextBoxKeyUp", Class5.textBox_0, New KeyEventArgs(Keys.Enter))
         Assert.Equal({"Quinn Roe", "Quinn Vale"}, Rows(main.lvListView))
         Assert.Contains("quinn", CStr(Class5.smethod_86("Contact", "Search", "")))
+        ' The box emptied ends the search.
+        Class5.textBox_0.Text = ""
+        ProgramSession.Invoke(main, "SearchText_CheckEmpty", Class5.textBox_0, EventArgs.Empty)
+        Assert.Equal("", Class5.string_32)
+
+        ' In the calendar, the appointments found are listed with their times (lvTime).
+        ProgramSession.Invoke(main, "method_15", CShort(7))
+        ProgramSession.Invoke(main, "Button_41_Activate", main.Button_41, EventArgs.Empty)
+        Dim appointment As ItemWindow = Application.OpenForms.OfType(Of ItemWindow)().Last()
+        appointment.Value(DBAppointment.AppointmentFields.Subject) = "Quinn visit"
+        appointment.Value(DBAppointment.AppointmentFields.StartTime) = Today.AddHours(9)
+        appointment.Value(DBAppointment.AppointmentFields.EndTime) = Today.AddHours(10)
+        Dim visit As Integer = appointment.Save()
+        appointment.Close()
+        Class5.textBox_0.Text = "quinn"
+        ProgramSession.Invoke(main, "comboBox_0_TextBoxKeyUp", Class5.textBox_0, New KeyEventArgs(Keys.Enter))
+        Assert.Equal({"Time_" & visit}, main.lvTime.Items.Cast(Of ListViewItem)().Select(Function(row) row.Name).ToArray())
+        Class5.textBox_0.Text = ""
+        ProgramSession.Invoke(main, "SearchText_CheckEmpty", Class5.textBox_0, EventArgs.Empty)
+        ProgramSession.Invoke(main, "method_15", CShort(1))
 
         ' The find window: all fields, then the subset of those found, then the sum of a column.
         ProgramSession.Invoke(main, "ShowFinder")
@@ -250,7 +270,7 @@ Public Class DataJobsTests
         file = IO.Path.Combine(ProgramSession.Folder, "site.htm")
         Wizard(3, file).Close()
         Assert.Contains("header.htm", IO.File.ReadAllText(file))
-        For Each frame As String In {"header.htm", "footer.htm", "contacts.htm", "m" & Today.ToString("yyyyMM") & ".htm"}
+        For Each frame As String In {"header.htm", "footer.htm", "contacts.htm", "m" & main.dateTime_0.ToString("yyyyMM") & ".htm"}
             Assert.True(IO.File.Exists(Class5.smethod_10(IO.Path.GetDirectoryName(file)) & frame), frame)
         Next
     End Sub
