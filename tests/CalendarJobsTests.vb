@@ -221,4 +221,31 @@ Public Class CalendarJobsTests
         ProgramSession.Invoke(main, "method_355", New Date(2027, 1, 1))
         Assert.Contains(vbTab & Class5.dbappointment_0.Query("select ROWID from main where URL='" & url & "'") & ",", Drawn(main))
     End Sub
+    <Fact>
+    Public Sub TodayViewListsTheComingDaysAsItsDaysMenuSets()
+        Dim main As frmMain = OpenModule(7)
+        Dim soon As Date = Today.AddDays(3).AddHours(9)
+        Dim id As Integer = SaveNew(main, "Button_41_Activate", DBAppointment.AppointmentFields.Subject, "Soon",
+                                    DBAppointment.AppointmentFields.StartTime, soon, DBAppointment.AppointmentFields.EndTime, soon.AddHours(1))
+        Dim shown = Function() main.picCal.Controls.ContainsKey("A" & soon.ToString("yyyyMMdd") & "_" & id)
+
+        ' The window is not shown, and Mono's split panels report no size while their window is hidden
+        ' (the view draws nothing then): the window counts as shown while the view is drawn.
+        Dim shownFlag As FieldInfo = GetType(Control).GetField("is_visible", BindingFlags.Instance Or BindingFlags.NonPublic)
+        shownFlag.SetValue(main, True)
+        Try
+            ProgramSession.Invoke(main, "Button_16_Activate", Nothing, EventArgs.Empty)
+            Dim days As New Divelements.SandRibbon.MenuItem With {.Text = "5"}
+            ProgramSession.Invoke(main, "MenuToday_Days_Activate", days, EventArgs.Empty)
+            Assert.True(shown())
+            ' Two days from today leave it out.
+            days.Text = "2"
+            ProgramSession.Invoke(main, "MenuToday_Days_Activate", days, EventArgs.Empty)
+            Assert.Equal("2", Class5.smethod_86("Setting", "TodayDays", ""))
+            Assert.False(shown())
+            ProgramSession.Invoke(main, "Button_13_Activate", Nothing, EventArgs.Empty)
+        Finally
+            shownFlag.SetValue(main, False)
+        End Try
+    End Sub
 End Class
