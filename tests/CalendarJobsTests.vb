@@ -248,4 +248,18 @@ Public Class CalendarJobsTests
             shownFlag.SetValue(main, False)
         End Try
     End Sub
+    <Fact>
+    Public Sub AppointmentReminderIsKeptAndDescribedInItsTip()
+        ' The alarms themselves are fired by a separate notice program; the program keeps each item's reminder.
+        Dim main As frmMain = OpenModule(7)
+        Dim start As Date = Today.AddDays(5).AddHours(14)
+        Dim id As Integer = SaveNew(main, "Button_41_Activate", DBAppointment.AppointmentFields.Subject, "Reminded",
+                                    DBAppointment.AppointmentFields.StartTime, start, DBAppointment.AppointmentFields.EndTime, start.AddHours(1),
+                                    DBAppointment.AppointmentFields.AlarmDistance, 120)
+        Assert.Equal("120", Class5.dbappointment_0.Query("select ReminderTimeBeforeStart from main where ROWID=" & id))
+        ' Two hours before (whole hours are told in hours); none without a reminder.
+        Assert.Contains(Class8.smethod_1(30164, "2", Class8.smethod_2(21242)), Class5.class6_0.GetAppointmentDescription(id))
+        Class5.dbappointment_0.Execute("update main set ReminderTimeBeforeStart=-1 where ROWID=" & id, True)
+        Assert.DoesNotContain(Class8.smethod_1(30164, "2", Class8.smethod_2(21242)), Class5.class6_0.GetAppointmentDescription(id))
+    End Sub
 End Class
