@@ -181,14 +181,14 @@ Public Class DataJobsTests
         For Each style As Integer In {0, 1}
             Dim pages As Drawing.Printing.PreviewPageInfo() = Print(main, style)
             Assert.NotEmpty(pages)
-            Assert.True(Inked(pages(0)) > 0)
+            Assert.True(Inked(pages(0)) > 0, "contacts " & style)
         Next
 
         ' The calendar module prints its month, in two copies.
         ProgramSession.Invoke(main, "method_15", CShort(7))
         Dim month As Drawing.Printing.PreviewPageInfo() = Print(main, 0, 2)
         Assert.Equal(2, month.Length)
-        Assert.True(Inked(month(1)) > 0)
+        Assert.True(Inked(month(1)) > 0, "month")
 
         ' The task list (style 1) prints a task's start date in its first column.
         ProgramSession.Invoke(main, "method_15", CShort(9))
@@ -196,22 +196,23 @@ Public Class DataJobsTests
         Dim task As ItemWindow = Application.OpenForms.OfType(Of ItemWindow)().Last()
         task.Value(DBTask.TaskFields.Subject) = "Print task"
         task.Value(DBTask.TaskFields.StartDate) = New Date(2027, 3, 10)
-        task.Save()
+        Dim id As Integer = task.Save()
         task.Close()
-        For Each row As ListViewItem In main.lvTask.Items
-            row.Selected = row.Text = "Print task"
-        Next
         Dim dialog As frmPrint = Nothing
         Dim page As New Drawing.Bitmap(Print(main, 1, 1, dialog).Single().Image)
+        ' The rows are the task list's (their ids in w, their heights in ad, from 1): the task's row.
+        Dim ids() As Integer = Field(dialog, "w"), heights() As Integer = Field(dialog, "ad")
+        Dim line As Integer = Array.IndexOf(ids, id)
+        Assert.True(line > 0, "task row")
         Dim edges() As Integer = Field(dialog, "int_15")
-        Dim top As Integer = CInt(Field(dialog, "short_3")) + dialog.int_3 + CInt(Field(dialog, "int_9"))
+        Dim top As Integer = CInt(Field(dialog, "short_3")) + dialog.int_3 + CInt(Field(dialog, "int_9")) + heights.Skip(1).Take(line - 1).Sum()
         Dim dark As Integer
         For x As Integer = edges(1) + 2 To edges(2) - 2
-            For y As Integer = top + 2 To top + CType(Field(dialog, "ad"), Integer())(1) - 6
+            For y As Integer = top + 2 To top + heights(line) - 6
                 If page.GetPixel(x, y).GetBrightness() < 0.7 Then dark += 1
             Next
         Next
-        Assert.True(dark > 0)
+        Assert.True(dark > 0, "start date")
     End Sub
 
     ' The import and export wizard as the File menu opens it (MenuItem_59 without its ShowDialog):
