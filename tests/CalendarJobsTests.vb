@@ -262,4 +262,22 @@ Public Class CalendarJobsTests
         Class5.dbappointment_0.Execute("update main set ReminderTimeBeforeStart=-1 where ROWID=" & id, True)
         Assert.DoesNotContain(Class8.smethod_1(30164, "2", Class8.smethod_2(21242)), Class5.class6_0.GetAppointmentDescription(id))
     End Sub
+    <Fact>
+    Public Sub RecentContactsNodeListsThoseChangedInThePeriodItsMenuSets()
+        Dim main As frmMain = OpenModule(1)
+        main.tvTreeView.SelectedNode = main.tvTreeView.Nodes("C_0")
+        main.lvListView.Handle.ToInt32()
+        Dim fresh As Integer = SaveNew(main, "Button_0_Activate", DBContact.ContactFields.FullName, "Changed Today")
+        Dim older As Integer = SaveNew(main, "Button_0_Activate", DBContact.ContactFields.FullName, "Changed Lately")
+        Class5.dbcontact_0.Execute("update main set ModifyTime='" & Class5.smethod_90(Today.AddDays(-20), True) & "' where ROWID=" & older, True)
+        Dim listed = Function(id As Integer) main.lvListView.Items.ContainsKey("C_" & id)
+
+        main.tvTreeView.SelectedNode = main.tvTreeView.Nodes("Recent")
+        ProgramSession.Invoke(main, "MenuItem_88_Activate", Nothing, EventArgs.Empty)
+        Assert.True(listed(fresh))
+        Assert.False(listed(older))
+        ProgramSession.Invoke(main, "MenuItem_89_Activate", Nothing, EventArgs.Empty)
+        Assert.True(listed(older))
+        main.tvTreeView.SelectedNode = main.tvTreeView.Nodes("C_0")
+    End Sub
 End Class
