@@ -53,7 +53,8 @@ Partial Friend Class frmMain
         On Error Resume Next
         Dim others As New List(Of Form)
         For Each openForm As Form In Application.OpenForms
-            If Not openForm Is Me Then others.Add(openForm)
+            ' The reading pane's item window sits in the main window and stays with it.
+            If Not openForm Is Me AndAlso openForm.TopLevel Then others.Add(openForm)
         Next
         For Each openForm As Form In others
             openForm.Close()
