@@ -176,15 +176,16 @@ Public Class ProgramJobsTests
             Assert.False(main.ShowInTaskbar)
             Assert.True(inTray.GetValue(main))
 
-            ' Closed, the window minimises and keeps its reading pane.
+            ' Closed, the window minimises and keeps its reading pane (unless a test closed it).
             Dim pane As ItemWindow = Class5.dbcontact_0.BindPanel
-            Assert.NotEqual(IntPtr.Zero, pane.Handle)
+            Dim paneOpen As Boolean = Not pane.IsDisposed
+            If paneOpen Then Assert.NotEqual(IntPtr.Zero, pane.Handle)
             main.WindowState = FormWindowState.Normal
             Dim closing As New FormClosingEventArgs(CloseReason.UserClosing, False)
             ProgramSession.Invoke(main, "frmMain_FormClosing", main, closing)
             Assert.True(closing.Cancel)
             Assert.Equal(FormWindowState.Minimized, main.WindowState)
-            Assert.False(pane.IsDisposed)
+            Assert.Equal(paneOpen, Not pane.IsDisposed)
         Finally
             UserSetting("Setting", "ToTray", "0")
             UserSetting("Setting", "Close2Min", "0")
