@@ -8,13 +8,27 @@ Imports Xunit
 ''' export wizard, backup and restore, settings templates.</summary>
 Public Class DataJobsTests
 
+    ' The session's user logged on again as log off does it (method_354: the modules saved, the
+    ' login dialog's OK, the main window set up), so the data folder is the session's whatever
+    ' other tests logged on to.
+    Private Shared Sub LogOn(ByVal main As frmMain)
+        ' A refused login would stop at the dialog's message.
+        Assert.NotEqual(-1, New DBDirect With {.DataFolder = ProgramSession.Folder}.Login(ProgramSession.User, ProgramSession.Password))
+        ProgramSession.Invoke(main, "SaveAndCloseModules")
+        Dim login As New frmLogin
+        login.Retrieve_DataFolder(ProgramSession.Folder)
+        login.cboUser.Text = ProgramSession.User
+        login.txtPassword.Text = ProgramSession.Password
+        ProgramSession.Invoke(login, "cmdOK_Click", login.cmdOK, EventArgs.Empty)
+        Assert.True(login.isLogin)
+        ProgramSession.Invoke(main, "method_9", True)
+    End Sub
+
     ' The main window on the contacts module, the list filled from the root folder.
     Private Shared Function Contacts() As frmMain
         Dim main As frmMain = ProgramSession.Main()
-        For Each file As KeyValuePair(Of DBDirect, String) In New Dictionary(Of DBDirect, String) From {{Class5.dbcontact_0, "contacts.wpx"}, {Class5.dbappointment_0, "calendar.wpx"}, {Class5.dbtask_0, "tasks.wpx"}, {Class5.dbnote_0, "note2_index.wpx"}}
-            file.Key.OpenDB(ProgramSession.Folder & file.Value)
-        Next
         If Class5.string_6 = "" Then Class5.string_6 = "enu"
+        LogOn(main)
         ProgramSession.Invoke(main, "method_15", CShort(1))
         main.tvTreeView.SelectedNode = main.tvTreeView.Nodes("C_0")
         main.lvListView.Handle.ToInt32()
@@ -175,9 +189,9 @@ Public Class DataJobsTests
         AddContact(main, "Pia Stone", "Stone Ltd")
         ProgramSession.Invoke(main, "RefreshContactList")
         For Each row As ListViewItem In main.lvListView.Items
-            row.Selected = True
+            row.Selected = row.Text = "Pia Stone"
         Next
-        ' The contact list (style 0) and the cards (style 1) of the rows selected.
+        ' The contact list (style 0) and the cards (style 1) of the row selected.
         For Each style As Integer In {0, 1}
             Dim pages As Drawing.Printing.PreviewPageInfo() = Print(main, style)
             Assert.NotEmpty(pages)
@@ -309,14 +323,7 @@ Public Class DataJobsTests
         w = BackupWizard(False, folder)
         Class5.user_0.Logout()
         ProgramSession.Invoke(w, "PasswordSelect", False, Class5.user_0.GetUsersList())
-        ProgramSession.Invoke(main, "SaveAndCloseModules")
-        Dim login As New frmLogin
-        login.Retrieve_DataFolder(ProgramSession.Folder)
-        login.cboUser.Text = ProgramSession.User
-        login.txtPassword.Text = ProgramSession.Password
-        ProgramSession.Invoke(login, "cmdOK_Click", login.cmdOK, EventArgs.Empty)
-        Assert.True(login.isLogin)
-        ProgramSession.Invoke(main, "method_9", True)
+        LogOn(main)
         Assert.Equal("1", Class5.dbcontact_0.Query("select count(*) from main where FullName='Bea Backup'"))
         Assert.Equal("", Class5.dbcontact_0.Query("select ROWID from main where ROWID=" & later))
     End Sub
