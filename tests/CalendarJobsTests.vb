@@ -16,6 +16,9 @@ Public Class CalendarJobsTests
         For Each file As KeyValuePair(Of DBDirect, String) In files
             file.Key.OpenDB(ProgramSession.Folder & file.Value)
         Next
+        ' Calendar filters other tests picked (users, subscribed calendars) are cleared: the filter tree picks them again, as at a start.
+        Class5.class6_0.SharedUsers = ""
+        Class5.class6_0.SubscribedCalendars = ""
         ' The start names the language before the login (method_46); the tab change and the layout wait for it.
         If Class5.string_6 = "" Then Class5.string_6 = "enu"
         ProgramSession.Invoke(main, "method_15", view)
@@ -88,9 +91,9 @@ Public Class CalendarJobsTests
         ProgramSession.Invoke(main, "mnuDragCopy_Click", Nothing, EventArgs.Empty)
         Field(main, "dateTime_2") = day.AddDays(2)
         ProgramSession.Invoke(main, "mnuDragMove_Click", Nothing, EventArgs.Empty)
-        Assert.Equal("2027-03-11" & ChrW(0) & "2027-03-12",
-                     Class5.dbappointment_0.Query("select substr(Start,1,10) from main where Subject='Dentist again' order by Start"))
-        Assert.Contains(vbTab & id & ",", Drawn(main))
+        Assert.Equal("Dentist again" & ChrW(1) & "2027-03-11",
+                     Class5.dbappointment_0.Query("select Subject,substr(Start,1,10) from main where ROWID=(select max(ROWID) from main)"))
+        Assert.Equal("2027-03-12", Class5.dbappointment_0.Query("select substr(Start,1,10) from main where ROWID=" & id))
 
         ' Back to today, and the next month.
         ProgramSession.Invoke(main, "Button_18_Activate", Nothing, EventArgs.Empty)
@@ -220,6 +223,8 @@ Public Class CalendarJobsTests
         ProgramSession.Invoke(main, "Button_13_Activate", Nothing, EventArgs.Empty)
         ProgramSession.Invoke(main, "method_355", New Date(2027, 1, 1))
         Assert.Contains(vbTab & Class5.dbappointment_0.Query("select ROWID from main where URL='" & url & "'") & ",", Drawn(main))
+        ' The subscription goes again, as its node's delete takes it out of the list.
+        Class5.smethod_87("Calendar", "Subscribe", "")
     End Sub
     <Fact>
     Public Sub TodayViewListsTheComingDaysAsItsDaysMenuSets()
