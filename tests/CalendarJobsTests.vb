@@ -146,6 +146,13 @@ Public Class CalendarJobsTests
         LastWindow().Close()
         ProgramSession.Invoke(main, "Button_11_Activate", Nothing, EventArgs.Empty)
         Assert.Equal("2", Class5.dbtask_0.Query("select Status from main where ROWID=" & hotel))
+        ' With the done tasks' filter off it leaves the list; on again, it is back.
+        Dim doneFilter As TreeNode = main.tvFilter.Nodes.Find("ShowDoneTasks", True).Single()
+        For Each shown As Boolean In {False, True}
+            ProgramSession.Invoke(main, "method_174", doneFilter, shown, False)
+            ProgramSession.Invoke(main, "method_200", doneFilter)
+            Assert.Equal(shown, main.lvTask.Items.ContainsKey("Task_" & hotel))
+        Next
     End Sub
     <Fact>
     Public Sub ContactIsFlaggedForTomorrowThenDoneThenCleared()
