@@ -9,12 +9,6 @@ Public Class ContactJobsTests
     ' The main window on a module (a ribbon tab: method_15 selects it, its change comes back to method_15).
     Private Shared Function Open(ByVal view As Short) As frmMain
         Dim main As frmMain = ProgramSession.Main()
-        ' Other tests open and close data files of their own: the session's are opened again, as the
-        ' login opens them, so records (New Item) use them.
-        Dim files As New Dictionary(Of DBDirect, String) From {{Class5.dbcontact_0, "contacts.wpx"}, {Class5.dbappointment_0, "calendar.wpx"}, {Class5.dbtask_0, "tasks.wpx"}, {Class5.dbnote_0, "note2_index.wpx"}}
-        For Each file As KeyValuePair(Of DBDirect, String) In files
-            file.Key.OpenDB(ProgramSession.Folder & file.Value)
-        Next
         ' The language the start (method_46) sets; the tab change does nothing without one.
         If Class5.string_6 = "" Then Class5.string_6 = "enu"
         ProgramSession.Invoke(main, "method_15", view)

@@ -10,6 +10,8 @@ Public Class ItemWindowsTests
 
     Private ReadOnly folder As String = Path.Combine(Path.GetTempPath(), "wpw" & Guid.NewGuid().ToString("N")) & "/"
     Private ReadOnly contacts As DBContact
+    ' The windows open before the test (the program session's, with its reading pane) stay open.
+    Private ReadOnly openBefore As New List(Of Form)(Application.OpenForms.Cast(Of Form)())
 
     ' A data folder logged in as the program does, with one mail account.
     Public Sub New()
@@ -24,7 +26,7 @@ Public Class ItemWindowsTests
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+        For Each f As Form In Application.OpenForms.Cast(Of Form)().Except(openBefore).ToList()
             f.Close()
         Next
         Try

@@ -15,13 +15,6 @@ Public Class MailJobsTests
     ' The main window on the mail module (a ribbon tab: method_15 selects it, its change comes back to method_15).
     Private Shared Function Mail() As frmMain
         Dim main As frmMain = ProgramSession.Main()
-        ' The library's tests open data files of their own; the program's files are the ones in use
-        ' again (the user's settings and new items go by the files opened last).
-        Dim files() As String = {"contacts.wpx", "calendar.wpx", "tasks.wpx", "note2_index.wpx", "mail_index.wpx", "sms.wpx"}
-        Dim dbs() As DBDirect = {Class5.dbcontact_0, Class5.dbappointment_0, Class5.dbtask_0, Class5.dbnote_0, Class5.dbmail_0, Class5.dbsms}
-        For i As Integer = 0 To files.Length - 1
-            dbs(i).OpenDB(Class5.string_2 & files(i))
-        Next
         ' The language the start (method_46) sets; the tab change does nothing without one.
         If Class5.string_6 = "" Then Class5.string_6 = "enu"
         ProgramSession.Invoke(main, "method_15", CShort(13))

@@ -16,7 +16,18 @@ Friend Module ProgramSession
 
     ''' <summary>The main window after a login to a new data folder (made at the first call).</summary>
     Public Function Main() As frmMain
-        If window IsNot Nothing Then Return window
+        If window IsNot Nothing Then
+            ' Other tests log users on and open data files in folders of their own (the library keeps
+            ' one session user and goes by the files opened last): the session's user and files are
+            ' taken up again, as the login does it.
+            Class5.user_0.Login(User, Password, "")
+            Dim files() As String = {"contacts.wpx", "calendar.wpx", "tasks.wpx", "note2_index.wpx", "mail_index.wpx", "sms.wpx"}
+            Dim dbs() As WinPIM15.DBDirect = {Class5.dbcontact_0, Class5.dbappointment_0, Class5.dbtask_0, Class5.dbnote_0, Class5.dbmail_0, Class5.dbsms}
+            For i As Integer = 0 To files.Length - 1
+                dbs(i).OpenDB(Class5.string_2 & files(i))
+            Next
+            Return window
+        End If
         Folder = Path.Combine(Path.GetTempPath(), "pim" & Guid.NewGuid().ToString("N")) & "/"
         Directory.CreateDirectory(Folder)
         ' The first user of a new folder, an administrator (level 5), as frmUser makes it.
