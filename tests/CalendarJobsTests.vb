@@ -11,11 +11,6 @@ Public Class CalendarJobsTests
     ' The main window on a module (1 contacts, 7 calendar, 9 tasks, 11 notes) as its ribbon tab opens it.
     Private Shared Function OpenModule(ByVal view As Short) As frmMain
         Dim main As frmMain = ProgramSession.Main()
-        ' Other tests open data files of their own: the session's are opened again, as the login opens them.
-        Dim files As New Dictionary(Of DBDirect, String) From {{Class5.dbcontact_0, "contacts.wpx"}, {Class5.dbappointment_0, "calendar.wpx"}, {Class5.dbtask_0, "tasks.wpx"}, {Class5.dbnote_0, "note2_index.wpx"}}
-        For Each file As KeyValuePair(Of DBDirect, String) In files
-            file.Key.OpenDB(ProgramSession.Folder & file.Value)
-        Next
         ' Calendar filters other tests picked (users, subscribed calendars) are cleared: the filter tree picks them again, as at a start.
         Class5.class6_0.SharedUsers = ""
         Class5.class6_0.SubscribedCalendars = ""

@@ -8,17 +8,9 @@ Imports Xunit
 ''' sessions, the network server and the syncs, through the main window of the one program session.</summary>
 Public Class SyncJobsTests
 
-    ' The program's window. Other tests open and close data files of their own, and an item of the
-    ' library reads the last opened file of its class: the program's files are that again.
+    ' The program's window, its user and data files taken up again (ProgramSession.Main).
     Private Shared Function Session() As frmMain
-        Dim window As frmMain = ProgramSession.Main()
-        Dim opened As IDictionary = GetType(DBDirect).GetField("lastOpened", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).GetValue(Nothing)
-        For Each db As DBDirect In New DBDirect() {Class5.dbcontact_0, Class5.dbappointment_0, Class5.dbtask_0, Class5.dbnote_0, Class5.dbmail_0, Class5.dbsms}
-            opened(db.GetType()) = db
-        Next
-        ' Their logins change the session's user, whose settings the library reads.
-        Class5.dbcontact_0.Login(ProgramSession.User, ProgramSession.Password, "")
-        Return window
+        Return ProgramSession.Main()
     End Function
 
     ' A contact of the session's data folder, made current as a click in the list makes it.
