@@ -14,24 +14,6 @@ Public Class ProgramJobsTests
         Return ProgramSession.Main()
     End Function
 
-    ' A contact of the session's data folder, made current as a click in the list makes it.
-    Private Shared Function AddContact(ByVal ParamArray fields() As Object) As Integer
-        With Class5.dbcontact_0
-            .NewContact()
-            For i As Integer = 0 To fields.Length - 1 Step 2
-                .SetField(fields(i), fields(i + 1))
-            Next
-            Dim id As Integer = .AddContact()
-            .SetPointer(id)
-            Return id
-        End With
-    End Function
-
-    Private Shared Function UserSetting(ByVal section As String, ByVal key As String, ByVal value As String) As String
-        Class5.smethod_87(section, key, value)
-        Return value
-    End Function
-
     ' The user dialog as it loads when shown (its tree made, whose AfterSelect lists the users).
     Private Shared Function UserDialog() As frmUser
         Dim dialog As New frmUser

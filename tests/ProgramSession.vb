@@ -54,4 +54,23 @@ Friend Module ProgramSession
         Dim m As MethodInfo = target.GetType().GetMethod(name, BindingFlags.Instance Or BindingFlags.Static Or BindingFlags.Public Or BindingFlags.NonPublic)
         Return m.Invoke(target, args)
     End Function
+
+    ''' <summary>A contact of the session's data folder, made current as a click in the list makes it.</summary>
+    Public Function AddContact(ByVal ParamArray fields() As Object) As Integer
+        With Class5.dbcontact_0
+            .NewContact()
+            For i As Integer = 0 To fields.Length - 1 Step 2
+                .SetField(fields(i), fields(i + 1))
+            Next
+            Dim id As Integer = .AddContact()
+            .SetPointer(id)
+            Return id
+        End With
+    End Function
+
+    ''' <summary>A setting of the session's user, as the options write it.</summary>
+    Public Function UserSetting(ByVal section As String, ByVal key As String, ByVal value As String) As String
+        Class5.smethod_87(section, key, value)
+        Return value
+    End Function
 End Module

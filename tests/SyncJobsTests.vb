@@ -13,19 +13,6 @@ Public Class SyncJobsTests
         Return ProgramSession.Main()
     End Function
 
-    ' A contact of the session's data folder, made current as a click in the list makes it.
-    Private Shared Function AddContact(ByVal ParamArray fields() As Object) As Integer
-        With Class5.dbcontact_0
-            .NewContact()
-            For i As Integer = 0 To fields.Length - 1 Step 2
-                .SetField(fields(i), fields(i + 1))
-            Next
-            Dim id As Integer = .AddContact()
-            .SetPointer(id)
-            Return id
-        End With
-    End Function
-
     ' The check of the programs and devices the functions need, which the main window starts.
     Private Shared Sub WaitForTheComponentCheck(ByVal main As frmMain)
         Dim worker As System.ComponentModel.BackgroundWorker = ProgramSession.Invoke(main, "get_BackgroundWorker_0")
@@ -33,11 +20,6 @@ Public Class SyncJobsTests
             Application.DoEvents()
         Loop
     End Sub
-
-    Private Shared Function UserSetting(ByVal section As String, ByVal key As String, ByVal value As String) As String
-        Class5.smethod_87(section, key, value)
-        Return value
-    End Function
 
     <Fact>
     Public Sub DialingAContactPhoneDialsTheModemWithTheOutsideLineAndKeepsTheCallAsANote()
