@@ -460,6 +460,16 @@ Public Class SyncJobsTests
     ' in the account dialog (once for the session: another pair would link the same items again).
     Private Shared Sub DavAccounts()
         If Class5.smethod_86("SyncCloud", "MailAccount1User", "") <> "" Then Return
+        ' The server keeps what earlier runs sent there: each session starts with it empty.
+        For Each collection As String In {"calendar/", "contacts/"}
+            Using client As New Net.WebClient
+                client.Credentials = New Net.NetworkCredential("dav", "secret")
+                client.Headers("Depth") = "1"
+                For Each href As Text.RegularExpressions.Match In Text.RegularExpressions.Regex.Matches(client.UploadString(Dav & collection, "PROPFIND", ""), "<href>([^<]+\.(?:ics|vcf))</href>")
+                    DavRequest("DELETE", "http://127.0.0.1:10232" & href.Groups(1).Value)
+                Next
+            End Using
+        Next
         AddCloudAccount(5, Dav & "calendar/", True, False)
         AddCloudAccount(4, Dav & "contacts/", False, True)
     End Sub
@@ -472,6 +482,7 @@ Public Class SyncJobsTests
     Public Sub CloudSyncBringsTheServerCalendarAndContactsHereAndSendsOurs()
         Dim main As frmMain = Session()
         Dim name As String = "Dav" & Guid.NewGuid().ToString("N").Substring(0, 8)
+        DavAccounts()
         PutOnDav(name, "Event there " & name, "Card There " & name)
         AddContact(DBContact.ContactFields.FullName, "Card Here " & name)
         Class5.dbappointment_0.NewAppointment()
@@ -479,7 +490,6 @@ Public Class SyncJobsTests
         Class5.dbappointment_0.SetField(DBAppointment.AppointmentFields.StartDate, #12/21/2026 9:00:00 AM#)
         Class5.dbappointment_0.SetField(DBAppointment.AppointmentFields.EndDate, #12/21/2026 10:00:00 AM#)
         Class5.dbappointment_0.AddAppointment()
-        DavAccounts()
         Dim dialog As New frmCloudSync
         ProgramSession.Invoke(dialog, "frmCloudSync_Load", dialog, EventArgs.Empty)
         ProgramSession.Invoke(dialog, "cmdStart_Click", dialog.cmdStart, EventArgs.Empty)
@@ -497,8 +507,8 @@ Public Class SyncJobsTests
     Public Sub CloudSyncTakesTheServerChangeAndDeletionOfItemsSyncedBefore()
         Dim main As frmMain = Session()
         Dim name As String = "Dav" & Guid.NewGuid().ToString("N").Substring(0, 8)
-        PutOnDav(name, "Event " & name, "Card " & name)
         DavAccounts()
+        PutOnDav(name, "Event " & name, "Card " & name)
         RunSync(main, "cloud")
         Assert.Equal("1", Count(Class5.dbcontact_0, "FullName", "Card " & name))
         ' Another device renames the card and deletes the event.
