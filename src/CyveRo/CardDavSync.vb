@@ -347,6 +347,8 @@ Public Class CardDavSync
             requestStream.Write(bodyBytes, 0, bodyBytes.Length)
             requestStream.Close()
             response = CType(request.GetResponse(), HttpWebResponse)
+            ' The response is closed on every path: an open one keeps its connection.
+            Using response
             If Not (response.StatusCode = HttpStatusCode.OK Or response.StatusCode = 207) Then
                 ReportProgress(response.StatusDescription, -1)
                 Return Nothing
@@ -355,8 +357,8 @@ Public Class CardDavSync
             serializer = New XmlSerializer(GetType(System.Xml.XmlElement))
             serializer = New XmlSerializer(GetType(System.Xml.XmlElement))
             result = CType(serializer.Deserialize(response.GetResponseStream()), XmlElement)
-            response.Close()
             Return result
+            End Using
         Catch ex As Exception
             ReportProgress(ex.Message, -1)
             Return Nothing
@@ -383,10 +385,11 @@ Public Class CardDavSync
                 requestStream.Close()
             End If
             response = CType(request.GetResponse(), HttpWebResponse)
+            Using response
             If Not (response.StatusCode = HttpStatusCode.OK Or response.StatusCode = HttpStatusCode.Created Or response.StatusCode = HttpStatusCode.NoContent) Then
                 Return False
             End If
-            response.Close()
+            End Using
         Catch ex As Exception
             RaiseEvent Progress(ex.Message, -1)
             Return False
@@ -1118,11 +1121,12 @@ CardComplete:
                 request.Headers.Add("Depth", "1")
                 request.Method = "GET"
                 response = CType(request.GetResponse(), HttpWebResponse)
+                Using response
                 If response.StatusCode = HttpStatusCode.OK Then
-                    Using reader As New StreamReader(response.GetResponseStream())
-                        Return reader.ReadToEnd
-                    End Using
+                    Dim reader As New StreamReader(response.GetResponseStream())
+                    Return reader.ReadToEnd
                 End If
+                End Using
             Catch
             End Try
         Catch ex As WebException

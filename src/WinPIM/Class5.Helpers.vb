@@ -362,7 +362,8 @@ Namespace WinPIM
             If kind = 2 AndAlso Not address.Contains("://") Then address = "http://" & address
             If kind = 0 AndAlso Not address.Contains(":") Then address = "http://" & address
             ' A mail is written in the program's own mail window unless the options name another mail program (Program\EMail).
-            If kind = 1 AndAlso smethod_86("Program", "EMail", Class8.smethod_2(2000)) = Class8.smethod_2(2000) Then
+            Dim mailer As String = smethod_86("Program", "EMail", Class8.smethod_2(2000))
+            If kind = 1 AndAlso mailer = Class8.smethod_2(2000) Then
                 dbmail_0.NewWindow(address)
                 Return
             End If
@@ -370,9 +371,9 @@ Namespace WinPIM
                 ' A web page opens in the browser of the options (Program\Browser), else in the system's.
                 If smethod_86("Program", "Browser", "") <> "" AndAlso LCase(address) Like "http*://*" Then
                     Process.Start(smethod_86("Program", "Browser", ""), address)
-                ElseIf kind = 1 AndAlso smethod_86("Program", "EMail", "") <> "" AndAlso smethod_86("Program", "EMail", "") <> Class8.smethod_2(21656) Then
+                ElseIf kind = 1 AndAlso mailer <> "" AndAlso mailer <> Class8.smethod_2(21656) Then
                     ' Another mail program the options name; the system's (21656) is the system's handler.
-                    Process.Start(smethod_86("Program", "EMail", ""), """" & address & """")
+                    Process.Start(mailer, """" & address & """")
                 Else
                     Process.Start(address)
                 End If

@@ -686,7 +686,8 @@ Public Class CloudCalendarSync
 
             newStream.Close() '关闭连接.
 
-            Dim objResponse As Net.HttpWebResponse = objRequest.GetResponse
+            ' The response is closed on every path: an open one keeps its connection.
+            Using objResponse As Net.HttpWebResponse = objRequest.GetResponse
             If objResponse.StatusCode <> Net.HttpStatusCode.OK And objResponse.StatusCode <> 207 Then
                 ReportProgress(objResponse.StatusDescription, -1)
                 Return Nothing
@@ -694,9 +695,9 @@ Public Class CloudCalendarSync
             serializer = New XmlSerializer(GetType(Xml.XmlElement))
             serializer = New XmlSerializer(GetType(Xml.XmlElement))
             Dim xmlresult As Xml.XmlElement = serializer.Deserialize(objResponse.GetResponseStream)
-            objResponse.Close()
 
             Return xmlresult
+            End Using
         Catch ex As Exception
             ReportProgress(ex.Message, -1)
             Return Nothing
@@ -735,15 +736,15 @@ Public Class CloudCalendarSync
                 requestStream.Close()
             End If
 
-            Dim objResponse As Net.HttpWebResponse = objRequest.GetResponse
+            Using objResponse As Net.HttpWebResponse = objRequest.GetResponse
             If objResponse.StatusCode = Net.HttpStatusCode.OK Or objResponse.StatusCode = Net.HttpStatusCode.Created Then
                 Dim reader As New IO.StreamReader(objResponse.GetResponseStream)
                 Dim strdata As String = reader.ReadToEnd
-                objResponse.Close()
                 Return strdata
             Else
                 Return ""
             End If
+            End Using
 
         Catch ex As Exception
             Return ""
@@ -1583,14 +1584,14 @@ Public Class CloudCalendarSync
             objRequest.Headers.Add("Authorization", "Basic " & sAuthroization)
             objRequest.Headers.Add("Depth", "1")
             objRequest.Method = "GET"
-            Dim objResponse As Net.HttpWebResponse = objRequest.GetResponse
+            Using objResponse As Net.HttpWebResponse = objRequest.GetResponse
             If objResponse.StatusCode = Net.HttpStatusCode.OK Then
                 Dim reader As New IO.StreamReader(objResponse.GetResponseStream)
                 Dim strdata As String = reader.ReadToEnd
-                objResponse.Close()
                 Return strdata
 
             End If
+            End Using
 
         Catch ex As Exception
             Return ""
