@@ -30,11 +30,6 @@ Public Class CalendarJobsTests
         End Set
     End Property
 
-    ' The item window the main window opened last.
-    Private Shared Function LastWindow() As ItemWindow
-        Return Application.OpenForms.OfType(Of ItemWindow)().Last()
-    End Function
-
     ' The window a new button opened, filled with field, value pairs and saved; its ROWID.
     Private Shared Function SaveNew(ByVal main As frmMain, ByVal button As String, ByVal ParamArray fields() As Object) As Integer
         ProgramSession.Invoke(main, button, Nothing, EventArgs.Empty)

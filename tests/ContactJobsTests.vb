@@ -26,11 +26,6 @@ Public Class ContactJobsTests
         Return main
     End Function
 
-    ' The item window the main window opened last.
-    Private Shared Function LastWindow() As ItemWindow
-        Return Application.OpenForms.OfType(Of ItemWindow)().Last()
-    End Function
-
     ' A contact made with the ribbon's new contact button and its window's Save; its row selected.
     Private Shared Function AddContact(ByVal main As frmMain, ByVal name As String, Optional ByVal company As String = "") As ListViewItem
         ProgramSession.Invoke(main, "Button_0_Activate", main.Button_0, EventArgs.Empty)

@@ -41,16 +41,6 @@ Public Class ItemWindowsTests
         Return db
     End Function
 
-    Private Shared Sub Click(ByVal window As Control, ByVal textId As Integer)
-        For Each c As Control In window.Controls
-            If TypeOf c Is Button AndAlso c.Text = Language.smethod_2(textId) Then
-                CType(c, Button).PerformClick()
-                Return
-            End If
-            Click(c, textId)
-        Next
-    End Sub
-
     <Fact>
     Public Sub ContactWindowAddsEditsAndCopiesTheCompanyAndReadsVCards()
         Dim changes As New List(Of String)
@@ -184,7 +174,7 @@ Public Class ItemWindowsTests
         w.Box(2).Text = "Hello"
         Dim id As Integer = w.Save()
         Assert.Equal(CStr(sms.GetMailFolderPointer(DBSMS.MailFolder.Inner)) & ChrW(1) & "0170" & ChrW(1) & "Hello", sms.Query("select Parent,Number,Message from main where ROWID=" & id))
-        Click(sms.Show(id), 30421)
+        ClickButton(sms.Show(id), 30421)
         Assert.Equal(CStr(sms.GetMailFolderPointer(DBSMS.MailFolder.Outbox)) & ChrW(1) & "0", sms.Query("select Parent,Status from main where ROWID=" & id))
     End Sub
 End Class

@@ -30,9 +30,10 @@ Public Class MailJobsTests
         Next
     End Sub
 
-    ' A handler of the main window's send and receive (the per-account menu item as sender), waiting until the run ended.
-    Private Shared Sub SendReceive(ByVal main As frmMain, ByVal handler As String, Optional ByVal sender As Object = Nothing)
-        ProgramSession.Invoke(main, handler, sender, EventArgs.Empty)
+    ' A handler of the main window's or the server mail window's send and receive (the per-account
+    ' menu item or the button as sender), waiting until the run ended.
+    Private Shared Sub SendReceive(ByVal window As Form, ByVal handler As String, Optional ByVal sender As Object = Nothing)
+        ProgramSession.Invoke(window, handler, sender, EventArgs.Empty)
         Dim until As Date = Now.AddSeconds(60)
         Do While My.Forms.FrmSendReceive.bBusy And Now < until
             Application.DoEvents()
@@ -248,16 +249,6 @@ Public Class MailJobsTests
         SendReceive(main, "MenuItem_1_Activate")
     End Sub
 
-    ' A run of the server mail window's buttons, waiting until the send and receive dialog is done.
-    Private Shared Sub RunRemote(ByVal remote As frmRemote, ByVal handler As String, ByVal button As ToolStripItem)
-        ProgramSession.Invoke(remote, handler, button, EventArgs.Empty)
-        Dim until As Date = Now.AddSeconds(60)
-        Do While My.Forms.FrmSendReceive.bBusy And Now < until
-            Application.DoEvents()
-            Threading.Thread.Sleep(10)
-        Loop
-    End Sub
-
     ' The row of the server mail window's list with this subject (Nothing when not listed).
     Private Shared Function RemoteRow(ByVal remote As frmRemote, ByVal subject As String) As ListViewItem
         Return remote.lvItems.Items.Cast(Of ListViewItem)().FirstOrDefault(Function(i) i.SubItems(2).Text = subject)
@@ -275,7 +266,7 @@ Public Class MailJobsTests
         ProgramSession.Invoke(main, "Button_12_Activate", Nothing, EventArgs.Empty)
         Dim remote As frmRemote = My.Forms.frmRemote
         Assert.Equal("Test 1 (test@localhost)", remote.iAccount.Text)
-        RunRemote(remote, "iAll_Click", remote.iAll)
+        SendReceive(remote, "iAll_Click", remote.iAll)
         Assert.Equal("33105", RemoteRow(remote, keep).Text)
         ' Marks: the one to receive (a copy stays on the server), the other to delete on the server.
         For Each item As ListViewItem In remote.lvItems.Items
@@ -286,11 +277,11 @@ Public Class MailJobsTests
             item.Selected = item Is RemoteRow(remote, drop)
         Next
         ProgramSession.Invoke(remote, "iDel_Click", remote.iDel, EventArgs.Empty)
-        RunRemote(remote, "iRun_Click", remote.iRun)
+        SendReceive(remote, "iRun_Click", remote.iRun)
         Assert.Equal(CStr(Class5.dbmail_0.GetMailFolderPointer(DBMail.MailFolder.Inbox)), Class5.dbmail_0.Query("select Parent from main where Subject='" & keep & "' and Account='test@localhost' and Parent<>" & Class5.dbmail_0.GetMailFolderPointer(DBMail.MailFolder.Sent)))
 
         ' Listed again: the received one is kept on the server as received, the other is gone.
-        RunRemote(remote, "iAll_Click", remote.iAll)
+        SendReceive(remote, "iAll_Click", remote.iAll)
         Assert.Equal("33107", RemoteRow(remote, keep).Text)
         Assert.Null(RemoteRow(remote, drop))
         remote.Close()

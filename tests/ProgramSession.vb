@@ -73,4 +73,25 @@ Friend Module ProgramSession
         Class5.smethod_87(section, key, value)
         Return value
     End Function
+
+    ''' <summary>The item window opened last (item windows are shown, not modal).</summary>
+    Public Function LastWindow() As WinPIM15.ItemWindow
+        Return LastWindow(Of WinPIM15.ItemWindow)()
+    End Function
+
+    ''' <summary>The window of this kind opened last.</summary>
+    Public Function LastWindow(Of T As Windows.Forms.Form)() As T
+        Return Windows.Forms.Application.OpenForms.OfType(Of T)().Last()
+    End Function
+
+    ''' <summary>Clicks the button with this text id in a window or its parts.</summary>
+    Public Sub ClickButton(ByVal window As Windows.Forms.Control, ByVal textId As Integer)
+        For Each c As Windows.Forms.Control In window.Controls
+            If TypeOf c Is Windows.Forms.Button AndAlso c.Text = WinPIM15.Language.smethod_2(textId) Then
+                CType(c, Windows.Forms.Button).PerformClick()
+                Return
+            End If
+            ClickButton(c, textId)
+        Next
+    End Sub
 End Module

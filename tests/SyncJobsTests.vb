@@ -56,21 +56,6 @@ Public Class SyncJobsTests
         Assert.Equal("/tmp/offer.pdf", other.Attachments.Single())
     End Sub
 
-    ' The window of this kind the job opened last (item windows are shown, not modal).
-    Private Shared Function OpenWindow(Of T As Form)() As T
-        Return Application.OpenForms.OfType(Of T)().Last()
-    End Function
-
-    Private Shared Sub ClickButton(ByVal window As Control, ByVal textId As Integer)
-        For Each c As Control In window.Controls
-            If TypeOf c Is Button AndAlso c.Text = Class8.smethod_2(textId) Then
-                CType(c, Button).PerformClick()
-                Return
-            End If
-            ClickButton(c, textId)
-        Next
-    End Sub
-
     <Fact>
     Public Sub SmsToAContactAndToTheSelectedContactsGoesToThePaidWebSmsService()
         Dim main As frmMain = Session()
@@ -93,14 +78,14 @@ Public Class SyncJobsTests
             item.Selected = id = first Or id = second
         Next
         ProgramSession.Invoke(main, "mSMSSelect_Click", main.mSMSSelect, EventArgs.Empty)
-        Assert.Equal("Sam One<13900000001>,Sam One<13900000011>,Two Ltd<13900000002>", CType(OpenWindow(Of ItemWindow)().Value(1), String))
-        OpenWindow(Of ItemWindow)().Close()
+        Assert.Equal("Sam One<13900000001>,Sam One<13900000011>,Two Ltd<13900000002>", CType(LastWindow().Value(1), String))
+        LastWindow().Close()
 
         ' The current contact: its business and mobile numbers; sent while the account is unpaid, it waits in the outbox.
         Class5.dbcontact_0.SetPointer(first)
         Class5.dbcontact_0.SetField(DBContact.ContactFields.e_BizPhone, "010-1")
         ProgramSession.Invoke(main, "mGSMMsg_Click", main.mGSMMsg, EventArgs.Empty)
-        Dim message As ItemWindow = OpenWindow(Of ItemWindow)()
+        Dim message As ItemWindow = LastWindow()
         Assert.Equal("Sam One<010-1>,Sam One<13900000001>", CType(message.Value(1), String))
         message.Value(2) = "Hello"
         ClickButton(message, 30421)
@@ -112,7 +97,7 @@ Public Class SyncJobsTests
             client.UploadString(Service & "credit?user=" & account & "&password=pw", "5")
         End Using
         ProgramSession.Invoke(main, "mGSMMsg_Click", main.mGSMMsg, EventArgs.Empty)
-        message = OpenWindow(Of ItemWindow)()
+        message = LastWindow()
         message.Value(2) = "Paid"
         ClickButton(message, 30421)
         Dim sent As String = Class5.dbsms.GetMailFolderPointer(DBSMS.MailFolder.Sent)
@@ -205,7 +190,7 @@ Public Class SyncJobsTests
         main.Button_47.Checked = False
         For Each button As String In {"Button_33_Activate", "Button_37_Activate"}
             ProgramSession.Invoke(main, button, main, EventArgs.Empty)
-            Dim mail As MailWindow = OpenWindow(Of MailWindow)()
+            Dim mail As MailWindow = LastWindow(Of MailWindow)()
             Assert.Equal("note" & id & ".mht", mail.Attachments.Items(0))
             Assert.Equal("The note's text", File.ReadAllText(Path.Combine(Path.GetTempPath(), "note" & id & ".mht")))
             mail.Close()
