@@ -514,7 +514,16 @@ Public Class MailJobsTests
         ProgramSession.Invoke(main, "Popup_4_BeforePopup", main.Popup_4, Nothing)
         ProgramSession.Invoke(RibbonItem(main.MenuItem_12, name), "PerformActivate")
         Assert.Equal(file, documents(documents.Count - 1).Template)
+        ' The contact menu's Mail merge item shows with Word found by the start's check (its stand-in), the functions of missing components hidden.
+        Dim check As System.ComponentModel.BackgroundWorker = ProgramSession.Invoke(main, "get_BackgroundWorker_0")
+        Do While check.IsBusy
+            Application.DoEvents()
+        Loop
+        Dim showAll As Boolean = Class5.bool_12
+        Class5.bool_12 = False
         ProgramSession.Invoke(main, "ContactItemMenu_Opening", main.ContactItemMenu, New System.ComponentModel.CancelEventArgs)
+        Class5.bool_12 = showAll
+        Assert.True(main.mMailMerge.Available)
         count = documents.Count
         main.mTemplateMerge.DropDownItems.Cast(Of ToolStripItem)().First(Function(i) i.Text = name).PerformClick()
         Assert.Equal(count + 1, documents.Count)

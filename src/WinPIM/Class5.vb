@@ -96,9 +96,9 @@ Namespace WinPIM
         Public bool_15 As Boolean
         ' The mail list shows a search among deleted items.
         Public bool_21 As Boolean
-        ' Components found on this computer: e-mail, phone dialer, fax, SMS, instant messenger,
-        ' and the "show all functions" override; Outlook and Word.
-        Public bool_7, bool_8, bool_9, bool_10, bool_11, bool_12 As Boolean
+        ' Components found on this computer: phone dialer, fax, SMS, instant messenger, and the
+        ' "show all functions" override; Outlook and Word (the templates and the mail merge).
+        Public bool_8, bool_9, bool_10, bool_11, bool_12 As Boolean
         Public bOutlookInstalled, bWordInstalled As Boolean
         ' The data folder is a database server ("host:port"), not a local folder.
         Public bool_0 As Boolean

@@ -56,7 +56,7 @@ Partial Friend Class frmFinder
 
             ' bool_12 forces these items visible whatever the single flag says. On the first tab
             ' this replaces the value set for mMailMerge above.
-            mMailMerge.Visible = bool_7 Or bool_12
+            mMailMerge.Visible = bWordInstalled Or bool_12
             mDialSep.Visible = bool_8 Or bool_12
             mFaxSep.Visible = bool_9 Or bool_12
             mSMSSep.Visible = bool_10 Or bool_12

@@ -75,7 +75,7 @@ Partial Friend Class frmMain
 		Call ContactInfoEnable(mFaxH, 10430, bAccess)
 		mFaxSep.Visible = bAccess And (Class5.bool_9 Or Class5.bool_12)
 		
-		mMailMerge.Visible = Class5.bool_7 Or Class5.bool_12
+		mMailMerge.Visible = Class5.bWordInstalled Or Class5.bool_12
 		mSMSSep.Visible = Class5.bool_10 Or Class5.bool_12
 		mSMSSelect.Visible = Class5.bool_10 Or Class5.bool_12
 		
