@@ -360,6 +360,33 @@ Public Class SyncJobsTests
         Assert.Equal("1", Class5.dbcontact_0.Query("select count(*) from main where FullName='Out " & name & "'"))
     End Sub
 
+    <Fact>
+    Public Sub OutlookSyncAskedWithTheFolderSyncStartsTheFolderSyncOnceAtItsEnd()
+        Dim name As String = "Of" & Guid.NewGuid().ToString("N").Substring(0, 8)
+        Dim other As String = OtherDataFolder("dee", "pw4", name)
+        Dim main As frmMain = Session()
+        OutlookContacts()
+        UserSetting("SyncFolder", "Sync_Folder", other)
+        UserSetting("SyncFolder", "Sync_Items", "1")
+        UserSetting("SyncFolder", "Sync_Auto", "0")
+        UserSetting("SyncOutlook", "Sync_Auto", "1")
+        UserSetting("SyncOutlook", "SyncItem", "3")
+        Dim folderSync As cFolderSync = ProgramSession.Invoke(main, "get_CFolderSync_0")
+        Dim runs As Integer
+        Dim counted As cFolderSync.ProgressEventHandler = Sub(percent, message) If percent = 31 Then runs += 1
+        AddHandler folderSync.Progress, counted
+        Try
+            ' Contacts and calendar with Outlook, then the folder sync once, handed on at the Outlook sync's end.
+            RunSync(main, "outlookfolder")
+            Assert.Equal(1, runs)
+            RunSync(main, "outlook")
+            Assert.Equal(1, runs)
+        Finally
+            RemoveHandler folderSync.Progress, counted
+        End Try
+        Assert.Equal("1", Class5.dbcontact_0.Query("select count(*) from main where FullName='" & name & "'"))
+    End Sub
+
     ' What the web sync service answers another device of the account that posts these items.
     Private Shared Function WebSyncService(ByVal account As String, ByVal ParamArray contacts() As String) As String
         Dim request As String = "<sync user=""" & account & """ password=""pw"" kind=""contacts.wpx"" since=""0"">"

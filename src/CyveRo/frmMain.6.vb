@@ -324,8 +324,9 @@ Partial Friend Class frmMain
 
     ''' <summary>
     ''' The argument is a keyword string. "web" and "cloud" are exclusive and are tested first.
-    ''' "outlook" and "folder" may both run in one call. Only the matched keyword is removed, and
-    ''' any other text is passed on unchanged.
+    ''' "outlook" and "folder" may both run in one call: the folder sync then starts at the end of
+    ''' the Outlook sync (Class14_0_ProgressChanged). Only the matched keyword is removed, and any
+    ''' other text is passed on unchanged.
     ''' </summary>
     Private Sub BackgroundWorker_1_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles BackgroundWorker_1.DoWork
         ' On a first start nothing is synchronised, but RunWorkerCompleted still runs and
@@ -343,8 +344,7 @@ Partial Friend Class frmMain
         Else
             If InStr(sTaskCmd, "outlook") Then
                 Class14_0.RunSync(1, Replace(sTaskCmd, "outlook", ""))
-            End If
-            If InStr(sTaskCmd, "folder") Then
+            ElseIf InStr(sTaskCmd, "folder") Then
                 CFolderSync_0.StartSync(Replace(sTaskCmd, "folder", ""))
             End If
         End If

@@ -1032,8 +1032,7 @@ Namespace WinPIM
 		''' <summary>
 		''' Commits the current type's changes, then starts the next type or, after notes, records
 		''' LastSync. LastSync is the current time plus 3 seconds, so a run ending at 10:00:00
-		''' records 10:00:03. ProgressChanged is raised once per nested level, after the later types
-		''' have run.
+		''' records 10:00:03. ProgressChanged is raised once a run, after the notes, the last type.
 		''' </summary>
 		Private Sub switchFinished()
 			Select Case iSyncType
@@ -1048,11 +1047,11 @@ Namespace WinPIM
 			End Select
 			If iSyncType = 4 Then
 				Class5.smethod_87("SyncOutlook", "LastSync", VB6.Format(DateAdd(DateInterval.Second, 3, Now), "YYYY-MM-DD HH:NN:SS"))
+				RaiseEvent ProgressChanged(m_strClassName)
 			Else
 				iSyncType = iSyncType + 1
 				RunSync(iSyncType, m_strClassName)
 			End If
-			RaiseEvent ProgressChanged(m_strClassName)
 		End Sub
 
 		Private Sub OutlookSync()

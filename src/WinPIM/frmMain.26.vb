@@ -143,6 +143,16 @@ Partial Friend Class frmMain
     End Sub
 
     ''' <summary>
+    ''' The Outlook sync has ended: a "folder" left in its status text starts the folder sync, with
+    ''' the marker removed so it is not passed on again.
+    ''' </summary>
+    Private Sub Class14_0_ProgressChanged(ByVal sPara As String) Handles Class14_0.ProgressChanged
+        If InStr(sPara, "folder") > 0 Then
+            CFolderSync_0.StartSync(Replace(sPara, "folder", ""))
+        End If
+    End Sub
+
+    ''' <summary>
     ''' The calendar sync of the cloud accounts is followed by their contact sync, which gets the
     ''' same status text, so an automatic run stays automatic.
     ''' </summary>
