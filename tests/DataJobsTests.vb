@@ -147,6 +147,31 @@ Public Class DataJobsTests
         Assert.Equal({"Zed Can"}, found(1))
     End Sub
 
+    <Fact>
+    Public Sub FindWindowFindsATaskAndANoteOnTheirPages()
+        Dim main As frmMain = Contacts()
+        ' From the tasks module (9) and the notes module (11), the find window opens on their page
+        ' (3 and 4), its search panel on that page; the item made there is found in all fields.
+        For Each kind As Object() In {New Object() {9S, "Button_38_Activate", DBTask.TaskFields.Subject}, New Object() {11S, "Button_39_Activate", DBNote.NoteFields.Subject}}
+            ProgramSession.Invoke(main, "method_15", kind(0))
+            ProgramSession.Invoke(main, kind(1), Nothing, EventArgs.Empty)
+            Dim w As ItemWindow = Application.OpenForms.OfType(Of ItemWindow)().Last()
+            w.Value(kind(2)) = "Findable " & kind(0)
+            w.Save()
+            w.Close()
+            ProgramSession.Invoke(main, "ShowFinder")
+            Dim finder As frmFinder = My.Forms.frmFinder
+            Assert.Equal(If(kind(0) = 9S, 2, 3), finder.TabStrip.SelectedIndex)
+            Assert.Same(finder.TabStrip.SelectedTab, finder.PanelSearch.Parent)
+            finder.cboFields.SelectedIndex = Enumerable.Range(0, finder.cboFields.Items.Count).First(Function(i) VB6.GetItemData(finder.cboFields, i) = -99)
+            finder.txtFind.Text = "Findable " & kind(0)
+            ProgramSession.Invoke(finder, "cmdFind_Click", finder.cmdFind, EventArgs.Empty)
+            Assert.Equal({"Findable " & kind(0)}, Rows(finder.lvReport))
+            finder.Close()
+        Next
+        ProgramSession.Invoke(main, "method_15", CShort(1))
+    End Sub
+
     ' The print dialog as the File menu's print opens it for the module shown (method_352 without
     ' its ShowDialog), printing through a controller that draws the pages into bitmaps; the pages.
     Private Shared Function Print(ByVal main As frmMain, ByVal style As Integer, Optional ByVal copies As Integer = 1, Optional ByRef dialog As frmPrint = Nothing) As Drawing.Printing.PreviewPageInfo()

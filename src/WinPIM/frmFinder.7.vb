@@ -12,11 +12,12 @@ Partial Friend Class frmFinder
     ''' Sets up the page: its data file (object_0), the fields that can be searched, the result
     ''' columns (which the statistics field lists) and the buttons of the page. Pages 1 to 5 are
     ''' contacts, calendar, tasks, notes and mail; page 6 lists the recycle bin, page 7 finds the
-    ''' text in every kind of item.
+    ''' text in every kind of item. The search panel moves to the page selected.
     ''' </summary>
     Private Sub TabStrip_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TabStrip.SelectedIndexChanged
         Dim page As Integer = TabStrip.SelectedIndex + 1
         Dim i As Integer
+        TabStrip.SelectedTab.Controls.Add(PanelSearch)
         object_0 = KindDB(PageKind(page))
         lvReport.Items.Clear()
         lvReport.Columns.Clear()
