@@ -212,15 +212,19 @@ Public Class DataJobsTests
     Public Sub PrintOfContactsTheCalendarMonthAndTasks()
         Dim main As frmMain = Contacts()
         AddContact(main, "Pia Stone", "Stone Ltd")
+        AddContact(main, "Paul Brook", "Brook Ltd")
         ProgramSession.Invoke(main, "RefreshContactList")
         For Each row As ListViewItem In main.lvListView.Items
-            row.Selected = row.Text = "Pia Stone"
+            row.Selected = row.Text = "Pia Stone" Or row.Text = "Paul Brook"
         Next
-        ' The contact list (style 0) and the cards (style 1) of the row selected.
+        ' The contact list (style 0) and the cards (style 1) of the rows selected; the list heads
+        ' the two with their index letter once.
+        Dim dialog As frmPrint = Nothing
         For Each style As Integer In {0, 1}
-            Dim pages As Drawing.Printing.PreviewPageInfo() = Print(main, style)
+            Dim pages As Drawing.Printing.PreviewPageInfo() = Print(main, style, 1, dialog)
             Assert.NotEmpty(pages)
             Assert.True(Inked(pages(0)) > 0, "contacts " & style)
+            If style = 0 Then Assert.Equal(1, dialog.rtxtTmp.Lines.Count(Function(text) Trim(text) = "P"))
         Next
 
         ' The calendar module prints its month, in two copies.
@@ -237,7 +241,6 @@ Public Class DataJobsTests
         task.Value(DBTask.TaskFields.StartDate) = New Date(2027, 3, 10)
         Dim id As Integer = task.Save()
         task.Close()
-        Dim dialog As frmPrint = Nothing
         Dim page As New Drawing.Bitmap(Print(main, 1, 1, dialog).Single().Image)
         ' The rows are the task list's (their ids in w, their heights in ad, from 1): the task's row.
         Dim ids() As Integer = Field(dialog, "w"), heights() As Integer = Field(dialog, "ad")

@@ -9,6 +9,8 @@ Partial Friend Class frmPrint
     Private struct5_0() As Struct5
     Private dateTime_1 As DateTime
     Private string_0 As String
+    ' The index letter printed last: one heading per letter (method_6).
+    Private strIndex As String
 #End Region
 
 #Region "打印联系人"
@@ -103,6 +105,7 @@ Partial Friend Class frmPrint
             Call smethod_118(vardata)
         End If
         Me.rtxtTmp.Rtf = ""
+        strIndex = ""
         Me.rtxtTmp.SelectionAlignment = HorizontalAlignment.Left
         Me.rtxtTmp.Font = Me.font_0
         ReDim arrContact(list.Columns.Count - 1)
@@ -198,7 +201,6 @@ Partial Friend Class frmPrint
 #End Region
 #Region "联系人数据"
     Private Sub method_6(ByVal strName As String)
-        Dim strIndex As String
         With Me.rtxtTmp
             If Me.chkIndex.CheckState <> System.Windows.Forms.CheckState.Unchecked Then
                 ' The heading is the pinyin of the first character only. An empty result adds no
