@@ -111,7 +111,7 @@ Public Class DataJobsTests
             ProgramSession.Invoke(finder, "cmdSum_Click", finder.cmdSum, EventArgs.Empty)
         Finally
             Language.LanguageCode = ""
-            IO.Directory.Delete(IO.Path.Combine(Application.StartupPath, "Language"), True)
+            IO.Directory.Delete(folder, True)
         End Try
         Assert.Equal("2;2;42 EUR", finder.txtResult.Text)
         finder.Close()
@@ -316,6 +316,49 @@ Public Class DataJobsTests
         For Each frame As String In {"header.htm", "footer.htm", "contacts.htm", "m" & main.dateTime_0.ToString("yyyyMM") & ".htm"}
             Assert.True(IO.File.Exists(Class5.smethod_10(IO.Path.GetDirectoryName(file)) & frame), frame)
         Next
+    End Sub
+
+    <Fact>
+    Public Sub WizardBrowseOpensTheFileDialogOfTheVCardAndICalendarImports()
+        ' The file box of these imports is read-only: the Browse button's dialog, whose filter is a
+        ' text id, is the only way to name the file. The language file the build puts beside the
+        ' program, taken into the test host's folder under a code of the test's own.
+        Dim main As frmMain = Contacts()
+        Dim previous As String = Class5.string_6
+        Dim code As String = "t" & Guid.NewGuid().ToString("N")
+        Dim folder As String = IO.Path.Combine(Application.StartupPath, "Language", code)
+        IO.Directory.CreateDirectory(folder)
+        IO.File.Copy(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Language", "enu", "Language.ini"), IO.Path.Combine(folder, "Language.ini"))
+        Class5.string_6 = code
+        Try
+            For Each import As Short() In {New Short() {1, -1}, New Short() {7, -5}}
+                ProgramSession.Invoke(main, "method_15", import(0))
+                Dim w As frmWizard = My.Forms.frmWizard
+                w.short_1 = 0
+                w.short_2 = 0
+                w.Show()
+                w.lstAction.SelectedIndex = Enumerable.Range(0, w.lstAction.Items.Count).First(Function(i) VB6.GetItemData(w.lstAction, i) = import(1))
+                ProgramSession.Invoke(w, "cmdNext_Click", w.cmdNext, EventArgs.Empty)
+                Assert.True(w.txtFileName.ReadOnly)
+                ' The dialog, once open, is closed by a timer (it is modal).
+                Dim before As List(Of Form) = Application.OpenForms.Cast(Of Form)().ToList()
+                Dim opened As Boolean
+                Using closer As New Timer With {.Interval = 200}
+                    AddHandler closer.Tick, Sub()
+                                                Dim dialog As Form = Application.OpenForms.Cast(Of Form)().Except(before).FirstOrDefault()
+                                                If dialog IsNot Nothing Then opened = True : dialog.Close()
+                                            End Sub
+                    closer.Start()
+                    ProgramSession.Invoke(w, "cmdBrowse_Click", w.cmdBrowse, EventArgs.Empty)
+                End Using
+                w.Close()
+                Assert.True(opened, "file dialog of " & import(1))
+            Next
+        Finally
+            Class5.string_6 = previous
+            IO.Directory.Delete(folder, True)
+            ProgramSession.Invoke(main, "method_15", CShort(1))
+        End Try
     End Sub
 
     ' The wizard on its backup (7) or restore (8) page, as the File menu's backup and restore open it.

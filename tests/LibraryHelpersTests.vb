@@ -132,7 +132,7 @@ Public Class LibraryHelpersTests
             End Using
         Finally
             Language.LanguageCode = ""
-            Directory.Delete(Path.Combine(Application.StartupPath, "Language"), True)
+            Directory.Delete(folder, True)
         End Try
     End Sub
 
