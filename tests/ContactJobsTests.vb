@@ -113,6 +113,22 @@ Public Class ContactJobsTests
         Assert.Equal(CStr(folderId), Class5.dbcontact_0.Query("select Parent from main where ROWID=" & Mid(item.Name, 3)))
         ProgramSession.Invoke(main, "RefreshContactList")
         Assert.Equal({item.Name}, main.lvListView.Items.Cast(Of ListViewItem)().Select(Function(row) row.Name).ToArray())
+        ' Another one moved there with the row menu's Move, the folder picked in its chooser and OK.
+        main.tvTreeView.SelectedNode = main.tvTreeView.Nodes("C_0")
+        ProgramSession.Invoke(main, "RefreshContactList")
+        item = AddContact(main, "Di Moss")
+        Dim pick As EventHandler = Nothing
+        pick = Sub()
+                   Dim chooser As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Modal AndAlso f.Controls.OfType(Of TreeView)().Any())
+                   If chooser Is Nothing Then Return
+                   RemoveHandler Application.Idle, pick
+                   Dim tree As TreeView = chooser.Controls.OfType(Of TreeView)().Single()
+                   tree.SelectedNode = tree.Nodes.Find("Friends", True).Single()
+                   chooser.AcceptButton.PerformClick()
+               End Sub
+        AddHandler Application.Idle, pick
+        ProgramSession.Invoke(main, "mContactMove_Click", Nothing, EventArgs.Empty)
+        Assert.Equal(CStr(folderId), Class5.dbcontact_0.Query("select Parent from main where ROWID=" & Mid(item.Name, 3)))
 
         ' A note folder.
         Open(11)

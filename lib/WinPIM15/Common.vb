@@ -477,9 +477,12 @@ Namespace WinPIM15
                     nodes = nodes(name).Nodes
                 Next
             Next
-            If Not Choose(title, tree) OrElse tree.SelectedNode Is Nothing Then Return False
-            folderName = tree.SelectedNode.Text
-            folderId = db.Group2Pointer(CStr(tree.SelectedNode.Tag))
+            ' The selection is taken while the chooser is open: Mono's tree drops it when the dialog closes.
+            Dim chosen As TreeNode = Nothing
+            AddHandler tree.AfterSelect, Sub(sender As Object, e As TreeViewEventArgs) chosen = e.Node
+            If Not Choose(title, tree) OrElse chosen Is Nothing Then Return False
+            folderName = chosen.Text
+            folderId = db.Group2Pointer(CStr(chosen.Tag))
             Return True
         End Function
 
