@@ -161,6 +161,9 @@ Public Class CalendarJobsTests
         Assert.Equal(Today.AddDays(1).ToString("yyyy-MM-dd") & " 1", flag())
         ProgramSession.Invoke(main, "mContactTagDone_Click", Nothing, EventArgs.Empty)
         Assert.Equal(Today.ToString("yyyy-MM-dd") & " 2", flag())
+        ' The task list lists the flagged contact beside the tasks.
+        Assert.True(OpenModule(9).lvTask.Items.ContainsKey("Contact_" & id))
+        OpenModule(1)
         ProgramSession.Invoke(main, "mContactTagClear_Click", Nothing, EventArgs.Empty)
         Assert.EndsWith(" 0", flag())
     End Sub

@@ -120,6 +120,17 @@ Namespace WinPIM
                 Call My.Forms.frmMain.lvTask.Items.AddRange(Row_Item)
                 Call Class5.smethod_110(My.Forms.frmMain.lvTask, sortColumn)
             End If
+            ' The flagged mails and contacts (TaskTag) are listed after the tasks.
+            For Each id As String In Split(Class5.dbmail_0.Query("select ROWID from main where length(DeletedTime)=0 and Type<>9 and TaskTag>0"), vbNullChar)
+                If id = "" Then Continue For
+                Class5.class9_0.LoadChildren(CInt(id))
+                AddItemToList(AddMailItem(CInt(id)))
+            Next
+            For Each id As String In Split(Class5.dbcontact_0.Query("select ROWID from main where length(DeletedTime)=0 and Type<>9 and TaskTag>0"), vbNullChar)
+                If id = "" Then Continue For
+                Class5.class12_0.SelectTask(CInt(id))
+                AddItemToList(AddContactItem(CInt(id)))
+            Next
             My.Forms.frmMain.lvTask.SortDirection = System.Windows.Forms.SortOrder.None
         End Sub
 
