@@ -248,6 +248,13 @@ Public Class CalendarJobsTests
             ProgramSession.Invoke(main, "MenuToday_Days_Activate", days, EventArgs.Empty)
             Assert.Equal("2", Class5.smethod_86("Setting", "TodayDays", ""))
             Assert.False(shown())
+            ' A task without a day is listed while the no-due tasks item (MenuItem_93) is checked.
+            SaveNew(main, "Button_38_Activate", DBTask.TaskFields.Subject, "Someday")
+            For Each noDue As Boolean In {False, True}
+                main.MenuItem_93.Checked = Not noDue
+                ProgramSession.Invoke(main, "mnuShowNoDueTasks_Activate", main.MenuItem_93, EventArgs.Empty)
+                Assert.Equal(noDue, main.picCal.Controls.Cast(Of Control)().Any(Function(c) c.Text.Contains("Someday")))
+            Next
             ProgramSession.Invoke(main, "Button_13_Activate", Nothing, EventArgs.Empty)
         Finally
             shownFlag.SetValue(main, False)

@@ -288,14 +288,14 @@ Partial Friend Class frmMain
             CheckDat = False
             DatStart = Nothing
 
-            ' Tasks without status 2 show when they have no start date or start within TodayDays.
-            ' Status 2 tasks show only when their DateCompleted is today.
+            ' Tasks without status 2 show when they start within TodayDays, or have no start date
+            ' while Task\ShowNoDueTasks is on. Status 2 tasks show only when their DateCompleted is today.
             If AArray(5) <> 2 Then
                 DatStart = Class5.smethod_63(AArray(2))
                 If DatStart <> Nothing Then
                     CheckDat = DatStart <= Today.AddDays(intDays)
                 Else
-                    CheckDat = True
+                    CheckDat = CBool(Class5.smethod_86("Task", "ShowNoDueTasks", True))
                 End If
             Else
                 DatStart = Class5.smethod_63(AArray(4))
