@@ -66,8 +66,10 @@ Partial Friend Class frmMain
             Class5.smethod_21(False)
             Exit Sub
         End If
-        method_9(True)
+        ' Shown first: under Mono a list whose columns come back while the window is hidden
+        ' (SaveAndCloseModules clears them) stays undrawn.
         Me.Show()
+        method_9(True)
     End Sub
 
     ''' <summary>
