@@ -212,8 +212,8 @@ Namespace WinPIM15
             If uid = "" Then Return Nothing
             Dim emails() As String = Split(QueryValue("select EmailAddress||char(1)||Email2Address from main where UID=@p0", uid), ChrW(1))
             Dim list As New ListView With {.Dock = DockStyle.Fill, .View = View.Details, .FullRowSelect = True}
-            list.Columns.Add("", 300)
-            list.Columns.Add("", 140)
+            list.Columns.Add(Language.smethod_2(21921), 300)
+            list.Columns.Add(Language.smethod_2(21929), 140)
             Dim sources As New List(Of DBDirect)
             For Each kind As Type In New Type() {GetType(DBAppointment), GetType(DBTask), GetType(DBNote), GetType(DBMail)}
                 Dim db As DBDirect = Opened(kind)
