@@ -120,17 +120,6 @@ Namespace WinPIM
                 Call My.Forms.frmMain.lvTask.Items.AddRange(Row_Item)
                 Call Class5.smethod_110(My.Forms.frmMain.lvTask, sortColumn)
             End If
-            ' The flagged mails and contacts (TaskTag) are listed after the tasks.
-            For Each id As String In Split(Class5.dbmail_0.Query("select ROWID from main where length(DeletedTime)=0 and Type<>9 and TaskTag>0"), vbNullChar)
-                If id = "" Then Continue For
-                Class5.class9_0.LoadChildren(CInt(id))
-                AddItemToList(AddMailItem(CInt(id)))
-            Next
-            For Each id As String In Split(Class5.dbcontact_0.Query("select ROWID from main where length(DeletedTime)=0 and Type<>9 and TaskTag>0"), vbNullChar)
-                If id = "" Then Continue For
-                Class5.class12_0.SelectTask(CInt(id))
-                AddItemToList(AddContactItem(CInt(id)))
-            Next
             My.Forms.frmMain.lvTask.SortDirection = System.Windows.Forms.SortOrder.None
         End Sub
 
@@ -1693,7 +1682,7 @@ nextemail:
         ''' <summary>
         ''' Fills the task list with the top-level tasks of the task range around onDate (Task\Range:
         ''' 1 year, 2 month, 3 week) and of the checked states (Task\TaskStatusFilter), done tasks
-        ''' left out with hideDone; keepFocus selects the focused task again.
+        ''' left out with hideDone, then the flagged mails and contacts; keepFocus selects the focused task again.
         ''' </summary>
         Public Sub LoadTasks(ByVal onDate As Date, ByVal keepFocus As Boolean, ByVal hideDone As Boolean)
             Dim lv As SortableListView = My.Forms.frmMain.lvTask
@@ -1727,6 +1716,17 @@ nextemail:
             where = where & " and Status in (" & IIf(states = "", "-1", states) & ")"
             LoadParentKeys()
             RefreshTasks(where)
+            ' The flagged mails and contacts (TaskTag) are listed after the tasks.
+            For Each id As String In Split(Class5.dbmail_0.Query("select ROWID from main where length(DeletedTime)=0 and Type<>9 and TaskTag>0"), vbNullChar)
+                If id = "" Then Continue For
+                Class5.class9_0.LoadChildren(CInt(id))
+                AddItemToList(AddMailItem(CInt(id)))
+            Next
+            For Each id As String In Split(Class5.dbcontact_0.Query("select ROWID from main where length(DeletedTime)=0 and Type<>9 and TaskTag>0"), vbNullChar)
+                If id = "" Then Continue For
+                Class5.class12_0.SelectTask(CInt(id))
+                AddItemToList(AddContactItem(CInt(id)))
+            Next
             UpdateSortImages()
             If focusedKey <> "" Then Class5.smethod_95(lv, focusedKey)
         End Sub
