@@ -181,14 +181,16 @@ Public Class CalendarJobsTests
         Dim listed = Function() main.lvInfo.Items.Cast(Of ListViewItem)().Select(Function(row) Split(CStr(row.Tag), "_")(0)).ToArray()
         Dim item As ListViewItem = main.lvInfo.Items(Array.IndexOf(listed(), CStr(id)))
 
-        ' A double click on its row opens it; its tags (as the note keeps them, ",a,b,") make a tag's node, which lists it.
+        ' A double click on its row opens it; its tags typed there (kept as ",a,b,") make a tag's node, which lists it.
         Dim p As Drawing.Point = item.Bounds.Location + New Drawing.Size(3, 3)
         ProgramSession.Invoke(main, "method_132", main.lvInfo, New MouseEventArgs(MouseButtons.Left, 2, p.X, p.Y, 0))
         Assert.Equal(id, LastWindow().ID)
-        Class5.dbnote_0.Execute("update main set Tag=',errands,' where ROWID=" & id, True)
-        LastWindow().Close()
+        ' Field 21 is the Tag column.
+        LastWindow().Box(21).Text = "errands"
+        ProgramSession.ClickButton(LastWindow(), 10220)
+        Assert.Equal(",errands,", Class5.dbnote_0.Query("select Tag from main where ROWID=" & id))
         ProgramSession.Invoke(main, "method_205", False)
-        main.tvInfo.SelectedNode = main.tvInfo.Nodes("T_").Nodes(0)
+        main.tvInfo.SelectedNode = main.tvInfo.Nodes("T_").Nodes("T_errands")
         ProgramSession.Invoke(main, "method_115", main.tvInfo, New TreeViewEventArgs(main.tvInfo.SelectedNode))
         Assert.Equal({CStr(id)}, listed())
 

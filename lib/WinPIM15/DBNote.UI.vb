@@ -11,6 +11,8 @@ Namespace WinPIM15
             w.AddField(page, 21)
             w.AddField(page, NoteFields.Note, "M"c).Height = 300
             If id > 0 AndAlso CStr(w.Value(NoteFields.Note)) = "" Then w.Value(NoteFields.Note) = DBMail.MessageText(GetBody(id))
+            ' Tags are stored between commas (",home,errands,"), as the tag tree reads them.
+            AddHandler w.Saving, Sub() If CStr(w.Value(21)).Trim(","c) <> "" Then SetValue(w.Row, 21, "," & CStr(w.Value(21)).Trim(","c) & ",")
             AddHandler w.Saved, Sub() SaveBody(w.ID, "MIME-Version: 1.0" & vbCrLf & vbCrLf & CStr(w.Value(NoteFields.Note)), "")
             w.AddButton(10010, Sub() If w.ID > 0 Then RaisePrint(w.ID))
             Return w
