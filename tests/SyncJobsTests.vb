@@ -181,6 +181,8 @@ Public Class SyncJobsTests
         Class5.dbnote_0.NewNote()
         Class5.dbnote_0.SetField(DBNote.NoteFields.Subject, "Shared note")
         Dim id As Integer = Class5.dbnote_0.AddNote("The note's text")
+        Class5.dbnote_0.NewNote()
+        Dim other As Integer = Class5.dbnote_0.AddNote("Another text")
         ' The note's folder (the standard one) picked in the tree lists it.
         main.tvInfo.SelectedNode = main.tvInfo.Nodes.Find("C_1", True).Single()
         ProgramSession.Invoke(main, "MenuItem_31_Activate", main, EventArgs.Empty)
@@ -196,6 +198,20 @@ Public Class SyncJobsTests
             mail.Close()
         Next
         main.Button_47.Checked = True
+        ' With the reading pane on (another note shown by the keys), a click on the row shows the note there and Forward sends it.
+        main.lvInfo.FocusedItem = main.lvInfo.Items("C_" & other)
+        ProgramSession.Invoke(main, "method_131", main.lvInfo, New KeyEventArgs(Keys.Down))
+        main.lvInfo.FocusedItem = main.lvInfo.Items("C_" & id)
+        Dim p As Drawing.Point = main.lvInfo.FocusedItem.Bounds.Location + New Drawing.Size(3, 3)
+        ProgramSession.Invoke(main, "lvInfo_MouseUp", main.lvInfo, New MouseEventArgs(MouseButtons.Left, 1, p.X, p.Y, 0))
+        ProgramSession.Invoke(main, "Button_37_Activate", main, EventArgs.Empty)
+        Assert.Equal(Path.GetFileName(Class5.dbmail_0.BindFile), LastWindow(Of MailWindow)().Attachments.Items(0))
+        Assert.Contains("The note's text", File.ReadAllText(Class5.dbmail_0.BindFile))
+        LastWindow(Of MailWindow)().Close()
+        ' The share chunk stands on the mail tab too, without the notes' Forward.
+        ProgramSession.Invoke(main, "method_15", CShort(13))
+        Assert.Contains(main.RibbonChunk_12, main.TabMail.Chunks.Cast(Of Object)())
+        Assert.False(main.Button_37.Visible)
     End Sub
     ' A new data folder of another user with a contact of its own (the other computer's data).
     Private Shared Function OtherDataFolder(ByVal user As String, ByVal password As String, ByVal contact As String) As String

@@ -223,6 +223,8 @@ Partial Friend Class frmMain
 #Region "Lists"
 
     Private Sub lvInfo_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles lvInfo.MouseUp
+        ' A left click shows the note in the reading pane, as the keys do (method_131).
+        If e.Button = MouseButtons.Left Then ShowSelectedInfo(lvInfo.FocusedItem, False)
         If e.Button <> MouseButtons.Right Then Exit Sub
         Dim lvItem As ListViewItem = lvInfo.GetItemAt(e.X, e.Y)
         ' A note row gets the note menu; empty list space gets the list menu.

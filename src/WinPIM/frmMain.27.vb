@@ -55,6 +55,11 @@ Partial Friend Class frmMain
         If flags(0) Or flags(4) Then
             If Not ribbonTab_0.Chunks.Contains(RibbonChunk_4) Then ribbonTab_0.Chunks.Add(RibbonChunk_4)
         End If
+        ' The share chunk serves notes and mail; its forward button (Button_37) notes alone.
+        If flags(4) Or flags(5) Then
+            If Not ribbonTab_0.Chunks.Contains(RibbonChunk_12) Then ribbonTab_0.Chunks.Add(RibbonChunk_12)
+            Button_37.Visible = flags(4)
+        End If
         ' So does the views chunk (large icons, details and the reading pane) for contacts, notes
         ' and mail.
         If flags(0) Or flags(4) Or flags(5) Then
