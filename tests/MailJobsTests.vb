@@ -166,6 +166,33 @@ Public Class MailJobsTests
         ProgramSession.Invoke(main, "CategoryMenu_Opening", main.CategoryMenu, New System.ComponentModel.CancelEventArgs)
         main.CategoryMenu.Items.Cast(Of ToolStripItem)().Last(Function(i) i.Text = "Work").PerformClick()
         Assert.Equal("," & Class5.dbmail_0.Query("select ROWID from Categories where Name='Work'") & ",", Class5.dbmail_0.Query("select Categories from main where ROWID=" & read))
+        ' The menu's Choose: a new category typed in its dialog (beside Work, ticked) is stored by its id too.
+        Dim home As String = "Home" & Guid.NewGuid().ToString("N").Substring(0, 6)
+        ProgramSession.Answer(Sub() ProgramSession.Invoke(main, "mCatN99_Click", Nothing, EventArgs.Empty),
+                              Sub(dialog)
+                                  dialog.Controls.OfType(Of TextBox)().First().Text = home
+                                  dialog.DialogResult = DialogResult.OK
+                              End Sub)
+        Assert.Equal("," & Class5.dbmail_0.Query("select ROWID from Categories where Name='Work'") & "," & Class5.dbmail_0.Query("select ROWID from Categories where Name='" & home & "'") & ",",
+                     Class5.dbmail_0.Query("select Categories from main where ROWID=" & read))
+
+        ' Its properties (the list menu) show the source of the mail in the reading pane.
+        main.UpdateMailButtons(read, False)
+        Dim source As String = ""
+        ProgramSession.Answer(Sub() ProgramSession.Invoke(main, "mMailProp_Click", Nothing, EventArgs.Empty),
+                              Sub(dialog)
+                                  source = CType(dialog, frmMailProp).txtInfo.Text
+                                  dialog.Close()
+                              End Sub)
+        Assert.Contains("Subject: Read one", source)
+
+        ' A new folder of the folder menu, named, stays in the tree when the tree is placed again.
+        main.tvMail.SelectedNode = main.tvMail.Nodes("folder")
+        ProgramSession.Invoke(main, "FolderCreate_Mail", Nothing, EventArgs.Empty)
+        ProgramSession.Invoke(main, "tvMail_AfterLabelEdit", main.tvMail, New NodeLabelEditEventArgs(main.tvMail.SelectedNode, "Projects"))
+        Dim folder As String = CStr(main.tvMail.SelectedNode.Tag)
+        ProgramSession.Invoke(main, "method_204")
+        Assert.Single(main.tvMail.Nodes.Find("C_" & folder, True))
 
         ' Deleting moves the mail to the deleted folder; there the folder's Empty takes it away.
         Class5.smethod_87("Setting", "RecycleConfirm", "0")

@@ -84,6 +84,24 @@ Friend Module ProgramSession
         Return Windows.Forms.Application.OpenForms.OfType(Of T)().Last()
     End Function
 
+    ''' <summary>Runs what opens a modal dialog; reply answers the dialog (and closes it) once it shows.</summary>
+    Public Sub Answer(ByVal run As Action, ByVal reply As Action(Of Windows.Forms.Form))
+        Dim before As New List(Of Windows.Forms.Form)(Windows.Forms.Application.OpenForms.Cast(Of Windows.Forms.Form)())
+        Dim timer As New Windows.Forms.Timer With {.Interval = 50}
+        AddHandler timer.Tick, Sub()
+                                   Dim dialog As Windows.Forms.Form = Windows.Forms.Application.OpenForms.Cast(Of Windows.Forms.Form)().FirstOrDefault(Function(f) f.Modal AndAlso Not before.Contains(f))
+                                   If dialog Is Nothing Then Return
+                                   timer.Stop()
+                                   reply(dialog)
+                               End Sub
+        timer.Start()
+        Try
+            run()
+        Finally
+            timer.Dispose()
+        End Try
+    End Sub
+
     ''' <summary>Clicks the button with this text id in a window or its parts.</summary>
     Public Sub ClickButton(ByVal window As Windows.Forms.Control, ByVal textId As Integer)
         For Each c As Windows.Forms.Control In window.Controls

@@ -27,7 +27,6 @@ Namespace WinPIM15
             FromAddress = 7
             efPOP3Status = 7
             mail_Account = 7
-            Mailbox = 7
             Attachments = 8
             Priority = 9
             efReceivedDate = 10
@@ -35,6 +34,7 @@ Namespace WinPIM15
             efSize = 11
             mail_Length = 11
             Folder = 12
+            Mailbox = 12
             efAccount = 12
             CodePage = 13
             ItemType = 13

@@ -224,15 +224,9 @@ Partial Class frmMain
         ' The focused row's current category text preselects the dialog.
         If lvMail.FocusedItem.SubItems.Count > i Then cats = lvMail.FocusedItem.SubItems.Item(i).Text
 
-        ' After a confirmed choice, the focused record is written directly. When lvMail.GetNativeMessageResult()
-        ' returns 1, the selection-wide update below is skipped.
-        If common_0.SelectCategory(Class5.dbmail_0, cats) Then
-            Class5.dbmail_0.SetPointer(lvMail.FocusedItem.Tag)
-            Class5.dbmail_0.SetField(DBMail.EMailFields.Categories, cats)
-            Class5.dbmail_0.Update(lvMail.FocusedItem.Tag, "", Nothing)
-            If lvMail.GetNativeMessageResult() = 1 Then Exit Sub
-        End If
-
+        ' The dialog gives names, as the category menu does; CategoryAdd stores their ids in the
+        ' selected rows, one or more.
+        common_0.SelectCategory(Class5.dbmail_0, cats)
         CategoryAdd(cats)
     End Sub
 

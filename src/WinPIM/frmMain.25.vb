@@ -6,7 +6,6 @@ Partial Friend Class frmMain
     Private m_sOFile As String
     Public m_bHasMBox As Boolean
     Private m_iAttIndex As Integer
-    Friend WithEvents btnPreview As Divelements.SandRibbon.Button
     Friend WithEvents mnuShowLinkedItems As Divelements.SandRibbon.MenuItem
     Friend WithEvents mnuTodayDays As Divelements.SandRibbon.MenuItem
     Friend WithEvents mnuShowNoDueTasks As Divelements.SandRibbon.MenuItem
@@ -45,7 +44,7 @@ Partial Friend Class frmMain
     Private Sub mMailProp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mMailProp.Click
         Dim frmNewMail As New frmMailProp
         ' The preview view with the preview button checked reads the body from the bound file.
-        If Class5.short_116 = 13 And btnPreview.Checked = True Then
+        If Class5.short_116 = 13 And Button_47.Checked = True Then
             frmNewMail.mstrInfo = Class5.common_0.GetFileContent(Class5.dbmail_0.BindFile, False)
         Else
             If Class5.short_116 <> 13 Then
