@@ -149,6 +149,22 @@ Public Class ProgramJobsTests
             Assert.True(main.NotifyIcon_0.Visible)
             Assert.False(main.ShowInTaskbar)
             Assert.True(inTray.GetValue(main))
+            ' The Resize that follows (Mono makes the window anew for ShowInTaskbar) leaves it there.
+            ProgramSession.Invoke(main, "frmMain_Resize", main, EventArgs.Empty)
+            Assert.True(inTray.GetValue(main))
+            ' Load raised again (by Mono, as the window made anew shows from the tray) starts nothing:
+            ' a login window that opens is counted and closed.
+            Dim logins As Integer
+            Dim closer As New Timer With {.Interval = 200, .Enabled = True}
+            AddHandler closer.Tick, Sub()
+                                        For Each login As frmLogin In Application.OpenForms.OfType(Of frmLogin)().ToArray()
+                                            logins += 1
+                                            login.Close()
+                                        Next
+                                    End Sub
+            ProgramSession.Invoke(main, "frmMain_Load", main, EventArgs.Empty)
+            closer.Dispose()
+            Assert.Equal(0, logins)
 
             ' Closed, the window minimises and keeps its reading pane (unless a test closed it).
             Dim pane As ItemWindow = Class5.dbcontact_0.BindPanel

@@ -190,10 +190,10 @@ Partial Friend Class frmMain
     ''' </summary>
     Private Sub frmMain_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
         If Class5.string_29 = "" Then Exit Sub
-        If g_bInTray Then
+        If g_bInTray AndAlso sender Is mTrayOpen Then
             g_bInTray = False
-            Me.Show()
             Me.WindowState = FormWindowState.Normal
+            Me.Show()
             Me.ShowInTaskbar = True
             NotifyIcon_0.Visible = False
             Me.Activate()
@@ -201,11 +201,9 @@ Partial Friend Class frmMain
             If sender Is mTrayOpen Then
                 Me.WindowState = FormWindowState.Normal
             ElseIf CBool(Class5.smethod_86("Setting", "ToTray", 0)) Then
-                ' First: Mono makes the window again for it, which resizes it (back from the tray
-                ' once g_bInTray is set).
-                Me.ShowInTaskbar = False
                 g_bInTray = True
                 NotifyIcon_0.Visible = True
+                Me.ShowInTaskbar = False
                 Me.Hide()
             End If
         End If

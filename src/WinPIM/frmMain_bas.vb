@@ -304,6 +304,9 @@ Partial Friend Class frmMain
 
 
     Private Sub frmMain_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        ' Mono raises Load again when the window shows after its handle was made anew (ShowInTaskbar
+        ' in and out of the tray); the start runs once.
+        If Class5.bool_15 Then Exit Sub
         If method_46() Then
             method_9(False)
             ' The key filter is registered only when method_46 returns True.
