@@ -94,10 +94,25 @@ Public Class ProgramJobsTests
         If Class5.string_6 = "" Then Class5.string_6 = "enu"
         ProgramSession.Invoke(main, "method_15", CShort(1))
         Dim node As String = main.tvTreeView.SelectedNode.Name
+        ' The reading pane on the card of a contact of this folder.
+        Dim pane As ItemWindow = Class5.dbcontact_0.BindPanel
+        Class5.dbcontact_0.BindWindowsChangeView(3)
+        Class5.dbcontact_0.ShowInBindWindow(AddContact(DBContact.ContactFields.FullName, "Pane Pia"), Nothing)
+        Dim card As Control = pane.Controls.OfType(Of TabControl)().Single().TabPages(3).Controls(0)
+        Assert.StartsWith("Pane Pia", card.Text)
         Try
             LogOffAndOn(main, ProgramSession.Folder, other, "pw2")
             Assert.Equal(other, Class5.string_4)
             Assert.Equal("", Class5.smethod_86("Contact", "SelectedNodeKey", ""))
+            ' Another data folder, new (its first user): the pane shows nothing of the folder before.
+            Dim folder As String = Path.Combine(Path.GetTempPath(), "pim" & Guid.NewGuid().ToString("N")) & "/"
+            Directory.CreateDirectory(folder)
+            Dim users As New DBDirect With {.DataFolder = folder}
+            users.CreateUser("eve", 5 * 256 + 255, "e1", False, "")
+            users.CloseDB()
+            LogOffAndOn(main, folder, "eve", "e1")
+            Assert.Equal(0, pane.ID)
+            Assert.Equal("", card.Text.Trim())
         Finally
             LogOffAndOn(main, ProgramSession.Folder, ProgramSession.User, ProgramSession.Password)
         End Try

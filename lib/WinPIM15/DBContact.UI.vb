@@ -153,6 +153,7 @@ Namespace WinPIM15
         Public Sub BindWindowsChangeView(ByVal view As Integer)
             If view < 0 Then
                 BindPanel.Open(0)
+                ShowCard()
             ElseIf view < BindPanel.Pages.TabCount Then
                 BindPanel.Pages.SelectedIndex = view
             End If

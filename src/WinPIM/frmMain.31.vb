@@ -238,10 +238,9 @@ Partial Friend Class frmMain
 
         UpdateTitle()
         nodex.EnsureVisible()
-        If lvListView.Items.Count > 0 Then
-            If lvListView.FocusedItem Is Nothing Then Class5.smethod_95(lvListView, 0)
-            ShowItemPreview(lvListView.FocusedItem)
-        End If
+        If lvListView.Items.Count > 0 AndAlso lvListView.FocusedItem Is Nothing Then Class5.smethod_95(lvListView, 0)
+        ' An empty folder empties the reading pane.
+        BackSeachToComm()
     End Sub
 
     ''' <summary>
