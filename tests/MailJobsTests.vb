@@ -1,3 +1,4 @@
+Imports System.Security.Cryptography.X509Certificates
 Imports System.Text
 Imports System.Windows.Forms
 Imports WinPIM
@@ -126,6 +127,37 @@ Public Class MailJobsTests
         ShowFolder(main, "inbox")
         Assert.Contains(main.lvMail.Items.Cast(Of ListViewItem)(), Function(i) CStr(i.Tag) = id)
     End Sub
+
+    <Fact>
+    Public Sub Job11_Pop3sAccountAsksOnceAboutTheServerCertificateOnTheWindowThreadAndReceivesAfterOk()
+        Dim main As frmMain = Mail()
+        Account(1, "test@localhost", False)
+        Dim subject As String = "Secure " & Guid.NewGuid().ToString("N")
+        SendToServer(main, subject)
+        Class5.smethod_87("MailAccount1", "POPSSL", "1")
+        Class5.smethod_87("MailAccount1", "POPPort", "10995")
+        ' The server's self-signed certificate not trusted yet, as on a first run (OK puts it among the trusted roots).
+        Dim roots As New X509Store(StoreName.Root, StoreLocation.CurrentUser)
+        roots.Open(OpenFlags.ReadWrite)
+        roots.RemoveRange(roots.Certificates.Find(X509FindType.FindBySubjectDistinguishedName, "CN=localhost", False))
+        roots.Close()
+        ' The question answered OK where it must be shown, on the window thread.
+        Dim asked As Integer
+        Dim answer As New Timer With {.Interval = 100}
+        AddHandler answer.Tick, Sub()
+                                    Dim dialog As Form = Application.OpenForms.OfType(Of CertificateDialog)().FirstOrDefault(Function(f) f.Visible And Not f.InvokeRequired)
+                                    If dialog Is Nothing Then Exit Sub
+                                    asked += 1
+                                    CType(dialog.AcceptButton, Button).PerformClick()
+                                End Sub
+        answer.Start()
+        SendReceive(main, "MenuItem_30_Activate")
+        SendReceive(main, "MenuItem_30_Activate")
+        answer.Stop()
+        Assert.Equal(1, asked)
+        Assert.Equal(CStr(Class5.dbmail_0.GetMailFolderPointer(DBMail.MailFolder.Inbox)), Class5.dbmail_0.Query("select Parent from main where Subject='" & subject & "' and Account='test@localhost' and Parent<>" & Class5.dbmail_0.GetMailFolderPointer(DBMail.MailFolder.Sent)))
+    End Sub
+
     <Fact>
     Public Sub Job10_MailIsMarkedReadAndUnreadFilteredByItsStateGivenACategoryAndDeletedFromTheList()
         Dim main As frmMain = Mail()

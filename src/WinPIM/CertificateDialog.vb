@@ -41,8 +41,7 @@ Friend Class CertificateDialog
     End Sub
 
     Private Sub CertificateDialog_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.VisibleChanged
-        ' The caller shows and hides the form once before it sets the fields, so they are read
-        ' each time it becomes visible.
+        ' The caller sets the fields before it shows the form; they are read when it becomes visible.
         If Not Visible Then Exit Sub
         txtInfo.Text = sMessageText & vbCrLf & "Issued to: " & sCommon & vbCrLf & "Subject: " & sSubject & vbCrLf & _
             "Issued by: " & sSigner & vbCrLf & "Valid from " & sFrom & " to " & sUntil

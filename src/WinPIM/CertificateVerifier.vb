@@ -16,10 +16,17 @@ Friend Class CertificateVerifier
     ''' </summary>
     Private Shared ReadOnly SeenCertificatesh As New Hashtable()
 
+    ''' <summary>The window whose thread asks the question: Rebex calls Verify on the thread that
+    ''' connects, where no window can be answered.</summary>
+    Friend Owner As Control
+
     Public Function Verify(ByVal socket As TlsSocket, ByVal commonName As String, _
     ByVal certificateChain As CertificateChain) As TlsCertificateAcceptance _
     Implements ICertificateVerifier.Verify
 
+        If Owner IsNot Nothing AndAlso Owner.InvokeRequired Then
+            Return CType(Owner.Invoke(New Func(Of TlsSocket, String, CertificateChain, TlsCertificateAcceptance)(AddressOf Verify), socket, commonName, certificateChain), TlsCertificateAcceptance)
+        End If
 
         Dim result As ValidationResult = certificateChain.Validate(commonName, ValidationOptions.None)
 
@@ -98,10 +105,8 @@ Friend Class CertificateVerifier
 
             If Not SeenCertificatesh.Contains(certHash) Then
                 Dim certDialog As CertificateDialog = New CertificateDialog()
-                ' Showing and hiding the dialog makes it load before the fields below are set and
-                ' it is shown modally.
-                certDialog.Show()
-                certDialog.Hide()
+                ' The dialog reads the fields below when it is shown (a form shown and hidden
+                ' before ShowDialog stays disabled under Mono).
                 certDialog.sMessageText = sb.ToString()
                 certDialog.sCommon = user_certificate.GetCommonName()
                 certDialog.sSubject = user_certificate.GetSubjectName()

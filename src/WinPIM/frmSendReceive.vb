@@ -345,7 +345,7 @@ Partial Friend Class frmSendReceive
 				SMTPS.Connect(sServer, CInt(GetSetting("MailAccount" & iAccount, "SMTPPort", "25")))
 			Else
 				Dim oTls As New TlsParameters
-				oTls.CertificateVerifier = New CertificateVerifier
+				oTls.CertificateVerifier = New CertificateVerifier With {.Owner = Me}
 				SMTPS.Connect(sServer, CInt(GetSetting("MailAccount" & iAccount, "SMTPPort", "465")), oTls, SmtpSecurity.Secure)
 			End If
 			If GetSetting("MailAccount" & iAccount, "PWD", "") <> "" AndAlso Not LoginAccount(iAccount, SMTPS) Then bSentError = True
@@ -457,7 +457,7 @@ Partial Friend Class frmSendReceive
 				Dim oTls As New TlsParameters
 				oTls.Version = TlsVersion.Any
 				oTls.AllowedSuites = TlsCipherSuite.All
-				oTls.CertificateVerifier = New CertificateVerifier
+				oTls.CertificateVerifier = New CertificateVerifier With {.Owner = Me}
 				.Connect(GetSetting("MailAccount" & iAccount, "POP3", ""), CInt(GetSetting("MailAccount" & iAccount, "POPPort", "110")), oTls, oSecurity)
 			End If
 
