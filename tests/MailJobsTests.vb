@@ -297,6 +297,24 @@ Public Class MailJobsTests
         Assert.Contains(name, ServerState(2, seen))
         Class5.smethod_87("MailAccount2", "Deleted", "1")
     End Sub
+
+    <Fact>
+    Public Sub Job13_ImapSyncRefusedByTheServerListsNoMailToFetchNotThoseOfTheSyncBefore()
+        Dim main As frmMain = Mail()
+        Account(1, "test@localhost", False)
+        Account(2, "imap@localhost", True)
+        Account(3, "imapwrong@localhost", True)
+        Class5.smethod_87("MailAccount3", "PWD", Class5.StringEncode("bad"))
+        SendToServer(main, "Listed " & Guid.NewGuid().ToString("N"))
+        ' As the receive runs one account's folder after another: the first lists the new mail, the refused one lists none.
+        Dim sync As New ImapMailSync
+        Assert.True(sync.SyncMessages("INBOX", 2, Class5.dbmail_0.GetFolderId("INBOX", "", 2), True))
+        Assert.NotEqual("", sync.GetEntries())
+        Assert.False(sync.SyncMessages("", 3, 0, True))
+        Assert.Equal("", sync.GetEntries())
+        Class5.smethod_87("MailAccount2", "Deleted", "1")
+        Class5.smethod_87("MailAccount3", "Deleted", "1")
+    End Sub
     ' Sends mails with these subjects from account 1 to its own mailbox (new mail, then the send menu item).
     Private Shared Sub SendToServer(ByVal main As frmMain, ByVal ParamArray subjects() As String)
         For Each subject As String In subjects

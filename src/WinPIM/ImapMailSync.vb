@@ -192,6 +192,8 @@ Class ImapMailSync
         Dim lUnReadTemp As String
 
         lIMAP_iAccount_Last = iParentKey
+        ' A sync that cannot log in lists no entries (not those of the sync before it).
+        sbHdrCached = New StringBuilder
         If Not EnsureConnected(sFolder) Then Exit Function
 
         On Error Resume Next
@@ -218,7 +220,6 @@ Class ImapMailSync
         sUniqueIDs_Server = ""
         sbServerUIDs = New StringBuilder
         bDock_HdrCached = bHdrCachedOnly
-        sbHdrCached = New StringBuilder
 
         sSR_SenderName = ""
         iLastReport = 0
