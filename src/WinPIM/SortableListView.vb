@@ -91,6 +91,11 @@ Partial Public Class SortableListView
     Me.OwnerDraw = True
   End Sub
 
+  Private Sub SortableListView_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.VisibleChanged
+    ' Mono draws the header of columns added while the list was hidden only after a redraw.
+    If Me.Visible Then Me.BeginUpdate() : Me.EndUpdate()
+  End Sub
+
   Private Sub SortableListView_ColumnClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ColumnClickEventArgs) Handles Me.ColumnClick
     ' Header sorting works only in virtual mode, where rows come from itemList.
     If Not Me.VirtualMode Then
