@@ -310,7 +310,13 @@ Public Class MailJobsTests
         Dim sync As New ImapMailSync
         Assert.True(sync.SyncMessages("INBOX", 2, Class5.dbmail_0.GetFolderId("INBOX", "", 2), True))
         Assert.NotEqual("", sync.GetEntries())
-        Assert.False(sync.SyncMessages("", 3, 0, True))
+        Dim told As Boolean
+        ProgramSession.Answer(Sub() Assert.False(sync.SyncMessages("", 3, 0, True)),
+                              Sub(box)
+                                  told = True
+                                  box.Close()
+                              End Sub)
+        Assert.True(told, "the refused login is told")
         Assert.Equal("", sync.GetEntries())
         Class5.smethod_87("MailAccount2", "Deleted", "1")
         Class5.smethod_87("MailAccount3", "Deleted", "1")

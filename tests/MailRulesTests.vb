@@ -99,7 +99,14 @@ Public Class MailRulesTests
             filter.Nodes.Add("MailAllAccounts", "").Nodes.Add("MailServerann@example.org", "", "CHECK_0")
             Assert.Equal("", mails.GetAllAccountsAddress(filter, True, False, "inbox"))
         End Using
-        Assert.False(DBMail.IMAPLogin(New Rebex.Net.Imap, 3))
+        ' A server that refuses the connection is told in a message.
+        Dim told As Boolean
+        ProgramSession.Answer(Sub() Assert.False(DBMail.IMAPLogin(New Rebex.Net.Imap, 3)),
+                              Sub(box)
+                                  told = True
+                                  box.Close()
+                              End Sub)
+        Assert.True(told)
         Assert.False(DBMail.IMAPLogin(New Rebex.Net.Imap, 1))
         mails.CloseDB()
         contacts.CloseDB()

@@ -115,7 +115,7 @@ Namespace WinPIM15
 
         ''' <summary>
         ''' Connects the IMAP client to the server of an account and logs in with its login and
-        ''' password; False when that fails.
+        ''' password; False, with the server's message, when that fails.
         ''' </summary>
         Public Shared Function IMAPLogin(ByVal client As Rebex.Net.Imap, ByVal account As Integer) As Boolean
             Dim host As String = AccountValue(account, "POP3")
@@ -134,7 +134,9 @@ Namespace WinPIM15
                 End If
                 client.Login(user, cSyncNet.DecodePassword(AccountValue(account, "PWD")))
                 Return client.State = Rebex.Net.ImapState.Authenticated
-            Catch
+            Catch ex As Exception
+                ' The server's answer is shown, as the send and receive window's own logins show it.
+                MsgBox(ex.Message, MsgBoxStyle.Exclamation)
                 Return False
             End Try
         End Function
@@ -152,10 +154,7 @@ Namespace WinPIM15
         Public Sub IMAPFolders(ByVal account As Integer)
             Dim folders As New List(Of String)
             Dim client As New Rebex.Net.Imap
-            If Not IMAPLogin(client, account) Then
-                MsgBox(AccountValue(account, "POP3"), MsgBoxStyle.Exclamation)
-                Return
-            End If
+            If Not IMAPLogin(client, account) Then Return
             For Each folder As Rebex.Net.ImapFolder In client.GetFolderList()
                 folders.Add(folder.Name)
             Next
