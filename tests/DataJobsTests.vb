@@ -340,17 +340,13 @@ Public Class DataJobsTests
                 w.lstAction.SelectedIndex = Enumerable.Range(0, w.lstAction.Items.Count).First(Function(i) VB6.GetItemData(w.lstAction, i) = import(1))
                 ProgramSession.Invoke(w, "cmdNext_Click", w.cmdNext, EventArgs.Empty)
                 Assert.True(w.txtFileName.ReadOnly)
-                ' The dialog, once open, is closed by a timer (it is modal).
-                Dim before As List(Of Form) = Application.OpenForms.Cast(Of Form)().ToList()
+                ' The dialog, once open, is closed (it is modal).
                 Dim opened As Boolean
-                Using closer As New Timer With {.Interval = 200}
-                    AddHandler closer.Tick, Sub()
-                                                Dim dialog As Form = Application.OpenForms.Cast(Of Form)().Except(before).FirstOrDefault()
-                                                If dialog IsNot Nothing Then opened = True : dialog.Close()
-                                            End Sub
-                    closer.Start()
-                    ProgramSession.Invoke(w, "cmdBrowse_Click", w.cmdBrowse, EventArgs.Empty)
-                End Using
+                ProgramSession.Answer(Sub() ProgramSession.Invoke(w, "cmdBrowse_Click", w.cmdBrowse, EventArgs.Empty),
+                                      Sub(dialog)
+                                          opened = True
+                                          dialog.Close()
+                                      End Sub)
                 w.Close()
                 Assert.True(opened, "file dialog of " & import(1))
             Next
