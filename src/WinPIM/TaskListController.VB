@@ -1717,12 +1717,13 @@ nextemail:
             LoadParentKeys()
             RefreshTasks(where)
             ' The flagged mails and contacts (TaskTag) are listed after the tasks.
-            For Each id As String In Split(Class5.dbmail_0.Query("select ROWID from main where length(DeletedTime)=0 and Type<>9 and TaskTag>0"), vbNullChar)
+            Dim flagged As String = "select ROWID from main where length(DeletedTime)=0 and Type<>9 and TaskTag>0"
+            For Each id As String In Split(Class5.dbmail_0.Query(flagged), vbNullChar)
                 If id = "" Then Continue For
                 Class5.class9_0.LoadChildren(CInt(id))
                 AddItemToList(AddMailItem(CInt(id)))
             Next
-            For Each id As String In Split(Class5.dbcontact_0.Query("select ROWID from main where length(DeletedTime)=0 and Type<>9 and TaskTag>0"), vbNullChar)
+            For Each id As String In Split(Class5.dbcontact_0.Query(flagged), vbNullChar)
                 If id = "" Then Continue For
                 Class5.class12_0.SelectTask(CInt(id))
                 AddItemToList(AddContactItem(CInt(id)))
