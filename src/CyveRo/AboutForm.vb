@@ -37,8 +37,6 @@ Friend Class AboutForm
 		
 		Me.Close()
 		
-		AppState.MhtBuilder.PlaySound(CyveRo16.Common.YQSound.None, 4)
-		
 	End Sub
 	
 	Private Sub cmdSysInfo_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdSysInfo.Click
@@ -129,19 +127,13 @@ SysInfoErr:
 
     Private Sub hlblEMail_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles hlblEMail.Click
 
-        Call AppState.WWWShell("Support <support@vendor.example>", 1)
-
     End Sub
 
     Private Sub hlblWeb_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles hlblWeb.Click
 
-        Call AppState.WWWShell("www.vendor.example", 2)
-
     End Sub
 
     Private Sub HyperLabel1_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles HyperLabel1.Click
-
-        Call AppState.WWWShell("www.vendor-net.example", 2)
 
     End Sub
 
