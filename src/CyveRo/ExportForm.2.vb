@@ -33,7 +33,7 @@ Partial Friend Class ExportForm
 
         '폴더 체크
         '화면 첫화면
-        strFile = AppState.CheckFolder(Me.txtFileName.Text) & "m" & Support.Format(d, "yyyymm") & ".htm"
+        strFile = AppState.CheckFolder(Path.GetDirectoryName(Me.txtFileName.Text)) & "m" & Support.Format(d, "yyyymm") & ".htm"
         '상세일정화면
         strHtml = "d" & Support.Format(d, "yyyymm") & ".htm"
 
@@ -66,9 +66,11 @@ Partial Friend Class ExportForm
         AppendLine(sb, "  <tr align=center bgcolor=#ffffff>")
 
         Dim Red As Short = 15
-        For i = 1 To 7
-            AppendLine(sb, "     <td width=30 height=22><b>" & AppState.DayStr(i, True, Me.CreateGraphics, Me.Font, Red) & "</b></td>")
-        Next i
+        Using g As System.Drawing.Graphics = Me.CreateGraphics()
+            For i = 1 To 7
+                AppendLine(sb, "     <td width=30 height=22><b>" & AppState.DayStr(i, True, g, Me.Font, Red) & "</b></td>")
+            Next i
+        End Using
         AppendLine(sb, "  </tr>")
 
         '특정월 마지막 날짜 구하기
@@ -131,7 +133,7 @@ Partial Friend Class ExportForm
         File.WriteAllText(strFile, sb.ToString())
 
         '상세일정화면
-        strHtml = AppState.CheckFolder(Me.txtFileName.Text) & strHtml
+        strHtml = AppState.CheckFolder(Path.GetDirectoryName(Me.txtFileName.Text)) & strHtml
 
         sb = New StringBuilder()
         WriteHtmlHeader(sb, "", False)
@@ -221,7 +223,7 @@ Continue_J:
         arrTmp = Split(RecList, " ")
 
         '파일생성
-        strHtml = AppState.CheckFolder(Me.txtFileName.Text) & "contacts.htm"
+        strHtml = AppState.CheckFolder(Path.GetDirectoryName(Me.txtFileName.Text)) & "contacts.htm"
 
         Dim sb As New StringBuilder()
 
