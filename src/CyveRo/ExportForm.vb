@@ -155,6 +155,7 @@ Partial Friend Class ExportForm
         If IsNumeric(tagName.Substring(0, 1)) Then
             tagName = "_" & tagName
         End If
+        tagName = System.Xml.XmlConvert.EncodeLocalName(tagName)
 
     End Sub
 
@@ -234,7 +235,7 @@ Partial Friend Class ExportForm
         AppendLine(sb, "</body>")
         AppendLine(sb, "</html>")
 
-        System.IO.File.WriteAllText(AppState.AddNetSlash(txtFileName.Text) & "header.htm", sb.ToString)
+        System.IO.File.WriteAllText(AppState.AddNetSlash(System.IO.Path.GetDirectoryName(txtFileName.Text)) & "header.htm", sb.ToString)
 
         sb = New System.Text.StringBuilder
         Call WriteHtmlHeader(sb, "", False)
@@ -249,12 +250,12 @@ Partial Friend Class ExportForm
         AppendLine(sb, "</body>")
         AppendLine(sb, "</html>")
 
-        System.IO.File.WriteAllText(AppState.AddNetSlash(txtFileName.Text) & "footer.htm", sb.ToString)
+        System.IO.File.WriteAllText(AppState.AddNetSlash(System.IO.Path.GetDirectoryName(txtFileName.Text)) & "footer.htm", sb.ToString)
 
         ' The count is inclusive: equal start and end dates give 1, and dates ten days apart give
         ' 11.
         Dim DayCount As Short = CShort(ToDate.ToOADate - FromDate.ToOADate + 1)
-        pbProgressBar.Maximum = DayCount
+        pbProgressBar.Maximum = Math.Max(DayCount, 0)
 
         ' After the loop this value is trimmed and written to the contacts page.
         Dim strRecList As String = " "
