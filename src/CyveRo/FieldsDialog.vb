@@ -124,8 +124,8 @@ Friend Class FieldsDialog
                 For j = 0 To UBound(fields)
                     For i = 0 To SourceList.Items.Count - 1
                         ' With Option Strict Off, the Short tag is compared loosely with the
-                        ' string taken from the setting.
-                        If SourceList.Items.Item(i).Tag = fields(j) Then
+                        ' numeric value of the string taken from the setting.
+                        If SourceList.Items.Item(i).Tag = Val(fields(j)) Then
                             Me.SourceList.Items.Item(i).Checked = True
                             Me.MoveItems(Me.SourceList, Me.TargetList, 0)
                             Exit For
@@ -153,7 +153,7 @@ Friend Class FieldsDialog
                 fields = Split(fieldText, ",")
                 For j = 0 To UBound(fields)
                     For i = 0 To SourceList.Items.Count - 1
-                        If SourceList.Items.Item(i).Tag = fields(j) Then
+                        If SourceList.Items.Item(i).Tag = Val(fields(j)) Then
                             Me.SourceList.Items.Item(i).Checked = True
                             Me.MoveItems(Me.SourceList, Me.TargetList, 0)
                             Exit For
