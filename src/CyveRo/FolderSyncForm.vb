@@ -61,7 +61,9 @@ NextFolder:
 			For itemIndex = 1 To cboPath.Items.Count
 				' Get size of text
 				Dim w As Integer
-				w = CreateGraphics.MeasureString(GetItemString(cboPath, itemIndex - 1), Font).Width
+				Using g As System.Drawing.Graphics = CreateGraphics()
+					w = g.MeasureString(GetItemString(cboPath, itemIndex - 1), Font).Width
+				End Using
 				' Get maximum width found.
 				If w > maxWidth Then
 					maxWidth = w
@@ -153,6 +155,7 @@ NextFolder:
 		Dim oDb As DBDirect
 		oDb = New DBDirect
 		
+		cboUser.Items.Clear()
 		oDb.OpenDB(txtpath & "contacts.wpx")
 		Call FillUserCombo(oDb.GetUsersList, cboUser)
 		If cboUser.Items.Count = 1 Then
