@@ -160,7 +160,7 @@ Namespace CyveRo
             Dim ks As String = AppState.ReadSetting("Contact", "SelectedNodeKey", "")
             ' The saved key is used only when it is non-empty and still found in the tree.
             ' Otherwise the root contacts folder is selected.
-            If tvTreeView.Nodes.Find(ks, True).Length And (ks <> "") Then
+            If (ks <> "") AndAlso tvTreeView.Nodes.Find(ks, True).Length > 0 Then
                 tvTreeView.SelectedNode = tvTreeView.Nodes.Find(ks, True)(0)
             Else
                 tvTreeView.SelectedNode = tvTreeView.Nodes("C_0")
