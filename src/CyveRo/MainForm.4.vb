@@ -125,7 +125,7 @@ Partial Friend Class MainForm
     ''' </summary>
     Private Function CountBitmapColumns(lf As Integer) As Integer
 
-        Me.MainRibbon.CreateGraphics()
+        Me.MainRibbon.CreateGraphics().Dispose()
         Dim oBM As New Bitmap(Me.MainRibbon.Width, Me.MainRibbon.Height)
         Me.MainRibbon.DrawToBitmap(oBM, New Rectangle(0, 0, Me.MainRibbon.Width, Me.MainRibbon.Height))
         ' The middle row of the first stored rectangle; for example, Top 20 and Height 24 give row
@@ -264,8 +264,13 @@ Partial Friend Class MainForm
         strSaveTmp = Replace(strSaveTmp, e.Node.Text & ",,", tmpUserInput & ",,", 1, 1, vbBinaryCompare)
 
         Dim strRegTmp As String = ReadSetting(g_strSearchData_Filter, "SearchGroup", "")
-        strRegTmp = Replace(strRegTmp, e.Node.Tag, strSaveTmp, 1, -1, vbBinaryCompare)
+        Dim groups As String() = Split(strRegTmp, ";;")
+        For index As Integer = 0 To groups.Length - 1
+            If groups(index) = e.Node.Tag Then groups(index) = strSaveTmp : Exit For
+        Next
+        strRegTmp = Join(groups, ";;")
         WriteSetting(g_strSearchData_Filter, "SearchGroup", strRegTmp)
+        e.Node.Tag = strSaveTmp
     End Sub
 
     ''' <summary>
@@ -458,7 +463,7 @@ Done1:
         If e.Button = Windows.Forms.MouseButtons.Right Then
             Dim tnTmp As TreeNode = Me.tvInfo.HitTest(e.Location).Node
             If tnTmp Is Nothing = False Then
-                If Me.tvInfo.SelectedNode.Name = tnTmp.Name Then
+                If Me.tvInfo.SelectedNode IsNot Nothing AndAlso Me.tvInfo.SelectedNode.Name = tnTmp.Name Then
                 Else
                     tvInfo.SelectedNode = tnTmp
                 End If
