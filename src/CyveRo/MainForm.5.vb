@@ -171,7 +171,9 @@ Partial Friend Class MainForm
         Dim xMailPage As String = MhtBuilder.GetFileContent(xPage, False)
         xMailPage = Replace(xMailPage, "<FONTNAME>", Me.Font.Name)
         Dim dpix As Integer
-        dpix = CInt(Me.CreateGraphics.DpiX)
+        Using xGraphics As Graphics = Me.CreateGraphics
+            dpix = CInt(xGraphics.DpiX)
+        End Using
         ' Converts the point size to pixels, e.g. 9 pt at 96 dpi gives 12 px.
         Dim sw As Integer = CShort(MyReg("Setting", "FontSize", GetMyString(1001))) * dpix / 72
         xMailPage = Replace(xMailPage, "<FONTSIZE>", CStr(sw))
@@ -239,10 +241,11 @@ Partial Friend Class MainForm
                             If xNode.Attributes("lang").Value <> xXmlLang Then Continue For
                             If Not xNode.Attributes("winver") Is Nothing Then
                                 Dim xVer As String = xNode.Attributes("winver").Value
-                                ' The winver value and the OS "major.minor" are compared as
-                                ' strings; a Document is included only when its winver is not
+                                ' The winver value and the OS major and minor are compared as
+                                ' numbers; a Document is included only when its winver is not
                                 ' below the running version.
-                                If xVer >= System.Environment.OSVersion.Version.Major & "." & System.Environment.OSVersion.Version.Minor Then
+                                Dim xVerParts() As String = Split(xVer & ".0", ".")
+                                If Val(xVerParts(0)) > System.Environment.OSVersion.Version.Major Or (Val(xVerParts(0)) = System.Environment.OSVersion.Version.Major And Val(xVerParts(1)) >= System.Environment.OSVersion.Version.Minor) Then
                                     xFieldValue &= xNode.InnerXml
                                 End If
                             Else
@@ -255,6 +258,7 @@ Partial Friend Class MainForm
                     End Try
                     xNewRow = Replace(xOldFieldName, "<field_value>", xFieldValue)
                 Case Else
+                    xNewRow = ""
             End Select
             xPage = Replace(xPage, xOldFieldName, xNewRow)
             If xNewRow <> "" Then
