@@ -343,7 +343,9 @@ Partial Friend Class MainForm
                         Repl = Replace(Repl, vbLf, " ")
 
 
-                        If CreateGraphics().MeasureString(Repl, lvsub.Font).Width > lvsub.Bounds.Width - 2 Then Title = lvsub.Text
+                        Using g As System.Drawing.Graphics = CreateGraphics()
+                            If g.MeasureString(Repl, lvsub.Font).Width > lvsub.Bounds.Width - 2 Then Title = lvsub.Text
+                        End Using
                     End If
                     ' A name beginning with ChrW(1) suppresses the tooltip.
                     If Title Like ChrW(1) & "*" Then Title = ""
