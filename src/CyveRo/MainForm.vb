@@ -492,7 +492,7 @@ Partial Friend Class MainForm
         If Not (key = Keys.None Or key > 255) Then
             Dim nCharCode As Keys
             '调用KeyDown事件
-            If Me.CalendarCanvas.Visible And Not (m.Msg = 256) AndAlso Me.MainSplitter.ActiveControl IsNot Nothing Then
+            If Me.CalendarCanvas.Visible AndAlso m.Msg = 256 AndAlso Me.MainSplitter.ActiveControl IsNot Nothing Then
                 Select Case key
                     Case (Keys.PageUp), (Keys.PageDown), (Keys.End), (Keys.Home), (Keys.Left), (Keys.Up), (Keys.Right), (Keys.Down)
                         If ContainsHandle(m.HWnd, Me) = True And Me.MainSplitter.ActiveControl.Name = "PanelPreview" Then
@@ -516,7 +516,7 @@ Partial Friend Class MainForm
                 End Select
             End If
 
-            If Me.CheckToggleButton.Checked Then
+            If Me.CheckToggleButton.Checked AndAlso (m.Msg = 256 Or m.Msg = 257) Then
                 nCharCode = key
                 Select Case nCharCode
                     Case (Keys.S)
@@ -527,7 +527,7 @@ Partial Friend Class MainForm
                             'True表示保存事件已经发生，阻止其他事件
                             Return True
                         End If
-                        _cachedFlag = False
+                        If m.Msg = 257 Then _cachedFlag = False
                     Case (Keys.ControlKey)
                         _cachedFlag = True
                     Case Else
