@@ -187,7 +187,7 @@ Partial Friend Class SearchForm
 
     End Sub
 
-    Private Sub OnOpenMapWorkClick(sender As Object, e As EventArgs) Handles mapCompanyMenuItem.DisplayStyleChanged
+    Private Sub OnOpenMapWorkClick(sender As Object, e As EventArgs) Handles mapCompanyMenuItem.Click
         AppState.ContactDb.OpenMap(_contact.GetField(DBContact.ContactFields.ContactWorkCity),
                                    _contact.GetField(DBContact.ContactFields.ContactWorkStreet),
                                    _contact.GetField(DBContact.ContactFields.ContactWorkDistrict),
