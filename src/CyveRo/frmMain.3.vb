@@ -173,7 +173,7 @@ Partial Friend Class frmMain
                     ' Subitem i+1 shows field code desc(i); existing subitems are reused so a
                     ' refresh updates in place.
                     For i = 0 To desc.Length - 1
-                        Dim value As String
+                        Dim value As String = ""
                         Dim dTime As DateTime = Nothing
                         histKey = Val(desc(i))
                         If histKey = 21 Then
