@@ -313,6 +313,11 @@ Partial Friend Class frmMain
         method_380()
     End Sub
     Private Sub method_380()
+        If Not solidBrush_0 Is Nothing Then solidBrush_0.Dispose()
+        If Not solidBrush_1 Is Nothing Then solidBrush_1.Dispose()
+        If Not solidBrush_2 Is Nothing Then solidBrush_2.Dispose()
+        If Not solidBrush_3 Is Nothing Then solidBrush_3.Dispose()
+        If Not pen_0 Is Nothing Then pen_0.Dispose()
         solidBrush_0 = New SolidBrush(RibbonManager_0.Renderer.ColorTable.PopupText)
         solidBrush_1 = New SolidBrush(RibbonManager_0.Renderer.ColorTable.HighlightColor)
         solidBrush_2 = New SolidBrush(RibbonManager_0.Renderer.ColorTable.ButtonGroupBackground)
@@ -343,6 +348,10 @@ Partial Friend Class frmMain
         Dim rect_0 As WindowPlacement
         Dim point_0 As CursorPosition
         GetCursorPos(point_0) '2013.12.20
+        If Class5.gclass0_0 Is Nothing Then
+            e.Cancel = True
+            Exit Sub
+        End If
         ' The cursor Y relative to the top of the list view.
         Dim y As Integer = Class5.gclass0_0.PointToClient(New Point(point_0.Columns, point_0.Rows)).Y
         Dim int_5 As Integer = Class5.SendMessageA_1(Class5.gclass0_0.Handle, &H101F, 0, 0) 'LVM_GETHEADER
@@ -483,6 +492,10 @@ Partial Friend Class frmMain
             treeNode_1.Remove()
             Dim treeNode_temp As TreeNode = treeNode_0.Nodes.Add(string_name, string_text, "FOLDER", "FOLDER")
             treeNode_temp.Tag = CStr(int_23)
+            Dim treeNode_children(treeNode_1.Nodes.Count - 1) As TreeNode
+            treeNode_1.Nodes.CopyTo(treeNode_children, 0)
+            treeNode_1.Nodes.Clear()
+            treeNode_temp.Nodes.AddRange(treeNode_children)
             treeNode_0.Expand()
         End If
     End Sub
