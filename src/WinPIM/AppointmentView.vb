@@ -41,7 +41,7 @@ Partial Friend Class AppointmentView
                 If contactField <> "" Then
                     contacts = Split(contactField, ",")
                     For iRef = 0 To contacts.Length - 1
-                        If InStr(attendeeIDs, contacts(iRef)) <> 0 Then Continue For
+                        If InStr("," & attendeeIDs & ",", "," & contacts(iRef) & ",") <> 0 Then Continue For
                         Class5.smethod_47(attendeeIDs, contacts(iRef), ",", False)
                     Next
                 End If
@@ -499,7 +499,7 @@ Partial Friend Class AppointmentView
     End Function
 
     Public Function HasCustomColor(Optional ByVal bNoDefault As Boolean = False) As Boolean
-        If GetAutoCategory(False) <> 0 Then
+        If GetAutoCategory(bNoDefault) <> 0 Then
             HasCustomColor = True
         Else
             HasCustomColor = Class5.dbappointment_0.GetBufferField(AppointmentFields.AppointmentFlag) <> Class5.string_4
