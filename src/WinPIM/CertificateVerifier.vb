@@ -34,7 +34,7 @@ Friend Class CertificateVerifier
             Dim sb As StringBuilder
             Dim status As ValidationStatus = result.Status
             Dim statuses As ValidationStatus() = DirectCast(System.Enum.GetValues(GetType(ValidationStatus)), ValidationStatus())
-            Dim no_root As Boolean = True
+            Dim no_root As Boolean = (certificateChain.RootCertificate Is Nothing)
             sb = New StringBuilder()
             For i As Integer = 0 To statuses.Length - 1
                 ' Each flag found is cleared so it produces only one message. A zero-valued member
@@ -59,7 +59,7 @@ Friend Class CertificateVerifier
                         Case ValidationStatus.RootNotTrusted
                             message = "Server certificate was issued by an untrusted authority."
                             If (certificateChain.RootCertificate IsNot Nothing) Then
-                                no_root = True
+                                no_root = False
                             End If
                             Exit Select
                         Case ValidationStatus.IncompleteChain
@@ -104,7 +104,7 @@ Friend Class CertificateVerifier
             End If
 
             If Not SeenCertificatesh.Contains(certHash) Then
-                Dim certDialog As CertificateDialog = New CertificateDialog()
+                Using certDialog As CertificateDialog = New CertificateDialog()
                 ' The dialog reads the fields below when it is shown (a form shown and hidden
                 ' before ShowDialog stays disabled under Mono).
                 certDialog.sMessageText = sb.ToString()
@@ -138,6 +138,7 @@ Friend Class CertificateVerifier
                     SeenCertificatesh.Add(certHash, user_certificate)
                     Return TlsCertificateAcceptance.Accept
                 End If
+                End Using
             Else
                 Return TlsCertificateAcceptance.Accept
             End If
