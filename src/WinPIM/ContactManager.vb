@@ -100,7 +100,7 @@ Friend Class ContactManager
             End If
         Next i
 
-        sql = sql & " end where rowid in (" & where1 & ")"
+        sql = sql & " else Maplist end where rowid in (" & where1 & ")"
         Class5.dbcontact_0.Execute(sql, True)
     End Sub
     ''' <summary>
@@ -695,7 +695,7 @@ Friend Class ContactManager
                 For i = 0 To CType(UBound(items), Short)
                     h = False
                     item = Split(items(i), Chr(1))
-                    d2 = CDate(item(3))
+                    d2 = If(item(3) <> "", CDate(item(3)), Nothing)
                     tag = CByte(item(4))
                     If d2 <> Nothing Then
                         d3 = d2.AddDays(Class5.class9_0.GetFlagDays(tag))
@@ -785,6 +785,16 @@ Friend Class ContactManager
             FillRecord(DateView, item)
 
             If xl_DateView.Contains("C_" & item(0)) Then
+                With DateView
+                    .Date = .Birthday
+                    If .Birthday <> Nothing And (CByte(item(4)) And &H2) = 0 Then
+                        Dim d3 As Date = .Birthday.AddDays(Class5.class9_0.GetFlagDays(CByte(item(4))))
+                        If .Birthday < Today Then .Birthday = Today
+                        If d3 < Today Then d3 = Today
+                        .Date = .Birthday
+                        If CBool(Class5.smethod_86("Calendar", "ShowInDue", 1)) And Class5.short_116 = &H7 Then .Date = d3
+                    End If
+                End With
                 xl_DateView.Remove("C_" & item(0))
             End If
 
@@ -926,7 +936,7 @@ Friend Class ContactManager
                 ' and its complement. The zero-padded 'mmdd' text sorts in date order.
                 If hz = "<>" Then
                     If optionValue = &H9 Then
-                        tmp = "Format$(Birthday,'mmdd') between '" & dayTo & "' and '" & dayFrom & "'"
+                        tmp = "Format$(Birthday,'mmdd') >'" & dayTo & "' and Format$(Birthday,'mmdd')<'" & dayFrom & "'"
                     Else
                         tmp = "Format$(Birthday,'mmdd') <'" & dayFrom & "' or Format$(Birthday,'mmdd')>'" & dayTo & "'"
 
@@ -1039,9 +1049,9 @@ Friend Class ContactManager
             End If
             For i = 0 To UBound(items)
                 ' i / 10 = i \ 10 holds only for multiples of ten, so the bar moves every tenth
-                ' row. With 25 rows, Maximum is 25, the values go 1, 2, 3, and the end sets 25.
+                ' row. With 25 rows, Maximum is 25, the values go 1, 11, 21, and the end sets 25.
                 If ((i / 10) = (i \ 10)) And (progress IsNot Nothing) Then
-                    progress.Value = i \ 10 + 1
+                    progress.Value = i + 1
                 End If
                 item = Split(items(i), Chr(1))
                 ' For a single file, the first row fixes filename as path, and one builder
@@ -1072,7 +1082,7 @@ Friend Class ContactManager
                 progress.Value = progress.Maximum
             End If
 
-            If singleFile Then
+            If singleFile And b IsNot Nothing Then
                 System.IO.File.WriteAllText(filename, b.ToString())
             End If
 
