@@ -104,7 +104,9 @@ Partial Friend Class ExportForm
             FileEncoding = AppState.MhtBuilder.detectTextEncoding(_currentFileName, detectedName, 10000, False)
 
             rs = New System.IO.StreamReader(_currentFileName, FileEncoding)
+            Try
             m_CsvReader = New CsvReader(rs, True)
+            m_CsvReader.DefaultParseErrorAction = ParseErrorAction.AdvanceToNextLine
 
             ' Reads the header row so that it is not returned as a record.
             m_CsvReader.GetFieldHeaders()
@@ -285,7 +287,7 @@ Partial Friend Class ExportForm
                                             ' TaskUIDs collects each parent UID once, quoted for
                                             ' the SQL IN list. Embedded quotes are doubled, so
                                             ' O'Hara becomes 'O''Hara'.
-                                            If InStr(TaskUIDs, ParentUID) <> 0 Then
+                                            If InStr("," & TaskUIDs & ",", ",'" & ParentUID.Replace("'", "''") & "',") <> 0 Then
 
                                             Else
                                                 AppState.AppendDelimited(TaskUIDs, "'" & ParentUID.Replace("'", "''") & "'", ",", False)
@@ -326,7 +328,7 @@ Partial Friend Class ExportForm
 
                         End With
                     End If
-                Catch ex As Microsoft.VisualBasic.FileIO.MalformedLineException
+                Catch ex As MalformedCsvException
                 End Try
 
             End While
@@ -396,7 +398,9 @@ CommitTasks:
                 End If
             End If
 
+            Finally
             rs.Close()
+            End Try
         Else
             Dim FileText As String = AppState.MhtBuilder.GetFileContent(_currentFileName, False)
             Dim FileBytes() As Byte = System.Text.Encoding.UTF8.GetBytes(FileText)
