@@ -251,8 +251,8 @@ cmdFileError:
 
     Private Sub OnInvertSelectionClick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
         Dim iLoop As Short
-        ' The loop starts at 1, so item 0 is never toggled.
-        For iLoop = 1 To ContactListView.Items.Count - 1
+        ' The loop starts at 0, so every item is toggled.
+        For iLoop = 0 To ContactListView.Items.Count - 1
             ContactListView.Items.Item((iLoop)).Checked = Not ContactListView.Items.Item((iLoop)).Checked
         Next iLoop
     End Sub
