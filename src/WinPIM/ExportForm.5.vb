@@ -61,8 +61,9 @@ Namespace WinPIM
                         ' gets its own .vcf named after its sanitised FullName.
                         _currentFileName = AppState.CombinePath(txtFileName.Text, AppState.SafeFileName(arrFields(0), " ") & ".vcf")
                     End If
-                    ' When ConfirmOverwrite returns False, this contact is not exported.
-                    If AppState.ConfirmOverwrite(_currentFileName) Then
+                    ' When ConfirmOverwrite returns False, this contact is not exported. In combined
+                    ' mode the prompt is shown once, and declining it ends the export.
+                    If (chkOne.CheckState = CheckState.Checked And sb IsNot Nothing) OrElse AppState.ConfirmOverwrite(_currentFileName) Then
                         ' And binds tighter than Or, so this reads (combined and no builder yet)
                         ' or separate. A combined export reuses one builder for all contacts,
                         ' while separate files get a fresh builder per contact.
@@ -74,11 +75,13 @@ Namespace WinPIM
                         ' is written once after the loop.
                         If chkOne.CheckState <> CheckState.Unchecked Then Continue For
                         File.WriteAllText(_currentFileName, sb.ToString)
+                    ElseIf chkOne.CheckState = CheckState.Checked Then
+                        Exit For
                     End If
                 Next
                 ' Fills the bar at the end, since the loop only steps it every tenth row.
                 pbProgressBar.Value = pbProgressBar.Maximum
-                If chkOne.CheckState = CheckState.Checked Then
+                If chkOne.CheckState = CheckState.Checked And sb IsNot Nothing Then
                     File.WriteAllText(_currentFileName, sb.ToString)
                 End If
             End If
@@ -133,6 +136,7 @@ Namespace WinPIM
 
             ' Populate mail account
             With cboAccount
+                .Items.Clear()
                 i = 1
                 ' Accounts are numbered from 1, and the scan stops at the first number whose Mail
                 ' setting is empty. A gap in numbering therefore hides later accounts.
@@ -150,6 +154,7 @@ Namespace WinPIM
 
             ' Populate imap
             With cboMailBox
+                .Items.Clear()
                 column = New Collection
                 AppState.Helper.GetAllNodes(My.Forms.MainForm.tvMail.Nodes, column)
                 For Each item In column
@@ -159,7 +164,7 @@ Namespace WinPIM
                         .Items.Add(New Compatibility.VB6.ListBoxItem(AppState.FolderDisplayName(item.Text), item.Tag))
                     End If
                 Next
-                .SelectedIndex = 0
+                If .Items.Count <> 0 Then .SelectedIndex = 0
             End With
         End Sub
 
@@ -442,6 +447,7 @@ Namespace WinPIM
                         EndDatePicker.DateValue = AppState.Helper.DateInSameMonth(My.Forms.MainForm.SelectedDate, -1)
 
                         With cboImport
+                            .Items.Clear()
                             .Items.Add(ResourceStrings.FormatString(21371, ResourceStrings.GetString(30114), "", ""))
                             .Items.Add(ResourceStrings.FormatString(21371, ResourceStrings.GetString(30115), "", ""))
                             ' Index 0 is the entry built from string 30114, which is preselected
