@@ -53,7 +53,7 @@ Public Class FolderSearchForm
         Dim objFileList As IO.FileInfo() = objWorkDir.GetFiles(pattern)
         Dim objFile As IO.FileInfo
         If objFileList.Length > 0 Then
-            Dim mSize As Integer
+            Dim mSize As Long
             ' Starts at Date.MinValue, so the first file always sets it.
             Dim mLastTime As Date
             For Each objFile In objFileList
