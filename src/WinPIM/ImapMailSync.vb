@@ -153,6 +153,9 @@ Class ImapMailSync
                 If (sIMAP_Account <> sAccountKey) Or (IMAPS.State <> ImapState.Authenticated) Then
                     If (IMAPS.State <> ImapState.Disconnected) And (sIMAP_Account = sAccountKey) Then
                         IMAPS.Abort()
+                        If Not DBMail.IMAPLogin(IMAPS, lIMAP_iAccount_Last) Then
+                            Exit Function
+                        End If
                     Else
                         If sIMAP_Account <> sAccountKey Then
                             IMAPS.Disconnect()
@@ -228,11 +231,13 @@ Class ImapMailSync
         Dim ic As New ImapMessageCollection
         Dim isTempNeeded As New ImapMessageSet
 
+        Err.Clear()
         If bDock_HdrCached Then
             ic = IMAPS.GetMessageList(CType(14, ImapListFields))
         Else
             ic = IMAPS.GetMessageList(CType(10, ImapListFields))
         End If
+        If Err.Number <> 0 Then Exit Function
 
         Dim i As Integer
         For i = 0 To ic.Count - 1
@@ -367,6 +372,7 @@ SyncMessagesExit:
 ModifyExists:
             If sbHdrCached.Length Then sbHdrCached.Append(vbTab)
             sbHdrCached.Append(imi.Length & vbTab & imi.UniqueId & vbTab & vEntry(0) & vbTab & imi.Flags.ToString)
+            Return True
         End If
 
     End Function
