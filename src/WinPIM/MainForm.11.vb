@@ -141,6 +141,9 @@ Partial Friend Class MainForm
 			DayFont = CalendarCanvas.Font
 		End If
 
+		If _bufferGraphics IsNot Nothing Then _bufferGraphics.Dispose()
+		' The canvas may still show the last buffer until a new one is set.
+		If _backBuffer IsNot Nothing AndAlso _backBuffer IsNot CalendarCanvas.Image Then _backBuffer.Dispose()
 		_backBuffer = New Bitmap(CalendarCanvas.Width, CalendarCanvas.Height)
 		_bufferGraphics = Graphics.FromImage(_backBuffer)
 
@@ -177,6 +180,8 @@ Partial Friend Class MainForm
 
 		CalendarCanvas.SetBounds(0, 0, ContentSplit.Panel2.Width, ContentSplit.Panel2.Height)
 		' Rebuilt after SetBounds so the buffer matches the resized canvas.
+		If _bufferGraphics IsNot Nothing Then _bufferGraphics.Dispose()
+		If _backBuffer IsNot Nothing Then _backBuffer.Dispose()
 		_backBuffer = New Bitmap(CalendarCanvas.Width, CalendarCanvas.Height)
 		_bufferGraphics = Graphics.FromImage(_backBuffer)
 
@@ -391,7 +396,9 @@ Partial Friend Class MainForm
 						' the cell border.
 						boxOffset = 1
 					End If
-					g.DrawRectangle(New Pen(System.Drawing.Color.Red), _gridLeft + col * _columnWidth + boxOffset, _gridTop + row * _rowHeight + _layout.Minor + boxOffset, _columnWidth - boxOffset, _rowHeight - boxOffset - 1)
+					Using todayPen As New Pen(System.Drawing.Color.Red)
+						g.DrawRectangle(todayPen, _gridLeft + col * _columnWidth + boxOffset, _gridTop + row * _rowHeight + _layout.Minor + boxOffset, _columnWidth - boxOffset, _rowHeight - boxOffset - 1)
+					End Using
 				End If
 			Next
 		Next
