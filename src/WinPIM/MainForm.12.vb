@@ -71,6 +71,8 @@ Partial Friend Class MainForm
 
         If showTimes Then
             GridPicture.SetBounds(0, HeaderPanel.Height, ContentSplit.Panel1.Width, _layout.Minor)
+            If _secondaryGraphics IsNot Nothing Then _secondaryGraphics.Dispose()
+            If _timeBitmap IsNot Nothing Then _timeBitmap.Dispose()
             _timeBitmap = New Bitmap(GridPicture.Width, GridPicture.Height)
             _secondaryGraphics = Graphics.FromImage(_timeBitmap)
 
@@ -116,6 +118,8 @@ Partial Friend Class MainForm
                 CalendarCanvas.SetBounds(0, 0, ContentSplit.Panel2.Width, ContentSplit.Panel2.Height)
             End If
 
+            If gpic IsNot Nothing Then gpic.Dispose()
+            If _backBuffer IsNot Nothing Then _backBuffer.Dispose()
             _backBuffer = New Bitmap(CalendarCanvas.Width, CalendarCanvas.Height)
             ' From here on all drawing goes to the back buffer, and the caller's Graphics
             ' reference is replaced with it.
@@ -267,7 +271,7 @@ Partial Friend Class MainForm
         drawFlags(gpic, showTimes, startdag, startdag.AddDays(dgn - 1))
 
         ' Scroll, image, selection and title updates apply only to the screen.
-        If Not showTimes Then Exit Sub
+        If Not showTimes Then dpen.Dispose() : Exit Sub
 
         Call UpdateScrollBar(v)
         CalendarCanvas.Image = _backBuffer
