@@ -94,15 +94,15 @@ Partial Class MainForm
                 Else
                     fromY = areaTop
                 End If
-                ' Keeps the band edge 3 pixels inside the canvas bottom.
-                If fromY > CalendarCanvas.Height - 3 Then fromY = CalendarCanvas.Height - 3
+                ' Keeps the band edge 3 pixels inside the drawing area bottom.
+                If fromY > fillHeight - 3 Then fromY = fillHeight - 3
 
                 If toTime > startTime Then
                     toY = CInt(areaTop + (toTime.ToOADate - startTime.ToOADate) * 24 * (areaHeight / hourCount))
                 Else
                     toY = areaTop
                 End If
-                If toY > CalendarCanvas.Height - 3 Then toY = CalendarCanvas.Height - 3
+                If toY > fillHeight - 3 Then toY = fillHeight - 3
 
                 rect.X = areaLeft + 1
                 ' Min and Abs let toTime come before fromTime.
@@ -136,6 +136,8 @@ Partial Class MainForm
                 hourTime = TimeSerial(_startHour + i, 0, 0)
                 .DrawString(hourTime.ToShortTimeString, DayFont, _textBrush, rect, labelFormat)
             Next
+            markerPen.Dispose()
+            labelFormat.Dispose()
         End With
     End Sub
 
