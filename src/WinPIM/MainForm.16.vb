@@ -189,7 +189,7 @@ ErrorHandler:
         ElseIf Not DayMode Then
             FDate = AppState.CalendarGrid.CalendarFirstDay(_anchorDate2)
             If _showAdjacentDays Then
-                If MyDate >= FDate And MyDate <= FDate.AddDays((_visibleWeekCount * 7) - 2) Then
+                If MyDate >= FDate And MyDate <= FDate.AddDays((_visibleWeekCount * 7) - 1) Then
                     IsDateVisible = True
                 Else
                     IsDateVisible = False
@@ -237,6 +237,7 @@ ErrorHandler:
         AllDayEvents = False
 
         CalendarCanvas.SetBounds(0, 0, MainSplitter.Panel2.Width, MainSplitter.Panel2.Height)
+        If _bufferGraphics IsNot Nothing Then _bufferGraphics.Dispose()
         _bufferGraphics = CalendarCanvas.CreateGraphics
         AppState.AppointmentIndex.SetFirstWeek(Today)
         Dim RectClient As Rectangle
@@ -311,11 +312,14 @@ ErrorHandler:
         AddSeparatorLine(20 + CInt((CalendarCanvas.Width - 60) * 0.6) + 10, 20, 20 + CInt((RectClient.Width - 60) * 0.6) + 10, CalendarCanvas.Height - 20)
         ' The bitmap size is fixed, so the back buffer is made only after the canvas has reached
         ' its final height.
+        Dim oldBuffer As Image = _backBuffer
         _backBuffer = New Bitmap(CalendarCanvas.Width, CalendarCanvas.Height)
+        _bufferGraphics.Dispose()
         _bufferGraphics = Graphics.FromImage(_backBuffer)
         'init canvans
         _bufferGraphics.Clear(SystemColors.Window)
         CalendarCanvas.Image = _backBuffer
+        If oldBuffer IsNot Nothing Then oldBuffer.Dispose()
         SelectedDate = Today
         lblToday.Text = BuildDayTooltip(Today.Date)
 
@@ -339,7 +343,10 @@ ErrorHandler:
             If .Tag = 1 Then
                 '-set bounds
                 .SetBounds(CalendarCanvas.Width, 0, .Width, ContentSplit.Panel2.Height)
-                Dim sz As SizeF = CalendarCanvas.CreateGraphics().MeasureString("A", Me.Font)
+                Dim sz As SizeF
+                Using g As Graphics = CalendarCanvas.CreateGraphics()
+                    sz = g.MeasureString("A", Me.Font)
+                End Using
                 Dim iControlHeight As Short = System.Math.Max(sz.Height + 4, 20)
 
                 ' One page is four text lines, and a line is at least 20 pixels.
