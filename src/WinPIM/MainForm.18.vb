@@ -63,14 +63,14 @@ Namespace WinPIM
                 '   Check date and end date
                 '----------------------------
                 z = DateTime.FromOADate(CType(fields(1), Double))
-                ' Only the two endpoints are tested. With selectedDayOnly both bounds are the same
-                ' instant, so a match needs an endpoint equal to SelectionStart.
+                ' A match needs the entry to overlap the range. With selectedDayOnly both bounds
+                ' are the same instant, so the entry must cover SelectionStart.
                 If z >= rangeStart And z <= rangeEnd Then
                     Return True
                 End If
 
                 z = DateTime.FromOADate(CType(fields(2), Double))
-                If z >= rangeStart And z <= rangeEnd Then
+                If z >= rangeStart And DateTime.FromOADate(CType(fields(1), Double)) <= rangeEnd Then
                     Return True
                 End If
             Next
@@ -256,11 +256,14 @@ Namespace WinPIM
 
                     ParseItemId(lvTime.FocusedItem.Name, _copySourceId)
 
+                Else
+                    _activeMode = 1
+                    _copySourceId = 0
                 End If
 
-                ' _copySourceId and _activeMode are not reset above, so when no item has focus the
-                ' values from the previous right-click decide which menu opens.
-                If _copySourceId Then
+                ' When no item has focus, _copySourceId and _activeMode are reset above, so the
+                ' day menu opens with id 0.
+                If _copySourceId <> 0 Or _activeMode = 1 Then
 
                     If _activeMode = 3 Then
                         ' This is the id that OpenMailItem, ReplyToMail, ForwardMail and
@@ -538,7 +541,7 @@ Namespace WinPIM
             If CurrentView = 13 Then
                 ' In view 13 the id comes from the Tag of the focused mail row, and the search
                 ' text is passed only while the node named "search" is selected.
-                MailDb.Show(CInt(lvMail.FocusedItem.Tag), False, CStr(IIf(tvMail.SelectedNode.Name = "search", SearchText, "")))
+                MailDb.Show(CInt(lvMail.FocusedItem.Tag), False, CStr(IIf(tvMail.SelectedNode IsNot Nothing AndAlso tvMail.SelectedNode.Name = "search", SearchText, "")))
 
             Else
                 MailDb.Show(_currentMailId, False, "")
