@@ -85,7 +85,7 @@ Partial Class MainForm
     End Sub
 
     Private Sub OnMarkReadClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles MarkReadButton.Click
-        MarkSelectedMails(True)
+        MarkSelectedMails(False)
     End Sub
 
     Private Sub OnSyncClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles SyncButton.Click
