@@ -147,6 +147,9 @@ mm:
                 If lvMail.Items(mm).SubItems.Count > SubjectPos Then
                     lvMail.Items(mm).SubItems(SubjectPos).Text = activeText
                 Else
+                    Do While lvMail.Items(mm).SubItems.Count < SubjectPos
+                        lvMail.Items(mm).SubItems.Add("")
+                    Loop
                     lvMail.Items(mm).SubItems.Insert(SubjectPos, New ListViewItem.ListViewSubItem(Nothing, activeText))
                 End If
             End If
