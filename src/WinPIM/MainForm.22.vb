@@ -168,11 +168,16 @@ Partial Friend Class MainForm
     End Sub
 
     Private Sub ChangeColorScheme()
+        If _textBrush IsNot Nothing Then _textBrush.Dispose()
         _textBrush = New SolidBrush(Ribbon.Renderer.ColorTable.PopupText)
+        If _highlightBrush IsNot Nothing Then _highlightBrush.Dispose()
         _highlightBrush = New SolidBrush(Ribbon.Renderer.ColorTable.HighlightColor)
+        If _buttonGroupBrush IsNot Nothing Then _buttonGroupBrush.Dispose()
         _buttonGroupBrush = New SolidBrush(Ribbon.Renderer.ColorTable.ButtonGroupBackground)
+        If _backgroundBrush IsNot Nothing Then _backgroundBrush.Dispose()
         _backgroundBrush = New SolidBrush(SystemColors.Window)
         MainSplitter.BackColor = Ribbon.Renderer.ColorTable.RibbonChunkTextArea1
+        If _gridPen IsNot Nothing Then _gridPen.Dispose()
         _gridPen = New Pen(Ribbon.Renderer.ColorTable.ButtonGroupEdge2)
         Calendar.TitleBackColor = Ribbon.Renderer.ColorTable.ButtonGroupEdge2
         BackButton.FlatAppearance.MouseOverBackColor = Ribbon.Renderer.ColorTable.HighlightColor
@@ -207,6 +212,10 @@ Partial Friend Class MainForm
 
         Dim MsgBoxSize As WindowPlacement, ret As Integer, p As CursorPosition, cursorTop As Integer
 
+        If ActiveListView Is Nothing Then
+            e.Cancel = True
+            Exit Sub
+        End If
         GetCursorPos(p)
         ' Converts the cursor's screen row into a row relative to the list view by subtracting the
         ' form, ribbon and list offsets.
