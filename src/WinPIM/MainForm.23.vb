@@ -123,7 +123,7 @@ Partial Friend Class MainForm
         ' The ELSE branch keeps Maplist unchanged for selected rows that got no WHEN branch.
         sql = sql & " else Maplist end where rowid in (" & val & ")"
 
-        db.Execute(sql)
+        If InStr(sql, " when '") > 0 Then db.Execute(sql)
         db.Commit("import")
     End Sub
 
