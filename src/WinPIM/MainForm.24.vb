@@ -21,7 +21,12 @@ Partial Class MainForm
             ' Every child of the canvas is cleared on each scroll and the arrows are rebuilt. Find
             ' below can therefore only hit an arrow made earlier in this loop for the same day, so
             ' each day gets at most one arrow each way.
+            Dim oldArrows(CalendarCanvas.Controls.Count - 1) As Control
+            CalendarCanvas.Controls.CopyTo(oldArrows, 0)
             CalendarCanvas.Controls.Clear()
+            For Each oldArrow As Control In oldArrows
+                oldArrow.Dispose()
+            Next
 
             Dim i As Integer
             ' Entries are read from index 1, so index 0 is never looked at.
@@ -48,7 +53,8 @@ Partial Class MainForm
                                 lblDown.Visible = True
                             Else
                                 lblDown = ContentSplit.Panel2.Controls.Find("Down" & .iDayToolBar.ToString, True)(0)
-                                If .rect.Top < lblDown.Tag Then lblDown.Tag = .rect.Top
+                                Dim iDownValue As Integer = .rect.Top + .rect.Height - ContentSplit.Panel2.Height + 1
+                                If iDownValue < lblDown.Tag Then lblDown.Tag = iDownValue
                             End If
                         End If
                         If .rect.Top + .rect.Height < DayScrollBar.Value Then
@@ -111,6 +117,7 @@ Partial Class MainForm
         Dim timeTest As System.DateTime = #12:00:00 PM#
         Dim XswidthTime As System.Drawing.SizeF = g.MeasureString(timeTest.ToShortTimeString, DayFont)
         Dim iTime As Integer = XswidthTime.Width
+        g.Dispose()
 
         _gridLeft = 9 + iTime
 
@@ -503,9 +510,11 @@ Partial Class MainForm
         If NotebookARC() Then Exit Sub
 
         Dim sValue As String = fxGetSetting("Calendar", "Subscribe", "")
-        ' A case-insensitive substring test, so a name contained in an already subscribed name
-        ' counts as present and is not added.
-        If InStr(sValue, s_Name, CompareMethod.Text) <> 0 Then Exit Sub
+        ' A case-insensitive test against each subscribed name, so only an exact match counts as
+        ' present and is not added.
+        For Each sSubscribed As String In sValue.Split(","c)
+            If String.Compare(sSubscribed, s_Name, True) = 0 Then Exit Sub
+        Next
         subStringSplitT(sValue, s_Name, ",", False)
         subSetSetting("Calendar", "Subscribe", sValue)
 
