@@ -321,8 +321,9 @@ Partial Friend Class MainForm
     End Sub
 
     Private Sub AboutClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles AboutButton.Activate
-        Dim f As New MoveableForm
-        f.ShowDialog()
+        Using f As New MoveableForm
+            f.ShowDialog()
+        End Using
     End Sub
 
     Private Sub RecycleConfirmClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles CutMenuItem.Activate
