@@ -108,7 +108,7 @@ Partial Class MainForm
         If aa = "" Then Exit Sub
 
         AppState.OptionDb.SetPointer(4)
-        oldAddress = AppState.OptionDb.GetField(fieldIndex)
+        oldAddress = CStr(AppState.OptionDb.GetField(fieldIndex)).Trim(","c)
 
         ' Doubles single quotes, then turns the comma list into a quoted SQL list. "5,9" becomes
         ' "5','9", which the wrapping quotes make ('5','9').
@@ -118,10 +118,9 @@ Partial Class MainForm
         Address = Split(xReturn, Chr(0))
         For xColumnsNo = 0 To Address.Length - 1
             xNewsender = AppState.MailDb.GetSenderInfo(Address(xColumnsNo), 1, ";")
-            ' This is a substring test, so a sender already contained anywhere in the list is
-            ' skipped. Because oldAddress grows inside the loop, repeats within one selection are
-            ' added only once.
-            If InStr(oldAddress, xNewsender) Then
+            ' Entries are compared whole, so a sender already in the list is skipped. Because
+            ' oldAddress grows inside the loop, repeats within one selection are added only once.
+            If InStr("," & oldAddress & ",", "," & xNewsender & ",") Then
             Else
                 AppState.AppendToList(oldAddress, xNewsender, ",", False)
                 isUpdated = True
@@ -390,6 +389,10 @@ Partial Class MainForm
         If AppState.CurrentView = 9 Then
             ' In view 9 the focused task is used, which needs a focused item. Other views use the
             ' id cached in _cachedThirdId.
+            If lvTask.FocusedItem Is Nothing Then
+                PopulateContactMenu(TaskMenuItem, "")
+                Exit Sub
+            End If
             tid = lvTask.FocusedItem.Tag
         Else
             tid = _cachedThirdId
@@ -431,8 +434,12 @@ Partial Class MainForm
         ' CompanyName, EMailAddress, Email2Address, QQ. The code indexes cArrayColumn by that
         ' order.
         iLinks = AppState.ContactDb.Query("select ROWID,FullName,CompanyName,EMailAddress,Email2Address,QQ from [main] where UID in ('" & Replace(Replace(contactUids, "'", "''"), ",", "','") & "')")
-        ' With no matching contacts, item 0 keeps the visibility and Tag from the previous fill.
-        If iLinks = "" Then Exit Sub
+        ' With no matching contacts, item 0 is hidden and its Tag cleared.
+        If iLinks = "" Then
+            menuItem.DropDownItems(0).Visible = False
+            menuItem.DropDownItems(0).Tag = ""
+            Exit Sub
+        End If
         xAddress = Split(iLinks, Chr(0))
         For rowIndex = 0 To UBound(xAddress)
             cArrayColumn = Split(xAddress(rowIndex), Chr(1))
