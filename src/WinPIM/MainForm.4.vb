@@ -164,6 +164,8 @@ Partial Friend Class MainForm
         AppState.ActiveTreeView = Nothing
     End Select
 
+    RemoveHandler AppState.SearchBox.GotFocus, AddressOf SearchBoxEnter
+    RemoveHandler AppState.SearchBox.LostFocus, AddressOf SearchBoxLeave
     AddHandler AppState.SearchBox.GotFocus, AddressOf SearchBoxEnter
     AddHandler AppState.SearchBox.LostFocus, AddressOf SearchBoxLeave
     tvInfo.Visible = flags(4)
