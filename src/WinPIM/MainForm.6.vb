@@ -191,6 +191,8 @@ Partial Friend Class MainForm
 			End If
 		End If
 
+		oGrh.Dispose()
+
 	End Sub
 
 	Private Function ComputeChecksumHex(ByVal strId As String) As String
@@ -247,14 +249,14 @@ Partial Friend Class MainForm
 
 			Dim Contents() As String
 			Contents = Split(LCase(Buff), vbTab)
-			If Contents(0) = LCase(GetRegistryItem("WinPIM", "Setting", "MailFolder", "")) And Contents(1) = GetRegistryItem("WinPIM", "Setting", "MailUser", "") Then
+			If Contents(0) = LCase(GetRegistryItem("WinPIM", "Setting", "MailFolder", "")) And Contents(1) = LCase(GetRegistryItem("WinPIM", "Setting", "MailUser", "")) Then
 				Dim strCmd As String
 				' A mailto: argument is passed on whole as a "new" command. Any other argument is
 				' sent as a lower-cased file path without its quotes.
 				If LCase(Command()) Like "mailto:*" Then
 					strCmd = "new" & vbTab & CStr(6) & vbTab & Command()
 				Else
-					strCmd = "file" & vbTab & LCase(Mid(Command(), 2, Len(Command()) - 2))
+					strCmd = "file" & vbTab & LCase(Mid(Command(), 2, Math.Max(Len(Command()) - 2, 0)))
 				End If
 				If SendMessageByString(lHwnd, WM_SETTEXT, 0, strCmd.ToString) Then
 					SendCommandToExistingInstance = True
@@ -387,6 +389,7 @@ Partial Friend Class MainForm
 
             Dim strKey As String = "C_" + tempStringReal(0)
             Dim bCreate As Boolean
+            Dim oldNode As TreeNode = Nothing
             If removeChildNodes.Contains(strKey) Then
                 itmX = removeChildNodes(strKey)
 
@@ -404,6 +407,8 @@ Partial Friend Class MainForm
                 ' parent.
                 If itmX.Parent.Name <> strTmp Then
                     itmX.Remove()
+                    removeChildNodes.Remove(strKey)
+                    oldNode = itmX
                     bCreate = True
                 Else
                     If itmX.Text <> tempStringReal(1) Then itmX.Text = tempStringReal(1)
@@ -437,6 +442,13 @@ Partial Friend Class MainForm
 
 
                     Dim objItem As TreeNode = parentNode.Nodes.Add(strKey, tempStringReal(1), "FOLDER", "FOLDER")
+                    If Not oldNode Is Nothing Then
+                        Do While oldNode.Nodes.Count > 0
+                            Dim childNode As TreeNode = oldNode.Nodes(0)
+                            childNode.Remove()
+                            objItem.Nodes.Add(childNode)
+                        Loop
+                    End If
                     If tempStringReal(3) <> "" Then
                         objItem.ForeColor = System.Drawing.ColorTranslator.FromOle(gColors.GetLngRGB(Val(tempStringReal(3))))
                     End If
