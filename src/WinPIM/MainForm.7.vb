@@ -193,7 +193,7 @@ Partial Friend Class MainForm
                         bGoodDestination = False
                     End If
                 Else
-                    If (i.FullPath Like _dragSourceNode.FullPath & AppState.MainTreeView.PathSeparator & "*") Or (i.Name = _dragSourceNode.Parent.Name) Or (_dragSourceNode.Name = i.Name) Then
+                    If (i.FullPath Like _dragSourceNode.FullPath & AppState.MainTreeView.PathSeparator & "*") Or (_dragSourceNode.Parent IsNot Nothing AndAlso i.Name = _dragSourceNode.Parent.Name) Or (_dragSourceNode.Name = i.Name) Then
                         bGoodDestination = False
                     Else
                         bGoodDestination = (i.Name <> "C_1")
