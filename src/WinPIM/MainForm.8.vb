@@ -265,11 +265,15 @@ Partial Friend Class MainForm
                     ' forces a full tree rebuild instead of a count bump.
                     If InStr(pIdList, vbTab) > 0 And ExtractHiddenIds(pIdList) = "" Then
                         If Not pLoading Then
-                            xParts = Split(pIdList, vbTab)
-                            ' For a single entry such as "42<TAB>3", node C_3 and the root C_0
-                            ' each gain one. Counts are not touched while pLoading is set.
-                            UpdateNodeCount(tvTreeView.Nodes.Find("C_" & xParts(1), True)(0), 1)
-                            UpdateNodeCount(tvTreeView.Nodes("C_0"), 1)
+                            For Each xEntry As String In Split(pIdList, ",")
+                                xParts = Split(xEntry, vbTab)
+                                ' For a single entry such as "42<TAB>3", node C_3 and the root C_0
+                                ' each gain one. Counts are not touched while pLoading is set.
+                                If xParts.Length > 1 Then
+                                    UpdateNodeCount(tvTreeView.Nodes.Find("C_" & xParts(1), True)(0), 1)
+                                End If
+                                UpdateNodeCount(tvTreeView.Nodes("C_0"), 1)
+                            Next
                         End If
                     Else
                         RebuildFolderTree()
@@ -297,7 +301,7 @@ Partial Friend Class MainForm
             ' In the search node the level is ignored and every entry qualifies. For
             ' "5<TAB>2,6<TAB>3,7<TAB>2<TAB>9" at level 2 the result is "5": 6 has another level
             ' and 7 carries flag 9. CDbl throws if the second field is not numeric.
-            If CDbl(xFields(1)) = pLevel Or xSearch Then
+            If xFields.Length < 2 OrElse xSearch OrElse CDbl(xFields(1)) = pLevel Then
                 If xFields.Length <= 2 Then
                     AppendToList(xResult, xFields(0), ",", False)
                 Else
@@ -401,6 +405,7 @@ Partial Friend Class MainForm
         xFileDialog.ShowDialog()
 
         Dim xFilename As String = xFileDialog.FileName
+        xFileDialog.Dispose()
         ' Cancelling the dialog leaves FileName empty.
         If xFilename = "" Then Exit Sub
 
