@@ -253,13 +253,13 @@ Partial Friend Class MainForm
                 foundItem = AppState.ActiveList.Items(AppState.CurrentTree.SelectedNode.FirstNode.Name)
             End If
         End If
-        Me._searchMismatch = foundItem.Text.ToLower.Substring(0, sKey.Length) <> sKey.ToLower
         If foundItem Is Nothing Then
             If AppState.Language = "chs" Then
                 SearchByPinYin(sKey)
             End If
             Exit Sub
         End If
+        Me._searchMismatch = foundItem.Text.ToLower.Substring(0, sKey.Length) <> sKey.ToLower
         SelectItemByKey(foundItem.Name)
     End Sub
 
