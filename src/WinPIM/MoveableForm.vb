@@ -51,6 +51,7 @@ Public Class MoveableForm
         strInstallPath &= "\"
 
         GoButton.Enabled = False
+        Try
         ' The first pass only counts into intTotal for the progress maximum. The second pass below
         ' must cover the same folders under the same condition, or the bar will not match.
         SubDirCount(ResourcePath, True, True, intTotal)
@@ -91,8 +92,10 @@ Public Class MoveableForm
         MhtBuilder.SaveSettingEx(strInstallPath & "winpim.ini", "Register6", "WABCode", GetSTR("WinPIM", "Register6", "WABCode", ""))
 
         MsgBox(ResourceGetFormString(50407), MsgBoxStyle.Information)
+        Finally
         ' This must come before Me.Close, or the FormClosing handler would cancel the close.
         GoButton.Enabled = True
+        End Try
         Me.Close()
     End Sub
 
