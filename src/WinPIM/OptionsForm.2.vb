@@ -97,7 +97,7 @@ Partial Friend Class OptionsForm
         Dim Index As Short = cmdFile.GetIndex(eventSender)
         FileOpenDialog.Filter = ResourceStrings.GetString(21657)
         FileOpenDialog.FileName = ""
-        If FileOpenDialog.ShowDialog() Then cboFile.Item(Index).Text = FileOpenDialog.FileName
+        If FileOpenDialog.ShowDialog() = System.Windows.Forms.DialogResult.OK Then cboFile.Item(Index).Text = FileOpenDialog.FileName
     End Sub
     Private Sub OnBrowseBackupClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdFolder.Click
         Dim p As String
@@ -138,7 +138,6 @@ Partial Friend Class OptionsForm
         Dim i As Short
         Dim nItem As System.Windows.Forms.ListViewItem
         lvAccount.Items.Clear()
-        lvAccount.Columns(1).AutoResize(System.Windows.Forms.ColumnHeaderAutoResizeStyle.ColumnContent)
         Do
             i = i + 1
             ' Accounts live under consecutive keys MailAccount1, MailAccount2, and so on. The scan
@@ -166,6 +165,7 @@ Partial Friend Class OptionsForm
         Loop
         ' Sort once, after every row has been added.
         SortListView(lvAccount)
+        lvAccount.Columns(1).AutoResize(System.Windows.Forms.ColumnHeaderAutoResizeStyle.ColumnContent)
     End Sub
     Private Sub OnEditAccountClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdOpen.Click
         If lvAccount.Items.Count = 0 Then Exit Sub
