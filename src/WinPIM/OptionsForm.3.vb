@@ -168,8 +168,8 @@ Partial Friend Class OptionsForm
         tvType.SelectedNode = tvType.Nodes(0)
         If _canEdit = False Then
             fraCalendar.Text = fraCalendar.Text & ResourceStrings.LoadString(60020)
-            ' The task frame takes the calendar caption, which already has the read-only suffix.
-            fraTask.Text = fraCalendar.Text
+            ' The task frame gets the same read-only suffix on its own caption.
+            fraTask.Text = fraTask.Text & ResourceStrings.LoadString(60020)
             colorCalendarFore.Enabled = False
             colorCalendarBack.Enabled = False
             colorTaskFore.Enabled = False
