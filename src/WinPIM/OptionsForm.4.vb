@@ -54,7 +54,7 @@ Partial Friend Class OptionsForm
                 Else
                     M = 0
                 End If
-                T = CInt(ReadProfile("Calendar", "I" & ItemKey, CStr(M)))
+                T = CInt(Val(ReadProfile("Calendar", "I" & ItemKey, CStr(M))))
                 ' A stored 0 shows the "EMPTY" image instead of "Style0".
                 If T = 0 Then
                     NodeItem.ImageKey = "EMPTY"
@@ -170,7 +170,7 @@ Partial Friend Class OptionsForm
                 If hh > 0 And hh < 16 Then
                     ' Turns "Style3" into "3", the value that ApplyCalendarNodeStyles turns back
                     ' into "Style" & T.
-                    Call WriteProfile("Calendar", "I" & NodeItem.Name, Mid(NodeItem.ImageKey, 6))
+                    Call WriteProfile("Calendar", "I" & NodeItem.Name, CStr(Val(Mid(NodeItem.ImageKey, 6))))
                     Call WriteProfile("Calendar", "P" & NodeItem.Name, CStr(NodeItem.Tag))
                 End If
                 If hh > 2 And hh < 16 Then
@@ -229,7 +229,7 @@ Partial Friend Class OptionsForm
         Call SaveProfile("Program", "EMail", cboFile(1).Text)
         ' "(none)" is stored as an empty string.
         Call SaveProfile("Program", "Browser", IIf(cboFile(2).Text = "(none)", "", cboFile(2).Text))
-        Call SaveProfile("Program", "FaxProgram", cboFax.SelectedText)
+        Call SaveProfile("Program", "FaxProgram", cboFax.Text)
 
         ' All file type and mail client registration is skipped while AccountList is disabled.
         If AccountList.Enabled = True Then
@@ -241,6 +241,7 @@ Partial Friend Class OptionsForm
             Dim Mail8_Key As RegistryKey = Mail7_Key.OpenSubKey("SOFTWARE\RegisteredApplications", True)
             If Not Mail8_Key Is Nothing Then
                 Call RegEditWrite(Mail8_Key, "WinPIM", "Software\Clients\Mail\WinPIM\Capabilities")
+                Mail8_Key.Close()
             End If
             RegisterMailClient("Calendar", False)
             RegisterMailClient("Contacts", False)
