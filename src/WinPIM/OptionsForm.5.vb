@@ -37,17 +37,20 @@ Partial Friend Class OptionsForm
     ''' silently, leaving the keys already written in place.
     ''' </summary>
     Private Sub RegisterMailClient(_Name As String, Optional _CanStartMail As Boolean = False)
+        Dim regClients As RegistryKey = Nothing
+        Dim reg As RegistryKey = Nothing
+        Dim reg2 As RegistryKey = Nothing
         Try
             Dim regMachine As RegistryKey = Registry.LocalMachine
             ' create root 
-            Dim regClients As RegistryKey = regMachine.OpenSubKey("Software\Clients\" & _Name & "\WinPIM", True)
+            regClients = regMachine.OpenSubKey("Software\Clients\" & _Name & "\WinPIM", True)
             ' OpenSubKey returns Nothing when the key is missing, and the key is then created.
             If regClients Is Nothing Then regClients = regMachine.CreateSubKey("Software\Clients\" & _Name & "\WinPIM")
             '---default value
             regClients.SetValue("", ResourceStrings.GetText(2000))
-            Dim reg As RegistryKey = regClients.CreateSubKey("shell")
-            reg = reg.CreateSubKey("open")
-            reg = reg.CreateSubKey("command")
+            reg = regClients.CreateSubKey("shell")
+            reg = NextKey(reg, reg, "open")
+            reg = NextKey(reg, reg, "command")
             ' The quotes keep a path with spaces as one argument, and %1 passes the URL or file
             ' on.
             reg.SetValue("", """" & AppState.gAppPath & "WinPIM.exe"" %1")
@@ -55,9 +58,9 @@ Partial Friend Class OptionsForm
             If _CanStartMail Then
                 ' The key chain is created here, before the values below are written into it by
                 ' path.
-                reg = regClients.CreateSubKey("Capabilities")
-                reg = reg.CreateSubKey("StartMenu")
-                reg = reg.CreateSubKey("UrlAssociations")
+                reg = NextKey(reg, regClients, "Capabilities")
+                reg = NextKey(reg, reg, "StartMenu")
+                reg = NextKey(reg, reg, "UrlAssociations")
 
                 AppState.SetRegistryValue(&H80000002, "SOFTWARE\Clients\Mail\WinPIM\Capabilities", "ApplicationDescription", "WinPIM, all-in-one Personal Information Manager")
 
@@ -67,21 +70,21 @@ Partial Friend Class OptionsForm
                 ' This name points to the ProgID that RegisterMailtoHandler writes under HKCR.
                 AppState.SetRegistryValue(&H80000002, "SOFTWARE\Clients\Mail\WinPIM\Capabilities\UrlAssociations", "mailto", "WinPIM.Url.Mailto")
 
-                reg = regClients.CreateSubKey("InstallInfo")
+                reg = NextKey(reg, regClients, "InstallInfo")
                 AppState.SetRegistryValue(&H80000002, "SOFTWARE\Clients\Mail\WinPIM\InstallInfo", "HideIconsCommand", """" & AppState.gAppPath & "WinPIM.exe"" /spadhideicons")
                 AppState.SetRegistryValue(&H80000002, "SOFTWARE\Clients\Mail\WinPIM\InstallInfo", "IconsVisible", 1)
                 AppState.SetRegistryValue(&H80000002, "SOFTWARE\Clients\Mail\WinPIM\InstallInfo", "ReinstallCommand", """" & AppState.gAppPath & "WinPIM.exe"" /spadreinstall")
                 AppState.SetRegistryValue(&H80000002, "SOFTWARE\Clients\Mail\WinPIM\InstallInfo", "ShowIconsCommand", """" & AppState.gAppPath & "WinPIM.exe"" /spadshowicons")
 
-                reg = regClients.CreateSubKey("Protocols")
+                reg = NextKey(reg, regClients, "Protocols")
 
-                Dim reg2 As RegistryKey = reg.CreateSubKey("mailto")
-                reg = reg2.CreateSubKey("DefaultIcon")
+                reg2 = reg.CreateSubKey("mailto")
+                reg = NextKey(reg, reg2, "DefaultIcon")
                 Call AppState.SaveIntoRegistry(reg, "", AppState.gAppPath & "WinPIM.exe ")
 
-                reg = reg2.CreateSubKey("shell")
-                reg = reg.CreateSubKey("open")
-                reg = reg.CreateSubKey("command")
+                reg = NextKey(reg, reg2, "shell")
+                reg = NextKey(reg, reg, "open")
+                reg = NextKey(reg, reg, "command")
                 Call AppState.SaveIntoRegistry(reg, "", """" & AppState.gAppPath & "WinPIM.exe"" %1")
 
                 ' The Send To shortcut is added only when registering as a mail client.
@@ -91,6 +94,10 @@ Partial Friend Class OptionsForm
 
         Catch
 
+        Finally
+            If reg2 IsNot Nothing Then reg2.Close()
+            If reg IsNot Nothing Then reg.Close()
+            If regClients IsNot Nothing Then regClients.Close()
         End Try
 
 
@@ -120,21 +127,33 @@ Partial Friend Class OptionsForm
     ''' Every failure, such as missing access to HKCR, is ignored.
     ''' </summary>
     Private Sub RegisterMailtoHandler()
-        Dim regUrl As RegistryKey
+        Dim regUrl As RegistryKey = Nothing
+        Dim reg As RegistryKey = Nothing
         Try
             Dim regClasses As RegistryKey = Registry.ClassesRoot
             regUrl = regClasses.CreateSubKey("WinPIM.Url.Mailto")
-            Dim reg As RegistryKey = regUrl.CreateSubKey("DefaultIcon")
+            reg = regUrl.CreateSubKey("DefaultIcon")
             Call AppState.SaveIntoRegistry(reg, "", AppState.gAppPath & "WinPIM.exe,0")
-            reg = regUrl.CreateSubKey("shell")
-            reg = reg.CreateSubKey("open")
-            reg = reg.CreateSubKey("command")
+            reg = NextKey(reg, regUrl, "shell")
+            reg = NextKey(reg, reg, "open")
+            reg = NextKey(reg, reg, "command")
             Call AppState.SaveIntoRegistry(reg, "", """" & AppState.gAppPath & "WinPIM.exe"" %1")
 
         Catch
 
+        Finally
+            If reg IsNot Nothing Then reg.Close()
+            If regUrl IsNot Nothing Then regUrl.Close()
         End Try
     End Sub
+
+    Private Shared Function NextKey(oldKey As RegistryKey, parent As RegistryKey, name As String) As RegistryKey
+        Try
+            Return parent.CreateSubKey(name)
+        Finally
+            oldKey.Close()
+        End Try
+    End Function
 
     ''' <summary>
     ''' These Leave handlers assume the tree has a selected node.
