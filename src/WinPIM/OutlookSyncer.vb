@@ -933,7 +933,7 @@ Namespace WinPIM
 						End If
 						padOutlookItemTag("")
 						m_rs.Delete(getItemItem(iIdx, hash3))
-						hash3.Remove(iIdx)
+						hash3.Remove(getKeyItem(iIdx, hash3))
 					End If
 				End If
 			Next
