@@ -37,6 +37,7 @@ Partial Class PrintForm
 		Dim zz As Short
 		Dim tempStr As String
 		Dim dpbrush As System.Drawing.SolidBrush
+		Dim oldFont As Drawing.Font
 		Dim CellRect As Drawing.Rectangle
 		Dim li As SortableListView
 		
@@ -149,8 +150,12 @@ Partial Class PrintForm
 					
 					Case True
 						
+						oldFont = _printFont
 						_printFont = VB6.FontChangeBold(_printFont, rs.Items.Item(i).Font.Bold)
+						If Not oldFont Is _printFont Then oldFont.Dispose()
+						oldFont = _printFont
 						_printFont = VB6.FontChangeStrikeout(_printFont, rs.Items.Item(i).Font.Strikeout)
+						If Not oldFont Is _printFont Then oldFont.Dispose()
 						dpbrush = New System.Drawing.SolidBrush(rs.Items.Item(i).ForeColor)
 						
 						
@@ -179,6 +184,7 @@ Partial Class PrintForm
 							End If
 							
 						Next zz
+						dpbrush.Dispose()
 					Case False
 				End Select
 				
