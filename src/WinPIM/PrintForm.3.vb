@@ -216,7 +216,7 @@ Partial Friend Class PrintForm
                 Next
                 For i1 = 39 To 40
                     s1(i1 - 1) = i1
-                    AppState.FieldOrder(i1 - 1) = i1
+                    AppState.FieldOrder(i1 - 1) = i1 - 1
                 Next
                 For i1 = 43 To 48
                     s1(i1 - 3) = i1
@@ -445,7 +445,7 @@ nextItem:
 
         ' If the short name contains 日, its last character is kept; otherwise its first character
         ' is kept.
-        s1 = WeekdayName(Weekday(dt1, FirstDayOfWeek.Sunday), True, FirstDayOfWeek.System)
+        s1 = WeekdayName(Weekday(dt1, FirstDayOfWeek.Sunday), True, FirstDayOfWeek.Sunday)
         If Len(s1) > 0 Then
             If InStr(s1, "日") = 0 Then
                 s1 = Microsoft.VisualBasic.Left(s1, 1)
