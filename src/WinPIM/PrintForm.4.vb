@@ -170,7 +170,8 @@ Partial Friend Class PrintForm
 			e.Graphics.DrawLine(Pens.Black, _columnEdges(1) + w1, Y, _columnEdges(1) + w1, Y + ww)
 			e.Graphics.DrawLine(Pens.Black, _columnEdges(1), Y + ww, _columnEdges(1) + w1 + 1, Y + ww)
 		End If
-		' Titles are drawn in bold, and the font is set back to normal afterwards.
+		' Titles are drawn in bold, and the font is set back afterwards.
+		Dim oldFont As Font = _printFont
 		_printFont = VB6.FontChangeBold(_printFont, True)
 
 		P1.Y = Y + CellPadding
@@ -204,7 +205,9 @@ Partial Friend Class PrintForm
 			' A column of zero width gets no title, because a nonzero width converts to True.
 			If _columnEdges(w0 + 1) - _columnEdges(w0) Then e.Graphics.DrawString(xR, _printFont, Brushes.Black, P1)
 		Next
-		_printFont = VB6.FontChangeBold(_printFont, False)
+		Dim boldFont As Font = _printFont
+		_printFont = oldFont
+		boldFont.Dispose()
 	End Sub
 	Private Sub SelFont_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
 		On Error GoTo errx
@@ -261,6 +264,7 @@ errx:
 	Private Sub SelPage_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
 		If cboPage.SelectedIndex = 0 Then Exit Sub
 		LoadPrintFont()
+		Dim oldMargins As Margins = Document.DefaultPageSettings.Margins
 		With PageSetup
 			.Document = Document
 			' On metric systems, the margins are converted before the dialog opens, so it shows
@@ -268,6 +272,7 @@ errx:
 			If Globalization.RegionInfo.CurrentRegion.IsMetric Then Document.DefaultPageSettings.Margins = PrinterUnitConvert.Convert(Document.DefaultPageSettings.Margins, PrinterUnit.Display, PrinterUnit.TenthsOfAMillimeter)
 		End With
 		If PageSetup.ShowDialog() <> Windows.Forms.DialogResult.OK Then
+			Document.DefaultPageSettings.Margins = oldMargins
 		Else
 			Call AppState.PutReg("Setting", "MarginsLeft", Document.DefaultPageSettings.Margins.Left)
 			Call AppState.PutReg("Setting", "MarginsTop", Document.DefaultPageSettings.Margins.Top)
