@@ -60,7 +60,7 @@ Partial Friend Class RemoteForm
         If Not WindowState = System.Windows.Forms.FormWindowState.Minimized Then
             AppState.WriteSettingsString("Setting", "RemoteWindow", WindowState)
         End If
-        If My.Forms.MailForm.MailSending AndAlso My.Forms.MailForm.MailFirst Then
+        If Not eventArgs.Cancel AndAlso My.Forms.MailForm.MailSending AndAlso My.Forms.MailForm.MailFirst Then
             My.Forms.MailForm.StopMail()
             My.Forms.MailForm.Close()
         End If
@@ -78,11 +78,11 @@ Partial Friend Class RemoteForm
         If icnt <> System.Windows.Forms.FormWindowState.Minimized Then
             WindowState = CType(icnt, System.Windows.Forms.FormWindowState)
         End If
-        icnt = 0
+        icnt = 1
         On Error GoTo 0
         ' Enumerates the account sections until one has an empty Mail value. Deleted accounts and
         ' accounts of Type 1 are not listed.
-        Do
+        Do Until Len(AppState.GetSettingsString("MailAccount" & CStr(icnt), "Mail", "")) = 0
             If Not Len(AppState.GetSettingsString("MailAccount" & CStr(icnt), "Deleted", "")) = 0 Then
             ElseIf AppState.GetSettingsString("MailAccount" & CStr(icnt), "Type", CStr(0)) <> 1 Then
                 sServer = AppState.GetSettingsString("MailAccount" & CStr(icnt), "Mail", "")
@@ -93,7 +93,7 @@ Partial Friend Class RemoteForm
                 MailAccounts(AccountBox.Items.Count - 1) = icnt
             End If
             icnt = icnt + 1
-        Loop Until Len(AppState.GetSettingsString("MailAccount" & CStr(icnt), "Mail", "")) = 0
+        Loop
         If AccountBox.Items.Count = 0 Then
             If MsgBox(ResourceStrings.LoadResString(32040), CType(MsgBoxStyle.YesNo, MsgBoxStyle)) = MsgBoxResult.Yes Then
                 AppState.AccountManager.MailAccount(0)
@@ -104,7 +104,7 @@ Partial Friend Class RemoteForm
         For icnt = 0 To CShort(lvItems.Columns.Count - 1)
             lvItems.Columns.Item(icnt).ImageKey = ""
         Next
-        iLastAccount = 1
+        iLastAccount = CShort(AccountBox.SelectedIndex)
         FontSize = AppState.GetSettingsString("Setting", "RemoteList", "")
         Dim ss As Object = Split(FontSize, ",")
         ' Pads the saved width list to five entries. Unset entries compare equal to an empty
