@@ -306,7 +306,7 @@ Friend Class RuleEditorForm
                 txtName.Text = TA(0)
             End If
             For k = 1 To UBound(TA)
-                TA2 = Split(TA(k), ",")
+                TA2 = Split(TA(k), ",", 2)
                 ' A numeric key is a condition, and a name is an action.
                 If Not IsNumeric(TA2(0)) Then
 
@@ -412,6 +412,7 @@ getout:
             Item.Text = Replace(Item.SubItems.Item(1).Tag, "...", GetBrief(ofd.FileName))
             If Not Item.Checked Then Item.Checked = True
         End If
+        ofd.Dispose()
 
     End Sub
 
