@@ -68,7 +68,7 @@ Partial Friend Class SearchForm
                     SearchValue = Strings.Left(txtFind.Text, separatorPos - 1)
                     SearchValue2 = Mid(txtFind.Text, separatorPos + 2)
 
-                    If Not IsValidSearchValue(SearchValue) Or Not IsValidSearchValue(SearchValue2) Then GoTo Error_rutine
+                    If Not IsValidSearchValue(SearchValue) OrElse Not IsValidSearchValue(SearchValue2) Then GoTo Error_rutine
                 Else
                     Call ShowInvalidInput()
                     GoTo Error_rutine
@@ -222,7 +222,7 @@ Loop_:
                         Sign = True
                     End If
                 Else
-                    SuffixPosition = InStr(Position + 1, FieldValue, Suffix)
+                    SuffixPosition = InStr(Position + Len(Prefix), FieldValue, Suffix)
                     If SuffixPosition <> 0 Then
                         ' With both markers the number is the text between them. For the tag "Cost
                         ' *EUR" and the text "Cost 12EUR", the factor is "12".
