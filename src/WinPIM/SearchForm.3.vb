@@ -245,7 +245,7 @@ SkipItem:
         MenuSeparatorSix.Visible = (TabStrip.SelectedIndex = 0)
         ' Tab index 5 hides the subset and print entries.
         SubsetMenuItem.Visible = (TabStrip.SelectedIndex <> 5)
-        SubsetMenuItem.Enabled = (lvReport.FocusedItem.ImageKey <> "Folder")
+        SubsetMenuItem.Enabled = (lvReport.FocusedItem Is Nothing OrElse lvReport.FocusedItem.ImageKey <> "Folder")
         SeparatorBottom.Visible = (TabStrip.SelectedIndex <> 5)
         PrintMenuItem.Visible = (TabStrip.SelectedIndex <> 5)
         MenuSeparatorEight.Visible = (TabStrip.SelectedIndex <> 5)
@@ -273,7 +273,7 @@ SkipItem:
             MenuSeparatorFive.Visible = AppState.ContactModifyShared Or AppState.IsAdmin
             ReportMenuItem.Visible = AppState.ContactModifyShared Or AppState.IsAdmin
             ' Shown only when contact field 6 is named "ICQ".
-            ChartMenuItem.Visible = (AppState.MailModifyShared Or AppState.IsAdmin) And AppState.ContactDb.FieldName(6) = "ICQ"
+            ChartMenuItem.Visible = (AppState.ContactModifyShared Or AppState.IsAdmin) And AppState.ContactDb.FieldName(6) = "ICQ"
             SearchMenuItem.Text = ResourceStrings.FormatString(10488, ResourceStrings.GetString(30069), "", "")
             ' Each web or map entry is hidden when that address of the focused contact is empty.
             SearchMenuItem.Visible = Not _contact.IsEmptyAddress(11, False)
