@@ -132,8 +132,10 @@ Partial Friend Class SearchForm
         Select Case logicOperator
             Case " between "
                 Select Case cboType.SelectedIndex
-                    Case 0, 1
+                    Case 0
                         clause = clause & " and '" & Replace(values(1), "'", "''") & "'"
+                    Case 1
+                        clause = clause & " and '" & Compatibility.VB6.Format(Val(values(1)), "00") & "'"
                     Case 2
                         clause = clause & " and '" & Compatibility.VB6.Format(CDate(values(1)), "mmdd") & "'"
                     Case 3
