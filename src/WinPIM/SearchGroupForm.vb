@@ -103,7 +103,14 @@ Public Class SearchGroupForm
             Else
                 ' Swaps only this group's old text inside the saved list, so EditingRule must
                 ' match the stored text exactly.
-                ruleText = Replace(savedGroups, EditingRule, ruleText)
+                Dim groups As String() = Split(savedGroups, ";;")
+                For index = 0 To groups.Length - 1
+                    If groups(index) = EditingRule Then
+                        groups(index) = ruleText
+                        Exit For
+                    End If
+                Next index
+                ruleText = Join(groups, ";;")
             End If
         End If
         Class5.smethod_87(moduleName, "SearchGroup", ruleText)
@@ -118,7 +125,7 @@ Public Class SearchGroupForm
         If cboValue.Visible = True Then
             findValue = cboValue.Text
         Else
-            findValue = txtFind.Text.Trim.Replace(",,", ",").Replace(";;", ";")
+            findValue = txtFind.Text.Trim.Replace(",,", ",").Replace(";;", ";").Replace(",;", ",")
         End If
         ' Rule text is field ItemData,,type index,,logic ItemData,,value,,value index, e.g.
         ' "5,,0,,2,,abc,,-1".
