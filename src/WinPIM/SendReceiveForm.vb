@@ -532,7 +532,7 @@ H_Quit:
 
         Dim s As String
         Dim by(Data.Length - 1) As Byte
-        by = Data.GetBuffer
+        by = Data.ToArray
         s = System.Text.Encoding.Default.GetString(by)
 
         Dim sa(2) As String
@@ -885,11 +885,13 @@ L0:
             Else
                 ' A comma in the row key means a server-folder row ("address,folder"), which is
                 ' handled by UIDL. A key without a comma is a POP3 row.
+                Err.Clear()
                 If InStr(maAccounts(i).MailList, ",") = 0 Then
                     ReceivePop3(maAccounts(i).AccountId, SyncMode)
                 Else
                     UIDL(maAccounts(i).AccountId)
                 End If
+                If Err.Number <> 0 Then bHasErrorExit = True
 
                 If bHasErrorExit Then
                     sa(2) = "ERROR"
