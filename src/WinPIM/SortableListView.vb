@@ -31,6 +31,11 @@ Partial Public Class SortableListView
     Public CompareMode As Integer
     Public Direction As System.Windows.Forms.SortOrder
 
+    Private Function SortText(ByVal item As System.Windows.Forms.ListViewItem) As String
+      If item.ToolTipText.Length > 0 Then Return item.ToolTipText
+      Return item.SubItems(Me.SortColumnIndex).Text
+    End Function
+
     Public Overridable Function Compare(ByVal x As Object, ByVal y As Object) As Integer Implements System.Collections.IComparer.Compare
       ' Return figure:   1 = x > y,  0 = x = y, -1 = x < y
 
@@ -41,10 +46,9 @@ Partial Public Class SortableListView
       If Me.Direction <> System.Windows.Forms.SortOrder.Descending Then
         Select Case Me.CompareMode
           Case 0
-            ' Whether tooltips are compared depends only on x having one; y's tooltip is used even
-            ' when empty.
-            If Me.SortColumnIndex = 0 AndAlso l1.ToolTipText.Length > 0 Then
-              Return String.Compare(l1.ToolTipText, l2.ToolTipText)
+            ' On column 0 each item sorts on its tooltip, or on its text when it has no tooltip.
+            If Me.SortColumnIndex = 0 Then
+              Return String.Compare(Me.SortText(l1), Me.SortText(l2))
             Else
               Return String.Compare(l1.SubItems(Me.SortColumnIndex).Text, l2.SubItems(Me.SortColumnIndex).Text)
             End If
@@ -64,8 +68,8 @@ Partial Public Class SortableListView
       Else
         Select Case Me.CompareMode
           Case 0
-            If Me.SortColumnIndex = 0 AndAlso l1.ToolTipText.Length > 0 Then
-              Return -(String.Compare(l1.ToolTipText, l2.ToolTipText))
+            If Me.SortColumnIndex = 0 Then
+              Return -(String.Compare(Me.SortText(l1), Me.SortText(l2)))
             Else
               Return -(String.Compare(l1.SubItems(Me.SortColumnIndex).Text, l2.SubItems(Me.SortColumnIndex).Text))
             End If
@@ -257,9 +261,9 @@ Partial Public Class SortableListView
       overlay = CType(Me.LargeImageList.Images("Shortcut"), Bitmap)
     End If
 
-    With Graphics.FromImage(image)
-      .DrawImageUnscaled(overlay, 0, 0)
-    End With
+    Using g As Graphics = Graphics.FromImage(image)
+      g.DrawImageUnscaled(overlay, 0, 0)
+    End Using
 
   End Sub
 
@@ -471,8 +475,8 @@ Partial Public Class SortableListView
     If Me.FocusedItem Is Nothing Then
       If Me.itemList.Count > 0 Then Me.FocusedItem = Me.Items(Me.itemList.Count - 1)
     Else
-      If removedBefore > 0 Then
-        Me.FocusedItem = Me.Items(n - removedBefore)
+      If removedBefore > 0 AndAlso Me.itemList.Count > 0 Then
+        Me.FocusedItem = Me.Items(Math.Min(n - removedBefore, Me.itemList.Count - 1))
       End If
     End If
   End Sub
@@ -528,6 +532,9 @@ Partial Public Class SortableListView
       Me.Refresh()   ' Used to show the new sortorder
     End If
 
+    ' No change if the items have not changed
+    If Me.VirtualListSize <> Me.itemList.Count Then Me.VirtualListSize = Me.itemList.Count
+
     ' A Nothing string compares equal to "" here, so this also covers no focused or selected row.
     If selectedName <> "" Then     ' No selected item otherwise
       Me.SelectedIndices.Clear()     ' To avoid calling ItemSelectionChanged() twice
@@ -537,11 +544,6 @@ Partial Public Class SortableListView
       Me.FocusedItem = CType(Me.itemList(index), ListViewItem)
       Me.itemList(index).EnsureVisible()
     End If
-
-    ' No change if the items have not changed
-    If Me.VirtualListSize = Me.itemList.Count Then Exit Sub
-
-    Me.VirtualListSize = Me.itemList.Count
 
   End Sub
 
