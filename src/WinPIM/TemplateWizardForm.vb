@@ -267,6 +267,8 @@ Public Class TemplateWizardForm
             ' Entries without ";;" are padded to two elements so strTemp(1) can be read below.
             If strTemp.Length < 2 Then ReDim Preserve strTemp(1)
 
+            If strTemp(0) = "" Then Continue For
+
             ' Paths are normalised to start and end with a backslash, e.g. "Work" becomes
             ' "\Work\".
             If strTemp(0).Substring(strTemp(0).Length - 1, 1) <> "\" Then 'If last char is NOT "\"
@@ -290,6 +292,7 @@ Public Class TemplateWizardForm
         strTemp = Split(p_strGroupText, "\,")
 
         For intLoopA = 0 To strTemp.Length - 1
+            If strTemp(intLoopA) = "" Then Continue For
 
             If strTemp(intLoopA).Substring(strTemp(intLoopA).Length - 1, 1) <> "\" Then 'If last char is NOT "\"
                 strTemp(intLoopA) = strTemp(intLoopA) & "\"
@@ -464,12 +467,12 @@ Public Class TemplateWizardForm
 
         For intLoop1 As Integer = 0 To 19
             p_xmlWriter.WriteStartElement(aryFieldsValue(intLoop1))
-            p_xmlWriter.WriteAttributeString("Type", AppState.GetSetting("Fields", "Type_" & intLoop1, CStr(0)))
+            p_xmlWriter.WriteAttributeString("Type", AppState.GetSetting("Fields", "Type_" & (intLoop1 + 1), CStr(0)))
             p_xmlWriter.WriteElementString("Name", Contact.FieldDefineName(CShort(aryFieldsKey(intLoop1))))
             ' The Values element is written only for type 2 fields. Their tab-separated items are
             ' stored with "\," in place of each tab.
-            If AppState.GetSetting("Fields", "Type_" & intLoop1, CStr(0)) = 2 Then
-                p_xmlWriter.WriteElementString("Values", Replace(AppState.GetSetting("Fields", "Items_" & intLoop1, ""), vbTab, "\,"))
+            If AppState.GetSetting("Fields", "Type_" & (intLoop1 + 1), CStr(0)) = 2 Then
+                p_xmlWriter.WriteElementString("Values", Replace(AppState.GetSetting("Fields", "Items_" & (intLoop1 + 1), ""), vbTab, "\,"))
             End If
             p_xmlWriter.WriteEndElement()
         Next
@@ -491,7 +494,11 @@ Public Class TemplateWizardForm
         Dim xmlNode As XmlNode
         Dim xmlRoot As XmlNode
         xmlDoc.XmlResolver = Nothing
-        xmlDoc.Load(strFileName_Template)
+        Try
+            xmlDoc.Load(strFileName_Template)
+        Catch ex As XmlException
+            Return False
+        End Try
         xmlRoot = xmlDoc.SelectSingleNode("WinPIM_Template")
         If xmlRoot Is Nothing Then Return False
         xmlNodes = xmlRoot.ChildNodes
