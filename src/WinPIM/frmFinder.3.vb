@@ -285,7 +285,7 @@ End Sub
       cboType.Visible = Not (VB6.GetItemData(cboLogic, cboLogic.SelectedIndex) = 0) And Not cboValue.Visible
 
       Select Case TabStrip.SelectedIndex + 1
-        Case 3
+        Case 2
           Select Case Microsoft.VisualBasic.Compatibility.VB6.GetItemData(cboFields, cboFields.SelectedIndex)
             Case 1, 2, 20, 21
               cboType.Visible = True
@@ -295,7 +295,7 @@ End Sub
           ' A hidden cboType is forced to 3 so method_13 still compares the full yyyymmdd
           ' date.
           If Not cboType.Visible Then cboType.SelectedIndex = 3
-        Case 4
+        Case 3
           Select Case Microsoft.VisualBasic.Compatibility.VB6.GetItemData(cboFields, cboFields.SelectedIndex)
             Case 1, 2, 12, 24, 25
               cboType.Visible = True
@@ -369,8 +369,10 @@ End Sub
 
 		If tmpCategory2 = " between " Then
 			Select Case cboType.SelectedIndex
-				Case 0, 1
+				Case 0
           tmpCategory1 = tmpCategory1 & " and '" & Replace(tmpField(1), "'", "''") & "'"
+				Case 1
+          tmpCategory1 = tmpCategory1 & " and '" & VB6.Format(Val(tmpField(1)), "00") & "'"
 				Case 2
           tmpCategory1 = tmpCategory1 & " and '" & VB6.Format(CDate(tmpField(1)), "mmdd") & "'"
 				Case 3
