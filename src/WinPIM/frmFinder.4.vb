@@ -84,16 +84,16 @@ CheckDuplicatesOnly:
                                     ' the year end, e.g. lower "1220" and upper "0105".
                                     strQuery = "Format$(Birthday,'mmdd') between '" & strBirthday_Lower & "' and '" & strBirthday_Upper & "'"
                                 Else
-                                    strQuery = "Format$(Birthday,'mmdd') >='" & strBirthday_Lower & "' or Format$(Birthday,'mmdd')<='" & strBirthday_Upper & "'"
+                                    strQuery = "(Format$(Birthday,'mmdd') >='" & strBirthday_Lower & "' or Format$(Birthday,'mmdd')<='" & strBirthday_Upper & "')"
                                 End If
                             Else
                                 ' For the negated wrapped range, the days from upper to lower
                                 ' remain. For a normal range, the days before lower or after upper
                                 ' remain.
                                 If cboValue.SelectedIndex = 9 Then
-                                    strQuery = "Format$(Birthday,'mmdd') between '" & strBirthday_Upper & "' and '" & strBirthday_Lower & "'"
+                                    strQuery = "Format$(Birthday,'mmdd') >'" & strBirthday_Upper & "' and Format$(Birthday,'mmdd')<'" & strBirthday_Lower & "'"
                                 Else
-                                    strQuery = "Format$(Birthday,'mmdd') <'" & strBirthday_Lower & "' or Format$(Birthday,'mmdd')>'" & strBirthday_Upper & "'"
+                                    strQuery = "(Format$(Birthday,'mmdd') <'" & strBirthday_Lower & "' or Format$(Birthday,'mmdd')>'" & strBirthday_Upper & "')"
                                 End If
                             End If
                         Case 53 'Birthday Reminder
@@ -203,13 +203,13 @@ CheckDuplicatesOnly:
         Dim ArrData1, ArrIDs, ArrData2 As Object
         Dim ArrItems() As System.Windows.Forms.ListViewItem
         Dim strAppointmentData, strItemID As String
-        Dim lngA, lngB As Integer
+        Dim lngA, lngB, lngC As Integer
         '-------------------------------------------------------------------------------
         strAppointmentData = Class5.dbappointment_0.Query("select ROWID,Body,ExceptList,Subject from Main where ExceptList<>''")
         If strAppointmentData = "" Then Exit Sub
 
         ArrData1 = Split(strAppointmentData, vbNullChar, -1, CompareMethod.Binary)
-        ReDim ArrItems(UBound(ArrData1))
+        ReDim ArrItems(-1)
         For lngA = 0 To UBound(ArrData1)
             ArrData2 = Split(ArrData1(lngA), ChrW(1), -1, CompareMethod.Binary)
             ArrIDs = Split(ArrData2(2), ",")
@@ -218,13 +218,15 @@ CheckDuplicatesOnly:
                     ' The name joins the entry's position and the ROWID. For example, the third
                     ' date of record 17 gives "E2C_17".
                     strItemID = "E" & CStr(lngB) & "C_" & ArrData2(0)
-                    ArrItems(lngA) = New System.Windows.Forms.ListViewItem(smethod_64(ArrData2(3), ArrData2(1)) & " (" & CDate(ArrIDs(lngB)) & ")", "CALENDAR")
-                    ArrItems(lngA).Name = strItemID
+                    lngC = ArrItems.Length
+                    ReDim Preserve ArrItems(lngC)
+                    ArrItems(lngC) = New System.Windows.Forms.ListViewItem(smethod_64(ArrData2(3), ArrData2(1)) & " (" & CDate(ArrIDs(lngB)) & ")", "CALENDAR")
+                    ArrItems(lngC).Name = strItemID
 
-                    ArrItems(lngA).SubItems.Add(Class8.smethod_2(30114))
-                    ArrItems(lngA).Tag = "30114"
+                    ArrItems(lngC).SubItems.Add(Class8.smethod_2(30114))
+                    ArrItems(lngC).Tag = "30114"
                     ' Keeps the date text exactly as it appears in ExceptList.
-                    ArrItems(lngA).SubItems(1).Tag = ArrIDs(lngB)
+                    ArrItems(lngC).SubItems(1).Tag = ArrIDs(lngB)
                 End If
             Next lngB
         Next lngA
@@ -248,7 +250,7 @@ CheckDuplicatesOnly:
                 If intPos <> 0 Then
                     string_1 = VB.Left(txtFind.Text, intPos - 1)
                     string_2 = Mid(txtFind.Text, intPos + 2)
-                    If method_26(string_1) = False Or method_26(string_2) = False Then Exit Function
+                    If method_26(string_1) = False OrElse method_26(string_2) = False Then Exit Function
                 Else
                     method_27()
                     Exit Function
@@ -395,7 +397,7 @@ EventExitSub:
         '-------------------------------------------------------------------------------
         If InStr(txtStatTag.Text, "*", vbTextCompare) = 0 Or Trim(txtStatTag.Text) = "*" Or Trim(txtStatTag.Text) = "" Then
             int_0 = 440
-            MsgBox(Class8.smethod_2(21928), MsgBoxStyle.Critical + MsgBoxStyle.Question + MsgBoxStyle.MsgBoxHelp)
+            MsgBox(Class8.smethod_2(21928), MsgBoxStyle.Critical + MsgBoxStyle.MsgBoxHelp)
         Else
 
             lngTokenStart = InStr(txtStatTag.Text, "*")
@@ -445,7 +447,7 @@ EventExitSub:
                         Else
                             ' With both tokens, the value is the text between the start token and
                             ' the next end token after it.
-                            lngLeng = InStr(lngTokenStart + 1, strArea, strTokenEnd, vbTextCompare)
+                            lngLeng = InStr(lngTokenStart + Len(strTokenStart), strArea, strTokenEnd, vbTextCompare)
                             If lngLeng <> 0 Then
                                 strValue = Mid(strArea, lngTokenStart + Len(strTokenStart), lngLeng - lngTokenStart - Len(strTokenStart))
                                 If IsNumeric(strValue) Or strValue.Trim() = "" Then sngValue = Val(strValue)
