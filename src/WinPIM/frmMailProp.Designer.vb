@@ -68,8 +68,8 @@ Partial Class frmMailProp
         '
         'tbWrap
         '
-        Me.tbWrap.Checked = True
-        Me.tbWrap.CheckState = System.Windows.Forms.CheckState.Checked
+        Me.tbWrap.Checked = False
+        Me.tbWrap.CheckState = System.Windows.Forms.CheckState.Unchecked
         Me.tbWrap.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
         Me.tbWrap.ImageTransparentColor = System.Drawing.Color.Magenta
         Me.tbWrap.Name = "tbWrap"
