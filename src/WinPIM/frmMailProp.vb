@@ -17,7 +17,7 @@ Public Class frmMailProp
         ' header view is then empty.
         Dim iPos As Integer = InStr(mstrInfo, vbCrLf & vbCrLf)
         If iPos Then
-            txtInfo.Text = mstrInfo.Substring(0, iPos)
+            txtInfo.Text = mstrInfo.Substring(0, iPos - 1)
         Else
             txtInfo.Text = ""
         End If
@@ -45,7 +45,7 @@ Public Class frmMailProp
     Private Sub tbCopy_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tbCopy.Click
         If txtInfo.SelectionLength Then
             System.Windows.Forms.Clipboard.SetText(txtInfo.SelectedText)
-        Else
+        ElseIf txtInfo.Text <> "" Then
             System.Windows.Forms.Clipboard.SetText(txtInfo.Text)
         End If
     End Sub
