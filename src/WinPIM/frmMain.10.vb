@@ -136,7 +136,9 @@ Partial Friend Class frmMain
         aString1 = Class5.common_0.GetFileContent(filePath, False)
 
         aString1 = Replace(aString1, "<FONTNAME>", Font.Name)
-        Dim aPixelsPerInch As Integer = CreateGraphics.DpiX
+        Dim aGraphics As System.Drawing.Graphics = CreateGraphics()
+        Dim aPixelsPerInch As Integer = aGraphics.DpiX
+        aGraphics.Dispose()
         ' Converts points to pixels. For example, 9 pt at 96 DPI gives 12 px, and 10 pt at 120 DPI
         ' gives 16.67, which rounds to 17.
         Dim FontSize As Integer = CShort(Class5.smethod_86("Setting", "FontSize", Class8.smethod_2(1001))) * aPixelsPerInch / 72
@@ -197,6 +199,7 @@ Partial Friend Class frmMain
             If aString2 = "" Or aString3 = "" Then
                 Exit Do
             End If
+            aString6 = ""
             Select Case aString3
                 Case "WinPIMNews"
                     Dim aString7 As String
@@ -228,9 +231,10 @@ Partial Friend Class frmMain
                                 SettxtWarm += w.InnerXml
                             Else
                                 Dim aString As String = w.Attributes("winver").Value
-                                ' Compared as text against the running Windows major.minor, for
-                                ' example "6.1" >= "6.1". Only blocks that pass are appended.
-                                If aString >= Environment.OSVersion.Version.Major & "." & Environment.OSVersion.Version.Minor Then
+                                ' Compared as numbers against the running Windows major.minor, for
+                                ' example 6.1 >= 6.1. Only blocks that pass are appended.
+                                Dim aVerParts() As String = Split(aString & ".0", ".")
+                                If Val(aVerParts(0)) > Environment.OSVersion.Version.Major Or (Val(aVerParts(0)) = Environment.OSVersion.Version.Major And Val(aVerParts(1)) >= Environment.OSVersion.Version.Minor) Then
                                     SettxtWarm += w.InnerXml
                                 End If
                             End If
