@@ -382,7 +382,7 @@ Partial Friend Class frmMain
         If listViewItem_1 IsNot Nothing Then
             ' The search string is passed only when the mail tree's "search" node is selected.
             ' Otherwise an empty string is passed.
-            WinPIM.Class5.dbmail_0.Show(listViewItem_1.Tag, False, IIf(Me.tvMail.SelectedNode.Name = "search", WinPIM.Class5.string_32, ""))
+            WinPIM.Class5.dbmail_0.Show(listViewItem_1.Tag, False, IIf(Me.tvMail.SelectedNode IsNot Nothing AndAlso Me.tvMail.SelectedNode.Name = "search", WinPIM.Class5.string_32, ""))
         End If
     End Sub
     Private Sub method_213(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles lvMail.MouseMove
@@ -524,6 +524,7 @@ Partial Friend Class frmMain
                 End If
             Next
 
+            If string_51 = "" Then Exit Sub
             array_6 = Split(string_50, ",")
             array_7 = Split(string_51, ",")
             For int_29 = 0 To UBound(array_7)
