@@ -29,7 +29,7 @@ Partial Friend Class frmMain
 			Else
 				Call method_226()
 			End If
-		ElseIf Not class7_0(-1) Then 
+		ElseIf Not isChecked Then 
 			Call method_223(Today, 0, False, False)
 		Else
 			Call method_223(Today, 0, True, False)
