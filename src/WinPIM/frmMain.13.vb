@@ -220,6 +220,8 @@ Partial Friend Class frmMain
             rect.Height = 5 + int_10
             g.DrawString(TimeSerial(short_4 + hourIndex, 0, 0).ToShortTimeString, font_0, solidBrush_0, rect, labelFormat)
         Next hourIndex
+        nowPen.Dispose()
+        labelFormat.Dispose()
     End Sub
 
     'Draw the header background and vertical day divisors
@@ -275,9 +277,9 @@ Partial Friend Class frmMain
             rect.Y = top
             rect.Width = fullWidth
             rect.Height = headerHeight
-            g.FillRectangle( _
-                New SolidBrush(RibbonManager_0.Renderer.ColorTable.ButtonGroupBackground), _
-                rect)
+            Using headerBrush As New SolidBrush(RibbonManager_0.Renderer.ColorTable.ButtonGroupBackground)
+                g.FillRectangle(headerBrush, rect)
+            End Using
 
         End If
 
