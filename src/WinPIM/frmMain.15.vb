@@ -168,6 +168,7 @@ Partial Class frmMain
         ' white fill with black border and text.
         Dim fillBrush As LinearGradientBrush = New LinearGradientBrush(rect, itemColor, Class5.common_0.GetGradientColor(itemColor), System.Drawing.Drawing2D.LinearGradientMode.Vertical)
         g.FillRectangle(fillBrush, rect)
+        fillBrush.Dispose()
 
         Select Case itemType
             Case 1
@@ -182,6 +183,7 @@ Partial Class frmMain
         textBrush = New SolidBrush(itemColor)
 
         g.DrawRectangle(borderPen, boxLeft, boxTop, boxWidth, boxHeight)
+        borderPen.Dispose()
 
         nearFormat = New StringFormat
         nearFormat.LineAlignment = StringAlignment.Near
@@ -210,11 +212,11 @@ Partial Class frmMain
                 If (endText = "") Then
                     'No End to show
                 Else
-                    g.DrawString(endText, font_0, New SolidBrush(itemColor), rect, farFormat)
+                    g.DrawString(endText, font_0, textBrush, rect, farFormat)
                 End If
                 If (startText <> "") Then
                     rect.X = boxLeft + 3 + iconWidth
-                    g.DrawString(startText, font_0, New SolidBrush(itemColor), rect, nearFormat)
+                    g.DrawString(startText, font_0, textBrush, rect, nearFormat)
                 End If
 
                 startSize = g.MeasureString(startText, Me.Font)
@@ -227,12 +229,12 @@ Partial Class frmMain
                 ' start time.
                 If Not (((rect.Width - (maxSideWidth * 2)) < g.MeasureString(itemText, font_0).Width) Or (rect.Height < int_10)) Then
                     rect.X = boxLeft + 3
-                    g.DrawString(itemText, font_0, New SolidBrush(itemColor), rect, centerFormat)
+                    g.DrawString(itemText, font_0, textBrush, rect, centerFormat)
                 Else
                     rect.X = boxLeft + 3 + iconWidth
                     rect.X = CInt(CSng(rect.X) + g.MeasureString(startText, font_0).Width)
                     rect.Width = CInt(CSng(rect.Width) - iconWidth - g.MeasureString(startText & endText, font_0).Width)
-                    g.DrawString(itemText, font_0, New SolidBrush(itemColor), rect, nearFormat)
+                    g.DrawString(itemText, font_0, textBrush, rect, nearFormat)
                 End If
             End If
         Else
@@ -284,6 +286,7 @@ Partial Class frmMain
         nearFormat.Dispose()
         farFormat.Dispose()
         centerFormat.Dispose()
+        textBrush.Dispose()
     End Sub
 
     Private Sub method_257(ByRef g As Graphics, ByVal iconLeft As Integer, ByVal iconTop As Integer, ByVal iconWidth As Integer, ByVal iconHeight As Integer, ByVal imageKey As String)
@@ -379,9 +382,10 @@ Partial Class frmMain
         Dim barTop As Integer
         Dim barHeight As Integer
         Dim lastDay As Date = day.AddDays(dayCount)
-        ' Walks back from day + dayCount until the day list for lastDay holds this key followed by
-        ' two spaces. It stops at day itself or at 42 days after dateTime_1.
-        Do Until InStr(Class5.class6_0.GetCombinedDayList(lastDay, dateTime_1), itemKey & "  ") > 0
+        ' Walks back from day + dayCount until the comma-separated day list for lastDay holds this
+        ' key followed by two spaces (a comma before it, so key 23 does not match 123). It stops at
+        ' day itself or at 42 days after dateTime_1.
+        Do Until InStr("," & Class5.class6_0.GetCombinedDayList(lastDay, dateTime_1), "," & itemKey & "  ") > 0
             ' pastView is set if any probed day lies after dateTime_1. It suppresses the end time
             ' on the last segment.
             If (lastDay > dateTime_1) Then
