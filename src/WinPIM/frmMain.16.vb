@@ -98,7 +98,9 @@ Partial Friend Class frmMain
                     Class5.class9_0.UpdateNodeCount(tvMail.Nodes.Find("sent", True)(0), int_25)
                 Case Else
 
-                    Dim m_Node As TreeNode = tvMail.Nodes.Find("C_" & Class5.dbmail_0.GetField(DBMail.EMailFields.Folder), True)(0)
+                    Dim m_Nodes As TreeNode() = tvMail.Nodes.Find("C_" & Class5.dbmail_0.GetField(DBMail.EMailFields.Folder), True)
+                    Dim m_Node As TreeNode = Nothing
+                    If m_Nodes.Length > 0 Then m_Node = m_Nodes(0)
                     If Not (m_Node Is Nothing) Then
                         Class5.class9_0.UpdateNodeCount(m_Node, int_25)
                     End If
@@ -107,7 +109,9 @@ Partial Friend Class frmMain
 
 
         Else
-            Dim M As TreeNode = tvMail.Nodes.Find(string_5, True)(0)
+            Dim M_Found As TreeNode() = tvMail.Nodes.Find(string_5, True)
+            Dim M As TreeNode = Nothing
+            If M_Found.Length > 0 Then M = M_Found(0)
             If Not (M Is Nothing) Then
                 Class5.class9_0.UpdateNodeCount(M, int_25)
             End If
