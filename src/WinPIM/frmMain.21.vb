@@ -221,8 +221,8 @@ Partial Friend Class frmMain
     End Sub
 
     ''' <summary>
-    ''' Moves the calendar to a date. When Class5.short_116 is not 7 (and bool_10 is off), the
-    ''' passed date is ignored and both the stored date and the selection go to today.
+    ''' Moves the calendar to a date. When Class5.short_116 is not 7 (and bool_10 is off), both
+    ''' the stored date and the selection go to the passed date.
     ''' </summary>
     Private Sub method_355(ByVal dateTime_6 As Date)
         If bool_10 = True Then
@@ -230,8 +230,8 @@ Partial Friend Class frmMain
 
         Else
             If Class5.short_116 <> 7 Then
-                dateTime_0 = Today
-                dpNav.SelectionStart = Today
+                dateTime_0 = dateTime_6
+                dpNav.SelectionStart = dateTime_6
             Else
                 If method_299(dateTime_6) = False Then
                     dateTime_0 = dateTime_6
