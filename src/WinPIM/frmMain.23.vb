@@ -198,7 +198,9 @@ Partial Friend Class frmMain
                                     ' line.
                                     ttText = Replace(lvSub.Text, vbCrLf, " ")
                                     ttText = Replace(ttText, vbLf, " ")
-                                    sHeight = CreateGraphics.MeasureString(ttText, lvSub.Font)
+                                    Using g As Graphics = CreateGraphics()
+                                        sHeight = g.MeasureString(ttText, lvSub.Font)
+                                    End Using
                                     ' The text is shown only when it does not fit in its column,
                                     ' allowing 2 pixels of margin.
                                     If sHeight.Width > lvSub.Bounds.Width - 2 Then
@@ -349,6 +351,9 @@ Partial Friend Class frmMain
         ' All of picCal's child controls are removed on every scroll and the jump buttons are
         ' rebuilt. So the Find calls below only see buttons made earlier in this same pass, which
         ' keeps one button per day and direction.
+        Do While picCal.Controls.Count > 0
+            picCal.Controls(0).Dispose()
+        Loop
         picCal.Controls.Clear()
         Dim i As Integer
         For i = 1 To UBound(MCalBounds)
@@ -372,8 +377,9 @@ Partial Friend Class frmMain
                         Else
                             Dim MyButton As LinkLabel = PanelPreview.Panel2.Controls.Find("Down" & .HKCUDay.ToString, True)(0)
                             ' A later hidden entry of the same day can only lower the target,
-                            ' never raise it.
-                            If .Bounds.Top < MyButton.Tag Then MyButton.Tag = .Bounds.Top
+                            ' never raise it; the target is of the same kind as the one made above.
+                            Dim downValue As Integer = .Bounds.Top + .Bounds.Height - PanelPreview.Panel2.Height + 1
+                            If downValue < MyButton.Tag Then MyButton.Tag = downValue
                         End If
                     End If
                     ' The entry ends above the visible top. The Up tag keeps the largest hidden
@@ -413,7 +419,8 @@ Partial Friend Class frmMain
     End Sub
 
     Private Function CalBounds_Up_Down_Left(ByVal rect As Rectangle) As Integer
-        With picCal.CreateGraphics
+        Using gr As Graphics = picCal.CreateGraphics
+        With gr
             ' 432000000000 ticks is 12 hours, so this is noon. Its short-time text is measured to
             ' size the time column.
             Dim Fmt As New Date(ticks:=432000000000)
@@ -440,6 +447,7 @@ Partial Friend Class frmMain
             End If
             Return picCal.Width - 16
         End With
+        End Using
     End Function
 
     Private Sub Timer_0_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles Timer_0.Tick
