@@ -292,7 +292,7 @@ Partial Friend Class frmMain
 
     Private Sub RefreshListViewInfo()
         Select Case Class5.short_116
-            Case Is <= 5
+            Case Is <= 6
                 If bool_0 Then
                     method_51()
                 Else
