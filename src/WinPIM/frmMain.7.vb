@@ -264,16 +264,16 @@ Partial Friend Class frmMain
 		End If
 		
 		If aTemp(2) = "" Then ' -- mobile phone
-		ElseIf InStr(sList, aTemp(2)) = 0 Then ' -- mobile phone not yet in dialing list
+		ElseIf InStr(sList, "<" & aTemp(2) & ">") = 0 Then ' -- mobile phone not yet in dialing list
 			If sList <> "" Then sList = sList & ","
 			sList = sList & sTo & "<" & aTemp(2) & ">"
 		End If
 		
 		If aTemp(3) = "" Then ' -- mobile phone 2
 		Else ' -- mobile phone 2
-			' Duplicates are found by substring search, so a number contained in an entry already
-			' listed is skipped as well.
-			If InStr(sList, aTemp(3)) Then Exit Sub ' -- mobile phone 2 already in dialing list
+			' Duplicates are found by searching for the bracketed number among the entries already
+			' listed.
+			If InStr(sList, "<" & aTemp(3) & ">") Then Exit Sub ' -- mobile phone 2 already in dialing list
 			If sList <> "" Then sList = sList & ","
 			sList = sList & sTo & "<" & aTemp(3) & ">"
 		End If
