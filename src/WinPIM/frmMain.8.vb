@@ -158,7 +158,7 @@ m5:
     Private Function method_110(ByVal limitX As Integer) As Integer
         Dim var, eleft, eleft2 As Object
 
-        RibMain.CreateGraphics()
+        RibMain.CreateGraphics().Dispose()
         Dim bmap As New Bitmap(RibMain.Width, RibMain.Height)
         RibMain.DrawToBitmap(bmap, New Rectangle(0, 0, RibMain.Width, RibMain.Height))
         ' Height / 2 is floating division rounded on assignment, so Top 30 and Height 21 give row
@@ -391,7 +391,7 @@ m2:
             If tn Is Nothing Then Exit Sub
             ' Selects the node under the pointer first, so the menu acts on it. Only folders and
             ' single tags get the menu.
-            If tvInfo.SelectedNode.Name = tn.Name Then
+            If tvInfo.SelectedNode IsNot Nothing AndAlso tvInfo.SelectedNode.Name = tn.Name Then
             Else
                 tvInfo.SelectedNode = tn
             End If
