@@ -229,7 +229,7 @@ Partial Class frmMain
                 BackSeachToComm()
 
             Case 13 'mail
-                oldParent = CInt(tvMail.SelectedNode.Tag)
+                Integer.TryParse(tvMail.SelectedNode.Tag, oldParent)
 
                 If tvMail.Nodes.ContainsKey("search") = False Then
                     searchNode = tvMail.Nodes.Add("search", Class8.smethod_2(10483), "ZSearch", "ZSearch")
