@@ -338,9 +338,9 @@ Partial Friend Class frmMain
         ' 16 bits of WParam are kept, and only values 1 to 255 go on.
         Dim keyData As Keys = CType((m.WParam.ToInt32 And 65535), Keys)
         If Not (keyData = Keys.None Or CInt(keyData) > 255) Then
-            ' 256 is WM_KEYDOWN, so calendar navigation acts on the other messages, such as the
-            ' key-up 257.
-            If ((picCal.Visible) And (m.Msg <> 256)) AndAlso (Not Me.PanelClient.ActiveControl Is Nothing) Then
+            ' Calendar navigation acts only on the key-down message 256; the key-down is consumed so
+            ' the focused control (the calendar's scroll bar) does not move as well.
+            If ((picCal.Visible) And (m.Msg = 256)) AndAlso (Not Me.PanelClient.ActiveControl Is Nothing) Then
                 Select Case keyData
                     Case Keys.PageUp, Keys.PageDown, Keys.End, Keys.Home, Keys.Left, Keys.Up, Keys.Right, Keys.Down
                         If ((Me.IsSubChild(m.HWnd.ToInt32, Me) = True) And (Me.PanelClient.ActiveControl.Name = "PanelPreview")) Then
@@ -360,7 +360,9 @@ Partial Friend Class frmMain
                         Exit Select
                 End Select
             End If
-            If Me.Button_47.Checked Then
+            ' Only key-down 256 and key-up 257 count; the character message 258 that Ctrl+S makes
+            ' would clear the flag.
+            If Me.Button_47.Checked And (m.Msg = 256 Or m.Msg = 257) Then
                 Select Case keyData
                     Case Keys.S
                         ' Save runs only on an S key-up (257) while the flag set by a ControlKey
@@ -369,7 +371,7 @@ Partial Friend Class frmMain
                             Button_5_Activate(Nothing, Nothing)
                             Return True
                         End If
-                        i = False
+                        If m.Msg <> 256 Then i = False
                     Case Keys.ControlKey
                         i = True
                     Case Else
