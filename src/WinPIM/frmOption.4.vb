@@ -164,6 +164,7 @@ errosr:
         New_PreDefine = New frmPreDefine
         New_PreDefine.int_0 = lvField.SelectedItems(0).Index + 1
         New_PreDefine.ShowDialog()
+        New_PreDefine.Dispose()
         ' If no list was saved, the row goes back to mode 1 and False is returned.
         If Class5.smethod_86("Fields", "Items_" & lvField.SelectedItems(0).Index + 1, "") = "" Then
             cboSelection.SelectedIndex = 1
