@@ -156,8 +156,12 @@ Namespace WinPIM
                 If optSelection.Checked = True And ppItem.Items.Item(i).Selected = False Then
                 Else
                     If ppDraw Then
+                        Dim ppOldFont As Font = font_0
                         font_0 = Compatibility.VB6.Support.FontChangeBold(font_0, ppItem.Items(i).Font.Bold)
+                        If Not ppOldFont Is font_0 Then ppOldFont.Dispose()
+                        ppOldFont = font_0
                         font_0 = Compatibility.VB6.Support.FontChangeStrikeout(font_0, ppItem.Items(i).Font.Strikeout)
+                        If Not ppOldFont Is font_0 Then ppOldFont.Dispose()
                         ppBrush = New SolidBrush(ppItem.Items.Item(i).ForeColor)
 
                         For j = 0 To ppColumnCount - 1
@@ -196,6 +200,7 @@ L1:
                             GoTo L2
 
                         Next
+                        ppBrush.Dispose()
                     End If
 
                     short_4 = short_4 + 1
