@@ -32,7 +32,7 @@ Partial Friend Class frmPrint
 		Dim y As Integer
 		Dim item As Struct9
 		Dim isTask As Boolean
-		Dim items As Collection
+		Static items As Collection
 		Dim size As SizeF
 		Dim db As Object
 		Dim fieldNote As Integer
@@ -103,7 +103,6 @@ Partial Friend Class frmPrint
 			int_15(colCount + 1) = CInt(int_13 + int_6 - 4 * float_0)
 		End If
 		On Error Resume Next
-		items = New Collection
 		lv = lvSource
 		item = Nothing
 		' Row heights (ad) and record keys (w) are kept across pages. They are rebuilt only on the
@@ -112,6 +111,7 @@ Partial Friend Class frmPrint
 		If short_2 = 0 Or ac <> Class5.short_118 Then
 			ReDim ad(0)
 			ReDim w(0)
+			items = New Collection
 			For i = 0 To lv.Items.Count - 1
 				skip = False
 				skip = optSelection.Checked And Not lv.Items(i).Selected
@@ -175,6 +175,7 @@ Partial Friend Class frmPrint
 					method_19(e, colCount, isTask, layout, showGrid)
 				End If
 				If Class5.short_118 = 9 Then
+					brush.Dispose()
 					brush = New System.Drawing.SolidBrush(item.color_0)
 				End If
 				For col = 1 To colCount
@@ -220,6 +221,7 @@ Partial Friend Class frmPrint
 				End If
 			End If
 		Next
+		brush.Dispose()
 		' short_2 becomes the total page count. It is shown as "(n/total)" and also marks the rows
 		' as already measured.
 		short_2 = page
@@ -354,6 +356,7 @@ Partial Friend Class frmPrint
 		End If
 		' The header uses a bold copy of font_0. It must be switched back before rows are drawn,
 		' since they share font_0.
+		Dim plainFont As Font = font_0
 		font_0 = VB6.Support.FontChangeBold(font_0, True)
 		headerPos.Y = short_3 + int_3
 		For col = 1 To colCount
@@ -388,7 +391,8 @@ Partial Friend Class frmPrint
 				e.Graphics.DrawString(str, font_0, Brushes.Black, headerPos)
 			End If
 		Next
-		font_0 = VB6.Support.FontChangeBold(font_0, False)
+		font_0.Dispose()
+		font_0 = plainFont
 	End Sub
 
 	Private Sub cboFont_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboFont.SelectedIndexChanged
