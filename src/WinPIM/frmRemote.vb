@@ -110,7 +110,7 @@ next_account:
             lvItems.Columns(curcol).ImageKey = ""
         Next curcol
 
-        iOldAccount = 1
+        iOldAccount = CShort(iAccount.SelectedIndex)
 
         iColumns = Class5.smethod_86("Setting", "RemoteList", "")
 
