@@ -350,7 +350,7 @@ Friend Class frmRule
 		' Numeric first fields are condition codes, found in lvCondition by the key "C_" & code.
 		' All others are the action names move, copy or forward, used directly as lvAction keys.
 		For I = 1 To UBound(item)
-			Action = Split(item(I), ",")
+			Action = Split(item(I), ",", 2)
 			
 			If Not IsNumeric(Action(0)) Then
 				
