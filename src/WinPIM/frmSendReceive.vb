@@ -474,7 +474,10 @@ Partial Friend Class frmSendReceive
 
 			If .State = Pop3State.Authenticated And Not bError Then
 				Dim oList As Pop3MessageCollection = POPS.GetMessageList(Pop3ListFields.UniqueId Or Pop3ListFields.Length)
-				If oList.Count = 0 Then Return
+				If oList.Count = 0 Then
+					.Disconnect()
+					Return
+				End If
 
 				ReDim aMessages(oList.Count - 1)
 				For i As Integer = 0 To oList.Count - 1
@@ -562,7 +565,7 @@ Partial Friend Class frmSendReceive
 						Case Else
 							iMessageCount = iInitValue
 							lTotalSize = 0
-							For k As Integer = UBound(aMessages) To UBound(aMessages) - iInitValue - 1 Step -1
+							For k As Integer = UBound(aMessages) To UBound(aMessages) - iInitValue + 1 Step -1
 								aMessages(k).bSelected = True
 								lTotalSize = lTotalSize + aMessages(k).iSize
 							Next
@@ -652,7 +655,7 @@ Partial Friend Class frmSendReceive
 							If iFound >= 0 Then
 								sAction = Replace(aRemoteItems(iFound).sAction, "&", "&&")
 								Select Case sAction
-									Case sGetCopy, sGetDelete
+									Case Replace(sGetCopy, "&", "&&"), Replace(sGetDelete, "&", "&&")
 										iMessageIndex = iMessageIndex + 1
 										ShowStatus(Class8.smethod_1(32054, CStr(iMessageIndex), iMessageCount & ", " & FormatSize(aMessages(k).iSize) & "/" & FormatSize(lTotalSize), ""))
 										bMailInstalled = False
@@ -663,7 +666,7 @@ Partial Friend Class frmSendReceive
 										If bCancelSendReceive Or bError Then Exit For
 										' A copied message is deselected so its UIDL is saved; a
 										' message downloaded and then deleted stays selected.
-										If sAction = sGetCopy Then
+										If sAction = Replace(sGetCopy, "&", "&&") Then
 											aMessages(k).bSelected = False
 											If bSilentMode Then
 												Me.Invoke(dUpdate, 0, New String() {CStr(6), sItemKey, Replace(sGetCopy, "&&", "&"), CStr(8421504), "MAIL"})
@@ -914,7 +917,7 @@ Partial Friend Class frmSendReceive
 		' Progress is the share of headers done. For example, message 3 of 12 gives 25.
 		Me.Invoke(dUpdate, CInt(iMessageIndex / iMessageCount * 100), New String() {""})
 		Dim aBuffer(msData.Length - 1) As Byte
-		aBuffer = msData.GetBuffer()
+		aBuffer = msData.ToArray()
 		' Encoding.Default decodes with the system ANSI code page.
 		Dim sHeader As String = System.Text.Encoding.Default.GetString(aBuffer)
 		Me.Invoke(dUpdate, 0, New String() {CStr(3), sHeader, CStr(iIndex)})
@@ -1316,11 +1319,13 @@ lbl_ERROR:
             If aAccounts(i).iType > 0 Then
                 SendAccount(aAccounts(i).iAccount)
             Else
+                Err.Clear()
                 If (InStr(aAccounts(i).sKey, ",") <> 0) Then
                     ReceiveIMAP(aAccounts(i).iAccount)
                 Else
                     ReceivePOP3(aAccounts(i).iAccount, iMode)
                 End If
+                If Err.Number <> 0 Then bError = True
 
                 ' On cancel, Str is sent unchanged, so the row keeps its "TARGET" icon.
                 If Not (bError) Then
