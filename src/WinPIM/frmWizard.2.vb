@@ -271,8 +271,8 @@ cmdBrowse_ClickError:
 
     Private Sub cmdInvert_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdInvert.Click
         Dim i As Short
-        ' Starts at 1, so the first row is never toggled.
-        For i = 1 To lsField.Items.Count - 1
+        ' Every row is toggled, starting from the first.
+        For i = 0 To lsField.Items.Count - 1
             lsField.Items(i).Checked = Not lsField.Items(i).Checked
         Next
 
@@ -669,8 +669,8 @@ cmdBrowse_ClickError:
     End Sub
     ''' <summary>
     ''' Writes string_5 at /Note_Info/&lt;lowercased string_3&gt;/&lt;cleaned string_4&gt;, creating
-    ''' missing levels. Writing the same key twice keeps the last value. Any exception, such as a
-    ''' key that is not a valid XML name, drops that entry without a message.
+    ''' missing levels. Writing the same key twice keeps the last value. Any exception drops that
+    ''' entry without a message.
     ''' </summary>
     Private Sub WriteXmlMessage(ByVal string_3 As String, ByVal string_4 As String, _
                       ByVal string_5 As String, ByVal xmlDocument_0 As System.Xml.XmlDocument)
@@ -701,7 +701,8 @@ cmdBrowse_ClickError:
 
     ''' <summary>
     ''' Lowercases and trims, turns @ and spaces into _, and prefixes _ before a leading digit, so
-    ''' "3 Notes" becomes "_3_notes". An empty string throws at Substring.
+    ''' "3 Notes" becomes "_3_notes"; any other character an XML name may not hold is then encoded.
+    ''' An empty string throws at Substring.
     ''' </summary>
     Private Sub CheckFileName(ByRef string_3 As String)
         string_3 = string_3.Trim.ToLower
@@ -710,6 +711,7 @@ cmdBrowse_ClickError:
         If IsNumeric(string_3.Substring(0, 1)) Then
             string_3 = "_" & string_3
         End If
+        string_3 = System.Xml.XmlConvert.EncodeLocalName(string_3)
 
     End Sub
 
