@@ -78,7 +78,7 @@ Partial Friend Class frmWizard
         ' of 0 or below. The progress bar does not accept a negative maximum.
         Dim iToDay As Short = dtEnd.ToOADate - dtStart.ToOADate + 1
 
-        pbProgressBar.Maximum = iToDay
+        pbProgressBar.Maximum = Math.Max(iToDay, 0)
 
         Dim i As Short
         Dim strContacts As String = " "
@@ -142,9 +142,11 @@ Partial Friend Class frmWizard
         Dim j As Short
         Dim k As Short
         Dim iRowHeight As Short = 15
-        For i = 1 To 6 + 1
-            method_20(sb, "     <td width=30 height=22><b>" & Class5.smethod_104(i, True, Me.CreateGraphics(), Me.Font, iRowHeight) & "</b></td>")
-        Next i
+        Using g As System.Drawing.Graphics = Me.CreateGraphics()
+            For i = 1 To 6 + 1
+                method_20(sb, "     <td width=30 height=22><b>" & Class5.smethod_104(i, True, g, Me.Font, iRowHeight) & "</b></td>")
+            Next i
+        End Using
         method_20(sb, "  </tr>")
 
         ' Day d of the month goes to slot d - 1 + iStart, where iStart (1 to 7) is the weekday of
@@ -307,6 +309,7 @@ jContinue:
             Dim ContactID As Integer
             For i = 0 To UBound(objY)
                 Class5.dbcontact_0.SetPointer(CStr(Val(objY(i))))
+                ContactID = CInt(Val(objY(i)))
                 method_20(sb, "  <tr width='100%' bgcolor='#DDDDFF'><a name='" & objY(i) & "'></a><b>" & Class5.dbcontact_0.GetField(WinPIM15.DBContact.ContactFields.FullName) & "</b></tr>")
                 method_20(sb, "  <tr width='100%'>" & _
                                 Replace( _
