@@ -76,7 +76,7 @@ Partial Friend Class frmWizard
 		pbProgressBar.Value = pbProgressBar.Maximum
 		' In one-file mode the shared builder is written once, after all contacts. string_0 was
 		' taken from txtFileName on the first record only.
-		If chkOne.CheckState = CheckState.Checked Then File.WriteAllText(string_0, SB.ToString)
+		If chkOne.CheckState = CheckState.Checked AndAlso SB IsNot Nothing Then File.WriteAllText(string_0, SB.ToString)
 	End Sub
 
 	Private Sub cmdOpen_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdOpen.Click
@@ -186,7 +186,7 @@ Partial Friend Class frmWizard
 				' outbox. The tag becomes the item data.
 				If (Val(TN.Tag) > 0) And Not TN.Name Like "folder_*" And TN.Name <> "outbox" Then .Items.Add(New Microsoft.VisualBasic.Compatibility.VB6.ListBoxItem(smethod_100(TN.Text), CInt(TN.Tag)))
 			Next
-			.SelectedIndex = 0
+			If .Items.Count Then .SelectedIndex = 0
 		End With
 	End Sub
 
