@@ -31,9 +31,10 @@ Partial Friend Class MainForm
             If dEndDate > dLastDate Then dEndDate = dLastDate
             Do
                 Dim sEntries As String = AppState.AppointmentIndex.GetDayEntries(dEndDate, _anchorDate2)
-                ' An appointment's entries in a day list end with two spaces, so matching the id
-                ' plus two spaces keeps id 12 from matching inside 123.
-                If InStr(sEntries, sStr & "  ") > 0 Then Exit Do
+                ' An appointment's entries in a day list are comma separated and end with two
+                ' spaces, so matching a comma, the id and two spaces keeps id 12 from matching
+                ' inside 123 or 312.
+                If InStr("," & sEntries, "," & sStr & "  ") > 0 Then Exit Do
                 ' The bar's end lies past the anchor date, so the last segment is drawn without an
                 ' end cap.
                 If dEndDate > _anchorDate2 Then nBoolStop = True
