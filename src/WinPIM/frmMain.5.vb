@@ -279,7 +279,7 @@ Partial Friend Class frmMain
     Public Sub SetStatusText(ByVal text As String)
         ' The ampersand is doubled so the label shows it literally instead of as a mnemonic.
         text = Replace(text, "&", "&&")
-        Dim canvas As Graphics = Me.CreateGraphics
+        Using canvas As Graphics = Me.CreateGraphics
         Dim textFont As Font = Me.Font
         Dim available As Integer = Label_1.ParentItem.Bounds.Width - Label_1.Bounds.Left
         ' If the label starts past its parent's right edge, the old text is kept.
@@ -306,6 +306,7 @@ Partial Friend Class frmMain
         Loop Until canvas.MeasureString(text, textFont).Width < available OrElse text.Length <= 1
 
         Label_1.Text = text
+        End Using
 
     End Sub
 
@@ -353,13 +354,13 @@ Partial Friend Class frmMain
         Dim message As String
         ' The request is forwarded only when the running instance uses the same mail folder and
         ' user as this one. Otherwise the function returns False.
-        If LCase(Class5.smethod_1("WinPIM", "Setting", "MailFolder", "")) = parts(0) And Class5.smethod_1("WinPIM", "Setting", "MailUser", "") = parts(1) Then
+        If LCase(Class5.smethod_1("WinPIM", "Setting", "MailFolder", "")) = parts(0) And LCase(Class5.smethod_1("WinPIM", "Setting", "MailUser", "")) = parts(1) Then
             If LCase(Command()) Like "mailto:*" Then
                 message = "new" & vbTab & "6" & vbTab & Command()
             Else
                 ' Mid$ strips the surrounding quotes, so "C:\x\a.wpx" with quotes becomes
                 ' c:\x\a.wpx.
-                message = "file" & vbTab & LCase(Mid$(Command(), 2, Len(Command()) - 2))
+                message = "file" & vbTab & LCase(Mid$(Command(), 2, Math.Max(Len(Command()) - 2, 0)))
             End If
             If SendMessageA(instanceWnd, 12, 0, message.ToString) <> 0 Then
                 ForwardToRunningInstance = True
@@ -506,7 +507,7 @@ Partial Friend Class frmMain
                 Else
                     ' A tree node cannot be dropped on itself, on its own parent, on any
                     ' descendant, or on C_1.
-                    If targetNode.FullPath Like treeNode_1.FullPath & Class5.treeView_0.PathSeparator & "*" Or targetNode.Name = treeNode_1.Parent.Name Or treeNode_1.Name = targetNode.Name Then
+                    If targetNode.FullPath Like treeNode_1.FullPath & Class5.treeView_0.PathSeparator & "*" Or (treeNode_1.Parent IsNot Nothing AndAlso targetNode.Name = treeNode_1.Parent.Name) Or treeNode_1.Name = targetNode.Name Then
                         canDrop = False
                     Else
                         canDrop = targetNode.Name <> "C_1"
