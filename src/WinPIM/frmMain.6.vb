@@ -745,6 +745,7 @@ Partial Friend Class frmMain
         DotOpenFileDialog.ShowDialog()
 
         Dim fileName As String = DotOpenFileDialog.FileName
+        DotOpenFileDialog.Dispose()
 
         ' Cancelling the dialog leaves FileName empty, so nothing is opened.
         If fileName = "" Then
