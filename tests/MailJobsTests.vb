@@ -621,4 +621,21 @@ Public Class MailJobsTests
         Assert.False(main.MenuItem_12.Enabled)
         Assert.False(main.mTemplateMerge.Enabled)
     End Sub
+
+    <Fact>
+    Public Sub Job10_SearchBoxListsTheMailFoundAndSearchesAgainFromItsSearchNode()
+        Dim main As frmMain = Mail()
+        Account(1, "test@localhost", False)
+        Dim found As Integer = Received(DBMail.MailFolder.Inbox, "Ann <ann@example.org>", "Zephyr plans", "text")
+        ShowFolder(main, "inbox")
+        ' Enter lists the mail found under the search node; Enter again, with that node selected, searches again.
+        For Each round As Integer In {1, 2}
+            Class5.textBox_0.Text = "zephyr"
+            ProgramSession.Invoke(main, "comboBox_0_TextBoxKeyUp", Class5.textBox_0, New KeyEventArgs(Keys.Enter))
+            Assert.Equal("search", main.tvMail.SelectedNode.Name)
+            Assert.Contains(main.lvMail.Items.Cast(Of ListViewItem)(), Function(i) CInt(i.Tag) = found)
+        Next
+        Class5.textBox_0.Text = ""
+        ProgramSession.Invoke(main, "SearchText_CheckEmpty", Class5.textBox_0, EventArgs.Empty)
+    End Sub
 End Class
