@@ -237,9 +237,9 @@ Partial Friend Class frmMain
             End If
         Next i
 
-        op = op & " end where rowid in (" & ids & ")"
+        op = op & " else Maplist end where rowid in (" & ids & ")"
 
-        obj.Execute(op)
+        If InStr(op, " when '") > 0 Then obj.Execute(op)
 
         obj.Commit("import")
 
