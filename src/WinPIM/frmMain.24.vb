@@ -653,9 +653,10 @@ Partial Class frmMain
 
     Private Sub MenuItem_60_Activate(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem_60.Activate
 
-        Dim Form As New frmMoveable
+        Using Form As New frmMoveable
 
-        Form.ShowDialog()
+            Form.ShowDialog()
+        End Using
 
 
     End Sub
