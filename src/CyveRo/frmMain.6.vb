@@ -116,7 +116,7 @@ Partial Friend Class frmMain
         Next
         If sSelected = "" Then Exit Sub
         WinPIM.Class5.common_0.InfoDB.SetPointer(4)
-        Dim MailList As String = WinPIM.Class5.common_0.InfoDB.GetField(iField)
+        Dim MailList As String = CStr(WinPIM.Class5.common_0.InfoDB.GetField(iField)).Trim(","c)
         '去掉已选择的邮件已在list中的
         sSelected = Replace(Replace(sSelected, "'", "''"), ",", "','")
         Dim MailSender As String = WinPIM.Class5.dbmail_0.Query("select MailFrom from main where ROWID in ('" & sSelected & "')")
@@ -124,8 +124,8 @@ Partial Friend Class frmMain
         Dim aSenders() As String = Split(MailSender, vbNullChar)
         For i = 0 To aSenders.Length - 1
             Dim UserString As String = WinPIM.Class5.dbmail_0.GetSenderInfo(aSenders(i), 1, ";")
-            ' A sender is added only when its text is not already found in the stored list.
-            If InStr(MailList, UserString) = 0 Then
+            ' A sender is added only when it is not already a whole entry of the stored list.
+            If InStr("," & MailList & ",", "," & UserString & ",") = 0 Then
                 WinPIM.Class5.smethod_47(MailList, UserString, ",", False)
                 bChanged = True
             End If
@@ -414,6 +414,10 @@ Partial Friend Class frmMain
         If WinPIM.Class5.short_116 = 9 Then
             ' In view 9 the focused task is used; otherwise int_12 is used. Field 8 holds the
             ' comma-separated contact UID list.
+            If lvTask.FocusedItem Is Nothing Then
+                doContactList(mnuTaskContacts, "")
+                Exit Sub
+            End If
             iContectUID = lvTask.FocusedItem.Tag
         Else
             iContectUID = int_12
@@ -462,8 +466,10 @@ Partial Friend Class frmMain
         ' UIDs are quoted the same way as in SetMailList. Fields come back in this order: ROWID,
         ' FullName, CompanyName, EMailAddress, Email2Address, QQ.
         aString = WinPIM.Class5.dbcontact_0.Query("select ROWID,FullName,CompanyName,EMailAddress,Email2Address,QQ from [main] where UID in ('" & Replace(Replace(sUidList, "'", "''"), ",", "','") & "')")
-        ' With no matching contacts, item 0 keeps the visibility and Tag it had before.
+        ' With no matching contacts, item 0 is hidden and its Tag cleared.
         If aString = "" Then
+            mnuParent.DropDownItems.Item(0).Visible = False
+            mnuParent.DropDownItems.Item(0).Tag = ""
             Exit Sub
         End If
 
