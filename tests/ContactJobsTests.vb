@@ -273,4 +273,20 @@ Public Class ContactJobsTests
         ProgramSession.Invoke(main, "method_9", True)
         Assert.Equal(skin, CInt(main.RibbonManager_0.Renderer.ColorScheme))
     End Sub
+    <Fact>
+    Public Sub ContactsLinkedToAFolderKeepTheLinksTheyHad()
+        Dim main As frmMain = Contacts()
+        ProgramSession.Invoke(main, "Button_1_Activate", main.Button_1, EventArgs.Empty)
+        Dim folder As Integer = CInt(main.tvTreeView.SelectedNode.Tag)
+        main.tvTreeView.SelectedNode = main.tvTreeView.Nodes("C_0")
+        ProgramSession.Invoke(main, "RefreshContactList")
+        ' A contact linked to the folder (the drop menu's Map), then it and a new one linked again.
+        Dim first As String = AddContact(main, "Al Link").Name
+        ProgramSession.Invoke(main, "method_384", folder)
+        AddContact(main, "Bo Link")
+        main.lvListView.Items(first).Selected = True
+        ProgramSession.Invoke(main, "method_384", folder)
+        Dim ids As String = Mid(first, 3) & "," & Mid(main.lvListView.FocusedItem.Name, 3)
+        Assert.Equal("," & folder & "," & ChrW(0) & "," & folder & ",", Class5.dbcontact_0.Query("select MapList from main where ROWID in (" & ids & ") order by ROWID"))
+    End Sub
 End Class
