@@ -260,6 +260,7 @@ goon:
             If string_array2.Length < 2 Then
                 ReDim Preserve string_array2(1)
             End If
+            If string_array2(0) = "" Then Continue For
 
             ' Paths are made to start and end with a backslash, so "Work" becomes "\Work\".
             If string_array2(0).Substring(string_array2(0).Length - 1, 1) <> "\" Then
@@ -284,6 +285,7 @@ goon:
         string_array1 = Split(strgroup, "\,")
 
         For istr2 = 0 To string_array1.Length - 1
+            If string_array1(istr2) = "" Then Continue For
             ' This gives the same backslash wrapping as contact groups, so "Ideas" becomes
             ' "\Ideas\".
             If string_array1(istr2).Substring(string_array1(istr2).Length - 1, 1) <> "\" Then
@@ -474,7 +476,11 @@ goon:
         lvItems.Items.Clear()
 
         xmldoc.XmlResolver = Nothing
-        xmldoc.Load(strfile)
+        Try
+            xmldoc.Load(strfile)
+        Catch ex As XmlException
+            Return False
+        End Try
         xmllist = xmldoc.SelectSingleNode("WinPIM_Template").ChildNodes
 
         ' Each item is keyed by its section's element name, and Import looks the checkbox up by
