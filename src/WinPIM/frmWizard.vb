@@ -85,6 +85,7 @@ Partial Class frmWizard
             parser.TextFieldType = FieldType.Delimited
             parser.SetDelimiters(",")
             parser.HasFieldsEnclosedInQuotes = True
+            Try
             ' Skip the first line (headers)
             If Not parser.EndOfData Then
                 parser.ReadFields()
@@ -280,7 +281,7 @@ Partial Class frmWizard
                                             ' added once to strAppoint, which is reused as the SQL
                                             ' IN list.
                                             Class5.smethod_47(strTask, CStr(intTaskID) & "," & strParentUID, ",", False)
-                                            If InStr(strAppoint, strParentUID) = 0 Then
+                                            If InStr("," & strAppoint & ",", ",'" & Replace(strParentUID, "'", "''") & "',") = 0 Then
                                                 ' Single quotes are doubled for the SQL literal, so
                                                 ' O'Neil becomes 'O''Neil'.
                                                 Class5.smethod_47(strAppoint, "'" & Replace(strParentUID, "'", "''") & "'", ",", False)
@@ -402,7 +403,9 @@ Partial Class frmWizard
                 End If
             End If
 
+            Finally
             parser.Close()
+            End Try
         Else
 
             ' get file contents
