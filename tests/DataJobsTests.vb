@@ -258,14 +258,16 @@ Public Class DataJobsTests
     End Sub
 
     ' The import and export wizard as the File menu opens it (MenuItem_59 without its ShowDialog):
-    ' the action of the given item data chosen, the file named, then Next until the last page.
-    Private Shared Function Wizard(ByVal action As Integer, ByVal file As String, Optional ByVal one As Boolean = False) As frmWizard
+    ' the action of the given item data chosen, the file named, then Next until the last page
+    ' (choose, when given, sets the wizard's boxes before each Next).
+    Private Shared Function Wizard(ByVal action As Integer, ByVal file As String, Optional ByVal one As Boolean = False, Optional ByVal choose As Action(Of frmWizard) = Nothing) As frmWizard
         Dim w As frmWizard = My.Forms.frmWizard
         w.short_1 = 0
         w.short_2 = 0
         w.Show()
         w.lstAction.SelectedIndex = Enumerable.Range(0, w.lstAction.Items.Count).First(Function(i) VB6.GetItemData(w.lstAction, i) = action)
         For [step] As Integer = 1 To 6
+            If choose IsNot Nothing Then choose(w)
             ProgramSession.Invoke(w, "cmdNext_Click", w.cmdNext, EventArgs.Empty)
             ' The file its file dialog picks (an import's list of files too).
             If w.txtFileName.Text = "" Then
@@ -315,6 +317,38 @@ Public Class DataJobsTests
         Assert.Contains("header.htm", IO.File.ReadAllText(file))
         For Each frame As String In {"header.htm", "footer.htm", "contacts.htm", "m" & main.dateTime_0.ToString("yyyyMM") & ".htm"}
             Assert.True(IO.File.Exists(Class5.smethod_10(IO.Path.GetDirectoryName(file)) & frame), frame)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub CalendarSiteOfAnEndDateBeforeTheStartIsWritten()
+        ' The dates chosen on the wizard's date page, the end two days before the start.
+        Dim main As frmMain = Contacts()
+        ProgramSession.Invoke(main, "method_15", CShort(7))
+        Dim file As String = IO.Path.Combine(ProgramSession.Folder, "backwards.htm")
+        Wizard(3, file, choose:=Sub(w) w.cboEnd.DateValue = w.cboStart.DateValue.AddDays(-2)).Close()
+        ProgramSession.Invoke(main, "method_15", CShort(1))
+        Assert.Contains("header.htm", IO.File.ReadAllText(file))
+    End Sub
+
+    <Fact>
+    Public Sub TasksImportedFromCsvAreLinkedToTheirParents()
+        ' Two parents whose UIDs are one the start of the other, the child of the longer one first;
+        ' the tasks module opened after the calendar, whose date the wizard's date page takes.
+        Dim main As frmMain = Contacts()
+        ProgramSession.Invoke(main, "method_15", CShort(7))
+        ProgramSession.Invoke(main, "method_15", CShort(9))
+        Dim uid As String = "T" & Guid.NewGuid().ToString("N")
+        Dim file As String = IO.Path.Combine(ProgramSession.Folder, "tasks.csv")
+        IO.File.WriteAllLines(file, {"ID,ParentID," & Class8.smethod_2(21342),
+                                     uid & "-10,,Parent ten", uid & "-1,,Parent one",
+                                     uid & "-c10," & uid & "-10,Child of ten", uid & "-c1," & uid & "-1,Child of one"})
+        Wizard(-2, file).Close()
+        ProgramSession.Invoke(main, "method_15", CShort(1))
+        For Each n As String In {"10", "1"}
+            Dim parent As String = Class5.dbtask_0.Query("select ROWID from main where UID='" & uid & "-" & n & "'")
+            Assert.NotEqual("", parent)
+            Assert.Equal(parent, Class5.dbtask_0.Query("select Parent from main where UID='" & uid & "-c" & n & "'"))
         Next
     End Sub
 
