@@ -148,6 +148,91 @@ Public Class DataJobsTests
     End Sub
 
     <Fact>
+    Public Sub FindWindowKeepsTheZodiacSignToTheSubsetAndItsNegationOffItsBoundaryDays()
+        Dim main As frmMain = Contacts()
+        Class5.smethod_87("Setting", "Zodiac", 1)
+        For Each contact As Object() In {New Object() {"Yule Edge", New Date(1990, 12, 22)}, New Object() {"Yule Mid", New Date(1990, 6, 25)}, New Object() {"Noel Out", New Date(1990, 12, 25)}}
+            ProgramSession.Invoke(main, "Button_0_Activate", main.Button_0, EventArgs.Empty)
+            Dim w As ItemWindow = Application.OpenForms.OfType(Of ItemWindow)().Last()
+            w.Box(DBContact.ContactFields.FullName).Text = contact(0)
+            w.Value(DBContact.ContactFields.Birthday) = contact(1)
+            w.Save()
+            w.Close()
+        Next
+        ' "Yule" in all fields, then Capricorn (index 9) within those rows only; then "not
+        ' Capricorn", which leaves out its first day, 22 December.
+        ProgramSession.Invoke(main, "ShowFinder")
+        Dim finder As frmFinder = My.Forms.frmFinder
+        finder.cboFields.SelectedIndex = Enumerable.Range(0, finder.cboFields.Items.Count).First(Function(i) VB6.GetItemData(finder.cboFields, i) = -99)
+        finder.txtFind.Text = "Yule"
+        ProgramSession.Invoke(finder, "cmdFind_Click", finder.cmdFind, EventArgs.Empty)
+        finder.cboFields.SelectedIndex = Enumerable.Range(0, finder.cboFields.Items.Count).First(Function(i) VB6.GetItemData(finder.cboFields, i) = 201)
+        finder.cboValue.SelectedIndex = 9
+        ProgramSession.Invoke(finder, "cmdFindSubset_Click", finder.cmdFindSubset, EventArgs.Empty)
+        Dim subset() As String = Rows(finder.lvReport)
+        finder.cboLogic.SelectedIndex = 1
+        finder.cboValue.SelectedIndex = 9
+        ProgramSession.Invoke(finder, "cmdFind_Click", finder.cmdFind, EventArgs.Empty)
+        Dim others() As String = Rows(finder.lvReport).Where(Function(name) name.StartsWith("Yule")).ToArray()
+        finder.Close()
+        Class5.smethod_87("Setting", "Zodiac", 0)
+        Assert.Equal({"Yule Edge"}, subset)
+        Assert.Equal({"Yule Mid"}, others)
+    End Sub
+
+    <Fact>
+    Public Sub FindWindowSearchesAMonthRangeOfBirthdays()
+        Dim main As frmMain = Contacts()
+        For Each contact As Object() In {New Object() {"Mona Apr", New Date(1985, 4, 10)}, New Object() {"Mona Nov", New Date(1985, 11, 10)}}
+            ProgramSession.Invoke(main, "Button_0_Activate", main.Button_0, EventArgs.Empty)
+            Dim w As ItemWindow = Application.OpenForms.OfType(Of ItemWindow)().Last()
+            w.Box(DBContact.ContactFields.FullName).Text = contact(0)
+            w.Value(DBContact.ContactFields.Birthday) = contact(1)
+            w.Save()
+            w.Close()
+        Next
+        ' The birthday's month (type 1) between 3 and 5, typed as "3//5".
+        ProgramSession.Invoke(main, "ShowFinder")
+        Dim finder As frmFinder = My.Forms.frmFinder
+        finder.cboFields.SelectedIndex = Enumerable.Range(0, finder.cboFields.Items.Count).First(Function(i) VB6.GetItemData(finder.cboFields, i) = DBContact.ContactFields.Birthday)
+        finder.cboLogic.SelectedIndex = 6
+        finder.cboType.SelectedIndex = 1
+        finder.txtFind.Text = "3//5"
+        ProgramSession.Invoke(finder, "cmdFind_Click", finder.cmdFind, EventArgs.Empty)
+        Dim found() As String = Rows(finder.lvReport).Where(Function(name) name.StartsWith("Mona")).ToArray()
+        finder.Close()
+        Assert.Equal({"Mona Apr"}, found)
+    End Sub
+
+    <Fact>
+    Public Sub FindWindowSumsBetweenAStartTokenAndAnEndTokenItHolds()
+        Dim main As frmMain = Contacts()
+        AddContact(main, "Ravi Rao", "Rs. 12.")
+        ProgramSession.Invoke(main, "ShowFinder")
+        Dim finder As frmFinder = My.Forms.frmFinder
+        finder.cboFields.SelectedIndex = Enumerable.Range(0, finder.cboFields.Items.Count).First(Function(i) VB6.GetItemData(finder.cboFields, i) = -99)
+        finder.txtFind.Text = "Ravi Rao"
+        ProgramSession.Invoke(finder, "cmdFind_Click", finder.cmdFind, EventArgs.Empty)
+        ProgramSession.Invoke(finder, "cmdStatistic_Click", finder.cmdStatistic, EventArgs.Empty)
+        finder.cboStatField.SelectedIndex = finder.cboStatField.Items.Cast(Of Object)().ToList().FindIndex(Function(i) finder.lvReport.Columns(VB6.GetItemData(finder.cboStatField, finder.cboStatField.Items.IndexOf(i))).Text = Class5.dbcontact_0.FieldDefineName(DBContact.ContactFields.Company))
+        ' The end token "." also stands in the start token "Rs. ".
+        finder.txtStatTag.Text = "Rs. *."
+        Dim folder As String = IO.Path.Combine(Application.StartupPath, "Language", "tst")
+        IO.Directory.CreateDirectory(folder)
+        IO.File.WriteAllLines(IO.Path.Combine(folder, "Language.ini"), {"21927=%1;%2;%3"})
+        Try
+            Language.LanguageCode = "tst"
+            ProgramSession.Invoke(finder, "cmdSum_Click", finder.cmdSum, EventArgs.Empty)
+        Finally
+            Language.LanguageCode = ""
+            IO.Directory.Delete(folder, True)
+        End Try
+        Dim result As String = finder.txtResult.Text
+        finder.Close()
+        Assert.Equal("1;1;Rs. 12.", result)
+    End Sub
+
+    <Fact>
     Public Sub FindWindowFindsATaskAndANoteOnTheirPages()
         Dim main As frmMain = Contacts()
         ' From the tasks module (9) and the notes module (11), the find window opens on their page
