@@ -170,7 +170,7 @@ Partial Friend Class MainForm
                 Me.lvPlan.Columns(0).Text = ResourceStrings.GetString(30113)
                 Me.LoadWorkHours()
 
-            Case Is <= 5
+            Case Is <= 6
                 If Me._diaryLoaded Then
                     Me.RebuildFolderTree()
                 Else
