@@ -92,6 +92,8 @@ Partial Friend Class frmPrint
             WinPIM.Class5.smethod_87("Setting", "MarginsTop", PrintDocument_0.DefaultPageSettings.Margins.Top)
             WinPIM.Class5.smethod_87("Setting", "MarginsRight", PrintDocument_0.DefaultPageSettings.Margins.Right)
             WinPIM.Class5.smethod_87("Setting", "MarginsBottom", PrintDocument_0.DefaultPageSettings.Margins.Bottom)
+        Else
+            PrintDocument_0.DefaultPageSettings.Margins = oldMargins
         End If
         ' Paper size and orientation are saved per layout (the key ends in short_118) and whatever
         ' the dialog result. Margins are shared by all layouts and saved only on OK.
