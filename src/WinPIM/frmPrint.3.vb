@@ -238,7 +238,7 @@ Partial Friend Class frmPrint
 #Region "取星期的简称"
     Private Function method_9(ByVal dtDate As DateTime) As String
         Dim strdateTime As String
-        strdateTime = WeekdayName(Weekday(dtDate, FirstDayOfWeek.Sunday), True, FirstDayOfWeek.System)
+        strdateTime = WeekdayName(Weekday(dtDate, FirstDayOfWeek.Sunday), True, FirstDayOfWeek.Sunday)
         If Len(strdateTime) > 0 Then
             ' If the short name holds this character, its last character is kept. Otherwise the
             ' first is kept, for example "Mon" gives "M".
