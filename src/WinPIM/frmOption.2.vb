@@ -129,7 +129,7 @@ Partial Friend Class frmOption
 		Dim Index As Short = cmdFile.GetIndex(sender)
 		OpenFileDialog_0.Filter = Class8.smethod_2(21657)
 		OpenFileDialog_0.FileName = ""
-		If OpenFileDialog_0.ShowDialog() <> System.Windows.Forms.DialogResult.None Then
+		If OpenFileDialog_0.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
 			cboFile(Index).Text = OpenFileDialog_0.FileName
 		End If
 	End Sub
@@ -174,7 +174,6 @@ Partial Friend Class frmOption
 		Dim i As Short
 		Dim litem As System.Windows.Forms.ListViewItem
 		lvAccount.Items.Clear()
-		lvAccount.Columns(1).AutoResize(System.Windows.Forms.ColumnHeaderAutoResizeStyle.ColumnContent)
 		Do
 			i = i + 1
 			' Sections MailAccount1, MailAccount2, ... are read in order until one has no Mail
@@ -195,6 +194,7 @@ Partial Friend Class frmOption
 			End If
 		Loop 
 		Class5.smethod_43(lvAccount)
+		lvAccount.Columns(1).AutoResize(System.Windows.Forms.ColumnHeaderAutoResizeStyle.ColumnContent)
 	End Sub
 
 	Private Sub cmdOpen_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdOpen.Click
@@ -305,7 +305,7 @@ Partial Friend Class frmOption
 				' type gets no image. A stored "I"-prefixed value overrides this, and any nonzero
 				' value selects the "Style" & n image.
 				If ICount > 0 And ICount < 3 Then iStyle = ICount Else iStyle = 0
-				ICount = CInt(Class5.smethod_86("Calendar", "I" & nodeX.Name, CStr(iStyle)))
+				ICount = CInt(Val(Class5.smethod_86("Calendar", "I" & nodeX.Name, CStr(iStyle))))
 				If ICount Then
 					nodeX.ImageKey = ("Style" & ICount)
 					nodeX.SelectedImageKey = ("Style" & ICount)
