@@ -173,8 +173,8 @@ Partial Friend Class frmOption
         tvType.SelectedNode = tvType.Nodes(0)
         If Class5.smethod_56(True, 0) = False Then
             Frame3.Text = Frame3.Text & Class8.smethod_2(60020)
-            ' The task frame takes the calendar caption, which already has the read-only suffix.
-            Frame6.Text = Frame3.Text
+            ' The task frame gets the same read-only suffix on its own caption.
+            Frame6.Text = Frame6.Text & Class8.smethod_2(60020)
             colorCalendarFore.Enabled = False
             colorCalendarBack.Enabled = False
             colorTaskFore.Enabled = False
