@@ -83,7 +83,7 @@ Partial Friend Class frmOption
                 If iLength > 0 And iLength < 16 Then
                     ' Drops the five-character "Style" prefix of the image key, so "Style3" is
                     ' stored as "3".
-                    Class5.smethod_87("Calendar", "I" & node.Name, Mid(node.ImageKey, 6))
+                    Class5.smethod_87("Calendar", "I" & node.Name, CStr(Val(Mid(node.ImageKey, 6))))
                     Class5.smethod_87("Calendar", "P" & node.Name, node.Tag)
                 End If
                 ' Only types 3 to 15 store a name. Types 1 and 2 keep their built-in text, which
@@ -172,6 +172,7 @@ Partial Friend Class frmOption
             Dim newkey As Microsoft.Win32.RegistryKey = localmachine.OpenSubKey("SOFTWARE\RegisteredApplications", True)
             If newkey IsNot Nothing Then
                 SaveRegKey(newkey, "WinPIM", "Software\Clients\Mail\WinPIM\Capabilities")
+                newkey.Close()
             End If
 
             ' All three types get a client key and an open command. Only Mail also gets
@@ -280,28 +281,31 @@ Partial Friend Class frmOption
     ''' registration for this type, and keys already written stay in place.
     ''' </summary>
     Private Sub SetFileType(ByVal stype As String, Optional ByVal mailClient As Boolean = False)
+        Dim newkey As Microsoft.Win32.RegistryKey = Nothing
+        Dim subKey As Microsoft.Win32.RegistryKey = Nothing
+        Dim subKey2 As RegistryKey = Nothing
         Try
 
             Dim localmachine As Microsoft.Win32.RegistryKey = Registry.LocalMachine
-            Dim newkey As Microsoft.Win32.RegistryKey = localmachine.OpenSubKey("Software\Clients\" & stype & "\WinPIM", True)
+            newkey = localmachine.OpenSubKey("Software\Clients\" & stype & "\WinPIM", True)
             If newkey Is Nothing Then
                 newkey = localmachine.CreateSubKey("Software\Clients\" & stype & "\WinPIM")
             End If
             ' The open command quotes the executable path so paths with spaces work. %1 passes the
             ' opened item.
             newkey.SetValue("", Class8.smethod_2(2000))
-            Dim subKey As Microsoft.Win32.RegistryKey = newkey.CreateSubKey("shell")
-            subKey = subKey.CreateSubKey("open")
-            subKey = subKey.CreateSubKey("command")
+            subKey = newkey.CreateSubKey("shell")
+            subKey = NextKey(subKey, subKey, "open")
+            subKey = NextKey(subKey, subKey, "command")
 
             subKey.SetValue("", Chr(34) & Class5.string_29 & "WinPIM.exe" & Chr(34) & " %1")
             If mailClient Then
                 ' Builds the Capabilities\StartMenu\UrlAssociations chain under the client key
                 ' before its values are written.
-                subKey = newkey.CreateSubKey("Capabilities")
+                subKey = NextKey(subKey, newkey, "Capabilities")
 
-                subKey = subKey.CreateSubKey("StartMenu")
-                subKey = subKey.CreateSubKey("UrlAssociations")
+                subKey = NextKey(subKey, subKey, "StartMenu")
+                subKey = NextKey(subKey, subKey, "UrlAssociations")
 
                 SetRegistryKeyAndValue(HKEY_LOCAL_MACHINE,
                         "SOFTWARE\Clients\Mail\WinPIM\Capabilities",
@@ -317,7 +321,7 @@ Partial Friend Class frmOption
                        "WinPIM.Url.Mailto")
 
 
-                subKey = newkey.CreateSubKey("InstallInfo")
+                subKey = NextKey(subKey, newkey, "InstallInfo")
 
                 SetRegistryKeyAndValue(HKEY_LOCAL_MACHINE,
                         "SOFTWARE\Clients\Mail\WinPIM\InstallInfo",
@@ -335,20 +339,24 @@ Partial Friend Class frmOption
                        "SOFTWARE\Clients\Mail\WinPIM\InstallInfo",
                        "ShowIconsCommand",
                        Chr(34) & Class5.string_29 & "WinPIM.exe" & Chr(34) & " /spadshowicons")
-                subKey = newkey.CreateSubKey("Protocols")
-                Dim subKey2 As RegistryKey = subKey.CreateSubKey("mailto")
-                subKey = subKey2.CreateSubKey("DefaultIcon")
+                subKey = NextKey(subKey, newkey, "Protocols")
+                subKey2 = subKey.CreateSubKey("mailto")
+                subKey = NextKey(subKey, subKey2, "DefaultIcon")
                 SaveRegKey(subKey, "", Class5.string_29 & "WinPIM.exe ")
 
-                subKey = subKey2.CreateSubKey("shell")
-                subKey = subKey.CreateSubKey("open")
-                subKey = subKey.CreateSubKey("command")
+                subKey = NextKey(subKey, subKey2, "shell")
+                subKey = NextKey(subKey, subKey, "open")
+                subKey = NextKey(subKey, subKey, "command")
                 SaveRegKey(subKey, "", Chr(34) & Class5.string_29 & "WinPIM.exe" & Chr(34) & " %1")
 
                 ' The Send To shortcut is created only on the mail path.
                 CreateShortcut(Class5.string_29 & "WinPIM.exe", "WinPIM", "", 0, 0)
             End If
         Catch
+        Finally
+            If subKey2 IsNot Nothing Then subKey2.Close()
+            If subKey IsNot Nothing Then subKey.Close()
+            If newkey IsNot Nothing Then newkey.Close()
         End Try
 
     End Sub
@@ -387,18 +395,31 @@ Partial Friend Class frmOption
     ''' command. Errors are swallowed.
     ''' </summary>
     Private Sub ClearExternMailOpenCommand()
+        Dim newkey As Microsoft.Win32.RegistryKey = Nothing
+        Dim subKey As Microsoft.Win32.RegistryKey = Nothing
         Try
             Dim HKCR As Microsoft.Win32.RegistryKey = Registry.ClassesRoot
-            Dim newkey As Microsoft.Win32.RegistryKey = HKCR.CreateSubKey("WinPIM.Url.Mailto")
-            Dim subKey As Microsoft.Win32.RegistryKey = newkey.CreateSubKey("DefaultIcon")
+            newkey = HKCR.CreateSubKey("WinPIM.Url.Mailto")
+            subKey = newkey.CreateSubKey("DefaultIcon")
             SaveRegKey(subKey, "", Class5.string_29 & "WinPIM.exe,0")
-            subKey = newkey.CreateSubKey("shell")
-            subKey = subKey.CreateSubKey("open")
-            subKey = subKey.CreateSubKey("command")
+            subKey = NextKey(subKey, newkey, "shell")
+            subKey = NextKey(subKey, subKey, "open")
+            subKey = NextKey(subKey, subKey, "command")
             SaveRegKey(subKey, "", Chr(34) & Class5.string_29 & "WinPIM.exe" & Chr(34) & " %1")
         Catch
+        Finally
+            If subKey IsNot Nothing Then subKey.Close()
+            If newkey IsNot Nothing Then newkey.Close()
         End Try
     End Sub
+
+    Private Shared Function NextKey(ByVal oldKey As RegistryKey, ByVal parent As RegistryKey, ByVal name As String) As RegistryKey
+        Try
+            Return parent.CreateSubKey(name)
+        Finally
+            oldKey.Close()
+        End Try
+    End Function
 
     Private Sub txtPre_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtPre.Leave
         ' The trimmed text becomes the node's Tag, which OK_Click saves as the "P" key. A node
