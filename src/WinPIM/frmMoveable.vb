@@ -49,6 +49,7 @@ Public Class frmMoveable
 
         TargetDrive = TargetDrive & "\"
         cmdGo.Enabled = False
+        Try
         ' The True passes fill lngTotalFiles before it becomes the progress maximum. The same
         ' folders must be passed again below with False, or the bar will not reach its end.
         FileSysDialog(Class5.string_29, True, True, lngTotalFiles)
@@ -84,9 +85,11 @@ Public Class frmMoveable
         Class5.common_0.SaveSettingEx(TargetDrive & "winpim.ini", "Register6", "WABName", Class5.smethod_1("WinPIM", "Register6", "WABName", ""))
         Class5.common_0.SaveSettingEx(TargetDrive & "winpim.ini", "Register6", "WABCode", Class5.smethod_1("WinPIM", "Register6", "WABCode", ""))
         MsgBox(Class8.smethod_2(50407), MsgBoxStyle.Information)
+        Finally
         ' Close from code also arrives as UserClosing, so cmdGo must be enabled first or the close
         ' is cancelled.
         cmdGo.Enabled = True
+        End Try
 
         Me.Close()
     End Sub
