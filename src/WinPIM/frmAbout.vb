@@ -35,9 +35,6 @@ Friend Class frmAbout
         ' Close about dialog
         Me.Close()
 
-        ' Activate sound
-        Class5.common_0.PlaySound(WinPIM15.Common.YQSound.YQ_DEFAULT, 4)
-
     End Sub
 
     Private Sub cmdSysInfo_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdSysInfo.Click
@@ -123,19 +120,13 @@ errLabel:
 
     Private Sub hlblEMail_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles hlblEMail.Click
 
-        Class5.smethod_17("WinPIM Support <support@organizer.example>", 1)
-
     End Sub
 
     Private Sub hlblWeb_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles hlblWeb.Click
 
-        Class5.smethod_17("www.organizer.example", 2)
-
     End Sub
 
     Private Sub HyperLabel1_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles HyperLabel1.Click
-
-        Class5.smethod_17("www.organizer-net.example", 2)
 
     End Sub
 
