@@ -126,7 +126,7 @@ Friend Class frmFields
                 vFields = Split(strFields, ",")
                 For li = 0 To UBound(vFields)
                     For li2 = 0 To lstSource.Items.Count - 1
-                        If lstSource.Items(li2).Tag = vFields(li) Then
+                        If lstSource.Items(li2).Tag = Val(vFields(li)) Then
                             lstSource.Items(li2).Checked = True
                             MoveItems(lstSource, lstDesc, 0)
                             Exit For
@@ -151,7 +151,7 @@ Friend Class frmFields
                 vFields = Split(strFields, ",")
                 For li = 0 To UBound(vFields)
                     For li2 = 0 To lstSource.Items.Count - 1
-                        If lstSource.Items(li2).Tag = vFields(li) Then
+                        If lstSource.Items(li2).Tag = Val(vFields(li)) Then
                             lstSource.Items(li2).Checked = True
                             MoveItems(lstSource, lstDesc, 0)
                             Exit For
