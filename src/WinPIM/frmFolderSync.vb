@@ -91,7 +91,9 @@ Partial Public Class frmFolderSync
             For H2 As Short = 1 To CShort(cboPath.Items.Count)
 
                 'サイズ取得
-                size = Me.CreateGraphics.MeasureString(GetItemString(cboPath, H2 - 1), Me.Font)
+                Using g As Graphics = Me.CreateGraphics()
+                    size = g.MeasureString(GetItemString(cboPath, H2 - 1), Me.Font)
+                End Using
                 'サイズを比較
                 h = CInt(size.Width)
                 If h > X Then
@@ -194,6 +196,7 @@ Partial Public Class frmFolderSync
             Exit Sub
         End If
         Dim DB As New WinPIM15.DBDirect
+        cboUser.Items.Clear()
         DB.OpenDB(strPath & "contacts.wpx")
         SetUserItems(DB.GetUsersList(), cboUser)
         If cboUser.Items.Count = 1 Then cboUser.SelectedIndex = 0
