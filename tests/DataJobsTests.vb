@@ -340,6 +340,34 @@ Public Class DataJobsTests
             Next
         Next
         Assert.True(dark > 0, "start date")
+
+        ' A task list longer than a page prints its rows on the later pages too.
+        Dim longTasks As New List(Of Integer)
+        For Each subject As String In {"Long task 1", "Long task 2"}
+            ProgramSession.Invoke(main, "Button_38_Activate", main.Button_38, EventArgs.Empty)
+            task = Application.OpenForms.OfType(Of ItemWindow)().Last()
+            task.Value(DBTask.TaskFields.Subject) = subject
+            task.Value(DBTask.TaskFields.Body) = String.Join(vbCrLf, Enumerable.Repeat("Note line", 60))
+            longTasks.Add(task.Save())
+            task.Close()
+        Next
+        Dim sheets As Drawing.Printing.PreviewPageInfo() = Print(main, 1, 1, dialog)
+        Assert.True(sheets.Length > 1, "pages")
+        edges = Field(dialog, "int_15")
+        Dim rowsTop As Integer = CInt(Field(dialog, "short_3")) + dialog.int_3 + CInt(Field(dialog, "int_9"))
+        dark = 0
+        For Each sheet As Drawing.Printing.PreviewPageInfo In sheets.Skip(1)
+            page = New Drawing.Bitmap(sheet.Image)
+            For x As Integer = edges(3) + 2 To edges(4) - 2 Step 2
+                For y As Integer = rowsTop + 2 To page.Height - 1 Step 4
+                    If page.GetPixel(x, y).GetBrightness() < 0.5 Then dark += 1
+                Next
+            Next
+        Next
+        For Each longTask As Integer In longTasks
+            Class5.dbtask_0.Delete(longTask, True)
+        Next
+        Assert.True(dark > 0, "rows of the later pages")
     End Sub
 
     ' The import and export wizard as the File menu opens it (MenuItem_59 without its ShowDialog):
