@@ -211,6 +211,15 @@ Public Class ContactJobsTests
         dialog.cmdOK.PerformClick()
         Assert.Contains("%", main.lvTask.Columns.Cast(Of ColumnHeader)().Select(Function(column) column.Text))
         Assert.EndsWith(",10", CStr(Class5.smethod_86("Task", "ListFields", "")))
+        ' With every field taken off, the dialog opens again with none chosen.
+        dialog = New frmFields
+        dialog.Show()
+        dialog._cmdRemove_1.PerformClick()
+        dialog.cmdOK.PerformClick()
+        dialog = New frmFields
+        ProgramSession.Invoke(dialog, "frmFields_Load", dialog, EventArgs.Empty)
+        Assert.Equal(0, dialog.lstDesc.Items.Count)
+        dialog.Dispose()
         Class5.smethod_87("Task", "ListFields", saved)
         Class5.class7_0.ResetColumns()
     End Sub
