@@ -467,8 +467,8 @@ L0:
 			If Not bool_11 Then
 				result = Month(checkDate) = Month(dateTime_1)
 			Else
-				' With int_8 = 6, this covers firstDay through firstDay + 40.
-				result = checkDate >= weekStart And checkDate <= weekStart.AddDays(int_8 * 7 - 2)
+				' With int_8 = 6, this covers firstDay through firstDay + 41, the last cell.
+				result = checkDate >= weekStart And checkDate <= weekStart.AddDays(int_8 * 7 - 1)
 			End If
 		End If
 		Return result
