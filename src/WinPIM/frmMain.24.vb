@@ -155,9 +155,10 @@ Partial Class frmMain
         If Class5.smethod_19() Then Return
 
         Dim strSubscribe As String = Class5.smethod_86("Calendar", "Subscribe", "")
-        ' This is a case-insensitive substring test, so any URL contained in the stored list
-        ' counts as already subscribed.
-        If InStr(strSubscribe, strText, CompareMethod.Text) Then Return
+        ' Only a URL equal to one in the stored list (case aside) counts as already subscribed.
+        For Each strOld As String In Split(strSubscribe, ",")
+            If String.Compare(strOld, strText, True) = 0 Then Return
+        Next
 
         Call Class5.smethod_47(strSubscribe, strText, ",", False)
         Call Class5.smethod_87("Calendar", "Subscribe", strSubscribe)
