@@ -139,6 +139,7 @@ Partial Friend Class frmMain
         bool_13 = False
 
         picCal.SetBounds(0, 0, PanelClient.Panel2.Width, PanelClient.Panel2.Height)
+        If graphics_0 IsNot Nothing Then graphics_0.Dispose()
         graphics_0 = picCal.CreateGraphics()
 
         Class5.class6_0.GetDaysInfo(Today)
@@ -215,10 +216,13 @@ Partial Friend Class frmMain
         DrawRect(X1, Y1, X3 + CInt((picCal.ClientRectangle.Width - 60) * 0.6) + 10, picCal.Height - 20)
         ' The bitmap is made only after the final height is known, so it covers rows added by
         ' SetCalendarPicBox.
+        Dim oldBitmap As Image = bitmap_0
         bitmap_0 = New Bitmap(picCal.Width, picCal.Height)
+        graphics_0.Dispose()
         graphics_0 = Graphics.FromImage(bitmap_0)
         graphics_0.Clear(SystemColors.Window)
         picCal.Image = bitmap_0
+        If oldBitmap IsNot Nothing Then oldBitmap.Dispose()
         dateTime_0 = Today
         lblToday.Text = method_264(Today.Date)
 
@@ -241,7 +245,9 @@ Partial Friend Class frmMain
             If .Tag <> 1 Then Exit Sub
             .SetBounds(picCal.Width, 0, .Width, PanelPreview.Panel2.Height)
             Dim intHei As Single
-            intHei = picCal.CreateGraphics.MeasureString("A", Me.Font).Height
+            Using g As Graphics = picCal.CreateGraphics
+                intHei = g.MeasureString("A", Me.Font).Height
+            End Using
             ' The scroll step is one text line plus 4 px, never less than 20 px.
             Dim int As Short = Math.Max(intHei + 4, 20)
             .LargeChange = int * 4
