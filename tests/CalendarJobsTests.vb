@@ -229,6 +229,46 @@ Public Class CalendarJobsTests
         Class5.smethod_87("Calendar", "Subscribe", "")
     End Sub
     <Fact>
+    Public Sub CalendarWhoseAddressLiesInsideASubscribedOneIsSubscribedToo()
+        Dim main As frmMain = OpenModule(7)
+        Dim file As String = IO.Path.Combine(ProgramSession.Folder, "feed.ics")
+        IO.File.WriteAllText(file, "BEGIN:VCALENDAR" & vbCrLf & "VERSION:2.0" & vbCrLf & "X-WR-CALNAME:Feed" & vbCrLf & "END:VCALENDAR" & vbCrLf)
+        ' Feeds 12 and 1 of one address; feed 12 is subscribed already.
+        Dim url As String = New Uri(file).AbsoluteUri & "?id="
+        Class5.smethod_87("Calendar", "Subscribe", url & "12")
+        ' The subscribe button asks for the address in a box and refreshes the calendars on a thread.
+        ProgramSession.Answer(Sub() ProgramSession.Invoke(main, "Button_32_Activate", Nothing, EventArgs.Empty),
+                              Sub(box)
+                                  box.Controls.OfType(Of TextBox)().Single().Text = url & "1"
+                                  CType(box.AcceptButton, Button).PerformClick()
+                              End Sub)
+        ' The thread hands the view's refresh to the window's thread.
+        Do While CType(Field(main, "thread_2"), Threading.Thread).IsAlive
+            Application.DoEvents()
+        Loop
+        Assert.Equal({url & "12", url & "1"}, Split(Class5.smethod_86("Calendar", "Subscribe", ""), ","))
+        Class5.smethod_87("Calendar", "Subscribe", "")
+    End Sub
+    <Fact>
+    Public Sub LastDayOfTheMonthGridIsSelectedInTheMonthShown()
+        Dim main As frmMain = OpenModule(7)
+        ProgramSession.Invoke(main, "Button_13_Activate", Nothing, EventArgs.Empty)
+        ' The month grid shows the days of the months beside it (the view menu's item).
+        Dim adjacent As Boolean = main.MenuItem_46.Checked
+        If Not adjacent Then ProgramSession.Invoke(main, "MenuItem_46_Activate", Nothing, EventArgs.Empty)
+        Try
+            Dim day As New Date(2027, 3, 10)
+            ProgramSession.Invoke(main, "method_355", day)
+            ' Its last cell, a day of April, is selected in the March grid like the other April days.
+            Dim lastCell As Date = Class5.dbappointment_0.CalendarFirstDay(day).AddDays(CInt(Field(main, "int_8")) * 7 - 1)
+            ProgramSession.Invoke(main, "method_355", lastCell)
+            Assert.Equal(lastCell, main.dpNav.SelectionStart)
+            Assert.Equal(day.ToString("y"), main.lblMonth.Text)
+        Finally
+            If Not adjacent Then ProgramSession.Invoke(main, "MenuItem_46_Activate", Nothing, EventArgs.Empty)
+        End Try
+    End Sub
+    <Fact>
     Public Sub TodayViewListsTheComingDaysAsItsDaysMenuSets()
         Dim main As frmMain = OpenModule(7)
         Dim soon As Date = Today.AddDays(3).AddHours(9)
