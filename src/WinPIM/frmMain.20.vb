@@ -213,10 +213,13 @@ Handles lvTime.MouseDown
                 End If
 
                 Class5.smethod_113(lvTime.FocusedItem.Name, int_2)
+            Else
+                int_3 = 1
+                int_2 = 0
             End If
 
-            ' An id of 0 opens no menu.
-            If int_2 Then
+            ' With no focused item the day menu opens with id 0.
+            If int_2 <> 0 Or int_3 = 1 Then
                 If int_3 = 3 Then
 
                     If lvTime.Items.Count <> 0 Then
@@ -486,7 +489,7 @@ Handles lvTime.MouseDown
         ' int_13 from the last right-click on lvTime. A search node also passes the search text
         ' string_32.
         If Class5.short_116 = 13 Then
-            Class5.dbmail_0.Show(CInt(lvMail.FocusedItem.Tag), False, CType(IIf(tvMail.SelectedNode.Name = "search", Class5.string_32, ""), String))
+            Class5.dbmail_0.Show(CInt(lvMail.FocusedItem.Tag), False, CType(IIf(tvMail.SelectedNode IsNot Nothing AndAlso tvMail.SelectedNode.Name = "search", Class5.string_32, ""), String))
         Else
             Class5.dbmail_0.Show(int_13, False, "")
         End If
