@@ -370,9 +370,9 @@ Partial Class MainForm
                 DrawCalendar(_bufferGraphics, True, AppState.gListActiveTab = 7, False, False)
             End If
         Else
-            ' On any other tab the argument is ignored and today is selected.
-            SelectedDate = Today.Date
-            Calendar.SelectionStart = Today.Date
+            ' On any other tab the passed date is stored and selected.
+            SelectedDate = General
+            Calendar.SelectionStart = General
         End If
 
     End Sub
