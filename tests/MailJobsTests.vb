@@ -556,6 +556,31 @@ Public Class MailJobsTests
     End Sub
 
     <Fact>
+    Public Sub Job14_RuleConditionHoldingACommaIsShownWholeWhenTheRuleIsOpenedAgain()
+        Mail()
+        Dim name As String = "Rule " & Guid.NewGuid().ToString("N")
+        Dim dialog As New frmRule
+        dialog.lvRule.Handle.ToInt32()
+        ProgramSession.Invoke(dialog, "frmRule_Load", dialog, EventArgs.Empty)
+        ProgramSession.Invoke(dialog, "cmdNew_Click", dialog.cmdNew, EventArgs.Empty)
+        dialog.txtName.Text = name
+        dialog.lvCondition.Items("C_5").Tag = "Invoice, May"
+        dialog.lvCondition.Items("C_5").Checked = True
+        dialog.lvAction.Items("forward").Tag = "ann@example.org"
+        dialog.lvAction.Items("forward").Checked = True
+        ProgramSession.Invoke(dialog, "cmdSave_Click", dialog.cmdSave, EventArgs.Empty)
+        ProgramSession.Invoke(dialog, "frmRule_FormClosing", dialog, New FormClosingEventArgs(CloseReason.UserClosing, False))
+        dialog.Dispose()
+
+        dialog = New frmRule
+        dialog.lvRule.Handle.ToInt32()
+        ProgramSession.Invoke(dialog, "frmRule_Load", dialog, EventArgs.Empty)
+        ProgramSession.Invoke(dialog, "ShowRule", dialog.lvRule.Items.Cast(Of ListViewItem)().First(Function(i) i.Text = name))
+        Assert.Equal("Invoice, May", CStr(dialog.lvCondition.Items("C_5").Tag))
+        dialog.Dispose()
+    End Sub
+
+    <Fact>
     Public Sub Job14_RemovedRuleIsLeftOutOfTheDialogAndTheRuleMenuWhoseAllEntryListsTheRulesAfterIt()
         Dim main As frmMain = Mail()
         Dim n As Integer = 1
