@@ -71,6 +71,21 @@ Public Class ContactJobsTests
     End Sub
 
     <Fact>
+    Public Sub ContactEditedInTheReadingPaneIsSavedWithCtrlS()
+        Dim main As frmMain = Contacts()
+        Dim item As ListViewItem = AddContact(main, "Dee Ash")
+        ProgramSession.Invoke(main, "ShowItemPreview", item)
+        Class5.dbcontact_0.BindPanel.Box(DBContact.ContactFields.FullName).Text = "Dee Oak"
+        Assert.True(main.Button_47.Checked)
+        ' Ctrl+S as the window's key filter gets it: Ctrl down, S down, the character 19, S up.
+        For Each key As Integer() In {New Integer() {256, 17}, New Integer() {256, 83}, New Integer() {258, 19}, New Integer() {257, 83}}
+            main.PreFilterMessage(Message.Create(IntPtr.Zero, key(0), New IntPtr(key(1)), IntPtr.Zero))
+        Next
+        Assert.False(main.RibbonChunk_4.Visible)
+        Assert.Equal("Dee Oak", Class5.dbcontact_0.Query("select FullName from main where ROWID=" & Mid(item.Name, 3)))
+    End Sub
+
+    <Fact>
     Public Sub NewContactOfTheSameCompanyAndItemsLinkedToAContact()
         Dim main As frmMain = Contacts()
         Dim item As ListViewItem = AddContact(main, "Bob Ray", "Acme")
