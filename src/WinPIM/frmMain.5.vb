@@ -71,7 +71,7 @@ Partial Friend Class frmMain
         method_51()
         Dim selectedKey As String = Class5.smethod_86("Contact", "SelectedNodeKey", "")
         ' An empty or unknown saved key falls back to the root folder.
-        If tvTreeView.Nodes.Find(selectedKey, True).Length = 0 OrElse selectedKey = "" Then
+        If selectedKey = "" OrElse tvTreeView.Nodes.Find(selectedKey, True).Length = 0 Then
             tvTreeView.SelectedNode = tvTreeView.Nodes("C_0")
         Else
             tvTreeView.SelectedNode = tvTreeView.Nodes.Find(selectedKey, True)(0)
