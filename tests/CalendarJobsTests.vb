@@ -12,8 +12,8 @@ Public Class CalendarJobsTests
     Private Shared Function OpenModule(ByVal view As Short) As frmMain
         Dim main As frmMain = ProgramSession.Main()
         ' Calendar filters other tests picked (users, subscribed calendars) are cleared: the filter tree picks them again, as at a start.
-        Class5.class6_0.SharedUsers = ""
-        Class5.class6_0.SubscribedCalendars = ""
+        Class5.calendarModule.SharedUsers = ""
+        Class5.calendarModule.SubscribedCalendars = ""
         ' The start names the language before the login (method_46); the tab change and the layout wait for it.
         If Class5.string_6 = "" Then Class5.string_6 = "enu"
         ProgramSession.Invoke(main, "method_15", view)
@@ -312,9 +312,9 @@ Public Class CalendarJobsTests
                                     DBAppointment.AppointmentFields.AlarmDistance, 120)
         Assert.Equal("120", Class5.dbappointment_0.Query("select ReminderTimeBeforeStart from main where ROWID=" & id))
         ' Two hours before (whole hours are told in hours); none without a reminder.
-        Assert.Contains(Class8.smethod_1(30164, "2", Class8.smethod_2(21242)), Class5.class6_0.GetAppointmentDescription(id))
+        Assert.Contains(Class8.smethod_1(30164, "2", Class8.smethod_2(21242)), Class5.calendarModule.GetAppointmentDescription(id))
         Class5.dbappointment_0.Execute("update main set ReminderTimeBeforeStart=-1 where ROWID=" & id, True)
-        Assert.DoesNotContain(Class8.smethod_1(30164, "2", Class8.smethod_2(21242)), Class5.class6_0.GetAppointmentDescription(id))
+        Assert.DoesNotContain(Class8.smethod_1(30164, "2", Class8.smethod_2(21242)), Class5.calendarModule.GetAppointmentDescription(id))
     End Sub
     <Fact>
     Public Sub RecentContactsNodeListsThoseChangedInThePeriodItsMenuSets()

@@ -236,7 +236,7 @@ Public Class ContactJobsTests
         Assert.Equal(0, dialog.lstDesc.Items.Count)
         dialog.Dispose()
         Class5.smethod_87("Task", "ListFields", saved)
-        Class5.class7_0.ResetColumns()
+        Class5.taskModule.ResetColumns()
     End Sub
 
     <Fact>

@@ -65,12 +65,12 @@ Partial Friend Class AppointmentView
                 lvItem.Name = "Time_" & idAry(i)
                 ' A nonzero recurrence type marks a repeating entry.
                 If Class5.dbappointment_0.GetBufferField(AppointmentFields.RecurrenceType) Then lvItem.ImageKey = "REPEAT"
-                lvItem.SubItems.Add(Class5.class6_0.GetAppointmentLabel())
+                lvItem.SubItems.Add(Class5.calendarModule.GetAppointmentLabel())
                 lvItem.SubItems.Add(GetAttendeeNames(contactList, Class5.dbappointment_0.GetBufferField(AppointmentFields.Contacts)))
                 lvItem.SubItems.Add(Class5.dbappointment_0.GetBufferField(AppointmentFields.URL))
-                If Class5.class6_0.HasCustomColor(False) Then
-                    lvItem.ForeColor = Class5.class6_0.AppointmentColor
-                    If Class5.class6_0.HasCustomColor(True) Then lvItem.SubItems(1).ForeColor = Class5.class6_0.GetLabelColor(Nothing, False)
+                If Class5.calendarModule.HasCustomColor(False) Then
+                    lvItem.ForeColor = Class5.calendarModule.AppointmentColor
+                    If Class5.calendarModule.HasCustomColor(True) Then lvItem.SubItems(1).ForeColor = Class5.calendarModule.GetLabelColor(Nothing, False)
 
                 End If
             Next
@@ -99,7 +99,7 @@ Partial Friend Class AppointmentView
         Dim CList As String
         ' An empty source list still adds its separator, which leaves runs of commas; the replaces
         ' below collapse them.
-        CList = GetDayList(SDate, "", endDate) & "," & Class5.class12_0.GetTaskIdsOnDate(SDate) & "," & Class5.class7_0.GetTaskIdsForDate(SDate) & "," & Class5.class13_0.GetTaskIdsForDate(SDate) & "," & Class5.class9_0.GetTaskIdsForDate(SDate)
+        CList = GetDayList(SDate, "", endDate) & "," & Class5.contactModule.GetTaskIdsOnDate(SDate) & "," & Class5.taskModule.GetTaskIdsForDate(SDate) & "," & Class5.noteModule.GetTaskIdsForDate(SDate) & "," & Class5.mailModule.GetTaskIdsForDate(SDate)
 
         ' Runs are at most four commas long, so the longest is collapsed first. For example
         ' "5,,,,9" becomes "5,9", and five empty lists give ",,,," then "," then "".

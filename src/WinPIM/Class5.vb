@@ -26,14 +26,14 @@ Namespace WinPIM
         Public lunar_0 As New WinPIM15.Lunar
 
         ' The list controllers of the modules: calendar, tasks, mail, contacts, notes.
-        Public class6_0 As New AppointmentView
-        Public class7_0 As New TaskListController
-        Public class9_0 As New Class9
-        Public class13_0 As New Class13
+        Public calendarModule As New AppointmentView
+        Public taskModule As New TaskListController
+        Public mailModule As New MailListController
+        Public noteModule As New NoteListController
         Private contactManager_0 As ContactManager
 
         ''' <summary>The contacts list controller, made on first use (after login).</summary>
-        Public Property class12_0 As ContactManager
+        Public Property contactModule As ContactManager
             Get
                 If contactManager_0 Is Nothing Then contactManager_0 = New ContactManager
                 Return contactManager_0

@@ -349,7 +349,7 @@ Friend Class ContactManager
                 Case &H49 '信息日期
                     tmp = ""
                     d = Class5.smethod_63(values(columnMap(i)))
-                    Class5.class9_0.GetFlagTags(values(UBound(values)), d, tmp, s)
+                    Class5.mailModule.GetFlagTags(values(UBound(values)), d, tmp, s)
                 Case &H28
                     tmp = _fieldHelper.FieldString(Class5.ColumnOrder(i), values(columnMap(i)))
                 Case Else
@@ -362,7 +362,7 @@ Friend Class ContactManager
                 ' also stores the long form in Name.
                 Case &H33, &H50, &H51
                     If Class5.ColumnOrder(i) = &H33 Then
-                        item.SubItems(i + 1).Name = Class5.class12_0.FormatLongDate(d, 0)
+                        item.SubItems(i + 1).Name = Class5.contactModule.FormatLongDate(d, 0)
                     End If
                     item.SubItems(i + 1).Tag = d
                 Case &H49
@@ -698,7 +698,7 @@ Friend Class ContactManager
                     d2 = If(item(3) <> "", CDate(item(3)), Nothing)
                     tag = CByte(item(4))
                     If d2 <> Nothing Then
-                        d3 = d2.AddDays(Class5.class9_0.GetFlagDays(tag))
+                        d3 = d2.AddDays(Class5.mailModule.GetFlagDays(tag))
 
                         h1 = Not ((tag And &H2) = 0)
 
@@ -788,7 +788,7 @@ Friend Class ContactManager
                 With DateView
                     .Date = .Birthday
                     If .Birthday <> Nothing And (CByte(item(4)) And &H2) = 0 Then
-                        Dim d3 As Date = .Birthday.AddDays(Class5.class9_0.GetFlagDays(CByte(item(4))))
+                        Dim d3 As Date = .Birthday.AddDays(Class5.mailModule.GetFlagDays(CByte(item(4))))
                         If .Birthday < Today Then .Birthday = Today
                         If d3 < Today Then d3 = Today
                         .Date = .Birthday

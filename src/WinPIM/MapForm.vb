@@ -131,7 +131,7 @@ Public Class MapForm
                 strAddrAll = Replace(strAddrAll, Chr(13) + Chr(10), ", ")
                 strHashKey = GetCRC32(strAddrAll, True)
                 If (Not hshAddress.ContainsKey(strHashKey)) Then
-                    strAddressMem = Class5.class12_0.ComposeDisplayName(SplitArray(10), SplitArray(11))
+                    strAddressMem = Class5.contactModule.ComposeDisplayName(SplitArray(10), SplitArray(11))
                     strAddressMem = Replace(strAddressMem, """", " ")
                     strAddressMem = Replace(strAddressMem, "\n", " ").Trim
                     hshAddress.Add(strHashKey, strAddressMem + "\n" + strAddrAll)

@@ -53,7 +53,7 @@ Public Class SmsBroadcastForm
                 ' Only 11-digit numbers starting with 1 are kept, which are mobile numbers. For a
                 ' number shared by several contacts, the first contact read keeps it.
                 If IsNumeric(n(index)) And (n(index).Length = 11) Then
-                    fullname = Class5.class12_0.ComposeDisplayName(n(0), n(1))
+                    fullname = Class5.contactModule.ComposeDisplayName(n(0), n(1))
                     tmp = n(index).Substring(0, 1)
                     If tmp = "1" AndAlso Not c_contact.Contains(n(index)) Then
                         c_contact.Add(fullname, n(index))

@@ -348,26 +348,26 @@ Namespace WinPIM
                 .Kind = 3
                 .ParentId = 0
                 .TaskId = id
-                .Creator = CStr(Class5.class9_0.GetFieldByCol(WinPIM15.DBMail.EMailFields.From))
+                .Creator = CStr(Class5.mailModule.GetFieldByCol(WinPIM15.DBMail.EMailFields.From))
 
-                If (Class5.class9_0.GetFieldByCol(WinPIM15.DBMail.EMailFields.FlagStatus) And 2) > 0 Then
+                If (Class5.mailModule.GetFieldByCol(WinPIM15.DBMail.EMailFields.FlagStatus) And 2) > 0 Then
                     ' flag completed
                     .PercentComplete = 100
-                    .CompletedDate = CDate(Class5.class9_0.GetFieldByCol(WinPIM15.DBMail.EMailFields.FlagDate))
+                    .CompletedDate = CDate(Class5.mailModule.GetFieldByCol(WinPIM15.DBMail.EMailFields.FlagDate))
                     .Status = 2
                     .StartDate = Nothing
                     .DueDate = Nothing
                 Else
-                    .StartDate = CDate(Class5.class9_0.GetFieldByCol(WinPIM15.DBMail.EMailFields.FlagDate))
-                    .DueDate = .StartDate.AddDays(Class5.class9_0.GetFlagDays(CInt(Class5.class9_0.GetFieldByCol(WinPIM15.DBMail.EMailFields.FlagStatus))))
+                    .StartDate = CDate(Class5.mailModule.GetFieldByCol(WinPIM15.DBMail.EMailFields.FlagDate))
+                    .DueDate = .StartDate.AddDays(Class5.mailModule.GetFlagDays(CInt(Class5.mailModule.GetFieldByCol(WinPIM15.DBMail.EMailFields.FlagStatus))))
                     .Status = 0
                     .PercentComplete = 0
                     .CompletedDate = Nothing
                 End If
 
-                .Attachments = CStr(Class5.class9_0.GetFieldByCol(WinPIM15.DBMail.EMailFields.Attachments))
+                .Attachments = CStr(Class5.mailModule.GetFieldByCol(WinPIM15.DBMail.EMailFields.Attachments))
 
-                Select Case Class5.class9_0.GetFieldByCol(WinPIM15.DBMail.EMailFields.Priority)
+                Select Case Class5.mailModule.GetFieldByCol(WinPIM15.DBMail.EMailFields.Priority)
                     Case 1, 2
                         .Priority = 2
                     Case 3
@@ -376,13 +376,13 @@ Namespace WinPIM
                         .Priority = 0
                 End Select
 
-                .RecurrenceType = CStr(Class5.class9_0.GetFieldByCol(WinPIM15.DBMail.EMailFields.Categories))
-                .ReadAccess = CStr(Class5.class9_0.GetFieldByCol(WinPIM15.DBMail.EMailFields.ReadAccess))
-                .Style = CStr(Class5.class9_0.GetFieldByCol(WinPIM15.DBMail.EMailFields.Style))
-                .Modifier = CStr(Class5.class9_0.GetFieldByCol(WinPIM15.DBMail.EMailFields.Modifier))
-                .Type = CStr(Class5.class9_0.GetFieldByCol(WinPIM15.DBMail.EMailFields.ItemType))
-                .ModifiedDate = CDate(Class5.class9_0.GetFieldByCol(WinPIM15.DBMail.EMailFields.ModifyTime))
-                .CreatedDate = CDate(Class5.class9_0.GetFieldByCol(WinPIM15.DBMail.EMailFields.CreateTime))
+                .RecurrenceType = CStr(Class5.mailModule.GetFieldByCol(WinPIM15.DBMail.EMailFields.Categories))
+                .ReadAccess = CStr(Class5.mailModule.GetFieldByCol(WinPIM15.DBMail.EMailFields.ReadAccess))
+                .Style = CStr(Class5.mailModule.GetFieldByCol(WinPIM15.DBMail.EMailFields.Style))
+                .Modifier = CStr(Class5.mailModule.GetFieldByCol(WinPIM15.DBMail.EMailFields.Modifier))
+                .Type = CStr(Class5.mailModule.GetFieldByCol(WinPIM15.DBMail.EMailFields.ItemType))
+                .ModifiedDate = CDate(Class5.mailModule.GetFieldByCol(WinPIM15.DBMail.EMailFields.ModifyTime))
+                .CreatedDate = CDate(Class5.mailModule.GetFieldByCol(WinPIM15.DBMail.EMailFields.CreateTime))
             End With
             mailIdList = mailIdList & CStr(id) & ","
             AddMailItem = I
@@ -407,32 +407,32 @@ Namespace WinPIM
                 .Kind = 4
                 .ParentId = 0
                 .TaskId = id
-                .Creator = Class5.class12_0.ComposeDisplayName(CStr(Class5.class12_0.GetRecordField(WinPIM15.DBContact.ContactFields.FileAs)), CStr(Class5.class12_0.GetRecordField(WinPIM15.DBContact.ContactFields.Company)))
+                .Creator = Class5.contactModule.ComposeDisplayName(CStr(Class5.contactModule.GetRecordField(WinPIM15.DBContact.ContactFields.FileAs)), CStr(Class5.contactModule.GetRecordField(WinPIM15.DBContact.ContactFields.Company)))
 
-                If Not ((Class5.class12_0.GetRecordField(WinPIM15.DBContact.ContactFields.FollowUpFlag) And 2) > 0) Then
-                    .StartDate = CDate(Class5.class12_0.GetRecordField(WinPIM15.DBContact.ContactFields.FollowUpDate))
-                    .DueDate = .StartDate.AddDays(Class5.class9_0.GetFlagDays(CInt(Class5.class12_0.GetRecordField(WinPIM15.DBContact.ContactFields.FollowUpFlag))))
+                If Not ((Class5.contactModule.GetRecordField(WinPIM15.DBContact.ContactFields.FollowUpFlag) And 2) > 0) Then
+                    .StartDate = CDate(Class5.contactModule.GetRecordField(WinPIM15.DBContact.ContactFields.FollowUpDate))
+                    .DueDate = .StartDate.AddDays(Class5.mailModule.GetFlagDays(CInt(Class5.contactModule.GetRecordField(WinPIM15.DBContact.ContactFields.FollowUpFlag))))
                     .Status = 0
                     .PercentComplete = 0
                     .CompletedDate = Nothing
                 Else
                     ' follow-up completed
                     .PercentComplete = 100
-                    .CompletedDate = CDate(Class5.class12_0.GetRecordField(WinPIM15.DBContact.ContactFields.FollowUpDate))
+                    .CompletedDate = CDate(Class5.contactModule.GetRecordField(WinPIM15.DBContact.ContactFields.FollowUpDate))
                     .Status = 2
                     .StartDate = Nothing
                     .DueDate = Nothing
                 End If
-                .Attachments = CStr(Class5.class12_0.GetRecordField(WinPIM15.DBContact.ContactFields.Attachments))
+                .Attachments = CStr(Class5.contactModule.GetRecordField(WinPIM15.DBContact.ContactFields.Attachments))
                 .Priority = 1
 
-                .RecurrenceType = CStr(Class5.class12_0.GetRecordField(WinPIM15.DBContact.ContactFields.Categories))
-                .ReadAccess = CStr(Class5.class12_0.GetRecordField(WinPIM15.DBContact.ContactFields.ReadAccess))
-                .Style = CStr(Class5.class12_0.GetRecordField(WinPIM15.DBContact.ContactFields.Style))
-                .Modifier = CStr(Class5.class12_0.GetRecordField(WinPIM15.DBContact.ContactFields.Modifier))
-                .Type = CStr(Class5.class12_0.GetRecordField(WinPIM15.DBContact.ContactFields.ItemType))
-                .ModifiedDate = CDate(Class5.class12_0.GetRecordField(WinPIM15.DBContact.ContactFields.ModifyTime))
-                .CreatedDate = CDate(Class5.class12_0.GetRecordField(WinPIM15.DBContact.ContactFields.CreateTime))
+                .RecurrenceType = CStr(Class5.contactModule.GetRecordField(WinPIM15.DBContact.ContactFields.Categories))
+                .ReadAccess = CStr(Class5.contactModule.GetRecordField(WinPIM15.DBContact.ContactFields.ReadAccess))
+                .Style = CStr(Class5.contactModule.GetRecordField(WinPIM15.DBContact.ContactFields.Style))
+                .Modifier = CStr(Class5.contactModule.GetRecordField(WinPIM15.DBContact.ContactFields.Modifier))
+                .Type = CStr(Class5.contactModule.GetRecordField(WinPIM15.DBContact.ContactFields.ItemType))
+                .ModifiedDate = CDate(Class5.contactModule.GetRecordField(WinPIM15.DBContact.ContactFields.ModifyTime))
+                .CreatedDate = CDate(Class5.contactModule.GetRecordField(WinPIM15.DBContact.ContactFields.CreateTime))
             End With
             contactIdList = contactIdList & CStr(id) & ","
             AddContactItem = I
@@ -804,7 +804,7 @@ Namespace WinPIM
             Dim detail As String
             Dim reminderValue As Short
             Dim weekDays As String
-            Dim Ttf As TaskListController = Class5.class7_0
+            Dim Ttf As TaskListController = Class5.taskModule
             LoadChildren(Aid)
 
             If ok Then
@@ -1196,7 +1196,7 @@ nextemail:
                 End If
 
                 Dim filter As String
-                filter = Class5.class6_0.CategoryFilter
+                filter = Class5.calendarModule.CategoryFilter
                 If filter <> "" Then
                     Dim sql As String = Class5.GetCategorySql(filter, Class5.dbtask_0)
                     If sql = "" Then
@@ -1370,7 +1370,7 @@ nextemail:
             Dim index As Short
 
             If My.Forms.frmMain.lvTask.FocusedItem.Name Like "Mail_*" Then
-                Class5.class9_0.LoadChildren(CInt(My.Forms.frmMain.lvTask.FocusedItem.Tag))
+                Class5.mailModule.LoadChildren(CInt(My.Forms.frmMain.lvTask.FocusedItem.Tag))
                 index = AddMailItem(CInt(My.Forms.frmMain.lvTask.FocusedItem.Tag))
                 AddItemToList(index, 0, True)
             ElseIf Not My.Forms.frmMain.lvTask.FocusedItem.Name Like "Contact_*" Then
@@ -1386,7 +1386,7 @@ nextemail:
                     Next
                 End If
             Else
-                Class5.class12_0.SelectTask(CInt(My.Forms.frmMain.lvTask.FocusedItem.Tag))
+                Class5.contactModule.SelectTask(CInt(My.Forms.frmMain.lvTask.FocusedItem.Tag))
                 index = AddContactItem(CInt(My.Forms.frmMain.lvTask.FocusedItem.Tag))
                 AddItemToList(index, 0, True)
             End If
@@ -1431,7 +1431,7 @@ nextemail:
 
         Public Function IsDescendantAt(ByVal index As Short, ByVal target As Integer) As Boolean
             Dim level As Integer
-            Dim parentLevel As Integer = Class5.class7_0.GetItemLevel(index)
+            Dim parentLevel As Integer = Class5.taskModule.GetItemLevel(index)
             Dim count As Integer = My.Forms.frmMain.lvTask.Items.Count
             For i As Integer = index + 1 To count - 1
                 GetItemState(i, level)
@@ -1720,12 +1720,12 @@ nextemail:
             Dim flagged As String = "select ROWID from main where length(DeletedTime)=0 and Type<>9 and TaskTag>0"
             For Each id As String In Split(Class5.dbmail_0.Query(flagged), vbNullChar)
                 If id = "" Then Continue For
-                Class5.class9_0.LoadChildren(CInt(id))
+                Class5.mailModule.LoadChildren(CInt(id))
                 AddItemToList(AddMailItem(CInt(id)))
             Next
             For Each id As String In Split(Class5.dbcontact_0.Query(flagged), vbNullChar)
                 If id = "" Then Continue For
-                Class5.class12_0.SelectTask(CInt(id))
+                Class5.contactModule.SelectTask(CInt(id))
                 AddItemToList(AddContactItem(CInt(id)))
             Next
             UpdateSortImages()

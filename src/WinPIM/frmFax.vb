@@ -99,7 +99,7 @@ Partial Friend Class frmFax
         Class5.common_0.ResourceLoadFormStrings(Me)
         cmdCover.Height = cboCover.Height
         cmdFile.Height = txtFile.Height
-        txtName.Text = Class5.class12_0.ComposeDisplayName(Class5.dbcontact_0.GetField(DBContact.ContactFields.cwztxm), Class5.dbcontact_0.GetField(DBContact.ContactFields.cwzt))
+        txtName.Text = Class5.contactModule.ComposeDisplayName(Class5.dbcontact_0.GetField(DBContact.ContactFields.cwztxm), Class5.dbcontact_0.GetField(DBContact.ContactFields.cwzt))
         GetCoverfilesByFileSystem()
     End Sub
 

@@ -53,8 +53,8 @@ Friend Class frmFields
             Case 9
                 Class5.smethod_87("Task", "ListFields", strList)
                 Class5.smethod_87("Task", "ColumnsWidth", "")
-                Class5.class7_0.ResetColumns()
-                Class5.class7_0.LoadTasks(My.Forms.frmMain.dateTime_0, False, False)
+                Class5.taskModule.ResetColumns()
+                Class5.taskModule.LoadTasks(My.Forms.frmMain.dateTime_0, False, False)
             Case 11
                 ' This "S_*" test must match the one in frmFields_Load, or the diary and memo
                 ' lists would read and write different keys.
@@ -65,7 +65,7 @@ Friend Class frmFields
                     Class5.smethod_87("Memo", "ListFields", strList)
                     Class5.smethod_87("Memo", "ColumnsWidth", "")
                 End If
-                Class5.class13_0.ResetColumns()
+                Class5.noteModule.ResetColumns()
                 Class5.smethod_87("Memo", "SelectedNodeKey", My.Forms.frmMain.tvInfo.SelectedNode.Name)
                 My.Forms.frmMain.method_203()
             Case 13

@@ -144,7 +144,7 @@ CheckDuplicatesOnly:
                         Case Is = 1
                             blnSortOrder = False
                     End Select
-                    class12_0.ShowData(lvReport, strQuery, strFolder, blnSortOrder)
+                    contactModule.ShowData(lvReport, strQuery, strFolder, blnSortOrder)
                 Case 2
                     method_16()
 

@@ -240,7 +240,7 @@ Partial Friend Class frmFinder
                 cTT.SetToolTip(lvReport, sTips)
 
             Case 2
-                sTips = class6_0.GetAppointmentDescription(oItem.Tag)
+                sTips = calendarModule.GetAppointmentDescription(oItem.Tag)
                 ' For this tab and the task tab, empty text cancels the tip rather than showing an
                 ' empty one. The note tab does not make this check.
                 If sTips = "" Then
@@ -252,9 +252,9 @@ Partial Friend Class frmFinder
                 End If
 
             Case 3
-                sTips = class7_0.GetTaskTooltip(oItem.Tag)
+                sTips = taskModule.GetTaskTooltip(oItem.Tag)
                 If sTips <> "" Then
-                    cTT.ToolTipTitle = class7_0.GetFieldByCol(DBTask.TaskFields.cfTaskSubject)
+                    cTT.ToolTipTitle = taskModule.GetFieldByCol(DBTask.TaskFields.cfTaskSubject)
                     cTT.SetToolTip(lvReport, sTips)
 
                 Else
@@ -277,7 +277,7 @@ Partial Friend Class frmFinder
                         cTT.SetToolTip(lvReport, sTips)
 
                     Case 30114
-                        sTips = class6_0.GetAppointmentDescription(iPointer)
+                        sTips = calendarModule.GetAppointmentDescription(iPointer)
                         ' Option Compare Text makes Like ignore case, so names starting with "e"
                         ' or "E" both get no tip in this branch.
                         If oItem.Name Like "E*" Then sTips = ""
@@ -289,9 +289,9 @@ Partial Friend Class frmFinder
                             Exit Sub
                         End If
                     Case 30115
-                        sTips = class7_0.GetTaskTooltip(iPointer)
+                        sTips = taskModule.GetTaskTooltip(iPointer)
                         If sTips <> "" Then
-                            cTT.ToolTipTitle = class7_0.GetFieldByCol(DBTask.TaskFields.cfTaskSubject)
+                            cTT.ToolTipTitle = taskModule.GetFieldByCol(DBTask.TaskFields.cfTaskSubject)
                             cTT.SetToolTip(lvReport, sTips)
 
                         Else

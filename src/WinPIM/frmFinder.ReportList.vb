@@ -188,7 +188,7 @@ Partial Friend Class frmFinder
                 Case 1
                     Call Class5.dbcontact_0.Show(CInt(lvItem.Tag), False, "", string_5)
                 Case 2
-                    Call class6_0.ShowAppointment(CInt(lvItem.Tag), 0, Date.MinValue, False)
+                    Call calendarModule.ShowAppointment(CInt(lvItem.Tag), 0, Date.MinValue, False)
                 Case 3
                     Call Class5.dbtask_0.Show(CInt(lvItem.Tag), False)
                 Case 4
@@ -203,7 +203,7 @@ Partial Friend Class frmFinder
                         Case 30110S
                             Call Class5.dbcontact_0.Show(all, False, "", "")
                         Case 30114S
-                            Call class6_0.ShowAppointment(all, 0, Date.MinValue, False)
+                            Call calendarModule.ShowAppointment(all, 0, Date.MinValue, False)
                         Case 30115S
                             Call Class5.dbtask_0.Show(all, False)
                         Case 30117S
@@ -290,19 +290,19 @@ Partial Friend Class frmFinder
             method_45()
         Else
             If (contactIds <> "") Then
-                result = class12_0.TryExecute(contactIds, -1, "")
+                result = contactModule.TryExecute(contactIds, -1, "")
             End If
             If (appointmentIds <> "") Then
-                result = class6_0.SearchAppointments(appointmentIds, -1, "")
+                result = calendarModule.SearchAppointments(appointmentIds, -1, "")
             End If
             If (taskIds <> "") Then
-                result = class7_0.RecordExists(taskIds, -1, "")
+                result = taskModule.RecordExists(taskIds, -1, "")
             End If
             If (noteIds <> "") Then
-                result = class13_0.Delete(noteIds, -1, "")
+                result = noteModule.Delete(noteIds, -1, "")
             End If
             If (mailIds <> "") Then
-                result = class9_0.Delete(mailIds, -1, "")
+                result = mailModule.Delete(mailIds, -1, "")
             End If
             If result Then
                 method_45()

@@ -37,7 +37,7 @@ Partial Friend Class frmFinder
                     End If
                 Next
                 ' The columns the contact rows bring: the name, then the contact list's columns.
-                If Class5.ColumnOrder Is Nothing Then Class5.class12_0.LoadColumnTypes()
+                If Class5.ColumnOrder Is Nothing Then Class5.contactModule.LoadColumnTypes()
                 lvReport.Columns.Add("Name", Class8.smethod_2(21602), 200)
                 For i = 0 To UBound(Class5.ColumnOrder)
                     lvReport.Columns.Add("", Class5.dbcontact_0.FieldDefineName(CInt(Class5.ColumnOrder(i))), 100)
@@ -263,7 +263,7 @@ Partial Friend Class frmFinder
             Dim item As ListViewItem = lvReport.Items.Add("C_" & f(0), "", "")
             Select Case kind
                 Case 30110
-                    item.Text = Class5.class12_0.ComposeDisplayName(f(1), f(2))
+                    item.Text = Class5.contactModule.ComposeDisplayName(f(1), f(2))
                     item.ImageKey = method_33(f(1), CShort(Val(f(3))))
                 Case 30114 : item.ImageKey = "CALENDAR"
                 Case 30115 : item.ImageKey = "TASK"

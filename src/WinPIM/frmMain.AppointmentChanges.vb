@@ -34,11 +34,11 @@ Partial Friend Class frmMain
                 If thread_2 IsNot Nothing AndAlso thread_2.IsAlive Then Exit Sub
                 If bool_19 Then Exit Sub
                 If Class5.short_116 = 9 Then
-                    Class5.class6_0.GetDaysInfo(Date.MinValue)
+                    Class5.calendarModule.GetDaysInfo(Date.MinValue)
                     method_183(dpNav.SelectionStart)
                 ElseIf Class5.short_116 = 7 Then
                     shown = IsAppointmentShown(ids)
-                    Class5.class6_0.GetDaysInfo(Date.MinValue)
+                    Class5.calendarModule.GetDaysInfo(Date.MinValue)
                     If shown Then RedrawCalendar()
                 End If
 
@@ -51,11 +51,11 @@ Partial Friend Class frmMain
                         Next
                     End If
                     shown = IsAppointmentShown(ids)
-                    If shown Or method_335(ids) Then Class5.class6_0.GetDaysInfo(Date.MinValue)
+                    If shown Or method_335(ids) Then Class5.calendarModule.GetDaysInfo(Date.MinValue)
                     If shown Then RedrawCalendar()
                 ElseIf Class5.short_116 = 9 Then
                     shown = IsAppointmentShown(ids)
-                    If shown Or method_335(ids) Then Class5.class6_0.GetDaysInfo(dpNav.SelectionStart)
+                    If shown Or method_335(ids) Then Class5.calendarModule.GetDaysInfo(dpNav.SelectionStart)
                     If shown Then method_183(dpNav.SelectionStart)
                 End If
 
@@ -129,7 +129,7 @@ Partial Friend Class frmMain
     ''' the day's list beside the calendar.
     ''' </summary>
     Private Sub method_233(ByVal taskIds As String)
-        Class5.class7_0.RemoveTasks(taskIds)
+        Class5.taskModule.RemoveTasks(taskIds)
         For Each id As String In Split(taskIds, ",")
             lvPlan.Items.RemoveByKey("Task_" & id)
         Next

@@ -69,9 +69,9 @@ Partial Class frmMain
                         endText = CStr(IIf(Class5.common_0.TimeValueEx(CDate(Class5.dbappointment_0.GetBufferField(2))) <> #12:00:00 AM#, " " & Class5.dbappointment_0.GetBufferField(2).ToShortTimeString, ""))
                     End If
 
-                    itemText = Class5.class6_0.GetAppointmentLabel()
+                    itemText = Class5.calendarModule.GetAppointmentLabel()
                 Else
-                    If (Class5.class6_0.IsMultiDayAppointment()) Then
+                    If (Class5.calendarModule.IsMultiDayAppointment()) Then
                         startText = CStr(IIf(Class5.common_0.TimeValueEx(CDate(Class5.dbappointment_0.GetBufferField(1))) <> #12:00:00 AM#, Class5.dbappointment_0.GetBufferField(1).ToShortTimeString & " ", ""))
 
                         If (showEndTime) Then
@@ -86,25 +86,25 @@ Partial Class frmMain
                         End If
                     End If
 
-                    itemText += Class5.class6_0.GetAppointmentLabel()
+                    itemText += Class5.calendarModule.GetAppointmentLabel()
                 End If
             Case 2
-                Class5.class7_0.LoadChildren(CInt(itemKey))
-                itemText = Class5.smethod_64(CStr(Class5.class7_0.GetFieldByCol(3)), CStr(Class5.class7_0.GetFieldByCol(4)))
+                Class5.taskModule.LoadChildren(CInt(itemKey))
+                itemText = Class5.smethod_64(CStr(Class5.taskModule.GetFieldByCol(3)), CStr(Class5.taskModule.GetFieldByCol(4)))
                 ' Strikeout applies when task field 9 is exactly 2. Mail and contacts below test
                 ' the bit of value 2 in their flag field instead.
-                font_0 = Microsoft.VisualBasic.Compatibility.VB6.FontChangeStrikeout(font_0, (Class5.class7_0.GetFieldByCol(9) = 2))
+                font_0 = Microsoft.VisualBasic.Compatibility.VB6.FontChangeStrikeout(font_0, (Class5.taskModule.GetFieldByCol(9) = 2))
             Case 3
-                Class5.class9_0.LoadChildren(CInt(itemKey))
-                itemText = CStr(Class5.class9_0.GetFieldByCol(5))
-                font_0 = Microsoft.VisualBasic.Compatibility.VB6.FontChangeStrikeout(font_0, (Class5.class9_0.GetFieldByCol(17) And 2) > 1)
+                Class5.mailModule.LoadChildren(CInt(itemKey))
+                itemText = CStr(Class5.mailModule.GetFieldByCol(5))
+                font_0 = Microsoft.VisualBasic.Compatibility.VB6.FontChangeStrikeout(font_0, (Class5.mailModule.GetFieldByCol(17) And 2) > 1)
             Case 4
-                Class5.class12_0.SelectTask(CInt(itemKey))
-                itemText = Class5.class12_0.ComposeDisplayName(CStr(Class5.class12_0.GetRecordField(39)), CStr(Class5.class12_0.GetRecordField(22)))
-                font_0 = Microsoft.VisualBasic.Compatibility.VB6.FontChangeStrikeout(font_0, (Class5.class12_0.GetRecordField(74) And 2) > 1)
+                Class5.contactModule.SelectTask(CInt(itemKey))
+                itemText = Class5.contactModule.ComposeDisplayName(CStr(Class5.contactModule.GetRecordField(39)), CStr(Class5.contactModule.GetRecordField(22)))
+                font_0 = Microsoft.VisualBasic.Compatibility.VB6.FontChangeStrikeout(font_0, (Class5.contactModule.GetRecordField(74) And 2) > 1)
             Case 5
-                Class5.class13_0.LoadChildren(CInt(itemKey))
-                itemText = CStr(Class5.class13_0.GetFieldByCol(1))
+                Class5.noteModule.LoadChildren(CInt(itemKey))
+                itemText = CStr(Class5.noteModule.GetFieldByCol(1))
         End Select
 
         Dim endSize As SizeF
@@ -134,7 +134,7 @@ Partial Class frmMain
         ' with start and end at the edges.
         If Not wrapText Then
             If (itemType = 1) Then
-                If Not Class5.class6_0.IsMultiDayAppointment() Then
+                If Not Class5.calendarModule.IsMultiDayAppointment() Then
                     If (Class5.common_0.TimeValueEx(CDate(Class5.dbappointment_0.GetBufferField(1))) = #12:00:00 AM#) And (Class5.common_0.TimeValueEx(CDate(Class5.dbappointment_0.GetBufferField(2))) = #12:00:00 AM#) Then
                         noInlineTime = True
                     End If
@@ -152,9 +152,9 @@ Partial Class frmMain
 
         Select Case itemType
             Case 1
-                itemColor = Class5.class6_0.GetLabelColor(Nothing, False)
+                itemColor = Class5.calendarModule.GetLabelColor(Nothing, False)
             Case 2
-                itemColor = Class5.class7_0.GetSubItemColor(0, 0, 0, Nothing)
+                itemColor = Class5.taskModule.GetSubItemColor(0, 0, 0, Nothing)
             Case 3, 4, 5
                 itemColor = Color.White
         End Select
@@ -172,9 +172,9 @@ Partial Class frmMain
 
         Select Case itemType
             Case 1
-                itemColor = Class5.class6_0.AppointmentColor
+                itemColor = Class5.calendarModule.AppointmentColor
             Case 2
-                itemColor = Class5.class7_0.GetItemColor(0, 0, 0, Nothing)
+                itemColor = Class5.taskModule.GetItemColor(0, 0, 0, Nothing)
             Case 3, 4, 5
                 itemColor = Color.Black
         End Select
@@ -260,14 +260,14 @@ Partial Class frmMain
                     iconCount += 1S
                 End If
 
-                Dim styleIndex As Integer = Class5.class6_0.GetIconIndex()
+                Dim styleIndex As Integer = Class5.calendarModule.GetIconIndex()
 
                 If (styleIndex <> 0) Then
                     method_257(g, boxLeft + 2 + (iconCount * iconSize) + iconCount, boxTop + 2, iconSize, iconSize, "Style" & styleIndex)
                     iconCount += 1S
                 End If
             Case 2
-                If Not (Class5.class7_0.GetFieldByCol(7) > 0) Then
+                If Not (Class5.taskModule.GetFieldByCol(7) > 0) Then
                     method_257(g, boxLeft + 2, boxTop + 2, iconSize, iconSize, "TASK")
                 Else
                     method_257(g, boxLeft + 2, boxTop + 2, iconSize, iconSize, "TaskAlarm")
@@ -332,7 +332,7 @@ Partial Class frmMain
                 totalWidth += iconSize
             End If
 
-            If (Class5.class6_0.GetIconIndex() <> 0) Then
+            If (Class5.calendarModule.GetIconIndex() <> 0) Then
                 totalWidth += iconSize
             End If
         Else
@@ -385,7 +385,7 @@ Partial Class frmMain
         ' Walks back from day + dayCount until the comma-separated day list for lastDay holds this
         ' key followed by two spaces (a comma before it, so key 23 does not match 123). It stops at
         ' day itself or at 42 days after dateTime_1.
-        Do Until InStr("," & Class5.class6_0.GetCombinedDayList(lastDay, dateTime_1), "," & itemKey & "  ") > 0
+        Do Until InStr("," & Class5.calendarModule.GetCombinedDayList(lastDay, dateTime_1), "," & itemKey & "  ") > 0
             ' pastView is set if any probed day lies after dateTime_1. It suppresses the end time
             ' on the last segment.
             If (lastDay > dateTime_1) Then
@@ -500,7 +500,7 @@ Partial Class frmMain
     Private Function method_261(ByVal itemKey As String) As Boolean
 
         If IsNumeric(itemKey) Then
-            Return Class5.class6_0.IsMultiDayAppointment() And Not (bool_8)
+            Return Class5.calendarModule.IsMultiDayAppointment() And Not (bool_8)
         End If
 
     End Function
@@ -559,7 +559,7 @@ Partial Class frmMain
 
             Dim dayList As String
 
-            dayList = Class5.class6_0.GetCombinedDayList(dateTime_0, #12:00:00 AM#)
+            dayList = Class5.calendarModule.GetCombinedDayList(dateTime_0, #12:00:00 AM#)
             ' The list was already cleared, so an empty day leaves it empty.
             If (dayList = "") Then
                 Exit Sub

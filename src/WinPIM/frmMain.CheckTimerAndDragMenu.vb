@@ -237,7 +237,7 @@ Partial Friend Class frmMain
 	End Function
     Private Sub mFolderEmpty_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mFolderEmpty.Click
         Dim tab As String = Class5.smethod_51(lvMail)
-        If Class5.class9_0.Delete(tab, -1, "") Then
+        If Class5.mailModule.Delete(tab, -1, "") Then
             lvMail.Items.Clear()
         End If
     End Sub
@@ -252,15 +252,15 @@ Partial Friend Class frmMain
     Private Sub mnuTimeCopy_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuTimeCopy.Click
         Class5.dbappointment_0.GetBuffer(int_9)
         Dim date_0 As Date = Class5.dbappointment_0.GetBufferField(1)
-        Class5.class6_0.CopyAppointmentTo(int_9, date_0)
+        Class5.calendarModule.CopyAppointmentTo(int_9, date_0)
     End Sub
     Private Sub mnuTimeMove_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuTimeMove.Click
         Class5.dbappointment_0.GetBuffer(int_9)
-        If Class5.class6_0.HasUrl Then
+        If Class5.calendarModule.HasUrl Then
             MsgBox(Class8.smethod_2(50149), 48, Nothing)
         Else
             Dim date_0 As Date = Class5.dbappointment_0.GetBufferField(1)
-            Class5.class6_0.MoveAppointment(date_0, int_9, dateTime_0)
+            Class5.calendarModule.MoveAppointment(date_0, int_9, dateTime_0)
         End If
     End Sub
     Private Sub mnuTimeToday_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuTimeToday.Click
@@ -438,28 +438,28 @@ Partial Friend Class frmMain
             Select Case int_3
                 Case 1
                     Class5.dbappointment_0.GetBuffer(int_2)
-                    If Class5.class6_0.HasUrl Then
+                    If Class5.calendarModule.HasUrl Then
                         MsgBox(Class8.smethod_2(50149), MsgBoxStyle.Exclamation, Nothing)
                     Else
                         ' The last argument is True only in the hour view with a drop at midnight.
-                        Class5.class6_0.MoveAppointment(int_2, dateTime_2, dateTime_0, bool_13 And dateTime_2.TimeOfDay.TotalMinutes = 0)
+                        Class5.calendarModule.MoveAppointment(int_2, dateTime_2, dateTime_0, bool_13 And dateTime_2.TimeOfDay.TotalMinutes = 0)
                     End If
                 Case 5
                     Class5.dbnote_0.Execute("update main set Date='" & Class5.smethod_90(dateTime_2, False) & "' where rowid=" & int_2, False)
                     method_203()
                 Case 3
-                    Class5.class9_0.LoadChildren(int_2)
+                    Class5.mailModule.LoadChildren(int_2)
                     ' Flag bit 2 becomes TaskTag 2, otherwise 1. The contact case below follows
                     ' the same rule.
-                    If (Class5.class9_0.GetFieldByCol(WinPIM15.DBMail.EMailFields.Flag) And 2) > 0 Then  '2010.08.05
+                    If (Class5.mailModule.GetFieldByCol(WinPIM15.DBMail.EMailFields.Flag) And 2) > 0 Then  '2010.08.05
                         Class5.dbmail_0.Execute("update main set TaskDate='" & Class5.smethod_90(dateTime_2, False) & "',TaskTag=2 where ROWID=" & int_2, True)
                     Else
                         Class5.dbmail_0.Execute("update main set TaskDate='" & Class5.smethod_90(dateTime_2, False) & "',TaskTag=1 where ROWID=" & int_2, True)
                     End If
                     method_203()
                 Case 4
-                    Class5.class12_0.SelectTask(int_2)
-                    If (Class5.class12_0.GetRecordField(WinPIM15.DBContact.ContactFields.FollowUpFlag) And 2) > 0 Then  '2010.08.05
+                    Class5.contactModule.SelectTask(int_2)
+                    If (Class5.contactModule.GetRecordField(WinPIM15.DBContact.ContactFields.FollowUpFlag) And 2) > 0 Then  '2010.08.05
                         Class5.dbcontact_0.Execute("update main set TaskDate='" & Class5.smethod_90(dateTime_2, False) & "',TaskTag=2 where ROWID=" & int_2, True)
                     Else
                         Class5.dbcontact_0.Execute("update main set TaskDate='" & Class5.smethod_90(dateTime_2, False) & "',TaskTag=1 where ROWID=" & int_2, True)

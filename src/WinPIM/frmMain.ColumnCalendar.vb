@@ -90,10 +90,10 @@ Partial Friend Class frmMain
         columnDays = dayCount
 
         ' The tasks, flagged mail, contacts and diary notes of the days shown.
-        Class5.class9_0.LoadCalendarTasks(firstDay, CShort(dayCount), False)
-        Class5.class7_0.LoadCalendarTasks(firstDay, CShort(dayCount))
-        Class5.class12_0.LoadCalendarTasks(firstDay, CShort(dayCount), False)
-        Class5.class13_0.LoadCalendarTasks(firstDay, CShort(dayCount))
+        Class5.mailModule.LoadCalendarTasks(firstDay, CShort(dayCount), False)
+        Class5.taskModule.LoadCalendarTasks(firstDay, CShort(dayCount))
+        Class5.contactModule.LoadCalendarTasks(firstDay, CShort(dayCount), False)
+        Class5.noteModule.LoadCalendarTasks(firstDay, CShort(dayCount))
 
         ' Build is the height of the all-day area for these days.
         Dim bars As New List(Of CalendarSpot)
@@ -297,7 +297,7 @@ Partial Friend Class frmMain
         barRows = 0
         iconRows = 0
         For day = 0 To dayCount - 1
-            Dim keys As String = Class5.class6_0.GetCombinedDayList(firstDay.AddDays(day), Date.MinValue)
+            Dim keys As String = Class5.calendarModule.GetCombinedDayList(firstDay.AddDays(day), Date.MinValue)
             If keys = "" Then Continue For
             Dim others As Integer = 0
             For Each key As String In Split(keys, ",")
@@ -312,7 +312,7 @@ Partial Friend Class frmMain
                 Class5.dbappointment_0.GetBuffer(CInt(Trim(key)))
                 Dim startTime As Date = CDate(Class5.dbappointment_0.GetBufferField(DBAppointment.AppointmentFields.StartTime))
                 Dim endTime As Date = CDate(Class5.dbappointment_0.GetBufferField(DBAppointment.AppointmentFields.EndTime))
-                If Not Class5.class6_0.IsMultiDayAppointment() And Not (Class5.common_0.TimeValueEx(startTime) = #12:00:00 AM# And Class5.common_0.TimeValueEx(endTime) = #12:00:00 AM#) Then Continue For
+                If Not Class5.calendarModule.IsMultiDayAppointment() And Not (Class5.common_0.TimeValueEx(startTime) = #12:00:00 AM# And Class5.common_0.TimeValueEx(endTime) = #12:00:00 AM#) Then Continue For
 
                 Dim spanFirst, spanLast As Date
                 method_244(firstDay.AddDays(day), firstDay, lastDay, key, spanFirst, spanLast)
@@ -415,7 +415,7 @@ Partial Friend Class frmMain
         Dim iconTop As Integer = top + Math.Max(barRows, 1) * struct1_0.Minor
         Dim day As Integer
         For day = 0 To dayCount - 1
-            Dim keys As String = Class5.class6_0.GetCombinedDayList(firstDay.AddDays(day), Date.MinValue)
+            Dim keys As String = Class5.calendarModule.GetCombinedDayList(firstDay.AddDays(day), Date.MinValue)
             If keys = "" Then Continue For
             Dim column As New Rectangle(columnLeft + CInt(day * dayWidth), iconTop, CInt(dayWidth), top + struct1_0.Build - iconTop)
             Dim perRow As Integer = Math.Max((column.Width - 4) \ 16, 1)
@@ -423,8 +423,8 @@ Partial Friend Class frmMain
             For Each key As String In Split(keys, ",")
                 Dim imageKey As String
                 If key Like "T_*" Then
-                    Class5.class7_0.LoadChildren(CInt(Mid(key, 3)))
-                    imageKey = If(Class5.class7_0.GetFieldByCol(7) > 0, "TaskAlarm", "TASK")
+                    Class5.taskModule.LoadChildren(CInt(Mid(key, 3)))
+                    imageKey = If(Class5.taskModule.GetFieldByCol(7) > 0, "TaskAlarm", "TASK")
                 ElseIf key Like "M_*" Then
                     imageKey = "MAIL"
                 ElseIf key Like "CT_*" Then
@@ -459,7 +459,7 @@ Partial Friend Class frmMain
         Dim dayWidth As Double = grid.Width / dayCount
         Dim day As Integer
         For day = 0 To dayCount - 1
-            Dim keys As String = Class5.class6_0.GetCombinedDayList(firstDay.AddDays(day), Date.MinValue)
+            Dim keys As String = Class5.calendarModule.GetCombinedDayList(firstDay.AddDays(day), Date.MinValue)
             If keys = "" Then Continue For
             Dim ids As New List(Of String)
             Dim spans As New List(Of DateRange)
@@ -469,7 +469,7 @@ Partial Friend Class frmMain
                 Class5.dbappointment_0.GetBuffer(CInt(key))
                 Dim startTime As Date = CDate(Class5.dbappointment_0.GetBufferField(DBAppointment.AppointmentFields.StartTime))
                 Dim endTime As Date = CDate(Class5.dbappointment_0.GetBufferField(DBAppointment.AppointmentFields.EndTime))
-                If Class5.class6_0.IsMultiDayAppointment() Then Continue For
+                If Class5.calendarModule.IsMultiDayAppointment() Then Continue For
                 If Class5.common_0.TimeValueEx(startTime) = #12:00:00 AM# And Class5.common_0.TimeValueEx(endTime) = #12:00:00 AM# Then Continue For
                 ' A repeated appointment keeps its times on the day it occurs; one that ends at
                 ' midnight ends with the day.
@@ -738,9 +738,9 @@ Partial Friend Class frmMain
         Else
             Select Case itemType
                 Case 1
-                    Class5.class6_0.ShowAppointment(itemId, 0, clickDay, False)
+                    Class5.calendarModule.ShowAppointment(itemId, 0, clickDay, False)
                 Case 2
-                    Class5.class7_0.ShowTask(itemId, False)
+                    Class5.taskModule.ShowTask(itemId, False)
                 Case 3
                     Class5.dbmail_0.Show(itemId, False, "")
                 Case 4
@@ -852,14 +852,14 @@ Partial Friend Class frmMain
         If itemId <> 0 Then
             Select Case itemType
                 Case 1
-                    cTT.SetToolTip(target, Class5.class6_0.GetAppointmentDescription(itemId))
+                    cTT.SetToolTip(target, Class5.calendarModule.GetAppointmentDescription(itemId))
                     cTT.ToolTipTitle = CStr(Class5.dbappointment_0.GetBufferField(DBAppointment.AppointmentFields.subject))
                 Case 2
                     cTT.ToolTipTitle = Class8.smethod_2(30115)
-                    cTT.SetToolTip(target, Class5.class7_0.GetTaskTooltip(itemId))
+                    cTT.SetToolTip(target, Class5.taskModule.GetTaskTooltip(itemId))
                 Case 3
-                    cTT.SetToolTip(target, Class5.class9_0.GetMailTooltip(itemId))
-                    cTT.ToolTipTitle = CStr(Class5.class9_0.GetFieldByCol(DBMail.EMailFields.Subject))
+                    cTT.SetToolTip(target, Class5.mailModule.GetMailTooltip(itemId))
+                    cTT.ToolTipTitle = CStr(Class5.mailModule.GetFieldByCol(DBMail.EMailFields.Subject))
                 Case 4
                     cTT.SetToolTip(target, Class5.dbcontact_0.Tips(itemId, True, False, False, False, title))
                     cTT.ToolTipTitle = title

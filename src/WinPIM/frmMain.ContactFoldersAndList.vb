@@ -119,7 +119,7 @@ Partial Friend Class frmMain
                     End If
                 End If
                 If Not itmX Is Nothing Then
-                    If tempStringReal(3) <> "" Then itmX.ForeColor = Class5.class6_0.GetLabelColor(Val(tempStringReal(3)), True)
+                    If tempStringReal(3) <> "" Then itmX.ForeColor = Class5.calendarModule.GetLabelColor(Val(tempStringReal(3)), True)
                     ' The folder shows how many contacts it holds.
                     Dim count As Integer = 0
                     If countSubItems.Contains(tempStringReal(0)) Then count = CInt(countSubItems(tempStringReal(0)))
@@ -213,7 +213,7 @@ Partial Friend Class frmMain
         Dim slots() As String = Split(Class5.dbcontact_0.Query("select Photo from main where rowid=" & folderId) & "", vbTab)
         ReDim Preserve slots(5)
         object_0 = slots
-        If Class5.ColumnOrder Is Nothing Then Class5.class12_0.LoadColumnTypes()
+        If Class5.ColumnOrder Is Nothing Then Class5.contactModule.LoadColumnTypes()
         _PublicColumns(slots(2))
         Dim order() As String = Split(slots(5), ",")
         For i As Integer = 0 To Math.Min(UBound(order), lvListView.Columns.Count - 1)
@@ -225,9 +225,9 @@ Partial Friend Class frmMain
         lvListView.Tag = GetListColumns()
 
         If nodex.Name = "Recent" Then
-            Class5.class12_0.ShowData(lvListView, RecentContactsCondition(), -1, False)
+            Class5.contactModule.ShowData(lvListView, RecentContactsCondition(), -1, False)
         Else
-            Class5.class12_0.ShowData(lvListView, "", folderId, nodex.Name = "C_0")
+            Class5.contactModule.ShowData(lvListView, "", folderId, nodex.Name = "C_0")
         End If
 
         If CStr(nodex.Tag) <> "" Then

@@ -182,7 +182,7 @@ Partial Friend Class frmMain
 		
 		Dim sTo As String
 		Dim sNumbers As String
-		sTo = Class5.class12_0.ComposeDisplayName(Class5.dbcontact_0.GetField(WinPIM15.DBContact.ContactFields.e_FullName), Class5.dbcontact_0.GetField(WinPIM15.DBContact.ContactFields.e_Company))
+		sTo = Class5.contactModule.ComposeDisplayName(Class5.dbcontact_0.GetField(WinPIM15.DBContact.ContactFields.e_FullName), Class5.dbcontact_0.GetField(WinPIM15.DBContact.ContactFields.e_Company))
 		
 		' Builds "Name<number>" entries joined by commas, e.g. "Ann<123>,Ann<456>".
 		If Class5.dbcontact_0.GetField(WinPIM15.DBContact.ContactFields.e_BizPhone) <> "" Then sNumbers = sTo & "<" & Class5.dbcontact_0.GetField(WinPIM15.DBContact.ContactFields.e_BizPhone) & ">"

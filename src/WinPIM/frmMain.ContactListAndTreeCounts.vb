@@ -520,7 +520,7 @@ Partial Friend Class frmMain
         Dim pointerString As String
 
         If Class5.short_116 = 7 Or Class5.short_116 = 9 Then
-            If Class5.class12_0.TryExecute(int_2, -1, "") Then
+            If Class5.contactModule.TryExecute(int_2, -1, "") Then
                 ClearEditContact()
                 Exit Sub
             End If
@@ -534,11 +534,11 @@ Partial Friend Class frmMain
             GetListViewSelectNode(lvListView, Pointer, pointerString, selectText)
             If Pointer = "" Then
             Else
-                Class5.class12_0.TryExecute(Pointer, -1, selectText)
+                Class5.contactModule.TryExecute(Pointer, -1, selectText)
             End If
 
             ' Linked entries are removed even when no item pointer came back.
-            If pointerString <> "" Then Class5.class12_0.RemoveLinked(pointerString)
+            If pointerString <> "" Then Class5.contactModule.RemoveLinked(pointerString)
 
             Exit Sub
         End If
@@ -555,7 +555,7 @@ Partial Friend Class frmMain
             prefixText = " " & Class8.smethod_2(20403)
             Class5.smethod_113(.SelectedNode.Name, nodeID)
 
-            Class5.class12_0.TryExecute(nodeID, -1, StripCount(.SelectedNode.Text) & prefixText)
+            Class5.contactModule.TryExecute(nodeID, -1, StripCount(.SelectedNode.Text) & prefixText)
             If bool_14 = True Then
                 .SelectedNode = GetTreeViewSelectNode(.SelectedNode)
             End If
@@ -596,7 +596,7 @@ Partial Friend Class frmMain
                 ' Nothing from GetTreeCount compares equal to "" here, so an empty match is
                 ' skipped.
                 If newFiles <> "" Then
-                    Class5.class12_0.UpdateItems(newFiles, cid)
+                    Class5.contactModule.UpdateItems(newFiles, cid)
                 End If
                 If shortcutID <> 3 Then
                     If InStr(argument, vbTab) > 0 And GetTreeCountIsRecylebin(argument) = "" Then
@@ -612,7 +612,7 @@ Partial Friend Class frmMain
                         method_51()
                     End If
                 Else
-                    Class5.class12_0.RefreshItems(newFiles)
+                    Class5.contactModule.RefreshItems(newFiles)
 
                 End If
 
@@ -731,7 +731,7 @@ Partial Friend Class frmMain
         Next
         BackSeachToComm()
         lvListView.EndUpdate()
-        Class5.class12_0.ShowSelectedItems()
+        Class5.contactModule.ShowSelectedItems()
     End Sub
 
     Private Sub mTemplateNew_Click(sender As Object, e As EventArgs) Handles mTemplateNew.Click

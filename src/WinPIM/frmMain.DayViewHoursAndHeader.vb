@@ -41,7 +41,7 @@ Partial Friend Class frmMain
         ' when the next day has none.
         Do Until curDay > rangeEnd
             found = False
-            Dim items As String = Class5.class6_0.GetCombinedDayList(curDay, Date.MinValue)
+            Dim items As String = Class5.calendarModule.GetCombinedDayList(curDay, Date.MinValue)
             If items <> "" Then
                 Dim parts As String() = Split(items, ",")
                 Dim i As Integer
@@ -70,7 +70,7 @@ Partial Friend Class frmMain
             curDay = startDay.AddDays(-1)
             Do Until curDay < rangeStart
                 found = False
-                Dim items As String = Class5.class6_0.GetCombinedDayList(curDay, Date.MinValue)
+                Dim items As String = Class5.calendarModule.GetCombinedDayList(curDay, Date.MinValue)
                 If items <> "" Then
                     Dim parts As String() = Split(items, ",")
                     Dim i2 As Integer

@@ -53,11 +53,11 @@ Partial Friend Class frmMain
             If ghostNames = "" Then
                 Exit Sub
             End If
-            class13_0.SetMapListEntry(ghostNames, targetGroup)
+            noteModule.SetMapListEntry(ghostNames, targetGroup)
 
         ElseIf short_116 = 13 Then
             If tvMail.SelectedNode.Name Like "folder_*" Then
-                short_1 = class9_0.GetAccountNumber(Nothing)
+                short_1 = mailModule.GetAccountNumber(Nothing)
                 ' Skips the first 8 + digit-count characters of the node name. With short_1 = 12
                 ' the copy starts at position 11, dropping "folder_12" and one separator
                 ' character.
@@ -94,9 +94,9 @@ Partial Friend Class frmMain
             End If
             If ghostNames = "" Then
             Else
-                class12_0.SetMapListEntry(ghostNames, targetGroup)
+                contactModule.SetMapListEntry(ghostNames, targetGroup)
             End If
-            class12_0.ShowSelectedItems()
+            contactModule.ShowSelectedItems()
         End If
     End Sub
 #End Region
@@ -121,7 +121,7 @@ Partial Friend Class frmMain
             ids = smethod_49(gclass0_0)
 
             If lvListView.Focused Then
-                class12_0.ImportContacts(ids, CInt(treeNode_0.Tag))
+                contactModule.ImportContacts(ids, CInt(treeNode_0.Tag))
             End If
 
             If lvInfo.Focused Then
@@ -511,13 +511,13 @@ Partial Friend Class frmMain
                 Show()
 
             Case "open"
-                ' flds(1) is a kind code: 1 contact, 2 the class6_0 item, 3 task. flds(2) must be
+                ' flds(1) is a kind code: 1 contact, 2 the calendarModule item, 3 task. flds(2) must be
                 ' a numeric id or CInt throws.
                 Select Case flds(1)
                     Case 1
                         dbcontact_0.Show(CInt(flds(2)), True, "", "")
                     Case 2
-                        class6_0.ShowAppointment(CInt(flds(2)), 0, New Date, True)
+                        calendarModule.ShowAppointment(CInt(flds(2)), 0, New Date, True)
                     Case 3
                         dbtask_0.Show(CInt(flds(2)), True)
                 End Select
@@ -530,7 +530,7 @@ Partial Friend Class frmMain
 
                         short_116 = 9
                         dateTime_0 = Today()
-                        class6_0.NewWindow(Today().Date, "", New Date, New Date, 0, "", "", "")
+                        calendarModule.NewWindow(Today().Date, "", New Date, New Date, 0, "", "", "")
                     Case 3
                         short_116 = 9
                         dateTime_0 = Today()
@@ -563,7 +563,7 @@ Partial Friend Class frmMain
                     dbcontact_0.NewWindow(flds(1))
                 End If
                 If flds(1) Like "*.ics" Then
-                    class6_0.OpenNewWindow(flds(1))
+                    calendarModule.OpenNewWindow(flds(1))
                 End If
                 If flds(1) Like "*.eml" Then
                     dbmail_0.ShowFile(flds(1))

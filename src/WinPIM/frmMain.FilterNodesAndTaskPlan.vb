@@ -81,16 +81,16 @@ Partial Friend Class frmMain
     ''' downloaded again in the background.
     ''' </summary>
     Private Sub method_21()
-        Class5.class6_0.CategoryFilter = Class5.smethod_86("Calendar", "CatFilter", "")
-        Class5.class6_0.SharedUsers = Class5.smethod_86("Calendar", "UserFilter", "")
-        Class5.class6_0.SubscribedCalendars = Class5.smethod_86("Calendar", "URLFilter", "")
+        Class5.calendarModule.CategoryFilter = Class5.smethod_86("Calendar", "CatFilter", "")
+        Class5.calendarModule.SharedUsers = Class5.smethod_86("Calendar", "UserFilter", "")
+        Class5.calendarModule.SubscribedCalendars = Class5.smethod_86("Calendar", "URLFilter", "")
         bool_8 = CBool(Class5.smethod_86("Calendar", "WeekView", False))
         bool_9 = CBool(Class5.smethod_86("Calendar", "DayView", False))
         bool_10 = CBool(Class5.smethod_86("Calendar", "TodayView", False))
-        Class5.class7_0.CategoryFilter = Class5.smethod_86("Task", "CatFilter", "")
-        Class5.class7_0.UserFilter = Class5.smethod_86("Task", "UserFilter", "")
-        Class5.class7_0.SortKey = CInt(Class5.smethod_86("Task", "SortIndex", CInt(Class5.class7_0.SortKey)))
-        Class5.class7_0.SortDirection = CInt(Class5.smethod_86("Task", "SortOrder", Class5.class7_0.SortDirection))
+        Class5.taskModule.CategoryFilter = Class5.smethod_86("Task", "CatFilter", "")
+        Class5.taskModule.UserFilter = Class5.smethod_86("Task", "UserFilter", "")
+        Class5.taskModule.SortKey = CInt(Class5.smethod_86("Task", "SortIndex", CInt(Class5.taskModule.SortKey)))
+        Class5.taskModule.SortDirection = CInt(Class5.smethod_86("Task", "SortOrder", Class5.taskModule.SortDirection))
         bool_1 = True
 
         If Class5.smethod_86("Calendar", "Subscribe", "") <> "" Then
@@ -103,8 +103,8 @@ Partial Friend Class frmMain
     ''' <summary>Loads the task list for the date picked in the month calendar.</summary>
     Public Sub method_201(ByVal keepFocus As Boolean)
         ' SaveAndCloseModules clears the columns, so they are built again when none exist.
-        If lvTask.Columns.Count = 0 Then Class5.class7_0.ResetColumns()
-        Class5.class7_0.LoadTasks(dpNav.SelectionStart, keepFocus, False)
+        If lvTask.Columns.Count = 0 Then Class5.taskModule.ResetColumns()
+        Class5.taskModule.LoadTasks(dpNav.SelectionStart, keepFocus, False)
     End Sub
 
     Private Sub method_172()
@@ -118,9 +118,9 @@ Partial Friend Class frmMain
         lvPlan.Items.Clear()
 
         Dim criteria As String = Nothing
-        Class5.class6_0.BuildFilter(criteria)
+        Class5.calendarModule.BuildFilter(criteria)
 
-        Dim result As String = Class5.class6_0.GetDayList(planDate, criteria)
+        Dim result As String = Class5.calendarModule.GetDayList(planDate, criteria)
         If result = "" Then Exit Sub
 
         Dim ids() As String = Split(result, ",")

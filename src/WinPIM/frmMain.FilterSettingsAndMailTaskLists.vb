@@ -185,15 +185,15 @@ Partial Friend Class frmMain
                             treeNode_5 = treeNode_5.NextNode
                         Loop
                     End If
-                    ' When short_116 is 9, only the user list reaches class7_0. The second list in
+                    ' When short_116 is 9, only the user list reaches taskModule. The second list in
                     ' str_10 is not used in that case.
                     If WinPIM.Class5.short_116 <> 9 Then
-                        WinPIM.Class5.class6_0.SharedUsers = str_8
-                        WinPIM.Class5.class6_0.SubscribedCalendars = str_10
+                        WinPIM.Class5.calendarModule.SharedUsers = str_8
+                        WinPIM.Class5.calendarModule.SubscribedCalendars = str_10
                         Me.method_186(Me.graphics_0, Me.dateTime_0, True, True)
                     Else
 
-                        WinPIM.Class5.class7_0.UserFilter = str_8
+                        WinPIM.Class5.taskModule.UserFilter = str_8
                         Me.method_201(True)
                     End If
                 End If
@@ -217,13 +217,13 @@ Partial Friend Class frmMain
                     ' is built and then dropped.
                     Select Case WinPIM.Class5.short_116
                         Case 7
-                            WinPIM.Class5.class6_0.CategoryFilter = str_8
+                            WinPIM.Class5.calendarModule.CategoryFilter = str_8
                             Me.method_186(Me.graphics_0, Me.dateTime_0, True, True)
                         Case 9
-                            WinPIM.Class5.class7_0.CategoryFilter = str_8
+                            WinPIM.Class5.taskModule.CategoryFilter = str_8
                             Me.method_201(True)
                         Case 13
-                            WinPIM.Class5.class9_0.CategoryFilter = str_8
+                            WinPIM.Class5.mailModule.CategoryFilter = str_8
                             Me.SearchMail()
                     End Select
 
@@ -435,24 +435,24 @@ Partial Friend Class frmMain
 
         If e.Column <> Me.lvTask.SortColumn Then
             Me.lvTask.SortColumn = e.Column
-            ' class7_0.SortDirection holds the sort direction: 1 draws the UP icon and 2 draws DOWN. A new
+            ' taskModule.SortDirection holds the sort direction: 1 draws the UP icon and 2 draws DOWN. A new
             ' column keeps its direction, and 0 becomes 1.
-            If Class5.class7_0.SortDirection = 0 Then
-                Class5.class7_0.SortDirection = 1
+            If Class5.taskModule.SortDirection = 0 Then
+                Class5.taskModule.SortDirection = 1
             End If
         Else
-            If Class5.class7_0.SortDirection = 1 Then
-                Class5.class7_0.SortDirection = 2
+            If Class5.taskModule.SortDirection = 1 Then
+                Class5.taskModule.SortDirection = 2
             Else
-                Class5.class7_0.SortDirection = 1
+                Class5.taskModule.SortDirection = 1
             End If
         End If
 
         WinPIM.Class5.smethod_113(Me.lvTask.Columns.Item(e.Column).Name, int_25)
         ' Enum1_0 never receives 100; that value is replaced by 9.
         If int_25 = 100 Then int_25 = 9
-        WinPIM.Class5.class7_0.SortKey = int_25
-        WinPIM.Class5.class7_0.LoadTasks(Me.dateTime_0, True, False)
+        WinPIM.Class5.taskModule.SortKey = int_25
+        WinPIM.Class5.taskModule.LoadTasks(Me.dateTime_0, True, False)
 
         'change graphic represent of headers
         For i = 0 To lvTask.Columns.Count - 1
@@ -471,7 +471,7 @@ Partial Friend Class frmMain
                     Me.lvTask.Columns.Item(i).TextAlign = HorizontalAlignment.Left
                 End If
             Else
-                If WinPIM.Class5.class7_0.SortDirection = 1 Then
+                If WinPIM.Class5.taskModule.SortDirection = 1 Then
                     Me.lvTask.Columns.Item(i).ImageKey = "UP"
                 Else
                     Me.lvTask.Columns.Item(i).ImageKey = "DOWN"
@@ -508,7 +508,7 @@ Partial Friend Class frmMain
             If Not Me.listViewItem_0 Is Nothing Then
 
                 int_31 = CInt(Me.listViewItem_0.Tag)
-                int_34 = WinPIM.Class5.class7_0.GetPreviousSiblingId(Me.listViewItem_0.Index)
+                int_34 = WinPIM.Class5.taskModule.GetPreviousSiblingId(Me.listViewItem_0.Index)
             Else
                 int_34 = 0
             End If
@@ -532,17 +532,17 @@ Partial Friend Class frmMain
                 int_30 = CInt(array_7(int_29))
                 'skip identical
                 If int_30 = int_31 Then Continue For
-                int_32 = WinPIM.Class5.class7_0.GetPreviousSiblingId(CInt(array_6(int_29)))
+                int_32 = WinPIM.Class5.taskModule.GetPreviousSiblingId(CInt(array_6(int_29)))
                 int_33 = 0
                 If int_32 = int_31 Then Continue For
                 If int_32 = int_34 Then
                     'move in list if moved item was childnode
                     If int_32 <> 0 Then
-                        WinPIM.Class5.class7_0.RemoveItemWithChildren(Me.lvTask.Items.Item("Task_" & CStr(int_30)).Index)
+                        WinPIM.Class5.taskModule.RemoveItemWithChildren(Me.lvTask.Items.Item("Task_" & CStr(int_30)).Index)
                         int_33 = Me.lvTask.Items.Item("Task_" & CStr(int_31)).Index
                     Else
-                        int_33 = WinPIM.Class5.class7_0.FindLastChildIndex(int_31) + 1
-                        WinPIM.Class5.class7_0.ChildDelete(int_30)
+                        int_33 = WinPIM.Class5.taskModule.FindLastChildIndex(int_31) + 1
+                        WinPIM.Class5.taskModule.ChildDelete(int_30)
                     End If
                 End If
                 ' With no positive target id the third argument is always True. Otherwise it is
@@ -555,7 +555,7 @@ Partial Friend Class frmMain
 
                 ' method_33 is called only when int_33 was set to a nonzero index in the branch
                 ' above.
-                If int_33 Then WinPIM.Class5.class7_0.MoveTask(int_30, int_33)
+                If int_33 Then WinPIM.Class5.taskModule.MoveTask(int_30, int_33)
             Next
         End If
         ' Rows dropped from the plan list become new tasks.
@@ -608,7 +608,7 @@ Partial Friend Class frmMain
 
                             ' If method_47 is true for any selected row with this target, the
                             ' whole drop is refused.
-                            If WinPIM.Class5.class7_0.IsDescendantAt(CShort(int_29), listViewItem_1.Index) Then
+                            If WinPIM.Class5.taskModule.IsDescendantAt(CShort(int_29), listViewItem_1.Index) Then
                                 bool_16 = False
 
                                 Exit For

@@ -174,9 +174,9 @@ Partial Friend Class frmMain
 
                 Dim tt As String
                 If WinPIM.Class5.short_116 = 9 Then
-                    tt = WinPIM.Class5.class7_0.UserFilter
+                    tt = WinPIM.Class5.taskModule.UserFilter
                 Else
-                    tt = WinPIM.Class5.class6_0.SharedUsers
+                    tt = WinPIM.Class5.calendarModule.SharedUsers
                 End If
 
                 ' In a single-line If, both statements after Then are conditional, so bind is True
@@ -215,15 +215,15 @@ Partial Friend Class frmMain
 
                 ChildNode = Node.Nodes.Add("User_" & WinPIM.Class5.string_4, WinPIM.Class5.string_4, "CHECK_0", "CHECK_0")
                 ChildNode.Tag = "CHECKBOX"
-                If WinPIM.Class5.class6_0.SharedUsers = "" Then WinPIM.Class5.class6_0.SharedUsers = ",," & WinPIM.Class5.string_4 & ",,"
-                If InStr(WinPIM.Class5.class6_0.SharedUsers, "," & WinPIM.Class5.string_4 & ",") Then method_174(ChildNode, True, False)
+                If WinPIM.Class5.calendarModule.SharedUsers = "" Then WinPIM.Class5.calendarModule.SharedUsers = ",," & WinPIM.Class5.string_4 & ",,"
+                If InStr(WinPIM.Class5.calendarModule.SharedUsers, "," & WinPIM.Class5.string_4 & ",") Then method_174(ChildNode, True, False)
             Else
                 Node = tvFilter.Nodes.Find("UsersAll", True)(0)
             End If
 
             ' bind is read once before the loop. With no saved selection, every subscribed
             ' calendar is appended, giving for example ",,keyA,,keyB,,".
-            bind = (WinPIM.Class5.class6_0.SubscribedCalendars = "")
+            bind = (WinPIM.Class5.calendarModule.SubscribedCalendars = "")
             strArr = Split(tt, ",")
             For j = 0 To UBound(strArr)
                 NodeKey = GetCRC32(strArr(j))
@@ -240,12 +240,12 @@ Partial Friend Class frmMain
                 ChildNode = Node.Nodes.Add("URL_" & NodeKey, strArr1(1), "CHECK_0", "CHECK_0")
                 ChildNode.Tag = "CHECKBOX"
                 If bind Then
-                    If WinPIM.Class5.class6_0.SubscribedCalendars = "" Then WinPIM.Class5.class6_0.SubscribedCalendars = ",,"
-                    WinPIM.Class5.class6_0.SubscribedCalendars &= NodeKey & ",,"
+                    If WinPIM.Class5.calendarModule.SubscribedCalendars = "" Then WinPIM.Class5.calendarModule.SubscribedCalendars = ",,"
+                    WinPIM.Class5.calendarModule.SubscribedCalendars &= NodeKey & ",,"
                 End If
             Next
 
-            tt = WinPIM.Class5.class6_0.SubscribedCalendars
+            tt = WinPIM.Class5.calendarModule.SubscribedCalendars
             If tt = "" Then GoTo L5
 
             ' Splitting the ",,"-delimited list on single commas yields empty entries, which are
@@ -275,7 +275,7 @@ L0:
                         ' Chr(0)-separated, so joining them with Chr(0) merges the lists.
                         strArr = Split(s2.Trim & Chr(0) & s3.Trim, Chr(0))
                     End If
-                    s6 = WinPIM.Class5.class6_0
+                    s6 = WinPIM.Class5.calendarModule
                     s = "Calendar"
 
                 Case 9 'Task
@@ -284,7 +284,7 @@ L0:
                     Else
                         strArr = Split(s3.Trim, Chr(0))
                     End If
-                    s6 = WinPIM.Class5.class7_0
+                    s6 = WinPIM.Class5.taskModule
                     s = "Task"
 
             End Select
@@ -306,7 +306,7 @@ L0:
                     End If
                 Next
 
-                If WinPIM.Class5.short_116 = 9 Then sCat = WinPIM.Class5.class7_0.CategoryFilter Else sCat = WinPIM.Class5.class6_0.CategoryFilter
+                If WinPIM.Class5.short_116 = 9 Then sCat = WinPIM.Class5.taskModule.CategoryFilter Else sCat = WinPIM.Class5.calendarModule.CategoryFilter
                 ' A blank filter means all categories. Setting u to 1 keeps the check at L6 from
                 ' clearing it again.
                 If sCat = "" Then u = 1 : method_174(Node, True, False) : GoTo L6

@@ -162,14 +162,14 @@ Partial Friend Class frmMain
                                 cTT.Tag = lvType & lvItem.Name
                                 Select Case lvType
                                     Case 1 'Calendar
-                                        tips = Class5.class6_0.GetAppointmentDescription(lvIndex)
+                                        tips = Class5.calendarModule.GetAppointmentDescription(lvIndex)
                                         cTT.ToolTipTitle = Class5.dbappointment_0.GetBufferField(DBAppointment.AppointmentFields.subject)
                                     Case 2 'Task
-                                        tips = Class5.class7_0.GetTaskTooltip(lvIndex)
-                                        cTT.ToolTipTitle = Class5.class7_0.GetFieldByCol(DBTask.TaskFields.Subject)
+                                        tips = Class5.taskModule.GetTaskTooltip(lvIndex)
+                                        cTT.ToolTipTitle = Class5.taskModule.GetFieldByCol(DBTask.TaskFields.Subject)
                                     Case 3 'Mail
-                                        tips = Class5.class9_0.GetMailTooltip(lvIndex)
-                                        cTT.ToolTipTitle = Class5.class9_0.GetFieldByCol(DBMail.EMailFields.Subject)
+                                        tips = Class5.mailModule.GetMailTooltip(lvIndex)
+                                        cTT.ToolTipTitle = Class5.mailModule.GetFieldByCol(DBMail.EMailFields.Subject)
                                     Case 4 'Contact
                                         Dim tvKey As String
                                         tvKey = tvTreeView.SelectedNode.Name
@@ -302,7 +302,7 @@ Partial Friend Class frmMain
     Private Sub MenuItem_72_Activate(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem_72.Activate
         MenuItem_72.Checked = Not MenuItem_72.Checked
         Class5.smethod_87("Contact", "ListGroupHideIndex", MenuItem_72.Checked)
-        Class5.class12_0.ShowSelectedItems()
+        Class5.contactModule.ShowSelectedItems()
     End Sub
 
     Private Sub picBarHeader_DragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles picBarHeader.DragDrop

@@ -18,9 +18,9 @@ Partial Friend Class frmMain
             Class5.smethod_87("Contact", "SelectedNodeKey", tvTreeView.SelectedNode.Name)
         End If
         If bool_1 Then
-            Class5.smethod_87("Calendar", "CatFilter", Class5.class6_0.CategoryFilter)
-            Class5.smethod_87("Calendar", "UserFilter", Class5.class6_0.SharedUsers)
-            Class5.smethod_87("Calendar", "URLFilter", Class5.class6_0.SubscribedCalendars)
+            Class5.smethod_87("Calendar", "CatFilter", Class5.calendarModule.CategoryFilter)
+            Class5.smethod_87("Calendar", "UserFilter", Class5.calendarModule.SharedUsers)
+            Class5.smethod_87("Calendar", "URLFilter", Class5.calendarModule.SubscribedCalendars)
             Class5.smethod_87("Calendar", "WeekView", bool_8)
             Class5.smethod_87("Calendar", "DayView", bool_9)
             Class5.smethod_87("Calendar", "TodayView", bool_10)
@@ -30,8 +30,8 @@ Partial Friend Class frmMain
             thread_2.Abort()
         End If
         If bool_2 Then
-            Class5.smethod_87("Task", "CatFilter", Class5.class7_0.CategoryFilter)
-            Class5.smethod_87("Task", "UserFilter", Class5.class7_0.UserFilter)
+            Class5.smethod_87("Task", "CatFilter", Class5.taskModule.CategoryFilter)
+            Class5.smethod_87("Task", "UserFilter", Class5.taskModule.UserFilter)
             Dim sColumnsWidth As String = ""
             ' Widths must be read before Columns.Clear below, which leaves no columns to read.
             For i As Short = 0 To lvTask.Columns.Count - 1
@@ -39,8 +39,8 @@ Partial Friend Class frmMain
             Next
             lvTask.Columns.Clear()
             Class5.smethod_87("Task", "ColumnsWidth", sColumnsWidth)
-            Class5.smethod_87("Task", "SortIndex", Class5.class7_0.SortKey)
-            Class5.smethod_87("Task", "SortOrder", Class5.class7_0.SortDirection)
+            Class5.smethod_87("Task", "SortIndex", Class5.taskModule.SortKey)
+            Class5.smethod_87("Task", "SortOrder", Class5.taskModule.SortDirection)
             bool_2 = False
         End If
         If bool_3 Then
@@ -62,7 +62,7 @@ Partial Friend Class frmMain
         End If
         If bool_4 Then
             method_167(CInt(tvMail.SelectedNode.Tag))
-            Class5.smethod_87("Mail", "CatFilter", Class5.class9_0.CategoryFilter)
+            Class5.smethod_87("Mail", "CatFilter", Class5.mailModule.CategoryFilter)
             bool_4 = False
             thread_0.Abort()
         End If
@@ -383,7 +383,7 @@ Partial Friend Class frmMain
                 tnFolder.Text = Class5.smethod_100(tnFolder.Text) & " (" & arrCounts(i + 1) & ")"
             End If
         Next
-        Label_0.Text = Class8.smethod_1(32066, CStr(Class5.class9_0.GetUnreadCount()), "", "")
+        Label_0.Text = Class8.smethod_1(32066, CStr(Class5.mailModule.GetUnreadCount()), "", "")
     End Sub
 
     Private Sub SetMailFolderIcon(ByRef tnFolder As TreeNode)

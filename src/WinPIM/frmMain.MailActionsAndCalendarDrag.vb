@@ -57,12 +57,12 @@ Partial Friend Class frmMain
         ' Mode 7 edits only record int_12. Otherwise every selected task is opened, using its Tag
         ' as the record id.
         If Class5.short_116 = 7 Then
-            Class5.class7_0.ShowTask(int_12, False)
+            Class5.taskModule.ShowTask(int_12, False)
         Else
             Dim i As Short
             For i = 0 To lvTask.Items.Count - 1
                 If lvTask.Items(i).Selected Then
-                    Class5.class7_0.ShowTask(CInt(lvTask.Items.Item(i).Tag), False)
+                    Class5.taskModule.ShowTask(CInt(lvTask.Items.Item(i).Tag), False)
                 End If
             Next i
         End If
@@ -83,26 +83,26 @@ Partial Friend Class frmMain
             ' other folder is found by node key "C_" plus that id.
             Select Case Class5.dbmail_0.GetField(DBMail.EMailFields.Folder)
                 Case CInt(tvMail.Nodes.Find("inbox", True)(0).Tag)
-                    Class5.class9_0.UpdateNodeCount(tvMail.Nodes.Find("inbox", True)(0), int_25)
-                    Label_0.Text = Class8.smethod_1(32066, Class5.class9_0.GetUnreadCount(), "", "")
+                    Class5.mailModule.UpdateNodeCount(tvMail.Nodes.Find("inbox", True)(0), int_25)
+                    Label_0.Text = Class8.smethod_1(32066, Class5.mailModule.GetUnreadCount(), "", "")
                 Case CInt(tvMail.Nodes.Find("outbox", True)(0).Tag)
-                    Class5.class9_0.UpdateNodeCount(tvMail.Nodes.Find("outbox", True)(0), int_25)
-                    Class5.class9_0.SetOutboxMode(True)
+                    Class5.mailModule.UpdateNodeCount(tvMail.Nodes.Find("outbox", True)(0), int_25)
+                    Class5.mailModule.SetOutboxMode(True)
                 Case CInt(tvMail.Nodes.Find("drafts", True)(0).Tag)
-                    Class5.class9_0.UpdateNodeCount(tvMail.Nodes.Find("drafts", True)(0), int_25)
+                    Class5.mailModule.UpdateNodeCount(tvMail.Nodes.Find("drafts", True)(0), int_25)
                 Case CInt(tvMail.Nodes.Find("spam", True)(0).Tag)
-                    Class5.class9_0.UpdateNodeCount(tvMail.Nodes.Find("spam", True)(0), int_25)
+                    Class5.mailModule.UpdateNodeCount(tvMail.Nodes.Find("spam", True)(0), int_25)
                 Case CInt(tvMail.Nodes.Find("deleted", True)(0).Tag)
-                    Class5.class9_0.UpdateNodeCount(tvMail.Nodes.Find("deleted", True)(0), int_25)
+                    Class5.mailModule.UpdateNodeCount(tvMail.Nodes.Find("deleted", True)(0), int_25)
                 Case CInt(tvMail.Nodes.Find("sent", True)(0).Tag)
-                    Class5.class9_0.UpdateNodeCount(tvMail.Nodes.Find("sent", True)(0), int_25)
+                    Class5.mailModule.UpdateNodeCount(tvMail.Nodes.Find("sent", True)(0), int_25)
                 Case Else
 
                     Dim m_Nodes As TreeNode() = tvMail.Nodes.Find("C_" & Class5.dbmail_0.GetField(DBMail.EMailFields.Folder), True)
                     Dim m_Node As TreeNode = Nothing
                     If m_Nodes.Length > 0 Then m_Node = m_Nodes(0)
                     If Not (m_Node Is Nothing) Then
-                        Class5.class9_0.UpdateNodeCount(m_Node, int_25)
+                        Class5.mailModule.UpdateNodeCount(m_Node, int_25)
                     End If
 
             End Select
@@ -113,7 +113,7 @@ Partial Friend Class frmMain
             Dim M As TreeNode = Nothing
             If M_Found.Length > 0 Then M = M_Found(0)
             If Not (M Is Nothing) Then
-                Class5.class9_0.UpdateNodeCount(M, int_25)
+                Class5.mailModule.UpdateNodeCount(M, int_25)
             End If
 
         End If
@@ -182,7 +182,7 @@ Partial Friend Class frmMain
             End If
         End If
 
-        Class5.class9_0.AddItem(Class5.dbmail_0.GetPointer())
+        Class5.mailModule.AddItem(Class5.dbmail_0.GetPointer())
 
         SetStatusText(Class8.smethod_1(30131, lvMail.Items.Count, lvMail.GetNativeMessageResult(), ""))
 
@@ -305,22 +305,22 @@ Partial Friend Class frmMain
                 ' with the folder name in the prompt.
                 If Not tvMail.SelectedNode.Name Like "folder_*" Then
                     Dim Str_Clause As String = " " & Class8.smethod_2(20403)
-                    If Class5.class9_0.Delete(CStr(tvMail.SelectedNode.Tag), -1, StripCount(tvMail.SelectedNode.Text) & Str_Clause) Then
+                    If Class5.mailModule.Delete(CStr(tvMail.SelectedNode.Tag), -1, StripCount(tvMail.SelectedNode.Text) & Str_Clause) Then
                         tvMail.SelectedNode.Remove()
                     End If
                 Else
                     Dim str_Prompt As String = Class8.smethod_1(30184, tvMail.SelectedNode.Text, Class8.smethod_2(20403), "")
                     If MsgBox(str_Prompt, MsgBoxStyle.YesNo Or MsgBoxStyle.Question) <> MsgBoxResult.No Then
                         Dim ID As String
-                        ID = Class5.class9_0.GetFolderName()
+                        ID = Class5.mailModule.GetFolderName()
                         ' The remote folder call runs first. If it fails, the local row and tree
                         ' node are kept and the error is shown.
-                        If Not class10_1.DeleteFolder(ID, Class5.class9_0.GetAccountNumber(Nothing)) Then
+                        If Not class10_1.DeleteFolder(ID, Class5.mailModule.GetAccountNumber(Nothing)) Then
                             MsgBox(Err.Description, MsgBoxStyle.Exclamation)
                             Exit Sub
                         End If
 
-                        Class5.class9_0.DeleteFolderItems(Class5.class9_0.GetAccountNumber(Nothing), ID, "")
+                        Class5.mailModule.DeleteFolderItems(Class5.mailModule.GetAccountNumber(Nothing), ID, "")
 
                         ' Single quotes are doubled for the SQL literal.
                         Class5.dbmail_0.Execute("delete from [Main] where ROWID='" & Replace(CStr(tvMail.SelectedNode.Tag), "'", "''") & "'", True)
@@ -351,7 +351,7 @@ Partial Friend Class frmMain
 
                     Else
 
-                        short_1 = Class5.class9_0.GetAccountNumber(Nothing)
+                        short_1 = Class5.mailModule.GetAccountNumber(Nothing)
                         string_2 = Class5.smethod_86("MailAccount" & CStr(short_1), "Map_deleted", "")
                         Dim String_7 As String
                         String_7 = Class5.dbmail_0.Query("select UID from main where ROWID in ('" & IDList & "')")
@@ -380,7 +380,7 @@ Partial Friend Class frmMain
 
                     End If
 
-                ElseIf Class5.class9_0.Delete(IDList, -1, "") Then
+                ElseIf Class5.mailModule.Delete(IDList, -1, "") Then
                 End If
                 UpdateTitle()
             End If
@@ -464,8 +464,8 @@ Partial Friend Class frmMain
             End If
 
             Select Case short_7
-                Case 1 : Class5.class6_0.ShowAppointment(int_25, 0, dateTime_0, False)
-                Case 2 : Class5.class7_0.ShowTask(int_25, False)
+                Case 1 : Class5.calendarModule.ShowAppointment(int_25, 0, dateTime_0, False)
+                Case 2 : Class5.taskModule.ShowTask(int_25, False)
                 Case 3 : Class5.dbmail_0.Show(int_25, False, "")
                 Case 4 : Class5.dbcontact_0.Show(int_25, False, "", "")
                 Case 5 : Class5.dbnote_0.Show(int_25, False, "", "")
@@ -519,7 +519,7 @@ Partial Friend Class frmMain
                 method_286(Time_0, rect0)
                 ' Hot zone of 16 x 8 pixels at the bottom-right corner of the day cell.
                 If e.X >= rect0.Right - 16 + 1 And e.X <= rect0.Right + 1 And e.Y >= rect0.Bottom - 8 + 1 And e.Y <= rect0.Bottom + 1 Then
-                    Str_Tag = Split(Class5.class6_0.GetCombinedDayList(Time_0, Date.MinValue), ",")
+                    Str_Tag = Split(Class5.calendarModule.GetCombinedDayList(Time_0, Date.MinValue), ",")
                     If bool_8 Then
                         ' Button_15 fires only when the cell is too short for all comma-separated
                         ' entries, counted as UBound + 1.

@@ -92,9 +92,9 @@ Partial Friend Class frmMain
         Dim others As New Microsoft.VisualBasic.Collection
         AddNodesByName(tvMail.Nodes, others)
         For Each node As TreeNode In others
-            If node.Name Like "C_*" Or node.Name Like "folder_*\*" Then Class5.class9_0.RefreshFolderNode(node)
+            If node.Name Like "C_*" Or node.Name Like "folder_*\*" Then Class5.mailModule.RefreshFolderNode(node)
         Next
-        Label_0.Text = Class8.smethod_1(32066, CStr(Class5.class9_0.GetUnreadCount()), "", "")
+        Label_0.Text = Class8.smethod_1(32066, CStr(Class5.mailModule.GetUnreadCount()), "", "")
         tvMail.EndBatchUpdate()
     End Sub
 
@@ -150,7 +150,7 @@ Partial Friend Class frmMain
     End Sub
 
     ''' <summary>
-    ''' The mail list takes the columns of the folder picked (Class9.ShowData builds them from the
+    ''' The mail list takes the columns of the folder picked (MailListController.ShowData builds them from the
     ''' folder's CC when there are none) and its saved sort (BCC: column, order).
     ''' </summary>
     Private Sub method_168()
@@ -174,7 +174,7 @@ Partial Friend Class frmMain
         tvMail.LabelEdit = False
         Dim newLabel As String = Trim(e.Label)
         If e.Node.Name = "" Then
-            Dim account As Short = Class5.class9_0.GetAccountNumber(e.Node.Parent)
+            Dim account As Short = Class5.mailModule.GetAccountNumber(e.Node.Parent)
             If newLabel = "" Then newLabel = e.Node.Text
             Dim parentPath As String = Mid(e.Node.Parent.Name, ("folder_" & CStr(account) & "\").Length + 1)
             Dim path As String = IIf(parentPath = "", newLabel, parentPath & "/" & newLabel)
@@ -206,7 +206,7 @@ Partial Friend Class frmMain
             If id = 0 Then Continue For
             Select Case action
                 Case 1
-                    Class5.class9_0.AddItem(id)
+                    Class5.mailModule.AddItem(id)
                 Case 2, 4
                     lvMail.Items.RemoveByKey("Mail_" & id)
             End Select

@@ -77,7 +77,7 @@ Partial Friend Class frmMain
 
         Dim aValue As String
         If tvMail.SelectedNode.Name Like "folder_*" Then
-            aValue = Class5.dbmail_0.MailAccountID(Class5.class9_0.GetAccountNumber(Nothing), "")
+            aValue = Class5.dbmail_0.MailAccountID(Class5.mailModule.GetAccountNumber(Nothing), "")
         Else
             Dim aNode As TreeNode = tvMail.SelectedNode
             aValue = LCase(Class5.dbmail_0.GetAllAccountsAddress(tvFilter, True, False, aNode.Name))
@@ -104,9 +104,9 @@ Partial Friend Class frmMain
         aString = aString & " and Account in (" & aErrorString & ")"
         ' method_37 gets the condition without the folder, and method_43 gets it limited to the
         ' selected folder.
-        Class5.class9_0.SetBaseFilter(aString)
+        Class5.mailModule.SetBaseFilter(aString)
         aString = aString & " and Parent=" & tvMail.SelectedNode.Tag
-        Class5.class9_0.ShowData(aString)
+        Class5.mailModule.ShowData(aString)
 
         If lvMail.Items.Count = 0 Then
             ShowNoItem("nomail.htm")
@@ -119,8 +119,8 @@ Partial Friend Class frmMain
 
         Dim sendValue(2) As String
         If tvMail.SelectedNode.Name Like "folder_*" Then
-            sendValue(0) = Class5.class9_0.GetFolderName()
-            sendValue(1) = Class5.class9_0.GetAccountNumber(Nothing)
+            sendValue(0) = Class5.mailModule.GetFolderName()
+            sendValue(1) = Class5.mailModule.GetAccountNumber(Nothing)
             ' Val yields 0 when the Tag is not numeric.
             sendValue(2) = Val(tvMail.SelectedNode.Tag)
             thread_0 = New Thread(AddressOf method_277)
@@ -310,7 +310,7 @@ Partial Friend Class frmMain
         If Class5.short_116 = 11 Then
             Class5.dbnote_0.NewWindow(0, dpNav.SelectionStart, "", "", False)
         Else
-            Class5.class6_0.NewWindow(dpNav.SelectionStart, "", Date.MinValue, Date.MinValue, 0, "", "", "")
+            Class5.calendarModule.NewWindow(dpNav.SelectionStart, "", Date.MinValue, Date.MinValue, 0, "", "", "")
         End If
     End Sub
 
@@ -386,7 +386,7 @@ Partial Friend Class frmMain
         lvPlan.Items.Clear()
         ' An empty task list is loaded first and marked NoDoneTasks.
         If aListView.Items.Count = 0 Then
-            Class5.class7_0.LoadTasks(dpNav.SelectionStart, False, True)
+            Class5.taskModule.LoadTasks(dpNav.SelectionStart, False, True)
             aListView.Tag = "NoDoneTasks"
         Else
 
@@ -397,8 +397,8 @@ Partial Friend Class frmMain
         On Error Resume Next
         Dim ii As Short
         For ii = 0 To aListView.Items.Count - 1
-            ' Items for which class7_0(ii) is True are not copied.
-            If Not Class5.class7_0(ii) Then
+            ' Items for which taskModule(ii) is True are not copied.
+            If Not Class5.taskModule(ii) Then
 
                 Dim aItem As New System.Windows.Forms.ListViewItem(aListView.Items(ii).Text, aListView.Items(ii).ImageKey)
                 ' 先row name 之後要用它搜尋

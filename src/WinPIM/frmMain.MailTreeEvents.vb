@@ -98,8 +98,8 @@ Partial Friend Class frmMain
                         Case "outbox"
                     End Select
                 Else
-                    Dim src As Short = Class5.class9_0.GetAccountNumber(Nothing)
-                    Dim tg As Short = Class5.class9_0.GetAccountNumber(node)
+                    Dim src As Short = Class5.mailModule.GetAccountNumber(Nothing)
+                    Dim tg As Short = Class5.mailModule.GetAccountNumber(node)
                     ' A message may only move between folders of the same account, and only onto a
                     ' node that has a folder id in its Tag.
                     If (src <> tg) Or node.Tag = "" Then

@@ -32,7 +32,7 @@ Implements IMessageFilter
         Dim sCats As String, iTop As Integer
         Dim iDay As Integer, iDays As Integer
 
-        sCats = Class5.class6_0.GetCombinedDayList(dAt, dateTime_1)
+        sCats = Class5.calendarModule.GetCombinedDayList(dAt, dateTime_1)
 
         If sCats <> "" Then
             vcats = Split(sCats, ",")
@@ -168,7 +168,7 @@ Implements IMessageFilter
     ''' </summary>
     Private Function InCurrentDay(ByVal strID As String) As Boolean
         InCurrentDay = False
-        If Class5.class6_0.IsMultiDayAppointment() Then
+        If Class5.calendarModule.IsMultiDayAppointment() Then
             If InStr(strID, " ") <> 0 Then Exit Function
             InCurrentDay = True
         End If
@@ -178,7 +178,7 @@ Implements IMessageFilter
     ''' </summary>
     Private Function InStillDay(ByVal strID As String) As Boolean
         InStillDay = False
-        If Class5.class6_0.IsMultiDayAppointment() Then
+        If Class5.calendarModule.IsMultiDayAppointment() Then
             If InStr(strID, "  ") = 0 Then Exit Function
             InStillDay = True
         End If

@@ -49,7 +49,7 @@ Partial Friend Class frmMain
         End If
 
         If skipLoad = False Then
-            Class5.class6_0.GetDaysInfo(dateTime_1)
+            Class5.calendarModule.GetDaysInfo(dateTime_1)
         End If
 
         ' The day entries are recorded again as the items are drawn.
@@ -74,10 +74,10 @@ Partial Friend Class frmMain
         ElseIf bool_9 Then
             ' 42 cells are 6 weeks of 7 days from the grid's first day, whatever the month length.
             firstDay = Class5.dbappointment_0.CalendarFirstDay(dateTime_1)
-            Class5.class9_0.LoadCalendarTasks(firstDay, 42, False)
-            Class5.class7_0.LoadCalendarTasks(firstDay, 42)
-            Class5.class12_0.LoadCalendarTasks(firstDay, 42, False)
-            Class5.class13_0.LoadCalendarTasks(firstDay, 42)
+            Class5.mailModule.LoadCalendarTasks(firstDay, 42, False)
+            Class5.taskModule.LoadCalendarTasks(firstDay, 42)
+            Class5.contactModule.LoadCalendarTasks(firstDay, 42, False)
+            Class5.noteModule.LoadCalendarTasks(firstDay, 42)
             method_262(dateTime_0, 0)
             Exit Sub
         End If
@@ -211,10 +211,10 @@ Partial Friend Class frmMain
                 loadStart = Class5.common_0.DateInSameMonth(dateTime_1, 1)
                 loadCount = daysInMonth
             End If
-            Class5.class9_0.LoadCalendarTasks(loadStart, CShort(loadCount), False)
-            Class5.class7_0.LoadCalendarTasks(loadStart, CShort(loadCount))
-            Class5.class12_0.LoadCalendarTasks(loadStart, CShort(loadCount), False)
-            Class5.class13_0.LoadCalendarTasks(loadStart, CShort(loadCount))
+            Class5.mailModule.LoadCalendarTasks(loadStart, CShort(loadCount), False)
+            Class5.taskModule.LoadCalendarTasks(loadStart, CShort(loadCount))
+            Class5.contactModule.LoadCalendarTasks(loadStart, CShort(loadCount), False)
+            Class5.noteModule.LoadCalendarTasks(loadStart, CShort(loadCount))
         End If
 
         Dim rightFormat As StringFormat = New StringFormat
@@ -225,7 +225,7 @@ Partial Friend Class frmMain
         leftFormat.LineAlignment = StringAlignment.Center
 
         Dim taskFilter As String
-        Class5.class6_0.BuildFilter(taskFilter)
+        Class5.calendarModule.BuildFilter(taskFilter)
 
         disabledBrush = New SolidBrush(RibbonManager_0.Renderer.ColorTable.RibbonDisabledText)
 
@@ -251,7 +251,7 @@ Partial Friend Class frmMain
 
                 ' Outside the calendar module the days with appointments are bold.
                 If Class5.short_116 <> 7 Then
-                    font_0 = Microsoft.VisualBasic.Compatibility.VB6.FontChangeBold(font_0, Class5.class6_0.GetDayList(firstDay.AddDays(cellNumber - 1), taskFilter) <> "")
+                    font_0 = Microsoft.VisualBasic.Compatibility.VB6.FontChangeBold(font_0, Class5.calendarModule.GetDayList(firstDay.AddDays(cellNumber - 1), taskFilter) <> "")
                 End If
 
                 'draw day of month
@@ -412,7 +412,7 @@ Partial Friend Class frmMain
         Else
             key = "Time_" & itemId
             Class5.dbappointment_0.GetBuffer(itemId)
-            text = Class5.dbappointment_0.DisplayTime(CDate(Class5.dbappointment_0.GetBufferField(DBAppointment.AppointmentFields.StartTime)), CDate(Class5.dbappointment_0.GetBufferField(DBAppointment.AppointmentFields.EndTime)), "", False) & " " & Class5.class6_0.GetAppointmentLabel()
+            text = Class5.dbappointment_0.DisplayTime(CDate(Class5.dbappointment_0.GetBufferField(DBAppointment.AppointmentFields.StartTime)), CDate(Class5.dbappointment_0.GetBufferField(DBAppointment.AppointmentFields.EndTime)), "", False) & " " & Class5.calendarModule.GetAppointmentLabel()
             imageKey = IIf(Class5.dbappointment_0.GetBufferField(DBAppointment.AppointmentFields.Reminder) >= 0, "ALARM", "CALENDAR")
         End If
         If list.Items.ContainsKey(key) Then Exit Sub
@@ -425,7 +425,7 @@ Partial Friend Class frmMain
     ''' </summary>
     Private Sub method_252(ByRef g As Graphics, ByVal day As Date, ByVal wrapText As Boolean)
         Dim cellRect As Rectangle = method_287(day)
-        Dim items As String = Class5.class6_0.GetCombinedDayList(day, dateTime_1)
+        Dim items As String = Class5.calendarModule.GetCombinedDayList(day, dateTime_1)
         If items = "" Then Exit Sub
         Dim dayCol, weekRow As Short
         method_267(day, dayCol, weekRow)

@@ -54,23 +54,23 @@ Partial Friend Class frmMain
 				If UBound(parts) = 0 And InStr(1, string_4(cellIndex), ",0" & vbTab) > 0 Then
 					itemKey = method_289(string_4(cellIndex), 0)
 					If itemKey Like "M_*" Then
-						Class5.class9_0.LoadChildren(CInt(Mid(itemKey, 3)))
-						itemTitle = CStr(Class5.class9_0.GetFieldByCol(WinPIM15.DBMail.EMailFields.Subject))
+						Class5.mailModule.LoadChildren(CInt(Mid(itemKey, 3)))
+						itemTitle = CStr(Class5.mailModule.GetFieldByCol(WinPIM15.DBMail.EMailFields.Subject))
 					ElseIf itemKey Like "T_*" Then
-						Class5.class7_0.LoadChildren(CInt(Mid(itemKey, 3)))
-						itemTitle = CStr(Class5.class7_0.GetFieldByCol(WinPIM15.DBTask.TaskFields.Subject))
+						Class5.taskModule.LoadChildren(CInt(Mid(itemKey, 3)))
+						itemTitle = CStr(Class5.taskModule.GetFieldByCol(WinPIM15.DBTask.TaskFields.Subject))
 					ElseIf itemKey Like "CT_*" Then
-						Class5.class12_0.SelectTask(CInt(Mid(itemKey, 4)))
-						itemTitle = Class5.class12_0.ComposeDisplayName(CStr(Class5.class12_0.GetRecordField(WinPIM15.DBContact.ContactFields.FullName)), CStr(Class5.class12_0.GetRecordField(WinPIM15.DBContact.ContactFields.Company)))
+						Class5.contactModule.SelectTask(CInt(Mid(itemKey, 4)))
+						itemTitle = Class5.contactModule.ComposeDisplayName(CStr(Class5.contactModule.GetRecordField(WinPIM15.DBContact.ContactFields.FullName)), CStr(Class5.contactModule.GetRecordField(WinPIM15.DBContact.ContactFields.Company)))
 					ElseIf itemKey Like "D_*" Then
-						Class5.class13_0.LoadChildren(CInt(Mid(itemKey, 3)))
-						itemTitle = CStr(Class5.class13_0.GetFieldByCol(WinPIM15.DBNote.NoteFields.Subject))
+						Class5.noteModule.LoadChildren(CInt(Mid(itemKey, 3)))
+						itemTitle = CStr(Class5.noteModule.GetFieldByCol(WinPIM15.DBNote.NoteFields.Subject))
 					Else
 						Class5.dbappointment_0.GetBuffer(CInt(itemKey))
 						If Not bool_8 Then
-							itemTitle = CStr(IIf(Class5.dbappointment_0.GetBufferField(WinPIM15.DBAppointment.AppointmentFields.StartTime) <> #12:00:00 AM#, Class5.dbappointment_0.GetBufferField(WinPIM15.DBAppointment.AppointmentFields.StartTime).ToShortTimeString & " ", "") & Class5.class6_0.GetAppointmentLabel())
+							itemTitle = CStr(IIf(Class5.dbappointment_0.GetBufferField(WinPIM15.DBAppointment.AppointmentFields.StartTime) <> #12:00:00 AM#, Class5.dbappointment_0.GetBufferField(WinPIM15.DBAppointment.AppointmentFields.StartTime).ToShortTimeString & " ", "") & Class5.calendarModule.GetAppointmentLabel())
 						Else
-							itemTitle = Class5.dbappointment_0.DisplayTime(CDate(Class5.dbappointment_0.GetBufferField(WinPIM15.DBAppointment.AppointmentFields.StartTime)), CDate(Class5.dbappointment_0.GetBufferField(WinPIM15.DBAppointment.AppointmentFields.EndTime)), "", False) & " " & Class5.class6_0.GetAppointmentLabel()
+							itemTitle = Class5.dbappointment_0.DisplayTime(CDate(Class5.dbappointment_0.GetBufferField(WinPIM15.DBAppointment.AppointmentFields.StartTime)), CDate(Class5.dbappointment_0.GetBufferField(WinPIM15.DBAppointment.AppointmentFields.EndTime)), "", False) & " " & Class5.calendarModule.GetAppointmentLabel()
 						End If
 					End If
 					textSize = graphics_0.MeasureString(itemTitle, font_0, CInt(float_1 - 7))
@@ -281,10 +281,10 @@ L0:
 		' The week here always starts on Monday. All four stores are loaded for those seven days
 		' before any day is drawn.
 		weekStart = dateTime_0.AddDays(-Weekday(dateTime_0, FirstDayOfWeek.Monday) + 1)
-		Class5.class9_0.LoadCalendarTasks(weekStart, 7, False)
-		Class5.class7_0.LoadCalendarTasks(weekStart, 7)
-		Class5.class12_0.LoadCalendarTasks(weekStart, 7, False)
-		Class5.class13_0.LoadCalendarTasks(weekStart, 7)
+		Class5.mailModule.LoadCalendarTasks(weekStart, 7, False)
+		Class5.taskModule.LoadCalendarTasks(weekStart, 7)
+		Class5.contactModule.LoadCalendarTasks(weekStart, 7, False)
+		Class5.noteModule.LoadCalendarTasks(weekStart, 7)
 		' Cleared so that no entry from the previous week can be hit.
 		Array.Clear(string_4, 0, string_4.Length)
 		For dayNo = 0 To 6

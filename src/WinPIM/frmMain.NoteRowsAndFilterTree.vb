@@ -80,7 +80,7 @@ Partial Friend Class frmMain
                         t.Expand()
                         t = t.Nodes.Add("C_" & _sFields(0), _sFields(2), "FOLDER", "FOLDER")
                         t.Tag = _sFields(0)
-                        t.ForeColor = ColorTranslator.FromOle(Class5.class12_0.GetLabelColor(CShort(_sFields(7))))
+                        t.ForeColor = ColorTranslator.FromOle(Class5.contactModule.GetLabelColor(CShort(_sFields(7))))
 
                     End If
 
@@ -89,7 +89,7 @@ Partial Friend Class frmMain
                     Dim t As TreeNode = Me.tvInfo.Nodes.Find("C_" & _sFields(0), True)(0)
 
                     t.Text = _sFields(2)
-                    t.ForeColor = ColorTranslator.FromOle(Class5.class12_0.GetLabelColor(CShort(_sFields(7))))
+                    t.ForeColor = ColorTranslator.FromOle(Class5.contactModule.GetLabelColor(CShort(_sFields(7))))
                     t = Nothing
 
                 End If
@@ -177,7 +177,7 @@ Partial Friend Class frmMain
                         Dim dTime As DateTime = Nothing
                         histKey = Val(desc(i))
                         If histKey = 21 Then
-                            value = Class5.class13_0.FormatTags(_sFields(13))
+                            value = Class5.noteModule.FormatTags(_sFields(13))
                         ElseIf histKey = 11 Then
                             value = _sFields(8)
                         ElseIf histKey = 14 Then

@@ -174,7 +174,7 @@ Partial Friend Class frmMain
 
     ''' <summary>The note list columns and the sort saved with them (SaveMemoColumns).</summary>
     Private Sub method_32()
-        Class5.class13_0.ResetColumns()
+        Class5.noteModule.ResetColumns()
         Dim sPrefix As String = ""
         If tvInfo.SelectedNode IsNot Nothing AndAlso tvInfo.SelectedNode.Name Like "S_*" Then sPrefix = "Diary"
         lvInfo.SortColumn = CInt(Val(Class5.smethod_86("Memo", sPrefix & "SortIndex", 0)))
@@ -233,7 +233,7 @@ Partial Friend Class frmMain
             ' Other nodes list their child nodes; a double-click opens one (method_132).
             ExitBindView()
             lvInfo.Items.Clear()
-            If lvInfo.Columns.Count = 0 Then Class5.class13_0.ResetColumns()
+            If lvInfo.Columns.Count = 0 Then Class5.noteModule.ResetColumns()
             For Each child As TreeNode In node.Nodes
                 If child.Name <> "" Then lvInfo.Items.Add(child.Name, child.Text, child.ImageKey)
             Next

@@ -253,13 +253,13 @@ Partial Friend Class frmMain
         Class5.smethod_113(item.Name, itemId)
         ' The name prefix decides which editor opens. Other names are appointments.
         If item.Name Like "Task_*" Then
-            Class5.class7_0.ShowTask(itemId, False)
+            Class5.taskModule.ShowTask(itemId, False)
         ElseIf item.Name Like "Mail_*" Then
             Class5.dbmail_0.Show(itemId, False, "")
         ElseIf item.Name Like "Contact_*" Then
             Class5.dbcontact_0.Show(itemId, False, "", "")
         Else
-            Class5.class6_0.ShowAppointment(itemId, 0, dateTime_0, False)
+            Class5.calendarModule.ShowAppointment(itemId, 0, dateTime_0, False)
         End If
     End Sub
 
@@ -428,15 +428,15 @@ Partial Friend Class frmMain
                 ' A cut link leaves its folder and is linked into the target.
                 If ghostKeys <> "" Then
                     If source = 1 Then
-                        Class5.class12_0.RemoveLinked(ghostKeys)
-                        Class5.class12_0.SetMapListEntry(ghostKeys, target)
+                        Class5.contactModule.RemoveLinked(ghostKeys)
+                        Class5.contactModule.SetMapListEntry(ghostKeys, target)
                     Else
-                        Class5.class13_0.SetMapListEntry(ghostKeys, target)
+                        Class5.noteModule.SetMapListEntry(ghostKeys, target)
                     End If
                 End If
             Else
-                If itemIds <> "" Then Class5.class12_0.ImportContacts(itemIds, target)
-                If ghostKeys <> "" Then Class5.class12_0.SetMapListEntry(ghostKeys, target)
+                If itemIds <> "" Then Class5.contactModule.ImportContacts(itemIds, target)
+                If ghostKeys <> "" Then Class5.contactModule.SetMapListEntry(ghostKeys, target)
             End If
         End If
         method_203()

@@ -405,8 +405,8 @@ m2:
         ExitBindView()
         If Class5.dbmail_0.BindPanel IsNot Nothing Then Class5.dbmail_0.BindPanel.Tag = ""
         ' Columns are rebuilt on request or when none exist, and an empty result shows nonote.htm.
-        If resetColumns Or lvInfo.Columns.Count = 0 Then Class5.class13_0.ResetColumns()
-        Class5.class13_0.LoadItems(query, selectedIndex)
+        If resetColumns Or lvInfo.Columns.Count = 0 Then Class5.noteModule.ResetColumns()
+        Class5.noteModule.LoadItems(query, selectedIndex)
         If lvInfo.Items.Count = 0 Then
             ShowNoItem("nonote.htm")
         End If

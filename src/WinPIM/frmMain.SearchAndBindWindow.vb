@@ -221,9 +221,9 @@ Partial Class frmMain
                 tvTreeView.SelectedNode = searchNode
 
                 If bTreeNode = False Then
-                    Class5.class12_0.ShowData(lvListView, sCondt, oldParent, bSubNode)
+                    Class5.contactModule.ShowData(lvListView, sCondt, oldParent, bSubNode)
                 Else
-                    Class5.class12_0.ShowData(lvListView, sCondt, 1, True)
+                    Class5.contactModule.ShowData(lvListView, sCondt, 1, True)
                 End If
 
                 BackSeachToComm()
@@ -275,7 +275,7 @@ Partial Class frmMain
                 End If
 
                 ' A mail matches if its body contains the text or the header condition matches.
-                Class5.class9_0.ShowData(sCondt & " and (ROWID in ('" & Replace(sIds, Chr(0), "','") & "') or (" & Class5.common_0.InAllFields(10414, Class5.string_32, "") & "))")
+                Class5.mailModule.ShowData(sCondt & " and (ROWID in ('" & Replace(sIds, Chr(0), "','") & "') or (" & Class5.common_0.InAllFields(10414, Class5.string_32, "") & "))")
 
                 If lvMail.Items.Count = 0 Then
                     ShowNoItem("nomail.htm")
@@ -337,7 +337,7 @@ Partial Class frmMain
                 If sTaskIds <> "" Then
                     sTaskCondt = sTaskCondt & " and Parent in (" & sTaskIds & ")"
                 End If
-                Class5.class7_0.RefreshTasks(sTaskCondt)
+                Class5.taskModule.RefreshTasks(sTaskCondt)
 
             Case 7
                 PanelPreview.Panel1Collapsed = True
@@ -356,7 +356,7 @@ Partial Class frmMain
                 lvTime.Visible = True
                 lvTime.BringToFront()
 
-                Class5.class6_0.LoadAppointments(Class5.common_0.InAllFields(30114, Class5.string_32, ""))
+                Class5.calendarModule.LoadAppointments(Class5.common_0.InAllFields(30114, Class5.string_32, ""))
         End Select
 
         Class5.gclass0_0.BackColor = System.Drawing.ColorTranslator.FromOle(&HFFFFFF)
@@ -384,17 +384,17 @@ Partial Class frmMain
             If tvInfo.SelectedNode.Name Like "C_*" And tvInfo.SelectedNode.Name <> "C_0" And tvInfo.SelectedNode.Name <> "C_1" Then
                 sText = " " & Class8.smethod_2(20403)
                 Class5.smethod_113(tvInfo.SelectedNode.Name, iFolder)
-                Class5.class13_0.Delete(iFolder, -1, StripCount(tvInfo.SelectedNode.Text) & sText)
+                Class5.noteModule.Delete(iFolder, -1, StripCount(tvInfo.SelectedNode.Text) & sText)
                 Class5.common_0.PlaySound(WinPIM15.Common.YQSound.Delete, 1)
                 Exit Sub
             End If
         ElseIf lvInfo.GetNativeMessageResult() <> 0 Then
             GetSelectedNoteIds(lvInfo, sIds, sFolders, sMsg)
             If sIds <> "" Then
-                Class5.class13_0.Delete(sIds, -1, sMsg)
+                Class5.noteModule.Delete(sIds, -1, sMsg)
             End If
             If sFolders <> "" Then
-                Class5.class13_0.DeleteFolders(sFolders)
+                Class5.noteModule.DeleteFolders(sFolders)
             End If
             ' The sound plays whether or not the delete call succeeded.
             Class5.common_0.PlaySound(WinPIM15.Common.YQSound.Delete, 1)
@@ -486,7 +486,7 @@ Partial Class frmMain
         Else
             ' Outside the notes module the note is taken from int_15, and it is removed from view
             ' only if the delete succeeds.
-            If Class5.class13_0.Delete(int_15, -1, "") Then
+            If Class5.noteModule.Delete(int_15, -1, "") Then
                 RedrawCalendar()
             End If
         End If
@@ -617,7 +617,7 @@ Partial Class frmMain
             ' is.
             If tvMail.SelectedNode.Name = "search" Then
             Else
-                currTreeNode = Class5.class9_0.GetSelectedFolderPath()
+                currTreeNode = Class5.mailModule.GetSelectedFolderPath()
             End If
         End If
 
@@ -671,10 +671,10 @@ Partial Class frmMain
             Class5.smethod_113(lvInfo.FocusedItem.Name, itmTmp)
         End If
 
-        Class5.class13_0.LoadChildren(itmTmp)
+        Class5.noteModule.LoadChildren(itmTmp)
         ' The contacts entry and its separator show only when the note has linked contacts.
-        mNoteContacts.Visible = Class5.class13_0.GetFieldByCol(WinPIM15.DBNote.NoteFields.Contacts) <> ""
-        mNoteContactsSep.Visible = Class5.class13_0.GetFieldByCol(WinPIM15.DBNote.NoteFields.Contacts) <> ""
+        mNoteContacts.Visible = Class5.noteModule.GetFieldByCol(WinPIM15.DBNote.NoteFields.Contacts) <> ""
+        mNoteContactsSep.Visible = Class5.noteModule.GetFieldByCol(WinPIM15.DBNote.NoteFields.Contacts) <> ""
     End Sub
 
     Private Sub SaveBindChanges(ByVal sender As Object, ByVal e As System.EventArgs)

@@ -16,12 +16,12 @@ Partial Friend Class frmMain
         For Each id As String In Split(ids, ",")
             If Val(id) = 0 Then Continue For
             Class5.dbappointment_0.GetBuffer(CInt(id))
-            If Class5.class6_0.HasUrl Then
+            If Class5.calendarModule.HasUrl Then
                 MsgBox(Class8.smethod_2(50149), MsgBoxStyle.Exclamation, Nothing)
                 Continue For
             End If
             Dim startTime As Date = CDate(Class5.dbappointment_0.GetBufferField(DBAppointment.AppointmentFields.StartTime))
-            Class5.class6_0.MoveAppointment(CInt(id), day.Date.Add(startTime.TimeOfDay), dpNav.SelectionStart.Date.Add(startTime.TimeOfDay), startTime.TimeOfDay.TotalMinutes = 0)
+            Class5.calendarModule.MoveAppointment(CInt(id), day.Date.Add(startTime.TimeOfDay), dpNav.SelectionStart.Date.Add(startTime.TimeOfDay), startTime.TimeOfDay.TotalMinutes = 0)
         Next
     End Sub
 

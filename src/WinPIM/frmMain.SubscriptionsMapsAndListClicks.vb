@@ -60,28 +60,28 @@ Partial Class frmMain
                 With Me
 
                     If .tvTreeView.Focused Then
-                        Class5.class12_0.TryExecute(CStr(treeNode_1.Tag), 1, "")
+                        Class5.contactModule.TryExecute(CStr(treeNode_1.Tag), 1, "")
                     End If
 
                     If .lvListView.Focused Then
-                        Class5.class12_0.TryExecute(Class5.smethod_49(lvListView), -1, "")
+                        Class5.contactModule.TryExecute(Class5.smethod_49(lvListView), -1, "")
                     End If
 
                 End With
 
             Case 13
                 If tvMail.Focused Then
-                    Class5.class9_0.Delete(CStr(treeNode_1.Tag), 1, "")
+                    Class5.mailModule.Delete(CStr(treeNode_1.Tag), 1, "")
                 End If
                 If lvMail.Focused Then
-                    Class5.class9_0.Delete(Class5.smethod_49(lvMail), -1, "")
+                    Class5.mailModule.Delete(Class5.smethod_49(lvMail), -1, "")
                 End If
             Case 11
                 If tvInfo.Focused Then
-                    Call Class5.class13_0.Delete(CStr(treeNode_1.Tag), 1, "")
+                    Call Class5.noteModule.Delete(CStr(treeNode_1.Tag), 1, "")
                 End If
                 If lvInfo.Focused Then
-                    Call Class5.class13_0.Delete(Class5.smethod_49(lvInfo), -1, "")
+                    Call Class5.noteModule.Delete(Class5.smethod_49(lvInfo), -1, "")
                 End If
             Case 9
                 Dim i As Integer
@@ -97,15 +97,15 @@ Partial Class frmMain
                 Next
                 If sTask = "" Then
                 Else
-                    Class5.class7_0.RecordExists(sTask, -1, "")
+                    Class5.taskModule.RecordExists(sTask, -1, "")
                 End If
                 If sContact = "" Then
                 Else
-                    Class5.class12_0.TryExecute(sContact, -1, "")
+                    Class5.contactModule.TryExecute(sContact, -1, "")
                 End If
                 If sEmail = "" Then
                 Else
-                    Class5.class9_0.Delete(sEmail, -1, "")
+                    Class5.mailModule.Delete(sEmail, -1, "")
                 End If
                 Call method_203()
                 Exit Select
@@ -166,10 +166,10 @@ Partial Class frmMain
         Dim strKey As String = GetCRC32(strText)
         ' CalendarKeys keeps each key wrapped in double commas. Starting empty and adding k1 then
         ' k2 gives ",,k1,," and then ",,k1,,k2,,".
-        If Class5.class6_0.SubscribedCalendars <> "" Then
-            Class5.class6_0.SubscribedCalendars = Class5.class6_0.SubscribedCalendars & strKey & ",,"
-        ElseIf Class5.class6_0.SubscribedCalendars = "" Then
-            Class5.class6_0.SubscribedCalendars = ",," & strKey & ",,"
+        If Class5.calendarModule.SubscribedCalendars <> "" Then
+            Class5.calendarModule.SubscribedCalendars = Class5.calendarModule.SubscribedCalendars & strKey & ",,"
+        ElseIf Class5.calendarModule.SubscribedCalendars = "" Then
+            Class5.calendarModule.SubscribedCalendars = ",," & strKey & ",,"
         End If
         ' An empty value is what makes method_423 treat this key as new and download it.
         Call Class5.smethod_87("Calendar", strKey, "")
@@ -213,7 +213,7 @@ Partial Class frmMain
             ' An empty value marks a newly added URL. It is downloaded once, and if the download
             ' fails the URL is removed from the subscription list.
             If str_Value = "" Then
-                If Class5.class6_0.SubscribeCalendar(strSplitSubscribe(i), strName, strFile) Then
+                If Class5.calendarModule.SubscribeCalendar(strSplitSubscribe(i), strName, strFile) Then
                     bChanged = True
                     Call Class5.smethod_87("Calendar", strKey, Now() & vbTab & strName & vbTab & strSplitSubscribe(i) & vbTab & "0" & vbTab & strFile)
                 Else
@@ -236,7 +236,7 @@ Partial Class frmMain
             ' are skipped.
             If DateDiff(DateInterval.Hour, Class5.smethod_63(str_Arr(0)), Now) <= 1 Then Continue For
 
-            If Class5.class6_0.SubscribeCalendar(strSplitSubscribe(i), strName, strFile) Then
+            If Class5.calendarModule.SubscribeCalendar(strSplitSubscribe(i), strName, strFile) Then
                 ' Only the timestamp changes. Name, URL, style and file keep their stored values.
                 str_Arr(0) = Now()
                 bChanged = True
@@ -334,8 +334,8 @@ Partial Class frmMain
 
         ' Both downloader caches are cleared so FillTree rebuilds them without the deleted
         ' calendar.
-        Class5.class6_0.SharedUsers = ""
-        Class5.class6_0.SubscribedCalendars = ""
+        Class5.calendarModule.SharedUsers = ""
+        Class5.calendarModule.SubscribedCalendars = ""
         FillTree()
         method_203()
 
@@ -494,9 +494,9 @@ Partial Class frmMain
                     ' A click on a state-2 icon archives the task. A click on any other state
                     ' marks it completed.
                     If Item.StateImageIndex <> 2 Then
-                        Call Class5.class7_0.ShowChildren(CInt(Item.Tag), True)
+                        Call Class5.taskModule.ShowChildren(CInt(Item.Tag), True)
                     Else
-                        Call Class5.class7_0.RemoveItemWithChildren(Item.Index)
+                        Call Class5.taskModule.RemoveItemWithChildren(Item.Index)
                     End If
 
                 End If
@@ -585,9 +585,9 @@ Partial Class frmMain
         ' Items.Count is read again on every pass.
         Do While Item <> lvTask.Items.Count
 
-            Select Case Class5.class7_0.GetItemState(Item, 0)
+            Select Case Class5.taskModule.GetItemState(Item, 0)
                 Case TaskListController.ExpandState.Expanded
-                    Call Class5.class7_0.RemoveItemWithChildren(Item)
+                    Call Class5.taskModule.RemoveItemWithChildren(Item)
             End Select
 
             Item += 1

@@ -477,7 +477,7 @@ Partial Friend Class frmMain
         For iSerial = 0 To UBound(sContacts)
             ' Fields within a row are separated by Chr(1).
             sContactsName = Split(sContacts(iSerial), Chr(1))
-            sContactName = WinPIM.Class5.class12_0.ComposeDisplayName(sContactsName(1), sContactsName(2))
+            sContactName = WinPIM.Class5.contactModule.ComposeDisplayName(sContactsName(1), sContactsName(2))
             aMailItem = mnuParent.DropDownItems.Add(Class8.smethod_1(30430, sContactName, "", ""))
             ' The name prefix ("open", "mailto", "qq") tells doContactClick which action to take.
             ' The Tag carries the ROWID, the addresses or the QQ number.

@@ -447,7 +447,7 @@ Partial Class frmMain
                 enableEdit = tn Like "C_*" Or (tn Like "folder_*" And InStr(tn, "/") > 0)
 
                 If enableEdit And tn Like "folder_*" Then
-                    Dim accountNumber As Integer = class9_0.GetAccountNumber(Nothing)
+                    Dim accountNumber As Integer = mailModule.GetAccountNumber(Nothing)
                     Dim s As String
                     Dim nameWithoutFlag As String
                     s = Class5.smethod_86("MailAccount" & accountNumber, "NotSelectable", "")

@@ -9,7 +9,7 @@ Partial Friend Class frmMain
 	Private Sub method_221(ByRef item As System.Windows.Forms.ListViewItem)
 		Dim isChecked As Boolean
 		
-		Dim column As Short = class7_0.GetCheckSubItemIndex
+		Dim column As Short = taskModule.GetCheckSubItemIndex
 		' Text other than the two check markers is left as is and isChecked stays False, so a task
 		' item then takes the not-done path.
 		Select Case item.SubItems.Item(column).Text
@@ -44,7 +44,7 @@ Partial Friend Class frmMain
 		Dim taskTag As Integer
 		
 		If int_3 = 4 Then
-			taskTag = IIf(clearTag, 0, class9_0.EncodeTag(tagIndex, tagOn))
+			taskTag = IIf(clearTag, 0, mailModule.EncodeTag(tagIndex, tagOn))
 			Call dbcontact_0.Execute( _
 					"update main set TaskDate='" & smethod_90(taskDate, False) & "',TaskTag=" & taskTag _
 					& " where ROWID=" & int_2, True)
@@ -58,7 +58,7 @@ Partial Friend Class frmMain
 			Call method_223(taskDate, tagIndex, tagOn, clearTag)
 		Else
 			Call dbmail_0.Execute( _
-					"update main set TaskDate='" & smethod_90(taskDate, False) & "',TaskTag=" & IIf(clearTag, 0, class9_0.EncodeTag(tagIndex, tagOn)) _
+					"update main set TaskDate='" & smethod_90(taskDate, False) & "',TaskTag=" & IIf(clearTag, 0, mailModule.EncodeTag(tagIndex, tagOn)) _
 					& " where ROWID=" & int_2, True)
 			
 			Call method_203()
@@ -87,7 +87,7 @@ Partial Friend Class frmMain
 			isContact = lvTask.FocusedItem.Name Like "Contact_*"
 		End If
 		
-		taskTag = IIf(clearTag, 0, class9_0.EncodeTag(tagIndex, tagOn))
+		taskTag = IIf(clearTag, 0, mailModule.EncodeTag(tagIndex, tagOn))
 		' Contacts refresh column 73 of the focused item and mails column 16.
 		If isContact Then
 			Call dbcontact_0.Execute( _
@@ -102,7 +102,7 @@ Partial Friend Class frmMain
 		End If
 		
 		If lvTask.Focused Then
-			Call class7_0.OpenFocusedItem(lvTask.FocusedItem.Tag)
+			Call taskModule.OpenFocusedItem(lvTask.FocusedItem.Tag)
 		End If
 	End Sub
 	
@@ -130,7 +130,7 @@ Partial Friend Class frmMain
 		If columnIndex = gclass0_0.Columns.Count Then Exit Sub
 		
 		tagValue = taskTag
-		Call class9_0.GetFlagTags(taskTag, taskDate, displayText, toolTip)
+		Call mailModule.GetFlagTags(taskTag, taskDate, displayText, toolTip)
 		
 		If toolTip = "" Then
 		Else
@@ -160,9 +160,9 @@ Partial Friend Class frmMain
 				' An empty DateCompleted marks the task as not completed.
 				Call Class5.dbtask_0.Execute("update main set Status=0,DateCompleted='' where rowid=" & .Tag, True)
 				If Not method_227 Then
-					Call class7_0.OpenFocusedItem("")
+					Call taskModule.OpenFocusedItem("")
 				Else
-					Call class7_0.LoadTasks(dateTime_0, False, False)
+					Call taskModule.LoadTasks(dateTime_0, False, False)
 				End If
 			End With
 		End If
@@ -205,11 +205,11 @@ Partial Friend Class frmMain
 			' list.
 			If short_116 = 9 Then
 				If tvFilter.Nodes.Find("ShowDoneTasks", True)(0).ImageKey = "CHECK_0" Then
-					If Not class7_0.HasChildren(0) Then
-						Call class7_0.ChildDelete(ids(i))
+					If Not taskModule.HasChildren(0) Then
+						Call taskModule.ChildDelete(ids(i))
 						' The index is read before RemoveByKey, while the "Task_" key still
 						' exists.
-						Call class7_0.RemoveItemWithChildren(lvTask.Items.Item("Task_" & ids(i)).Index)
+						Call taskModule.RemoveItemWithChildren(lvTask.Items.Item("Task_" & ids(i)).Index)
 						lvTask.Items.RemoveByKey("Task_" & ids(i))
 					End If
 				End If
@@ -218,9 +218,9 @@ Partial Friend Class frmMain
 		lvTask.EndUpdate()
 		
 		If Not method_227 Then
-			Call class7_0.OpenFocusedItem("")
+			Call taskModule.OpenFocusedItem("")
 		Else
-			Call class7_0.LoadTasks(dateTime_0, False, False)
+			Call taskModule.LoadTasks(dateTime_0, False, False)
 		End If
 	End Sub
 	
@@ -241,7 +241,7 @@ Partial Friend Class frmMain
 		End If
 		
 		If isTopLevel Then
-			Select Case class7_0.SortKey
+			Select Case taskModule.SortKey
 				Case TaskListController.SortField.CompletedDate, TaskListController.SortField.CreatedDate, TaskListController.SortField.Status
 					method_227 = True
 			End Select
@@ -256,7 +256,7 @@ Partial Friend Class frmMain
 		Dim subject, ids As String
 		
 		If short_116 = 7 Then
-			Call class7_0.RecordExists(int_12, -1, "")
+			Call taskModule.RecordExists(int_12, -1, "")
 		ElseIf lvTask.GetNativeMessageResult > 0 Then 
 			Dim i As Short
 			
@@ -276,7 +276,7 @@ Partial Friend Class frmMain
 				subject = ""
 			End If
 			
-			Call class7_0.RecordExists(ids, -1, subject)
+			Call taskModule.RecordExists(ids, -1, subject)
 		End If
 	End Sub
 	
@@ -320,10 +320,10 @@ Partial Friend Class frmMain
 				If Class5.dbtask_0.Parent = 0 Then
 					Call method_230()
 				Else
-					Dim parentIndex As Short = class7_0.FindLastChildIndex((Class5.dbtask_0.Parent))
+					Dim parentIndex As Short = taskModule.FindLastChildIndex((Class5.dbtask_0.Parent))
 					' A child row goes after its parent and the rows counted by method_52; with
 					' the parent at index 4 and method_52 giving 2, it lands at 7.
-					Call class7_0.InsertTaskItem((taskIds), parentIndex + 1 + class7_0.CountChildren(parentIndex), False)
+					Call taskModule.InsertTaskItem((taskIds), parentIndex + 1 + taskModule.CountChildren(parentIndex), False)
 				End If
 				
 				If short_116 = 7 Then
@@ -337,7 +337,7 @@ Partial Friend Class frmMain
 				method_233((taskIds))
 			Case 3
 				taskIds = method_232((taskIds))
-				Call class7_0.OpenFocusedItem((taskIds))
+				Call taskModule.OpenFocusedItem((taskIds))
 				
 				If short_116 = 7 Then
 					If lvPlan.Items.ContainsKey("Task_" & taskIds) Then
@@ -370,7 +370,7 @@ Partial Friend Class frmMain
 					End If
 				Case 4
 					Call Class5.dbtask_0.SetPointer(taskIds)
-					Call class7_0.DeleteTask(taskIds)
+					Call taskModule.DeleteTask(taskIds)
 			End Select
 			
 			If action = 2 Then
@@ -475,9 +475,9 @@ Partial Friend Class frmMain
 		mSepTaskNew.Visible = (taskId <> 0)
 		
 		' method_28 loads the task before method_29 reads its contacts.
-		Call class7_0.LoadChildren(taskId)
-		mnuTaskContacts.Visible = (class7_0.GetFieldByCol((DBTask.TaskFields.Contacts)) <> "" And taskId > 0)
-		mnuTaskContactsSep.Visible = (class7_0.GetFieldByCol((DBTask.TaskFields.Contacts)) <> "" And taskId > 0)
+		Call taskModule.LoadChildren(taskId)
+		mnuTaskContacts.Visible = (taskModule.GetFieldByCol((DBTask.TaskFields.Contacts)) <> "" And taskId > 0)
+		mnuTaskContactsSep.Visible = (taskModule.GetFieldByCol((DBTask.TaskFields.Contacts)) <> "" And taskId > 0)
 		mSepTaskRefresh.Visible = (taskId = 0)
 		mnuTaskRefresh.Visible = (taskId = 0)
 	End Sub
@@ -487,7 +487,7 @@ Partial Friend Class frmMain
 	End Sub
 	
 	Private Sub mnuTaskLevel_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuTaskLevel.Click
-		Call Class5.dbtask_0.NewWindow("", "", "", class7_0.GetParentTaskId((-1)), "", #12:00:00 PM#, False)
+		Call Class5.dbtask_0.NewWindow("", "", "", taskModule.GetParentTaskId((-1)), "", #12:00:00 PM#, False)
 	End Sub
 	
 	Private Sub mnuTaskSub_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuTaskSub.Click
@@ -507,11 +507,11 @@ Partial Friend Class frmMain
 		
 		taskId = lvTask.FocusedItem.Tag
 		
-		If Not class7_0.HasChildren((lvTask.FocusedItem.Index)) Then Exit Sub
+		If Not taskModule.HasChildren((lvTask.FocusedItem.Index)) Then Exit Sub
 		
-		targetId = class7_0.GetParentTaskId((lvTask.FocusedItem.Index))
+		targetId = taskModule.GetParentTaskId((lvTask.FocusedItem.Index))
 		' method_50 is applied twice, moving the task under its grandparent, one level up.
-		targetId = class7_0.GetParentTaskId((lvTask.Items.Item("Task_" & targetId).Index))
+		targetId = taskModule.GetParentTaskId((lvTask.Items.Item("Task_" & targetId).Index))
 		Call Class5.dbtask_0.Move(taskId, targetId)
 		
 		With lvTask.Items
@@ -529,12 +529,12 @@ Partial Friend Class frmMain
 		If lvTask.FocusedItem.Name Like "Task_*" Then
 			taskId = lvTask.FocusedItem.Tag
 			
-			class7_0.GetItemState((lvTask.FocusedItem.Index), focusedLevel)
+			taskModule.GetItemState((lvTask.FocusedItem.Index), focusedLevel)
 			
 			' The nearest earlier row at the same level becomes the new parent. If none is found,
 			' targetId stays 0 and nothing moves.
 			For index = lvTask.FocusedItem.Index - 1 To 0 Step -1
-				class7_0.GetItemState(index, level)
+				taskModule.GetItemState(index, level)
 				If focusedLevel = level Then
 					found = True
 					Exit For

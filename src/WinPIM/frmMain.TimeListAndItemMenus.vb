@@ -114,7 +114,7 @@ Partial Friend Class frmMain
         ' With bool_13 or short_116 9 and no search text, the id from the last right-click is
         ' edited.
         If (bool_13 Or Class5.short_116 = 9) And Class5.string_32 = "" Then
-            Class5.class6_0.ShowAppointment(int_9, 0, Me.dateTime_0, False)
+            Class5.calendarModule.ShowAppointment(int_9, 0, Me.dateTime_0, False)
             Exit Sub
         End If
         Dim appointmentId As Integer
@@ -130,7 +130,7 @@ Partial Friend Class frmMain
 
             Class5.smethod_113(item.Name, appointmentId)
 
-            Class5.class6_0.ShowAppointment(appointmentId, 0, Me.dateTime_0, False)
+            Class5.calendarModule.ShowAppointment(appointmentId, 0, Me.dateTime_0, False)
 
             Exit Sub
         End If
@@ -142,7 +142,7 @@ Partial Friend Class frmMain
             Exit Sub
         End If
 
-        Class5.class6_0.ShowAppointment(appointmentId, 0, Me.dateTime_0, False)
+        Class5.calendarModule.ShowAppointment(appointmentId, 0, Me.dateTime_0, False)
     End Sub
 
     Private Sub lvTime_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) _
@@ -159,7 +159,7 @@ Handles lvTime.MouseDown
 
         ' A double-click on empty space goes to method_12 with the current date and blank fields.
         If item Is Nothing Then
-            Class5.class6_0.NewWindow(dateTime_0, "", Date.MinValue, Date.MinValue, 0, "", "", "")
+            Class5.calendarModule.NewWindow(dateTime_0, "", Date.MinValue, Date.MinValue, 0, "", "", "")
 
             Exit Sub
         End If
@@ -168,7 +168,7 @@ Handles lvTime.MouseDown
         ' The name prefix decides which editor opens. Names without Task_, Mail_ or Contact_ are
         ' treated as appointments.
         If item.Name Like "Task_*" Then
-            Class5.class7_0.ShowTask(itemId, False)
+            Class5.taskModule.ShowTask(itemId, False)
             Exit Sub
         ElseIf item.Name Like "Mail_*" Then
             Class5.dbmail_0.Show(itemId, False, "")
@@ -320,7 +320,7 @@ Handles lvTime.MouseDown
         ' A non-repeating appointment goes to method_2 without asking the user.
         If Not CBool(Class5.dbappointment_0.GetField(DBAppointment.AppointmentFields.is_repeating)) Then
 
-            Class5.class6_0.SearchAppointments(CStr(appointmentId), -1, Class5.class6_0.GetAppointmentLabel())
+            Class5.calendarModule.SearchAppointments(CStr(appointmentId), -1, Class5.calendarModule.GetAppointmentLabel())
 
             Exit Sub
         End If
@@ -331,7 +331,7 @@ Handles lvTime.MouseDown
         Select Case MsgBox(Class8.smethod_2(30217) & vbNewLine & """" & Class5.smethod_64(CStr(Class5.dbappointment_0.GetField(DBAppointment.AppointmentFields.Subject)), CStr(Class5.dbappointment_0.GetField(DBAppointment.AppointmentFields.Notes))) & """" & vbNewLine & vbNewLine & Class8.smethod_2(30218) & vbNewLine & Class8.smethod_2(30219), MsgBoxStyle.Question + _
         MsgBoxStyle.DefaultButton2 + MsgBoxStyle.AbortRetryIgnore + MsgBoxStyle.OkCancel)
             Case MsgBoxResult.Yes
-                Class5.class6_0.SearchAppointments(CStr(appointmentId), 0, "")
+                Class5.calendarModule.SearchAppointments(CStr(appointmentId), 0, "")
             Case MsgBoxResult.No
                 Class5.dbappointment_0.Delete(appointmentId, Me.method_346, False)
 
@@ -343,7 +343,7 @@ Handles lvTime.MouseDown
         method_346 = Me.dateTime_0
 
         ' Unless method_6 is true, the selected date itself is returned.
-        If Not Class5.class6_0.IsMultiDayAppointment Then
+        If Not Class5.calendarModule.IsMultiDayAppointment Then
             Exit Function
         End If
 
@@ -550,7 +550,7 @@ Handles lvTime.MouseDown
                 If lvMail.Items(index).Selected Then
                     Dim attachment As String
 
-                    attachment = Class5.class9_0.SaveMessage(CInt(lvMail.Items(index).Tag), folder, "")
+                    attachment = Class5.mailModule.SaveMessage(CInt(lvMail.Items(index).Tag), folder, "")
 
                     ' Chr(0) goes only between entries, never in front of the first one.
                     If attachments = "" Then
@@ -562,7 +562,7 @@ Handles lvTime.MouseDown
                 End If
             Next
         Else
-            attachments = Class5.class9_0.SaveMessage(int_13, folder, "")
+            attachments = Class5.mailModule.SaveMessage(int_13, folder, "")
 
         End If
         ' When short_116 is not 13, only the single mail int_13 is attached.
@@ -624,8 +624,8 @@ Handles lvTime.MouseDown
                 ' short_1, string_1 and int_1, which must all be set before thr.Start().
                 Dim thr As New System.Threading.Thread(AddressOf method_358)
 
-                Me.string_0 = Class5.class9_0.GetFolderName()
-                Me.short_1 = Class5.class9_0.GetAccountNumber(Nothing)
+                Me.string_0 = Class5.mailModule.GetFolderName()
+                Me.short_1 = Class5.mailModule.GetAccountNumber(Nothing)
                 Me.string_1 = ids
                 ' Marking unread removes the IMAP flag and marking read adds it.
                 Me.int_1 = CInt(IIf(unread, Rebex.Net.ImapFlagAction.Remove, Rebex.Net.ImapFlagAction.Add))
@@ -634,7 +634,7 @@ Handles lvTime.MouseDown
 
             End If
 
-            Class5.class9_0.RefreshFolderNode(tvMail.SelectedNode)
+            Class5.mailModule.RefreshFolderNode(tvMail.SelectedNode)
         End If
         UpdateTitle()
     End Sub
@@ -680,7 +680,7 @@ Handles lvTime.MouseDown
 
         If tvMail.SelectedNode.Name Like "folder_*" Then
             Dim accountIndex As Short
-            accountIndex = Class5.class9_0.GetAccountNumber(Nothing)
+            accountIndex = Class5.mailModule.GetAccountNumber(Nothing)
 
             Class5.smethod_86("MailAccount" & accountIndex, "Map_spam", "")
 

@@ -142,7 +142,7 @@ Partial Friend Class frmMain
         If graphics_0 IsNot Nothing Then graphics_0.Dispose()
         graphics_0 = picCal.CreateGraphics()
 
-        Class5.class6_0.GetDaysInfo(Today)
+        Class5.calendarModule.GetDaysInfo(Today)
         P = 20
         iHight = 20
         ' The left column gets 60% of the width left after three 20 px margins. A width of 1060
@@ -156,7 +156,7 @@ Partial Friend Class frmMain
         iHight = iHight + lblCaption.Height + 5
 
         dateToday = Today
-        Class5.class6_0.BuildFilter(strSql)
+        Class5.calendarModule.BuildFilter(strSql)
 
         ' The TodayDays setting lists that many days, starting today.
         For x = 0 To CShort(GetSetting("Setting", "TodayDays", 5)) - 1
@@ -272,7 +272,7 @@ Partial Friend Class frmMain
 
         Dim strSql As String = "select ROWID,Body,Start,End,DateCompleted,Status,Type,Importance,Style,Subject,Complete" & " from main where Parent='" & intParent & "' and length(DeletedTime)=0"
 
-        Class5.class7_0.AppendFilters(strSql)
+        Class5.taskModule.AppendFilters(strSql)
 
         Dim s As String = Class5.dbtask_0.Query(strSql & " Order By SortValue")
 
@@ -315,8 +315,8 @@ Partial Friend Class frmMain
                 ' reference, so rows stack down through the recursion.
                 method_313(AArray, intLeft + intLevel * 20, intTop, intWidth - intLevel * 20)
 
-                ' Children are listed only under a shown parent whose "C_" key is in Class5.class7_0.ParentKeys.
-                If Class5.class7_0.ParentKeys.Contains("C_" & AArray(0)) Then ShowTaskList(AArray(0), intTop, intLeft, intWidth, intLevel + 1)
+                ' Children are listed only under a shown parent whose "C_" key is in Class5.taskModule.ParentKeys.
+                If Class5.taskModule.ParentKeys.Contains("C_" & AArray(0)) Then ShowTaskList(AArray(0), intTop, intLeft, intWidth, intLevel + 1)
             End If
         Next
     End Sub
@@ -360,7 +360,7 @@ Partial Friend Class frmMain
                 tvMail.SelectedNode = tvMail.Nodes.Find("outbox", True)(0)
 
             Case "NewAppointment"
-                Class5.class6_0.NewWindow(Today.Date, "", Date.MinValue, Date.MinValue, 0, "", "", "")
+                Class5.calendarModule.NewWindow(Today.Date, "", Date.MinValue, Date.MinValue, 0, "", "", "")
             Case "NewTask"
                 Class5.dbtask_0.NewWindow("", "", "", 0, "", #12:00:00 PM#, False)
             Case "Calendar"
@@ -373,9 +373,9 @@ Partial Friend Class frmMain
                 ' Keys starting with "A" carry the date in characters 2 to 9 as year, month and
                 ' day.
                 If strKey Like "A*" Then
-                    Class5.class6_0.ShowAppointment(intIndex, 0, DateSerial(Mid(strKey, 2, 4), Mid(strKey, 6, 2), Mid(strKey, 8, 2)), False)
+                    Class5.calendarModule.ShowAppointment(intIndex, 0, DateSerial(Mid(strKey, 2, 4), Mid(strKey, 6, 2), Mid(strKey, 8, 2)), False)
                 Else
-                    Class5.class7_0.ShowTask(intIndex, False)
+                    Class5.taskModule.ShowTask(intIndex, False)
                 End If
         End Select
     End Sub

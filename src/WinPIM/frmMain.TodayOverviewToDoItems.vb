@@ -44,11 +44,11 @@ Partial Friend Class frmMain
                 ' Both branches rewrite TaskDate to today. Only the TaskTag value and the text
                 ' style differ between reopening and completing.
                 If Not CType(sender.checked, Boolean) Then
-                    Class5.dbcontact_0.Execute("update main set TaskDate='" & Class5.smethod_90(Today.Date, False) & "',TaskTag=" & Class5.class9_0.EncodeTag(0, False) & " where ROWID=" & rowId, True)
+                    Class5.dbcontact_0.Execute("update main set TaskDate='" & Class5.smethod_90(Today.Date, False) & "',TaskTag=" & Class5.mailModule.EncodeTag(0, False) & " where ROWID=" & rowId, True)
                     newFont = New System.Drawing.Font(picCal.Font, FontStyle.Regular)
                     sender.forecolor = System.Drawing.Color.Black
                 Else
-                    Class5.dbcontact_0.Execute("update main set TaskDate='" & Class5.smethod_90(Today.Date, False) & "',TaskTag=" & Class5.class9_0.EncodeTag(0, True) & " where ROWID=" & rowId, True)
+                    Class5.dbcontact_0.Execute("update main set TaskDate='" & Class5.smethod_90(Today.Date, False) & "',TaskTag=" & Class5.mailModule.EncodeTag(0, True) & " where ROWID=" & rowId, True)
                     newFont = New System.Drawing.Font(picCal.Font, FontStyle.Strikeout)
                     sender.forecolor = System.Drawing.Color.Gray
                 End If
@@ -57,11 +57,11 @@ Partial Friend Class frmMain
                 sender.font = newFont
             ElseIf isMail Then
                 If Not CType(sender.checked, Boolean) Then
-                    Class5.dbmail_0.Execute("update main set TaskDate='" & Class5.smethod_90(Today.Date, False) & "',TaskTag=" & Class5.class9_0.EncodeTag(0, False) & " where ROWID=" & rowId, True)
+                    Class5.dbmail_0.Execute("update main set TaskDate='" & Class5.smethod_90(Today.Date, False) & "',TaskTag=" & Class5.mailModule.EncodeTag(0, False) & " where ROWID=" & rowId, True)
                     newFont = New System.Drawing.Font(picCal.Font, FontStyle.Regular)
                     sender.forecolor = System.Drawing.Color.Black
                 Else
-                    Class5.dbmail_0.Execute("update main set TaskDate='" & Class5.smethod_90(Today.Date, False) & "',TaskTag=" & Class5.class9_0.EncodeTag(0, True) & " where ROWID=" & rowId, True)
+                    Class5.dbmail_0.Execute("update main set TaskDate='" & Class5.smethod_90(Today.Date, False) & "',TaskTag=" & Class5.mailModule.EncodeTag(0, True) & " where ROWID=" & rowId, True)
                     newFont = New System.Drawing.Font(picCal.Font, FontStyle.Strikeout)
                     sender.forecolor = System.Drawing.Color.Gray
                 End If
@@ -142,8 +142,8 @@ Partial Friend Class frmMain
         taskBox.Tag = "TC_" & row(0)
         taskBox.Font = Me.font_0
         taskBox.SetBounds(CInt(xPos), (yPos + 5), (itemWidth - 5), Me.int_7)
-        taskBox.ForeColor = Class5.class7_0.GetItemColor(row(8), row(5), row(7), row(5))
-        taskBox.BackColor = Class5.class7_0.GetSubItemColor(row(8), row(5), row(7), row(5))
+        taskBox.ForeColor = Class5.taskModule.GetItemColor(row(8), row(5), row(7), row(5))
+        taskBox.BackColor = Class5.taskModule.GetSubItemColor(row(8), row(5), row(7), row(5))
         ' A lone "&" would be taken as a mnemonic prefix and hidden, so it is doubled.
         taskBox.Text = Replace(caption, "&", "&&")
         If row(5) = 2 Then
@@ -182,8 +182,8 @@ Partial Friend Class frmMain
 
         With taskBox
             .Font = font_0
-            .ForeColor = Class5.class7_0.GetItemColor(row(8), row(5), row(7), row(5))
-            .BackColor = Class5.class7_0.GetSubItemColor(row(8), row(5), row(7), row(5))
+            .ForeColor = Class5.taskModule.GetItemColor(row(8), row(5), row(7), row(5))
+            .BackColor = Class5.taskModule.GetSubItemColor(row(8), row(5), row(7), row(5))
             .Text = Replace(caption, "&", "&&")
             If row(5) = 2 Then .CheckState = CheckState.Checked
         End With
@@ -195,14 +195,14 @@ Partial Friend Class frmMain
         SubAddControls(contactBox)
         font_0 = picCal.Font
 
-        Dim caption As String = Class8.smethod_2(30110) & ": " & Class5.smethod_64(Class5.class12_0.GetRecordField(DBContact.ContactFields.FirstName), Class5.class12_0.GetRecordField(DBContact.ContactFields.LastName))
+        Dim caption As String = Class8.smethod_2(30110) & ": " & Class5.smethod_64(Class5.contactModule.GetRecordField(DBContact.ContactFields.FirstName), Class5.contactModule.GetRecordField(DBContact.ContactFields.LastName))
         Dim dueDate As Date
         Dim status As Integer
 
-        status = Class5.class12_0.GetRecordField(DBContact.ContactFields.Status)
+        status = Class5.contactModule.GetRecordField(DBContact.ContactFields.Status)
         ' The due date is TaskDate moved by a number of days that method_16 derives from the
         ' status.
-        dueDate = DateAdd(DateInterval.Day, Class5.class9_0.GetFlagDays(status), Class5.class12_0.GetRecordField(DBContact.ContactFields.TaskDate))
+        dueDate = DateAdd(DateInterval.Day, Class5.mailModule.GetFlagDays(status), Class5.contactModule.GetRecordField(DBContact.ContactFields.TaskDate))
         If dueDate <> #12:00:00 AM# Then
             caption = caption & " (" & dueDate.ToShortDateString & ")"
             ' Bit value 2 of the status marks a contact follow-up as done.
@@ -241,11 +241,11 @@ Partial Friend Class frmMain
         Dim mailBox As New System.Windows.Forms.CheckBox
         SubAddControls(mailBox)
         font_0 = picCal.Font
-        Dim caption As String = Class8.smethod_2(10414) & ": " & Class5.class9_0.GetFieldByCol(DBMail.EMailFields.Sender)
+        Dim caption As String = Class8.smethod_2(10414) & ": " & Class5.mailModule.GetFieldByCol(DBMail.EMailFields.Sender)
         Dim dueDate As Date
         Dim status As Integer
-        status = Class5.class9_0.GetFieldByCol(DBMail.EMailFields.Status)
-        dueDate = DateAdd(DateInterval.Day, Class5.class9_0.GetFlagDays(status), Class5.class9_0.GetFieldByCol(DBMail.EMailFields.TaskDate))
+        status = Class5.mailModule.GetFieldByCol(DBMail.EMailFields.Status)
+        dueDate = DateAdd(DateInterval.Day, Class5.mailModule.GetFlagDays(status), Class5.mailModule.GetFieldByCol(DBMail.EMailFields.TaskDate))
         If dueDate <> #12:00:00 AM# Then
             caption = caption & " (" & dueDate.ToShortDateString & ")"
             ' Bit value 2 of the status marks a mail follow-up as done, the same as for contacts.

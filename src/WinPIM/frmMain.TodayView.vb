@@ -63,7 +63,7 @@ Partial Friend Class frmMain
         If day = Today Then caption.ForeColor = Color.Red
         top = top + caption.Height + 2
 
-        Dim ids As String = Class5.class6_0.GetDayList(day, filter)
+        Dim ids As String = Class5.calendarModule.GetDayList(day, filter)
         If ids <> "" Then
             For Each entry As String In Split(ids, ",")
                 If Trim(entry) = "" Then Continue For
@@ -75,7 +75,7 @@ Partial Friend Class frmMain
                 item.Left = 30
                 item.Top = top
                 item.Width = width - 10
-                item.Text = Trim(Class5.dbappointment_0.DisplayTime(CDate(Class5.dbappointment_0.GetBufferField(DBAppointment.AppointmentFields.StartTime)), CDate(Class5.dbappointment_0.GetBufferField(DBAppointment.AppointmentFields.EndTime)), "", False) & " " & Class5.class6_0.GetAppointmentLabel())
+                item.Text = Trim(Class5.dbappointment_0.DisplayTime(CDate(Class5.dbappointment_0.GetBufferField(DBAppointment.AppointmentFields.StartTime)), CDate(Class5.dbappointment_0.GetBufferField(DBAppointment.AppointmentFields.EndTime)), "", False) & " " & Class5.calendarModule.GetAppointmentLabel())
                 item.Height = item.PreferredHeight
                 item.Tag = "A" & day.ToString("yyyyMMdd") & "_" & id
                 item.Name = item.Tag

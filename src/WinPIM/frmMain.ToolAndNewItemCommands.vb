@@ -302,7 +302,7 @@ Partial Friend Class frmMain
 
     Private Sub MenuItem_67_Activate(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem_67.Activate
 
-        Call dbtask_0.NewWindow("", "", "", class7_0.GetParentTaskId(-1), "", #12:00:00 PM#, False)
+        Call dbtask_0.NewWindow("", "", "", taskModule.GetParentTaskId(-1), "", #12:00:00 PM#, False)
 
     End Sub
 
@@ -326,7 +326,7 @@ Partial Friend Class frmMain
         Dim dir_temp As String = smethod_67()
         For i = 0 To lvMail.Items.Count - 1
             If lvMail.Items(i).Selected = True Then
-                attachTemp = class9_0.SaveMessage(CInt(lvMail.Items(i).Tag), dir_temp, "")
+                attachTemp = mailModule.SaveMessage(CInt(lvMail.Items(i).Tag), dir_temp, "")
                 ' attach starts as Nothing, which compares equal to "", so the first path gets no
                 ' separator.
                 If attach <> "" Then
@@ -354,8 +354,8 @@ Partial Friend Class frmMain
         ' Count is read again on every pass, so the bound follows the list if it changes inside
         ' the loop.
         While i <> lvTask.Items.Count
-            If class7_0.GetItemState(i, 0) = TaskListController.ExpandState.Collapsed Then
-                Call class7_0.ShowChildren(CInt(lvTask.Items(i).Tag), True)
+            If taskModule.GetItemState(i, 0) = TaskListController.ExpandState.Collapsed Then
+                Call taskModule.ShowChildren(CInt(lvTask.Items(i).Tag), True)
             End If
             i = i + 1
         End While
@@ -594,8 +594,8 @@ Partial Friend Class frmMain
             If dbmail_0.IsIMAP() = True Then
                 ' The worker thread takes no arguments and reads these fields, so all of them must
                 ' be set before Start.
-                string_0 = class9_0.GetFolderName()
-                short_1 = class9_0.GetAccountNumber(Nothing)
+                string_0 = mailModule.GetFolderName()
+                short_1 = mailModule.GetAccountNumber(Nothing)
                 string_1 = CStr(dbmail_0.GetField(DBMail.EMailFields.LibraryName))
                 int_1 = 0 'False
                 Dim mythr As New Threading.Thread(AddressOf method_358)
@@ -718,7 +718,7 @@ L0:
             ' Fields follow the select order: 0 Body, 1 Contacts, 2 Categories, 3 Subject. Every
             ' row must give all four.
             Dim item As String() = Split(temp(i), Chr(1))
-            class6_0.NewWindow(dateTime_6, item(1), #12:00:00 AM#, #12:00:00 AM#, 0, item(0), item(2), item(3))
+            calendarModule.NewWindow(dateTime_6, item(1), #12:00:00 AM#, #12:00:00 AM#, 0, item(0), item(2), item(3))
         Next
     End Sub
 

@@ -327,8 +327,8 @@ Partial Friend Class frmOption
 				'show Type
 				Dim ICount As Integer
 				ICount = CInt(Val(Mid(nodeX.Name, 3)))
-				nodeX.BackColor = Class5.class7_0.GetSubItemColor((ICount), 0, 1, Class5.string_29)
-				nodeX.ForeColor = Class5.class7_0.GetItemColor((ICount), 0, 1, Class5.string_29)
+				nodeX.BackColor = Class5.taskModule.GetSubItemColor((ICount), 0, 1, Class5.string_29)
+				nodeX.ForeColor = Class5.taskModule.GetItemColor((ICount), 0, 1, Class5.string_29)
 			End If
 		Next nodeX
 	End Sub

@@ -478,7 +478,7 @@ Partial Friend Class frmOption
         If tvType.SelectedNode.Name Like "T_*" Then
             iTag = CInt(Val(Mid(tvType.SelectedNode.Name, 3)))
             ' T_ nodes reset to their type's own colour. Other nodes reset to the tree's colour.
-            colorCalendarBack.DefaultColor = Class5.class6_0.GetLabelColor(iTag, True)
+            colorCalendarBack.DefaultColor = Class5.calendarModule.GetLabelColor(iTag, True)
         Else
             colorCalendarBack.DefaultColor = tvType.BackColor
         End If
@@ -536,7 +536,7 @@ Partial Friend Class frmOption
             colorTaskFore.DefaultColor = tvTask.ForeColor
         Else
             iTag = CInt(Val(Mid(tvTask.SelectedNode.Name, 3)))
-            colorTaskFore.DefaultColor = Class5.class7_0.GetItemColor(CShort(iTag), 0, 1, Class5.string_4)
+            colorTaskFore.DefaultColor = Class5.taskModule.GetItemColor(CShort(iTag), 0, 1, Class5.string_4)
         End If
         If node.Name Like "T_*" Then
             If Class5.smethod_56(True, 0) Then

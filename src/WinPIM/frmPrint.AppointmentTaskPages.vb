@@ -136,7 +136,7 @@ Partial Friend Class frmPrint
 					' The texts of the columns before the last, joined by tabs.
 					If Class5.short_118 = 9 Then
 						text = Class5.smethod_66(CDate(Class5.dbtask_0.GetField(CType(1, WinPIM15.DBTask.TaskFields)))) & vbTab & Class5.smethod_66(CDate(Class5.dbtask_0.GetField(CType(2, WinPIM15.DBTask.TaskFields))))
-						item.color_0 = Class5.class7_0.GetItemColor(CShort(Class5.dbtask_0.GetField(CType(13, WinPIM15.DBTask.TaskFields))), CShort(Class5.dbtask_0.GetField(CType(9, WinPIM15.DBTask.TaskFields))), CShort(Class5.dbtask_0.GetField(CType(11, WinPIM15.DBTask.TaskFields))), CStr(Class5.dbtask_0.GetField(CType(26, WinPIM15.DBTask.TaskFields))))
+						item.color_0 = Class5.taskModule.GetItemColor(CShort(Class5.dbtask_0.GetField(CType(13, WinPIM15.DBTask.TaskFields))), CShort(Class5.dbtask_0.GetField(CType(9, WinPIM15.DBTask.TaskFields))), CShort(Class5.dbtask_0.GetField(CType(11, WinPIM15.DBTask.TaskFields))), CStr(Class5.dbtask_0.GetField(CType(26, WinPIM15.DBTask.TaskFields))))
 					ElseIf Class5.bool_14 Then
 						text = Class5.smethod_66(CDate(Class5.dbappointment_0.GetField(CType(1, WinPIM15.DBAppointment.AppointmentFields)))) & vbTab & Class5.dbappointment_0.DisplayTime(CDate(Class5.dbappointment_0.GetField(CType(1, WinPIM15.DBAppointment.AppointmentFields))), CDate(Class5.dbappointment_0.GetField(CType(2, WinPIM15.DBAppointment.AppointmentFields))), "", False)
 					Else

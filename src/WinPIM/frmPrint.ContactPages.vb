@@ -137,7 +137,7 @@ Partial Friend Class frmPrint
                             Call method_6(list.Items.Item(i).Text)
                             For j = 1 To UBound(vardata) + 1
                                 ' The remind-time slot does not print as a field. It adds
-                                ' class12_0.GetContactDates() text between blank lines, and only when
+                                ' contactModule.GetContactDates() text between blank lines, and only when
                                 ' that text is not empty.
                                 If vardata(Class5.int_5(j - 1)) <> WinPIM15.DBContact.ContactFields.gl_datetimeSetRemindTime Then
                                     ' Slot 0 is never printed as a field line.
@@ -145,7 +145,7 @@ Partial Friend Class frmPrint
                                         strText = strText & dbcontact_0.FieldDefineName(vardata(Class5.int_5(j - 1))) & ": " & dbcontact_0.FieldString(vardata(Class5.int_5(j - 1)), "") & vbCrLf
                                     End If
                                 Else
-                                    vardata3 = class12_0.GetContactDates()
+                                    vardata3 = contactModule.GetContactDates()
 
                                     If vardata3 <> "" Then
                                         strText = strText + vbCrLf + vardata3 + vbCrLf

@@ -386,7 +386,7 @@ Partial Friend Class frmSendReceive
 			Dim cNodes As New Collection
 			Class5.common_0.GetAllNodes(.Nodes, cNodes)
 			For Each oNode As TreeNode In cNodes
-				Class5.class9_0.RefreshFolderNode(oNode)
+				Class5.mailModule.RefreshFolderNode(oNode)
 			Next
 			If Class5.short_116 = 13 AndAlso Not .SelectedNode Is Nothing Then
 				Dim oSelected As TreeNode = .SelectedNode

@@ -160,10 +160,10 @@ Partial Friend Class frmWizard
         Dim dtFirstDay As Date = Class5.common_0.DateInSameMonth(dtMonth, 1)
         Dim iStart As Short = Weekday(dtFirstDay, Class5.short_4)
         Dim strData As String
-        Class5.class6_0.CreateDirIfNotExist(strPath)
+        Class5.calendarModule.CreateDirIfNotExist(strPath)
         For i = 0 To iDays - 1
             astr(i + iStart) = i + 1
-            astrContent(i + 1) = Class5.class6_0.GetDayList(dtFirstDay.AddDays(i), strData, #12:00:00 AM#)
+            astrContent(i + 1) = Class5.calendarModule.GetDayList(dtFirstDay.AddDays(i), strData, #12:00:00 AM#)
         Next i
 
         For i = 0 To 5

@@ -578,9 +578,9 @@ cmdBrowse_ClickError:
                     Class5.smethod_113(.Items(i).Name, sTempID)
                     ' Kind 9 uses ExportContactEx and kind 10 uses ExportContact.
                     If short_2 <> 9 Then
-                        Class5.class9_0.SaveMessage(sTempID, sDost, "")
+                        Class5.mailModule.SaveMessage(sTempID, sDost, "")
                     Else
-                        Class5.class9_0.SaveMessageAsHtml(sTempID, sDost, "")
+                        Class5.mailModule.SaveMessageAsHtml(sTempID, sDost, "")
                     End If
 
                 End If

@@ -6,11 +6,11 @@ Imports WinPIM15.DBMail
 
 Namespace WinPIM
     ''' <summary>
-    ''' The list controller of the mail module (Class5.class9_0): fills lvMail from the mail file,
+    ''' The list controller of the mail module (Class5.mailModule): fills lvMail from the mail file,
     ''' keeps the unread counts of the mail folders, the follow-up flags (TaskTag: 1 open, 2 done,
     ''' plus four times the days the flag lasts) and the flagged mails of the calendar.
     ''' </summary>
-    Friend Class Class9
+    Friend Class MailListController
         Private _record As DBMail.Item
         Private _categoryFilter As String
         Private _baseFilter As String

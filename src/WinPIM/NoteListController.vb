@@ -6,10 +6,10 @@ Imports WinPIM15.DBNote
 
 Namespace WinPIM
     ''' <summary>
-    ''' The list controller of the notes module (Class5.class13_0): the columns and items of lvInfo,
+    ''' The list controller of the notes module (Class5.noteModule): the columns and items of lvInfo,
     ''' deleting and linking notes, and the diary entries of the calendar.
     ''' </summary>
-    Friend Class Class13
+    Friend Class NoteListController
         Private _record As DBNote.Item
         Private _calendarEntries As New List(Of KeyValuePair(Of Date, Integer))
 
