@@ -312,9 +312,9 @@ Public Class CalendarJobsTests
                                     DBAppointment.AppointmentFields.AlarmDistance, 120)
         Assert.Equal("120", Class5.dbappointment_0.Query("select ReminderTimeBeforeStart from main where ROWID=" & id))
         ' Two hours before (whole hours are told in hours); none without a reminder.
-        Assert.Contains(Class8.smethod_1(30164, "2", Class8.smethod_2(21242)), Class5.calendarModule.GetAppointmentDescription(id))
+        Assert.Contains(ResourceStrings.FormatString(30164, "2", ResourceStrings.GetString(21242)), Class5.calendarModule.GetAppointmentDescription(id))
         Class5.dbappointment_0.Execute("update main set ReminderTimeBeforeStart=-1 where ROWID=" & id, True)
-        Assert.DoesNotContain(Class8.smethod_1(30164, "2", Class8.smethod_2(21242)), Class5.calendarModule.GetAppointmentDescription(id))
+        Assert.DoesNotContain(ResourceStrings.FormatString(30164, "2", ResourceStrings.GetString(21242)), Class5.calendarModule.GetAppointmentDescription(id))
     End Sub
     <Fact>
     Public Sub RecentContactsNodeListsThoseChangedInThePeriodItsMenuSets()

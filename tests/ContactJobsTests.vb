@@ -198,7 +198,7 @@ Public Class ContactJobsTests
         Dim relations As Form = Application.OpenForms.Cast(Of Form)().Last()
         Dim rows As ListView = relations.Controls.OfType(Of ListView)().Single()
         Assert.Equal({"Call Gil"}, rows.Items.Cast(Of ListViewItem)().Select(Function(row) row.Text).ToArray())
-        Assert.Equal({Language.smethod_2(21921), Language.smethod_2(21929)}, rows.Columns.Cast(Of ColumnHeader)().Select(Function(column) column.Text).ToArray())
+        Assert.Equal({Language.GetString(21921), Language.GetString(21929)}, rows.Columns.Cast(Of ColumnHeader)().Select(Function(column) column.Text).ToArray())
         relations.Close()
     End Sub
 

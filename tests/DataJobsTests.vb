@@ -388,9 +388,9 @@ Public Class DataJobsTests
                 GetType(frmWizard).GetField("string_2", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).SetValue(w, New String() {file})
             End If
             w.chkOne.Checked = one
-            If w.cmdCancel.Text = Class8.smethod_2(20002) Then Exit For
+            If w.cmdCancel.Text = ResourceStrings.GetString(20002) Then Exit For
         Next
-        Assert.Equal(Class8.smethod_2(20002), w.cmdCancel.Text)
+        Assert.Equal(ResourceStrings.GetString(20002), w.cmdCancel.Text)
         Return w
     End Function
 
@@ -453,7 +453,7 @@ Public Class DataJobsTests
         ProgramSession.Invoke(main, "method_15", CShort(9))
         Dim uid As String = "T" & Guid.NewGuid().ToString("N")
         Dim file As String = IO.Path.Combine(ProgramSession.Folder, "tasks.csv")
-        IO.File.WriteAllLines(file, {"ID,ParentID," & Class8.smethod_2(21342),
+        IO.File.WriteAllLines(file, {"ID,ParentID," & ResourceStrings.GetString(21342),
                                      uid & "-10,,Parent ten", uid & "-1,,Parent one",
                                      uid & "-c10," & uid & "-10,Child of ten", uid & "-c1," & uid & "-1,Child of one"})
         Wizard(-2, file).Close()

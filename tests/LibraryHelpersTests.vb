@@ -121,8 +121,8 @@ Public Class LibraryHelpersTests
         File.WriteAllLines(Path.Combine(folder, "Language.ini"), {"20104=Hello %1", "30110=Contacts"})
         Try
             Language.LanguageCode = "tst"
-            Assert.Equal("Hello Ann", Language.smethod_1(20104, "Ann", "", ""))
-            Assert.Equal("123", Language.smethod_2(123))
+            Assert.Equal("Hello Ann", Language.FormatString(20104, "Ann", "", ""))
+            Assert.Equal("123", Language.GetString(123))
             Using form As New Form
                 form.Text = "30110"
                 form.Controls.Add(New Label With {.Text = "99999"})

@@ -463,8 +463,8 @@ Public Class MailJobsTests
         Account(1, "test@localhost", False)
         ' A template made in the template list (its New), saved among the templates.
         ProgramSession.Invoke(main, "mMailModuleNew_Click", Nothing, EventArgs.Empty)
-        Dim list As Form = Application.OpenForms.Cast(Of Form)().Last(Function(f) f.Text = Language.smethod_2(10463))
-        list.Controls.OfType(Of FlowLayoutPanel)().First().Controls.OfType(Of Button)().First(Function(b) b.Text = Language.smethod_2(32011)).PerformClick()
+        Dim list As Form = Application.OpenForms.Cast(Of Form)().Last(Function(f) f.Text = Language.GetString(10463))
+        list.Controls.OfType(Of FlowLayoutPanel)().First().Controls.OfType(Of Button)().First(Function(b) b.Text = Language.GetString(32011)).PerformClick()
         Dim template As MailWindow = LastMailWindow()
         Dim subject As String = "Invitation " & Guid.NewGuid().ToString("N")
         template.Value(DBMail.EMailFields.Subject) = subject

@@ -222,7 +222,7 @@ Public Class ProgramJobsTests
             Next
             Assert.Matches("^mailto:.*<ma@example.org>$", File.ReadAllText(log).Trim())
         Finally
-            UserSetting("Program", "EMail", Class8.smethod_2(2000))
+            UserSetting("Program", "EMail", ResourceStrings.GetString(2000))
         End Try
     End Sub
 
@@ -244,16 +244,16 @@ Public Class ProgramJobsTests
         WaitForTheComponentCheck(main)
         ' No modem, fax service, serial port or messenger here: the status bar counts them.
         Assert.True(main.Button_26.Visible)
-        Assert.Equal(Class8.smethod_1(33701, CStr(Class5.iMissingComponents), "", ""), main.Button_26.Text)
+        Assert.Equal(ResourceStrings.FormatString(33701, CStr(Class5.iMissingComponents), "", ""), main.Button_26.Text)
         Dim dialog As New frmNotEnable
         ProgramSession.Invoke(dialog, "frmNotEnable_Load", dialog, EventArgs.Empty)
-        Assert.Contains(Class8.smethod_1(33712, "QQ", "", ""), Listed(dialog))
+        Assert.Contains(ResourceStrings.FormatString(33712, "QQ", "", ""), Listed(dialog))
         ' Outlook, once missing, is found again (its stand-in) and leaves the list.
         Class5.bOutlookInstalled = False
         ProgramSession.Invoke(dialog, "cmdRefresh_Click", dialog.cmdRefresh, EventArgs.Empty)
         Assert.True(Class5.bOutlookInstalled)
         Assert.Equal("YES", Class5.smethod_1("WinPIM", "Setting", "OutlookInstalled", ""))
-        Assert.DoesNotContain(Class8.smethod_2(10473), Listed(dialog))
+        Assert.DoesNotContain(ResourceStrings.GetString(10473), Listed(dialog))
         ' The functions of missing components shown again.
         dialog.chkHide.Checked = False
         ProgramSession.Invoke(dialog, "cmdClose_Click", dialog.cmdClose, EventArgs.Empty)
@@ -268,7 +268,7 @@ Public Class ProgramJobsTests
             dialog = New frmNotEnable
             ProgramSession.Invoke(dialog, "frmNotEnable_Load", dialog, EventArgs.Empty)
             Assert.False(dialog.chkHide.Checked)
-            Assert.Contains(Class8.smethod_2(33714), Listed(dialog))
+            Assert.Contains(ResourceStrings.GetString(33714), Listed(dialog))
         Finally
             Class5.smethod_2("WinPIM", "Setting", "UseEdition", edition)
             Class5.bool_12 = False
@@ -311,7 +311,7 @@ Public Class ProgramJobsTests
         Try
             ' In the trial: the days used, the edition in use; another edition chosen.
             Dim dialog As frmEvaluation = EvaluationDialog()
-            Assert.Equal(Class8.smethod_1(22407, Common.GetRemainingDays(), "", ""), dialog.lblUses.Text)
+            Assert.Equal(ResourceStrings.FormatString(22407, Common.GetRemainingDays(), "", ""), dialog.lblUses.Text)
             Assert.True(dialog.optPersonal.Checked)
             dialog.optBusiness.Checked = True
             ProgramSession.Invoke(dialog, "cmdEvaluate_Click", dialog.cmdEvaluate, EventArgs.Empty)
@@ -319,7 +319,7 @@ Public Class ProgramJobsTests
             Assert.Equal("2", Class5.smethod_1("WinPIM", "Setting", "UseEdition", ""))
             ProgramSession.Invoke(main, "Popup_6_BeforePopup", main.Popup_6, Nothing)
             Assert.True(main.MenuItem_47.Visible)
-            Assert.Equal(Class8.smethod_2(22416), main.MenuItem_47.Text)
+            Assert.Equal(ResourceStrings.GetString(22416), main.MenuItem_47.Text)
 
             ' A name and key as the registration dialog saves them register nothing by themselves.
             Class5.smethod_2("WinPIM", "Register6", "Name71", "Reg Ro")
@@ -329,7 +329,7 @@ Public Class ProgramJobsTests
             Assert.Equal("", Class5.string_0)
             Dim about As New frmAbout
             ProgramSession.Invoke(about, "frmAbout_Load", about, EventArgs.Empty)
-            Assert.StartsWith(Class8.smethod_2(20105), about.lblRegister.Text)
+            Assert.StartsWith(ResourceStrings.GetString(20105), about.lblRegister.Text)
             Assert.Equal("WinPIM (" & ProgramSession.Invoke(about, "f_GetVersion") & ")", about.lblTitle.Text)
             about.Dispose()
 
@@ -343,7 +343,7 @@ Public Class ProgramJobsTests
             Assert.Equal("0", Class5.smethod_1("WinPIM", "Setting", "UseEdition", ""))
             ProgramSession.Invoke(main, "Popup_6_BeforePopup", main.Popup_6, Nothing)
             Assert.True(main.MenuItem_47.Visible)
-            Assert.Equal(Class8.smethod_2(22415), main.MenuItem_47.Text)
+            Assert.Equal(ResourceStrings.GetString(22415), main.MenuItem_47.Text)
         Finally
             info.Execute("update main set CompanyName='" & used & "' where ROWID=1")
             Class5.smethod_2("WinPIM", "Register6", "Name71", "")

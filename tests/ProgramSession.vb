@@ -105,7 +105,7 @@ Friend Module ProgramSession
     ''' <summary>Clicks the button with this text id in a window or its parts.</summary>
     Public Sub ClickButton(ByVal window As Windows.Forms.Control, ByVal textId As Integer)
         For Each c As Windows.Forms.Control In window.Controls
-            If TypeOf c Is Windows.Forms.Button AndAlso c.Text = WinPIM15.Language.smethod_2(textId) Then
+            If TypeOf c Is Windows.Forms.Button AndAlso c.Text = WinPIM15.Language.GetString(textId) Then
                 CType(c, Windows.Forms.Button).PerformClick()
                 Return
             End If

@@ -93,7 +93,7 @@ Namespace WinPIM15
 
         Private Shared Function Translate(ByVal text As String) As String
             Dim id As Integer
-            If text IsNot Nothing AndAlso Integer.TryParse(text.Trim(), id) AndAlso id > 0 Then Return Language.smethod_2(id)
+            If text IsNot Nothing AndAlso Integer.TryParse(text.Trim(), id) AndAlso id > 0 Then Return Language.GetString(id)
             Return text
         End Function
 
@@ -421,7 +421,7 @@ Namespace WinPIM15
                 If name <> "" Then list.Items.Add(name, chosen.Contains(name))
             Next
             Dim extra As New TextBox With {.Dock = DockStyle.Bottom}
-            If Not Choose(Language.smethod_2(21950), list, extra) Then Return False
+            If Not Choose(Language.GetString(21950), list, extra) Then Return False
             Dim names As New List(Of String)
             For Each name As Object In list.CheckedItems
                 names.Add(CStr(name))
@@ -451,7 +451,7 @@ Namespace WinPIM15
                 readList.Items.Add(cells(1), InStr(readUsers & "", "," & cells(0) & ",") > 0)
                 modifyList.Items.Add(cells(1), InStr(modifyUsers & "", "," & cells(0) & ",") > 0)
             Next
-            If Not Choose(Language.smethod_2(30074) & " / " & Language.smethod_2(30077), modifyList, readList) Then Return False
+            If Not Choose(Language.GetString(30074) & " / " & Language.GetString(30077), modifyList, readList) Then Return False
             readUsers = "," : modifyUsers = ","
             For i As Integer = 0 To ids.Count - 1
                 If readList.GetItemChecked(i) Then readUsers &= ids(i) & ","
@@ -465,7 +465,7 @@ Namespace WinPIM15
         ''' else contacts); gives its name and ROWID.
         ''' </summary>
         Public Shared Function BrowseFolder(ByVal title As String, ByRef folderName As String, ByRef folderId As Integer) As Boolean
-            Dim db As DBDirect = ModuleDB(If(title = Language.smethod_2(10414), 10414, If(title = Language.smethod_2(30089), 30117, 30110)))
+            Dim db As DBDirect = ModuleDB(If(title = Language.GetString(10414), 10414, If(title = Language.GetString(30089), 30117, 30110)))
             If db Is Nothing Then Return False
             Dim tree As New TreeView With {.Dock = DockStyle.Fill, .HideSelection = False}
             For Each entry As String In Split(db.GetAllGroups(), "\,")
@@ -497,7 +497,7 @@ Namespace WinPIM15
                 ids.Add(Split(row, ChrW(1))(0))
                 list.Items.Add(Split(row, ChrW(1))(1), InStr("," & uids & ",", "," & ids(ids.Count - 1) & ",") > 0)
             Next
-            If Not Choose(Language.smethod_2(30110), list) Then Return
+            If Not Choose(Language.GetString(30110), list) Then Return
             Dim chosen As New List(Of String)
             For Each index As Integer In list.CheckedIndices
                 chosen.Add(ids(index))

@@ -25,7 +25,7 @@ Namespace WinPIM15
             page = w.Page(30221)
             Dim photo As Control = w.AddField(page, ContactFields.Photo)
             Dim picture As New PictureBox With {.Height = 240, .SizeMode = PictureBoxSizeMode.Zoom}
-            Dim choose As New Button With {.Text = Language.smethod_2(20004), .AutoSize = True}
+            Dim choose As New Button With {.Text = Language.GetString(20004), .AutoSize = True}
             w.AddLine(page, choose, picture)
             AddHandler photo.TextChanged, Sub() picture.Image = PhotoImage(photo.Text)
             picture.Image = PhotoImage(photo.Text)
@@ -119,7 +119,7 @@ Namespace WinPIM15
                 If pane Is Nothing Then
                     pane = ContactWindow(0)
                     paneCard = New TextBox With {.Multiline = True, .ReadOnly = True, .Dock = DockStyle.Fill, .ScrollBars = ScrollBars.Vertical}
-                    Dim tab As New TabPage(Language.smethod_2(10319))
+                    Dim tab As New TabPage(Language.GetString(10319))
                     tab.Controls.Add(paneCard)
                     pane.Pages.TabPages.Add(tab)
                     AddHandler pane.Pages.SelectedIndexChanged, Sub() ShowCard()
@@ -213,8 +213,8 @@ Namespace WinPIM15
             If uid = "" Then Return Nothing
             Dim emails() As String = Split(QueryValue("select EmailAddress||char(1)||Email2Address from main where UID=@p0", uid), ChrW(1))
             Dim list As New ListView With {.Dock = DockStyle.Fill, .View = View.Details, .FullRowSelect = True}
-            list.Columns.Add(Language.smethod_2(21921), 300)
-            list.Columns.Add(Language.smethod_2(21929), 140)
+            list.Columns.Add(Language.GetString(21921), 300)
+            list.Columns.Add(Language.GetString(21929), 140)
             Dim sources As New List(Of DBDirect)
             For Each kind As Type In New Type() {GetType(DBAppointment), GetType(DBTask), GetType(DBNote), GetType(DBMail)}
                 Dim db As DBDirect = Opened(kind)
@@ -239,7 +239,7 @@ Namespace WinPIM15
                                              Dim db As Object = target(0)
                                              If TypeOf db Is DBAppointment Then db.Show(target(1), New Date, False) Else If TypeOf db Is DBTask Then db.Show(target(1), False) Else If TypeOf db Is DBNote Then db.Show(target(1), False, "", "") Else db.Show(target(1), False, "")
                                          End Sub
-            Dim window As New Form With {.Text = Language.smethod_2(50060) & " - " & QueryValue("select FullName from main where UID=@p0", uid), .ClientSize = New Size(460, 320), .StartPosition = FormStartPosition.CenterScreen}
+            Dim window As New Form With {.Text = Language.GetString(50060) & " - " & QueryValue("select FullName from main where UID=@p0", uid), .ClientSize = New Size(460, 320), .StartPosition = FormStartPosition.CenterScreen}
             window.Controls.Add(list)
             window.Show()
             Return window

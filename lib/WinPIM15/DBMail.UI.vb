@@ -347,7 +347,7 @@ Namespace WinPIM15
                        End Sub
             list.DisplayMember = "Text"
             Dim selected = Function() If(list.SelectedItem Is Nothing, 0, CInt(CType(list.SelectedItem, ListViewItem).Tag))
-            Dim window As New Form With {.Text = Language.smethod_2(10463), .ClientSize = New Size(360, 280), .StartPosition = FormStartPosition.CenterScreen}
+            Dim window As New Form With {.Text = Language.GetString(10463), .ClientSize = New Size(360, 280), .StartPosition = FormStartPosition.CenterScreen}
             Dim bar As New FlowLayoutPanel With {.Dock = DockStyle.Bottom, .Height = 34}
             Dim actions As New Dictionary(Of Integer, Action) From {
                 {32011, Sub()
@@ -359,7 +359,7 @@ Namespace WinPIM15
                 {10208, Sub() If selected() > 0 Then Delete(selected())}}
             For Each pair As KeyValuePair(Of Integer, Action) In actions
                 Dim run As Action = pair.Value
-                Dim button As New Button With {.Text = Language.smethod_2(pair.Key), .AutoSize = True}
+                Dim button As New Button With {.Text = Language.GetString(pair.Key), .AutoSize = True}
                 AddHandler button.Click, Sub() run()
                 bar.Controls.Add(button)
             Next
@@ -423,7 +423,7 @@ Namespace WinPIM15
                 Dim sender As String = Regex.Match(HeaderOf(message, "from"), "[\w.+-]+@[\w.-]+").Value.ToLower().Replace("'", "''")
                 If Common.UserSetting("Mail", "ShowLinkedItems", "1") <> "0" AndAlso contacts IsNot Nothing AndAlso sender <> "" Then
                     Dim names As String = contacts.Query("select FullName from main where length(DeletedTime)=0 and (lower(EmailAddress)='" & sender & "' or lower(Email2Address)='" & sender & "')").Replace(ChrW(0), "; ")
-                    If names <> "" Then head &= vbCrLf & Language.smethod_2(50060) & ": " & names
+                    If names <> "" Then head &= vbCrLf & Language.GetString(50060) & ": " & names
                 End If
                 BindPanel.ShowText(head, MessageText(message), target, False)
                 BindPanel.Tag = "Mail_" & id
@@ -469,7 +469,7 @@ Namespace WinPIM15
 
         ''' <summary>Asks whether to save the edits of the note in the pane (Yes saves them).</summary>
         Public Sub CheckChange_MailNote()
-            If paneNote > 0 AndAlso BindPanel.Modified AndAlso MsgBox(Language.smethod_2(30404), MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then SaveBingChanges()
+            If paneNote > 0 AndAlso BindPanel.Modified AndAlso MsgBox(Language.GetString(30404), MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then SaveBingChanges()
             BindPanel.Modified = False
         End Sub
 #End Region

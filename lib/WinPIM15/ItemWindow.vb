@@ -26,7 +26,7 @@ Namespace WinPIM15
 
         Public Sub New(ByVal db As DBDirect, ByVal id As Integer, ByVal captionId As Integer)
             Me.DB = db
-            Text = Language.smethod_2(captionId)
+            Text = Language.GetString(captionId)
             ClientSize = New Size(480, 540)
             StartPosition = FormStartPosition.CenterScreen
             Controls.Add(Pages)
@@ -63,7 +63,7 @@ Namespace WinPIM15
         End Sub
 
         Friend Function AddButton(ByVal textId As Integer, ByVal click As Action) As Button
-            Dim b As New Button With {.Text = Language.smethod_2(textId), .AutoSize = True}
+            Dim b As New Button With {.Text = Language.GetString(textId), .AutoSize = True}
             AddHandler b.Click, Sub() click()
             Bar.Controls.Add(b)
             Return b
@@ -74,7 +74,7 @@ Namespace WinPIM15
             Dim table As New TableLayoutPanel With {.Dock = DockStyle.Fill, .ColumnCount = 2, .AutoScroll = True}
             table.ColumnStyles.Add(New ColumnStyle(SizeType.Absolute, 150))
             table.ColumnStyles.Add(New ColumnStyle(SizeType.Percent, 100))
-            Dim tab As New TabPage(Language.smethod_2(textId))
+            Dim tab As New TabPage(Language.GetString(textId))
             tab.Controls.Add(table)
             Pages.TabPages.Add(tab)
             Return table
@@ -197,7 +197,7 @@ Namespace WinPIM15
 
         ''' <summary>Asks about unsaved edits of the pane page (Yes saves them).</summary>
         Friend Sub CheckChange()
-            If Modified AndAlso MsgBox(Language.smethod_2(30404), MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then Save()
+            If Modified AndAlso MsgBox(Language.GetString(30404), MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then Save()
             Modified = False
         End Sub
 
@@ -209,8 +209,8 @@ Namespace WinPIM15
                 dialog.StartPosition = FormStartPosition.CenterParent
                 dialog.ClientSize = New Size(300, 100)
                 Dim buttons As New FlowLayoutPanel With {.Dock = DockStyle.Bottom, .FlowDirection = FlowDirection.RightToLeft, .Height = 34}
-                Dim cancel As New Button With {.Text = Language.smethod_2(20001), .DialogResult = DialogResult.Cancel}
-                Dim ok As New Button With {.Text = Language.smethod_2(20000), .DialogResult = DialogResult.OK}
+                Dim cancel As New Button With {.Text = Language.GetString(20001), .DialogResult = DialogResult.Cancel}
+                Dim ok As New Button With {.Text = Language.GetString(20000), .DialogResult = DialogResult.OK}
                 buttons.Controls.AddRange(New Control() {cancel, ok})
                 dialog.AcceptButton = ok
                 dialog.CancelButton = cancel

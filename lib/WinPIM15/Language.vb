@@ -2,7 +2,7 @@ Namespace WinPIM15
     ''' <summary>
     ''' The library's texts by numeric id, read with the program's rules from the language file
     ''' of the current language beside the program: Language\&lt;code&gt;\Language.ini, one
-    ''' "id=text" a line, where %1, %2 and %3 stand for the values smethod_1 fills in. An id that
+    ''' "id=text" a line, where %1, %2 and %3 stand for the values FormatString fills in. An id that
     ''' no file supplies reads as its number.
     ''' </summary>
     Public NotInheritable Class Language
@@ -26,7 +26,7 @@ Namespace WinPIM15
         End Sub
 
         ''' <summary>The text of a string id.</summary>
-        Public Shared Function smethod_2(ByVal id As Integer) As String
+        Public Shared Function GetString(ByVal id As Integer) As String
             If table Is Nothing Then table = LoadTable(code)
             Dim text As String = Nothing
             If table.TryGetValue(id, text) Then Return text
@@ -34,8 +34,8 @@ Namespace WinPIM15
         End Function
 
         ''' <summary>The text of a string id with its placeholders %1, %2, %3 filled.</summary>
-        Public Shared Function smethod_1(ByVal id As Integer, Optional ByVal a1 As String = "", Optional ByVal a2 As String = "", Optional ByVal a3 As String = "") As String
-            Return Replace(Replace(Replace(smethod_2(id), "%1", a1 & ""), "%2", a2 & ""), "%3", a3 & "")
+        Public Shared Function FormatString(ByVal id As Integer, Optional ByVal a1 As String = "", Optional ByVal a2 As String = "", Optional ByVal a3 As String = "") As String
+            Return Replace(Replace(Replace(GetString(id), "%1", a1 & ""), "%2", a2 & ""), "%3", a3 & "")
         End Function
 
         Private Shared Function LoadTable(ByVal languageCode As String) As Dictionary(Of Integer, String)

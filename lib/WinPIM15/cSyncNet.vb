@@ -105,7 +105,7 @@ Namespace WinPIM15
             Dim password As New TextBox With {.Dock = DockStyle.Top, .UseSystemPasswordChar = True, .Text = DecodePassword(Common.ReadIni(settings, "Setting", "Sync_Net_PWD", ""))}
             Dim auto As New CheckBox With {.Dock = DockStyle.Top, .Text = "Auto", .Checked = Val(Common.ReadIni(settings, "Setting", "Sync_Net_Auto", "0")) <> 0}
             Using dialog As New Form
-                dialog.Text = Language.smethod_2(22650)
+                dialog.Text = Language.GetString(22650)
                 dialog.FormBorderStyle = FormBorderStyle.FixedDialog
                 dialog.StartPosition = FormStartPosition.CenterParent
                 dialog.ClientSize = New Size(340, 190)

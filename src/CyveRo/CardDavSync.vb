@@ -178,7 +178,7 @@ Public Class CardDavSync
                     providerName = " CardDav "
                     serverUrl = url
             End Select
-            ReportProgress(WinPIM.Class8.smethod_1(45003, providerName & WinPIM.Class8.smethod_2(30110), "", ""), 1)
+            ReportProgress(WinPIM.ResourceStrings.FormatString(45003, providerName & WinPIM.ResourceStrings.GetString(30110), "", ""), 1)
             addressBookUrl = ""
             remoteIdList = ""
             remoteCards.Clear()
@@ -192,14 +192,14 @@ Public Class CardDavSync
                     principal = credentials(0)
                 Else
                     If ProviderKind <> 2 Then principal = GetPrincipal()
-                    ReportProgress(WinPIM.Class8.smethod_1(45003, providerName & WinPIM.Class8.smethod_2(30110), "", ""), 2)
+                    ReportProgress(WinPIM.ResourceStrings.FormatString(45003, providerName & WinPIM.ResourceStrings.GetString(30110), "", ""), 2)
                 End If
                 ResolveAddressBook(principal)
             Else
                 addressBookUrl = url
             End If
             If addressBookUrl = "" Then Exit Sub
-            ReportProgress(WinPIM.Class8.smethod_1(45003, providerName & WinPIM.Class8.smethod_2(30110), "", ""), 3)
+            ReportProgress(WinPIM.ResourceStrings.FormatString(45003, providerName & WinPIM.ResourceStrings.GetString(30110), "", ""), 3)
             FetchRemoteCards()
         Catch ex As Exception
             ReportProgress(ex.Message, -1)
@@ -279,7 +279,7 @@ Public Class CardDavSync
                     Next
                 Next
             End If
-            ReportProgress(WinPIM.Class8.smethod_1(45003, providerName & WinPIM.Class8.smethod_2(30110), "", ""), 4)
+            ReportProgress(WinPIM.ResourceStrings.FormatString(45003, providerName & WinPIM.ResourceStrings.GetString(30110), "", ""), 4)
             CompleteSync()
         Catch ex As Exception
             ReportProgress(ex.Message, -1)
@@ -1357,11 +1357,11 @@ CollectDeleted:
             WinPIM.Class5.dbcontact_0.BeginTransaction("cloud")
             rowData = MergeRemoteRows(rowData)
             WinPIM.Class5.dbcontact_0.Commit("cloud")
-            ReportProgress(WinPIM.Class8.smethod_1(45003, providerName & WinPIM.Class8.smethod_2(30110), "", ""), 5)
+            ReportProgress(WinPIM.ResourceStrings.FormatString(45003, providerName & WinPIM.ResourceStrings.GetString(30110), "", ""), 5)
             If rowData <> "" Then
                 UploadRows(rowData)
             End If
-            ReportProgress(WinPIM.Class8.smethod_1(45003, providerName & WinPIM.Class8.smethod_2(30110), "", ""), 6)
+            ReportProgress(WinPIM.ResourceStrings.FormatString(45003, providerName & WinPIM.ResourceStrings.GetString(30110), "", ""), 6)
             UpdateSummary()
         Catch ex As Exception
             ReportProgress(ex.Message, -1)

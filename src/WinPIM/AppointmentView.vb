@@ -307,13 +307,13 @@ Partial Friend Class AppointmentView
             Dim sDate As Date = .GetBufferField(AppointmentFields.StartTime)
 
             If IsMultiDayAppointment() Then
-                Class5.smethod_47(TimeString, Class8.smethod_2(21903) & ": " & FormatShortDateTime(sDate), vbCrLf, False)
-                Class5.smethod_47(TimeString, Class8.smethod_2(21904) & ": " & FormatShortDateTime(.GetBufferField(AppointmentFields.EndTime)), vbCrLf, False)
+                Class5.smethod_47(TimeString, ResourceStrings.GetString(21903) & ": " & FormatShortDateTime(sDate), vbCrLf, False)
+                Class5.smethod_47(TimeString, ResourceStrings.GetString(21904) & ": " & FormatShortDateTime(.GetBufferField(AppointmentFields.EndTime)), vbCrLf, False)
             Else
                 If Class5.common_0.TimeValueEx(sDate) <> #12:00:00 AM# Then
-                    TimeString = Class8.smethod_2(30333) & ": " & sDate.ToShortDateString() & " " & sDate.ToShortTimeString() & " - " & .GetBufferField(AppointmentFields.EndTime).ToShortTimeString
+                    TimeString = ResourceStrings.GetString(30333) & ": " & sDate.ToShortDateString() & " " & sDate.ToShortTimeString() & " - " & .GetBufferField(AppointmentFields.EndTime).ToShortTimeString
                 Else
-                    TimeString = Class8.smethod_2(30238) & ": " & sDate.ToShortDateString
+                    TimeString = ResourceStrings.GetString(30238) & ": " & sDate.ToShortDateString
                 End If
             End If
 
@@ -322,7 +322,7 @@ Partial Friend Class AppointmentView
                 TimeString = TimeString + vbCrLf
             End If
 
-            If .GetBufferField(AppointmentFields.Location) <> "" Then TimeString = TimeString & Class8.smethod_2(21259) & ": " & .GetBufferField(AppointmentFields.Location) & vbCrLf
+            If .GetBufferField(AppointmentFields.Location) <> "" Then TimeString = TimeString & ResourceStrings.GetString(21259) & ": " & .GetBufferField(AppointmentFields.Location) & vbCrLf
 
             ' The stored recurrence type is one-based: 1 daily, 2 weekly, 3 monthly, 4 yearly.
             ' Zero means the entry does not repeat.
@@ -337,15 +337,15 @@ Partial Friend Class AppointmentView
                 ' DateNow is set to the start date so that the ChineseDate values read below refer
                 ' to that date.
                 Class5.lunar_0.DateNow = ssd
-                If .GetBufferField(AppointmentFields.EndDate) <> #12:00:00 AM# Then TimeString = TimeString & vbCrLf & Class8.smethod_1(30161, VB6.Format(.GetBufferField(AppointmentFields.EndDate), "long date"), "", "")
+                If .GetBufferField(AppointmentFields.EndDate) <> #12:00:00 AM# Then TimeString = TimeString & vbCrLf & ResourceStrings.FormatString(30161, VB6.Format(.GetBufferField(AppointmentFields.EndDate), "long date"), "", "")
 
-                TimeString += vbCrLf & Class8.smethod_2(30162)
+                TimeString += vbCrLf & ResourceStrings.GetString(30162)
                 rTime = Val(.GetBufferField(AppointmentFields.RepeatRange))
                 rType = .GetBufferField(AppointmentFields.RecurrenceType) - 1
                 Select Case rType
                     Case 0
                         'daily
-                        TimeString += Class8.smethod_1(30163, CStr(RepeatVal), Class8.smethod_2(21016), " ")
+                        TimeString += ResourceStrings.FormatString(30163, CStr(RepeatVal), ResourceStrings.GetString(21016), " ")
 
                     Case 1
                         'weekly
@@ -356,7 +356,7 @@ Partial Friend Class AppointmentView
                             If (Class5.smethod_40(rTime, i) = True) Then strDays = strDays & WeekdayName(i + 1, False, FirstDayOfWeek.Monday) & ","
                         Next 'i
 
-                        TimeString += Class8.smethod_1(30163, CStr(RepeatVal), Class8.smethod_2(21018), strDays)
+                        TimeString += ResourceStrings.FormatString(30163, CStr(RepeatVal), ResourceStrings.GetString(21018), strDays)
                         ' Drops the last character of the text, which is the comma after the last
                         ' day name.
                         TimeString = Left(TimeString, Len(TimeString) - 1)
@@ -365,45 +365,45 @@ Partial Friend Class AppointmentView
                         'monthly day
                         Select Case rTime
                             Case 0
-                                strRepeat = Class8.smethod_1(21210, Class8.OrdinalText(CShort(DateAndTime.Day(ssd))), "", "")
+                                strRepeat = ResourceStrings.FormatString(21210, ResourceStrings.OrdinalText(CShort(DateAndTime.Day(ssd))), "", "")
                             Case 1
-                                strRepeat = Class8.smethod_1(21211, Class8.smethod_1(21228, Class8.OrdinalText(Class5.common_0.WeekDayNumberInMonth(ssd)), "", ""), WeekdayName(Weekday(ssd, FirstDayOfWeek.Sunday), False, FirstDayOfWeek.Sunday), "")
+                                strRepeat = ResourceStrings.FormatString(21211, ResourceStrings.FormatString(21228, ResourceStrings.OrdinalText(Class5.common_0.WeekDayNumberInMonth(ssd)), "", ""), WeekdayName(Weekday(ssd, FirstDayOfWeek.Sunday), False, FirstDayOfWeek.Sunday), "")
                             Case 2
                                 Class5.lunar_0.ChineseDateType = 0
-                                strRepeat = Class8.smethod_1(21229, Right(CStr(Class5.lunar_0.ChineseDate), 2), "", "")
+                                strRepeat = ResourceStrings.FormatString(21229, Right(CStr(Class5.lunar_0.ChineseDate), 2), "", "")
                             Case 3
-                                strRepeat = Class8.smethod_1(21211, Class8.smethod_2(20311), WeekdayName(Weekday(ssd, FirstDayOfWeek.Sunday), False, FirstDayOfWeek.Sunday), "")
+                                strRepeat = ResourceStrings.FormatString(21211, ResourceStrings.GetString(20311), WeekdayName(Weekday(ssd, FirstDayOfWeek.Sunday), False, FirstDayOfWeek.Sunday), "")
                             Case 4
                                 ' Counts the day from the end of the month. Day 29 of a 31-day
                                 ' month gives 31 - 29 + 1 = 3.
-                                strRepeat = Class8.smethod_1(21210, Class8.smethod_1(21247, Class8.OrdinalText(CShort(Class5.common_0.DaysInMonth(ssd, 0, 0) - DateAndTime.Day(ssd) + 1)), "", ""), "", "")
+                                strRepeat = ResourceStrings.FormatString(21210, ResourceStrings.FormatString(21247, ResourceStrings.OrdinalText(CShort(Class5.common_0.DaysInMonth(ssd, 0, 0) - DateAndTime.Day(ssd) + 1)), "", ""), "", "")
                         End Select
-                        TimeString += Class8.smethod_1(30163, CStr(RepeatVal), Class8.smethod_2(21019), strRepeat)
+                        TimeString += ResourceStrings.FormatString(30163, CStr(RepeatVal), ResourceStrings.GetString(21019), strRepeat)
                     Case 3
                         'yearly
                         Select Case rTime
                             Case 0
-                                strRepeat = Class8.smethod_1(21212, Class8.smethod_1(21227, MonthName(Month(ssd), False), CStr(DateAndTime.Day(ssd)), ""), "", "")
+                                strRepeat = ResourceStrings.FormatString(21212, ResourceStrings.FormatString(21227, MonthName(Month(ssd), False), CStr(DateAndTime.Day(ssd)), ""), "", "")
                             Case 1
-                                strRepeat = Class8.smethod_1(21213, MonthName(Month(ssd), False), Class8.smethod_1(21228, Class8.OrdinalText(Class5.common_0.WeekDayNumberInMonth(ssd)), "", ""), WeekdayName(Weekday(ssd, FirstDayOfWeek.Sunday), False, FirstDayOfWeek.Sunday))
+                                strRepeat = ResourceStrings.FormatString(21213, MonthName(Month(ssd), False), ResourceStrings.FormatString(21228, ResourceStrings.OrdinalText(Class5.common_0.WeekDayNumberInMonth(ssd)), "", ""), WeekdayName(Weekday(ssd, FirstDayOfWeek.Sunday), False, FirstDayOfWeek.Sunday))
                             Case 2
                                 Class5.lunar_0.ChineseDateType = 0
-                                strRepeat = Class8.smethod_1(21230, CStr(Class5.lunar_0.ChineseDate), "", "")
+                                strRepeat = ResourceStrings.FormatString(21230, CStr(Class5.lunar_0.ChineseDate), "", "")
                             Case 3
-                                strRepeat = Class8.smethod_1(21213, MonthName(Month(ssd), False), Class8.smethod_2(20311), WeekdayName(Weekday(ssd, FirstDayOfWeek.Sunday), False, FirstDayOfWeek.Sunday))
+                                strRepeat = ResourceStrings.FormatString(21213, MonthName(Month(ssd), False), ResourceStrings.GetString(20311), WeekdayName(Weekday(ssd, FirstDayOfWeek.Sunday), False, FirstDayOfWeek.Sunday))
                             Case 4
                                 ' Describes the start date as Easter itself, or as a number of
                                 ' days after or before it.
                                 Dim Easterday As DateTime = Class5.common_0.EasterDate(CShort(Year(ssd)))
                                 If Easterday = ssd Then
-                                    strRepeat = Class8.smethod_2(21238)
+                                    strRepeat = ResourceStrings.GetString(21238)
                                 ElseIf Easterday <= ssd Then
-                                    strRepeat = Class8.smethod_1(21240, CStr(DateDiff(DateInterval.Day, Easterday, ssd)), "", "")
+                                    strRepeat = ResourceStrings.FormatString(21240, CStr(DateDiff(DateInterval.Day, Easterday, ssd)), "", "")
                                 Else
-                                    strRepeat = Class8.smethod_1(21239, CStr(DateDiff(DateInterval.Day, ssd, Easterday)), "", "")
+                                    strRepeat = ResourceStrings.FormatString(21239, CStr(DateDiff(DateInterval.Day, ssd, Easterday)), "", "")
                                 End If
                         End Select
-                        TimeString += Class8.smethod_1(30163, CStr(RepeatVal), Class8.smethod_2(21020), strRepeat)
+                        TimeString += ResourceStrings.FormatString(30163, CStr(RepeatVal), ResourceStrings.GetString(21020), strRepeat)
                 End Select
 
             End If 'repeat
@@ -416,24 +416,24 @@ Partial Friend Class AppointmentView
                 Dim beforeStr As String, alarmVal As Short
                 If TimeString <> "" Then TimeString = TimeString + vbCrLf + vbCrLf
                 If intAlarm = 0 Then
-                    beforeStr = Class8.smethod_2(21241)
+                    beforeStr = ResourceStrings.GetString(21241)
                     alarmVal = CShort(intAlarm)
                 ElseIf intAlarm Mod 1440 <> 0 Then
                     If intAlarm Mod 60 <> 0 Then
-                        beforeStr = Class8.smethod_2(21241)
+                        beforeStr = ResourceStrings.GetString(21241)
                         alarmVal = CShort(intAlarm)
                     Else
-                        beforeStr = Class8.smethod_2(21242)
+                        beforeStr = ResourceStrings.GetString(21242)
                         alarmVal = CShort(intAlarm / 60)
                     End If
                 Else
-                    beforeStr = Class8.smethod_2(21016)
+                    beforeStr = ResourceStrings.GetString(21016)
                     alarmVal = CShort(intAlarm / 1440)
                 End If
 
-                TimeString += Class8.smethod_1(30164, CStr(alarmVal), beforeStr, "")
+                TimeString += ResourceStrings.FormatString(30164, CStr(alarmVal), beforeStr, "")
                 If .GetBufferField(AppointmentFields.AlarmTime) <> "" Then
-                    TimeString = TimeString + vbCrLf + Class8.smethod_1(30165, CStr(.GetBufferField(AppointmentFields.AlarmTime)), "", "")
+                    TimeString = TimeString + vbCrLf + ResourceStrings.FormatString(30165, CStr(.GetBufferField(AppointmentFields.AlarmTime)), "", "")
                 End If
             End If
 
@@ -442,7 +442,7 @@ Partial Friend Class AppointmentView
                 ' Attachments are separated by "?", so the count is the number of parts.
                 Dim attachList As Object = Split(attachText, "?")
                 If TimeString <> "" Then TimeString = TimeString + vbCrLf + vbCrLf
-                TimeString = TimeString & Class8.smethod_2(21243) & " (" & UBound(attachList) + 1 & "):"
+                TimeString = TimeString & ResourceStrings.GetString(21243) & " (" & UBound(attachList) + 1 & "):"
                 TimeString = TimeString & vbCrLf & Class5.common_0.GetAttachInfo(attachText)
             End If
             If .GetBufferField(AppointmentFields.Contacts) <> "" Then
@@ -451,10 +451,10 @@ Partial Friend Class AppointmentView
                     TimeString = TimeString + vbCrLf + vbCrLf
                 End If
 
-                TimeString = TimeString & Class8.smethod_2(30110) & ": " & Class5.dbcontact_0.GetContactsFromID(CStr(.GetBufferField(AppointmentFields.Contacts)), ", ", False, False)
+                TimeString = TimeString & ResourceStrings.GetString(30110) & ": " & Class5.dbcontact_0.GetContactsFromID(CStr(.GetBufferField(AppointmentFields.Contacts)), ", ", False, False)
             End If
 
-            If .GetBufferField(AppointmentFields.AppointmentFlag) <> Class5.string_4 Then TimeString = TimeString & vbCrLf & vbCrLf & Class8.smethod_2(30074) & ": " & .GetBufferField(AppointmentFields.AppointmentFlag)
+            If .GetBufferField(AppointmentFields.AppointmentFlag) <> Class5.string_4 Then TimeString = TimeString & vbCrLf & vbCrLf & ResourceStrings.GetString(30074) & ": " & .GetBufferField(AppointmentFields.AppointmentFlag)
 
             If .GetBufferField(AppointmentFields.TipField) <> "" Then
                 If TimeString = "" Then
@@ -549,14 +549,14 @@ Partial Friend Class AppointmentView
     End Function
 
     Public Sub CopyAppointmentTo(ByVal rowid As Integer, ByVal dtStartDateTime As DateTime)
-        Dim newDate As Date = Class5.dbappointment_0.SelectDate(dtStartDateTime, Class8.smethod_2(10122))
+        Dim newDate As Date = Class5.dbappointment_0.SelectDate(dtStartDateTime, ResourceStrings.GetString(10122))
         If newDate <> Nothing Then
             Class5.dbappointment_0.Copy(rowid, newDate, False)
         End If
     End Sub
 
     Public Overloads Sub MoveAppointment(ByVal dtStartDateTime As DateTime, ByVal rowid As Integer, ByVal OldRemoveStartTime As Date)
-        Dim newdate As Date = Class5.dbappointment_0.SelectDate(dtStartDateTime, Class8.smethod_2(10123))
+        Dim newdate As Date = Class5.dbappointment_0.SelectDate(dtStartDateTime, ResourceStrings.GetString(10123))
         If newdate <> Nothing And newdate <> dtStartDateTime Then
             ' A target at exactly midnight is passed as bNoDelete = True.
             MoveAppointment(rowid, newdate, OldRemoveStartTime, newdate.TimeOfDay.TotalMinutes = 0)

@@ -362,8 +362,8 @@ Namespace WinPIM
             If kind = 2 AndAlso Not address.Contains("://") Then address = "http://" & address
             If kind = 0 AndAlso Not address.Contains(":") Then address = "http://" & address
             ' A mail is written in the program's own mail window unless the options name another mail program (Program\EMail).
-            Dim mailer As String = smethod_86("Program", "EMail", Class8.smethod_2(2000))
-            If kind = 1 AndAlso mailer = Class8.smethod_2(2000) Then
+            Dim mailer As String = smethod_86("Program", "EMail", ResourceStrings.GetString(2000))
+            If kind = 1 AndAlso mailer = ResourceStrings.GetString(2000) Then
                 dbmail_0.NewWindow(address)
                 Return
             End If
@@ -371,7 +371,7 @@ Namespace WinPIM
                 ' A web page opens in the browser of the options (Program\Browser), else in the system's.
                 If smethod_86("Program", "Browser", "") <> "" AndAlso LCase(address) Like "http*://*" Then
                     Process.Start(smethod_86("Program", "Browser", ""), address)
-                ElseIf kind = 1 AndAlso mailer <> "" AndAlso mailer <> Class8.smethod_2(21656) Then
+                ElseIf kind = 1 AndAlso mailer <> "" AndAlso mailer <> ResourceStrings.GetString(21656) Then
                     ' Another mail program the options name; the system's (21656) is the system's handler.
                     Process.Start(mailer, """" & address & """")
                 Else
@@ -506,7 +506,7 @@ Namespace WinPIM
         ''' data file raises the change. True when deleted.</summary>
         Public Function CanOpenFolder(ByVal ids As String, ByVal parentId As Integer, ByVal db As Object, ByVal caption As String) As Boolean
             If ids = "" OrElse smethod_19() Then Return False
-            If CBool(smethod_86("Setting", "RecycleConfirm", 1)) AndAlso MsgBox(Class8.smethod_1(30184, caption, "", ""), MsgBoxStyle.YesNo Or MsgBoxStyle.Question) <> MsgBoxResult.Yes Then Return False
+            If CBool(smethod_86("Setting", "RecycleConfirm", 1)) AndAlso MsgBox(ResourceStrings.FormatString(30184, caption, "", ""), MsgBoxStyle.YesNo Or MsgBoxStyle.Question) <> MsgBoxResult.Yes Then Return False
             For Each id As String In Split(Replace(ids, "'", ""), ",")
                 If Val(id) > 0 Then db.Delete(CInt(Val(id)), bSpecialMode OrElse db.Query("select length(DeletedTime)>0 from main where ROWID=" & CInt(Val(id))) = "1")
             Next

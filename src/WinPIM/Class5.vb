@@ -199,7 +199,7 @@ Namespace WinPIM
         ''' <summary>True (after a message) when the current user may not change the data.</summary>
         Public Function smethod_19() As Boolean
             If bool_3 Then Return False
-            MsgBox(Class8.smethod_2(21119), MsgBoxStyle.Exclamation)
+            MsgBox(ResourceStrings.GetString(21119), MsgBoxStyle.Exclamation)
             Return True
         End Function
 
@@ -207,7 +207,7 @@ Namespace WinPIM
         ''' message unless silent.</summary>
         Public Function smethod_56(ByVal silent As Boolean, ByVal kind As Integer) As Boolean
             If bool_3 Then Return True
-            If Not silent Then MsgBox(Class8.smethod_2(21119), MsgBoxStyle.Exclamation)
+            If Not silent Then MsgBox(ResourceStrings.GetString(21119), MsgBoxStyle.Exclamation)
             Return False
         End Function
 

@@ -39,12 +39,12 @@ Public Class CloudAccountForm
         txtGroup.Tag = iKey
         Select Case iKey
         Case 0
-            txtGroup.Text = Class8.smethod_2(30214)
+            txtGroup.Text = ResourceStrings.GetString(30214)
         Case 1
-            txtGroup.Text = Class8.smethod_2(30214) & "\" & Class8.smethod_2(50094)
+            txtGroup.Text = ResourceStrings.GetString(30214) & "\" & ResourceStrings.GetString(50094)
         Case Else
             Dim cContact As New WinPIM15.DBContact.Item
-            txtGroup.Text = Class8.smethod_2(30214) & cContact.FieldString(WinPIM15.DBContact.Item.FieldIndex.GROUP, CStr(iKey))
+            txtGroup.Text = ResourceStrings.GetString(30214) & cContact.FieldString(WinPIM15.DBContact.Item.FieldIndex.GROUP, CStr(iKey))
         End Select
     End Sub
 
@@ -67,18 +67,18 @@ Public Class CloudAccountForm
 
     Private Sub CmdOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdOk.Click
         If TxtUser.Text.Trim = "" Then
-            MsgBox(Class8.smethod_2(20820), MsgBoxStyle.Exclamation)
+            MsgBox(ResourceStrings.GetString(20820), MsgBoxStyle.Exclamation)
             TxtUser.Focus()
             Exit Sub
         End If
         If txtPwd.Text.Trim = "" Then
-            MsgBox(Class8.smethod_2(20820), MsgBoxStyle.Exclamation)
+            MsgBox(ResourceStrings.GetString(20820), MsgBoxStyle.Exclamation)
             txtPwd.Focus()
             Exit Sub
         End If
         ' The address is required only for the types that show it.
         If TxtUrl.Visible And TxtUrl.Text.Trim = "" Then
-            MsgBox(Class8.smethod_2(20820), MsgBoxStyle.Exclamation)
+            MsgBox(ResourceStrings.GetString(20820), MsgBoxStyle.Exclamation)
             TxtUrl.Focus()
             Exit Sub
         End If
@@ -123,7 +123,7 @@ Public Class CloudAccountForm
     Private Sub cmdGroup_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdGroup.Click
         ' Val turns a missing or non-numeric Tag into 0.
         Dim iCurrentKey As Integer = CInt(Val(txtGroup.Tag))
-        Dim sTitle As String = Class8.smethod_2(30214)
+        Dim sTitle As String = ResourceStrings.GetString(30214)
         Dim sNewGroup As String
         If Class5.common_0.BrowseFolder(sTitle, sNewGroup, iCurrentKey) Then
             txtGroup.Text = sNewGroup

@@ -286,12 +286,12 @@ Public Class CloudCalendarSync
                 Case 5 'CalDAV
                     sServerPrefix = sURL
             End Select
-            ReportProgress(Class8.smethod_1(45003, sCurrentServer & Class8.smethod_2(30111), "", ""), 1)
+            ReportProgress(ResourceStrings.FormatString(45003, sCurrentServer & ResourceStrings.GetString(30111), "", ""), 1)
 
             sAPPSELECT = "ROWID," & sAPPTAG & "," & sAPPURL & ",Subject,Start,End,Body,ReminderTimeBeforeStart,RecurrenceType,PatternEndDate,DayOfWeekMask,Interval,ExceptList,Location"
 
             If ProviderKind = 2 Then
-                ReportProgress(Class8.smethod_1(45003, sCurrentServer & Class8.smethod_2(30111), "", ""), 2)
+                ReportProgress(ResourceStrings.FormatString(45003, sCurrentServer & ResourceStrings.GetString(30111), "", ""), 2)
             ElseIf ProviderKind = 5 Then
                 ' CalDAV uses its URL directly as the calendar home; Yahoo, Google and ownCloud
                 ' use the user name.
@@ -312,7 +312,7 @@ Public Class CloudCalendarSync
             ' Nothing more happens when no calendar was found.
             GetiCloudFolderList(sAccountPath)
             If ServerData.Count <> 0 Then
-                ReportProgress(Class8.smethod_1(45003, sCurrentServer & Class8.smethod_2(30111), "", ""), 3)
+                ReportProgress(ResourceStrings.FormatString(45003, sCurrentServer & ResourceStrings.GetString(30111), "", ""), 3)
                 If ServerData.Count = 0 Then Return
                 SyncEventChanges()
                 Return
@@ -424,7 +424,7 @@ Public Class CloudCalendarSync
                     Next
                 Next
             End If
-            ReportProgress(Class8.smethod_1(45003, sCurrentServer & Class8.smethod_2(30111), "", ""), 4)
+            ReportProgress(ResourceStrings.FormatString(45003, sCurrentServer & ResourceStrings.GetString(30111), "", ""), 4)
             CompleteSync()
         Catch ex As Exception
             ReportProgress(ex.Message, -1)
@@ -946,9 +946,9 @@ Public Class CloudCalendarSync
         Dim i As Integer
         Dim Added As Boolean
         Select Case CalendarTemp.DisplayName
-            Case Class8.smethod_2(21252)
+            Case ResourceStrings.GetString(21252)
                 CalendarTemp.ColorIndex = 1
-            Case Class8.smethod_2(21253)
+            Case ResourceStrings.GetString(21253)
                 CalendarTemp.ColorIndex = 2
             Case Else
                 For i = 3 To 11
@@ -960,7 +960,7 @@ Public Class CloudCalendarSync
                 If Not Added Then
                     'add a new calendar
                     For i = 3 To 11
-                        If Class5.smethod_86("Calendar", "NT_" & i, "") = "" Or Class5.smethod_86("Calendar", "NT_" & i, "") = Class8.smethod_2(21254) & " " & i - 2 Then
+                        If Class5.smethod_86("Calendar", "NT_" & i, "") = "" Or Class5.smethod_86("Calendar", "NT_" & i, "") = ResourceStrings.GetString(21254) & " " & i - 2 Then
                             CalendarTemp.ColorIndex = i
                             Class5.smethod_87("Calendar", "NT_" & i, CalendarTemp.DisplayName)
                             Class5.smethod_87("Calendar", "T_" & i, System.Drawing.ColorTranslator.ToOle(CalendarTemp.Color).ToString)
@@ -1912,11 +1912,11 @@ Public Class CloudCalendarSync
             Class5.dbappointment_0.BeginTransaction("cloud")
             sServerRows = CollectOrphanedRows(sServerRows)
             Class5.dbappointment_0.Commit("cloud")
-            ReportProgress(Class8.smethod_1(45003, sCurrentServer & Class8.smethod_2(30111), "", ""), 5)
+            ReportProgress(ResourceStrings.FormatString(45003, sCurrentServer & ResourceStrings.GetString(30111), "", ""), 5)
             If sServerRows <> "" Then
                 RareContacts(sServerRows)
             End If
-            ReportProgress(Class8.smethod_1(45003, sCurrentServer & Class8.smethod_2(30111), "", ""), 6)
+            ReportProgress(ResourceStrings.FormatString(45003, sCurrentServer & ResourceStrings.GetString(30111), "", ""), 6)
             ApplyCalendarStyles()
             UpdateStatusText()
         Catch ex As Exception

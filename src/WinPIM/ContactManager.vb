@@ -21,7 +21,7 @@ Friend Class ContactManager
 
     Dim Pinyin As New WinPIM15.cPinYin
 
-    Dim _flagCaption As String = Class8.smethod_2(50074)
+    Dim _flagCaption As String = ResourceStrings.GetString(50074)
 
     Dim _fieldHelper As New WinPIM15.DBContact.Item
 #End Region
@@ -180,7 +180,7 @@ Friend Class ContactManager
                             ReDim Preserve Tomany(UBound(Tomany) + 1)
                             With Tomany(UBound(Tomany))
                                 .Date = d
-                                .Label = Class8.smethod_2(30114)
+                                .Label = ResourceStrings.GetString(30114)
                                 .Text = item(0)
                             End With
                         End If
@@ -209,7 +209,7 @@ Friend Class ContactManager
                     ReDim Preserve Tomany(UBound(Tomany) + 1)
                     With Tomany(UBound(Tomany))
                         .Date = d
-                        .Label = Class8.smethod_2(30115)
+                        .Label = ResourceStrings.GetString(30115)
                         .Text = item(0)
                     End With
                 End If
@@ -496,7 +496,7 @@ Friend Class ContactManager
                     If d > Today Then Yeard = Yeard - 1
 
                     If _ageLabel = "" Then
-                        _ageLabel = Class8.smethod_2(30408)
+                        _ageLabel = ResourceStrings.GetString(30408)
                     End If
                     tmp = tmp & ", " & _ageLabel & " " & Yeard
                 End If

@@ -48,7 +48,7 @@ Public Class CsvCombineDialog
     Private Sub OnOkClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OkButton.Click
         ' This only requires some "[" and some "]" to be present, not a matched pair.
         If CsvTextBox.Text.IndexOf("[") < 0 Or CsvTextBox.Text.IndexOf("]") < 0 Then
-            MsgBox(Class8.smethod_2(63058), MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly)   '유효한 열을 선택해 주십시오.
+            MsgBox(ResourceStrings.GetString(63058), MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly)   '유효한 열을 선택해 주십시오.
             Exit Sub
         End If
         Me._resultAccepted = True

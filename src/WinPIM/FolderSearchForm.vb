@@ -19,10 +19,10 @@ Public Class FolderSearchForm
             bgSearch.CancelAsync()
         Else
             If Not IO.Directory.Exists(FolderTextBox.Text) Then
-                MsgBox(Class8.smethod_2(41032), MsgBoxStyle.Exclamation)
+                MsgBox(ResourceStrings.GetString(41032), MsgBoxStyle.Exclamation)
                 Exit Sub
             End If
-            FindButton.Text = Class8.smethod_2(46013)
+            FindButton.Text = ResourceStrings.GetString(46013)
             ' The worker reads this text, so it is locked until the search completes.
             FolderTextBox.ReadOnly = True
             BrowseButton.Enabled = False
@@ -82,12 +82,12 @@ Public Class FolderSearchForm
         If e.ProgressPercentage = 1 Then
             oLL.SubItems.Add("")
         Else
-            oLL.SubItems.Add(Class8.smethod_2(60036))
+            oLL.SubItems.Add(ResourceStrings.GetString(60036))
         End If
     End Sub
 
     Private Sub bgSearch_RunWorkerCompleted(sender As Object, e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles bgSearch.RunWorkerCompleted
-        FindButton.Text = Class8.smethod_2(21902)
+        FindButton.Text = ResourceStrings.GetString(21902)
         FolderTextBox.ReadOnly = False
         BrowseButton.Enabled = True
         Class5.common_0.ResourceLoadFormStrings(FolderListView)

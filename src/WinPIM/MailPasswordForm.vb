@@ -14,7 +14,7 @@ Friend Class MailPasswordForm
 
     Private Sub MailPasswordForm_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
         Class5.common_0.ResourceLoadFormStrings(Me)   ' Load Form Strings
-        ServerLabel.Text = Class8.smethod_1(50051, ServerAddress, "", "")
+        ServerLabel.Text = ResourceStrings.FormatString(50051, ServerAddress, "", "")
 
         txtUser.Text = SavedUser
         txtPWD.Text = SavedPassword
@@ -33,7 +33,7 @@ Friend Class MailPasswordForm
                 ' accepted.
                 If (ctl.Text = "") And Not (ctl.Name = "txtSign") And Not (ctl.Name = "txtPWD") Then
                     ctl.Focus()
-                    MsgBox(Class8.smethod_2(20820), MsgBoxStyle.Exclamation)
+                    MsgBox(ResourceStrings.GetString(20820), MsgBoxStyle.Exclamation)
                     Exit Sub
                 End If
             End If

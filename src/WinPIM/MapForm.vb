@@ -21,7 +21,7 @@ Public Class MapForm
         Class5.common_0.ResourceLoadFormStrings(Me)
         With Me.MapBrowser
             .Navigate("about:blank")
-            .Document.Write("<center>" + Class8.smethod_2(60026) + "<br><img src='" + ToLocalFileUrl(Class5.string_29 + "icons\loading.gif").ToString() + "'></center>")
+            .Document.Write("<center>" + ResourceStrings.GetString(60026) + "<br><img src='" + ToLocalFileUrl(Class5.string_29 + "icons\loading.gif").ToString() + "'></center>")
         End With
         HashQuery = Class5.smethod_49(My.Forms.frmMain.lvListView)
         DirectQuery.OpenDB(Class5.string_2 & "map.wpx")
@@ -241,7 +241,7 @@ Public Class MapForm
 
     Private Sub bgGetData_RunWorkerCompleted(sender As Object, e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles bgGetData.RunWorkerCompleted
         MapBrowser.Navigate(FileMap)
-        InfoLabel.Text = Class8.smethod_1(60022, DataCount, "", "")
+        InfoLabel.Text = ResourceStrings.FormatString(60022, DataCount, "", "")
     End Sub
 
 End Class

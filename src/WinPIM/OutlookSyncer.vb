@@ -1428,16 +1428,16 @@ Namespace WinPIM
 			Select Case iSyncType
 				Case 1
 					findDefaultFolder(OL_CONTACT_ITEM)
-					RaiseEvent StatusChanged(21, Class8.smethod_1(45003, Class8.smethod_2(30110), "", ""))
+					RaiseEvent StatusChanged(21, ResourceStrings.FormatString(45003, ResourceStrings.GetString(30110), "", ""))
 				Case 2
 					findDefaultFolder(OL_APPOINTMENT_ITEM)
-					RaiseEvent StatusChanged(22, Class8.smethod_1(45003, Class8.smethod_2(30111), "", ""))
+					RaiseEvent StatusChanged(22, ResourceStrings.FormatString(45003, ResourceStrings.GetString(30111), "", ""))
 				Case 3
 					findDefaultFolder(OL_TASK_ITEM)
-					RaiseEvent StatusChanged(23, Class8.smethod_1(45003, Class8.smethod_2(30115), "", ""))
+					RaiseEvent StatusChanged(23, ResourceStrings.FormatString(45003, ResourceStrings.GetString(30115), "", ""))
 				Case 4
 					findDefaultFolder(OL_NOTE_ITEM)
-					RaiseEvent StatusChanged(24, Class8.smethod_1(45003, Class8.smethod_2(30117), "", ""))
+					RaiseEvent StatusChanged(24, ResourceStrings.FormatString(45003, ResourceStrings.GetString(30117), "", ""))
 			End Select
 
 			findOutlook = Not (m_objFolder Is Nothing)
@@ -1470,15 +1470,15 @@ Namespace WinPIM
 
 			Select Case iItemType
 				Case OL_APPOINTMENT_ITEM
-					sName = Class8.smethod_2(30111)
+					sName = ResourceStrings.GetString(30111)
 				Case OL_CONTACT_ITEM
-					sName = Class8.smethod_2(30110)
+					sName = ResourceStrings.GetString(30110)
 				Case OL_TASK_ITEM
-					sName = Class8.smethod_2(30115)
+					sName = ResourceStrings.GetString(30115)
 				Case OL_NOTE_ITEM
-					sName = Class8.smethod_2(30117)
+					sName = ResourceStrings.GetString(30117)
 			End Select
-			MsgBox(Class8.smethod_1(45029, m_nameSpace.folders(iFolderCount).name, sName, ""), MsgBoxStyle.Exclamation)
+			MsgBox(ResourceStrings.FormatString(45029, m_nameSpace.folders(iFolderCount).name, sName, ""), MsgBoxStyle.Exclamation)
 		End Sub
 
 		Private Sub setOutlookContact(ByVal objItem As Object, ByRef objOrg As Object, ByRef iPointer As Integer)

@@ -36,78 +36,78 @@ Public Class SearchDialog
         txtGroup.Tag = 0
         ' Item data -99 sits at index 0 for every kind. Kinds not handled below (8, 10, 12 and
         ' above 13) get only this entry.
-        AddField(Class8.smethod_2(21912), -99)
+        AddField(ResourceStrings.GetString(21912), -99)
 
         Select Case recordType
             Case (9)
-                AddField(Class8.smethod_2(21921), 3)
-                AddField(Class8.smethod_2(30115), 4)
-                AddField(Class8.smethod_2(21917), 11)
-                AddField(Class8.smethod_2(21905), 1)
-                AddField(Class8.smethod_2(21906), 2)
-                AddField(Class8.smethod_2(30207), 12)
-                AddField(Class8.smethod_2(30110), 8)
-                AddField(Class8.smethod_2(21913), 5)
-                AddField(Class8.smethod_2(22002), 9)
+                AddField(ResourceStrings.GetString(21921), 3)
+                AddField(ResourceStrings.GetString(30115), 4)
+                AddField(ResourceStrings.GetString(21917), 11)
+                AddField(ResourceStrings.GetString(21905), 1)
+                AddField(ResourceStrings.GetString(21906), 2)
+                AddField(ResourceStrings.GetString(30207), 12)
+                AddField(ResourceStrings.GetString(30110), 8)
+                AddField(ResourceStrings.GetString(21913), 5)
+                AddField(ResourceStrings.GetString(22002), 9)
                 AddField("%", 10)
-                AddField(Class8.smethod_2(21243), 6)
-                AddField(Class8.smethod_2(21950), 22)
-                AddField(Class8.smethod_2(21929), 25)
+                AddField(ResourceStrings.GetString(21243), 6)
+                AddField(ResourceStrings.GetString(21950), 22)
+                AddField(ResourceStrings.GetString(21929), 25)
                 AddField(Class5.dbcontact_0.FieldDefineName(80), 24)
-                AddField(Class8.smethod_2(30074), 26)
-                AddField(Class8.smethod_2(30077), 27)
-                AddField(Class8.smethod_2(33405), 28)
-                AddField(Class8.smethod_2(33406), 29)
+                AddField(ResourceStrings.GetString(30074), 26)
+                AddField(ResourceStrings.GetString(30077), 27)
+                AddField(ResourceStrings.GetString(33405), 28)
+                AddField(ResourceStrings.GetString(33406), 29)
             Case (7)
-                AddField(Class8.smethod_2(21921), 3)
-                AddField(Class8.smethod_2(21259), 4)
-                AddField(Class8.smethod_2(30114), 5)
-                AddField(Class8.smethod_2(21903), 1)
-                AddField(Class8.smethod_2(21904), 2)
-                AddField(Class8.smethod_2(21255), 12)
-                AddField(Class8.smethod_2(30110), 9)
-                AddField(Class8.smethod_2(21913), 6)
-                AddField(Class8.smethod_2(21243), 7)
-                AddField(Class8.smethod_2(21950), 18)
-                AddField(Class8.smethod_2(21929), 21)
-                AddField(Class8.smethod_2(30037), 20)
-                AddField(Class8.smethod_2(30074), 22)
-                AddField(Class8.smethod_2(30077), 23)
-                AddField(Class8.smethod_2(33405), 24)
-                AddField(Class8.smethod_2(33406), 25)
+                AddField(ResourceStrings.GetString(21921), 3)
+                AddField(ResourceStrings.GetString(21259), 4)
+                AddField(ResourceStrings.GetString(30114), 5)
+                AddField(ResourceStrings.GetString(21903), 1)
+                AddField(ResourceStrings.GetString(21904), 2)
+                AddField(ResourceStrings.GetString(21255), 12)
+                AddField(ResourceStrings.GetString(30110), 9)
+                AddField(ResourceStrings.GetString(21913), 6)
+                AddField(ResourceStrings.GetString(21243), 7)
+                AddField(ResourceStrings.GetString(21950), 18)
+                AddField(ResourceStrings.GetString(21929), 21)
+                AddField(ResourceStrings.GetString(30037), 20)
+                AddField(ResourceStrings.GetString(30074), 22)
+                AddField(ResourceStrings.GetString(30077), 23)
+                AddField(ResourceStrings.GetString(33405), 24)
+                AddField(ResourceStrings.GetString(33406), 25)
             Case (11)
-                txtGroup.Text = Class8.smethod_2(30089)
-                AddField(Class8.smethod_2(21921), 1)
-                AddField(Class8.smethod_2(30117), 2)
-                AddField(Class8.smethod_2(21243), 3)
-                AddField(Class8.smethod_2(33028), 21)
-                AddField(Class8.smethod_2(33033), 20)
-                AddField(Class8.smethod_2(30110), 22)
-                AddField(Class8.smethod_2(21929), 14)
+                txtGroup.Text = ResourceStrings.GetString(30089)
+                AddField(ResourceStrings.GetString(21921), 1)
+                AddField(ResourceStrings.GetString(30117), 2)
+                AddField(ResourceStrings.GetString(21243), 3)
+                AddField(ResourceStrings.GetString(33028), 21)
+                AddField(ResourceStrings.GetString(33033), 20)
+                AddField(ResourceStrings.GetString(30110), 22)
+                AddField(ResourceStrings.GetString(21929), 14)
                 AddField(Class5.dbcontact_0.FieldDefineName(80), 13)
-                AddField(Class8.smethod_2(30074), 15)
-                AddField(Class8.smethod_2(30077), 16)
-                AddField(Class8.smethod_2(33405), 17)
-                AddField(Class8.smethod_2(33406), 18)
+                AddField(ResourceStrings.GetString(30074), 15)
+                AddField(ResourceStrings.GetString(30077), 16)
+                AddField(ResourceStrings.GetString(33405), 17)
+                AddField(ResourceStrings.GetString(33406), 18)
             Case (13)
-                txtGroup.Text = Class8.smethod_2(33101)
-                AddField(Class8.smethod_2(33007), 1)
-                AddField(Class8.smethod_2(22205), 2)
-                AddField(Class8.smethod_2(21921), 5)
-                AddField(Class8.smethod_2(10414), 7)
-                AddField(Class8.smethod_2(21243), 8)
-                AddField(Class8.smethod_2(33010), 10)
-                AddField(Class8.smethod_2(21929), 23)
-                AddField(Class8.smethod_2(21950), 20)
-                AddField(Class8.smethod_2(33025), 6)
-                AddField(Class8.smethod_2(30074), 24)
-                AddField(Class8.smethod_2(30077), 25)
-                AddField(Class8.smethod_2(33405), 26)
-                AddField(Class8.smethod_2(33406), 27)
+                txtGroup.Text = ResourceStrings.GetString(33101)
+                AddField(ResourceStrings.GetString(33007), 1)
+                AddField(ResourceStrings.GetString(22205), 2)
+                AddField(ResourceStrings.GetString(21921), 5)
+                AddField(ResourceStrings.GetString(10414), 7)
+                AddField(ResourceStrings.GetString(21243), 8)
+                AddField(ResourceStrings.GetString(33010), 10)
+                AddField(ResourceStrings.GetString(21929), 23)
+                AddField(ResourceStrings.GetString(21950), 20)
+                AddField(ResourceStrings.GetString(33025), 6)
+                AddField(ResourceStrings.GetString(30074), 24)
+                AddField(ResourceStrings.GetString(30077), 25)
+                AddField(ResourceStrings.GetString(33405), 26)
+                AddField(ResourceStrings.GetString(33406), 27)
             ' Cases are tried in order. Kinds 7, 9, 11 and 13 never reach this branch, and every
             ' kind below 7 shares the main database's field list.
             Case Is < 7
-                txtGroup.Text = Class8.smethod_2(30214)
+                txtGroup.Text = ResourceStrings.GetString(30214)
                 Dim fieldList As String = Class5.dbcontact_0.GetSortedFields(False, True, False, False)
                 Dim fields As String() = Split(fieldList, ",")
                 Dim current As Integer
@@ -118,7 +118,7 @@ Public Class SearchDialog
                     ' setting is on; a missing setting defaults to "0", which is False.
                     If field = CStr(201) Then
                         If CBool(Class5.smethod_86("Setting", "Zodiac", CStr(0))) Then
-                            AddField(Class8.smethod_2(21914), 201)
+                            AddField(ResourceStrings.GetString(21914), 201)
                         End If
                     Else
                         ' Each entry is a numeric field id. It is converted to Short for the item
@@ -135,10 +135,10 @@ Public Class SearchDialog
 
         'Operator combo box
         With cboOperator
-            .Items.Add(Class8.smethod_2(10700))
-            .Items.Add(Class8.smethod_2(21723))
-            .Items.Add(Class8.smethod_2(21724))
-            .Items.Add(Class8.smethod_2(21725))
+            .Items.Add(ResourceStrings.GetString(10700))
+            .Items.Add(ResourceStrings.GetString(21723))
+            .Items.Add(ResourceStrings.GetString(21724))
+            .Items.Add(ResourceStrings.GetString(21725))
             .SelectedIndex = 3
         End With
     End Sub
@@ -159,11 +159,11 @@ Public Class SearchDialog
         ' in LoadFieldList.
         Select Case recordType
             Case 13
-                title = Class8.smethod_2(10414)
+                title = ResourceStrings.GetString(10414)
             Case 11
-                title = Class8.smethod_2(30089)
+                title = ResourceStrings.GetString(30089)
             Case Else
-                title = Class8.smethod_2(30214)
+                title = ResourceStrings.GetString(30214)
         End Select
         ' txtGroup keeps its text and Tag unless BrowseFolder returns True.
         If Class5.common_0.BrowseFolder(title, groupName, groupId) Then
@@ -181,17 +181,17 @@ Public Class SearchDialog
             .Items.Clear()
             Select Case logicKind
                 Case 0
-                    .Items.Add(New Microsoft.VisualBasic.Compatibility.VB6.ListBoxItem(Class8.smethod_2(21932), 0))
+                    .Items.Add(New Microsoft.VisualBasic.Compatibility.VB6.ListBoxItem(ResourceStrings.GetString(21932), 0))
                     'text
                     If cboFields.SelectedIndex > 0 Then
-                        .Items.Add(Class8.smethod_2(21930))
-                        .Items.Add(Class8.smethod_2(21931))
+                        .Items.Add(ResourceStrings.GetString(21930))
+                        .Items.Add(ResourceStrings.GetString(21931))
                         .Items.Add("=")
                         .Items.Add(">")
                         .Items.Add(">=")
                         .Items.Add("<")
                         .Items.Add("<=")
-                        .Items.Add(Class8.smethod_2(21933))
+                        .Items.Add(ResourceStrings.GetString(21933))
                     End If
                 Case 1
                     'dates
@@ -200,11 +200,11 @@ Public Class SearchDialog
                     .Items.Add(New Microsoft.VisualBasic.Compatibility.VB6.ListBoxItem(">=", 3))
                     .Items.Add(New Microsoft.VisualBasic.Compatibility.VB6.ListBoxItem("<", 4))
                     .Items.Add(New Microsoft.VisualBasic.Compatibility.VB6.ListBoxItem("<=", 5))
-                    .Items.Add(New Microsoft.VisualBasic.Compatibility.VB6.ListBoxItem(Class8.smethod_2(21933), 6))
-                    .Items.Add(New Microsoft.VisualBasic.Compatibility.VB6.ListBoxItem(Class8.smethod_2(21726), 7))
+                    .Items.Add(New Microsoft.VisualBasic.Compatibility.VB6.ListBoxItem(ResourceStrings.GetString(21933), 6))
+                    .Items.Add(New Microsoft.VisualBasic.Compatibility.VB6.ListBoxItem(ResourceStrings.GetString(21726), 7))
                 Case 2
                     .Items.Add(New Microsoft.VisualBasic.Compatibility.VB6.ListBoxItem("=", 8))
-                    .Items.Add(New Microsoft.VisualBasic.Compatibility.VB6.ListBoxItem(Class8.smethod_2(21933), 9))
+                    .Items.Add(New Microsoft.VisualBasic.Compatibility.VB6.ListBoxItem(ResourceStrings.GetString(21933), 9))
             End Select
             ' The list was just cleared, so this always raises cboLogic_SelectedIndexChanged and
             ' refreshes which inputs are visible.
@@ -222,16 +222,16 @@ Public Class SearchDialog
                         Case 12
                             LoadLogic(2)
                             .Items.Clear()
-                            .Items.Add(Class8.smethod_2(40041))
-                            .Items.Add(Class8.smethod_2(21252))
-                            .Items.Add(Class8.smethod_2(21253))
+                            .Items.Add(ResourceStrings.GetString(40041))
+                            .Items.Add(ResourceStrings.GetString(21252))
+                            .Items.Add(ResourceStrings.GetString(21253))
                             Dim current As Short
                             For current = 3 To 11
                                 ' Types 3 to 11 come from the Calendar ini keys NT_3 to NT_11 and
                                 ' default to the resource caption plus current minus 2, so NT_3
                                 ' shows "... 1" and NT_11 shows "... 9". After the three fixed
                                 ' entries, the list index equals the type number, 0 to 11.
-                                .Items.Add(Class5.smethod_86("Calendar", "NT" & "_" & current, Class8.smethod_2(21254) & " " & current - 2))
+                                .Items.Add(Class5.smethod_86("Calendar", "NT" & "_" & current, ResourceStrings.GetString(21254) & " " & current - 2))
                             Next
                         Case 1, 2, 20, 21
                             LoadLogic(1)
@@ -251,15 +251,15 @@ Public Class SearchDialog
                     .Items.Clear()
                     Select Case Microsoft.VisualBasic.Compatibility.VB6.Support.GetItemData(cboFields, cboFields.SelectedIndex)
                         Case 9
-                            .Items.Add(Class8.smethod_2(22003))
-                            .Items.Add(Class8.smethod_2(22005))
-                            .Items.Add(Class8.smethod_2(22004))
-                            .Items.Add(Class8.smethod_2(22008))
-                            .Items.Add(Class8.smethod_2(22009))
+                            .Items.Add(ResourceStrings.GetString(22003))
+                            .Items.Add(ResourceStrings.GetString(22005))
+                            .Items.Add(ResourceStrings.GetString(22004))
+                            .Items.Add(ResourceStrings.GetString(22008))
+                            .Items.Add(ResourceStrings.GetString(22009))
                         Case 11
-                            .Items.Add(Class8.smethod_2(21235))
-                            .Items.Add(Class8.smethod_2(21236))
-                            .Items.Add(Class8.smethod_2(21237))
+                            .Items.Add(ResourceStrings.GetString(21235))
+                            .Items.Add(ResourceStrings.GetString(21236))
+                            .Items.Add(ResourceStrings.GetString(21237))
                     End Select
                 Case 11
                     Select Case Microsoft.VisualBasic.Compatibility.VB6.Support.GetItemData(cboFields, cboFields.SelectedIndex)
@@ -287,23 +287,23 @@ Public Class SearchDialog
                         Case 40
                             ' The blank first entry lets the user match an empty value.
                             .Items.Add("")
-                            .Items.Add(Class8.smethod_2(30318))
-                            .Items.Add(Class8.smethod_2(30319))
+                            .Items.Add(ResourceStrings.GetString(30318))
+                            .Items.Add(ResourceStrings.GetString(30319))
                         Case 201
-                            .Items.Add(Class8.smethod_2(21729))
-                            .Items.Add(Class8.smethod_2(21730))
-                            .Items.Add(Class8.smethod_2(21731))
-                            .Items.Add(Class8.smethod_2(21732))
-                            .Items.Add(Class8.smethod_2(21733))
-                            .Items.Add(Class8.smethod_2(21734))
-                            .Items.Add(Class8.smethod_2(21735))
-                            .Items.Add(Class8.smethod_2(21736))
-                            .Items.Add(Class8.smethod_2(21737))
-                            .Items.Add(Class8.smethod_2(21738))
-                            .Items.Add(Class8.smethod_2(21727))
-                            .Items.Add(Class8.smethod_2(21728))
+                            .Items.Add(ResourceStrings.GetString(21729))
+                            .Items.Add(ResourceStrings.GetString(21730))
+                            .Items.Add(ResourceStrings.GetString(21731))
+                            .Items.Add(ResourceStrings.GetString(21732))
+                            .Items.Add(ResourceStrings.GetString(21733))
+                            .Items.Add(ResourceStrings.GetString(21734))
+                            .Items.Add(ResourceStrings.GetString(21735))
+                            .Items.Add(ResourceStrings.GetString(21736))
+                            .Items.Add(ResourceStrings.GetString(21737))
+                            .Items.Add(ResourceStrings.GetString(21738))
+                            .Items.Add(ResourceStrings.GetString(21727))
+                            .Items.Add(ResourceStrings.GetString(21728))
                         Case 202
-                            Dim letters As String = Class8.smethod_2(42008)
+                            Dim letters As String = ResourceStrings.GetString(42008)
                             Dim current As Short
                             ' One character of resource 42008 per item. If the string is shorter
                             ' than 12 characters, Mid returns "" and the item is blank.
@@ -311,8 +311,8 @@ Public Class SearchDialog
                                 .Items.Add(Mid(letters, current, 1))
                             Next
                         Case 53, 73
-                            .Items.Add(Class8.smethod_2(21710))
-                            .Items.Add(Class8.smethod_2(21711))
+                            .Items.Add(ResourceStrings.GetString(21710))
+                            .Items.Add(ResourceStrings.GetString(21711))
                     End Select
                     ' Setting SelectedIndex on an empty combo raises an error, hence the count
                     ' check.
@@ -324,12 +324,12 @@ Public Class SearchDialog
             ' block. For category and status fields they therefore replace whatever logic and
             ' value list that block set.
             Select Case cboFields.Text
-                Case Class8.smethod_2(21950)
+                Case ResourceStrings.GetString(21950)
                     LoadLogic(2)
                     PopulateCategory()
-                Case Class8.smethod_2(30074), Class8.smethod_2(30077), Class8.smethod_2(33406), Class8.smethod_2(33405)
+                Case ResourceStrings.GetString(30074), ResourceStrings.GetString(30077), ResourceStrings.GetString(33406), ResourceStrings.GetString(33405)
                     LoadLogic(2)
-                    PopulateStatuses(cboFields.Text = Class8.smethod_2(33406) Or cboFields.Text = Class8.smethod_2(33405))
+                    PopulateStatuses(cboFields.Text = ResourceStrings.GetString(33406) Or cboFields.Text = ResourceStrings.GetString(33405))
             End Select
             If .Items.Count <> 0 Then
                 .SelectedIndex = 0
@@ -406,7 +406,7 @@ Public Class SearchDialog
             cboValue.Items.Add(categories(current))
         Next
         ' Inserted after the sort so this entry always stays at index 0.
-        cboValue.Items.Insert(0, Class8.smethod_2(30703))
+        cboValue.Items.Insert(0, ResourceStrings.GetString(30703))
     End Sub
     Private Sub PopulateStatuses(ByVal isCallField As Boolean)
         ' Call-status fields pass False as the first argument, all other status fields pass True.

@@ -30,7 +30,7 @@ Public Class SearchGroupForm
             txtName.Text = header(0)
             ' An unknown folder id shows a fallback text, but Tag still keeps the id.
             If Class5.treeView_0.Nodes.Find("C_" & header(1), True).Length = 0 Then
-                txtGroup.Text = Class8.smethod_2(33101)
+                txtGroup.Text = ResourceStrings.GetString(33101)
             Else
                 txtGroup.Text = Class5.smethod_100(Class5.treeView_0.Nodes.Find("C_" & header(1), True)(0).FullPath)
             End If
@@ -59,11 +59,11 @@ Public Class SearchGroupForm
         If Class5.smethod_19() Then Exit Sub
 
         If txtName.Text.Trim = "" Then
-            MsgBox(Class8.smethod_2(20820), MsgBoxStyle.Exclamation)
+            MsgBox(ResourceStrings.GetString(20820), MsgBoxStyle.Exclamation)
             txtName.Focus()
             Exit Sub
         ElseIf RuleList.Items.Count = 0 Then
-            MsgBox(Class8.smethod_2(60014), MsgBoxStyle.Exclamation)
+            MsgBox(ResourceStrings.GetString(60014), MsgBoxStyle.Exclamation)
             Exit Sub
         End If
 
@@ -84,7 +84,7 @@ Public Class SearchGroupForm
             ' An existing node with the same name is accepted only when its Tag is the group being
             ' edited.
             If Class5.treeView_0.Nodes("search").Nodes("search" & groupName).Tag <> EditingRule Then
-                MsgBox(Class8.smethod_2(60013), MsgBoxStyle.Exclamation)
+                MsgBox(ResourceStrings.GetString(60013), MsgBoxStyle.Exclamation)
                 txtName.Focus()
                 Exit Sub
             End If

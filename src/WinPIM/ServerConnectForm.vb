@@ -45,7 +45,7 @@ Public Class ServerConnectForm
             If InStr(result, ".") = 0 Then
                 If result = "1" Then
                     ' ID not found - try again (46028)
-                    MsgBox(Class8.smethod_2(46028), MsgBoxStyle.Exclamation)
+                    MsgBox(ResourceStrings.GetString(46028), MsgBoxStyle.Exclamation)
                 End If
                 Exit Sub
             End If
@@ -100,7 +100,7 @@ Public Class ServerConnectForm
         ' Only an empty box is rejected; spaces count as a value.
         If entryBox.Text = "" Then
             'You do not enter a value (20820)
-            MsgBox(Class8.smethod_2(20820), MsgBoxStyle.Exclamation)
+            MsgBox(ResourceStrings.GetString(20820), MsgBoxStyle.Exclamation)
             entryBox.Focus()
             Return False
         End If

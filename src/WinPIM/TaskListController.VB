@@ -242,15 +242,15 @@ Namespace WinPIM
                         Case SortField.Status
                             Select Case .Status
                                 Case 0
-                                    infof1 = Class8.smethod_2(22003)
+                                    infof1 = ResourceStrings.GetString(22003)
                                 Case 1
-                                    infof1 = Class8.smethod_2(22005)
+                                    infof1 = ResourceStrings.GetString(22005)
                                 Case 2
-                                    infof1 = Class8.smethod_2(22004)
+                                    infof1 = ResourceStrings.GetString(22004)
                                 Case 3
-                                    infof1 = Class8.smethod_2(22008)
+                                    infof1 = ResourceStrings.GetString(22008)
                                 Case 4
-                                    infof1 = Class8.smethod_2(22009)
+                                    infof1 = ResourceStrings.GetString(22009)
                             End Select
                         Case SortField.PercentComplete
                             infof1 = CStr(.PercentComplete)
@@ -628,7 +628,7 @@ Namespace WinPIM
                     GetColumnCaption = " "
                 End If
             Else
-                GetColumnCaption = Class8.smethod_2(resourceId)
+                GetColumnCaption = ResourceStrings.GetString(resourceId)
             End If
         End Function
 
@@ -765,11 +765,11 @@ Namespace WinPIM
         Private Function GetImportanceText() As String
             Select Case GetFieldByCol(WinPIM15.DBTask.TaskFields.Importance)
                 Case 0
-                    GetImportanceText = Class8.smethod_2(21235)
+                    GetImportanceText = ResourceStrings.GetString(21235)
                 Case 1
-                    GetImportanceText = Class8.smethod_2(21236)
+                    GetImportanceText = ResourceStrings.GetString(21236)
                 Case 2
-                    GetImportanceText = Class8.smethod_2(21237)
+                    GetImportanceText = ResourceStrings.GetString(21237)
             End Select
         End Function
 
@@ -777,18 +777,18 @@ Namespace WinPIM
             If percentDone <> 100 Then
                 Select Case itemStatus
                     Case 0
-                        GetStatusText = Class8.smethod_2(22003)
+                        GetStatusText = ResourceStrings.GetString(22003)
                     Case 1
-                        GetStatusText = Class8.smethod_2(22005)
+                        GetStatusText = ResourceStrings.GetString(22005)
                     Case 2
-                        GetStatusText = Class8.smethod_2(22004)
+                        GetStatusText = ResourceStrings.GetString(22004)
                     Case 3
-                        GetStatusText = Class8.smethod_2(22008)
+                        GetStatusText = ResourceStrings.GetString(22008)
                     Case 4
-                        GetStatusText = Class8.smethod_2(22009)
+                        GetStatusText = ResourceStrings.GetString(22009)
                 End Select
             Else
-                GetStatusText = Class8.smethod_2(22004)
+                GetStatusText = ResourceStrings.GetString(22004)
             End If
         End Function
 
@@ -808,9 +808,9 @@ Namespace WinPIM
             LoadChildren(Aid)
 
             If ok Then
-                tip = Class8.smethod_2(21921) & ": " & Ttf.GetFieldByCol(WinPIM15.DBTask.TaskFields.Subject) & vbCrLf
+                tip = ResourceStrings.GetString(21921) & ": " & Ttf.GetFieldByCol(WinPIM15.DBTask.TaskFields.Subject) & vbCrLf
             End If
-            tip = tip & Class8.smethod_2(21917) & ": " & GetImportanceText() & vbCrLf
+            tip = tip & ResourceStrings.GetString(21917) & ": " & GetImportanceText() & vbCrLf
 
             Dim parts As Object
             Dim count As Integer
@@ -822,17 +822,17 @@ Namespace WinPIM
 
             If dataformat = Nothing Then
             Else
-                Class5.smethod_47(tip, Class8.smethod_2(21905) & ": " & CStr(dataformat), vbCrLf, False)
+                Class5.smethod_47(tip, ResourceStrings.GetString(21905) & ": " & CStr(dataformat), vbCrLf, False)
             End If
             dataformat = CDate(Ttf.GetFieldByCol(WinPIM15.DBTask.TaskFields.DueDate))
             If dataformat <> Nothing Then
-                Class5.smethod_47(tip, Class8.smethod_2(21906) & ": " & CStr(dataformat), vbCrLf, False)
+                Class5.smethod_47(tip, ResourceStrings.GetString(21906) & ": " & CStr(dataformat), vbCrLf, False)
             End If
 
             If Ttf.GetFieldByCol(WinPIM15.DBTask.TaskFields.Status) = 2 Then
                 dataformat = CDate(Ttf.GetFieldByCol(WinPIM15.DBTask.TaskFields.DateCompleted))
                 If dataformat <> Nothing Then
-                    Class5.smethod_47(tip, Class8.smethod_2(30207) & ": " & CStr(dataformat), vbCrLf, False)
+                    Class5.smethod_47(tip, ResourceStrings.GetString(30207) & ": " & CStr(dataformat), vbCrLf, False)
                 End If
             End If
 
@@ -843,7 +843,7 @@ Namespace WinPIM
                     Else
                         created = CDate(GetFieldByCol(WinPIM15.DBTask.TaskFields.CreateTime))
                         dataformat = created.Date
-                        Class5.smethod_47(tip, Class8.smethod_1(30160, VB6.Format(dataformat, "long date"), "", ""), vbCrLf, False)
+                        Class5.smethod_47(tip, ResourceStrings.FormatString(30160, VB6.Format(dataformat, "long date"), "", ""), vbCrLf, False)
                     End If
                     interval = CShort(Val(Ttf.GetFieldByCol(WinPIM15.DBTask.TaskFields.RecurrenceInterval)))
                     If interval <> 0 Then
@@ -853,14 +853,14 @@ Namespace WinPIM
                     Class5.lunar_0.DateNow = dataformat
 
                     If Ttf.GetFieldByCol(WinPIM15.DBTask.TaskFields.RecurrenceEnd) <> New Date Then
-                        tip = tip & vbCrLf & Class8.smethod_1(30161, VB6.Format(Ttf.GetFieldByCol(WinPIM15.DBTask.TaskFields.RecurrenceEnd), "long date"), "", "")
+                        tip = tip & vbCrLf & ResourceStrings.FormatString(30161, VB6.Format(Ttf.GetFieldByCol(WinPIM15.DBTask.TaskFields.RecurrenceEnd), "long date"), "", "")
                     End If
-                    tip = tip & vbCrLf & Class8.smethod_2(30162)
+                    tip = tip & vbCrLf & ResourceStrings.GetString(30162)
 
                     mask = CInt(Val(Ttf.GetFieldByCol(WinPIM15.DBTask.TaskFields.RecurrenceDays)))
                     Select Case Ttf.GetFieldByCol(WinPIM15.DBTask.TaskFields.RecurrenceType) - 1
                         Case 0
-                            tip &= Class8.smethod_1(30163, CStr(interval), Class8.smethod_2(21016), " ")
+                            tip &= ResourceStrings.FormatString(30163, CStr(interval), ResourceStrings.GetString(21016), " ")
                         Case 1
                             Dim dayIndex As Short
                             For dayIndex = 0 To 6
@@ -868,46 +868,46 @@ Namespace WinPIM
                                     weekDays = weekDays & WeekdayName(dayIndex + 1, False, FirstDayOfWeek.Monday) & ","
                                 End If
                             Next
-                            tip &= Class8.smethod_1(30163, CStr(interval), Class8.smethod_2(21018), weekDays)
+                            tip &= ResourceStrings.FormatString(30163, CStr(interval), ResourceStrings.GetString(21018), weekDays)
                             tip = Left(tip, Len(tip) - 1)
                         Case 2
                             Select Case mask
                                 Case 0
-                                    detail = Class8.smethod_1(21210, Class8.OrdinalText(CShort(DateAndTime.Day(dataformat))), "", "")
+                                    detail = ResourceStrings.FormatString(21210, ResourceStrings.OrdinalText(CShort(DateAndTime.Day(dataformat))), "", "")
                                 Case 1
-                                    detail = Class8.smethod_1(21211, Class8.smethod_1(21228, Class8.OrdinalText(Class5.common_0.WeekDayNumberInMonth(dataformat)), "", ""), WeekdayName(Weekday(dataformat, FirstDayOfWeek.Sunday), False, FirstDayOfWeek.Sunday), "")
+                                    detail = ResourceStrings.FormatString(21211, ResourceStrings.FormatString(21228, ResourceStrings.OrdinalText(Class5.common_0.WeekDayNumberInMonth(dataformat)), "", ""), WeekdayName(Weekday(dataformat, FirstDayOfWeek.Sunday), False, FirstDayOfWeek.Sunday), "")
                                 Case 2
                                     Class5.lunar_0.ChineseDateType = WinPIM15.Lunar.TypesOfChineseDate.FullChineseDate
-                                    detail = Class8.smethod_1(21229, Right(CStr(Class5.lunar_0.ChineseDate), 2), "", "")
+                                    detail = ResourceStrings.FormatString(21229, Right(CStr(Class5.lunar_0.ChineseDate), 2), "", "")
                                 Case 3
-                                    detail = Class8.smethod_1(21211, Class8.smethod_2(20311), WeekdayName(Weekday(dataformat, FirstDayOfWeek.Sunday), False, FirstDayOfWeek.Sunday), "")
+                                    detail = ResourceStrings.FormatString(21211, ResourceStrings.GetString(20311), WeekdayName(Weekday(dataformat, FirstDayOfWeek.Sunday), False, FirstDayOfWeek.Sunday), "")
                                 Case 4
                                     ' counted from the last day of the month
-                                    detail = Class8.smethod_1(21210, Class8.smethod_1(21247, Class8.OrdinalText(CShort(Class5.common_0.DaysInMonth(dataformat, 0, 0) - DateAndTime.Day(dataformat) + 1)), "", ""), "", "")
+                                    detail = ResourceStrings.FormatString(21210, ResourceStrings.FormatString(21247, ResourceStrings.OrdinalText(CShort(Class5.common_0.DaysInMonth(dataformat, 0, 0) - DateAndTime.Day(dataformat) + 1)), "", ""), "", "")
                             End Select
-                            tip &= Class8.smethod_1(30163, CStr(interval), Class8.smethod_2(21019), detail)
+                            tip &= ResourceStrings.FormatString(30163, CStr(interval), ResourceStrings.GetString(21019), detail)
                         Case 3
                             Select Case mask
                                 Case 0
-                                    detail = Class8.smethod_1(21212, Class8.smethod_1(21227, MonthName(Month(dataformat), False), CStr(DateAndTime.Day(dataformat)), ""), "", "")
+                                    detail = ResourceStrings.FormatString(21212, ResourceStrings.FormatString(21227, MonthName(Month(dataformat), False), CStr(DateAndTime.Day(dataformat)), ""), "", "")
                                 Case 1
-                                    detail = Class8.smethod_1(21213, MonthName(Month(dataformat), False), Class8.smethod_1(21228, Class8.OrdinalText(Class5.common_0.WeekDayNumberInMonth(dataformat)), "", ""), WeekdayName(Weekday(dataformat, FirstDayOfWeek.Sunday), False, FirstDayOfWeek.Sunday))
+                                    detail = ResourceStrings.FormatString(21213, MonthName(Month(dataformat), False), ResourceStrings.FormatString(21228, ResourceStrings.OrdinalText(Class5.common_0.WeekDayNumberInMonth(dataformat)), "", ""), WeekdayName(Weekday(dataformat, FirstDayOfWeek.Sunday), False, FirstDayOfWeek.Sunday))
                                 Case 2
                                     Class5.lunar_0.ChineseDateType = WinPIM15.Lunar.TypesOfChineseDate.FullChineseDate
-                                    detail = Class8.smethod_1(21230, CStr(Class5.lunar_0.ChineseDate), "", "")
+                                    detail = ResourceStrings.FormatString(21230, CStr(Class5.lunar_0.ChineseDate), "", "")
                                 Case 3
-                                    detail = Class8.smethod_1(21213, MonthName(Month(dataformat), False), Class8.smethod_2(20311), WeekdayName(Weekday(dataformat, FirstDayOfWeek.Sunday), False, FirstDayOfWeek.Sunday))
+                                    detail = ResourceStrings.FormatString(21213, MonthName(Month(dataformat), False), ResourceStrings.GetString(20311), WeekdayName(Weekday(dataformat, FirstDayOfWeek.Sunday), False, FirstDayOfWeek.Sunday))
                                 Case 4
                                     easter = Class5.common_0.EasterDate(CShort(Year(dataformat)))
                                     If easter = dataformat Then
-                                        detail = Class8.smethod_2(21238)
+                                        detail = ResourceStrings.GetString(21238)
                                     ElseIf easter <= dataformat Then
-                                        detail = Class8.smethod_1(21240, CStr(DateDiff(DateInterval.Day, easter, dataformat)), "", "")
+                                        detail = ResourceStrings.FormatString(21240, CStr(DateDiff(DateInterval.Day, easter, dataformat)), "", "")
                                     Else
-                                        detail = Class8.smethod_1(21239, CStr(DateDiff(DateInterval.Day, dataformat, easter)), "", "")
+                                        detail = ResourceStrings.FormatString(21239, CStr(DateDiff(DateInterval.Day, dataformat, easter)), "", "")
                                     End If
                             End Select
-                            tip &= Class8.smethod_1(30163, CStr(interval), Class8.smethod_2(21020), detail)
+                            tip &= ResourceStrings.FormatString(30163, CStr(interval), ResourceStrings.GetString(21020), detail)
                     End Select
                 End If
 
@@ -919,11 +919,11 @@ Namespace WinPIM
                     End If
                     If count <> 0 Then
                         reminderValue = CShort(count)
-                        detail = Class8.smethod_2(21016)
+                        detail = ResourceStrings.GetString(21016)
                     End If
-                    tip &= Class8.smethod_1(30164, CStr(reminderValue), detail, "")
+                    tip &= ResourceStrings.FormatString(30164, CStr(reminderValue), detail, "")
                     If Ttf.GetFieldByCol(WinPIM15.DBTask.TaskFields.Location) <> "" Then
-                        tip = tip & vbCrLf & Class8.smethod_1(30165, CStr(Ttf.GetFieldByCol(WinPIM15.DBTask.TaskFields.Location)), "", "")
+                        tip = tip & vbCrLf & ResourceStrings.FormatString(30165, CStr(Ttf.GetFieldByCol(WinPIM15.DBTask.TaskFields.Location)), "", "")
                     End If
                 End If
 
@@ -934,12 +934,12 @@ Namespace WinPIM
                     Else
                         tip &= vbCrLf & vbCrLf
                     End If
-                    tip = tip & Class8.smethod_2(21243) & " (" & CStr(UBound(parts) + 1) & "):"
+                    tip = tip & ResourceStrings.GetString(21243) & " (" & CStr(UBound(parts) + 1) & "):"
                     tip = tip & vbCrLf & Class5.common_0.GetAttachInfo(detail)
                 End If
             End If
 
-            tip = tip & vbCrLf & vbCrLf & Class8.smethod_2(22002) & ": " & _
+            tip = tip & vbCrLf & vbCrLf & ResourceStrings.GetString(22002) & ": " & _
                 GetStatusText(CInt(Ttf.GetFieldByCol(WinPIM15.DBTask.TaskFields.Status)), CInt(Ttf.GetFieldByCol(WinPIM15.DBTask.TaskFields.Complete))) & " " & _
                 GetPercentText(CInt(Ttf.GetFieldByCol(WinPIM15.DBTask.TaskFields.Status)), CInt(Ttf.GetFieldByCol(WinPIM15.DBTask.TaskFields.Complete)))
 
@@ -947,11 +947,11 @@ Namespace WinPIM
                 If tip <> "" Then
                     tip &= vbCrLf & vbCrLf
                 End If
-                tip = tip & Class8.smethod_2(30110) & ": " & Class5.dbcontact_0.GetContactsFromID(CStr(Ttf.GetFieldByCol(WinPIM15.DBTask.TaskFields.Contacts)), ", ", False, False)
+                tip = tip & ResourceStrings.GetString(30110) & ": " & Class5.dbcontact_0.GetContactsFromID(CStr(Ttf.GetFieldByCol(WinPIM15.DBTask.TaskFields.Contacts)), ", ", False, False)
             End If
 
             If Ttf.GetFieldByCol(WinPIM15.DBTask.TaskFields.ReadAccess) <> Class5.string_4 Then
-                tip = tip & vbCrLf & vbCrLf & Class8.smethod_2(30074) & ": " & Ttf.GetFieldByCol(WinPIM15.DBTask.TaskFields.ReadAccess)
+                tip = tip & vbCrLf & vbCrLf & ResourceStrings.GetString(30074) & ": " & Ttf.GetFieldByCol(WinPIM15.DBTask.TaskFields.ReadAccess)
             End If
 
             If Ttf.GetFieldByCol(WinPIM15.DBTask.TaskFields.Body) <> "" Then

@@ -61,7 +61,7 @@ Friend Class frmAbout
         Exit Sub
 
 errLabel:
-        MsgBox(Class8.smethod_2(20104), MsgBoxStyle.Information)
+        MsgBox(ResourceStrings.GetString(20104), MsgBoxStyle.Information)
 
     End Sub
 
@@ -77,7 +77,7 @@ errLabel:
 
         If Class5.bool_2 Then
 
-            lblRegister.Text = Class8.smethod_2(20106)
+            lblRegister.Text = ResourceStrings.GetString(20106)
 
         Else
 
@@ -88,12 +88,12 @@ errLabel:
                 If sBuf = "" Then
                     ' Labels treat a single & as an access-key marker, so doubling keeps
                     ' ampersands in the name visible.
-                    lblRegister.Text = Class8.smethod_2(20105) & Replace(Class5.smethod_1("WinPIM", "Register6", "Name71", ""), "&", "&&")
+                    lblRegister.Text = ResourceStrings.GetString(20105) & Replace(Class5.smethod_1("WinPIM", "Register6", "Name71", ""), "&", "&&")
                 Else
-                    lblRegister.Text = Class8.smethod_2(20105) & Replace(sBuf, "&", "&&")
+                    lblRegister.Text = ResourceStrings.GetString(20105) & Replace(sBuf, "&", "&&")
                 End If
             Else
-                lblRegister.Text = Class8.smethod_2(20105) & Replace(Class5.smethod_1("WinPIM", "Register6", "Name75", ""), "&", "&&")
+                lblRegister.Text = ResourceStrings.GetString(20105) & Replace(Class5.smethod_1("WinPIM", "Register6", "Name75", ""), "&", "&&")
             End If
         End If
 
@@ -101,9 +101,9 @@ errLabel:
 
         Select Case Class5.lJustUpgraded
             Case 1 ' Just upgraded to new version
-                lblTitle.Text = lblTitle.Text & " " & Class8.smethod_2(20119)
+                lblTitle.Text = lblTitle.Text & " " & ResourceStrings.GetString(20119)
             Case 2 ' Evaluation version
-                lblTitle.Text = lblTitle.Text & " " & Class8.smethod_2(20120)
+                lblTitle.Text = lblTitle.Text & " " & ResourceStrings.GetString(20120)
         End Select
 
         ' Activate about dialog. 

@@ -31,11 +31,11 @@ Friend Class frmCloudSync
 
                 Select Case WinPIM.Class5.smethod_86("SyncCloud", "MailAccount" & CStr(i) & "Action", 1)
                     Case 1
-                        lv.SubItems.Add(Class8.smethod_2(30111))
+                        lv.SubItems.Add(ResourceStrings.GetString(30111))
                     Case 2
-                        lv.SubItems.Add(Class8.smethod_2(30110))
+                        lv.SubItems.Add(ResourceStrings.GetString(30110))
                     Case 3
-                        lv.SubItems.Add(Class8.smethod_2(30110) & ", " & Class8.smethod_2(30111))
+                        lv.SubItems.Add(ResourceStrings.GetString(30110) & ", " & ResourceStrings.GetString(30111))
                 End Select
 
                 ' Tag holds the setting index, not the row position, because deleted accounts are
@@ -89,7 +89,7 @@ Friend Class frmCloudSync
 
     Private Sub cmdDel_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdDel.Click
         If lvCloud.SelectedItems.Count = 0 Then Exit Sub
-        If MsgBox(Class8.smethod_1(21120, lvCloud.SelectedItems(0).Text, "", ""), CType(MsgBoxStyle.OkCancel + MsgBoxStyle.Exclamation + MsgBoxStyle.DefaultButton2, MsgBoxStyle)) = MsgBoxResult.Ok Then
+        If MsgBox(ResourceStrings.FormatString(21120, lvCloud.SelectedItems(0).Text, "", ""), CType(MsgBoxStyle.OkCancel + MsgBoxStyle.Exclamation + MsgBoxStyle.DefaultButton2, MsgBoxStyle)) = MsgBoxResult.Ok Then
             ' Only the Deleted flag is set and User is left as it is, so the slot keeps its number
             ' and RefreshServers still reads past it.
             WinPIM.Class5.smethod_87("SyncCloud", "MailAccount" & lvCloud.SelectedItems(0).Tag & "Deleted", 1)
@@ -117,8 +117,8 @@ Friend Class frmCloudSync
     Private Sub WindowLayoutLoad(ByVal frm As frmCloudSync)
         WinPIM15.Common.ResourceLoadFormStrings(frm)
         RefreshServers()
-        cboSync.Items.Add(Class8.smethod_2(50503))
-        cboSync.Items.Add(Class8.smethod_2(50504))
+        cboSync.Items.Add(ResourceStrings.GetString(50503))
+        cboSync.Items.Add(ResourceStrings.GetString(50504))
         cboSync.SelectedIndex = CInt(Val(WinPIM.Class5.smethod_86("SyncCloud", "Sync_Auto", 0)))
     End Sub
 End Class

@@ -105,7 +105,7 @@ Friend Class frmEvaluation
         Class5.common_0.ResourceLoadFormStrings(Me)
         '残り日数
         Dim egg As Integer = WinPIM15.Common.GetRemainingDays()
-        lblUses.Text = Class8.smethod_1(22407, egg, "", "")
+        lblUses.Text = ResourceStrings.FormatString(22407, egg, "", "")
 
         'iniファイルから使用するエディションを取得
         Select Case Class5.smethod_1("WinPIM", "Setting", "UseEdition", 1)

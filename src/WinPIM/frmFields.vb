@@ -104,21 +104,21 @@ Friend Class frmFields
         Dim strFields As String
         Select Case Class5.short_116
             Case 9
-                AddToSourceList(Class8.smethod_2(21917), 11)
-                AddToSourceList(Class8.smethod_2(21243), 6)
-                AddToSourceList(Class8.smethod_2(22002), 9)
+                AddToSourceList(ResourceStrings.GetString(21917), 11)
+                AddToSourceList(ResourceStrings.GetString(21243), 6)
+                AddToSourceList(ResourceStrings.GetString(22002), 9)
                 AddToSourceList("%", 10)
-                AddToSourceList(Class8.smethod_2(21905), 1)
-                AddToSourceList(Class8.smethod_2(21906), 2)
-                AddToSourceList(Class8.smethod_2(30207), 12)
-                AddToSourceList(Class8.smethod_2(30110), 8)
-                AddToSourceList(Class8.smethod_2(21950), 22)
-                AddToSourceList(Class8.smethod_2(21929), 25)
-                AddToSourceList(Class8.smethod_2(30037), 24)
-                AddToSourceList(Class8.smethod_2(30074), 26)
-                AddToSourceList(Class8.smethod_2(30077), 27)
-                AddToSourceList(Class8.smethod_2(33405), 28)
-                AddToSourceList(Class8.smethod_2(33406), 29)
+                AddToSourceList(ResourceStrings.GetString(21905), 1)
+                AddToSourceList(ResourceStrings.GetString(21906), 2)
+                AddToSourceList(ResourceStrings.GetString(30207), 12)
+                AddToSourceList(ResourceStrings.GetString(30110), 8)
+                AddToSourceList(ResourceStrings.GetString(21950), 22)
+                AddToSourceList(ResourceStrings.GetString(21929), 25)
+                AddToSourceList(ResourceStrings.GetString(30037), 24)
+                AddToSourceList(ResourceStrings.GetString(30074), 26)
+                AddToSourceList(ResourceStrings.GetString(30077), 27)
+                AddToSourceList(ResourceStrings.GetString(33405), 28)
+                AddToSourceList(ResourceStrings.GetString(33406), 29)
                 ' The default applies when no setting is saved. Each saved id is checked and moved
                 ' on its own, so lstDesc keeps the saved order. Ids with no match are skipped, and
                 ' a repeated id finds nothing on its second pass.
@@ -134,15 +134,15 @@ Friend Class frmFields
                     Next
                 Next
             Case 11
-                AddToSourceList(Class8.smethod_2(33028), 21)
-                AddToSourceList(Class8.smethod_2(33033), 20)
-                AddToSourceList(Class8.smethod_2(30110), 22)
-                AddToSourceList(Class8.smethod_2(21929), 14)
-                AddToSourceList(Class8.smethod_2(30037), 13)
-                AddToSourceList(Class8.smethod_2(30074), 15)
-                AddToSourceList(Class8.smethod_2(30077), 16)
-                AddToSourceList(Class8.smethod_2(33405), 17)
-                AddToSourceList(Class8.smethod_2(33406), 18)
+                AddToSourceList(ResourceStrings.GetString(33028), 21)
+                AddToSourceList(ResourceStrings.GetString(33033), 20)
+                AddToSourceList(ResourceStrings.GetString(30110), 22)
+                AddToSourceList(ResourceStrings.GetString(21929), 14)
+                AddToSourceList(ResourceStrings.GetString(30037), 13)
+                AddToSourceList(ResourceStrings.GetString(30074), 15)
+                AddToSourceList(ResourceStrings.GetString(30077), 16)
+                AddToSourceList(ResourceStrings.GetString(33405), 17)
+                AddToSourceList(ResourceStrings.GetString(33406), 18)
                 If My.Forms.frmMain.tvInfo.SelectedNode.Name Like "S_*" Then
                     strFields = Class5.smethod_86("Memo", "DiaryListFields", CStr(21) & "," & CStr(20))
                 Else
@@ -159,21 +159,21 @@ Friend Class frmFields
                     Next
                 Next
             Case 13
-                AddToSourceList(Class8.smethod_2(21917), 9)
-                AddToSourceList(Class8.smethod_2(21243), 8)
-                AddToSourceList(Class8.smethod_2(33007), 1)
-                AddToSourceList(Class8.smethod_2(33008), 2)
-                AddToSourceList(Class8.smethod_2(21921), 5)
-                AddToSourceList(Class8.smethod_2(33017), 23)
-                AddToSourceList(Class8.smethod_2(33010), 10)
-                AddToSourceList(Class8.smethod_2(32001), 11)
-                AddToSourceList(Class8.smethod_2(21950), 20)
-                AddToSourceList(Class8.smethod_2(32084), 16)
-                AddToSourceList(Class8.smethod_2(32019), 15)
-                AddToSourceList(Class8.smethod_2(30037), 22)
-                AddToSourceList(Class8.smethod_2(33405), 26)
-                AddToSourceList(Class8.smethod_2(33406), 27)
-                AddToSourceList(Class8.smethod_2(33025), 6)
+                AddToSourceList(ResourceStrings.GetString(21917), 9)
+                AddToSourceList(ResourceStrings.GetString(21243), 8)
+                AddToSourceList(ResourceStrings.GetString(33007), 1)
+                AddToSourceList(ResourceStrings.GetString(33008), 2)
+                AddToSourceList(ResourceStrings.GetString(21921), 5)
+                AddToSourceList(ResourceStrings.GetString(33017), 23)
+                AddToSourceList(ResourceStrings.GetString(33010), 10)
+                AddToSourceList(ResourceStrings.GetString(32001), 11)
+                AddToSourceList(ResourceStrings.GetString(21950), 20)
+                AddToSourceList(ResourceStrings.GetString(32084), 16)
+                AddToSourceList(ResourceStrings.GetString(32019), 15)
+                AddToSourceList(ResourceStrings.GetString(30037), 22)
+                AddToSourceList(ResourceStrings.GetString(33405), 26)
+                AddToSourceList(ResourceStrings.GetString(33406), 27)
+                AddToSourceList(ResourceStrings.GetString(33025), 6)
                 ' For mail, the chosen fields come from the columns lvMail currently shows, not
                 ' from a saved setting.
                 For li = 0 To My.Forms.frmMain.lvMail.Columns.Count - 1

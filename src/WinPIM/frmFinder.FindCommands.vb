@@ -223,7 +223,7 @@ CheckDuplicatesOnly:
                     ArrItems(lngC) = New System.Windows.Forms.ListViewItem(smethod_64(ArrData2(3), ArrData2(1)) & " (" & CDate(ArrIDs(lngB)) & ")", "CALENDAR")
                     ArrItems(lngC).Name = strItemID
 
-                    ArrItems(lngC).SubItems.Add(Class8.smethod_2(30114))
+                    ArrItems(lngC).SubItems.Add(ResourceStrings.GetString(30114))
                     ArrItems(lngC).Tag = "30114"
                     ' Keeps the date text exactly as it appears in ExceptList.
                     ArrItems(lngC).SubItems(1).Tag = ArrIDs(lngB)
@@ -294,7 +294,7 @@ CheckDuplicatesOnly:
             .Focus()
         End With
         int_0 = 200
-        MsgBox(Class8.smethod_2(21708), MsgBoxStyle.Information + MsgBoxStyle.OKOnly)
+        MsgBox(ResourceStrings.GetString(21708), MsgBoxStyle.Information + MsgBoxStyle.OKOnly)
     End Sub
 
     Private Sub cmdFindSubset_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdFindSubset.Click
@@ -319,7 +319,7 @@ CheckDuplicatesOnly:
         ' and sum. method_29 and method_52 run in both cases.
         If lvReport.Items.Count > 0 Then
         Else
-            MsgBox(Class8.smethod_2(21907), MsgBoxStyle.Exclamation + MsgBoxStyle.OKOnly)
+            MsgBox(ResourceStrings.GetString(21907), MsgBoxStyle.Exclamation + MsgBoxStyle.OKOnly)
             GoTo EventExitSub
         End If
 
@@ -353,9 +353,9 @@ EventExitSub:
         ' This uses the zero-based tab index, unlike the other handlers, which add 1.
         Select Case TabStrip.SelectedIndex
             Case 0 'Contacts
-                strTitle = Class8.smethod_2(30214)
+                strTitle = ResourceStrings.GetString(30214)
             Case 3
-                strTitle = Class8.smethod_2(30089)
+                strTitle = ResourceStrings.GetString(30089)
             Case Else
                 strTitle = TabStrip.SelectedTab.Text
         End Select
@@ -383,9 +383,9 @@ EventExitSub:
         End If
 
         If fraStatistic.Visible = False Then
-            cmdStatistic.Text = Class8.smethod_2(21922) & " >>"
+            cmdStatistic.Text = ResourceStrings.GetString(21922) & " >>"
         Else
-            cmdStatistic.Text = "<< " & Class8.smethod_2(21922)
+            cmdStatistic.Text = "<< " & ResourceStrings.GetString(21922)
         End If
     End Sub
 
@@ -397,7 +397,7 @@ EventExitSub:
         '-------------------------------------------------------------------------------
         If InStr(txtStatTag.Text, "*", vbTextCompare) = 0 Or Trim(txtStatTag.Text) = "*" Or Trim(txtStatTag.Text) = "" Then
             int_0 = 440
-            MsgBox(Class8.smethod_2(21928), MsgBoxStyle.Critical + MsgBoxStyle.MsgBoxHelp)
+            MsgBox(ResourceStrings.GetString(21928), MsgBoxStyle.Critical + MsgBoxStyle.MsgBoxHelp)
         Else
 
             lngTokenStart = InStr(txtStatTag.Text, "*")
@@ -467,7 +467,7 @@ EventExitSub:
             ' lngA counts rows that gave at least one value, and lngErrors counts the values
             ' added. The sum replaces "*" in the pattern, so "$*" with a sum of 57.5 shows
             ' "$57.5".
-            txtResult.Text = Class8.smethod_1(21927, CStr(lngA), CStr(lngErrors), Replace(txtStatTag.Text, "*", CStr(sngSum)))
+            txtResult.Text = ResourceStrings.FormatString(21927, CStr(lngA), CStr(lngErrors), Replace(txtStatTag.Text, "*", CStr(sngSum)))
         End If
     End Sub
 

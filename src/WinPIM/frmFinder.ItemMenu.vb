@@ -66,14 +66,14 @@ Partial Friend Class frmFinder
             mSendIM.Visible = bool_11 Or bool_12
 
 
-            mMapHome.Text = Class8.smethod_1(10488, Class8.smethod_2(30069))
+            mMapHome.Text = ResourceStrings.FormatString(10488, ResourceStrings.GetString(30069))
             ' Each number here is the lowest of the five fields the matching map handler passes:
             ' home 11 to 15, company 23 to 27, other 55 to 59. Keep this check and the handler's
             ' fields in step.
             mMapHome.Visible = Not dbcontact_0.IsEmptyAddress(11)
-            mMapCompany.Text = Class8.smethod_1(10488, Class8.smethod_2(30068))
+            mMapCompany.Text = ResourceStrings.FormatString(10488, ResourceStrings.GetString(30068))
             mMapCompany.Visible = Not dbcontact_0.IsEmptyAddress(23)
-            mMapOther.Text = Class8.smethod_1(10488, Class8.smethod_2(30103))
+            mMapOther.Text = ResourceStrings.FormatString(10488, ResourceStrings.GetString(30103))
             mMapOther.Visible = Not dbcontact_0.IsEmptyAddress(55)
 
             ' Joining both mobile fields enables the item when either one is non-empty. & treats
@@ -247,7 +247,7 @@ Partial Friend Class frmFinder
                     e.Cancel = True
                     Exit Sub
                 Else
-                    cTT.ToolTipTitle = Class8.smethod_2(30166)
+                    cTT.ToolTipTitle = ResourceStrings.GetString(30166)
                     cTT.SetToolTip(lvReport, sTips)
                 End If
 
@@ -282,7 +282,7 @@ Partial Friend Class frmFinder
                         ' or "E" both get no tip in this branch.
                         If oItem.Name Like "E*" Then sTips = ""
                         If sTips <> "" Then
-                            cTT.ToolTipTitle = Class8.smethod_2(30166)
+                            cTT.ToolTipTitle = ResourceStrings.GetString(30166)
                             cTT.SetToolTip(lvReport, sTips)
                         Else
                             e.Cancel = True

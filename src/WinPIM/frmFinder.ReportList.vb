@@ -21,15 +21,15 @@ Partial Friend Class frmFinder
         ' Called directly so the page-dependent setup runs even when SelectedIndex did not change.
         TabStrip_SelectedIndexChanged(TabStrip, e)
         With cboType
-            .Items.Add(Class8.smethod_2(10700))
-            .Items.Add(Class8.smethod_2(21723))
-            .Items.Add(Class8.smethod_2(21724))
-            .Items.Add(Class8.smethod_2(21725))
+            .Items.Add(ResourceStrings.GetString(10700))
+            .Items.Add(ResourceStrings.GetString(21723))
+            .Items.Add(ResourceStrings.GetString(21724))
+            .Items.Add(ResourceStrings.GetString(21725))
             ' Selects the last of the four entries added above.
             .SelectedIndex = 3
         End With
         method_32()
-        cmdStatistic.Text = Class8.smethod_2(21922) & " >>"
+        cmdStatistic.Text = ResourceStrings.GetString(21922) & " >>"
 
         string_0 = LCase(Class5.dbmail_0.GetAllAccountsAddress(Nothing, True, False, ""))
         DBContact_0 = Class5.dbcontact_0
@@ -50,7 +50,7 @@ Partial Friend Class frmFinder
     End Sub
 
     Private Sub method_32()
-        Text = Class8.smethod_2(2000) & " - " & Class5.string_4 & " - " & Class8.smethod_2(10458)
+        Text = ResourceStrings.GetString(2000) & " - " & Class5.string_4 & " - " & ResourceStrings.GetString(10458)
         Class5.dbcontact_0.GetFieldCaption()
         txtFind.Text = ""
         method_52()
@@ -264,7 +264,7 @@ Partial Friend Class frmFinder
         ' Page 6 deletes rows permanently after confirmation. The other pages go through the
         ' per-type calls below.
         If (TabStrip.SelectedIndex + 1 = 6) Then
-            If (MsgBox(Class8.smethod_2(21938), (MsgBoxStyle.Question + (MsgBoxStyle.OkCancel + MsgBoxStyle.Critical))) <> MsgBoxResult.Ok) Then
+            If (MsgBox(ResourceStrings.GetString(21938), (MsgBoxStyle.Question + (MsgBoxStyle.OkCancel + MsgBoxStyle.Critical))) <> MsgBoxResult.Ok) Then
                 Return
             End If
             If (contactIds <> "") Then
@@ -317,7 +317,7 @@ Partial Friend Class frmFinder
         If lvReport.Items.Count = 0 Then Exit Sub
 
         ' Nothing changes unless the user confirms and then picks categories.
-        If MsgBox(Class8.smethod_1(21942, Class8.smethod_2(21950), "", ""), MsgBoxStyle.Question Or MsgBoxStyle.OkCancel) = MsgBoxResult.Ok Then
+        If MsgBox(ResourceStrings.FormatString(21942, ResourceStrings.GetString(21950), "", ""), MsgBoxStyle.Question Or MsgBoxStyle.OkCancel) = MsgBoxResult.Ok Then
             Select Case TabStrip.SelectedIndex + 1
                 Case 1
                     obj1 = Class5.dbcontact_0
@@ -471,7 +471,7 @@ Partial Friend Class frmFinder
         Dim readUsers As String = ","
         Dim modifyUsers As String = ","
         If lvReport.Items.Count = 0 Then Exit Sub
-        If MsgBox(Class8.smethod_1(21942, Class8.smethod_2(33400), "", ""), MsgBoxStyle.Question Or MsgBoxStyle.OkCancel) = MsgBoxResult.Ok Then
+        If MsgBox(ResourceStrings.FormatString(21942, ResourceStrings.GetString(33400), "", ""), MsgBoxStyle.Question Or MsgBoxStyle.OkCancel) = MsgBoxResult.Ok Then
             If common_0.SetAccess(Class5.string_4, readUsers, modifyUsers) Then
                 method_44(contactIds, appointmentIds, taskIds, noteIds, mailIds, False)
                 method_48(Class5.dbcontact_0, readUsers, modifyUsers, contactIds)
@@ -531,7 +531,7 @@ Partial Friend Class frmFinder
     Private Sub method_52()
         ' Shows the total and selected counts. Call it after any change to the items or the
         ' selection.
-        ToolStripStatusLabel1.Text = Class8.smethod_1(30131, lvReport.Items.Count, lvReport.SelectedItems.Count, "")
+        ToolStripStatusLabel1.Text = ResourceStrings.FormatString(30131, lvReport.Items.Count, lvReport.SelectedItems.Count, "")
     End Sub
 
     Private Sub bPrint_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles bPrint.Click

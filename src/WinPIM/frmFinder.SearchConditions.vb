@@ -57,7 +57,7 @@ Partial Friend Class frmFinder
 		If FieldID = CONTACT_EMAIL And (Not (bool_9 Or bool_12)) Then
 			Mval.InvokeMember("Visible", Reflection.BindingFlags.SetProperty, Nothing, DoList, New Object() {False})
 		End If
-		Mval.InvokeMember("Text", Reflection.BindingFlags.SetProperty, Nothing, DoList, New Object() {Class8.smethod_1(FieldID, dbcontact_0.FieldDefineName(vFieldID)) & ": " & dbcontact_0.GetField(CType(vFieldID, WinPIM15.DBContact.ContactFields))})
+		Mval.InvokeMember("Text", Reflection.BindingFlags.SetProperty, Nothing, DoList, New Object() {ResourceStrings.FormatString(FieldID, dbcontact_0.FieldDefineName(vFieldID)) & ": " & dbcontact_0.GetField(CType(vFieldID, WinPIM15.DBContact.ContactFields))})
 	End Sub
 
 	Private Sub mnuCopy_Click(ByVal CategoryName As String)
@@ -89,30 +89,30 @@ Partial Friend Class frmFinder
           Select Case Microsoft.VisualBasic.Compatibility.VB6.GetItemData(cboFields, cboFields.SelectedIndex)
             Case 40 '稱謂
               .Items.Add("")
-              .Items.Add(Class8.smethod_2(30318))
-              .Items.Add(Class8.smethod_2(30319))
+              .Items.Add(ResourceStrings.GetString(30318))
+              .Items.Add(ResourceStrings.GetString(30319))
             Case 202 '離開/到職日期的月份
-              tmpString = Class8.smethod_2(42008)
+              tmpString = ResourceStrings.GetString(42008)
               For TmpLong = 1 To 12
                 ' Takes one character per month, so string 42008 must have at least 12 characters.
                 .Items.Add(Mid(tmpString, TmpLong, 1))
               Next
             Case 201
-              .Items.Add(Class8.smethod_2(21729))
-              .Items.Add(Class8.smethod_2(21730))
-              .Items.Add(Class8.smethod_2(21731))
-              .Items.Add(Class8.smethod_2(21732))
-              .Items.Add(Class8.smethod_2(21733))
-              .Items.Add(Class8.smethod_2(21734))
-              .Items.Add(Class8.smethod_2(21735))
-              .Items.Add(Class8.smethod_2(21736))
-              .Items.Add(Class8.smethod_2(21737))
-              .Items.Add(Class8.smethod_2(21738))
-              .Items.Add(Class8.smethod_2(21727))
-              .Items.Add(Class8.smethod_2(21728))
+              .Items.Add(ResourceStrings.GetString(21729))
+              .Items.Add(ResourceStrings.GetString(21730))
+              .Items.Add(ResourceStrings.GetString(21731))
+              .Items.Add(ResourceStrings.GetString(21732))
+              .Items.Add(ResourceStrings.GetString(21733))
+              .Items.Add(ResourceStrings.GetString(21734))
+              .Items.Add(ResourceStrings.GetString(21735))
+              .Items.Add(ResourceStrings.GetString(21736))
+              .Items.Add(ResourceStrings.GetString(21737))
+              .Items.Add(ResourceStrings.GetString(21738))
+              .Items.Add(ResourceStrings.GetString(21727))
+              .Items.Add(ResourceStrings.GetString(21728))
             Case 53, 73
-              .Items.Add(Class8.smethod_2(21710))
-              .Items.Add(Class8.smethod_2(21711))
+              .Items.Add(ResourceStrings.GetString(21710))
+              .Items.Add(ResourceStrings.GetString(21711))
           End Select
           If .Items.Count Then .SelectedIndex = 0
 
@@ -121,12 +121,12 @@ Partial Friend Class frmFinder
             Case 12
               FillSearchLogic(2)
               .Items.Clear()
-              .Items.Add(Class8.smethod_2(40041))
-              .Items.Add(Class8.smethod_2(21252))
-              .Items.Add(Class8.smethod_2(21253))
+              .Items.Add(ResourceStrings.GetString(40041))
+              .Items.Add(ResourceStrings.GetString(21252))
+              .Items.Add(ResourceStrings.GetString(21253))
               For TmpLong = 3 To 11
                 ' The NT_3 to NT_11 labels fall back to a numbered default, 1 to 9.
-                .Items.Add(Class5.smethod_86("Calendar", "NT_" & CStr(TmpLong), Class8.smethod_2(21254) & " " & CStr(TmpLong - 2)))
+                .Items.Add(Class5.smethod_86("Calendar", "NT_" & CStr(TmpLong), ResourceStrings.GetString(21254) & " " & CStr(TmpLong - 2)))
               Next
 
             Case 1, 2, 20, 21
@@ -144,15 +144,15 @@ Partial Friend Class frmFinder
 
           Select Case Microsoft.VisualBasic.Compatibility.VB6.GetItemData(cboFields, cboFields.SelectedIndex)
             Case 9 '寄送日期
-              .Items.Add(Class8.smethod_2(22003))
-              .Items.Add(Class8.smethod_2(22005))
-              .Items.Add(Class8.smethod_2(22004))
-              .Items.Add(Class8.smethod_2(22008))
-              .Items.Add(Class8.smethod_2(22009))
+              .Items.Add(ResourceStrings.GetString(22003))
+              .Items.Add(ResourceStrings.GetString(22005))
+              .Items.Add(ResourceStrings.GetString(22004))
+              .Items.Add(ResourceStrings.GetString(22008))
+              .Items.Add(ResourceStrings.GetString(22009))
             Case 11 '寄送時間
-              .Items.Add(Class8.smethod_2(21235))
-              .Items.Add(Class8.smethod_2(21236))
-              .Items.Add(Class8.smethod_2(21237))
+              .Items.Add(ResourceStrings.GetString(21235))
+              .Items.Add(ResourceStrings.GetString(21236))
+              .Items.Add(ResourceStrings.GetString(21237))
           End Select
       Case 4
         Select Case Microsoft.VisualBasic.Compatibility.VB6.GetItemData(cboFields, cboFields.SelectedIndex)
@@ -173,13 +173,13 @@ Partial Friend Class frmFinder
     ' This runs after the tab-specific lists, so for category and task fields it replaces whatever
     ' list was built above.
     Select Case tmpField
-      Case Class8.smethod_2(21950)
+      Case ResourceStrings.GetString(21950)
         FillSearchLogic(2)
         Call Sub_Category(object_0)
-      Case Class8.smethod_2(30074), Class8.smethod_2(30077),
-           Class8.smethod_2(33406), Class8.smethod_2(33405)
+      Case ResourceStrings.GetString(30074), ResourceStrings.GetString(30077),
+           ResourceStrings.GetString(33406), ResourceStrings.GetString(33405)
         FillSearchLogic(2)
-        Call Sub_TaskCheck(cboFields.Text = Class8.smethod_2(33406) Or cboFields.Text = Class8.smethod_2(33405))
+        Call Sub_TaskCheck(cboFields.Text = ResourceStrings.GetString(33406) Or cboFields.Text = ResourceStrings.GetString(33405))
     End Select
 
     If .Items.Count Then .SelectedIndex = 0
@@ -228,7 +228,7 @@ End Sub
       Next
 
       ' The "all" entry goes in after sorting so it always stays first.
-      .Items.Insert(0, Class8.smethod_2(30703)) 'ALL
+      .Items.Insert(0, ResourceStrings.GetString(30703)) 'ALL
     End With
   End Sub
 
@@ -241,18 +241,18 @@ End Sub
       .Items.Clear()
       Select Case m_max
         Case 0 '字串
-          .Items.Add(Class8.smethod_2(21932))
+          .Items.Add(ResourceStrings.GetString(21932))
           VB6.SetItemData(cboLogic, .Items.Count - 1, 0)
           ' With the first field selected, only the first comparison is offered.
           If cboFields.SelectedIndex > 0 Then
-            .Items.Add(Class8.smethod_2(21930)) '開始
-            .Items.Add(Class8.smethod_2(21931)) '結束
+            .Items.Add(ResourceStrings.GetString(21930)) '開始
+            .Items.Add(ResourceStrings.GetString(21931)) '結束
             .Items.Add("=")
             .Items.Add(">")
             .Items.Add(">=")
             .Items.Add("<")
             .Items.Add("<=")
-            .Items.Add(Class8.smethod_2(21933))
+            .Items.Add(ResourceStrings.GetString(21933))
           End If
         Case 1 '數值
           .Items.Add(New Microsoft.VisualBasic.Compatibility.VB6.ListBoxItem("=", 1))
@@ -260,13 +260,13 @@ End Sub
           .Items.Add(New Microsoft.VisualBasic.Compatibility.VB6.ListBoxItem(">=", 3))
           .Items.Add(New Microsoft.VisualBasic.Compatibility.VB6.ListBoxItem("<", 4))
           .Items.Add(New Microsoft.VisualBasic.Compatibility.VB6.ListBoxItem("<=", 5))
-          .Items.Add(Class8.smethod_2(21933))
+          .Items.Add(ResourceStrings.GetString(21933))
           VB6.SetItemData(cboLogic, .Items.Count - 1, 6)
 
-          .Items.Add(New Microsoft.VisualBasic.Compatibility.VB6.ListBoxItem(Class8.smethod_2(21726), 7))
+          .Items.Add(New Microsoft.VisualBasic.Compatibility.VB6.ListBoxItem(ResourceStrings.GetString(21726), 7))
         Case 2
           .Items.Add(New Microsoft.VisualBasic.Compatibility.VB6.ListBoxItem("=", 8))
-          .Items.Add(Class8.smethod_2(21933))
+          .Items.Add(ResourceStrings.GetString(21933))
           VB6.SetItemData(cboLogic, .Items.Count - 1, 9)
       End Select
       ' Selecting an item raises cboLogic_SelectedIndexChanged, which updates which input controls

@@ -20,7 +20,7 @@ Friend Class frmFlash
         If Class5.bool_2 Then
 
         
-            lblRegister.Text = Class8.smethod_2(20105)
+            lblRegister.Text = ResourceStrings.GetString(20105)
             Dim Reg As String = Class5.smethod_1("WinPIM", "Register6", "1", "sampleuser[URET]")
             If Reg = "" Then
                 ' Ampersands are doubled so the label shows them instead of treating them as
@@ -31,16 +31,16 @@ Friend Class frmFlash
             End If
             lblRegName.Visible = True
             If Class5.g_Licence1 = 1 Then
-                lblEdition.Text = Class8.smethod_2(20119)
+                lblEdition.Text = ResourceStrings.GetString(20119)
             Else
-                lblEdition.Text = Class8.smethod_2(20120)
+                lblEdition.Text = ResourceStrings.GetString(20120)
             End If
         Else
-            lblRegister.Text = Class8.smethod_2(20106)
+            lblRegister.Text = ResourceStrings.GetString(20106)
             If Class5.gEdition <> 0 Then
-                lblEdition.Text = Class8.smethod_2(20118)
+                lblEdition.Text = ResourceStrings.GetString(20118)
             Else
-                lblEdition.Text = Class8.smethod_2(22413)
+                lblEdition.Text = ResourceStrings.GetString(22413)
             End If
         End If
         lblCopyright.Top = Me.Height - lblCopyright.Height - 40

@@ -114,11 +114,11 @@ Partial Public Class frmFolderSync
         '同期項目
         lstA.Columns(0).AutoResize(ColumnHeaderAutoResizeStyle.HeaderSize)
 
-        lstA.Items.Add(Class8.smethod_2(30110))
-        lstA.Items.Add(Class8.smethod_2(30111))
-        lstA.Items.Add(Class8.smethod_2(30115))
-        lstA.Items.Add(Class8.smethod_2(30117))
-        lstA.Items.Add(Class8.smethod_2(10414))
+        lstA.Items.Add(ResourceStrings.GetString(30110))
+        lstA.Items.Add(ResourceStrings.GetString(30111))
+        lstA.Items.Add(ResourceStrings.GetString(30115))
+        lstA.Items.Add(ResourceStrings.GetString(30117))
+        lstA.Items.Add(ResourceStrings.GetString(10414))
 
         '過去設定した値取得
         iSyncInfo = CInt(GetSetting("SyncFolder", "Sync_Items", CStr(&HFF)))
@@ -133,8 +133,8 @@ Partial Public Class frmFolderSync
 
         '同期タイプ（手動、自動）
         cboA = cboSync
-        cboA.Items.Add(Class8.smethod_2(50503))
-        cboA.Items.Add(Class8.smethod_2(50504))
+        cboA.Items.Add(ResourceStrings.GetString(50503))
+        cboA.Items.Add(ResourceStrings.GetString(50504))
         ' The saved value must be 0 or 1. Any other value makes SelectedIndex throw.
         cboA.SelectedIndex = CInt(GetSetting("SyncFolder", "Sync_Auto", CStr(0)))
         cboA = Nothing
@@ -155,7 +155,7 @@ Partial Public Class frmFolderSync
 
         With Dialog
             'タイトル
-            .Description = Class8.smethod_2(20708)
+            .Description = ResourceStrings.GetString(20708)
 
             If .ShowDialog = DialogResult.OK Then
                 strPath = .SelectedPath
@@ -192,7 +192,7 @@ Partial Public Class frmFolderSync
         If strPath = "" Then Exit Sub
         Class5.smethod_4(strPath)
         If Class5.g_Licence1 = 1 AndAlso GetDriveType(strPath) = IO.DriveType.Network Then
-            MsgBox(Class8.smethod_2(20716), MsgBoxStyle.OkOnly Or MsgBoxStyle.Information Or MsgBoxStyle.MsgBoxHelp)
+            MsgBox(ResourceStrings.GetString(20716), MsgBoxStyle.OkOnly Or MsgBoxStyle.Information Or MsgBoxStyle.MsgBoxHelp)
             Exit Sub
         End If
         Dim DB As New WinPIM15.DBDirect
@@ -237,7 +237,7 @@ Partial Public Class frmFolderSync
         ' Items.Count acts as a truth value here. With an empty user list and a blank user, both
         ' the login and the save are skipped, yet the dialog still closes with bolOK set.
         If cboUser.Text = "" And cboUser.Items.Count Then
-            MsgBox(Class8.smethod_2(20709), vbExclamation)
+            MsgBox(ResourceStrings.GetString(20709), vbExclamation)
             Exit Sub
         Else
 
@@ -263,7 +263,7 @@ Partial Public Class frmFolderSync
                 Else
                     'エラー
                     DB.CloseDB()
-                    MsgBox(Class8.smethod_2(30502), vbExclamation)
+                    MsgBox(ResourceStrings.GetString(30502), vbExclamation)
                     Return
                 End If
             End If

@@ -71,7 +71,7 @@ Partial Friend Class frmLogin
                 strDB = strDB & ":6512"
             Else
                 If Not IsNumeric(Mid(strDB, p + 1)) Then
-                    MsgBox(Class8.smethod_2(21208), MsgBoxStyle.Exclamation)
+                    MsgBox(ResourceStrings.GetString(21208), MsgBoxStyle.Exclamation)
                     Exit Sub
                 End If
             End If
@@ -195,7 +195,7 @@ Partial Friend Class frmLogin
         If Class5.user_0 Is Nothing Then Class5.user_0 = New WinPIM15.DBDirect
         Class5.user_0.DataFolder = Class5.string_2
         If Class5.user_0.DataFolder = "" Then
-            MsgBox(Class8.smethod_1(20725, Class5.string_2, "", ""), MsgBoxStyle.Exclamation)
+            MsgBox(ResourceStrings.FormatString(20725, Class5.string_2, "", ""), MsgBoxStyle.Exclamation)
             Exit Sub
         End If
         ' The data folder as the users table took it, with its trailing "\".
@@ -318,9 +318,9 @@ Partial Friend Class frmLogin
         Next i
         ContextMenuStrip1.Items.Add("-")
         Dim x As ToolStripItem
-        x = ContextMenuStrip1.Items.Add(Class8.smethod_2(20726))
+        x = ContextMenuStrip1.Items.Add(ResourceStrings.GetString(20726))
         AddHandler x.MouseUp, AddressOf MenuItem2_Click
-        x = ContextMenuStrip1.Items.Add(Class8.smethod_2(20727))
+        x = ContextMenuStrip1.Items.Add(ResourceStrings.GetString(20727))
         AddHandler x.MouseUp, AddressOf MenuItem2_Click
 
     End Sub
@@ -379,7 +379,7 @@ Partial Friend Class frmLogin
     Private Sub MenuItem2_Click(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
         ' The two action items are told apart by text, so resource strings 20726 and 20727 must
         ' differ.
-        If sender.text = Class8.smethod_2(20726) Then
+        If sender.text = ResourceStrings.GetString(20726) Then
             CreateUser()
         Else
             AddNewServer()
@@ -395,16 +395,16 @@ Partial Friend Class frmLogin
     ''' </summary>
     Private Sub cmdOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdOK.Click
         If Class5.user_0 Is Nothing OrElse Class5.user_0.DataFolder = "" Then
-            MsgBox(Class8.smethod_1(20725, Class5.string_2, "", ""), MsgBoxStyle.Exclamation)
+            MsgBox(ResourceStrings.FormatString(20725, Class5.string_2, "", ""), MsgBoxStyle.Exclamation)
             Exit Sub
         End If
         If cboUser.Text = "" Then
-            MsgBox(Class8.smethod_2(20709), MsgBoxStyle.Exclamation)
+            MsgBox(ResourceStrings.GetString(20709), MsgBoxStyle.Exclamation)
             cboUser.Focus()
             Exit Sub
         End If
         If Class5.user_0.Login(cboUser.Text, txtPassword.Text, "") = -1 Then
-            MsgBox(Class8.smethod_2(30502), MsgBoxStyle.Exclamation)
+            MsgBox(ResourceStrings.GetString(30502), MsgBoxStyle.Exclamation)
             txtPassword.SelectAll()
             txtPassword.Focus()
             Exit Sub
@@ -458,7 +458,7 @@ Partial Friend Class frmLogin
     ''' <summary>Menu item 20726: a data folder chosen in the folder dialog. A folder without
     ''' users asks for its first user (Retrieve_DataFolder).</summary>
     Private Sub CreateUser()
-        cDlg.Description = Class8.smethod_2(20708)
+        cDlg.Description = ResourceStrings.GetString(20708)
         cDlg.SelectedPath = strDataFolder
         If cDlg.ShowDialog(Me) <> DialogResult.OK Then Exit Sub
         Retrieve_DataFolder(cDlg.SelectedPath)

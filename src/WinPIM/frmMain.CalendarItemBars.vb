@@ -520,14 +520,14 @@ Partial Class frmMain
                 With Class5.lunar_0
                     .DateNow = dateTime_6
                     .ChineseDateType = CType(0, WinPIM15.Lunar.TypesOfChineseDate)
-                    caption = caption & "  " & Class8.smethod_2(20319) & .ChineseGanZhi & "(" & .ChineseAnimal & ")" & .ChineseDate
+                    caption = caption & "  " & ResourceStrings.GetString(20319) & .ChineseGanZhi & "(" & .ChineseAnimal & ")" & .ChineseDate
                 End With
             End If
         End If
 
         ' Week 1 is the week holding 1 January, with the week start taken from Class5.short_4. The
         ' second line also shows the day of the year.
-        caption += (ControlChars.CrLf & Class8.smethod_1(30209, CStr(DatePart(DateInterval.WeekOfYear, dateTime_6, CType(Class5.short_4, FirstDayOfWeek), FirstWeekOfYear.Jan1)), CStr(dateTime_6.DayOfYear), ""))
+        caption += (ControlChars.CrLf & ResourceStrings.FormatString(30209, CStr(DatePart(DateInterval.WeekOfYear, dateTime_6, CType(Class5.short_4, FirstDayOfWeek), FirstWeekOfYear.Jan1)), CStr(dateTime_6.DayOfYear), ""))
         caption += Class5.smethod_112(dateTime_6, "  ", False)
 
         Return caption

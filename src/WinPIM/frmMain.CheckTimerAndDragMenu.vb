@@ -76,7 +76,7 @@ Partial Friend Class frmMain
 						' is not 1.
 						If bool_min And Not (Class5.short_0 = 1) Then
 							int_22 = 260
-							MsgBox(Class8.smethod_2(30405), 48 + 16384)
+							MsgBox(ResourceStrings.GetString(30405), 48 + 16384)
 							bool_20 = True
 							Exit Sub
 						End If
@@ -131,7 +131,7 @@ Partial Friend Class frmMain
 				If bool_check Then
 					' SN11 is cleared before the prompt, and the form closes whatever the answer.
 					Class5.smethod_2("CyveRo", "Register6", "SN11", "")
-					If MsgBox(Class8.smethod_1(30244, CStr(date_serialnumber), "", ""), MsgBoxStyle.Exclamation + MsgBoxStyle.YesNo, Nothing) = MsgBoxResult.Yes Then
+					If MsgBox(ResourceStrings.FormatString(30244, CStr(date_serialnumber), "", ""), MsgBoxStyle.Exclamation + MsgBoxStyle.YesNo, Nothing) = MsgBoxResult.Yes Then
 						Class5.smethod_16(Me)
 					End If
 					bool_20 = True
@@ -151,7 +151,7 @@ Partial Friend Class frmMain
 			date_activesheet = Today
 		End If
 
-		If Val(Class5.smethod_86("Setting", "Reminder", 0)) Then MsgBox(Class8.smethod_2(30220), 16, Nothing)
+		If Val(Class5.smethod_86("Setting", "Reminder", 0)) Then MsgBox(ResourceStrings.GetString(30220), 16, Nothing)
 
 		' The interval is in minutes, default 30, and the key is spelled as it is stored.
 		' dateTime_5 starts at Date.MinValue, so the first tick with checking enabled checks at
@@ -257,7 +257,7 @@ Partial Friend Class frmMain
     Private Sub mnuTimeMove_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuTimeMove.Click
         Class5.dbappointment_0.GetBuffer(int_9)
         If Class5.calendarModule.HasUrl Then
-            MsgBox(Class8.smethod_2(50149), 48, Nothing)
+            MsgBox(ResourceStrings.GetString(50149), 48, Nothing)
         Else
             Dim date_0 As Date = Class5.dbappointment_0.GetBufferField(1)
             Class5.calendarModule.MoveAppointment(date_0, int_9, dateTime_0)
@@ -400,8 +400,8 @@ Partial Friend Class frmMain
             If int_3 <> 1 Then
                 dateTime_2 = dateTime_2.Date
             End If
-            mnuDragMove.Text = Class8.smethod_1(11100, CStr(dateTime_2), "", "")
-            mnuDragCopy.Text = Class8.smethod_1(11101, CStr(dateTime_2), "", "")
+            mnuDragMove.Text = ResourceStrings.FormatString(11100, CStr(dateTime_2), "", "")
+            mnuDragCopy.Text = ResourceStrings.FormatString(11101, CStr(dateTime_2), "", "")
             mnuDragMap.Visible = False
             ' Copy to a date is offered only for appointments.
             mnuDragCopy.Visible = int_3 = 1
@@ -410,11 +410,11 @@ Partial Friend Class frmMain
             mnuDragDel.Visible = False
         Else
             Dim string_0_name As String = StripCount(treeNode_0.Text)
-            mnuDragMove.Text = Class8.smethod_1(11100, string_0_name, "", "")
-            mnuDragCopy.Text = Class8.smethod_1(11101, string_0_name, "", "")
-            mnuDragMap.Text = Class8.smethod_1(11106, string_0_name, "", "")
-            mnuDragAdd.Text = Class8.smethod_1(11104, string_0_name, "", "")
-            mnuDragDel.Text = Class8.smethod_1(11105, string_0_name, "", "")
+            mnuDragMove.Text = ResourceStrings.FormatString(11100, string_0_name, "", "")
+            mnuDragCopy.Text = ResourceStrings.FormatString(11101, string_0_name, "", "")
+            mnuDragMap.Text = ResourceStrings.FormatString(11106, string_0_name, "", "")
+            mnuDragAdd.Text = ResourceStrings.FormatString(11104, string_0_name, "", "")
+            mnuDragDel.Text = ResourceStrings.FormatString(11105, string_0_name, "", "")
             ' In module 11, dropping on a node named T_* offers add and delete instead of move,
             ' copy and map.
             If Not (Class5.short_116 = 11 And treeNode_0.Name Like "T_*") Then
@@ -439,7 +439,7 @@ Partial Friend Class frmMain
                 Case 1
                     Class5.dbappointment_0.GetBuffer(int_2)
                     If Class5.calendarModule.HasUrl Then
-                        MsgBox(Class8.smethod_2(50149), MsgBoxStyle.Exclamation, Nothing)
+                        MsgBox(ResourceStrings.GetString(50149), MsgBoxStyle.Exclamation, Nothing)
                     Else
                         ' The last argument is True only in the hour view with a drop at midnight.
                         Class5.calendarModule.MoveAppointment(int_2, dateTime_2, dateTime_0, bool_13 And dateTime_2.TimeOfDay.TotalMinutes = 0)

@@ -181,7 +181,7 @@ Partial Friend Class frmMain
                 centered.LineAlignment = StringAlignment.Center
                 centered.Alignment = StringAlignment.Center
                 font_0 = VB6.FontChangeBold(font_0, True)
-                g.DrawString(CStr(firstDay) & " - " & CStr(firstDay.AddDays(6)) & ", " & Class8.smethod_1(20837, CStr(DatePart(DateInterval.WeekOfYear, theDate, CType(Class5.short_4, FirstDayOfWeek), FirstWeekOfYear.Jan1)), "", ""), font_0, solidBrush_0, box, centered)
+                g.DrawString(CStr(firstDay) & " - " & CStr(firstDay.AddDays(6)) & ", " & ResourceStrings.FormatString(20837, CStr(DatePart(DateInterval.WeekOfYear, theDate, CType(Class5.short_4, FirstDayOfWeek), FirstWeekOfYear.Jan1)), "", ""), font_0, solidBrush_0, box, centered)
                 font_0 = VB6.FontChangeBold(font_0, False)
             End If
             ' In print the captions and the all-day area come below the title line, and the
@@ -268,10 +268,10 @@ Partial Friend Class frmMain
         method_263(theDate)
 
         If dayCount = 1 Then
-            Me.Text = CStr(Class5.string_4 & IIf(Class5.bool_3, "", "(" & Class8.smethod_2(21119) & ")") & " - " & VB6.Format(firstDay, "long date"))
+            Me.Text = CStr(Class5.string_4 & IIf(Class5.bool_3, "", "(" & ResourceStrings.GetString(21119) & ")") & " - " & VB6.Format(firstDay, "long date"))
             lblMonth.Text = VB6.Format(firstDay, "long date")
         Else
-            Me.Text = CStr(Class5.string_4 & IIf(Class5.bool_3, "", "(" & Class8.smethod_2(21119) & ")") & " - " & VB6.Format(firstDay, "long date") & " - " & VB6.Format(firstDay.AddDays(dayCount - 1), "long date"))
+            Me.Text = CStr(Class5.string_4 & IIf(Class5.bool_3, "", "(" & ResourceStrings.GetString(21119) & ")") & " - " & VB6.Format(firstDay, "long date") & " - " & VB6.Format(firstDay.AddDays(dayCount - 1), "long date"))
             ' More than 20 days can only be a month.
             If dayCount > 20 Then
                 lblMonth.Text = dateTime_1.ToString("y")
@@ -855,7 +855,7 @@ Partial Friend Class frmMain
                     cTT.SetToolTip(target, Class5.calendarModule.GetAppointmentDescription(itemId))
                     cTT.ToolTipTitle = CStr(Class5.dbappointment_0.GetBufferField(DBAppointment.AppointmentFields.subject))
                 Case 2
-                    cTT.ToolTipTitle = Class8.smethod_2(30115)
+                    cTT.ToolTipTitle = ResourceStrings.GetString(30115)
                     cTT.SetToolTip(target, Class5.taskModule.GetTaskTooltip(itemId))
                 Case 3
                     cTT.SetToolTip(target, Class5.mailModule.GetMailTooltip(itemId))

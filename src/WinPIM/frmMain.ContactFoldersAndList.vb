@@ -82,7 +82,7 @@ Partial Friend Class frmMain
                 Dim strKey As String = "C_" & tempStringReal(0)
                 If Trim(tempStringReal(1)) = "" Then
                     If tempStringReal(0) = "1" Then
-                        tempStringReal(1) = Class8.smethod_2(50094)
+                        tempStringReal(1) = ResourceStrings.GetString(50094)
                     Else
                         tempStringReal(1) = "(no name)"
                     End If
@@ -144,7 +144,7 @@ Partial Friend Class frmMain
         Next
 
         itmX = tvTreeView.Nodes("C_0")
-        itmX.Text = Class8.smethod_2(30214) & IIf(totalInFolders > 0, " (" & totalInFolders & ")", "")
+        itmX.Text = ResourceStrings.GetString(30214) & IIf(totalInFolders > 0, " (" & totalInFolders & ")", "")
 
         ' Nodes added after the sorter is set are not sorted under Mono, so the tree is sorted here.
         tvTreeView.Sort()
@@ -231,9 +231,9 @@ Partial Friend Class frmMain
         End If
 
         If CStr(nodex.Tag) <> "" Then
-            SetStatusText(Class8.smethod_1(30167, CStr(lvListView.Items.Count), "", ""))
+            SetStatusText(ResourceStrings.FormatString(30167, CStr(lvListView.Items.Count), "", ""))
         Else
-            SetStatusText(Class8.smethod_2(30119))
+            SetStatusText(ResourceStrings.GetString(30119))
         End If
 
         UpdateTitle()

@@ -81,11 +81,11 @@ Partial Friend Class frmMain
 		
 		' Reset so the fax result does not carry into mMapSep below.
 		bAccess = False
-		mMapHome.Text = Class8.smethod_1(10488, Class8.smethod_2(30069), "", "")
+		mMapHome.Text = ResourceStrings.FormatString(10488, ResourceStrings.GetString(30069), "", "")
 		mMapHome.Visible = Not Class5.dbcontact_0.IsEmptyAddress(11, bAccess)
-		mMapCompany.Text = Class8.smethod_1(10488, Class8.smethod_2(30068), "", "")
+		mMapCompany.Text = ResourceStrings.FormatString(10488, ResourceStrings.GetString(30068), "", "")
 		mMapCompany.Visible = Not Class5.dbcontact_0.IsEmptyAddress(23, bAccess)
-		mMapOther.Text = Class8.smethod_1(10488, Class8.smethod_2(30103), "", "")
+		mMapOther.Text = ResourceStrings.FormatString(10488, ResourceStrings.GetString(30103), "", "")
 		mMapOther.Visible = Not Class5.dbcontact_0.IsEmptyAddress(55, bAccess)
 		mMapSep.Visible = bAccess
 		
@@ -123,7 +123,7 @@ Partial Friend Class frmMain
 		If nMLSkey = 10429 And Not (Class5.bool_8 Or Class5.bool_12) Then LateBindStrings.Visible = False
 		If nMLSkey = 10430 And Not (Class5.bool_9 Or Class5.bool_12) Then LateBindStrings.Visible = False
 		' Caption is "<field label>: <field value>".
-		LateBindStrings.Text = Class8.smethod_1(nMLSkey, Class5.dbcontact_0.FieldDefineName(iField), "", "") & ": " & Class5.dbcontact_0.GetField(iField)
+		LateBindStrings.Text = ResourceStrings.FormatString(nMLSkey, Class5.dbcontact_0.FieldDefineName(iField), "", "") & ": " & Class5.dbcontact_0.GetField(iField)
 		
 		LateBindStrings = Nothing
 		
@@ -336,7 +336,7 @@ Partial Friend Class frmMain
 				' info box instead.
 				If tvInfo.SelectedNode.Name Like "C_*" Then
 				Else
-					MsgBox(Class8.smethod_2(30116) & Class8.smethod_2(30194) & vbCrLf & vbCrLf & Class8.smethod_1(30195, Class8.smethod_2(30200), "", "") & tvInfo.SelectedNode.Text & vbCrLf & Class8.smethod_2(30197) & Class5.dbnote_0.GetInfo("WinPIMInfo", "Version", ""), MsgBoxStyle.Information)
+					MsgBox(ResourceStrings.GetString(30116) & ResourceStrings.GetString(30194) & vbCrLf & vbCrLf & ResourceStrings.FormatString(30195, ResourceStrings.GetString(30200), "", "") & tvInfo.SelectedNode.Text & vbCrLf & ResourceStrings.GetString(30197) & Class5.dbnote_0.GetInfo("WinPIMInfo", "Version", ""), MsgBoxStyle.Information)
 					Exit Sub
 				End If
 				With tvInfo.SelectedNode
@@ -403,7 +403,7 @@ Partial Friend Class frmMain
 					' Non-numeric tags and the search node fall back to the all-groups label with
 					' Tag 0.
 					If Not (IsNumeric(tvInfo.SelectedNode.Tag) And Not (tvInfo.SelectedNode.Name = "search")) Then
-						.txtGroup.Text = Class8.smethod_2(30089)
+						.txtGroup.Text = ResourceStrings.GetString(30089)
 						.txtGroup.Tag = 0
 					Else
 						.txtGroup.Text = StripCount(tvInfo.SelectedNode.FullPath)
@@ -412,7 +412,7 @@ Partial Friend Class frmMain
 				Case 13
 					.TabStrip.SelectedIndex = 4
 					If tvMail.SelectedNode.Name = "search" Then
-						.txtGroup.Text = Class8.smethod_2(10414)
+						.txtGroup.Text = ResourceStrings.GetString(10414)
 						.txtGroup.Tag = Nothing
 					Else
 						' The folder name is appended only when txtGroup holds no path yet.

@@ -95,7 +95,7 @@ Partial Friend Class frmMain
                 aSize(usertableCnt) = VB6.TwipsToPixelsX(CShort(aSize(usertableCnt)))
             Next
 
-            lvListView.Columns.Add("Name", Class8.smethod_2(21602) & "  ", CInt(aSize(0)))
+            lvListView.Columns.Add("Name", ResourceStrings.GetString(21602) & "  ", CInt(aSize(0)))
 
             Dim cnt As Int16
             Dim Index As Int16
@@ -127,12 +127,12 @@ Partial Friend Class frmMain
 
             End If
         Else
-            lvListView.Columns.Add("Name", Class8.smethod_2(21602) & "  ", 100)
+            lvListView.Columns.Add("Name", ResourceStrings.GetString(21602) & "  ", 100)
         End If
 
         If tvTreeView.SelectedNode.Name <> "Recent" Then Exit Sub
 
-        HeaderColumn = lvListView.Columns.Add("", Class8.smethod_2(50082), 100)
+        HeaderColumn = lvListView.Columns.Add("", ResourceStrings.GetString(50082), 100)
         HeaderColumn.Tag = "Date"
         HeaderColumn.Name = "Recent"
     End Sub
@@ -186,7 +186,7 @@ Partial Friend Class frmMain
         End If
 
         Class5.dbcontact_0.NewContact()
-        Class5.dbcontact_0.SetField(39, Class8.smethod_2(30130))
+        Class5.dbcontact_0.SetField(39, ResourceStrings.GetString(30130))
 
         If Class5.smethod_86("Setting", "Private", 0) <> 0 Then
             Class5.dbcontact_0.SetField(85, Class5.user_0)
@@ -413,7 +413,7 @@ Partial Friend Class frmMain
         End If
 
         ' Runs on every click, including clicks on empty space.
-        SetStatusText(Class8.smethod_1(30131, lvListView.Items.Count, lvListView.GetNativeMessageResult(), ""))
+        SetStatusText(ResourceStrings.FormatString(30131, lvListView.Items.Count, lvListView.GetNativeMessageResult(), ""))
 
     End Sub
 
@@ -552,7 +552,7 @@ Partial Friend Class frmMain
                 Exit Sub
             End If
 
-            prefixText = " " & Class8.smethod_2(20403)
+            prefixText = " " & ResourceStrings.GetString(20403)
             Class5.smethod_113(.SelectedNode.Name, nodeID)
 
             Class5.contactModule.TryExecute(nodeID, -1, StripCount(.SelectedNode.Text) & prefixText)

@@ -310,7 +310,7 @@ Partial Friend Class frmMain
         Else
             ' int_22 is set just before a message box that has a help button.
             int_22 = helpId
-            MsgBox(Class8.smethod_1(30416, fileName, string_29, ""), vbCritical + MsgBoxStyle.Question + MsgBoxStyle.MsgBoxHelp)
+            MsgBox(ResourceStrings.FormatString(30416, fileName, string_29, ""), vbCritical + MsgBoxStyle.Question + MsgBoxStyle.MsgBoxHelp)
         End If
     End Sub
 
@@ -351,7 +351,7 @@ Partial Friend Class frmMain
 
                     If TypeName(popup.Items(i)) = "PopupHeading" Then
                         With popup.Items(i)
-                            .text = Class8.smethod_2(CInt(popup.Items(i).text))
+                            .text = ResourceStrings.GetString(CInt(popup.Items(i).text))
                         End With
                     Else
                         common_0.ResourceLoadRibbonStrings(popup.Items(i))
@@ -575,7 +575,7 @@ Partial Friend Class frmMain
             Case "end"
                 bool_20 = True
                 int_22 = 260
-                MsgBox(Class8.smethod_2(30405), vbCritical + MsgBoxStyle.Question + MsgBoxStyle.MsgBoxHelp)
+                MsgBox(ResourceStrings.GetString(30405), vbCritical + MsgBoxStyle.Question + MsgBoxStyle.MsgBoxHelp)
 
         End Select
 

@@ -108,7 +108,7 @@ Partial Friend Class frmMain
     End Sub
 
     Private Sub method_172()
-        lvPlan.Columns(0).Text = Class8.smethod_2(30114) & " (" & dpNav.SelectionStart.Date & ")"
+        lvPlan.Columns(0).Text = ResourceStrings.GetString(30114) & " (" & dpNav.SelectionStart.Date & ")"
     End Sub
 
     ''' <summary>Lists the appointments of a day beside the task list (lvPlan).</summary>

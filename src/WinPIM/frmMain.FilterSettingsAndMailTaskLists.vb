@@ -422,7 +422,7 @@ Partial Friend Class frmMain
                 End If
             End If
         End If
-        Me.SetStatusText(WinPIM.Class8.smethod_1(30131, CStr(Me.lvMail.Items.Count), CStr(Me.lvMail.GetNativeMessageResult), ""))
+        Me.SetStatusText(WinPIM.ResourceStrings.FormatString(30131, CStr(Me.lvMail.Items.Count), CStr(Me.lvMail.GetNativeMessageResult), ""))
     End Sub
 #End Region
 

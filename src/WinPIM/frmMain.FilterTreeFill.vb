@@ -39,7 +39,7 @@ Partial Friend Class frmMain
 
         If WinPIM.Class5.short_116 = 13 Then
             'Mailbox
-            Node = tvFilter.Nodes.Add("MailAllAccounts", Class8.smethod_2(30920))
+            Node = tvFilter.Nodes.Add("MailAllAccounts", ResourceStrings.GetString(30920))
             Node.Tag = "CHECKBOX2"
             s1 = method_169(0)
             j = 1
@@ -76,7 +76,7 @@ Partial Friend Class frmMain
                 tvFilter.Nodes.RemoveAt(Node.Index)
             End If
 
-            Node = tvFilter.Nodes.Add("MailFilters", Class8.smethod_2(30917), "OPTION_1", "OPTION_1")
+            Node = tvFilter.Nodes.Add("MailFilters", ResourceStrings.GetString(30917), "OPTION_1", "OPTION_1")
             Node.Tag = "OPTION_1"
 
             i = CShort(WinPIM.Class5.smethod_86("Mail", "MailFilter", 1))
@@ -84,13 +84,13 @@ Partial Friend Class frmMain
             ' marked.
             If i > 4 Then i = 1
 
-            ChildNode = Node.Nodes.Add("MailAllMails", Class8.smethod_2(30914), IIf(i = 1, "OPTION_1", "OPTION_0"), IIf(i = 1, "OPTION_1", "OPTION_0"))
+            ChildNode = Node.Nodes.Add("MailAllMails", ResourceStrings.GetString(30914), IIf(i = 1, "OPTION_1", "OPTION_0"), IIf(i = 1, "OPTION_1", "OPTION_0"))
             ChildNode.Tag = "OPTION"
-            ChildNode = Node.Nodes.Add("MailNotRead", Class8.smethod_2(30915), IIf(i = 2, "OPTION_1", "OPTION_0"), IIf(i = 2, "OPTION_1", "OPTION_0"))
+            ChildNode = Node.Nodes.Add("MailNotRead", ResourceStrings.GetString(30915), IIf(i = 2, "OPTION_1", "OPTION_0"), IIf(i = 2, "OPTION_1", "OPTION_0"))
             ChildNode.Tag = "OPTION"
-            ChildNode = Node.Nodes.Add("MailNotReply", Class8.smethod_2(30916), IIf(i = 3, "OPTION_1", "OPTION_0"), IIf(i = 3, "OPTION_1", "OPTION_0"))
+            ChildNode = Node.Nodes.Add("MailNotReply", ResourceStrings.GetString(30916), IIf(i = 3, "OPTION_1", "OPTION_0"), IIf(i = 3, "OPTION_1", "OPTION_0"))
             ChildNode.Tag = "OPTION"
-            ChildNode = Node.Nodes.Add("MailHasAttach", Class8.smethod_2(30918), IIf(i = 4, "OPTION_1", "OPTION_0"), IIf(i = 4, "OPTION_1", "OPTION_0"))
+            ChildNode = Node.Nodes.Add("MailHasAttach", ResourceStrings.GetString(30918), IIf(i = 4, "OPTION_1", "OPTION_0"), IIf(i = 4, "OPTION_1", "OPTION_0"))
             ChildNode.Tag = "OPTION"
 
             If WinPIM.Class5.smethod_86("Mail", "ExpandFilter", 1) Then Node.Expand()
@@ -98,8 +98,8 @@ Partial Friend Class frmMain
 
         If WinPIM.Class5.short_116 = 9 Then
             'Tasks
-            Node = tvFilter.Nodes.Add("TasksRange", Class8.smethod_2(30904), "OPTION_1", "OPTION_1")
-            ChildNode = Node.Nodes.Add("TasksRange_0", Class8.smethod_2(30900)) : ChildNode.Tag = "OPTION"
+            Node = tvFilter.Nodes.Add("TasksRange", ResourceStrings.GetString(30904), "OPTION_1", "OPTION_1")
+            ChildNode = Node.Nodes.Add("TasksRange_0", ResourceStrings.GetString(30900)) : ChildNode.Tag = "OPTION"
             ChildNode = Node.Nodes.Add("TasksRange_1", "") : ChildNode.Tag = "OPTION"
             ChildNode = Node.Nodes.Add("TasksRange_2", "") : ChildNode.Tag = "OPTION"
             ChildNode = Node.Nodes.Add("TasksRange_3", "") : ChildNode.Tag = "OPTION"
@@ -111,20 +111,20 @@ Partial Friend Class frmMain
             method_174(tvFilter.Nodes.Find("TasksRange_" & WinPIM.Class5.smethod_86("Task", "Range", 0), True)(0), True, False)
             If WinPIM.Class5.smethod_86("Task", "ExpandRange", 1) Then Node.Expand()
 
-            Node = tvFilter.Nodes.Add("TasksAll", Class8.smethod_2(30905))
+            Node = tvFilter.Nodes.Add("TasksAll", ResourceStrings.GetString(30905))
             Node.Tag = "CHECKBOX2"
             ' The default 255 sets every bit, so all five states start checked. Bits 0 to 4 map to
             ' the five children in order.
             iStatus = CInt(WinPIM.Class5.smethod_86("Task", "TaskStatusFilter", 255))
-            ChildNode = Node.Nodes.Add("ShowTasks", Class8.smethod_2(22003), IIf(WinPIM.Class5.smethod_40(iStatus, 0), "CHECK_1", "CHECK_0"), IIf(WinPIM.Class5.smethod_40(iStatus, 0), "CHECK_1", "CHECK_0"))
+            ChildNode = Node.Nodes.Add("ShowTasks", ResourceStrings.GetString(22003), IIf(WinPIM.Class5.smethod_40(iStatus, 0), "CHECK_1", "CHECK_0"), IIf(WinPIM.Class5.smethod_40(iStatus, 0), "CHECK_1", "CHECK_0"))
             ChildNode.Tag = "CHECKBOX"
-            ChildNode = Node.Nodes.Add("ShowInProgressTasks", Class8.smethod_2(22005), IIf(WinPIM.Class5.smethod_40(iStatus, 1), "CHECK_1", "CHECK_0"), IIf(WinPIM.Class5.smethod_40(iStatus, 1), "CHECK_1", "CHECK_0"))
+            ChildNode = Node.Nodes.Add("ShowInProgressTasks", ResourceStrings.GetString(22005), IIf(WinPIM.Class5.smethod_40(iStatus, 1), "CHECK_1", "CHECK_0"), IIf(WinPIM.Class5.smethod_40(iStatus, 1), "CHECK_1", "CHECK_0"))
             ChildNode.Tag = "CHECKBOX"
-            ChildNode = Node.Nodes.Add("ShowDoneTasks", Class8.smethod_2(22004), IIf(WinPIM.Class5.smethod_40(iStatus, 2), "CHECK_1", "CHECK_0"), IIf(WinPIM.Class5.smethod_40(iStatus, 2), "CHECK_1", "CHECK_0"))
+            ChildNode = Node.Nodes.Add("ShowDoneTasks", ResourceStrings.GetString(22004), IIf(WinPIM.Class5.smethod_40(iStatus, 2), "CHECK_1", "CHECK_0"), IIf(WinPIM.Class5.smethod_40(iStatus, 2), "CHECK_1", "CHECK_0"))
             ChildNode.Tag = "CHECKBOX"
-            ChildNode = Node.Nodes.Add("ShowWaitingTasks", Class8.smethod_2(22008), IIf(WinPIM.Class5.smethod_40(iStatus, 3), "CHECK_1", "CHECK_0"), IIf(WinPIM.Class5.smethod_40(iStatus, 3), "CHECK_1", "CHECK_0"))
+            ChildNode = Node.Nodes.Add("ShowWaitingTasks", ResourceStrings.GetString(22008), IIf(WinPIM.Class5.smethod_40(iStatus, 3), "CHECK_1", "CHECK_0"), IIf(WinPIM.Class5.smethod_40(iStatus, 3), "CHECK_1", "CHECK_0"))
             ChildNode.Tag = "CHECKBOX"
-            ChildNode = Node.Nodes.Add("ShowDeferredTasks", Class8.smethod_2(22009), IIf(WinPIM.Class5.smethod_40(iStatus, 4), "CHECK_1", "CHECK_0"), IIf(WinPIM.Class5.smethod_40(iStatus, 4), "CHECK_1", "CHECK_0"))
+            ChildNode = Node.Nodes.Add("ShowDeferredTasks", ResourceStrings.GetString(22009), IIf(WinPIM.Class5.smethod_40(iStatus, 4), "CHECK_1", "CHECK_0"), IIf(WinPIM.Class5.smethod_40(iStatus, 4), "CHECK_1", "CHECK_0"))
             ChildNode.Tag = "CHECKBOX"
             UpdateSearchGroupImage(Node)
             If WinPIM.Class5.smethod_86("Task", "ExpandState", 1) Then Node.Expand()
@@ -159,7 +159,7 @@ Partial Friend Class frmMain
             End If
             ' At least two users are needed. A single user gets no Users node here.
             If UBound(strArr) > 0 Then
-                Node = tvFilter.Nodes.Add("UsersAll", Class8.smethod_2(IIf(WinPIM.Class5.short_116 = 9, 30906S, 50150)), "CHECK_0", "CHECK_0")
+                Node = tvFilter.Nodes.Add("UsersAll", ResourceStrings.GetString(IIf(WinPIM.Class5.short_116 = 9, 30906S, 50150)), "CHECK_0", "CHECK_0")
                 Node.Tag = "CHECKBOX2"
                 For j = 0 To UBound(strArr)
                     ChildNode = Node.Nodes.Add("User_" & strArr(j), strArr(j), "CHECK_0", "CHECK_0")
@@ -210,7 +210,7 @@ Partial Friend Class frmMain
             ' Subscriptions need a parent. Without a Users node, one is made holding only the
             ' current user, who is selected when no user list is saved.
             If tvFilter.Nodes.Find("UsersAll", True).Length = 0 Then
-                Node = tvFilter.Nodes.Add("UsersAll", Class8.smethod_2(50150), "CHECK_0", "CHECK_0")
+                Node = tvFilter.Nodes.Add("UsersAll", ResourceStrings.GetString(50150), "CHECK_0", "CHECK_0")
                 Node.Tag = "CHECKBOX2"
 
                 ChildNode = Node.Nodes.Add("User_" & WinPIM.Class5.string_4, WinPIM.Class5.string_4, "CHECK_0", "CHECK_0")
@@ -262,9 +262,9 @@ L5:
         End If
 L0:
         If WinPIM.Class5.short_116 = 9 Or WinPIM.Class5.short_116 = 7 Then
-            Node = tvFilter.Nodes.Add("CatAll", Class8.smethod_2(30907), "CHECK_0", "CHECK_0")
+            Node = tvFilter.Nodes.Add("CatAll", ResourceStrings.GetString(30907), "CHECK_0", "CHECK_0")
             Node.Tag = "CHECKBOX2"
-            ChildNode = Node.Nodes.Add("Cat_", Class8.smethod_2(30703))
+            ChildNode = Node.Nodes.Add("Cat_", ResourceStrings.GetString(30703))
             ChildNode.Tag = "CHECKBOX"
             Select Case WinPIM.Class5.short_116
                 Case 7 'Calendar
@@ -333,7 +333,7 @@ L6:
 
 
         If WinPIM.Class5.short_116 = 7 Then
-            Node = tvFilter.Nodes.Add("ShowTasksInCalendar", Class8.smethod_2(30910))
+            Node = tvFilter.Nodes.Add("ShowTasksInCalendar", ResourceStrings.GetString(30910))
             If bNoImg Then
                 Node.ImageKey = "CHECK_0"
             Else
@@ -342,14 +342,14 @@ L6:
             Node.SelectedImageKey = Node.ImageKey
             Node.Tag = "CHECKBOX"
 
-            ChildNode = Node.Nodes.Add("ShowDoneTasksInCalendar", Class8.smethod_2(22004), "CHECK_0", "CHECK_0")
+            ChildNode = Node.Nodes.Add("ShowDoneTasksInCalendar", ResourceStrings.GetString(22004), "CHECK_0", "CHECK_0")
             ChildNode.Tag = "CHECKBOX"
 
-            Dim ig As TreeNode = Node.Nodes.Add("ShowNotDoneTasksInCalendar", Class8.smethod_2(22010), "CHECK_0", "CHECK_0")
+            Dim ig As TreeNode = Node.Nodes.Add("ShowNotDoneTasksInCalendar", ResourceStrings.GetString(22010), "CHECK_0", "CHECK_0")
             ig.Tag = "CHECKBOX"
-            ChildNode = ig.Nodes.Add("ShowInStart", Class8.smethod_2(30911), "OPTION_0", "CHECK_0")
+            ChildNode = ig.Nodes.Add("ShowInStart", ResourceStrings.GetString(30911), "OPTION_0", "CHECK_0")
             ChildNode.Tag = "OPTION"
-            ChildNode = ig.Nodes.Add("ShowInDue", Class8.smethod_2(30912), "OPTION_0", "CHECK_0")
+            ChildNode = ig.Nodes.Add("ShowInDue", ResourceStrings.GetString(30912), "OPTION_0", "CHECK_0")
             ChildNode.Tag = "OPTION"
 
             If WinPIM.Class5.smethod_86("Calendar", "ExpandNotDoneTasks", 1) Then ig.Expand()
@@ -369,7 +369,7 @@ L6:
 
             If WinPIM.Class5.smethod_86("Calendar", "ExpandTask", 1) Then Node.Expand()
 
-            Node = tvFilter.Nodes.Add("ShowDiaryInCalendar", Class8.smethod_2(30922))
+            Node = tvFilter.Nodes.Add("ShowDiaryInCalendar", ResourceStrings.GetString(30922))
             If bNoImg Then
                 Node.ImageKey = "CHECK_0"
             Else

@@ -38,9 +38,9 @@ Partial Friend Class frmMain
         ' out. Full builds hide the check, register and evaluation entries.
         If Not Class5.bool_2 Then
             If WinPIM15.Common.GetRemainingDays() < 30 Then
-                MenuItem_47.Text = Class8.smethod_2(22416)
+                MenuItem_47.Text = ResourceStrings.GetString(22416)
             Else
-                MenuItem_47.Text = Class8.smethod_2(22415)
+                MenuItem_47.Text = ResourceStrings.GetString(22415)
             End If
         Else
             MenuItem_36.Visible = False

@@ -236,7 +236,7 @@ Partial Friend Class frmMain
                 Dim strArray() As String = Split(CStr(lviItem.Tag), "_")
                 ShowMailInBindWindow(CInt(strArray(0)), False)
             End If
-            SetStatusText(Class8.smethod_1(30131, CStr(lvInfo.Items.Count), CStr(lvInfo.GetNativeMessageResult()), ""))
+            SetStatusText(ResourceStrings.FormatString(30131, CStr(lvInfo.Items.Count), CStr(lvInfo.GetNativeMessageResult()), ""))
             Button_33.Enabled = True
             Button_37.Enabled = True
         End If
@@ -347,7 +347,7 @@ Partial Friend Class frmMain
                 tvFilter.Parent = PanelFilter.Panel1
                 tvFilter.Dock = DockStyle.Fill
                 FillTree()
-                lvPlan.Columns(0).Text = Class8.smethod_2(30113)
+                lvPlan.Columns(0).Text = ResourceStrings.GetString(30113)
                 method_350()
         End Select
     End Sub
@@ -383,7 +383,7 @@ Partial Friend Class frmMain
                 tnFolder.Text = Class5.smethod_100(tnFolder.Text) & " (" & arrCounts(i + 1) & ")"
             End If
         Next
-        Label_0.Text = Class8.smethod_1(32066, CStr(Class5.mailModule.GetUnreadCount()), "", "")
+        Label_0.Text = ResourceStrings.FormatString(32066, CStr(Class5.mailModule.GetUnreadCount()), "", "")
     End Sub
 
     Private Sub SetMailFolderIcon(ByRef tnFolder As TreeNode)
@@ -406,20 +406,20 @@ Partial Friend Class frmMain
     ''' sSuffix keeps node keys distinct per parent; only the unsuffixed set selects its inbox.
     ''' </summary>
     Private Sub AddMailFolders(ByRef tnParent As TreeNode, Optional ByVal sSuffix As String = "")
-        Dim tnFolder As TreeNode = tnParent.Nodes.Add("inbox" & sSuffix, Class8.smethod_2(32003), "MAIL_IN", "MAIL_IN")
+        Dim tnFolder As TreeNode = tnParent.Nodes.Add("inbox" & sSuffix, ResourceStrings.GetString(32003), "MAIL_IN", "MAIL_IN")
         tnFolder.Tag = CStr(Class5.dbmail_0.GetMailFolderPointer(WinPIM15.DBMail.MailFolder.Inbox))
         If sSuffix = "" Then
             tvMail.SelectedNode = tnFolder
         End If
-        tnFolder = tnParent.Nodes.Add("outbox" & sSuffix, Class8.smethod_2(32004), "MAIL_OUT", "MAIL_OUT")
+        tnFolder = tnParent.Nodes.Add("outbox" & sSuffix, ResourceStrings.GetString(32004), "MAIL_OUT", "MAIL_OUT")
         tnFolder.Tag = CStr(Class5.dbmail_0.GetMailFolderPointer(WinPIM15.DBMail.MailFolder.Outbox))
-        tnFolder = tnParent.Nodes.Add("sent" & sSuffix, Class8.smethod_2(32005), "MAIL_SENT", "MAIL_SENT")
+        tnFolder = tnParent.Nodes.Add("sent" & sSuffix, ResourceStrings.GetString(32005), "MAIL_SENT", "MAIL_SENT")
         tnFolder.Tag = CStr(Class5.dbmail_0.GetMailFolderPointer(WinPIM15.DBMail.MailFolder.Sent))
-        tnFolder = tnParent.Nodes.Add("drafts" & sSuffix, Class8.smethod_2(32062), "MAIL_DRAFTS", "MAIL_DRAFTS")
+        tnFolder = tnParent.Nodes.Add("drafts" & sSuffix, ResourceStrings.GetString(32062), "MAIL_DRAFTS", "MAIL_DRAFTS")
         tnFolder.Tag = CStr(Class5.dbmail_0.GetMailFolderPointer(WinPIM15.DBMail.MailFolder.Drafts))
-        tnFolder = tnParent.Nodes.Add("spam" & sSuffix, Class8.smethod_2(32092), "SPAM", "SPAM")
+        tnFolder = tnParent.Nodes.Add("spam" & sSuffix, ResourceStrings.GetString(32092), "SPAM", "SPAM")
         tnFolder.Tag = CStr(Class5.dbmail_0.GetMailFolderPointer(WinPIM15.DBMail.MailFolder.Spam))
-        tnFolder = tnParent.Nodes.Add("deleted" & sSuffix, Class8.smethod_2(32006), "MAIL_DELETED", "MAIL_DELETED")
+        tnFolder = tnParent.Nodes.Add("deleted" & sSuffix, ResourceStrings.GetString(32006), "MAIL_DELETED", "MAIL_DELETED")
         tnFolder.Tag = CStr(Class5.dbmail_0.GetMailFolderPointer(WinPIM15.DBMail.MailFolder.Deleted))
         tnParent.Expand()
     End Sub

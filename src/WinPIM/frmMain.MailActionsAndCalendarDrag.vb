@@ -84,7 +84,7 @@ Partial Friend Class frmMain
             Select Case Class5.dbmail_0.GetField(DBMail.EMailFields.Folder)
                 Case CInt(tvMail.Nodes.Find("inbox", True)(0).Tag)
                     Class5.mailModule.UpdateNodeCount(tvMail.Nodes.Find("inbox", True)(0), int_25)
-                    Label_0.Text = Class8.smethod_1(32066, Class5.mailModule.GetUnreadCount(), "", "")
+                    Label_0.Text = ResourceStrings.FormatString(32066, Class5.mailModule.GetUnreadCount(), "", "")
                 Case CInt(tvMail.Nodes.Find("outbox", True)(0).Tag)
                     Class5.mailModule.UpdateNodeCount(tvMail.Nodes.Find("outbox", True)(0), int_25)
                     Class5.mailModule.SetOutboxMode(True)
@@ -184,7 +184,7 @@ Partial Friend Class frmMain
 
         Class5.mailModule.AddItem(Class5.dbmail_0.GetPointer())
 
-        SetStatusText(Class8.smethod_1(30131, lvMail.Items.Count, lvMail.GetNativeMessageResult(), ""))
+        SetStatusText(ResourceStrings.FormatString(30131, lvMail.Items.Count, lvMail.GetNativeMessageResult(), ""))
 
     End Sub
 
@@ -221,7 +221,7 @@ Partial Friend Class frmMain
             If Not ProgressBar_0.Visible And int_25 < 100 Then
                 ProgressBar_0.Visible = True
                 ProgressBar_0.Value = 0
-                ProgressBar_0.Text = Class8.smethod_2(32311)
+                ProgressBar_0.Text = ResourceStrings.GetString(32311)
             End If
             ProgressBar_0.Value = int_25
             If int_25 = 100 Then
@@ -304,12 +304,12 @@ Partial Friend Class frmMain
                 ' Names without the "folder_" prefix are local folders, removed through method_25
                 ' with the folder name in the prompt.
                 If Not tvMail.SelectedNode.Name Like "folder_*" Then
-                    Dim Str_Clause As String = " " & Class8.smethod_2(20403)
+                    Dim Str_Clause As String = " " & ResourceStrings.GetString(20403)
                     If Class5.mailModule.Delete(CStr(tvMail.SelectedNode.Tag), -1, StripCount(tvMail.SelectedNode.Text) & Str_Clause) Then
                         tvMail.SelectedNode.Remove()
                     End If
                 Else
-                    Dim str_Prompt As String = Class8.smethod_1(30184, tvMail.SelectedNode.Text, Class8.smethod_2(20403), "")
+                    Dim str_Prompt As String = ResourceStrings.FormatString(30184, tvMail.SelectedNode.Text, ResourceStrings.GetString(20403), "")
                     If MsgBox(str_Prompt, MsgBoxStyle.YesNo Or MsgBoxStyle.Question) <> MsgBoxResult.No Then
                         Dim ID As String
                         ID = Class5.mailModule.GetFolderName()

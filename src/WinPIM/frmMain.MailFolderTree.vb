@@ -14,7 +14,7 @@ Partial Friend Class frmMain
     Private Sub method_22()
         tvMail.StartBatchUpdate()
         tvMail.Nodes.Clear()
-        Dim root As TreeNode = tvMail.Nodes.Add("folder", Class8.smethod_2(10414), "MAIL", "MAIL")
+        Dim root As TreeNode = tvMail.Nodes.Add("folder", ResourceStrings.GetString(10414), "MAIL", "MAIL")
         AddMailFolders(root)
 
         ' Accounts are numbered from 1; an account of Type 1 keeps its folders on the server.
@@ -94,7 +94,7 @@ Partial Friend Class frmMain
         For Each node As TreeNode In others
             If node.Name Like "C_*" Or node.Name Like "folder_*\*" Then Class5.mailModule.RefreshFolderNode(node)
         Next
-        Label_0.Text = Class8.smethod_1(32066, CStr(Class5.mailModule.GetUnreadCount()), "", "")
+        Label_0.Text = ResourceStrings.FormatString(32066, CStr(Class5.mailModule.GetUnreadCount()), "", "")
         tvMail.EndBatchUpdate()
     End Sub
 

@@ -126,7 +126,7 @@ Partial Friend Class frmMain
             thread_0 = New Thread(AddressOf method_277)
             thread_0.Start(sendValue)
         End If
-        SetStatusText(Class8.smethod_1(30131, lvMail.Items.Count, lvMail.GetNativeMessageResult(), ""))
+        SetStatusText(ResourceStrings.FormatString(30131, lvMail.Items.Count, lvMail.GetNativeMessageResult(), ""))
 
     End Sub
 
@@ -141,7 +141,7 @@ Partial Friend Class frmMain
         aGraphics.Dispose()
         ' Converts points to pixels. For example, 9 pt at 96 DPI gives 12 px, and 10 pt at 120 DPI
         ' gives 16.67, which rounds to 17.
-        Dim FontSize As Integer = CShort(Class5.smethod_86("Setting", "FontSize", Class8.smethod_2(1001))) * aPixelsPerInch / 72
+        Dim FontSize As Integer = CShort(Class5.smethod_86("Setting", "FontSize", ResourceStrings.GetString(1001))) * aPixelsPerInch / 72
         aString1 = Replace(aString1, "<FONTSIZE>", FontSize)
         Dim iPos As Integer = 1
         Dim aMidCharacter As String
@@ -203,7 +203,7 @@ Partial Friend Class frmMain
             Select Case aString3
                 Case "WinPIMNews"
                     Dim aString7 As String
-                    aString7 = Class5.smethod_86("Setting", "news", Class8.smethod_2(50072))
+                    aString7 = Class5.smethod_86("Setting", "news", ResourceStrings.GetString(50072))
                     ' Str adds a leading space, hence Trim. "##00" pads the minor part, so 15.3
                     ' becomes "v15.03".
                     aString7 = Replace(aString7, "<version>", "v" & Str(My.Application.Info.Version.Major).Trim & "." & VB6.Format(My.Application.Info.Version.Minor, "##00"))

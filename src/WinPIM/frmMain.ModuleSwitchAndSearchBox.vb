@@ -271,7 +271,7 @@ Partial Friend Class frmMain
                 SetPPPSplitterDistance(PanelFilter, Class5.smethod_86(section, "LeftSplitter", PanelFilter.Height / 2))
         End Select
         PanelClient.Refresh()
-        SetStatusText(Class8.smethod_2(30119))
+        SetStatusText(ResourceStrings.GetString(30119))
         If Not Class5.gclass0_0 Is Nothing Then Class5.gclass0_0.Focus()
         Class5.smethod_122()
     End Sub

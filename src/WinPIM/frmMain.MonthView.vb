@@ -271,7 +271,7 @@ Partial Friend Class frmMain
                     If Class5.short_5 = 1 Then
                         ' A lunar label counts as a holiday, drawn green, only when it contains
                         ' none of these five strings.
-                        If InStr(lunarText, Class8.smethod_2(42000)) = 0 And InStr(lunarText, Class8.smethod_2(42001)) = 0 And InStr(lunarText, Class8.smethod_2(42003)) = 0 And InStr(lunarText, Class8.smethod_2(30346)) = 0 And InStr(lunarText, Class8.smethod_2(20318)) = 0 Then
+                        If InStr(lunarText, ResourceStrings.GetString(42000)) = 0 And InStr(lunarText, ResourceStrings.GetString(42001)) = 0 And InStr(lunarText, ResourceStrings.GetString(42003)) = 0 And InStr(lunarText, ResourceStrings.GetString(30346)) = 0 And InStr(lunarText, ResourceStrings.GetString(20318)) = 0 Then
                             isHoliday = True
                         End If
                     End If
@@ -335,7 +335,7 @@ Partial Friend Class frmMain
 
                 ' With FirstWeekOfYear.Jan1, the week containing 1 January is week 1. Each row
                 ' shows the week of its first cell.
-                g.DrawString(Class8.smethod_1(30247, CStr(DatePart(DateInterval.WeekOfYear, firstDay.AddDays(row * 7), CType(Class5.short_4, FirstDayOfWeek), FirstWeekOfYear.Jan1)), "", ""), font_0, solidBrush_0, cellRect, centerFormat)
+                g.DrawString(ResourceStrings.FormatString(30247, CStr(DatePart(DateInterval.WeekOfYear, firstDay.AddDays(row * 7), CType(Class5.short_4, FirstDayOfWeek), FirstWeekOfYear.Jan1)), "", ""), font_0, solidBrush_0, cellRect, centerFormat)
             Next
 
             ' Undoes the rotation so later drawing on g is not turned.

@@ -297,7 +297,7 @@ L0:
 		dateTime_0 = savedDate
 		If onScreen Then
 			method_293(dateTime_0)
-			Me.Text = CStr(Class5.string_4 & IIf(Class5.bool_3, "", "(" & Class8.smethod_2(21119) & ")") & " - " & VB6.Format(weekStart, "long date") & " - " & VB6.Format(weekStart.AddDays(6), "long date"))
+			Me.Text = CStr(Class5.string_4 & IIf(Class5.bool_3, "", "(" & ResourceStrings.GetString(21119) & ")") & " - " & VB6.Format(weekStart, "long date") & " - " & VB6.Format(weekStart.AddDays(6), "long date"))
 			lblMonth.Text = VB6.Format(weekStart, "long date") & " - " & VB6.Format(weekStart.AddDays(6), "long date")
 			dateTime_1 = weekStart
 		End If

@@ -59,8 +59,8 @@ Partial Friend Class frmMain
         For Each node As TreeNode In all
             Dim id As String = CStr(IIf(node.Name = "C_0", "1", Mid(node.Name, 3)))
             Dim caption As String = Class5.smethod_100(node.Text)
-            If node.Name = "C_0" Then caption = Class8.smethod_2(30117)
-            If node.Name = "C_1" Then caption = Class8.smethod_2(50094)
+            If node.Name = "C_0" Then caption = ResourceStrings.GetString(30117)
+            If node.Name = "C_1" Then caption = ResourceStrings.GetString(50094)
             If countOf.ContainsKey(id) AndAlso CInt(countOf(id)) > 0 Then caption = caption & " (" & countOf(id) & ")"
             node.Text = caption
         Next
@@ -86,7 +86,7 @@ Partial Friend Class frmMain
                     Next
                 Next
             End If
-            tvInfo.Nodes("T_").Text = Class8.smethod_2(33028)
+            tvInfo.Nodes("T_").Text = ResourceStrings.GetString(33028)
             UpdateTagNodes(tagCounts, total)
         End If
 
@@ -142,7 +142,7 @@ Partial Friend Class frmMain
     Private Sub LoadDiaryNodes(ByVal table As Hashtable)
         If Not tvInfo.Nodes.ContainsKey("S_") Then Exit Sub
         Dim diary As TreeNode = tvInfo.Nodes("S_")
-        diary.Text = Class8.smethod_2(30112)
+        diary.Text = ResourceStrings.GetString(30112)
         ' An error skips its statement and execution continues, as for a value CDate cannot
         ' convert.
         On Error Resume Next
@@ -159,7 +159,7 @@ Partial Friend Class frmMain
             Else
                 yearNode = diary.Nodes.Add(key.Substring(0, 6), "")
             End If
-            yearNode.Text = CDate(table(key)).Year & Class8.smethod_2(10701)
+            yearNode.Text = CDate(table(key)).Year & ResourceStrings.GetString(10701)
             If yearNode.Nodes.ContainsKey(key) Then
                 yearNode.Nodes(key).Text = CDate(table(key)).ToString("MMM")
             Else
@@ -240,7 +240,7 @@ Partial Friend Class frmMain
             If lvInfo.Items.Count = 0 Then ShowNoItem("nonote.htm")
         End If
         UpdateTitle()
-        SetStatusText(Class8.smethod_1(30131, CStr(lvInfo.Items.Count), CStr(lvInfo.GetNativeMessageResult()), ""))
+        SetStatusText(ResourceStrings.FormatString(30131, CStr(lvInfo.Items.Count), CStr(lvInfo.GetNativeMessageResult()), ""))
     End Sub
 
     ''' <summary>

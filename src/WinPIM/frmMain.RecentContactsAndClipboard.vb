@@ -470,7 +470,7 @@ Partial Friend Class frmMain
         Dim folderName, title As String
         Dim folderId As Integer
         Dim tree As TreeView = IIf(Class5.short_116 = 11, tvInfo, tvTreeView)
-        title = Class8.smethod_2(IIf(Class5.short_116 = 11, 30089, 30214))
+        title = ResourceStrings.GetString(IIf(Class5.short_116 = 11, 30089, 30214))
         ' The dialog opens on the current folder. Val turns a non-numeric Tag into 0.
         folderId = Val(tree.SelectedNode.Tag)
         If Class5.common_0.BrowseFolder(title, folderName, folderId) Then
@@ -484,7 +484,7 @@ Partial Friend Class frmMain
         Dim folderName, title As String
         Dim folderId As Integer
         Dim tree As TreeView = IIf(Class5.short_116 = 11, tvInfo, tvTreeView)
-        title = Class8.smethod_2(IIf(Class5.short_116 = 11, 30089, 30214))
+        title = ResourceStrings.GetString(IIf(Class5.short_116 = 11, 30089, 30214))
         folderId = Val(tree.SelectedNode.Tag)
         If Class5.common_0.BrowseFolder(title, folderName, folderId) Then
             If folderId = Val(tree.SelectedNode.Tag) Then Exit Sub

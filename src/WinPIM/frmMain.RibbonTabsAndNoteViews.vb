@@ -16,7 +16,7 @@ Partial Friend Class frmMain
         End If
         For Each ctl In tabActive.Chunks
             If IsNumeric(ctl.Text) Then
-                ctl.Text = Class8.smethod_2(ctl.Text)
+                ctl.Text = ResourceStrings.GetString(ctl.Text)
                 Class5.common_0.ResourceLoadRibbonStrings(ctl)
             End If
         Next
@@ -502,7 +502,7 @@ m2:
                 folder = StripCount(tvInfo.Nodes("C_0").Nodes("C_1").Text)
             End If
         Else
-            folder = Class8.smethod_2(30117)
+            folder = ResourceStrings.GetString(30117)
         End If
         If ct = 0 Then ct = 1
         Class5.dbnote_0.NewWindow(ct, startDate, folder, "", False)

@@ -61,7 +61,7 @@ Partial Class frmMain
 
         ' The underlined item is always added after the history entries.
         GB = New Divelements.SandRibbon.GalleryButton
-        GB.Text = Class8.smethod_2(50071)
+        GB.Text = ResourceStrings.GetString(50071)
         GB.Font = New System.Drawing.Font(GB.Font, System.Drawing.FontStyle.Underline)
         GB.MinimumSize = New System.Drawing.Size(115, 13)
         GB.Padding = New Divelements.SandRibbon.WidgetEdges(2, 2, 2, 2)
@@ -214,7 +214,7 @@ Partial Class frmMain
                         bTreeNode = False
                     End If
 
-                    searchNode = tvTreeView.Nodes.Add("search", Class8.smethod_2(10483), "ZSearch", "ZSearch")
+                    searchNode = tvTreeView.Nodes.Add("search", ResourceStrings.GetString(10483), "ZSearch", "ZSearch")
                     searchNode.Tag = ""
                 End If
 
@@ -232,7 +232,7 @@ Partial Class frmMain
                 Integer.TryParse(tvMail.SelectedNode.Tag, oldParent)
 
                 If tvMail.Nodes.ContainsKey("search") = False Then
-                    searchNode = tvMail.Nodes.Add("search", Class8.smethod_2(10483), "ZSearch", "ZSearch")
+                    searchNode = tvMail.Nodes.Add("search", ResourceStrings.GetString(10483), "ZSearch", "ZSearch")
                     searchNode.Tag = ""
                 Else
                     searchNode = tvMail.Nodes("search")
@@ -300,7 +300,7 @@ Partial Class frmMain
                         bTreeNode = False
                     End If
 
-                    searchNode = tvInfo.Nodes.Add("search", Class8.smethod_2(10483), "ZSearch", "ZSearch")
+                    searchNode = tvInfo.Nodes.Add("search", ResourceStrings.GetString(10483), "ZSearch", "ZSearch")
                     ' Unlike the contact search node, this one keeps the parent the search started
                     ' from.
                     searchNode.Tag = oldParent
@@ -366,7 +366,7 @@ Partial Class frmMain
         SaveSearchHistory(Class5.string_32)
 
         If Class5.gclass0_0 IsNot Nothing Then
-            SetStatusText(Class8.smethod_1(30131, Class5.gclass0_0.Items.Count, Class5.gclass0_0.GetNativeMessageResult(), ""))
+            SetStatusText(ResourceStrings.FormatString(30131, Class5.gclass0_0.Items.Count, Class5.gclass0_0.GetNativeMessageResult(), ""))
         End If
     End Sub
 
@@ -382,7 +382,7 @@ Partial Class frmMain
         If tvInfo.Focused Then
             ' Folder nodes are named "C_" plus a number. C_0 and C_1 cannot be deleted from here.
             If tvInfo.SelectedNode.Name Like "C_*" And tvInfo.SelectedNode.Name <> "C_0" And tvInfo.SelectedNode.Name <> "C_1" Then
-                sText = " " & Class8.smethod_2(20403)
+                sText = " " & ResourceStrings.GetString(20403)
                 Class5.smethod_113(tvInfo.SelectedNode.Name, iFolder)
                 Class5.noteModule.Delete(iFolder, -1, StripCount(tvInfo.SelectedNode.Text) & sText)
                 Class5.common_0.PlaySound(WinPIM15.Common.YQSound.Delete, 1)
@@ -520,7 +520,7 @@ Partial Class frmMain
 
         ' A visible RibbonChunk_4 means the bound panel has unsaved edits. Yes saves them. No
         ' drops them by only hiding the group.
-        If MsgBox(Class8.smethod_2(30404), MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
+        If MsgBox(ResourceStrings.GetString(30404), MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
             'Save change
             SaveBindChanges(Nothing, Nothing)
         Else

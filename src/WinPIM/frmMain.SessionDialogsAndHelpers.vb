@@ -17,7 +17,7 @@ Partial Friend Class frmMain
             If Val(id) = 0 Then Continue For
             Class5.dbappointment_0.GetBuffer(CInt(id))
             If Class5.calendarModule.HasUrl Then
-                MsgBox(Class8.smethod_2(50149), MsgBoxStyle.Exclamation, Nothing)
+                MsgBox(ResourceStrings.GetString(50149), MsgBoxStyle.Exclamation, Nothing)
                 Continue For
             End If
             Dim startTime As Date = CDate(Class5.dbappointment_0.GetBufferField(DBAppointment.AppointmentFields.StartTime))

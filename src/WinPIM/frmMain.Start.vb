@@ -111,7 +111,7 @@ Partial Friend Class frmMain
         ' Cancel aborts the exit; Yes saves first and cancels the exit if the save fails; No
         ' closes without saving.
         If RibbonChunk_4.Visible Then
-            Select Case MsgBox(Class8.smethod_2(30404), MsgBoxStyle.YesNoCancel)
+            Select Case MsgBox(ResourceStrings.GetString(30404), MsgBoxStyle.YesNoCancel)
                 Case MsgBoxResult.Cancel
                     e.Cancel = True
                     Exit Sub

@@ -150,7 +150,7 @@ Partial Class frmMain
 
         Dim strText As String
 
-        If Not Class5.common_0.InputBoxEx(Class8.smethod_2(50148), strText, Class8.smethod_2(50147), "") Then Return
+        If Not Class5.common_0.InputBoxEx(ResourceStrings.GetString(50148), strText, ResourceStrings.GetString(50147), "") Then Return
 
         If Class5.smethod_19() Then Return
 
@@ -275,12 +275,12 @@ Partial Class frmMain
         ' up.
         mICalStyle.DropDownItems.Clear()
 
-        Dim strStyle As String = Class8.smethod_2(40041) & vbTab & Class8.smethod_2(21252) & vbTab & Class8.smethod_2(21253)
+        Dim strStyle As String = ResourceStrings.GetString(40041) & vbTab & ResourceStrings.GetString(21252) & vbTab & ResourceStrings.GetString(21253)
         Dim i As Integer
         ' Three fixed styles come first, then nine named ones (NT_3 to NT_11), twelve in all. Each
         ' item's Tag is its position, 0 to 11, which method_425 stores as the style.
         For i = 3 To 11
-            strStyle = strStyle & vbTab & Class5.smethod_86("Calendar", "NT_" & i, Class8.smethod_2(21254) & " " & (i - 2))
+            strStyle = strStyle & vbTab & Class5.smethod_86("Calendar", "NT_" & i, ResourceStrings.GetString(21254) & " " & (i - 2))
         Next
 
         Dim str() As String = Split(strStyle, vbTab)
@@ -318,7 +318,7 @@ Partial Class frmMain
 
     Private Sub mICalDel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mICalDel.Click
 
-        If MsgBox(Class8.smethod_2(21909) & vbCrLf & iCalMenu.Tag.text, MsgBoxStyle.Information Or MsgBoxStyle.OkCancel) <> MsgBoxResult.Ok Then Return
+        If MsgBox(ResourceStrings.GetString(21909) & vbCrLf & iCalMenu.Tag.text, MsgBoxStyle.Information Or MsgBoxStyle.OkCancel) <> MsgBoxResult.Ok Then Return
 
         Dim strIniFile As String = Class5.smethod_86("Calendar", Mid(iCalMenu.Tag.Name, 5), "")
         Dim strSplit() As String = Split(strIniFile, vbTab)
@@ -446,19 +446,19 @@ Partial Class frmMain
 
     Private Sub method_429() Handles lvListView.SelectAllRequested
 
-        SetStatusText(Class8.smethod_1(30131, lvListView.Items.Count, lvListView.GetNativeMessageResult(), ""))
+        SetStatusText(ResourceStrings.FormatString(30131, lvListView.Items.Count, lvListView.GetNativeMessageResult(), ""))
 
     End Sub
 
     Private Sub method_430() Handles lvInfo.SelectAllRequested
 
-        SetStatusText(Class8.smethod_1(30131, lvInfo.Items.Count, lvInfo.GetNativeMessageResult(), ""))
+        SetStatusText(ResourceStrings.FormatString(30131, lvInfo.Items.Count, lvInfo.GetNativeMessageResult(), ""))
 
     End Sub
 
     Private Sub method_431() Handles lvMail.SelectAllRequested
 
-        SetStatusText(Class8.smethod_1(30131, lvMail.Items.Count, lvMail.GetNativeMessageResult(), ""))
+        SetStatusText(ResourceStrings.FormatString(30131, lvMail.Items.Count, lvMail.GetNativeMessageResult(), ""))
 
     End Sub
 
@@ -562,19 +562,19 @@ Partial Class frmMain
 
         End If
 
-        SetStatusText(Class8.smethod_1(30131, lvTask.Items.Count, lvTask.GetNativeMessageResult(), ""))
+        SetStatusText(ResourceStrings.FormatString(30131, lvTask.Items.Count, lvTask.GetNativeMessageResult(), ""))
 
     End Sub
 
     Private Sub method_433() Handles lvTask.SelectAllRequested
 
-        SetStatusText(Class8.smethod_1(30131, lvTask.Items.Count, lvTask.GetNativeMessageResult(), ""))
+        SetStatusText(ResourceStrings.FormatString(30131, lvTask.Items.Count, lvTask.GetNativeMessageResult(), ""))
 
     End Sub
 
     Private Sub method_434() Handles lvTime.SelectAllRequested
 
-        SetStatusText(Class8.smethod_1(30131, lvTime.Items.Count, lvTime.GetNativeMessageResult(), ""))
+        SetStatusText(ResourceStrings.FormatString(30131, lvTime.Items.Count, lvTime.GetNativeMessageResult(), ""))
 
     End Sub
 

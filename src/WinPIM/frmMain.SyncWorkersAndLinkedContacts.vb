@@ -76,7 +76,7 @@ Partial Friend Class frmMain
         ' the comma list of rule numbers, for example "1,3".
         If aMenu.Items.Count Then
             aItem = New Divelements.SandRibbon.MenuItem
-            aItem.Text = Class8.smethod_2(50152)
+            aItem.Text = ResourceStrings.GetString(50152)
             aItem.Tag = sMenuName
             aItem.GroupName = "All"
             AddHandler aItem.Activate, AddressOf ApplyRule
@@ -85,7 +85,7 @@ Partial Friend Class frmMain
     End Sub
     Private Sub ApplyRule(ByVal sender As Object, ByVal e As System.EventArgs)
         Dim Result As MsgBoxResult
-        Result = MsgBox(Class8.smethod_1(50153, StripCount(tvMail.SelectedNode.Text), "", ""), MsgBoxStyle.OkCancel)
+        Result = MsgBox(ResourceStrings.FormatString(50153, StripCount(tvMail.SelectedNode.Text), "", ""), MsgBoxStyle.OkCancel)
         If Result = MsgBoxResult.Ok Then
             ' sender.tag is either one rule number or the comma list carried by the "All" entry.
             oMailRules.doRuleProcess(tvMail.SelectedNode.Tag, sender.tag)
@@ -161,7 +161,7 @@ Partial Friend Class frmMain
     Private Sub dbMail_StatusChanged(ByVal sValue As String) Handles DBMail_0.StatusTextChanged
         '用于邮件列表显示发送、接收等信息
         If sValue = "" Then
-            SetStatusText(Class8.smethod_1(30131, CStr(lvMail.Items.Count), CStr(lvMail.GetNativeMessageResult()), ""))
+            SetStatusText(ResourceStrings.FormatString(30131, CStr(lvMail.Items.Count), CStr(lvMail.GetNativeMessageResult()), ""))
         Else
             SetStatusText(sValue)
         End If
@@ -262,7 +262,7 @@ Partial Friend Class frmMain
     Private Sub BackgroundWorker_0_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BackgroundWorker_0.RunWorkerCompleted
         ' Any non-zero count shows the button. The count includes the +50 first-start marker.
         If iMissingComponents Then
-            Button_26.Text = Class8.smethod_1(33701, CStr(iMissingComponents), "", "")
+            Button_26.Text = ResourceStrings.FormatString(33701, CStr(iMissingComponents), "", "")
             Button_26.Visible = True
         End If
         DisableDIAL()
@@ -317,7 +317,7 @@ Partial Friend Class frmMain
 
     Private Sub Popup_18_BeforePopup(ByVal sender As System.Object, ByVal e As Divelements.SandRibbon.BeforePopupEventArgs) Handles Popup_18.BeforePopup
         If IsNumeric(MenuItem_79.Text) Then
-            MenuItem_79.Text = Class8.smethod_2(CInt(MenuItem_79.Text))
+            MenuItem_79.Text = ResourceStrings.GetString(CInt(MenuItem_79.Text))
         End If
 
     End Sub
@@ -356,11 +356,11 @@ Partial Friend Class frmMain
         ' provider, 21-24 Outlook, 31-35 folder. Any other code leaves sDisplayText as Nothing.
         Select Case e.ProgressPercentage
             Case 1
-                sDisplayText = Class8.smethod_2(30091) & " " & Class8.smethod_2(30110)
+                sDisplayText = ResourceStrings.GetString(30091) & " " & ResourceStrings.GetString(30110)
             Case 2
-                sDisplayText = Class8.smethod_2(30091) & " " & Class8.smethod_2(30111)
+                sDisplayText = ResourceStrings.GetString(30091) & " " & ResourceStrings.GetString(30111)
             Case 3
-                sDisplayText = Class8.smethod_2(30091) & " " & Class8.smethod_2(30115)
+                sDisplayText = ResourceStrings.GetString(30091) & " " & ResourceStrings.GetString(30115)
             Case 11
                 sDisplayText = "Yahoo"
             Case 12
@@ -368,29 +368,29 @@ Partial Friend Class frmMain
             Case 13
                 sDisplayText = "Google"
             Case 21
-                sDisplayText = "Outlook " & Class8.smethod_2(30110)
+                sDisplayText = "Outlook " & ResourceStrings.GetString(30110)
             Case 22
-                sDisplayText = "Outlook " & Class8.smethod_2(30111)
+                sDisplayText = "Outlook " & ResourceStrings.GetString(30111)
             Case 23
-                sDisplayText = "Outlook " & Class8.smethod_2(30115)
+                sDisplayText = "Outlook " & ResourceStrings.GetString(30115)
             Case 24
-                sDisplayText = "Outlook " & Class8.smethod_2(30117)
+                sDisplayText = "Outlook " & ResourceStrings.GetString(30117)
             Case 31
-                sDisplayText = Class8.smethod_2(20724) & " " & Class8.smethod_2(30110)
+                sDisplayText = ResourceStrings.GetString(20724) & " " & ResourceStrings.GetString(30110)
             Case 32
-                sDisplayText = Class8.smethod_2(20724) & " " & Class8.smethod_2(30111)
+                sDisplayText = ResourceStrings.GetString(20724) & " " & ResourceStrings.GetString(30111)
             Case 33
-                sDisplayText = Class8.smethod_2(20724) & " " & Class8.smethod_2(30115)
+                sDisplayText = ResourceStrings.GetString(20724) & " " & ResourceStrings.GetString(30115)
             Case 34
-                sDisplayText = Class8.smethod_2(20724) & " " & Class8.smethod_2(30117)
+                sDisplayText = ResourceStrings.GetString(20724) & " " & ResourceStrings.GetString(30117)
             Case 35
-                sDisplayText = Class8.smethod_2(20724) & " " & Class8.smethod_2(10414)
+                sDisplayText = ResourceStrings.GetString(20724) & " " & ResourceStrings.GetString(10414)
 
 
         End Select
-        Label_2.Text = Class8.smethod_1(45003, sDisplayText, "", "")
+        Label_2.Text = ResourceStrings.FormatString(45003, sDisplayText, "", "")
         ' UserState carries the detail text, which is shown in the tooltip.
-        Label_2.ToolTip = New Divelements.SandRibbon.SuperToolTip(Class8.smethod_2(22650), CStr(e.UserState), My.Resources.Sync16, False)
+        Label_2.ToolTip = New Divelements.SandRibbon.SuperToolTip(ResourceStrings.GetString(22650), CStr(e.UserState), My.Resources.Sync16, False)
         If Not Me.Label_2.Visible Then Me.Label_2.Visible = True
 
     End Sub
@@ -478,7 +478,7 @@ Partial Friend Class frmMain
             ' Fields within a row are separated by Chr(1).
             sContactsName = Split(sContacts(iSerial), Chr(1))
             sContactName = WinPIM.Class5.contactModule.ComposeDisplayName(sContactsName(1), sContactsName(2))
-            aMailItem = mnuParent.DropDownItems.Add(Class8.smethod_1(30430, sContactName, "", ""))
+            aMailItem = mnuParent.DropDownItems.Add(ResourceStrings.FormatString(30430, sContactName, "", ""))
             ' The name prefix ("open", "mailto", "qq") tells doContactClick which action to take.
             ' The Tag carries the ROWID, the addresses or the QQ number.
             aMailItem.Name = "open" & sContactsName(0)
@@ -486,7 +486,7 @@ Partial Friend Class frmMain
             AddHandler aMailItem.Click, AddressOf doContactClick
             If sContactsName(3) = "" And sContactsName(4) = "" Then
             Else
-                aMailItem = mnuParent.DropDownItems.Add(Class8.smethod_1(30431, sContactName, "", ""))
+                aMailItem = mnuParent.DropDownItems.Add(ResourceStrings.FormatString(30431, sContactName, "", ""))
                 aMailItem.Name = "mailto" & sContactsName(0)
                 sEmail = ""
                 AddHandler aMailItem.Click, AddressOf doContactClick
@@ -516,7 +516,7 @@ Partial Friend Class frmMain
             End If
             If sContactsName(5) = "" Then
             Else
-                aMailItem = mnuParent.DropDownItems.Add(Class8.smethod_1(30432, sContactName, "", ""))
+                aMailItem = mnuParent.DropDownItems.Add(ResourceStrings.FormatString(30432, sContactName, "", ""))
                 aMailItem.Name = "qq" & sContactsName(0)
                 aMailItem.Tag = sContactsName(5)
                 AddHandler aMailItem.Click, AddressOf doContactClick

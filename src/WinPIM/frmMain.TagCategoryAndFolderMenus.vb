@@ -270,7 +270,7 @@ Partial Class frmMain
         ' Nodes named "folder_*" only get a new tree node here. Anything else creates a folder
         ' record in the mail database first.
         If tvMail.SelectedNode.Name Like "folder_*" Then
-            tnnew = tvMail.SelectedNode.Nodes.Add("", Class8.smethod_2(30130), "FOLDER", "FOLDER")
+            tnnew = tvMail.SelectedNode.Nodes.Add("", ResourceStrings.GetString(30130), "FOLDER", "FOLDER")
             tvMail.SelectedNode = tnnew
         Else
 
@@ -280,7 +280,7 @@ Partial Class frmMain
                 .Group = 0
                 .NewMail()
                 .SetField(DBMail.EMailFields.Mailbox, 0)
-                .SetField(DBMail.EMailFields.Subject, Class8.smethod_2(30130))
+                .SetField(DBMail.EMailFields.Subject, ResourceStrings.GetString(30130))
                 .SetField(DBMail.EMailFields.CodePage, 9)
                 folderId = .AddMail("", Nothing)
             End With
@@ -339,7 +339,7 @@ Partial Class frmMain
                 Parent = 1
             End If
             .NewNote()
-            .SetField(DBNote.NoteFields.Subject, Class8.smethod_2(30130))
+            .SetField(DBNote.NoteFields.Subject, ResourceStrings.GetString(30130))
             .SetField(DBNote.NoteFields.DateStart, Now)
             ' A nonzero "Private" setting stamps ClassName and ProgID with string_4.
             If Class5.smethod_86("Setting", "Private", 0) = 0 Then
@@ -470,9 +470,9 @@ Partial Class frmMain
 
                     'set menu text depending on selected node
                     If tvMail.SelectedNode.Name = "spam" Then
-                        mFolderEmpty.Text = Class8.smethod_1(33022, Class8.smethod_2(32092), "", "")
+                        mFolderEmpty.Text = ResourceStrings.FormatString(33022, ResourceStrings.GetString(32092), "", "")
                     Else
-                        mFolderEmpty.Text = Class8.smethod_1(33022, Class8.smethod_2(32006), "", "")
+                        mFolderEmpty.Text = ResourceStrings.FormatString(33022, ResourceStrings.GetString(32006), "", "")
                     End If
                 End If
 
@@ -534,7 +534,7 @@ Partial Class frmMain
                 'deleting a notebook?
                 If tvInfo.SelectedNode.Name Like "T_*" Then
                     ' ask before deleting the notebook
-                    If MsgBox(Class8.smethod_1(33034, StripCount(tvInfo.SelectedNode.Text), "", ""), vbOKCancel) <> vbOK Then Exit Sub
+                    If MsgBox(ResourceStrings.FormatString(33034, StripCount(tvInfo.SelectedNode.Text), "", ""), vbOKCancel) <> vbOK Then Exit Sub
 
                     Dim itemsFound As String
                     ' The notebook node name "T_12" becomes ",12,". The commas on both sides stop

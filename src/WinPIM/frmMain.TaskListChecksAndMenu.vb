@@ -136,7 +136,7 @@ Partial Friend Class frmMain
 		Else
 			toolTip = toolTip & vbNewLine
 		End If
-		toolTip = toolTip & Class8.smethod_2(50074)
+		toolTip = toolTip & ResourceStrings.GetString(50074)
 		
 		gclass0_0.FocusedItem.SubItems.Item(columnIndex).Name = toolTip
 		gclass0_0.FocusedItem.SubItems.Item(columnIndex).Text = displayText

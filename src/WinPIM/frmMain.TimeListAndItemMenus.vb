@@ -258,7 +258,7 @@ Handles lvTime.MouseDown
 
         ' Runs for every mouse button, not only the right one, to refresh the status text with the
         ' item count.
-        SetStatusText(Class8.smethod_1(30131, CStr(lvTime.Items.Count), CStr(lvTime.GetNativeMessageResult), ""))
+        SetStatusText(ResourceStrings.FormatString(30131, CStr(lvTime.Items.Count), CStr(lvTime.GetNativeMessageResult), ""))
     End Sub
 
 #End Region
@@ -313,7 +313,7 @@ Handles lvTime.MouseDown
         ' Any appointment with a Location is refused here with a message instead of being deleted.
         If (Class5.dbappointment_0.GetField(DBAppointment.AppointmentFields.Location) <> "") Then
 
-            MsgBox(Class8.smethod_2(50149), MsgBoxStyle.ApplicationModal + MsgBoxStyle.Exclamation)
+            MsgBox(ResourceStrings.GetString(50149), MsgBoxStyle.ApplicationModal + MsgBoxStyle.Exclamation)
             Exit Sub
         End If
 
@@ -328,7 +328,7 @@ Handles lvTime.MouseDown
         ' AbortRetryIgnore (2) plus OkCancel (1) adds up to 3, the YesNoCancel style, so Yes, No
         ' and Cancel are shown and DefaultButton2 makes No the default. Cancel matches neither
         ' case and deletes nothing.
-        Select Case MsgBox(Class8.smethod_2(30217) & vbNewLine & """" & Class5.smethod_64(CStr(Class5.dbappointment_0.GetField(DBAppointment.AppointmentFields.Subject)), CStr(Class5.dbappointment_0.GetField(DBAppointment.AppointmentFields.Notes))) & """" & vbNewLine & vbNewLine & Class8.smethod_2(30218) & vbNewLine & Class8.smethod_2(30219), MsgBoxStyle.Question + _
+        Select Case MsgBox(ResourceStrings.GetString(30217) & vbNewLine & """" & Class5.smethod_64(CStr(Class5.dbappointment_0.GetField(DBAppointment.AppointmentFields.Subject)), CStr(Class5.dbappointment_0.GetField(DBAppointment.AppointmentFields.Notes))) & """" & vbNewLine & vbNewLine & ResourceStrings.GetString(30218) & vbNewLine & ResourceStrings.GetString(30219), MsgBoxStyle.Question + _
         MsgBoxStyle.DefaultButton2 + MsgBoxStyle.AbortRetryIgnore + MsgBoxStyle.OkCancel)
             Case MsgBoxResult.Yes
                 Class5.calendarModule.SearchAppointments(CStr(appointmentId), 0, "")
@@ -423,7 +423,7 @@ Handles lvTime.MouseDown
 
         ' NewWindow receives key=value pairs joined by &, here a subject and the exported .ics
         ' file to attach.
-        mailArgs = "subject=" + Class8.smethod_2(32052) + ": " + Class5.smethod_64(CStr(Class5.dbappointment_0.GetField(DBAppointment.AppointmentFields.Subject)), CStr(Class5.dbappointment_0.GetField(DBAppointment.AppointmentFields.Notes)))
+        mailArgs = "subject=" + ResourceStrings.GetString(32052) + ": " + Class5.smethod_64(CStr(Class5.dbappointment_0.GetField(DBAppointment.AppointmentFields.Subject)), CStr(Class5.dbappointment_0.GetField(DBAppointment.AppointmentFields.Notes)))
         mailArgs = mailArgs + "&attach=" + filePath
 
 

@@ -12,9 +12,9 @@ Partial Friend Class frmMain
         ' Integer And Boolean is a bitwise And, so the count is shown only when total is nonzero
         ' and not in viewer mode.
         If total And Not Class5.bool_0 Then
-            rootNode.Text = Class8.smethod_2(33028) & " (" & total & ")"
+            rootNode.Text = ResourceStrings.GetString(33028) & " (" & total & ")"
         Else
-            rootNode.Text = Class8.smethod_2(33028)
+            rootNode.Text = ResourceStrings.GetString(33028)
         End If
 
         tagNode = rootNode.FirstNode
@@ -60,10 +60,10 @@ Partial Friend Class frmMain
         tvTreeView.Dock = DockStyle.Fill
         tvTreeView.TreeViewNodeSorter = New WinPIM15.TreeViewSorter
         tvTreeView.Nodes.Clear()
-        Dim node As TreeNode = tvTreeView.Nodes.Add("C_0", Class8.smethod_2(30214), "CONTACT", "CONTACT")
+        Dim node As TreeNode = tvTreeView.Nodes.Add("C_0", ResourceStrings.GetString(30214), "CONTACT", "CONTACT")
         node.Tag = 0
         node.Expand()
-        node = tvTreeView.Nodes.Add("Recent", Class8.smethod_2(50073), "AContactsRecent", "AContactsRecent")
+        node = tvTreeView.Nodes.Add("Recent", ResourceStrings.GetString(50073), "AContactsRecent", "AContactsRecent")
         node.Tag = "Recent"
         node = tvTreeView.Nodes.Item("C_0").Nodes.Add("C_1", "", "CONTACT", "CONTACT")
         node.Tag = CStr(1)
@@ -116,16 +116,16 @@ Partial Friend Class frmMain
     Public Sub UpdateTitle()
         Dim title As String
         If Class5.bool_0 Then
-            title = Class8.smethod_2(22413) & " - "
+            title = ResourceStrings.GetString(22413) & " - "
         ElseIf Class5.IsPortableMode Then
-            title = Class8.smethod_2(20106) & " - "
+            title = ResourceStrings.GetString(20106) & " - "
         End If
-        title = title & Class5.string_4 & IIf(Class5.bool_3, "", "(" & Class8.smethod_2(21119) & ")")
+        title = title & Class5.string_4 & IIf(Class5.bool_3, "", "(" & ResourceStrings.GetString(21119) & ")")
         Select Case Class5.short_116
             Case 7
-                title = title & " - " & Class8.smethod_2(30111)
+                title = title & " - " & ResourceStrings.GetString(30111)
             Case 9
-                title = title & " - " & Class8.smethod_2(30113)
+                title = title & " - " & ResourceStrings.GetString(30113)
         End Select
         Me.Text = title
 
@@ -152,7 +152,7 @@ Partial Friend Class frmMain
         ' code.
         If position <= Len(Class5.NameU) Then Exit Sub
 
-        Dim languageMark As String = Class8.smethod_2(2000)
+        Dim languageMark As String = ResourceStrings.GetString(2000)
         If Asc(Strings.Left(languageMark, 1)) < 0 Then
             If Len(languageMark) > 2 Then
                 Class5.NameU = Mid(languageMark, 3, 1) & Class5.NameU

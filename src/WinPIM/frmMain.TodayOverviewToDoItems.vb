@@ -195,7 +195,7 @@ Partial Friend Class frmMain
         SubAddControls(contactBox)
         font_0 = picCal.Font
 
-        Dim caption As String = Class8.smethod_2(30110) & ": " & Class5.smethod_64(Class5.contactModule.GetRecordField(DBContact.ContactFields.FirstName), Class5.contactModule.GetRecordField(DBContact.ContactFields.LastName))
+        Dim caption As String = ResourceStrings.GetString(30110) & ": " & Class5.smethod_64(Class5.contactModule.GetRecordField(DBContact.ContactFields.FirstName), Class5.contactModule.GetRecordField(DBContact.ContactFields.LastName))
         Dim dueDate As Date
         Dim status As Integer
 
@@ -241,7 +241,7 @@ Partial Friend Class frmMain
         Dim mailBox As New System.Windows.Forms.CheckBox
         SubAddControls(mailBox)
         font_0 = picCal.Font
-        Dim caption As String = Class8.smethod_2(10414) & ": " & Class5.mailModule.GetFieldByCol(DBMail.EMailFields.Sender)
+        Dim caption As String = ResourceStrings.GetString(10414) & ": " & Class5.mailModule.GetFieldByCol(DBMail.EMailFields.Sender)
         Dim dueDate As Date
         Dim status As Integer
         status = Class5.mailModule.GetFieldByCol(DBMail.EMailFields.Status)

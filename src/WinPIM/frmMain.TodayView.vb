@@ -17,7 +17,7 @@ Partial Friend Class frmMain
         SubAddControls(o)
 
         With o
-            .Text = Class8.smethod_2(key)
+            .Text = ResourceStrings.GetString(key)
             If noBackground Then
                 .BackColor = RibbonManager_0.Renderer.ColorTable.ButtonGroupBackground
             End If

@@ -409,10 +409,10 @@ Partial Friend Class frmMain
         ' them instead of adding duplicates.
         If popup_20.Items.Count = 0 Then
             Me.menuItem_94 = New Divelements.SandRibbon.MenuItem()
-            Me.menuItem_94.Text = Class8.smethod_2(10490)
+            Me.menuItem_94.Text = ResourceStrings.GetString(10490)
             AddHandler menuItem_94.Activate, AddressOf Me.menuItem_94_Activate
             Me.menuItem_95 = New Divelements.SandRibbon.MenuItem()
-            Me.menuItem_95.Text = Class8.smethod_2(10491)
+            Me.menuItem_95.Text = ResourceStrings.GetString(10491)
             AddHandler menuItem_95.Activate, AddressOf Me.menuItem_95_Activate
             menu_0 = New Divelements.SandRibbon.Menu()
             menu_0.Items.Add(menuItem_94)
@@ -442,12 +442,12 @@ Partial Friend Class frmMain
         Call ContactInfoEnable(MenuItem_21, 10430, False)
 
         MenuItem_28.Visible = Class5.bool_11 Or Class5.bool_12
-        MenuItem_53.Text = Class8.smethod_1(10488, Class8.smethod_2(30069), "", "")
+        MenuItem_53.Text = ResourceStrings.FormatString(10488, ResourceStrings.GetString(30069), "", "")
         ' Each address entry shows only when that address of the current contact is not empty.
         MenuItem_53.Visible = Not dbcontact_0.IsEmptyAddress(11, False)
-        MenuItem_54.Text = Class8.smethod_1(10488, Class8.smethod_2(30068), "", "")
+        MenuItem_54.Text = ResourceStrings.FormatString(10488, ResourceStrings.GetString(30068), "", "")
         MenuItem_54.Visible = Not dbcontact_0.IsEmptyAddress(23, False)
-        MenuItem_55.Text = Class8.smethod_1(10488, Class8.smethod_2(30103), "", "")
+        MenuItem_55.Text = ResourceStrings.FormatString(10488, ResourceStrings.GetString(30103), "", "")
         MenuItem_55.Visible = Not dbcontact_0.IsEmptyAddress(55, False)
         MenuItem_26.Visible = dbcontact_0.GetField(DBContact.ContactFields.ExtendField3) <> ""
         MenuItem_27.Visible = dbcontact_0.GetField(DBContact.ContactFields.URL1) <> ""

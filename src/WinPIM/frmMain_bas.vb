@@ -226,7 +226,7 @@ Partial Friend Class frmMain
                                         m20 = m20.NextNode
                                     Loop
                                     If Not (m20 Is Nothing) Then
-                                        Call SetStatusText(Class8.smethod_2(50049))
+                                        Call SetStatusText(ResourceStrings.GetString(50049))
                                         Exit Sub
                                     End If
                                     m20 = nodeGCS.Parent
@@ -236,14 +236,14 @@ Partial Friend Class frmMain
                                     m20 = m20.NextNode
                                 Loop
                             End If
-                            Call SetStatusText(Class8.smethod_2(50050))
+                            Call SetStatusText(ResourceStrings.GetString(50050))
                             ' After no further match, the state is cleared so the next Enter
                             ' starts again from the root.
                             treeNode_2 = Nothing
                             short_6 = -1
                             Exit Sub
                         Else
-                            Call SetStatusText(Class8.smethod_2(50049))
+                            Call SetStatusText(ResourceStrings.GetString(50049))
                             If Not treeNode_2 Is Nothing And short_6 >= 0 Then
                                 tvInfo.SelectedNode = treeNode_2
                             End If

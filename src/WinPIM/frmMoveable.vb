@@ -24,14 +24,14 @@ Public Class frmMoveable
         Dim TargetDrive As String
         Dim bolNotTransportable As Boolean = Not Class5.smethod_56(False, 3)
         If bolNotTransportable Then
-            If MsgBox(TextFormatter(Class8.smethod_2(50408), Class8.smethod_2(21339), "", "") & Chr(13) & Chr(10) & Class8.smethod_2(50410), MsgBoxStyle.OkCancel + MsgBoxStyle.Exclamation) = MsgBoxResult.Cancel Then Exit Sub
+            If MsgBox(TextFormatter(ResourceStrings.GetString(50408), ResourceStrings.GetString(21339), "", "") & Chr(13) & Chr(10) & ResourceStrings.GetString(50410), MsgBoxStyle.OkCancel + MsgBoxStyle.Exclamation) = MsgBoxResult.Cancel Then Exit Sub
         End If
-        If Class5.IsPortableMode Then If MsgBox(Class8.smethod_2(50409) & Chr(13) & Chr(10) & Class8.smethod_2(50410), MsgBoxStyle.OkCancel + MsgBoxStyle.Exclamation) = MsgBoxResult.Cancel Then Exit Sub
+        If Class5.IsPortableMode Then If MsgBox(ResourceStrings.GetString(50409) & Chr(13) & Chr(10) & ResourceStrings.GetString(50410), MsgBoxStyle.OkCancel + MsgBoxStyle.Exclamation) = MsgBoxResult.Cancel Then Exit Sub
 
         ' An empty drive list must stop here, because the drive letter below is cut from the
         ' selected text.
         If cboDisc.Items.Count = 0 Then
-            MsgBox(Class8.smethod_2(50405), MsgBoxStyle.Exclamation)
+            MsgBox(ResourceStrings.GetString(50405), MsgBoxStyle.Exclamation)
             Me.Close()
             Exit Sub
         End If
@@ -44,7 +44,7 @@ Public Class frmMoveable
         If Not Class5.smethod_5(TargetDrive) Then
             MkDir(TargetDrive)
         Else
-            If MsgBox(Class8.smethod_2(50406), MsgBoxStyle.OkCancel) = MsgBoxResult.Cancel Then Exit Sub
+            If MsgBox(ResourceStrings.GetString(50406), MsgBoxStyle.OkCancel) = MsgBoxResult.Cancel Then Exit Sub
         End If
 
         TargetDrive = TargetDrive & "\"
@@ -84,7 +84,7 @@ Public Class frmMoveable
         Class5.common_0.SaveSettingEx(TargetDrive & "winpim.ini", "Setting", "Name71", Class5.smethod_1("WinPIM", "Setting", "Name71", ""))
         Class5.common_0.SaveSettingEx(TargetDrive & "winpim.ini", "Register6", "WABName", Class5.smethod_1("WinPIM", "Register6", "WABName", ""))
         Class5.common_0.SaveSettingEx(TargetDrive & "winpim.ini", "Register6", "WABCode", Class5.smethod_1("WinPIM", "Register6", "WABCode", ""))
-        MsgBox(Class8.smethod_2(50407), MsgBoxStyle.Information)
+        MsgBox(ResourceStrings.GetString(50407), MsgBoxStyle.Information)
         Finally
         ' Close from code also arrives as UserClosing, so cmdGo must be enabled first or the close
         ' is cancelled.

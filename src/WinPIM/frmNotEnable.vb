@@ -59,20 +59,20 @@ Partial Public Class frmNotEnable
         lvFunctions.Items.Clear()
         Dim lvi As ListViewItem
         If Not Class5.bOutlookInstalled Then
-            lvi = lvFunctions.Items.Add(Class8.smethod_2(10473))
-            lvi.SubItems.Add(Class8.smethod_2(33706))
+            lvi = lvFunctions.Items.Add(ResourceStrings.GetString(10473))
+            lvi.SubItems.Add(ResourceStrings.GetString(33706))
         End If
         If Not Class5.bWordInstalled Then
-            lvi = lvFunctions.Items.Add(Class8.smethod_2(10465))
-            lvi.SubItems.Add(Class8.smethod_2(33707))
+            lvi = lvFunctions.Items.Add(ResourceStrings.GetString(10465))
+            lvi.SubItems.Add(ResourceStrings.GetString(33707))
         End If
         If Not Class5.bool_11 Then
-            lvi = lvFunctions.Items.Add(Class8.smethod_1(33712, "QQ", "", ""))
-            lvi.SubItems.Add(Class8.smethod_1(33713, "QQ", "", ""))
+            lvi = lvFunctions.Items.Add(ResourceStrings.FormatString(33712, "QQ", "", ""))
+            lvi.SubItems.Add(ResourceStrings.FormatString(33713, "QQ", "", ""))
         End If
         If Class5.gEdition = 0 Then
-            lvi = lvFunctions.Items.Add(Class8.smethod_2(33714))
-            lvi.SubItems.Add(Class8.smethod_2(33715))
+            lvi = lvFunctions.Items.Add(ResourceStrings.GetString(33714))
+            lvi.SubItems.Add(ResourceStrings.GetString(33715))
         End If
     End Sub
 End Class

@@ -76,7 +76,7 @@ Partial Friend Class frmOption
 		Dim sReply As String
 		If Class5.smethod_56(False, 0) = False Then Exit Sub
 		With lvField.FocusedItem
-			If Class5.common_0.InputBoxEx(Class8.smethod_2(21653), sReply, "", .SubItems(1).Text) Then
+			If Class5.common_0.InputBoxEx(ResourceStrings.GetString(21653), sReply, "", .SubItems(1).Text) Then
 				' Subitem 1 holds the user label and may not exist yet, so it is inserted rather
 				' than assigned.
 				If lvField.FocusedItem.SubItems.Count <= 1 Then
@@ -105,7 +105,7 @@ Partial Friend Class frmOption
 		If lvAccount.FocusedItem Is Nothing Then Exit Sub
 		' Confirmation defaults to Cancel (DefaultButton2), so pressing Enter does not delete the
 		' account.
-		If MsgBox(Class8.smethod_1(21120, lvAccount.FocusedItem.Text & " (" & lvAccount.FocusedItem.SubItems(1).Text & ")", "", ""), (MsgBoxStyle.OkCancel + MsgBoxStyle.Exclamation + MsgBoxStyle.DefaultButton2)) <> MsgBoxResult.Ok Then Exit Sub
+		If MsgBox(ResourceStrings.FormatString(21120, lvAccount.FocusedItem.Text & " (" & lvAccount.FocusedItem.SubItems(1).Text & ")", "", ""), (MsgBoxStyle.OkCancel + MsgBoxStyle.Exclamation + MsgBoxStyle.DefaultButton2)) <> MsgBoxResult.Ok Then Exit Sub
 		If lvAccount.Items.Count = 0 Then Exit Sub
 		' Errors are ignored from here on, so a missing folder node in the main tree does not stop
 		' the INI writes below.
@@ -127,7 +127,7 @@ Partial Friend Class frmOption
 
 	Private Sub cmdFile_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdFile.Click
 		Dim Index As Short = cmdFile.GetIndex(sender)
-		OpenFileDialog_0.Filter = Class8.smethod_2(21657)
+		OpenFileDialog_0.Filter = ResourceStrings.GetString(21657)
 		OpenFileDialog_0.FileName = ""
 		If OpenFileDialog_0.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
 			cboFile(Index).Text = OpenFileDialog_0.FileName
@@ -181,7 +181,7 @@ Partial Friend Class frmOption
 			If Class5.smethod_86("MailAccount" & i, "Mail", "") = "" Then Exit Do
 			If Class5.smethod_86("MailAccount" & i, "Deleted", "") = "" Then
 				litem = lvAccount.Items.Add(Class5.smethod_86("MailAccount" & i, "From", ""))
-				If Class5.smethod_86("MailAccount" & i, "Default", "") <> "" Then litem.Text = litem.Text & " " & Class8.smethod_2(30201)
+				If Class5.smethod_86("MailAccount" & i, "Default", "") <> "" Then litem.Text = litem.Text & " " & ResourceStrings.GetString(30201)
 				If litem.SubItems.Count <= 1 Then
 					litem.SubItems.Insert(1, New System.Windows.Forms.ListViewItem.ListViewSubItem(Nothing, Class5.smethod_86("MailAccount" & i, "Mail", "")))
 				Else
@@ -206,7 +206,7 @@ Partial Friend Class frmOption
 			' After the account dialog closes, the row is refreshed from the INI, including the
 			' default suffix.
 			.Text = Class5.smethod_86("MailAccount" & .Tag, "From", "")
-			If Class5.smethod_86("MailAccount" & .Tag, "Default", "") <> "" Then .Text = .Text & " " & Class8.smethod_2(30201)
+			If Class5.smethod_86("MailAccount" & .Tag, "Default", "") <> "" Then .Text = .Text & " " & ResourceStrings.GetString(30201)
 			If lvAccount.FocusedItem.SubItems.Count <= 1 Then
 				lvAccount.FocusedItem.SubItems.Insert(1, New System.Windows.Forms.ListViewItem.ListViewSubItem(Nothing, Class5.smethod_86("MailAccount" & .Tag, "Mail", "")))
 			Else
@@ -218,7 +218,7 @@ Partial Friend Class frmOption
 	Private Sub cmdRestore_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdRestore.Click
 		If Class5.smethod_56(False, 0) = False Then Exit Sub
 		With lvField.FocusedItem
-			If MsgBox(Class8.smethod_1(21654, .SubItems(1).Text, .Text, ""), MsgBoxStyle.YesNo + MsgBoxStyle.Question) <> MsgBoxResult.Yes Then Exit Sub
+			If MsgBox(ResourceStrings.FormatString(21654, .SubItems(1).Text, .Text, ""), MsgBoxStyle.YesNo + MsgBoxStyle.Question) <> MsgBoxResult.Yes Then Exit Sub
 			If lvField.FocusedItem.SubItems.Count > 1 Then
 				' Item Text is the built-in label. Restoring copies it into the user label column.
 				lvField.FocusedItem.SubItems(1).Text = .Text
@@ -232,7 +232,7 @@ Partial Friend Class frmOption
 		Dim litem As System.Windows.Forms.ListViewItem
 		Dim i As Short
 		If Class5.smethod_56(False, 0) = False Then Exit Sub
-		If MsgBox(Class8.smethod_2(21655), MsgBoxStyle.YesNo + MsgBoxStyle.Question) <> MsgBoxResult.Yes Then Exit Sub
+		If MsgBox(ResourceStrings.GetString(21655), MsgBoxStyle.YesNo + MsgBoxStyle.Question) <> MsgBoxResult.Yes Then Exit Sub
 		For i = 0 To lvField.Items.Count - 1
 			litem = lvField.Items.Item(i)
 			If lvField.Items.Item(i).SubItems.Count <= 1 Then

@@ -41,7 +41,7 @@ Partial Friend Class frmOption
         ' missing setting leaves that control at its designer state instead of stopping the form.
         On Error Resume Next
         For Loop_Renamed = 1 To 20
-            Array_Name_Menu(Loop_Renamed - 1) = Class8.smethod_1(30070, CStr(Loop_Renamed), "", "")
+            Array_Name_Menu(Loop_Renamed - 1) = ResourceStrings.FormatString(30070, CStr(Loop_Renamed), "", "")
             Array_Name_Panel(Loop_Renamed - 1) = "CUSTOMFIELD_" & CStr(Loop_Renamed)
         Next
         ' Entries 0 to 6 take fixed numbers. Each number is looked up through FieldDefineName and
@@ -60,28 +60,28 @@ Partial Friend Class frmOption
         Next Loop_Renamed
         ' Entries 20 to 27 are fixed named fields. The loop at the ListView fill runs 0 To 27, so
         ' all three arrays need at least 28 slots.
-        Array_Name_Menu(20) = Class8.smethod_2(30004)
+        Array_Name_Menu(20) = ResourceStrings.GetString(30004)
         Array_Name_Panel(20) = "PAGER"
         Array_Level(20) = 4
-        Array_Name_Menu(21) = Class8.smethod_2(30001)
+        Array_Name_Menu(21) = ResourceStrings.GetString(30001)
         Array_Name_Panel(21) = "HOBBY"
         Array_Level(21) = 1
-        Array_Name_Menu(22) = Class8.smethod_2(30002)
+        Array_Name_Menu(22) = ResourceStrings.GetString(30002)
         Array_Name_Panel(22) = "GOODAT"
         Array_Level(22) = 2
-        Array_Name_Menu(23) = Class8.smethod_2(30003)
+        Array_Name_Menu(23) = ResourceStrings.GetString(30003)
         Array_Name_Panel(23) = "NICKNAME"
         Array_Level(23) = 3
-        Array_Name_Menu(24) = Class8.smethod_2(30027)
+        Array_Name_Menu(24) = ResourceStrings.GetString(30027)
         Array_Name_Panel(24) = "DEPARTMENT"
         Array_Level(24) = 31
-        Array_Name_Menu(25) = Class8.smethod_2(30028)
+        Array_Name_Menu(25) = ResourceStrings.GetString(30028)
         Array_Name_Panel(25) = "OFFICE"
         Array_Level(25) = 32
-        Array_Name_Menu(26) = Class8.smethod_2(30030)
+        Array_Name_Menu(26) = ResourceStrings.GetString(30030)
         Array_Name_Panel(26) = "JOB"
         Array_Level(26) = 34
-        Array_Name_Menu(27) = Class8.smethod_2(30094)
+        Array_Name_Menu(27) = ResourceStrings.GetString(30094)
         Array_Name_Panel(27) = "ICQ"
         Array_Level(27) = 6
 
@@ -105,11 +105,11 @@ Partial Friend Class frmOption
         For Loop_Renamed = 1 To 20
             Select Case Class5.smethod_86("Fields", "Type_" & CStr(Loop_Renamed), CStr(0))
                 Case CStr(0) 'Text
-                    lvField.Items(Loop_Renamed - 1).SubItems.Add(Class8.smethod_2(22670))
+                    lvField.Items(Loop_Renamed - 1).SubItems.Add(ResourceStrings.GetString(22670))
                 Case CStr(1) 'Profile
-                    lvField.Items(Loop_Renamed - 1).SubItems.Add(Class8.smethod_2(22671))
+                    lvField.Items(Loop_Renamed - 1).SubItems.Add(ResourceStrings.GetString(22671))
                 Case CStr(2) 'Modem
-                    lvField.Items(Loop_Renamed - 1).SubItems.Add(Class8.smethod_2(22672))
+                    lvField.Items(Loop_Renamed - 1).SubItems.Add(ResourceStrings.GetString(22672))
             End Select
             lvField.Items(Loop_Renamed - 1).SubItems(2).Tag = Class5.smethod_86("Fields", "Type_" & CStr(Loop_Renamed), CStr(0))
         Next Loop_Renamed
@@ -120,14 +120,14 @@ Partial Friend Class frmOption
         ' The order of these three entries has to match the type codes 0, 1 and 2 stored under
         ' "Fields\Type_n".
         With cboSelection
-            .Items.Add(Class8.smethod_2(22670))
-            .Items.Add(Class8.smethod_2(22671))
-            .Items.Add(Class8.smethod_2(22672))
+            .Items.Add(ResourceStrings.GetString(22670))
+            .Items.Add(ResourceStrings.GetString(22671))
+            .Items.Add(ResourceStrings.GetString(22672))
         End With
         With cboName
-            .Items.Add(Class8.smethod_2(22603))
-            .Items.Add(Class8.smethod_2(22604))
-            .Items.Add(Class8.smethod_2(22605))
+            .Items.Add(ResourceStrings.GetString(22603))
+            .Items.Add(ResourceStrings.GetString(22604))
+            .Items.Add(ResourceStrings.GetString(22605))
             ' The stored string is converted to an index and must be 0 to 2.
             .SelectedIndex = Class5.smethod_86("Setting", "NameAs", CStr(0))
         End With
@@ -140,19 +140,19 @@ Partial Friend Class frmOption
         tvType.ImageList = frmMain.ImageList1
 
         'Add Nodes
-        tvType.Nodes.Add("T_0", Class8.smethod_2(21675), "EMPTY", "EMPTY")
+        tvType.Nodes.Add("T_0", ResourceStrings.GetString(21675), "EMPTY", "EMPTY")
         ' T_0 and T_16 get no Tag; only T_1 and onward carry a PT_ setting.
-        tvType.Nodes.Add("T_16", Class8.smethod_2(21620), "EMPTY", "EMPTY")
-        With tvType.Nodes.Add("T_1", Class8.smethod_2(21252))
+        tvType.Nodes.Add("T_16", ResourceStrings.GetString(21620), "EMPTY", "EMPTY")
+        With tvType.Nodes.Add("T_1", ResourceStrings.GetString(21252))
             .Tag = Class5.smethod_86("Calendar", "PT_1", "")
         End With
-        With tvType.Nodes.Add("T_2", Class8.smethod_2(21253))
+        With tvType.Nodes.Add("T_2", ResourceStrings.GetString(21253))
             .Tag = Class5.smethod_86("Calendar", "PT_2", "")
         End With
         For Loop_Renamed = 3 To 11
             ' Nodes T_3 to T_11 default to the resource text plus n - 2, e.g. T_3 gives "... 1"
             ' and T_11 gives "... 9". Each node's Tag holds its PT_n setting.
-            tvType.Nodes.Add("T_" & Loop_Renamed, Class5.smethod_86("Calendar", "NT_" & Loop_Renamed, Class8.smethod_2(21254) & " " & Loop_Renamed - 2), "EMPTY", "EMPTY").Tag = Class5.smethod_86("Calendar", "PT_" & Loop_Renamed, "")
+            tvType.Nodes.Add("T_" & Loop_Renamed, Class5.smethod_86("Calendar", "NT_" & Loop_Renamed, ResourceStrings.GetString(21254) & " " & Loop_Renamed - 2), "EMPTY", "EMPTY").Tag = Class5.smethod_86("Calendar", "PT_" & Loop_Renamed, "")
         Next Loop_Renamed
         cboStyle.Items.Add("")
         For Loop_Renamed = 1 To 12
@@ -165,16 +165,16 @@ Partial Friend Class frmOption
         ' their PU_ setting.
         For Loop_Renamed = 0 To UBound(vUserList)
             If vUserList(Loop_Renamed) <> Class5.string_4 Then
-                tvType.Nodes.Add("U_" & vUserList(Loop_Renamed), Class8.smethod_1(21694, vUserList(Loop_Renamed), "", ""), "EMPTY", "EMPTY").Tag = Class5.smethod_86("Calendar", "PU_" & vUserList(Loop_Renamed), "")
+                tvType.Nodes.Add("U_" & vUserList(Loop_Renamed), ResourceStrings.FormatString(21694, vUserList(Loop_Renamed), "", ""), "EMPTY", "EMPTY").Tag = Class5.smethod_86("Calendar", "PU_" & vUserList(Loop_Renamed), "")
             End If
         Next Loop_Renamed
         ' This runs after the user nodes are added so that they are styled too.
         Call ShowTypeColors()
         tvType.SelectedNode = tvType.Nodes(0)
         If Class5.smethod_56(True, 0) = False Then
-            Frame3.Text = Frame3.Text & Class8.smethod_2(60020)
+            Frame3.Text = Frame3.Text & ResourceStrings.GetString(60020)
             ' The task frame gets the same read-only suffix on its own caption.
-            Frame6.Text = Frame6.Text & Class8.smethod_2(60020)
+            Frame6.Text = Frame6.Text & ResourceStrings.GetString(60020)
             colorCalendarFore.Enabled = False
             colorCalendarBack.Enabled = False
             colorTaskFore.Enabled = False
@@ -185,9 +185,9 @@ Partial Friend Class frmOption
         chkCalTips.CheckState = CShort(Class5.smethod_86("Calendar", "Tips", CStr(1)))
 
         With cboLunar
-            .Items.Add(Class8.smethod_2(21663))
-            .Items.Add(Class8.smethod_2(21664))
-            .Items.Add(Class8.smethod_2(21665))
+            .Items.Add(ResourceStrings.GetString(21663))
+            .Items.Add(ResourceStrings.GetString(21664))
+            .Items.Add(ResourceStrings.GetString(21665))
             .SelectedIndex = Class5.short_5
         End With
         ' Item n of lvWeek is checked against day index n - 1 in g_Workday. short_4 is 1-based,
@@ -211,22 +211,22 @@ Partial Friend Class frmOption
         ' shows instead of failing.
         cboScale.Text = Class5.smethod_86("Calendar", "TimeScale", CStr(30))
         With cboPreview
-            .Items.Add(Class8.smethod_2(21688))
-            .Items.Add(Class8.smethod_2(21689))
-            .Items.Add(Class8.smethod_2(22660))
-            .Items.Add(Class8.smethod_2(21690))
+            .Items.Add(ResourceStrings.GetString(21688))
+            .Items.Add(ResourceStrings.GetString(21689))
+            .Items.Add(ResourceStrings.GetString(22660))
+            .Items.Add(ResourceStrings.GetString(21690))
             .SelectedIndex = Class5.smethod_86("Memo", "Preview", CStr(2))
         End With
 
-        tvTask.Nodes.Add("T_" & CStr(1), Class8.smethod_2(33020))
-        tvTask.Nodes.Add("T_" & CStr(2), Class8.smethod_2(33018))
+        tvTask.Nodes.Add("T_" & CStr(1), ResourceStrings.GetString(33020))
+        tvTask.Nodes.Add("T_" & CStr(2), ResourceStrings.GetString(33018))
         For Loop_Renamed = 3 To 11
-            tvTask.Nodes.Add("T_" & Loop_Renamed, Class5.smethod_86("Task", "NT_" & Loop_Renamed, Class8.smethod_2(21254) & " " & Loop_Renamed - 2))
+            tvTask.Nodes.Add("T_" & Loop_Renamed, Class5.smethod_86("Task", "NT_" & Loop_Renamed, ResourceStrings.GetString(21254) & " " & Loop_Renamed - 2))
         Next
         vUserList = Class5.GetUserList(True, False)
         For Loop_Renamed = 0 To UBound(vUserList)
             If vUserList(Loop_Renamed) <> Class5.string_4 Then
-                tvTask.Nodes.Add("U_" & vUserList(Loop_Renamed), Class8.smethod_1(21694, vUserList(Loop_Renamed), "", ""))
+                tvTask.Nodes.Add("U_" & vUserList(Loop_Renamed), ResourceStrings.FormatString(21694, vUserList(Loop_Renamed), "", ""))
             End If
         Next Loop_Renamed
         Call ShowTaskColors()
@@ -264,9 +264,9 @@ Partial Friend Class frmOption
         ' The key name is read exactly as spelled, so saving must use the same spelling.
         txtInternal.Text = Class5.smethod_86("Mail", "CheckMailInernal", CStr(30))
         With cboReceipt
-            .Items.Add(Class8.smethod_2(22633))
-            .Items.Add(Class8.smethod_2(22634))
-            .Items.Add(Class8.smethod_2(22635))
+            .Items.Add(ResourceStrings.GetString(22633))
+            .Items.Add(ResourceStrings.GetString(22634))
+            .Items.Add(ResourceStrings.GetString(22635))
             .SelectedIndex = Class5.smethod_86("Mail", "MailReceipt", CStr(1))
         End With
         chkNotice.CheckState = IIf(Class5.smethod_86("Setting", "Notice", True), 1, 0)
@@ -305,16 +305,16 @@ Partial Friend Class frmOption
             PanelProgram.Top = cboModem.Top
         End If
 
-        cboFile(2).Items.Add(Class8.smethod_2(21656))
+        cboFile(2).Items.Add(ResourceStrings.GetString(21656))
         ' Text is set before the items are added, so a stored program path that is not in the list
         ' still shows.
-        cboFile(1).Text = Class5.smethod_86("Program", "EMail", Class8.smethod_2(2000))
-        cboFile(1).Items.Add(Class8.smethod_2(2000))
-        cboFile(1).Items.Add(Class8.smethod_2(21656))
-        cboFile(2).Text = Class5.smethod_86("Program", "Browser", Class8.smethod_2(21656))
+        cboFile(1).Text = Class5.smethod_86("Program", "EMail", ResourceStrings.GetString(2000))
+        cboFile(1).Items.Add(ResourceStrings.GetString(2000))
+        cboFile(1).Items.Add(ResourceStrings.GetString(21656))
+        cboFile(2).Text = Class5.smethod_86("Program", "Browser", ResourceStrings.GetString(21656))
         If Class5.bool_9 Or Class5.bool_12 Then
             If Class5.CanCreateObject("FaxComEx.FaxDocument") Then
-                cboFax.Items.Add(Class8.smethod_2(22614))
+                cboFax.Items.Add(ResourceStrings.GetString(22614))
             End If
             If Class5.CanCreateObject("WinFax.SDKSend") Then
                 cboFax.Items.Add("Symantec WinFax")
@@ -361,26 +361,26 @@ Partial Friend Class frmOption
         End If
         With lstAssocations
             .Columns(0).AutoResize(System.Windows.Forms.ColumnHeaderAutoResizeStyle.HeaderSize)
-            .Items.Add(".VCF (" & Class8.smethod_2(30110) & ")")
+            .Items.Add(".VCF (" & ResourceStrings.GetString(30110) & ")")
 
             ' &H80000000 is HKEY_CLASSES_ROOT. The box is checked only on an exact, case-sensitive
             ' match of the class name.
             If Class5.RegQueryString(&H80000000, ".VCF", "", strName) Then
                 If strName = "WinPIM.File.vcf" Then .Items(0).Checked = True
             End If
-            .Items.Add(".ICS (" & Class8.smethod_2(30111) & ")")
+            .Items.Add(".ICS (" & ResourceStrings.GetString(30111) & ")")
 
             If Class5.RegQueryString(&H80000000, ".ICS", "", strName) Then
                 If strName = "WinPIM.File.ics" Then .Items(1).Checked = True
             End If
-            .Items.Add(".EML (" & Class8.smethod_2(10414) & ")")
+            .Items.Add(".EML (" & ResourceStrings.GetString(10414) & ")")
 
             If Class5.RegQueryString(&H80000000, ".EML", "", strName) Then
                 If strName = "WinPIM.File.eml" Then .Items(2).Checked = True
             End If
         End With
         chkDefaultMail.CheckState = IIf(bdefaultMail, 1, 0)
-        chkDefaultUser.Text = Class8.smethod_1(22639, Class5.string_4, "", "")
+        chkDefaultUser.Text = ResourceStrings.FormatString(22639, Class5.string_4, "", "")
         '----Receive for User default setting checked
         If chkDefaultMail.CheckState Then
             If LCase(Class5.smethod_1("WinPIM", "Setting", "MailFolder", "")) = LCase(Class5.string_2) Then
@@ -397,13 +397,13 @@ Partial Friend Class frmOption
             ' disabled, and the frame caption gets a note.
             lstAssocations.Enabled = False
             chkDefaultMail.Enabled = False
-            FraFiles.Text = FraFiles.Text & " (" & Class8.smethod_2(22658) & ")"
+            FraFiles.Text = FraFiles.Text & " (" & ResourceStrings.GetString(22658) & ")"
         End If
 
         'Locale
         Class5.dbnote_0.LoadInfo(Class5.dbnote_0.GetInfo("WinPIMInfo", "Code", ""), cboCountry)
         ' This entry is appended after the loaded list, so it is always last.
-        cboCountry.Items.Add(Class8.smethod_2(21693))
+        cboCountry.Items.Add(ResourceStrings.GetString(21693))
         cboCountry.Text = Class5.smethod_86("Setting", "Country", Globalization.RegionInfo.CurrentRegion.DisplayName)
         Sound_Check.CheckState = IIf(Class5.smethod_86("Setting", "Sound", True), 1, 0)
         chkBackUp.CheckState = IIf(Class5.smethod_86("Setting", "BackUp", True), 1, 0)
@@ -412,21 +412,21 @@ Partial Friend Class frmOption
         chkTray.CheckState = CShort(Class5.smethod_86("Setting", "ToTray", CStr(0)))
         chkPrivate.CheckState = CShort(Class5.smethod_86("Setting", "Private", CStr(0)))
         txtFontName(2).Text = Class5.smethod_86("Setting", "FontName", Me.Font.Name)
-        txtFontSize(2).Text = Class5.smethod_86("Setting", "FontSize", Class8.smethod_2(1001))
+        txtFontSize(2).Text = Class5.smethod_86("Setting", "FontSize", ResourceStrings.GetString(1001))
         With cboViewMode
-            .Items.Add(Class8.smethod_2(30110))
-            .Items.Add(Class8.smethod_2(30229))
-            .Items.Add(Class8.smethod_2(30111))
-            .Items.Add(Class8.smethod_2(30113))
-            .Items.Add(Class8.smethod_2(30117))
-            .Items.Add(Class8.smethod_2(10414))
+            .Items.Add(ResourceStrings.GetString(30110))
+            .Items.Add(ResourceStrings.GetString(30229))
+            .Items.Add(ResourceStrings.GetString(30111))
+            .Items.Add(ResourceStrings.GetString(30113))
+            .Items.Add(ResourceStrings.GetString(30117))
+            .Items.Add(ResourceStrings.GetString(10414))
             ' Setting\DefaultView has to be in the range 0 to 5 to match the six entries above.
             .SelectedIndex = CShort(Class5.smethod_86("Setting", "DefaultView", CStr(0)))
         End With
         With cboAttach
-            .Items.Add(Class8.smethod_2(50043))
-            .Items.Add(Class8.smethod_2(50044))
-            .Items.Add(Class8.smethod_2(50045))
+            .Items.Add(ResourceStrings.GetString(50043))
+            .Items.Add(ResourceStrings.GetString(50044))
+            .Items.Add(ResourceStrings.GetString(50045))
             .SelectedIndex = CShort(Class5.smethod_86("Setting", "Documents", CStr(0)))
         End With
         txtTips.Text = Class5.smethod_86("Setting", "TipsTime", CStr(10))
@@ -436,9 +436,9 @@ Partial Friend Class frmOption
         chkClose.CheckState = CShort(Class5.smethod_86("Setting", "Close2Min", CStr(0)))
         chkZodiac.CheckState = CShort(Class5.smethod_86("Setting", "Zodiac", CStr(0)))
         With cboAutoScale
-            .Items.Add(Class8.smethod_2(22648))
-            .Items.Add(Class8.smethod_2(22646))
-            .Items.Add(Class8.smethod_2(22647))
+            .Items.Add(ResourceStrings.GetString(22648))
+            .Items.Add(ResourceStrings.GetString(22646))
+            .Items.Add(ResourceStrings.GetString(22647))
             .SelectedIndex = CShort(Class5.smethod_86("Setting", "AutoScale", CStr(2)))
         End With
 

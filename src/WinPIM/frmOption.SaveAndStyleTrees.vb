@@ -158,12 +158,12 @@ Partial Friend Class frmOption
         SaveSetting("Program", "EMail", cboFile.Item(1).Text)
         ' When the browser box shows the VR(21656) entry, an empty string is stored instead of
         ' that text.
-        SaveSetting("Program", "Browser", IIf(cboFile.Item(2).Text = Class8.smethod_2(21656), "", cboFile.Item(2).Text))
+        SaveSetting("Program", "Browser", IIf(cboFile.Item(2).Text = ResourceStrings.GetString(21656), "", cboFile.Item(2).Text))
         SaveSetting("Program", "FaxProgram", cboFax.Text)
         ' Registry and file-type registration run only while lstAssocations is enabled. The
         ' preferences above are already saved by the time this block starts.
         If lstAssocations.Enabled Then
-            AssociateExt(".wpx", "WinPIM", Class8.smethod_2(30505), "datafile.ico")
+            AssociateExt(".wpx", "WinPIM", ResourceStrings.GetString(30505), "datafile.ico")
             AssociateExt(".WP7", "WinPIM2", "WinPIM License", "licence.ico")
 
             Dim localmachine As Microsoft.Win32.RegistryKey = Registry.LocalMachine
@@ -293,7 +293,7 @@ Partial Friend Class frmOption
             End If
             ' The open command quotes the executable path so paths with spaces work. %1 passes the
             ' opened item.
-            newkey.SetValue("", Class8.smethod_2(2000))
+            newkey.SetValue("", ResourceStrings.GetString(2000))
             subKey = newkey.CreateSubKey("shell")
             subKey = NextKey(subKey, subKey, "open")
             subKey = NextKey(subKey, subKey, "command")

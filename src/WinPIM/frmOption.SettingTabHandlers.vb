@@ -25,9 +25,9 @@ errosr:
         ' shows 500 MB.
         lblSizeLimit.Visible = cboAttach.SelectedIndex < 2
         If cboAttach.SelectedIndex = 1 Then
-            lblSizeLimit.Text = Class8.smethod_1(22649, "500 MB", "", "")
+            lblSizeLimit.Text = ResourceStrings.FormatString(22649, "500 MB", "", "")
         Else
-            lblSizeLimit.Text = Class8.smethod_1(22649, "50 MB", "", "")
+            lblSizeLimit.Text = ResourceStrings.FormatString(22649, "50 MB", "", "")
         End If
     End Sub
     Private Function IsAdmin() As Boolean

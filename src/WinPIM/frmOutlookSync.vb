@@ -86,10 +86,10 @@ Friend Class frmOutlookSync
 
         With lstItem
             .Columns(0).AutoResize(ColumnHeaderAutoResizeStyle.HeaderSize)
-            .Items.Add(WinPIM.Class8.smethod_2(30110))
-            .Items.Add(WinPIM.Class8.smethod_2(30111))
-            .Items.Add(WinPIM.Class8.smethod_2(30115))
-            .Items.Add(WinPIM.Class8.smethod_2(30117) & WinPIM.Class8.smethod_2(45033))
+            .Items.Add(WinPIM.ResourceStrings.GetString(30110))
+            .Items.Add(WinPIM.ResourceStrings.GetString(30111))
+            .Items.Add(WinPIM.ResourceStrings.GetString(30115))
+            .Items.Add(WinPIM.ResourceStrings.GetString(30117) & WinPIM.ResourceStrings.GetString(45033))
             ' 255 as the default means all four entries start checked.
             item = CInt(Val(WinPIM.Class5.smethod_86("SyncOutlook", "SyncItem", 255)))
             For i = 0 To 3
@@ -106,8 +106,8 @@ Friend Class frmOutlookSync
                 optCyveRo2Outlook.Checked = True
         End Select
 
-        cboSync.Items.Add(WinPIM.Class8.smethod_2(50503))
-        cboSync.Items.Add(WinPIM.Class8.smethod_2(50504))
+        cboSync.Items.Add(WinPIM.ResourceStrings.GetString(50503))
+        cboSync.Items.Add(WinPIM.ResourceStrings.GetString(50504))
         cboSync.SelectedIndex = CInt(Val(WinPIM.Class5.smethod_86("SyncOutlook", "Sync_Auto", 0)))
     End Sub
 

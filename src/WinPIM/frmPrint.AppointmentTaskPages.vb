@@ -366,24 +366,24 @@ Partial Friend Class frmPrint
 					If Class5.bool_14 Then
 						Select Case col
 							Case 1
-								str = Class8.smethod_2(20300)
+								str = ResourceStrings.GetString(20300)
 							Case 2
-								str = Class8.smethod_2(30333)
+								str = ResourceStrings.GetString(30333)
 						End Select
 					Else
-						str = Class8.smethod_2(30333)
+						str = ResourceStrings.GetString(30333)
 					End If
 				Else
-					str = Class8.smethod_2(30114)
+					str = ResourceStrings.GetString(30114)
 				End If
 			Else
 				Select Case col
 					Case 1
-						str = Class8.smethod_2(21905)
+						str = ResourceStrings.GetString(21905)
 					Case 2
-						str = Class8.smethod_2(21906)
+						str = ResourceStrings.GetString(21906)
 					Case 3
-						str = Class8.smethod_2(30115)
+						str = ResourceStrings.GetString(30115)
 				End Select
 			End If
 			' Headers of zero-width columns are not drawn.

@@ -121,10 +121,10 @@ Namespace WinPIM
                 End If
                 ' Print a page label on this page.
                 If chkPage.CheckState Then
-                    sizf = printArgs.Graphics.MeasureString(Class8.smethod_1(20817, CStr(pageNumber), "", ""), font_0)
+                    sizf = printArgs.Graphics.MeasureString(ResourceStrings.FormatString(20817, CStr(pageNumber), "", ""), font_0)
                     n = sizf.Width
                     ' Centres the label across the printable width, int_8 above the bottom margin.
-                    ppGraphics.DrawString(Class8.smethod_1(20817, CStr(pageNumber), "", ""), font_0, Brushes.Black, int_13 / 2 - n / 2 + int_6, int_11 - int_5 - int_8)
+                    ppGraphics.DrawString(ResourceStrings.FormatString(20817, CStr(pageNumber), "", ""), font_0, Brushes.Black, int_13 / 2 - n / 2 + int_6, int_11 - int_5 - int_8)
                 End If
                 ' Column headers (bold)
                 font_0 = Compatibility.VB6.Support.FontChangeBold(font_0, True)

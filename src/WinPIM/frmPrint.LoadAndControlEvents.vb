@@ -150,7 +150,7 @@ Partial Friend Class frmPrint
         Next fieldIndex
         Return True
 ExitFunction:
-        MsgBox(Class8.smethod_2(50135), 48)
+        MsgBox(ResourceStrings.GetString(50135), 48)
         Return False
     End Function
 
@@ -189,7 +189,7 @@ ExitFunction:
 
     Private Function method_24() As Boolean
         If cboPrinter.Text = "" Then
-            MsgBox(Class8.smethod_2(30137), 48)
+            MsgBox(ResourceStrings.GetString(30137), 48)
             Return False
         End If
         Return True
@@ -207,7 +207,7 @@ ExitFunction:
 						' blank, and "Numeric" one that is checked by ValidNumberTextBox. The
 						' first failing box gets focus, and the function returns False.
 						If .Tag Like "*Empty*" And Not .Locked AndAlso .Text = "" Then
-                            MsgBox(Class8.smethod_2(20820), 64)
+                            MsgBox(ResourceStrings.GetString(20820), 64)
                             .Focus()
                             Exit Function
 
@@ -299,22 +299,22 @@ lab_preview:
         Select Case short_118
             Case 4, 5, 6
                 lstStyle.Height = 90
-                tsTabStrip.TabPages.Item(0).Text = Class8.smethod_2(30111)
-                lblRecentBook.Text = Class8.smethod_2(30111)
+                tsTabStrip.TabPages.Item(0).Text = ResourceStrings.GetString(30111)
+                lblRecentBook.Text = ResourceStrings.GetString(30111)
                 With Me.lstStyle
-                    .Items.Add(Class8.smethod_2(10047))
-                    .Items.Add(Class8.smethod_2(20861))
-                    .Items.Add(Class8.smethod_2(20862))
-                    .Items.Add(Class8.smethod_2(20847))
+                    .Items.Add(ResourceStrings.GetString(10047))
+                    .Items.Add(ResourceStrings.GetString(20861))
+                    .Items.Add(ResourceStrings.GetString(20862))
+                    .Items.Add(ResourceStrings.GetString(20847))
                 End With
-                Me.Label1.Item(5).Text = Class8.smethod_2(20823)
+                Me.Label1.Item(5).Text = ResourceStrings.GetString(20823)
                 txtRow.Text = 1
                 txtCol.Text = 1
-                chkPage.Text = Class8.smethod_2(20824)
+                chkPage.Text = ResourceStrings.GetString(20824)
                 chkPage.CheckState = System.Windows.Forms.CheckState.Checked
                 chkGrid.Visible = False
-                chkIndex.Text = Class8.smethod_2(20843)
-                chkEmpty.Text = Class8.smethod_2(20841)
+                chkIndex.Text = ResourceStrings.GetString(20843)
+                chkEmpty.Text = ResourceStrings.GetString(20841)
                 chkIndex.CheckState = System.Windows.Forms.CheckState.Unchecked
                 chkEmpty.CheckState = System.Windows.Forms.CheckState.Checked
                 chkEmpty.Visible = False
@@ -343,23 +343,23 @@ lab_preview:
             Case 8, 9, 10, 11
                 chkSubject.Visible = True
                 lstStyle.Height = 90
-                tsTabStrip.TabPages.Item(0).Text = Class8.smethod_2(30113)
-                lblRecentBook.Text = Class8.smethod_2(30113)
+                tsTabStrip.TabPages.Item(0).Text = ResourceStrings.GetString(30113)
+                lblRecentBook.Text = ResourceStrings.GetString(30113)
                 With Me.lstStyle
                     ' And binds tighter than Or, so this reads (Not bool_14) Or (bool_14 And
                     ' short_118 = 8). Without bool_14 all four styles are added; with it only the
                     ' entries matching the current layout are added.
                     If Not bool_14 Or bool_14 And short_118 = 8 Then
-                        .Items.Add(Class8.smethod_2(30114))
+                        .Items.Add(ResourceStrings.GetString(30114))
                     End If
                     If Not bool_14 Or bool_14 And (short_118 = 9 Or short_118 = 11) Then
-                        .Items.Add(Class8.smethod_2(30115))
+                        .Items.Add(ResourceStrings.GetString(30115))
                     End If
                     If Not bool_14 Or bool_14 And short_118 = 10 Then
-                        .Items.Add(Class8.smethod_2(20844))
+                        .Items.Add(ResourceStrings.GetString(20844))
                     End If
                     If Not bool_14 Or bool_14 And (short_118 = 9 Or short_118 = 11) Then
-                        .Items.Add(Class8.smethod_2(20858))
+                        .Items.Add(ResourceStrings.GetString(20858))
                     End If
                     If bool_14 Then
                         .SelectedIndex = 0
@@ -372,16 +372,16 @@ lab_preview:
                         Else
                             .SelectedIndex = short_118 - 8
                         End If
-                        optAll.Text = Class8.smethod_1(20827, VB6.Format(frmMain.DateTime_0, "long date"), "", "")
+                        optAll.Text = ResourceStrings.FormatString(20827, VB6.Format(frmMain.DateTime_0, "long date"), "", "")
                         method_29(20846)
                     End If
                 End With
                 Me.Label1.Item(6).Visible = False
                 txtCol.Visible = False
-                chkIndex.Text = Class8.smethod_2(20843)
+                chkIndex.Text = ResourceStrings.GetString(20843)
                 chkIndex.Visible = True
                 chkIndex.CheckState = System.Windows.Forms.CheckState.Unchecked
-                chkEmpty.Text = Class8.smethod_2(20841)
+                chkEmpty.Text = ResourceStrings.GetString(20841)
                 chkEmpty.CheckState = System.Windows.Forms.CheckState.Checked
                 chkGrid.CheckState = System.Windows.Forms.CheckState.Checked
                 txtRow.Text = "1"
@@ -389,14 +389,14 @@ lab_preview:
             Case 12, 13
                 Dim titleText As String
                 If short_118 = 12 Then
-                    titleText = Class8.smethod_2(30117)
+                    titleText = ResourceStrings.GetString(30117)
                 Else
-                    titleText = Class8.smethod_2(10414)
+                    titleText = ResourceStrings.GetString(10414)
                 End If
                 lblRecentBook.Text = titleText
                 tsTabStrip.TabPages.Item(0).Text = titleText
-                optList.Text = Class8.smethod_2(20863)
-                optPhone.Text = Class8.smethod_2(20864)
+                optList.Text = ResourceStrings.GetString(20863)
+                optPhone.Text = ResourceStrings.GetString(20864)
                 With Me.lstStyle
                     .Items.Add(titleText)
                     .SelectedIndex = 0
@@ -408,7 +408,7 @@ lab_preview:
                 chkEmpty.Visible = False
                 chkGrid.Visible = False
                 gbCopies.Visible = False
-                optSelection.Text = Class8.smethod_1(20865, CStr(method_2().GetNativeMessageResult()), "", "")
+                optSelection.Text = ResourceStrings.FormatString(20865, CStr(method_2().GetNativeMessageResult()), "", "")
                 optSelection.Checked = True
                 chkPage.Visible = False
                 ' The option frame and list and phone choices show only when int_18 is 0.
@@ -419,16 +419,16 @@ lab_preview:
                 cboFont.Visible = False
 
             Case Else
-                tsTabStrip.TabPages.Item(0).Text = Class8.smethod_2(30110)
+                tsTabStrip.TabPages.Item(0).Text = ResourceStrings.GetString(30110)
                 If bool_14 Then
                     lblRecentBook.Text = ""
                 Else
-                    lblRecentBook.Text = Class8.smethod_2(20826) & " " & Class5.smethod_100(frmMain.tvTreeView.SelectedNode.Text)
+                    lblRecentBook.Text = ResourceStrings.GetString(20826) & " " & Class5.smethod_100(frmMain.tvTreeView.SelectedNode.Text)
                 End If
                 With lstStyle
 
-                    .Items.Add(Class8.smethod_2(10039))
-                    .Items.Add(Class8.smethod_2(10041))
+                    .Items.Add(ResourceStrings.GetString(10039))
+                    .Items.Add(ResourceStrings.GetString(10041))
 
                     ' Only two styles are listed here. Setting the index raises
                     ' lstStyle_SelectedIndexChanged, and its method_32 reassigns short_118 from
@@ -537,7 +537,7 @@ lab_preview:
     End Sub
 
     Private Sub method_29(ByVal int_19 As Integer)
-        lblTip.Text = " (" & Class8.smethod_2(int_19) & ")"
+        lblTip.Text = " (" & ResourceStrings.GetString(int_19) & ")"
         lblTip.Left = lblRecentBook.Left + lblRecentBook.Width
         lblTip.Visible = True
     End Sub

@@ -32,7 +32,7 @@ Partial Friend Class frmPrint
     ''' <summary>True, after a message, when the chosen printer cannot print.</summary>
     Private Function IsPrintBlocked() As Boolean
         If PrintDocument_0.PrinterSettings.IsValid Then Return False
-        MsgBox(Class8.smethod_2(30137), MsgBoxStyle.Exclamation)
+        MsgBox(ResourceStrings.GetString(30137), MsgBoxStyle.Exclamation)
         Return True
     End Function
 
@@ -132,7 +132,7 @@ Partial Friend Class frmPrint
         Dim iChart As Integer = int_13 - iNameWidth
         Dim iRows As Integer = Math.Max(1, int_14 \ int_9 - 2)
         ' Title and the span of the chart.
-        e.Graphics.DrawString(Class8.smethod_2(30115) & "  " & Class5.smethod_66(dateTime_0.Date) & " - " & Class5.smethod_66(dateTime_1.Date), font_0, Brushes.Black, int_6, int_4)
+        e.Graphics.DrawString(ResourceStrings.GetString(30115) & "  " & Class5.smethod_66(dateTime_0.Date) & " - " & Class5.smethod_66(dateTime_1.Date), font_0, Brushes.Black, int_6, int_4)
         e.Graphics.DrawLine(Pens.Black, int_6, int_4 + int_9 * 2 - 2, int_6 + int_13, int_4 + int_9 * 2 - 2)
         short_2 = CShort((UBound(struct5_0) + iRows - 1) \ iRows)
         For i = (pageNo - 1) * iRows + 1 To Math.Min(UBound(struct5_0), pageNo * iRows)

@@ -58,7 +58,7 @@ Partial Class frmPrint
         ' written to read stored values. Int truncates the size: "10.5" shows as 10. A non-numeric
         ' stored size makes CDbl throw.
         Me.cboFont.Items.Add(smethod_86("Setting", "PrintFontName" & short_118, Me.Font.Name) & ", " & Int(CDbl(smethod_86("Setting", "PrintFontSiez" & short_118, "11"))))
-        Me.cboFont.Items.Add(Class8.smethod_2(20854))
+        Me.cboFont.Items.Add(ResourceStrings.GetString(20854))
         ' Index 0 always holds the saved value.
         Me.cboFont.SelectedIndex = 0
         Me.toolTip_0.SetToolTip(Me.cboFont, Me.cboFont.Text)
@@ -81,14 +81,14 @@ Partial Class frmPrint
         ' Nothing and the entry starts with ", ". The call also sets the document's paper size.
         Dim strTmp1 As String = method_1(CShort(smethod_86("Setting", "PrintPage" & short_118, "9"))) & ", " 'A4
         If CBool(smethod_86("Setting", "PrintLandscape" & short_118, CStr(defaultLandscape))) Then
-            strTmp1 += Class8.smethod_2(20855) '橫向
+            strTmp1 += ResourceStrings.GetString(20855) '橫向
             Me.PrintDocument_0.DefaultPageSettings.Landscape = True
         Else
-            strTmp1 += Class8.smethod_2(20856) '直向
+            strTmp1 += ResourceStrings.GetString(20856) '直向
             Me.PrintDocument_0.DefaultPageSettings.Landscape = False
         End If
         Me.cboPage.Items.Add(strTmp1)
-        Me.cboPage.Items.Add(Class8.smethod_2(20854))
+        Me.cboPage.Items.Add(ResourceStrings.GetString(20854))
         Me.cboPage.SelectedIndex = 0
         Me.toolTip_0.SetToolTip(Me.cboPage, Me.cboPage.Text)
 

@@ -50,7 +50,7 @@ Friend Class frmProp
         ' Single quotes in the path are doubled to keep the SQL literal intact. Every row whose
         ' ROWID appears in SelSql gets the same photo and company value.
         Class5.dbcontact_0.Execute("update [main] set Photo='" & Replace(sPhoto, "'", "''") & "',CustomField5='" & sCompany & "' where ROWID in (" & SelSql & ")", True)
-        MsgBox(Class8.smethod_2(21414), MsgBoxStyle.Information)
+        MsgBox(ResourceStrings.GetString(21414), MsgBoxStyle.Information)
     End Sub
 
     ''' <summary>The contacts of a folder and of the folders under it, as a select of their
@@ -211,9 +211,9 @@ Friend Class frmProp
         ' blank is 0, then 1 to 3.
         With cboColor '颜色类型
             .Items.Add("")
-            .Items.Add(Class8.smethod_2(10925))
-            .Items.Add(Class8.smethod_2(10926))
-            .Items.Add(Class8.smethod_2(10927))
+            .Items.Add(ResourceStrings.GetString(10925))
+            .Items.Add(ResourceStrings.GetString(10926))
+            .Items.Add(ResourceStrings.GetString(10927))
         End With
 
         If Class5.short_116 <> 11 Then
@@ -406,7 +406,7 @@ Friend Class frmProp
     Private Sub mnuBrowser_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuBrowser.Click
         Dim cd As System.Windows.Forms.OpenFileDialog = New System.Windows.Forms.OpenFileDialog()
         Dim sPath As String
-        cd.Filter = Class8.smethod_2(30203)
+        cd.Filter = ResourceStrings.GetString(30203)
         cd.ShowDialog()
         sPath = cd.FileName
         If sPath = "" Then Exit Sub

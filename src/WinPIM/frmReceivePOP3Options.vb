@@ -14,7 +14,7 @@ Public Class frmReceivePOP3Options
         Class5.common_0.ResourceLoadFormStrings(Me)
 
         ' Caller must set server name and port before showing the form.
-        lblInfo.Text = Class8.smethod_1(32401, m_sPop3ServerName, CStr(m_iPOP3ServerPort), "")
+        lblInfo.Text = ResourceStrings.FormatString(32401, m_sPop3ServerName, CStr(m_iPOP3ServerPort), "")
 
         With cboRecent
             .Items.Add("100")

@@ -46,7 +46,7 @@ Friend Class frmRegist
         WinPIM.Class5.smethod_2("CyveRo", "Register6", "Name71", WinPIM.Class5.NameU)
         WinPIM.Class5.smethod_2("CyveRo", "Register6", "SN11", UCase(WinPIM.Class5.SNU))
 
-        MsgBox(Class8.smethod_2(20908), MsgBoxStyle.Information Or MsgBoxStyle.OKOnly)
+        MsgBox(ResourceStrings.GetString(20908), MsgBoxStyle.Information Or MsgBoxStyle.OKOnly)
         Me.Close()
     End Sub
     Private Sub Command2_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command2.Click

@@ -42,12 +42,12 @@ Friend Class frmRemote
     End Sub
 
     Public Sub DisplaySelected()
-        sInfo.Text = Class8.smethod_1(30131, CStr(lvItems.Items.Count), CStr(lvItems.SelectedItems.Count), "")
+        sInfo.Text = ResourceStrings.FormatString(30131, CStr(lvItems.Items.Count), CStr(lvItems.SelectedItems.Count), "")
     End Sub
 
     Private Sub frmRemote_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         If bData Then
-            If VB.MsgBox(Class8.smethod_2(33108), MsgBoxStyle.Exclamation Or MsgBoxStyle.OkCancel) = MsgBoxResult.Cancel Then e.Cancel = True
+            If VB.MsgBox(ResourceStrings.GetString(33108), MsgBoxStyle.Exclamation Or MsgBoxStyle.OkCancel) = MsgBoxResult.Cancel Then e.Cancel = True
         End If
 
         Dim sColumns As String
@@ -99,7 +99,7 @@ next_account:
         Next i
 
         If iAccount.Items.Count = 0 Then
-            If MsgBox(Class8.smethod_2(32040), MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
+            If MsgBox(ResourceStrings.GetString(32040), MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
                 Class5.dbmail_0.MailAccount(0)
             End If
         Else
@@ -118,12 +118,12 @@ next_account:
         ' Pads to five entries so indexes 0 to 4 are always valid. A saved "1650,2000" leaves the
         ' last three empty, so they fall back to 5000, 2000 and 1440 twips.
         ReDim Preserve vColumns(4)
-        ihdrx = lvItems.Columns.Add("", Class8.smethod_2(32084), CInt(VB6.TwipsToPixelsX(VB.IIf(vColumns(0) <> "", vColumns(0), 1650))))
-        ihdrx = lvItems.Columns.Add("", Class8.smethod_2(33007), CInt(VB6.TwipsToPixelsX(VB.IIf(vColumns(1) <> "", vColumns(1), 2000))))
-        ihdrx = lvItems.Columns.Add("", Class8.smethod_2(33009), CInt(VB6.TwipsToPixelsX(VB.IIf(vColumns(2) <> "", vColumns(2), 5000))))
-        ihdrx = lvItems.Columns.Add("", Class8.smethod_2(33010), CInt(VB6.TwipsToPixelsX(VB.IIf(vColumns(3) <> "", vColumns(3), 2000))))
+        ihdrx = lvItems.Columns.Add("", ResourceStrings.GetString(32084), CInt(VB6.TwipsToPixelsX(VB.IIf(vColumns(0) <> "", vColumns(0), 1650))))
+        ihdrx = lvItems.Columns.Add("", ResourceStrings.GetString(33007), CInt(VB6.TwipsToPixelsX(VB.IIf(vColumns(1) <> "", vColumns(1), 2000))))
+        ihdrx = lvItems.Columns.Add("", ResourceStrings.GetString(33009), CInt(VB6.TwipsToPixelsX(VB.IIf(vColumns(2) <> "", vColumns(2), 5000))))
+        ihdrx = lvItems.Columns.Add("", ResourceStrings.GetString(33010), CInt(VB6.TwipsToPixelsX(VB.IIf(vColumns(3) <> "", vColumns(3), 2000))))
         ihdrx.Tag = "Date"
-        ihdrx = lvItems.Columns.Add("", Class8.smethod_2(32001), CInt(VB6.TwipsToPixelsX(VB.IIf(vColumns(4) <> "", vColumns(4), 1440))))
+        ihdrx = lvItems.Columns.Add("", ResourceStrings.GetString(32001), CInt(VB6.TwipsToPixelsX(VB.IIf(vColumns(4) <> "", vColumns(4), 1440))))
         ihdrx.Tag = "Number"
         ihdrx = Nothing
         lvItems.GridLines = False
@@ -228,7 +228,7 @@ next_account:
     Private Sub iAccount_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles iAccount.SelectedIndexChanged
         If bData Then
             If iOldAccount <> iAccount.SelectedIndex Then
-                If VB.MsgBox(Class8.smethod_2(33108), MsgBoxStyle.Critical Or MsgBoxStyle.Exclamation Or MsgBoxStyle.OkCancel) = MsgBoxResult.Cancel Then
+                If VB.MsgBox(ResourceStrings.GetString(33108), MsgBoxStyle.Critical Or MsgBoxStyle.Exclamation Or MsgBoxStyle.OkCancel) = MsgBoxResult.Cancel Then
                     ' Resetting the selection raises this event again; since bData is still set
                     ' and the index now equals iOldAccount, that nested call exits early and the
                     ' marks are kept.
@@ -248,7 +248,7 @@ next_account:
         Dim machinename As String = Class5.smethod_86("MailAccount" & CStr(iAccountIndex(iAccount.SelectedIndex)), "Mail", "")
 
         If bData Then
-            If VB.MsgBox(Class8.smethod_2(33108), MsgBoxStyle.Critical Or MsgBoxStyle.Exclamation Or MsgBoxStyle.OkCancel) = MsgBoxResult.Cancel Then
+            If VB.MsgBox(ResourceStrings.GetString(33108), MsgBoxStyle.Critical Or MsgBoxStyle.Exclamation Or MsgBoxStyle.OkCancel) = MsgBoxResult.Cancel Then
                 Exit Sub
             End If
         End If
@@ -264,7 +264,7 @@ next_account:
     Private Sub iNew_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles iNew.Click
         If iAccount.Text = "" Then Exit Sub
         If bData Then
-            If VB.MsgBox(Class8.smethod_2(33108), MsgBoxStyle.Critical Or MsgBoxStyle.Exclamation Or MsgBoxStyle.OkCancel) = MsgBoxResult.Cancel Then
+            If VB.MsgBox(ResourceStrings.GetString(33108), MsgBoxStyle.Critical Or MsgBoxStyle.Exclamation Or MsgBoxStyle.OkCancel) = MsgBoxResult.Cancel Then
                 Exit Sub
             End If
         End If

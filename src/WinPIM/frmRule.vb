@@ -90,7 +90,7 @@ Friend Class frmRule
 		
 		If lvRule.Items.Count = 0 Then Exit Sub
 		
-		If MsgBox(Class8.smethod_2(21909), MsgBoxStyle.OkCancel) <> MsgBoxResult.Ok Then Exit Sub
+		If MsgBox(ResourceStrings.GetString(21909), MsgBoxStyle.OkCancel) <> MsgBoxResult.Ok Then Exit Sub
 		
 		
 		Class5.smethod_113(lvRule.FocusedItem.Name, index)
@@ -135,7 +135,7 @@ Friend Class frmRule
 		Dim active As Boolean
 		
 		If Trim(txtName.Text) = "" Then
-			MsgBox(Class8.smethod_2(20820), MsgBoxStyle.Exclamation)
+			MsgBox(ResourceStrings.GetString(20820), MsgBoxStyle.Exclamation)
 			txtName.Focus()
 			SaveRule = False
 			Exit Function
@@ -149,7 +149,7 @@ Friend Class frmRule
 		Next I
 		
 		If active = False Then
-			MsgBox(Class8.smethod_2(33209), MsgBoxStyle.Exclamation)
+			MsgBox(ResourceStrings.GetString(33209), MsgBoxStyle.Exclamation)
 			lvCondition.Focus()
 			SaveRule = False
 			Exit Function
@@ -164,7 +164,7 @@ Friend Class frmRule
 		Next I
 		
 		If active = False Then
-			MsgBox(Class8.smethod_2(33210), MsgBoxStyle.Exclamation)
+			MsgBox(ResourceStrings.GetString(33210), MsgBoxStyle.Exclamation)
 			lvAction.Focus()
 			SaveRule = False
 			Exit Function
@@ -208,7 +208,7 @@ Friend Class frmRule
 		' Save is enabled only in an edit state, so this asks about unsaved edits. Cancel keeps
 		' the form open, Yes keeps it open if validation fails, and No discards.
 		If cmdSave.Enabled Then
-			Select Case MsgBox(Class8.smethod_2(30404), MsgBoxStyle.YesNoCancel)
+			Select Case MsgBox(ResourceStrings.GetString(30404), MsgBoxStyle.YesNoCancel)
 				Case MsgBoxResult.Cancel
 					eventArgs.Cancel = True
 				Case MsgBoxResult.Yes
@@ -295,12 +295,12 @@ Friend Class frmRule
 		
 		With lvCondition
 			.Items.Clear()
-			.Items.Add(Class8.smethod_1(33201, Class8.smethod_2(33007), "...", ""))
-			.Items.Add(Class8.smethod_1(33201, Class8.smethod_2(21921), "...", ""))
-			.Items.Add(Class8.smethod_1(33201, Class8.smethod_2(33008), "...", ""))
-			.Items.Add(Class8.smethod_1(33201, Class8.smethod_2(33012), "...", ""))
-			.Items.Add(Class8.smethod_1(33202, "...", "", ""))
-			.Items.Add(Class8.smethod_2(33203))
+			.Items.Add(ResourceStrings.FormatString(33201, ResourceStrings.GetString(33007), "...", ""))
+			.Items.Add(ResourceStrings.FormatString(33201, ResourceStrings.GetString(21921), "...", ""))
+			.Items.Add(ResourceStrings.FormatString(33201, ResourceStrings.GetString(33008), "...", ""))
+			.Items.Add(ResourceStrings.FormatString(33201, ResourceStrings.GetString(33012), "...", ""))
+			.Items.Add(ResourceStrings.FormatString(33202, "...", "", ""))
+			.Items.Add(ResourceStrings.GetString(33203))
 			
 			' SubItems(1).Tag keeps the caption template with "..." so a value can be substituted
 			' again later. SubItems(2).Tag keeps the code that SaveRule writes. Only the first
@@ -324,9 +324,9 @@ Friend Class frmRule
 		
 		With lvAction
 			.Items.Clear()
-			.Items.Add(Class8.smethod_1(33204, "...", "", ""))
-			.Items.Add(Class8.smethod_1(33205, "...", "", ""))
-			.Items.Add(Class8.smethod_1(33206, "...", "", ""))
+			.Items.Add(ResourceStrings.FormatString(33204, "...", "", ""))
+			.Items.Add(ResourceStrings.FormatString(33205, "...", "", ""))
+			.Items.Add(ResourceStrings.FormatString(33206, "...", "", ""))
 			For I = 0 To .Items.Count - 1
 				.Items(I).Name = item(I)
 				.Items(I).SubItems.Add("...")

@@ -134,9 +134,9 @@ Partial Friend Class frmSendReceive
 		bCancelSendReceive = False
 		If bReceive Then
 			If bUpdate = True Then
-				Me.Text = Class8.smethod_2(32008)
+				Me.Text = ResourceStrings.GetString(32008)
 			Else
-				Me.Text = Class8.smethod_2(32056)
+				Me.Text = ResourceStrings.GetString(32056)
 			End If
 		End If
 
@@ -161,11 +161,11 @@ Partial Friend Class frmSendReceive
 						Dim aFolders() As String = Split(GetSetting("MailAccount" & j, "ShowFolders", ""), vbTab)
 						For i As Integer = 0 To UBound(aFolders)
 							If GetSetting("MailAccount" & j, "Sync" & aFolders(i), 1) > 0 Then
-								AddAccountRow(LCase(GetSetting("MailAccount" & j, "Mail", "")) & "," & aFolders(i), Class8.smethod_2(32058) & " " & GetSetting("MailAccount" & j, "From", "") & "/" & aFolders(i), CStr(j), 0)
+								AddAccountRow(LCase(GetSetting("MailAccount" & j, "Mail", "")) & "," & aFolders(i), ResourceStrings.GetString(32058) & " " & GetSetting("MailAccount" & j, "From", "") & "/" & aFolders(i), CStr(j), 0)
 							End If
 						Next
 					Else
-						AddAccountRow(LCase(GetSetting("MailAccount" & j, "Mail", "")), Class8.smethod_2(32058) & " " & GetSetting("MailAccount" & j, "From", ""), CStr(j), 0)
+						AddAccountRow(LCase(GetSetting("MailAccount" & j, "Mail", "")), ResourceStrings.GetString(32058) & " " & GetSetting("MailAccount" & j, "From", ""), CStr(j), 0)
 					End If
 				End If
 
@@ -174,7 +174,7 @@ Partial Friend Class frmSendReceive
 					Dim iMailSize As Integer = 0
 					Dim sIds As String = FindOutboxMails(LCase(GetSetting("MailAccount" & j, "Mail", "")), iMailSize)
 					If sIds <> "" Then
-						AddAccountRow("C_" & j, Class8.smethod_2(32050) & " " & GetSetting("MailAccount" & j, "From", ""), sIds, iMailSize)
+						AddAccountRow("C_" & j, ResourceStrings.GetString(32050) & " " & GetSetting("MailAccount" & j, "From", ""), sIds, iMailSize)
 					End If
 				End If
 			End If
@@ -338,7 +338,7 @@ Partial Friend Class frmSendReceive
 		iTotalSize = 0
 		lSentSize = 0
 		lTotalSize = aAccounts(iAccountId).iType
-		ShowStatus(Class8.smethod_1(32030, sServer, "", ""))
+		ShowStatus(ResourceStrings.FormatString(32030, sServer, "", ""))
 		Try
 			SMTPS.Disconnect()
 			If GetSetting("MailAccount" & iAccount, "SMTPSSL", "0") = 0 Then
@@ -351,7 +351,7 @@ Partial Friend Class frmSendReceive
 			If GetSetting("MailAccount" & iAccount, "PWD", "") <> "" AndAlso Not LoginAccount(iAccount, SMTPS) Then bSentError = True
 			For i As Integer = 0 To UBound(aIds)
 				If bCancelSendReceive Or bSentError Then Exit For
-				ShowStatus(Class8.smethod_1(32054, CStr(i + 1), CStr(UBound(aIds) + 1), ""))
+				ShowStatus(ResourceStrings.FormatString(32054, CStr(i + 1), CStr(UBound(aIds) + 1), ""))
 				iTransferId = CInt(aIds(i))
 				SendMailItem(iAccount)
 			Next
@@ -363,7 +363,7 @@ Partial Friend Class frmSendReceive
 		If bSentError Then
 			Me.Invoke(dUpdate, 0, New String() {CStr(2), CStr(iAccountId), "ERROR", sLastResponse})
 		ElseIf Not bCancelSendReceive Then
-			Me.Invoke(dUpdate, 100, New String() {CStr(2), CStr(iAccountId), "DONE", Class8.smethod_2(32049)})
+			Me.Invoke(dUpdate, 100, New String() {CStr(2), CStr(iAccountId), "DONE", ResourceStrings.GetString(32049)})
 		End If
 	End Sub
 
@@ -444,7 +444,7 @@ Partial Friend Class frmSendReceive
 		iAccountCRC = crc.Value
 
 		With POPS
-			ShowStatus(Class8.smethod_1(32030, GetSetting("MailAccount" & iAccount, "POP3", ""), "", ""))
+			ShowStatus(ResourceStrings.FormatString(32030, GetSetting("MailAccount" & iAccount, "POP3", ""), "", ""))
 			Me.Invoke(dUpdate, 0, New String() {""})
 			' The same Pop3 object is reused for every account, so any earlier session is closed
 			' first.
@@ -496,8 +496,8 @@ Partial Friend Class frmSendReceive
 
 				' UI strings hold "&&" for a literal ampersand; this turns them into the single
 				' "&" form used by remote-list actions.
-				sGetCopy = Replace(Class8.smethod_2(33105), "&&", "&")
-				sGetDelete = Replace(Class8.smethod_2(33106), "&&", "&")
+				sGetCopy = Replace(ResourceStrings.GetString(33105), "&&", "&")
+				sGetDelete = Replace(ResourceStrings.GetString(33106), "&&", "&")
 				iMessageCount = 0
 				iMessageIndex = 0
 
@@ -591,7 +591,7 @@ Partial Friend Class frmSendReceive
 						Next
 						If iFound >= 0 Then
 							sAction = Replace(aRemoteItems(iFound).sAction, "&", "&&")
-							If sAction = Class8.smethod_2(33107) Then
+							If sAction = ResourceStrings.GetString(33107) Then
 								aMessages(k).bSelected = False
 								Class5.smethod_47(sRemoved, sRemoveKey, ",", False)
 							End If
@@ -610,7 +610,7 @@ Partial Friend Class frmSendReceive
 						Case 0
 							If aMessages(k).bSelected Then
 								iMessageIndex = iMessageIndex + 1
-								ShowStatus(Class8.smethod_1(32054, CStr(iMessageIndex), iMessageCount & ", " & FormatSize(aMessages(k).iSize) & "/" & FormatSize(lTotalSize), ""))
+								ShowStatus(ResourceStrings.FormatString(32054, CStr(iMessageIndex), iMessageCount & ", " & FormatSize(aMessages(k).iSize) & "/" & FormatSize(lTotalSize), ""))
 								bMailInstalled = False
 								' POP3 message numbers start at 1, while aMessages starts at 0.
 								.GetMessage(k + 1, ms)
@@ -632,14 +632,14 @@ Partial Friend Class frmSendReceive
 						Case 1
 							iMessageIndex = iMessageIndex + 1
 							If iMessageIndex <= iMessageCount Then
-								ShowStatus(Class8.smethod_1(32054, CStr(iMessageIndex), CStr(iMessageCount), ""))
+								ShowStatus(ResourceStrings.FormatString(32054, CStr(iMessageIndex), CStr(iMessageCount), ""))
 								.GetMessageHeaders(k + 1, ms)
 								ShowHeaders(ms, k)
 							End If
 						Case 2
 							If aMessages(k).bSelected Then
 								iMessageIndex = iMessageIndex + 1
-								ShowStatus(Class8.smethod_1(32054, CStr(iMessageIndex), CStr(iMessageCount), ""))
+								ShowStatus(ResourceStrings.FormatString(32054, CStr(iMessageIndex), CStr(iMessageCount), ""))
 								.GetMessageHeaders(k + 1, ms)
 								ShowHeaders(ms, k)
 							End If
@@ -657,7 +657,7 @@ Partial Friend Class frmSendReceive
 								Select Case sAction
 									Case Replace(sGetCopy, "&", "&&"), Replace(sGetDelete, "&", "&&")
 										iMessageIndex = iMessageIndex + 1
-										ShowStatus(Class8.smethod_1(32054, CStr(iMessageIndex), iMessageCount & ", " & FormatSize(aMessages(k).iSize) & "/" & FormatSize(lTotalSize), ""))
+										ShowStatus(ResourceStrings.FormatString(32054, CStr(iMessageIndex), iMessageCount & ", " & FormatSize(aMessages(k).iSize) & "/" & FormatSize(lTotalSize), ""))
 										bMailInstalled = False
 										.GetMessage(k + 1, ms)
 										iMessageSize = aMessages(k).iSize
@@ -674,21 +674,21 @@ Partial Friend Class frmSendReceive
 												Me.Invoke(dUpdate, 0, New String() {CStr(5), sItemKey})
 											End If
 										Else
-											ShowStatus(Class8.smethod_2(10238), sItemKey)
+											ShowStatus(ResourceStrings.GetString(10238), sItemKey)
 											.Delete(k + 1)
 											Me.Invoke(dUpdate, 0, New String() {CStr(5), sItemKey})
 										End If
-									Case Class8.smethod_2(10238)
-										ShowStatus(Class8.smethod_2(10238), sItemKey)
+									Case ResourceStrings.GetString(10238)
+										ShowStatus(ResourceStrings.GetString(10238), sItemKey)
 										.Delete(k + 1)
 										Me.Invoke(dUpdate, 0, New String() {CStr(5), sItemKey})
 									' This action re-selects the message only when its UIDL is not
 									' yet known.
-									Case Class8.smethod_2(33104)
+									Case ResourceStrings.GetString(33104)
 										If Not cUIDL.Contains(aMessages(k).sUIDL) Then
 											aMessages(k).bSelected = True
 										End If
-									Case Class8.smethod_2(33107)
+									Case ResourceStrings.GetString(33107)
 										If Not bSilentMode Then
 											aMessages(k).bSelected = False
 											Me.Invoke(dUpdate, 0, New String() {CStr(5), sItemKey})
@@ -705,7 +705,7 @@ Partial Friend Class frmSendReceive
 			End If
 
 			If bCancelSendReceive Then Return
-			ShowStatus(Class8.smethod_2(32039))
+			ShowStatus(ResourceStrings.GetString(32039))
 			.Disconnect()
 		End With
 	End Sub
@@ -765,10 +765,10 @@ Partial Friend Class frmSendReceive
 				oItem = New System.Windows.Forms.ListViewItem
 				oItem.Name = "U" & aMessages(i).sUIDL
 				If Not cUIDL.Contains(aMessages(i).sUIDL) Then
-					oItem.Text = Class8.smethod_2(IIf(bLeaveOnServer, 33105, 33106))
+					oItem.Text = ResourceStrings.GetString(IIf(bLeaveOnServer, 33105, 33106))
 					oItem.ImageKey = "_MAIL"
 				Else
-					oItem.Text = Class8.smethod_2(33107)
+					oItem.Text = ResourceStrings.GetString(33107)
 					oItem.ForeColor = ColorTranslator.FromOle(8421504)
 					oItem.ImageKey = "MAIL"
 					Class5.smethod_47(sUIDLList, aMessages(i).sUIDL, ",", False)
@@ -814,7 +814,7 @@ Partial Friend Class frmSendReceive
 
 		If msData.Length = 0 Then
 			bError = True
-			Me.Invoke(dUpdate, 0, New String() {CStr(2), CStr(iAccountId), "ERROR", Class8.smethod_2(32024)})
+			Me.Invoke(dUpdate, 0, New String() {CStr(2), CStr(iAccountId), "ERROR", ResourceStrings.GetString(32024)})
 			Return
 		End If
 
@@ -832,18 +832,18 @@ Partial Friend Class frmSendReceive
 	Private Sub CheckMailInstalled()
 		If Not bMailInstalled Then
 			With lvAccounts.Items(iAccountId).SubItems(1)
-				.Text = Class8.smethod_2(32024)
+				.Text = ResourceStrings.GetString(32024)
 			End With
 			pbMail.Value = 100
 			bError = True
-			Me.Invoke(dUpdate, 0, New String() {CStr(2), CStr(iAccountId), "ERROR", Class8.smethod_2(32024)})
+			Me.Invoke(dUpdate, 0, New String() {CStr(2), CStr(iAccountId), "ERROR", ResourceStrings.GetString(32024)})
 		End If
 	End Sub
 
 	Private Sub ReceiveIMAP(ByVal iAccount As Integer)
 		bError = False
 		bListLoaded = False
-		ShowStatus(Class8.smethod_1(32030, GetSetting("MailAccount" & iAccount, "POP3", ""), "", ""))
+		ShowStatus(ResourceStrings.FormatString(32030, GetSetting("MailAccount" & iAccount, "POP3", ""), "", ""))
 
 		If Not bCancelSendReceive Then
 			Dim iPos As Long
@@ -871,7 +871,7 @@ Partial Friend Class frmSendReceive
 					' 2 then 1 of 2.
 					For iPos = au.Length - 4 To 0 Step -4
 						If bCancelSendReceive Then Return
-						ShowStatus(Class8.smethod_1(32054, CStr(iPos / 4 + 1), CStr((UBound(au) + 1) / 4) & ", " & FormatSize(CLng(au(iPos))) & "/" & FormatSize(lTotalSize), ""))
+						ShowStatus(ResourceStrings.FormatString(32054, CStr(iPos / 4 + 1), CStr((UBound(au) + 1) / 4) & ", " & FormatSize(CLng(au(iPos))) & "/" & FormatSize(lTotalSize), ""))
 						cIMAPHeader.DownloadMessage(au(iPos + 1), lTotalSize, sFolder, CShort(iAccount), Nothing, 0)
 						If cIMAPHeader.GetDataStream() IsNot Nothing Then
 							ms = cIMAPHeader.GetDataStream()
@@ -884,14 +884,14 @@ Partial Friend Class frmSendReceive
 					Next
 				End If
 			Else
-				ShowStatus(Class8.smethod_2(32311))
+				ShowStatus(ResourceStrings.GetString(32311))
 				If Not cIMAPHeader.SyncMessages(au(1), CShort(aAccounts(iAccountId).iAccount), Class5.dbmail_0.GetFolderId(au(1), sAccountUIDL, CShort(iAccount)), False) Then
 					bError = True
 				End If
 			End If
 
 			If Not bCancelSendReceive Then
-				ShowStatus(Class8.smethod_2(32039))
+				ShowStatus(ResourceStrings.GetString(32039))
 			End If
 		End If
 	End Sub
@@ -1333,7 +1333,7 @@ lbl_ERROR:
 
                     Else
                         Str(2) = "DONE"
-                        Str(3) = Class8.smethod_2(32049)
+                        Str(3) = ResourceStrings.GetString(32049)
                     End If
                 Else
                     Str(2) = "ERROR"

@@ -18,7 +18,7 @@ Friend Class frmSpam
     End Sub
     Private Sub cmdAdd2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdAdd2.Click
        Dim Entry As String
-        If Class5.common_0.InputBoxEx(Class8.smethod_2(33316), Entry, "", "") Then
+        If Class5.common_0.InputBoxEx(ResourceStrings.GetString(33316), Entry, "", "") Then
             ' Entries without a dot are dropped without a message.
             If InStr(Entry, ".") Then
               lstBlack.Items.Add(Entry)
@@ -49,7 +49,7 @@ Friend Class frmSpam
 
         ' With no selection SelectedIndex is -1, which is below Nothing (0).
         If lstWhite.SelectedIndex < Nothing Then Exit Sub
-        If Class5.common_0.InputBoxEx(Class8.smethod_2(33316), Entry, "", GetItemString(lstWhite, lstWhite.SelectedIndex)) Then
+        If Class5.common_0.InputBoxEx(ResourceStrings.GetString(33316), Entry, "", GetItemString(lstWhite, lstWhite.SelectedIndex)) Then
             If InStr(Entry, ".") Then
                 SetItemString(lstWhite, lstWhite.SelectedIndex, Entry)
             End If
@@ -61,7 +61,7 @@ Friend Class frmSpam
         Dim Entry As String
 
         If lstBlack.SelectedIndex < Nothing Then Exit Sub
-        If Class5.common_0.InputBoxEx(Class8.smethod_2(33316), Entry, "", GetItemString(lstBlack, lstBlack.SelectedIndex)) Then
+        If Class5.common_0.InputBoxEx(ResourceStrings.GetString(33316), Entry, "", GetItemString(lstBlack, lstBlack.SelectedIndex)) Then
             If InStr(Entry, ".") Then
                 SetItemString(lstBlack, lstBlack.SelectedIndex, Entry)
             End If
@@ -70,7 +70,7 @@ Friend Class frmSpam
     End Sub
     Private Sub cmdNew_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdNew.Click
         Dim Entry As String
-        If Class5.common_0.InputBoxEx(Class8.smethod_2(33316), Entry, "", "") Then
+        If Class5.common_0.InputBoxEx(ResourceStrings.GetString(33316), Entry, "", "") Then
             If InStr(Entry, ".") Then
              lstWhite.Items.Add(Entry)
             End If
@@ -174,7 +174,7 @@ Friend Class frmSpam
         BayesDB.Login("Bayes", "", "")
 
         BayesDB.CloseDB()
-        MsgBox(Class8.smethod_2(33319), MsgBoxStyle.Information)
+        MsgBox(ResourceStrings.GetString(33319), MsgBoxStyle.Information)
 
     End Sub
 End Class

@@ -24,7 +24,7 @@ Public Class frmTemplate
         ' The button caption doubles as the wizard state. When it reads the finish caption, this
         ' click runs the chosen action; otherwise it moves from the start page to the selection
         ' list.
-        If cmdNext.Text = Class8.smethod_2(21329) Then
+        If cmdNext.Text = ResourceStrings.GetString(21329) Then
             If optExport.Checked Then
                 dlgf = New SaveFileDialog
                 dlgf.Filter = "*.xml|*.xml"
@@ -41,7 +41,7 @@ Public Class frmTemplate
             If optExport.Checked Then
                 'Display tree when export
                 TreeInitAllPackages_1()
-                lblInfo.Text = Class8.smethod_2(50605)
+                lblInfo.Text = ResourceStrings.GetString(50605)
             End If
             If optImport.Checked Then
                 df = New OpenFileDialog
@@ -50,13 +50,13 @@ Public Class frmTemplate
                 If df.ShowDialog <> DialogResult.OK Then Exit Sub
                 strfile = df.FileName
                 If TreeInitAllPackages() = False Then
-                    MsgBox(Class8.smethod_2(21331), MsgBoxStyle.Information)
+                    MsgBox(ResourceStrings.GetString(21331), MsgBoxStyle.Information)
                     Exit Sub
                 End If
-                lblInfo.Text = Class8.smethod_2(50606)
+                lblInfo.Text = ResourceStrings.GetString(50606)
             End If
 
-            cmdNext.Text = Class8.smethod_2(21329)
+            cmdNext.Text = ResourceStrings.GetString(21329)
             cmdBack.Enabled = True
         End If
         PanelStart.Visible = False
@@ -119,7 +119,7 @@ Public Class frmTemplate
 
         ' Clone XmlDoCument
         xmldoc.Clone()
-        MsgBox(Class8.smethod_2(30153), MsgBoxStyle.Information)
+        MsgBox(ResourceStrings.GetString(30153), MsgBoxStyle.Information)
         Me.Close()
     End Sub
 
@@ -345,7 +345,7 @@ goon:
         writer.WriteEndElement()
         writer.WriteEndDocument()
         writer.Close()
-        MsgBox(Class8.smethod_2(50616), MsgBoxStyle.Information)
+        MsgBox(ResourceStrings.GetString(50616), MsgBoxStyle.Information)
         Me.Close()
     End Sub
 
@@ -369,7 +369,7 @@ goon:
                     ' Only styles 3 to 11 carry a name and pre-tag. The default name counts from
                     ' 1, so style 3 is numbered 1.
                     If style >= 3 And style <= 11 Then
-                        xmlWriter.WriteElementString("Name", Class5.smethod_86("Calendar", "NT_" & style, Class8.smethod_2(21254) & " " & (style - 2)))
+                        xmlWriter.WriteElementString("Name", Class5.smethod_86("Calendar", "NT_" & style, ResourceStrings.GetString(21254) & " " & (style - 2)))
                         xmlWriter.WriteElementString("PreTag", Class5.smethod_86("Calendar", "PT_" & style, ""))
                     End If
                     xmlWriter.WriteEndElement()
@@ -393,7 +393,7 @@ goon:
             xmlWriter.WriteStartElement("Style_" & defnum)
             ' Only styles 3 to 11 carry a name, numbered from 1 as in the calendar export.
             If defnum > 2 Then
-                xmlWriter.WriteElementString("Name", Class5.smethod_86("Task", "NT_" & defnum, Class8.smethod_2(21254) & " " & (defnum - 2)))
+                xmlWriter.WriteElementString("Name", Class5.smethod_86("Task", "NT_" & defnum, ResourceStrings.GetString(21254) & " " & (defnum - 2)))
             End If
             xmlWriter.WriteElementString("BackColor", Class5.smethod_86("Task", "T_" & defnum, -2147483643))
             ' aint is only filled up to index 6, so styles 7 to 11 pass 0 here.
@@ -488,21 +488,21 @@ goon:
         For Each node In xmllist
             Select Case node.Name
                 Case "Contacts_Group"
-                    lvItems.Items.Add(node.Name, Class8.smethod_2(50607), 0)
+                    lvItems.Items.Add(node.Name, ResourceStrings.GetString(50607), 0)
                 Case "Contacts_Fields"
-                    lvItems.Items.Add(node.Name, Class8.smethod_2(50608), 0)
+                    lvItems.Items.Add(node.Name, ResourceStrings.GetString(50608), 0)
                 Case "Contacts_Categories"
-                    lvItems.Items.Add(node.Name, Class8.smethod_2(50609), 0)
+                    lvItems.Items.Add(node.Name, ResourceStrings.GetString(50609), 0)
                 Case "Calendar_Style"
-                    lvItems.Items.Add(node.Name, Class8.smethod_2(50610), 0)
+                    lvItems.Items.Add(node.Name, ResourceStrings.GetString(50610), 0)
                 Case "Calendar_Categories"
-                    lvItems.Items.Add(node.Name, Class8.smethod_2(50611), 0)
+                    lvItems.Items.Add(node.Name, ResourceStrings.GetString(50611), 0)
                 Case "Task_Style"
-                    lvItems.Items.Add(node.Name, Class8.smethod_2(50612), 0)
+                    lvItems.Items.Add(node.Name, ResourceStrings.GetString(50612), 0)
                 Case "Task_Categories"
-                    lvItems.Items.Add(node.Name, Class8.smethod_2(50613), 0)
+                    lvItems.Items.Add(node.Name, ResourceStrings.GetString(50613), 0)
                 Case "Note_Group"
-                    lvItems.Items.Add(node.Name, Class8.smethod_2(50614), 0)
+                    lvItems.Items.Add(node.Name, ResourceStrings.GetString(50614), 0)
             End Select
         Next node
         'Clone XmlDoCument
@@ -532,7 +532,7 @@ goon:
 
         lvItems.Items.Clear()
         For index = 0 To 7
-            lvItems.Items.Add(Class8.smethod_2(50607 + index))
+            lvItems.Items.Add(ResourceStrings.GetString(50607 + index))
         Next index
 
         For index = 0 To 7
@@ -547,7 +547,7 @@ goon:
         PanelTree.Visible = False
         ' The start caption is restored so the next click of cmdNext is step one again. lvItems is
         ' rebuilt at that point.
-        cmdNext.Text = Class8.smethod_2(21320)
+        cmdNext.Text = ResourceStrings.GetString(21320)
         cmdBack.Enabled = False
     End Sub
 End Class

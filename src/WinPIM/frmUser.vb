@@ -34,11 +34,11 @@ Partial Friend Class frmUser
         cboLevel.SelectedIndex = 4
         ' One access right for each kind of data, kept as bits 0 to 4, all granted at first.
         For Each id As Integer In New Integer() {30110, 30111, 30115, 30117, 10414}
-            lstAccess.Items.Add(Class8.smethod_2(id)).Checked = True
+            lstAccess.Items.Add(ResourceStrings.GetString(id)).Checked = True
         Next
         ' The tree: all accounts, then one node a group.
         Dim users() As String = Class5.GetUserList(True, False)
-        tvGroup.Nodes.Add("All", Class8.smethod_2(21111))
+        tvGroup.Nodes.Add("All", ResourceStrings.GetString(21111))
         For Each name As String In Class5.GetUserList(True, True)
             If Array.IndexOf(users, name) < 0 Then tvGroup.Nodes.Add("U_" & name, name, "GROUP", "GROUP")
         Next
@@ -125,7 +125,7 @@ Partial Friend Class frmUser
             strValidName = Class5.common_0.GetValidFileName(txtName.Text, "")
             txtName.Text = Trim(strValidName)
             If txtName.Text = "" Then
-                MsgBox(Class8.smethod_2(20709), MsgBoxStyle.Exclamation)
+                MsgBox(ResourceStrings.GetString(20709), MsgBoxStyle.Exclamation)
                 txtName.Focus()
                 Exit Function
             End If
@@ -144,7 +144,7 @@ Partial Friend Class frmUser
                     ' than the item's own fails, so a case-only rename passes. For a new user or
                     ' group, any case-insensitive match fails.
                     If strExisting = strNewName And strNewName <> LCase(lvUser.FocusedItem.Text) And (optNew.Checked = False And optGroup.Checked = False) Or (optNew.Checked Or optGroup.Checked) And strNewName = strExisting Then
-                        MsgBox(Class8.smethod_2(41027), MsgBoxStyle.Exclamation)
+                        MsgBox(ResourceStrings.GetString(41027), MsgBoxStyle.Exclamation)
                         txtName.Focus()
                         Exit Function
                     End If
@@ -155,12 +155,12 @@ Partial Friend Class frmUser
         If optGroup.Checked = True Then
         ElseIf Not txtPassword.ReadOnly Then
             If txtPassword.Text <> txtVerify.Text Then
-                MsgBox(Class8.smethod_2(41028), MsgBoxStyle.Exclamation)
+                MsgBox(ResourceStrings.GetString(41028), MsgBoxStyle.Exclamation)
                 Exit Function
             End If
             ' An empty password is accepted only after the user answers Yes.
             If txtPassword.Text = "" Then
-                If MsgBox(Class8.smethod_2(41029), MsgBoxStyle.YesNo Or MsgBoxStyle.Exclamation) = MsgBoxResult.No Then
+                If MsgBox(ResourceStrings.GetString(41029), MsgBoxStyle.YesNo Or MsgBoxStyle.Exclamation) = MsgBoxResult.No Then
                     Exit Function
                 End If
             End If
@@ -173,7 +173,7 @@ Partial Friend Class frmUser
         ' handler can show topic 438.
         If cboLevel.SelectedIndex <> 4 AndAlso Class5.gEdition = 1 Then
             HelpID = 438
-            MsgBox(Class8.smethod_2(20716), MsgBoxStyle.MsgBoxHelp)
+            MsgBox(ResourceStrings.GetString(20716), MsgBoxStyle.MsgBoxHelp)
             cboLevel.SelectedIndex = 4
         End If
     End Sub
@@ -182,7 +182,7 @@ Partial Friend Class frmUser
         cmdBack.Enabled = False
         fraPage(0).Visible = True
         fraPage(1).Visible = False
-        cmdNext.Text = Class8.smethod_2(21320)
+        cmdNext.Text = ResourceStrings.GetString(21320)
     End Sub
 
     Private Sub cmdCancel_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdCancel.Click
@@ -198,7 +198,7 @@ Partial Friend Class frmUser
         Dim bytAccess(1) As Byte
 		' The Next button's text doubles as the page state. While it reads text 21320 page 0 is
 		' showing, and any other text means page 1, where a click commits.
-		If cmdNext.Text <> Class8.smethod_2(21320) Then
+		If cmdNext.Text <> ResourceStrings.GetString(21320) Then
 			If ValidateData Then
 				If optNew.Checked Then
 					CreateUser()
@@ -247,11 +247,11 @@ Partial Friend Class frmUser
             If optGroup.Checked Then
                 If Class5.gEdition = 1 Then
                     HelpID = 438
-                    MsgBox(Class8.smethod_2(20716), MsgBoxStyle.MsgBoxHelp)
+                    MsgBox(ResourceStrings.GetString(20716), MsgBoxStyle.MsgBoxHelp)
                     Exit Sub
                 End If
             End If
-			cmdNext.Text = Class8.smethod_2(21329)
+			cmdNext.Text = ResourceStrings.GetString(21329)
 			cmdBack.Enabled = True
 			fraPage(0).Visible = False
 			fraPage(1).Visible = True
@@ -285,8 +285,8 @@ Partial Friend Class frmUser
                     ' selects index 2.
                     cboLevel.SelectedIndex = CInt(Val(lvUser.FocusedItem.SubItems.Item(1).Text) - 1)
                 End If
-				lblInfo.Text = Class8.smethod_2(21116) & lvUser.FocusedItem.Text
-				lblNew.Text = Class8.smethod_2(21114)
+				lblInfo.Text = ResourceStrings.GetString(21116) & lvUser.FocusedItem.Text
+				lblNew.Text = ResourceStrings.GetString(21114)
                 txtName.Text = lvUser.FocusedItem.Text
                 Randomize()
                 ' Rnd() is below 1, so this is below 10,000,000. The dot is then stripped and the
@@ -299,15 +299,15 @@ Partial Friend Class frmUser
                 ' becomes a''b.
                 txtEMail.Text = Class5.dbcontact_0.Query("select email from users where name='" & Replace(txtName.Text, "'", "''") & "'")
             ElseIf optNew.Checked Then
-                lblInfo.Text = Class8.smethod_2(21125)
-                lblNew.Text = Class8.smethod_2(21114)
+                lblInfo.Text = ResourceStrings.GetString(21125)
+                lblNew.Text = ResourceStrings.GetString(21114)
                 txtName.Text = ""
                 txtPassword.Text = ""
                 txtVerify.Text = ""
                 txtEMail.Text = ""
             ElseIf optGroup.Checked Then
-                lblInfo.Text = Class8.smethod_2(21130)
-                lblNew.Text = Class8.smethod_2(21131)
+                lblInfo.Text = ResourceStrings.GetString(21130)
+                lblNew.Text = ResourceStrings.GetString(21131)
                 txtName.Text = ""
                 txtEMail.Text = ""
             End If
@@ -331,7 +331,7 @@ Partial Friend Class frmUser
         If lvUser.FocusedItem.Text = Class5.string_4 And tvGroup.SelectedNode.Index = 0 Then Exit Sub
         Dim SettingPath As String
         Dim res As MsgBoxResult
-        res = MsgBox(Class8.smethod_1(21120, lvUser.FocusedItem.Text, "", ""), MsgBoxStyle.OkCancel Or MsgBoxStyle.Exclamation Or MsgBoxStyle.DefaultButton2)
+        res = MsgBox(ResourceStrings.FormatString(21120, lvUser.FocusedItem.Text, "", ""), MsgBoxStyle.OkCancel Or MsgBoxStyle.Exclamation Or MsgBoxStyle.DefaultButton2)
         If res = MsgBoxResult.Ok Then
             ' Under "All" the account is deleted outright along with its settings file. Under a
             ' group only the membership is removed.

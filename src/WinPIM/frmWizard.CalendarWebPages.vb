@@ -12,7 +12,7 @@ Partial Friend Class frmWizard
 
         Dim sb As New System.Text.StringBuilder
 
-        _ProduceHTML(sb, Class8.smethod_2(30111), True)
+        _ProduceHTML(sb, ResourceStrings.GetString(30111), True)
 
         method_20(sb, "<frameset rows='28,*,20' frameborder=0px framespacing=0px border=0px>")
         method_20(sb, "  <frame name=header src='header.htm' marginwidth=0px marginheight=0px>")
@@ -48,7 +48,7 @@ Partial Friend Class frmWizard
 
         method_20(sb, "<body bgcolor='#0063A5'>")
 
-        method_20(sb, "<p align='center'><b><font size='5' color='#FFFFFF'>" & Class5.string_4 & " - " & Class8.smethod_2(30111) & "</font></b></p>")
+        method_20(sb, "<p align='center'><b><font size='5' color='#FFFFFF'>" & Class5.string_4 & " - " & ResourceStrings.GetString(30111) & "</font></b></p>")
         method_20(sb, "</body>")
         method_20(sb, "</html>")
 
@@ -62,9 +62,9 @@ Partial Friend Class frmWizard
         method_20(sb, "<body bgcolor='#0063A5'>")
         method_20(sb, "<table border=0 cellspacing=0 bordercolor=#111111 width=100% cellpadding=0>")
         method_20(sb, "  <tr>")
-        method_20(sb, "    <td width='50%'><font color='#FFFFFF'><i>" & Class8.smethod_2(30037) & ": " & Now & "</i></font></td>")
+        method_20(sb, "    <td width='50%'><font color='#FFFFFF'><i>" & ResourceStrings.GetString(30037) & ": " & Now & "</i></font></td>")
 
-        method_20(sb, "    <td width='50%'><p align='right'><i><a target='_blank' href='http://www.organizer-home.example'><font color='#FFFFFF'>" & Class8.smethod_2(2000) & "</font></a></i></td>")
+        method_20(sb, "    <td width='50%'><p align='right'><i><a target='_blank' href='http://www.organizer-home.example'><font color='#FFFFFF'>" & ResourceStrings.GetString(2000) & "</font></a></i></td>")
 
         method_20(sb, "  </tr>")
         method_20(sb, "</table>")
@@ -202,7 +202,7 @@ Partial Friend Class frmWizard
         Next i
 
         method_20(sb, "  <tr align=center>")
-        method_20(sb, "    <td width=210 height=22 colspan='7' bgcolor='#FFFFFF'><b>" & Class8.smethod_2(30110) & "</b></td>")
+        method_20(sb, "    <td width=210 height=22 colspan='7' bgcolor='#FFFFFF'><b>" & ResourceStrings.GetString(30110) & "</b></td>")
 
         method_20(sb, "  </tr>")
 
@@ -271,7 +271,7 @@ xContinue:
                     Next x
                 End If
 
-                If strFullName <> "" Then method_20(sb, "<br>" & Class8.smethod_2(30110) & ": " & strFullName)
+                If strFullName <> "" Then method_20(sb, "<br>" & ResourceStrings.GetString(30110) & ": " & strFullName)
 
                 method_20(sb, "</td>")
 

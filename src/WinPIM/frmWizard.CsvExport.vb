@@ -64,38 +64,38 @@ Partial Friend Class frmWizard
                 ReDim schema(13)
                 ReDim strQuery(13)
 
-                schema(0) = Class8.smethod_2(21903)
+                schema(0) = ResourceStrings.GetString(21903)
                 strQuery(0) = "Start"
-                schema(1) = Class8.smethod_2(21904)
+                schema(1) = ResourceStrings.GetString(21904)
                 strQuery(1) = "End"
-                schema(2) = Class8.smethod_2(21921)
+                schema(2) = ResourceStrings.GetString(21921)
                 strQuery(2) = "Subject"
-                schema(3) = Class8.smethod_2(21259)
+                schema(3) = ResourceStrings.GetString(21259)
                 strQuery(3) = "Location"
-                schema(4) = Class8.smethod_2(21342)
+                schema(4) = ResourceStrings.GetString(21342)
                 strQuery(4) = "Body"
 
-                schema(5) = Class8.smethod_2(21203)
+                schema(5) = ResourceStrings.GetString(21203)
                 strQuery(5) = "ReminderTimeBeforeStart"
-                schema(6) = Class8.smethod_2(21950)
+                schema(6) = ResourceStrings.GetString(21950)
                 strQuery(6) = "Categories"
 
-                schema(7) = Class8.smethod_2(21001)
+                schema(7) = ResourceStrings.GetString(21001)
                 strQuery(7) = "RecurrenceType"
-                schema(8) = Class8.smethod_2(21350)
+                schema(8) = ResourceStrings.GetString(21350)
                 strQuery(8) = "Interval"
-                schema(9) = Class8.smethod_2(21351)
+                schema(9) = ResourceStrings.GetString(21351)
                 strQuery(9) = "DayOfWeekMask"
-                schema(10) = Class8.smethod_2(21352)
+                schema(10) = ResourceStrings.GetString(21352)
                 strQuery(10) = "PatternEndDate"
 
                 schema(11) = "ID"
                 strQuery(11) = "UID"
 
-                schema(12) = Class8.smethod_2(30110)
+                schema(12) = ResourceStrings.GetString(30110)
                 strQuery(12) = "Contacts"
 
-                schema(13) = Class8.smethod_2(30035)
+                schema(13) = ResourceStrings.GetString(30035)
                 strQuery(13) = "IsBirthday"
 
                 sLine = Join(schema, ",")
@@ -150,44 +150,44 @@ Partial Friend Class frmWizard
                 ReDim schema(17)
                 ReDim strQuery(17)
 
-                schema(0) = Class8.smethod_2(21921)
+                schema(0) = ResourceStrings.GetString(21921)
                 strQuery(0) = "Subject"
-                schema(1) = Class8.smethod_2(21905)
+                schema(1) = ResourceStrings.GetString(21905)
                 strQuery(1) = "Start"
-                schema(2) = Class8.smethod_2(21906)
+                schema(2) = ResourceStrings.GetString(21906)
                 strQuery(2) = "End"
-                schema(3) = Class8.smethod_2(21917)
+                schema(3) = ResourceStrings.GetString(21917)
                 strQuery(3) = "Importance"
-                schema(4) = Class8.smethod_2(22002)
+                schema(4) = ResourceStrings.GetString(22002)
                 strQuery(4) = "Status"
                 schema(5) = "%"
                 strQuery(5) = "Complete"
-                schema(6) = Class8.smethod_2(21342)
+                schema(6) = ResourceStrings.GetString(21342)
                 strQuery(6) = "Body"
 
-                schema(7) = Class8.smethod_2(21203)
+                schema(7) = ResourceStrings.GetString(21203)
                 strQuery(7) = "ReminderDaysBeforeStart"
-                schema(8) = Class8.smethod_2(21950)
+                schema(8) = ResourceStrings.GetString(21950)
                 strQuery(8) = "Categories"
 
 
-                schema(9) = Class8.smethod_2(21001)
+                schema(9) = ResourceStrings.GetString(21001)
                 strQuery(9) = "RecurrenceType"
-                schema(10) = Class8.smethod_2(21350)
+                schema(10) = ResourceStrings.GetString(21350)
                 strQuery(10) = "Interval"
-                schema(11) = Class8.smethod_2(21351)
+                schema(11) = ResourceStrings.GetString(21351)
                 strQuery(11) = "DayOfWeekMask"
-                schema(12) = Class8.smethod_2(21352)
+                schema(12) = ResourceStrings.GetString(21352)
                 strQuery(12) = "PatternEndDate"
-                schema(13) = Class8.smethod_2(21353)
+                schema(13) = ResourceStrings.GetString(21353)
                 strQuery(13) = "Regenerate"
 
-                schema(14) = Class8.smethod_2(30207)
+                schema(14) = ResourceStrings.GetString(30207)
                 strQuery(14) = "DateCompleted"
 
                 schema(15) = "ID"
                 strQuery(15) = "UID"
-                schema(16) = Class8.smethod_2(30110)
+                schema(16) = ResourceStrings.GetString(30110)
                 strQuery(16) = "Contacts"
                 schema(17) = "ParentID"
                 strQuery(17) = "Parent"

@@ -132,12 +132,12 @@ skip:
         method_20(sbHtml, "")
         method_20(sbHtml, "")
         method_20(sbHtml, "")
-        Call method_20(sbHtml, "<meta name=""GENERATOR"" content=""" & My.Application.Info.CompanyName & "--" & Class8.smethod_2(2000) & """>")
+        Call method_20(sbHtml, "<meta name=""GENERATOR"" content=""" & My.Application.Info.CompanyName & "--" & ResourceStrings.GetString(2000) & """>")
         If strTitle <> "" Then
             method_20(sbHtml, "<title>" & txtTitle.Text & "</title>")
         End If
         If blnNoStyle Then GoTo 1
-        method_20(sbHtml, "<STYLE type='text/css'> body, table {font-family:'" & Class8.smethod_2(1000) & "'; font-size: 14px; line-height:18px;}</STYLE>")
+        method_20(sbHtml, "<STYLE type='text/css'> body, table {font-family:'" & ResourceStrings.GetString(1000) & "'; font-size: 14px; line-height:18px;}</STYLE>")
 
 1:
         Call method_20(sbHtml, "")

@@ -200,10 +200,10 @@ Partial Friend Class frmWizard
 		cboStart.CanBeEmpty = False
 		cboEnd.CanBeEmpty = False
 		If short_2 = 7 Then
-			Text = Class8.smethod_2(21339)
+			Text = ResourceStrings.GetString(21339)
 		End If
 		If short_1 = 8 Then
-			Text = Class8.smethod_2(21340)
+			Text = ResourceStrings.GetString(21340)
 		End If
 		' These two actions bypass the action list, open page 6 directly, and relabel Next.
 		If short_2 = 7 Or short_1 = 8 Then
@@ -216,7 +216,7 @@ Partial Friend Class frmWizard
 				chkFiles.Visible = Not Class5.IsPortableMode
 			End If
 			cmdBack.Visible = False
-			cmdNext.Text = Class8.smethod_2(20000)
+			cmdNext.Text = ResourceStrings.GetString(20000)
 			cmdNext.Enabled = True
 		Else
 			If Class5.bool_14 = False Then
@@ -239,79 +239,79 @@ Partial Friend Class frmWizard
 				Select Case int_0
 					' Every int_0 below 7 gets this action set.
 					Case Is < 7
-						Text = Class8.smethod_2(30110)
+						Text = ResourceStrings.GetString(30110)
 						If blnScan Then
-							.Items.Add(Class8.smethod_1(30145, Class8.smethod_2(21359), "", ""))
+							.Items.Add(ResourceStrings.FormatString(30145, ResourceStrings.GetString(21359), "", ""))
 							SetItemData(lstAction, .Items.Count - 1, 2)
-							.Items.Add(Class8.smethod_1(30145, Class8.smethod_2(21360), "", ""))
+							.Items.Add(ResourceStrings.FormatString(30145, ResourceStrings.GetString(21360), "", ""))
 							SetItemData(lstAction, .Items.Count - 1, 1)
-							.Items.Add(Class8.smethod_1(30145, Class8.smethod_2(21361), "", ""))
+							.Items.Add(ResourceStrings.FormatString(30145, ResourceStrings.GetString(21361), "", ""))
 							SetItemData(lstAction, .Items.Count - 1, 3)
 						End If
 						If Not Class5.bool_14 Then
-							.Items.Add(Class8.smethod_1(30150, Class8.smethod_2(21359), "", ""))
+							.Items.Add(ResourceStrings.FormatString(30150, ResourceStrings.GetString(21359), "", ""))
 							SetItemData(lstAction, .Items.Count - 1, -2)
-							.Items.Add(Class8.smethod_1(30150, Class8.smethod_2(21360), "", ""))
+							.Items.Add(ResourceStrings.FormatString(30150, ResourceStrings.GetString(21360), "", ""))
 							SetItemData(lstAction, .Items.Count - 1, -1)
 						End If
 					Case 7
-						Text = Class8.smethod_2(30114)
+						Text = ResourceStrings.GetString(30114)
 						If blnScan Then
-							.Items.Add(Class8.smethod_1(30145, Class8.smethod_2(21362), "", ""))
+							.Items.Add(ResourceStrings.FormatString(30145, ResourceStrings.GetString(21362), "", ""))
 							SetItemData(lstAction, .Items.Count - 1, 5)
-							.Items.Add(Class8.smethod_1(30145, Class8.smethod_2(21363), "", ""))
+							.Items.Add(ResourceStrings.FormatString(30145, ResourceStrings.GetString(21363), "", ""))
 							SetItemData(lstAction, .Items.Count - 1, 6)
-							.Items.Add(Class8.smethod_1(30145, Class8.smethod_2(21361), "", ""))
+							.Items.Add(ResourceStrings.FormatString(30145, ResourceStrings.GetString(21361), "", ""))
 							SetItemData(lstAction, .Items.Count - 1, 3)
 							If Class5.bool_14 Then
-								.Items.Add(Class8.smethod_1(30145, Class8.smethod_2(21359), "", ""))
+								.Items.Add(ResourceStrings.FormatString(30145, ResourceStrings.GetString(21359), "", ""))
 								SetItemData(lstAction, .Items.Count - 1, 2)
 							End If
 						End If
 						If Not Class5.bool_14 Then
 
-							.Items.Add(Class8.smethod_1(30150, Class8.smethod_2(21359), "", ""))
+							.Items.Add(ResourceStrings.FormatString(30150, ResourceStrings.GetString(21359), "", ""))
 							SetItemData(lstAction, .Items.Count - 1, -2)
-							.Items.Add(Class8.smethod_1(30150, Class8.smethod_2(21362), "", ""))
+							.Items.Add(ResourceStrings.FormatString(30150, ResourceStrings.GetString(21362), "", ""))
 							SetItemData(lstAction, .Items.Count - 1, -5)
-							.Items.Add(Class8.smethod_1(30150, Class8.smethod_2(21363), "", ""))
+							.Items.Add(ResourceStrings.FormatString(30150, ResourceStrings.GetString(21363), "", ""))
 							SetItemData(lstAction, .Items.Count - 1, -6)
 						End If
 					Case 9
-						Text = Class8.smethod_2(30115)
+						Text = ResourceStrings.GetString(30115)
 						If blnScan Then
-							.Items.Add(Class8.smethod_1(30145, Class8.smethod_2(21359), "", ""))
+							.Items.Add(ResourceStrings.FormatString(30145, ResourceStrings.GetString(21359), "", ""))
 							SetItemData(lstAction, .Items.Count - 1, 2)
 						End If
 						If Not Class5.bool_14 Then
-							.Items.Add(Class8.smethod_1(30150, Class8.smethod_2(21359), "", ""))
+							.Items.Add(ResourceStrings.FormatString(30150, ResourceStrings.GetString(21359), "", ""))
 							SetItemData(lstAction, .Items.Count - 1, -2)
 						End If
 					Case 11
-						Text = Class8.smethod_2(30117)
+						Text = ResourceStrings.GetString(30117)
 						If blnScan Then
-							.Items.Add(Class8.smethod_1(30145, Class8.smethod_2(21364), "", ""))
+							.Items.Add(ResourceStrings.FormatString(30145, ResourceStrings.GetString(21364), "", ""))
 
 							SetItemData(lstAction, .Items.Count - 1, 4)
 						End If
 						If Not Class5.bool_14 Then
-							.Items.Add(Class8.smethod_1(30150, Class8.smethod_2(21364), "", ""))
+							.Items.Add(ResourceStrings.FormatString(30150, ResourceStrings.GetString(21364), "", ""))
 							SetItemData(lstAction, .Items.Count - 1, -4)
-							.Items.Add(Class8.smethod_1(30150, Class8.smethod_2(21359), "", ""))
+							.Items.Add(ResourceStrings.FormatString(30150, ResourceStrings.GetString(21359), "", ""))
 							SetItemData(lstAction, .Items.Count - 1, -2)
 						End If
 					Case 13
-						Text = Class8.smethod_2(10414)
+						Text = ResourceStrings.GetString(10414)
 						If blnScan Then
-							.Items.Add(Class8.smethod_1(30145, Class8.smethod_2(21365), "", ""))
+							.Items.Add(ResourceStrings.FormatString(30145, ResourceStrings.GetString(21365), "", ""))
 							SetItemData(lstAction, .Items.Count - 1, 9)
-							.Items.Add(Class8.smethod_1(30145, Class8.smethod_2(21366), "", ""))
+							.Items.Add(ResourceStrings.FormatString(30145, ResourceStrings.GetString(21366), "", ""))
 							SetItemData(lstAction, .Items.Count - 1, 10)
 						End If
 						If Not Class5.bool_14 Then
-							.Items.Add(Class8.smethod_1(30150, Class8.smethod_2(21365), "", ""))
+							.Items.Add(ResourceStrings.FormatString(30150, ResourceStrings.GetString(21365), "", ""))
 							SetItemData(lstAction, .Items.Count - 1, -9)
-							.Items.Add(Class8.smethod_1(30150, Class8.smethod_2(21366), "", ""))
+							.Items.Add(ResourceStrings.FormatString(30150, ResourceStrings.GetString(21366), "", ""))
 							SetItemData(lstAction, .Items.Count - 1, -10)
 						End If
 				End Select
@@ -357,10 +357,10 @@ Partial Friend Class frmWizard
 		chkOne.Visible = False
 		Select Case short_2
 			Case 5
-				chkOne.Text = Class8.smethod_2(21347)
+				chkOne.Text = ResourceStrings.GetString(21347)
 				chkOne.Visible = True
 			Case 1
-				chkOne.Text = Class8.smethod_2(21347)
+				chkOne.Text = ResourceStrings.GetString(21347)
 				chkOne.Visible = True
 		End Select
 
@@ -370,17 +370,17 @@ Partial Friend Class frmWizard
 			Select Case short_1
 				Case 4
 					j1 = 30152
-					cmdNext.Text = Class8.smethod_2(21329)
+					cmdNext.Text = ResourceStrings.GetString(21329)
 				Case 1, 5, 6, 9, 10
 					j1 = 30152
-					cmdNext.Text = Class8.smethod_2(21329)
+					cmdNext.Text = ResourceStrings.GetString(21329)
 					txtFileName.ReadOnly = True
 				Case Else
 					j1 = 30152
 
 			End Select
 			pbProgressBar.Visible = False
-			lblProgress.Text = Class8.smethod_2(30153)
+			lblProgress.Text = ResourceStrings.GetString(30153)
 			lblView.Visible = False
 			cmdView.Visible = False
 		Else
@@ -400,11 +400,11 @@ Partial Friend Class frmWizard
 				Case 5
 					cmdView.Visible = False
 					lblView.Visible = False
-					If Not Class5.bool_14 Then cmdNext.Text = Class8.smethod_2(21329)
+					If Not Class5.bool_14 Then cmdNext.Text = ResourceStrings.GetString(21329)
 				Case 6
 					cmdView.Visible = False
 					lblView.Visible = False
-					cmdNext.Text = Class8.smethod_2(21329)
+					cmdNext.Text = ResourceStrings.GetString(21329)
 				Case 9
 					cmdView.Visible = False
 					lblView.Visible = False
@@ -415,9 +415,9 @@ Partial Friend Class frmWizard
 					optSelect.Checked = True
 			End Select
 
-			lblProgress.Text = Class8.smethod_2(30149)
+			lblProgress.Text = ResourceStrings.GetString(30149)
 		End If
-		lblFileName.Text = Class8.smethod_2(j1)
+		lblFileName.Text = ResourceStrings.GetString(j1)
 
 		If short_2 = 2 Or short_1 = 2 Then
 			lsField.Items.Clear()
@@ -427,16 +427,16 @@ Partial Friend Class frmWizard
 				cboStart.DateValue = common_0.DateInSameMonth(frmMain.dateTime_0, CShort(1))
 				cboEnd.DateValue = common_0.DateInSameMonth(frmMain.dateTime_0, CShort(-1))
 				With cboImport
-					.Items.Add(Class8.smethod_1(21371, Class8.smethod_2(30114), "", ""))
-					.Items.Add(Class8.smethod_1(21371, Class8.smethod_2(30115), "", ""))
+					.Items.Add(ResourceStrings.FormatString(21371, ResourceStrings.GetString(30114), "", ""))
+					.Items.Add(ResourceStrings.FormatString(21371, ResourceStrings.GetString(30115), "", ""))
 					' The first entry is preselected when int_0 is 7, and the second otherwise.
 					.SelectedIndex = IIf(int_0 = 7, 0, 1)
 					.Visible = True
 				End With
 			Else
 				If short_116 = 11 Then
-					cboYS.Items.Add(New Microsoft.VisualBasic.Compatibility.VB6.ListBoxItem(Class8.smethod_2(21342), CShort(2)))
-					cboYS.Items.Add(New Microsoft.VisualBasic.Compatibility.VB6.ListBoxItem(Class8.smethod_2(33028), CShort(21)))
+					cboYS.Items.Add(New Microsoft.VisualBasic.Compatibility.VB6.ListBoxItem(ResourceStrings.GetString(21342), CShort(2)))
+					cboYS.Items.Add(New Microsoft.VisualBasic.Compatibility.VB6.ListBoxItem(ResourceStrings.GetString(33028), CShort(21)))
 				Else
 					strValue = dbcontact_0.GetSortedFields(False, False, False, True)
 					vardate = Split(strValue, ",")

@@ -27,49 +27,49 @@ Partial Friend Class frmWizard
 		' different numbers in the two lists (21342 is 4 in the first and 5 in the second).
 		If cboImport.SelectedIndex Then
             With cboYS
-                .Items.Add(New ListBoxItem(Class8.smethod_2(21921), 3))
-                .Items.Add(New ListBoxItem(Class8.smethod_2(21905), 1))
-                .Items.Add(New ListBoxItem(Class8.smethod_2(21906), 2))
+                .Items.Add(New ListBoxItem(ResourceStrings.GetString(21921), 3))
+                .Items.Add(New ListBoxItem(ResourceStrings.GetString(21905), 1))
+                .Items.Add(New ListBoxItem(ResourceStrings.GetString(21906), 2))
 
-                .Items.Add(New ListBoxItem(Class8.smethod_2(21917), 11)) '网站URL
-                .Items.Add(New ListBoxItem(Class8.smethod_2(22002), 9)) '电话
+                .Items.Add(New ListBoxItem(ResourceStrings.GetString(21917), 11)) '网站URL
+                .Items.Add(New ListBoxItem(ResourceStrings.GetString(22002), 9)) '电话
                 .Items.Add(New ListBoxItem("%", 10)) '手机
 
-                .Items.Add(New ListBoxItem(Class8.smethod_2(21342), 4)) '电子邮箱
-                .Items.Add(New ListBoxItem(Class8.smethod_2(21203), 7)) '昵称
-                .Items.Add(New ListBoxItem(Class8.smethod_2(21950), 22)) '分类
+                .Items.Add(New ListBoxItem(ResourceStrings.GetString(21342), 4)) '电子邮箱
+                .Items.Add(New ListBoxItem(ResourceStrings.GetString(21203), 7)) '昵称
+                .Items.Add(New ListBoxItem(ResourceStrings.GetString(21950), 22)) '分类
 
-                .Items.Add(New ListBoxItem(Class8.smethod_2(21001), 15))
-                .Items.Add(New ListBoxItem(Class8.smethod_2(21350), 16))
-                .Items.Add(New ListBoxItem(Class8.smethod_2(21351), 17))
-                .Items.Add(New ListBoxItem(Class8.smethod_2(21352), 18))
-                .Items.Add(New ListBoxItem(Class8.smethod_2(21353), 19))
+                .Items.Add(New ListBoxItem(ResourceStrings.GetString(21001), 15))
+                .Items.Add(New ListBoxItem(ResourceStrings.GetString(21350), 16))
+                .Items.Add(New ListBoxItem(ResourceStrings.GetString(21351), 17))
+                .Items.Add(New ListBoxItem(ResourceStrings.GetString(21352), 18))
+                .Items.Add(New ListBoxItem(ResourceStrings.GetString(21353), 19))
 
-                .Items.Add(New ListBoxItem(Class8.smethod_2(30207), 12)) '照片数据
+                .Items.Add(New ListBoxItem(ResourceStrings.GetString(30207), 12)) '照片数据
                 .Items.Add(New ListBoxItem("ID", 30))
-                .Items.Add(New ListBoxItem(Class8.smethod_2(30110), 8))
+                .Items.Add(New ListBoxItem(ResourceStrings.GetString(30110), 8))
                 .Items.Add(New ListBoxItem("ParentID", 21))
             End With
 
 		Else
             With cboYS
-                .Items.Add(New ListBoxItem(Class8.smethod_2(21903), 1))
-                .Items.Add(New ListBoxItem(Class8.smethod_2(21904), 2))
-                .Items.Add(New ListBoxItem(Class8.smethod_2(21921), 3))
+                .Items.Add(New ListBoxItem(ResourceStrings.GetString(21903), 1))
+                .Items.Add(New ListBoxItem(ResourceStrings.GetString(21904), 2))
+                .Items.Add(New ListBoxItem(ResourceStrings.GetString(21921), 3))
 
-                .Items.Add(New ListBoxItem(Class8.smethod_2(21259), 4))
-                .Items.Add(New ListBoxItem(Class8.smethod_2(21342), 5))
-                .Items.Add(New ListBoxItem(Class8.smethod_2(21203), 8)) '昵称
-                .Items.Add(New ListBoxItem(Class8.smethod_2(21950), 18)) '分类
+                .Items.Add(New ListBoxItem(ResourceStrings.GetString(21259), 4))
+                .Items.Add(New ListBoxItem(ResourceStrings.GetString(21342), 5))
+                .Items.Add(New ListBoxItem(ResourceStrings.GetString(21203), 8)) '昵称
+                .Items.Add(New ListBoxItem(ResourceStrings.GetString(21950), 18)) '分类
 
-                .Items.Add(New ListBoxItem(Class8.smethod_2(21001), 13))
-                .Items.Add(New ListBoxItem(Class8.smethod_2(21350), 14))
-                .Items.Add(New ListBoxItem(Class8.smethod_2(21351), 15))
-                .Items.Add(New ListBoxItem(Class8.smethod_2(21352), 16))
+                .Items.Add(New ListBoxItem(ResourceStrings.GetString(21001), 13))
+                .Items.Add(New ListBoxItem(ResourceStrings.GetString(21350), 14))
+                .Items.Add(New ListBoxItem(ResourceStrings.GetString(21351), 15))
+                .Items.Add(New ListBoxItem(ResourceStrings.GetString(21352), 16))
 
                 .Items.Add(New ListBoxItem("ID", 26))
-                .Items.Add(New ListBoxItem(Class8.smethod_2(30110), 9))
-                .Items.Add(New ListBoxItem(Class8.smethod_2(30035), 10))
+                .Items.Add(New ListBoxItem(ResourceStrings.GetString(30110), 9))
+                .Items.Add(New ListBoxItem(ResourceStrings.GetString(30035), 10))
             End With
 
 		End If
@@ -110,9 +110,9 @@ Partial Friend Class frmWizard
 
 	Private Sub chkOne_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles chkOne.CheckStateChanged
         If chkOne.CheckState Then
-            lblFileName.Text = Class8.smethod_2(30148)
+            lblFileName.Text = ResourceStrings.GetString(30148)
         Else
-            lblFileName.Text = Class8.smethod_2(21322)
+            lblFileName.Text = ResourceStrings.GetString(21322)
         End If
         txtFileName.Text = ""
 
@@ -120,7 +120,7 @@ Partial Friend Class frmWizard
 
 	Private Sub cmdBack_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdBack.Click
 		short_0 = short_0 - 1 '目前步数
-		cmdNext.Text = Class8.smethod_2(21320)
+		cmdNext.Text = ResourceStrings.GetString(21320)
 
 		Select Case short_0
 			Case 0
@@ -199,21 +199,21 @@ Partial Friend Class frmWizard
 
         Select Case iValue
             Case 1
-                TempStr1 = Class8.smethod_2(21323)
+                TempStr1 = ResourceStrings.GetString(21323)
             Case 2
-                TempStr1 = Class8.smethod_2(21324)
+                TempStr1 = ResourceStrings.GetString(21324)
             Case 3
-                TempStr1 = Class8.smethod_2(21325)
+                TempStr1 = ResourceStrings.GetString(21325)
             Case 4
-                TempStr1 = Class8.smethod_2(21357)
+                TempStr1 = ResourceStrings.GetString(21357)
             Case 5
-                TempStr1 = Class8.smethod_2(21327)
+                TempStr1 = ResourceStrings.GetString(21327)
             Case 6
-                TempStr1 = Class8.smethod_2(21328)
+                TempStr1 = ResourceStrings.GetString(21328)
             Case 9
-                TempStr1 = Class8.smethod_2(21348)
+                TempStr1 = ResourceStrings.GetString(21348)
             Case 10
-                TempStr1 = Class8.smethod_2(21358)
+                TempStr1 = ResourceStrings.GetString(21358)
 
         End Select
 
@@ -282,7 +282,7 @@ cmdBrowse_ClickError:
         Dim TotalCount As Integer
         If short_1 = 8 Then
             If (Trim(txtFolder.Text) = "" Or (Not FolderExists(txtFolder.Text))) Then
-                MsgBox(Class8.smethod_2(41031), MsgBoxStyle.Information)
+                MsgBox(ResourceStrings.GetString(41031), MsgBoxStyle.Information)
                 txtFolder.Focus()
                 Exit Sub
             End If
@@ -292,7 +292,7 @@ cmdBrowse_ClickError:
             ' The converter is offered only when contacts.wpf exists without contacts.wpx. In
             ' every other case the user is logged out and asked to log in again.
             If Not (Not Class5.smethod_5(sPath & "contacts.wpx") And Class5.smethod_5(sPath & "contacts.wpf")) Then
-                If MsgBox(Class8.smethod_2(21344), MsgBoxStyle.OkCancel Or MsgBoxStyle.Exclamation Or MsgBoxStyle.Question Or MsgBoxStyle.DefaultButton2) = MsgBoxResult.Ok Then
+                If MsgBox(ResourceStrings.GetString(21344), MsgBoxStyle.OkCancel Or MsgBoxStyle.Exclamation Or MsgBoxStyle.Question Or MsgBoxStyle.DefaultButton2) = MsgBoxResult.Ok Then
                     Dim MyUsersList As String = user_0.GetUsersList
                     user_0.Logout()
                     ' There is a 1.5 second pause between logout and the new login.
@@ -303,7 +303,7 @@ cmdBrowse_ClickError:
             Else
 
 
-                If (MsgBox(Class8.smethod_2(21356), MsgBoxStyle.YesNo) = MsgBoxResult.Yes) Then
+                If (MsgBox(ResourceStrings.GetString(21356), MsgBoxStyle.YesNo) = MsgBoxResult.Yes) Then
                     If Class5.smethod_5(string_29 & "convert7.exe") Then
                         Call Shell(string_29 & "convert7.exe", AppWinStyle.NormalFocus)
                     End If
@@ -323,7 +323,7 @@ cmdBrowse_ClickError:
 
             ' The button caption is used as the state: text 21329 means the last step, so changing
             ' the caption elsewhere changes what Next does.
-            If cmdNext.Text = Class8.smethod_2(21329) Then
+            If cmdNext.Text = ResourceStrings.GetString(21329) Then
                 Select Case short_1
                     Case 2
 
@@ -333,29 +333,29 @@ cmdBrowse_ClickError:
                             Case 7
                                 If cboImport.SelectedIndex = 0 Then
                                     If Not method_26() Then
-                                        Call MsgBox(Class8.smethod_2(21343), MsgBoxStyle.Exclamation)
+                                        Call MsgBox(ResourceStrings.GetString(21343), MsgBoxStyle.Exclamation)
                                         Exit Sub
                                     End If
                                 Else
                                     If Not method_24() Then
-                                        Call MsgBox(Class8.smethod_2(21354), MsgBoxStyle.Exclamation)
+                                        Call MsgBox(ResourceStrings.GetString(21354), MsgBoxStyle.Exclamation)
                                         Exit Sub
                                     End If
 
                                 End If
                             Case 9
                                 If Not method_24() Then
-                                    Call MsgBox(Class8.smethod_2(21354), MsgBoxStyle.Exclamation)
+                                    Call MsgBox(ResourceStrings.GetString(21354), MsgBoxStyle.Exclamation)
                                     Exit Sub
                                 End If
                             Case 11
                                 If Not method_25() Then
-                                    Call MsgBox(Class8.smethod_2(21354), MsgBoxStyle.Exclamation)
+                                    Call MsgBox(ResourceStrings.GetString(21354), MsgBoxStyle.Exclamation)
                                     Exit Sub
                                 End If
                             Case Else
                                 If Not method_27() Then
-                                    Call MsgBox(Class8.smethod_2(21333), MsgBoxStyle.Exclamation)
+                                    Call MsgBox(ResourceStrings.GetString(21333), MsgBoxStyle.Exclamation)
                                     Exit Sub
                                 End If
 
@@ -440,17 +440,17 @@ cmdBrowse_ClickError:
                     cmdView.Enabled = True
                 End If
                 imgImage.Image = imgSuccess.Image
-                Me.cmdCancel.Text = Class8.smethod_2(20002) '结束
+                Me.cmdCancel.Text = ResourceStrings.GetString(20002) '结束
 
             ElseIf short_0 <> 0 Then
 				'检查文件位置是否正确
 				If Not FolderExportOrNot() And Not short_2 = 0 And short_0 = 1 Then
 					' The overwrite and name checks apply only to single-file exports at step 1.
 					If Class5.smethod_5(txtFileName.Text) Then
-						If MsgBox(Class8.smethod_1(21330, txtFileName.Text, "", ""), MsgBoxStyle.Exclamation Or MsgBoxStyle.YesNo) = MsgBoxResult.No Then Exit Sub
+						If MsgBox(ResourceStrings.FormatString(21330, txtFileName.Text, "", ""), MsgBoxStyle.Exclamation Or MsgBoxStyle.YesNo) = MsgBoxResult.No Then Exit Sub
                     End If
                     If Class5.smethod_6(txtFileName.Text) = False Then
-                        Call MsgBox(Class8.smethod_2(21336), MsgBoxStyle.Exclamation) '文件名中含有非法字符
+                        Call MsgBox(ResourceStrings.GetString(21336), MsgBoxStyle.Exclamation) '文件名中含有非法字符
                         Exit Sub
                     End If
                 End If
@@ -478,13 +478,13 @@ cmdBrowse_ClickError:
                                 ' These export kinds need no further pages and can finish from
                                 ' page 1.
                                 If short_2 = 1 Or bool_0 Or short_2 = 9 Or short_2 = 10 Or short_2 = 4 Then
-                                    cmdNext.Text = Class8.smethod_2(21329)
+                                    cmdNext.Text = ResourceStrings.GetString(21329)
                                 End If
                             Else
                                 ShowfraPage(7)
                                 cboStart.DateValue = common_0.DateInSameMonth(frmMain.dateTime_0, 1)
                                 cboEnd.DateValue = common_0.DateInSameMonth(frmMain.dateTime_0, -1)
-                                cmdNext.Text = Class8.smethod_2(21329)
+                                cmdNext.Text = ResourceStrings.GetString(21329)
                             End If
                         Else
                             If loadFields() Then
@@ -506,14 +506,14 @@ cmdBrowse_ClickError:
                                 End With
                                 mapFields()
                                 ShowfraPage(3)
-                                cmdNext.Text = Class8.smethod_2(21329)
+                                cmdNext.Text = ResourceStrings.GetString(21329)
                             Else
-                                Call MsgBox(Class8.smethod_2(21331), MsgBoxStyle.Exclamation, Class8.smethod_2(21332))
+                                Call MsgBox(ResourceStrings.GetString(21331), MsgBoxStyle.Exclamation, ResourceStrings.GetString(21332))
                                 Me.Close()
                             End If
                         End If
                     Case 3
-                        cmdNext.Text = Class8.smethod_2(21329)
+                        cmdNext.Text = ResourceStrings.GetString(21329)
                         Dim nodes As System.Windows.Forms.TreeNode
                         ' The WinPIM export goes to page 2. Other exports go to page 4 with titles
                         ' taken from the selected tree node, which must exist when not in finder
@@ -525,8 +525,8 @@ cmdBrowse_ClickError:
                                 txtBookName.Text = nodes.Text
                                 nodes = Nothing
                             Else
-                                txtTitle.Text = Class8.smethod_2(30110)
-                                txtBookName.Text = Class8.smethod_2(30110)
+                                txtTitle.Text = ResourceStrings.GetString(30110)
+                                txtBookName.Text = ResourceStrings.GetString(30110)
                             End If
                             txtBorder.Text = "1"
                             ShowfraPage(4)
@@ -544,7 +544,7 @@ cmdBrowse_ClickError:
             Exit Sub
         End If
         If (Trim(txtFolder.Text) = "" Or (Not FolderExists(txtFolder.Text))) Then
-            MsgBox(Class8.smethod_2(41031), MsgBoxStyle.Information)
+            MsgBox(ResourceStrings.GetString(41031), MsgBoxStyle.Information)
             txtFolder.Focus()
             Exit Sub
         End If
@@ -742,7 +742,7 @@ cmdBrowse_ClickError:
 		ChDate = True
 		If Not IsDate(object_0.Text) Then
 			Call object_0.Focus()
-			Call MsgBox(Class8.smethod_2(21208), MsgBoxStyle.Exclamation)
+			Call MsgBox(ResourceStrings.GetString(21208), MsgBoxStyle.Exclamation)
 			ChDate = False
 		End If
 

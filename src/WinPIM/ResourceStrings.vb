@@ -2,18 +2,18 @@ Namespace WinPIM
     ''' <summary>
     ''' The program's texts by numeric id. They come from the language file of the current
     ''' language (Class5.string_6) beside the program, read by the library's look-up (WinPIM15.Language): Language\&lt;code&gt;\Language.ini, one
-    ''' "id=text" a line, where %1, %2 and %3 stand for the values smethod_1 fills in. An id that
+    ''' "id=text" a line, where %1, %2 and %3 stand for the values FormatString fills in. An id that
     ''' no file supplies reads as its number, so captions then show their ids.
     ''' </summary>
-    Friend Module Class8
+    Friend Module ResourceStrings
         ''' <summary>The text of a string id.</summary>
-        Public Function smethod_2(ByVal id As Integer) As String
-            Return WinPIM15.Language.smethod_2(id)
+        Public Function GetString(ByVal id As Integer) As String
+            Return WinPIM15.Language.GetString(id)
         End Function
 
         ''' <summary>The text of a string id with its placeholders %1, %2, %3 filled.</summary>
-        Public Function smethod_1(ByVal id As Integer, Optional ByVal a1 As String = "", Optional ByVal a2 As String = "", Optional ByVal a3 As String = "") As String
-            Return WinPIM15.Language.smethod_1(id, a1, a2, a3)
+        Public Function FormatString(ByVal id As Integer, Optional ByVal a1 As String = "", Optional ByVal a2 As String = "", Optional ByVal a3 As String = "") As String
+            Return WinPIM15.Language.FormatString(id, a1, a2, a3)
         End Function
 
         ''' <summary>A text with its placeholders %1, %2, %3 filled.</summary>
