@@ -323,7 +323,7 @@ Public Class CalendarJobsTests
         main.lvListView.Handle.ToInt32()
         Dim fresh As Integer = SaveNew(main, "Button_0_Activate", DBContact.ContactFields.FullName, "Changed Today")
         Dim older As Integer = SaveNew(main, "Button_0_Activate", DBContact.ContactFields.FullName, "Changed Lately")
-        Class5.dbcontact_0.Execute("update main set ModifyTime='" & Class5.smethod_90(Today.AddDays(-20), True) & "' where ROWID=" & older, True)
+        Class5.dbcontact_0.Execute("update main set ModifyTime='" & Class5.FormatDbDate(Today.AddDays(-20), True) & "' where ROWID=" & older, True)
         Dim listed = Function(id As Integer) main.lvListView.Items.ContainsKey("C_" & id)
 
         main.tvTreeView.SelectedNode = main.tvTreeView.Nodes("Recent")

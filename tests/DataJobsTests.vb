@@ -429,7 +429,7 @@ Public Class DataJobsTests
         Wizard(3, file).Close()
         Assert.Contains("header.htm", IO.File.ReadAllText(file))
         For Each frame As String In {"header.htm", "footer.htm", "contacts.htm", "m" & main.dateTime_0.ToString("yyyyMM") & ".htm"}
-            Assert.True(IO.File.Exists(Class5.smethod_10(IO.Path.GetDirectoryName(file)) & frame), frame)
+            Assert.True(IO.File.Exists(Class5.AddNetSlash(IO.Path.GetDirectoryName(file)) & frame), frame)
         Next
     End Sub
 

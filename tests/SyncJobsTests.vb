@@ -74,7 +74,7 @@ Public Class SyncJobsTests
         Assert.NotEqual(IntPtr.Zero, main.lvListView.Handle)
         For Each item As ListViewItem In main.lvListView.Items
             Dim id As Integer
-            Class5.smethod_113(item.Name, id)
+            Class5.ParseItemId(item.Name, id)
             item.Selected = id = first Or id = second
         Next
         ProgramSession.Invoke(main, "mSMSSelect_Click", main.mSMSSelect, EventArgs.Empty)

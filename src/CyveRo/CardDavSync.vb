@@ -269,7 +269,7 @@ Public Class CardDavSync
                                         cardId = cardFields(86)
                                         If Not (remoteCards.Contains(cardId)) Then
                                             remoteCards.Add(cardId, cardFields)
-                                            WinPIM.Class5.smethod_47(remoteIdList, cardId, vbNullChar, False)
+                                            WinPIM.Class5.AppendDelimited(remoteIdList, cardId, vbNullChar, False)
                                         End If
                                         IncrementProcessed()
                                     End If
@@ -595,7 +595,7 @@ CheckBase64:
                     fields(40) = Val(value)
                 Case "BDAY"
                     If IsDate(value) Then
-                        fields(51) = WinPIM.Class5.smethod_63(value)
+                        fields(51) = WinPIM.Class5.ParseDate(value)
                     Else
                         fields(51) = DateSerial(CInt(Val(Left(value, 4))), CInt(Val(Mid(value, 5, 2))), CInt(Val(Right(value, 2))))
                     End If
@@ -662,7 +662,7 @@ CheckBase64:
                 Case "X-ID", "UID"
                     fields(86) = value
                 Case "PHOTO"
-                    WinPIM.Class5.smethod_47(extraLines, lineText, vbCrLf, False)
+                    WinPIM.Class5.AppendDelimited(extraLines, lineText, vbCrLf, False)
                     For paramIndex As Integer = 1 To keyParts.Length - 1
                         parts = Split(keyParts(paramIndex), "=")
                         Select Case parts(0).ToUpper
@@ -687,7 +687,7 @@ CheckBase64:
                 Case "PRODID"
                 Case "REV", "BEGIN", "VERSION"
                 Case Else
-                    WinPIM.Class5.smethod_47(extraLines, lineText, vbCrLf, False)
+                    WinPIM.Class5.AppendDelimited(extraLines, lineText, vbCrLf, False)
             End Select
         Next
         Return Nothing
@@ -1038,7 +1038,7 @@ CardComplete:
         UpdateSummary()
         WinPIM.Class5.dbcontact_0.Execute(sql, True)
         If values(86).Substring(0, 1) = "'" Then
-            WinPIM.Class5.smethod_47(newRowIds, values(86).Substring(1, values(86).Length - 2), ",", False)
+            WinPIM.Class5.AppendDelimited(newRowIds, values(86).Substring(1, values(86).Length - 2), ",", False)
         End If
     End Sub
     Private Function ToFileName(ByVal name As String) As String
@@ -1073,7 +1073,7 @@ CardComplete:
                 WinPIM.Class5.RemoveItem(remoteIdList, ids(index), vbNullChar)
                 If remoteCards.ContainsKey(ids(index)) Then
                     expectedCount += 1
-                    WinPIM.Class5.smethod_47(toDelete, ids(index), ",", False)
+                    WinPIM.Class5.AppendDelimited(toDelete, ids(index), ",", False)
                 End If
             End If
         Next
@@ -1170,7 +1170,7 @@ CardComplete:
                 unchanged = True
             End If
             If Not (unchanged) Then
-                WinPIM.Class5.smethod_47(restoreIds, rowFields(0), ",", False)
+                WinPIM.Class5.AppendDelimited(restoreIds, rowFields(0), ",", False)
             Else
                 deletedLocal.Add(rowFields(syncFieldIndex), rowFields(0))
             End If
@@ -1218,7 +1218,7 @@ CollectUnseen:
         For index = localCount - 1 To 0 Step -1
 
             If Not (seen(index)) Then
-                WinPIM.Class5.smethod_47(unseenIndexes, CStr(index), ",", False)
+                WinPIM.Class5.AppendDelimited(unseenIndexes, CStr(index), ",", False)
             End If
         Next
         prunedIds = ""
@@ -1235,7 +1235,7 @@ CollectUnseen:
             End If
             If unchanged Then
                 localByContent.Remove(content)
-                WinPIM.Class5.smethod_47(prunedIds, localFields(0), ",", False)
+                WinPIM.Class5.AppendDelimited(prunedIds, localFields(0), ",", False)
                 localById.Remove(KeyAt(localById, CInt(indexList(index))))
                 localRows.Remove("C_" & localFields(0))
             End If

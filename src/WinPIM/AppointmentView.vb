@@ -42,7 +42,7 @@ Partial Friend Class AppointmentView
                     contacts = Split(contactField, ",")
                     For iRef = 0 To contacts.Length - 1
                         If InStr("," & attendeeIDs & ",", "," & contacts(iRef) & ",") <> 0 Then Continue For
-                        Class5.smethod_47(attendeeIDs, contacts(iRef), ",", False)
+                        Class5.AppendDelimited(attendeeIDs, contacts(iRef), ",", False)
                     Next
                 End If
             Next
@@ -179,7 +179,7 @@ Partial Friend Class AppointmentView
             Dim aryShowUid() As String = Split(m_SharedUsers, ",")
             For i = 1 To UBound(aryShowUid) - 1
                 If aryShowUid(i) = "" Then Continue For
-                Class5.smethod_47(seprator, aryShowUid(i), ",", False)
+                Class5.AppendDelimited(seprator, aryShowUid(i), ",", False)
             Next
             If seprator <> "" Then
                 'users
@@ -210,7 +210,7 @@ Partial Friend Class AppointmentView
                     ' is only used while that URL is still in the subscribe list.
                     Dim fields() As String = Split(Class5.smethod_86("Calendar", AryCatlist(i), ""), vbTab)
                     If fields.Length >= 3 Then
-                        If InStr(AllUrls, fields(2), CompareMethod.Text) <> 0 Then Class5.smethod_47(seprator, fields(2), ",", False)
+                        If InStr(AllUrls, fields(2), CompareMethod.Text) <> 0 Then Class5.AppendDelimited(seprator, fields(2), ",", False)
                     End If
                 End If
             Next
@@ -307,8 +307,8 @@ Partial Friend Class AppointmentView
             Dim sDate As Date = .GetBufferField(AppointmentFields.StartTime)
 
             If IsMultiDayAppointment() Then
-                Class5.smethod_47(TimeString, ResourceStrings.GetString(21903) & ": " & FormatShortDateTime(sDate), vbCrLf, False)
-                Class5.smethod_47(TimeString, ResourceStrings.GetString(21904) & ": " & FormatShortDateTime(.GetBufferField(AppointmentFields.EndTime)), vbCrLf, False)
+                Class5.AppendDelimited(TimeString, ResourceStrings.GetString(21903) & ": " & FormatShortDateTime(sDate), vbCrLf, False)
+                Class5.AppendDelimited(TimeString, ResourceStrings.GetString(21904) & ": " & FormatShortDateTime(.GetBufferField(AppointmentFields.EndTime)), vbCrLf, False)
             Else
                 If Class5.common_0.TimeValueEx(sDate) <> #12:00:00 AM# Then
                     TimeString = ResourceStrings.GetString(30333) & ": " & sDate.ToShortDateString() & " " & sDate.ToShortTimeString() & " - " & .GetBufferField(AppointmentFields.EndTime).ToShortTimeString
@@ -648,7 +648,7 @@ Partial Friend Class AppointmentView
     Private Function GetAttendeeNames(ByVal names As Collection, ByVal ids As String) As String
         Dim result As String = ""
         For Each id As String In Split(ids & "", ",")
-            If id <> "" AndAlso names.Contains(id) Then Class5.smethod_47(result, names(id), ", ", False)
+            If id <> "" AndAlso names.Contains(id) Then Class5.AppendDelimited(result, names(id), ", ", False)
         Next
         Return result
     End Function

@@ -124,7 +124,7 @@ Friend Class CertificateVerifier
                         If InStr(sValidCert, certHash, CompareMethod.Text) = 0 Then
                             Dim sSubValue As String = certHash
                             Dim sDelim As String = ","
-                            Class5.smethod_47(sValidCert, sSubValue, sDelim, False)
+                            Class5.AppendDelimited(sValidCert, sSubValue, sDelim, False)
                             Class5.smethod_87("Setting", "Trusted", sValidCert)
                         End If
                     Else

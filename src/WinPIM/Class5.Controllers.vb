@@ -19,7 +19,7 @@ Namespace WinPIM
             End Select
             Dim values() As String = Split(value & "", ",")
             For i As Integer = 0 To UBound(values)
-                If subField = 0 AndAlso IsDate(values(i)) Then values(i) = smethod_90(CDate(values(i)), True)
+                If subField = 0 AndAlso IsDate(values(i)) Then values(i) = FormatDbDate(CDate(values(i)), True)
                 If subField > 0 Then values(i) = Format(CInt(Val(values(i))), IIf(subField = 1, "0000", "00"))
                 values(i) = "'" & Replace(values(i), "'", "''") & "'"
             Next

@@ -27,7 +27,7 @@ Namespace WinPIM
         End Function
 
         ''' <summary>Appends an item to a delimited list; with unique, only when not yet in it.</summary>
-        Public Sub smethod_47(ByRef list As String, ByVal item As Object, ByVal delimiter As String, Optional ByVal unique As Boolean = False)
+        Public Sub AppendDelimited(ByRef list As String, ByVal item As Object, ByVal delimiter As String, Optional ByVal unique As Boolean = False)
             Dim text As String = CStr(item)
             If list = "" Then
                 list = text
@@ -109,13 +109,13 @@ Namespace WinPIM
         End Sub
 
         ''' <summary>A date as the data files store it: "yyyy-MM-dd HH:mm:ss", or the date alone.</summary>
-        Public Function smethod_90(ByVal value As Date, ByVal dateOnly As Boolean) As String
+        Public Function FormatDbDate(ByVal value As Date, ByVal dateOnly As Boolean) As String
             If dateOnly Then Return value.ToString("yyyy-MM-dd", Globalization.CultureInfo.InvariantCulture)
             Return value.ToString("yyyy-MM-dd HH:mm:ss", Globalization.CultureInfo.InvariantCulture)
         End Function
 
         ''' <summary>A stored date; an empty or unreadable text gives the empty date.</summary>
-        Public Function smethod_63(ByVal text As String) As Date
+        Public Function ParseDate(ByVal text As String) As Date
             Dim value As Date
             If Date.TryParseExact(text & "", New String() {"yyyy-MM-dd HH:mm:ss", "yyyy-MM-dd HH:mm", "yyyy-MM-dd", "yyyyMMdd'T'HHmmss", "yyyyMMdd"}, Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.None, value) Then Return value
             If IsDate(text) Then Return CDate(text)
@@ -136,7 +136,7 @@ Namespace WinPIM
 
         ''' <summary>The name of a week day (1 = the first day of the week, short_4) that fits a
         ''' width: the full name, else the abbreviation when allowed, else its first letter.</summary>
-        Public Function smethod_104(ByVal weekdayNumber As Short, ByVal abbreviate As Boolean, ByVal g As Graphics, ByVal font As Font, ByVal width As Short) As String
+        Public Function DayStr(ByVal weekdayNumber As Short, ByVal abbreviate As Boolean, ByVal g As Graphics, ByVal font As Font, ByVal width As Short) As String
             Dim day As Integer = ((weekdayNumber - 1 + short_4 - 1) Mod 7) + 1
             Dim name As String = WeekdayName(day, False, FirstDayOfWeek.Sunday)
             If abbreviate AndAlso g.MeasureString(name, font).Width > width Then name = WeekdayName(day, True, FirstDayOfWeek.Sunday)
@@ -146,7 +146,7 @@ Namespace WinPIM
 
         ''' <summary>The festival of a day shown with the lunar calendar (the solar term), after
         ''' separator; "" when there is none or the lunar calendar is off.</summary>
-        Public Function smethod_112(ByVal value As Date, ByVal separator As String, ByVal withDate As Boolean) As String
+        Public Function GetHolidayText(ByVal value As Date, ByVal separator As String, ByVal withDate As Boolean) As String
             If short_5 = 0 OrElse Not (string_6 = "chs" OrElse string_6 = "cht") Then Return ""
             lunar_0.DateNow = value
             Dim term As String = lunar_0.ChineseSolarTerm
@@ -155,15 +155,15 @@ Namespace WinPIM
         End Function
 
         ''' <summary>Days from one date to another.</summary>
-        Public Function smethod_123(ByVal fromDate As Date, ByVal toDate As Date) As Integer
+        Public Function CalendarCount(ByVal fromDate As Date, ByVal toDate As Date) As Integer
             Return CInt(DateDiff(DateInterval.Day, fromDate, toDate))
         End Function
 
-        Public Sub smethod_38(ByRef value As Integer, ByVal bit As Integer)
+        Public Sub SetBit(ByRef value As Integer, ByVal bit As Integer)
             value = value Or (1 << bit)
         End Sub
 
-        Public Sub smethod_39(ByRef value As Integer, ByVal bit As Integer)
+        Public Sub ClearBit(ByRef value As Integer, ByVal bit As Integer)
             value = value And Not (1 << bit)
         End Sub
 
@@ -180,7 +180,7 @@ Namespace WinPIM
         End Sub
 
         ''' <summary>A file or folder exists.</summary>
-        Public Function smethod_5(ByVal path As String) As Boolean
+        Public Function FileExists(ByVal path As String) As Boolean
             Return path <> "" AndAlso (IO.File.Exists(path) OrElse IO.Directory.Exists(path))
         End Function
 
@@ -189,19 +189,19 @@ Namespace WinPIM
         End Function
 
         ''' <summary>A folder path with a trailing "\".</summary>
-        Public Function smethod_10(ByVal path As String) As String
+        Public Function AddNetSlash(ByVal path As String) As String
             If path = "" OrElse path.EndsWith("\") OrElse path.EndsWith("/") Then Return path
             Return path & "\"
         End Function
 
         ''' <summary>Gives a folder path its trailing "\".</summary>
         Public Sub smethod_4(ByRef path As String)
-            path = smethod_10(Trim(path))
+            path = AddNetSlash(Trim(path))
         End Sub
 
         ''' <summary>A folder and a file name joined.</summary>
         Public Function smethod_92(ByVal folder As String, ByVal fileName As String) As String
-            Return smethod_10(folder) & fileName
+            Return AddNetSlash(folder) & fileName
         End Function
 
         ''' <summary>The file name part of a path.</summary>
@@ -245,20 +245,20 @@ Namespace WinPIM
         Public Function smethod_67() As String
             Dim folder As String = IO.Path.Combine(IO.Path.GetTempPath(), "WinPIM")
             IO.Directory.CreateDirectory(folder)
-            Return smethod_10(folder)
+            Return AddNetSlash(folder)
         End Function
 
         ''' <summary>The id in an item or node key such as "Task_12" or "C_3": the number after the
         ''' last "_" (the whole key when it has none).</summary>
-        Public Sub smethod_113(ByVal key As String, ByRef id As Integer)
+        Public Sub ParseItemId(ByVal key As String, ByRef id As Integer)
             id = CInt(Val(Mid(key & "", InStrRev(key & "", "_") + 1)))
         End Sub
 
         ''' <summary>The ids of the selected rows of a list, comma separated.</summary>
-        Public Function smethod_49(ByVal list As ListView, Optional ByVal pattern As String = "") As String
+        Public Function GetSelectedIds(ByVal list As ListView, Optional ByVal pattern As String = "") As String
             Dim ids As String = ""
             For Each item As ListViewItem In list.SelectedItems
-                If pattern = "" OrElse item.Name Like pattern Then smethod_47(ids, ListItemId(item), ",", False)
+                If pattern = "" OrElse item.Name Like pattern Then AppendDelimited(ids, ListItemId(item), ",", False)
             Next
             Return ids
         End Function
@@ -267,7 +267,7 @@ Namespace WinPIM
         Public Function smethod_51(ByVal list As ListView) As String
             Dim ids As String = ""
             For Each item As ListViewItem In list.Items
-                smethod_47(ids, ListItemId(item), ",", False)
+                AppendDelimited(ids, ListItemId(item), ",", False)
             Next
             Return ids
         End Function
@@ -275,12 +275,12 @@ Namespace WinPIM
         Private Function ListItemId(ByVal item As ListViewItem) As String
             If item.Tag IsNot Nothing AndAlso CStr(item.Tag) <> "" Then Return CStr(item.Tag)
             Dim id As Integer
-            smethod_113(item.Name, id)
+            ParseItemId(item.Name, id)
             Return CStr(id)
         End Function
 
         ''' <summary>Selects and focuses one row of a list, given by index or by key.</summary>
-        Public Sub smethod_95(ByVal list As ListView, ByVal indexOrKey As Object)
+        Public Sub SelectListItem(ByVal list As ListView, ByVal indexOrKey As Object)
             Dim index As Integer = -1
             If TypeOf indexOrKey Is String Then
                 If list.Items.ContainsKey(CStr(indexOrKey)) Then index = list.Items(CStr(indexOrKey)).Index
@@ -302,7 +302,7 @@ Namespace WinPIM
         End Sub
 
         ''' <summary>Full-row selection, and the last column takes the width left.</summary>
-        Public Sub smethod_43(ByVal list As ListView)
+        Public Sub FitColumns(ByVal list As ListView)
             list.FullRowSelect = True
             If list.Columns.Count = 0 Then Return
             Dim used As Integer
@@ -314,7 +314,7 @@ Namespace WinPIM
         End Sub
 
         ''' <summary>Marks the sorted column of a list in its header with the sort direction.</summary>
-        Public Sub smethod_110(ByVal list As ListView, ByVal column As Short)
+        Public Sub SortListView(ByVal list As ListView, ByVal column As Short)
             Dim direction As SortOrder = list.Sorting
             If TypeOf list Is SortableListView Then direction = CType(list, SortableListView).SortDirection
             For i As Integer = 0 To list.Columns.Count - 1
@@ -449,7 +449,7 @@ Namespace WinPIM
         Public Function GetCategorySql(ByVal filter As String, ByVal db As Object) As String
             Dim sql As String = ""
             For Each id As String In Split(filter & "", ",")
-                If IsNumeric(id) Then smethod_47(sql, "instr(Categories,'," & CInt(id) & ",')", " or ", True)
+                If IsNumeric(id) Then AppendDelimited(sql, "instr(Categories,'," & CInt(id) & ",')", " or ", True)
             Next
             Return sql
         End Function
@@ -479,9 +479,9 @@ Namespace WinPIM
                     ElseIf deletedOnly Then
                         Dim deleted As String = ""
                         GetCategoryIds(db, CInt(fields(0)), deleted)
-                        smethod_47(ids, deleted, ",", False)
+                        AppendDelimited(ids, deleted, ",", False)
                     ElseIf fields(1) = "" Then
-                        smethod_47(ids, fields(0), ",", False)
+                        AppendDelimited(ids, fields(0), ",", False)
                         pending.Enqueue(fields(0))
                     End If
                 Next
@@ -505,7 +505,7 @@ Namespace WinPIM
         ''' or all with bSpecialMode (delete permanently), are removed, the others moved there; the
         ''' data file raises the change. True when deleted.</summary>
         Public Function CanOpenFolder(ByVal ids As String, ByVal parentId As Integer, ByVal db As Object, ByVal caption As String) As Boolean
-            If ids = "" OrElse smethod_19() Then Return False
+            If ids = "" OrElse IsReadOnlyMode() Then Return False
             If CBool(smethod_86("Setting", "RecycleConfirm", 1)) AndAlso MsgBox(ResourceStrings.FormatString(30184, caption, "", ""), MsgBoxStyle.YesNo Or MsgBoxStyle.Question) <> MsgBoxResult.Yes Then Return False
             For Each id As String In Split(Replace(ids, "'", ""), ",")
                 If Val(id) > 0 Then db.Delete(CInt(Val(id)), bSpecialMode OrElse db.Query("select length(DeletedTime)>0 from main where ROWID=" & CInt(Val(id))) = "1")

@@ -34,11 +34,11 @@ Namespace WinPIM
             If TypeOf Form.ActiveForm Is frmFinder Then view = CType(Form.ActiveForm, frmFinder).lvReport
             Dim list As String = ""
             If view Is Nothing Then Return ""
-            For Each id As String In Split(smethod_49(view), ",")
+            For Each id As String In Split(GetSelectedIds(view), ",")
                 If id = "" Then Continue For
                 Dim contact As New WinPIM15.DBContact.Item(id)
                 Dim address As String = contact.GetField(WinPIM15.DBContact.ContactFields.e_EMail1Address)
-                If address <> "" Then smethod_47(list, contact.GetField(WinPIM15.DBContact.ContactFields.FullName) & " <" & address & ">", "; ", True)
+                If address <> "" Then AppendDelimited(list, contact.GetField(WinPIM15.DBContact.ContactFields.FullName) & " <" & address & ">", "; ", True)
             Next
             Return list
         End Function

@@ -197,7 +197,7 @@ Namespace WinPIM
         End Sub
 
         ''' <summary>True (after a message) when the current user may not change the data.</summary>
-        Public Function smethod_19() As Boolean
+        Public Function IsReadOnlyMode() As Boolean
             If bool_3 Then Return False
             MsgBox(ResourceStrings.GetString(21119), MsgBoxStyle.Exclamation)
             Return True

@@ -103,8 +103,8 @@ Public Class CloudAccountForm
         Dim iAction As Integer
         ' A hidden box counts as unchecked, so a type without calendar or contacts always saves
         ' that bit cleared.
-        If ChkCalendar.Checked And ChkCalendar.Visible Then Class5.smethod_38(iAction, 0)
-        If ChkContacts.Checked And ChkContacts.Visible Then Class5.smethod_38(iAction, 1)
+        If ChkCalendar.Checked And ChkCalendar.Visible Then Class5.SetBit(iAction, 0)
+        If ChkContacts.Checked And ChkContacts.Visible Then Class5.SetBit(iAction, 1)
         Class5.smethod_87("SyncCloud", "MailAccount" & AccountNumber & "Action", iAction)
 
         Me.Close()

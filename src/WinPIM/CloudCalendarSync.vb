@@ -407,7 +407,7 @@ Public Class CloudCalendarSync
                                                     If Not ServerEvent.Contains(strUID) Then
                                                         oServerItem.CalendarKey = GetHashTalbeItem(hashNewResult, i)
                                                         ServerEvent.Add(strUID, oServerItem)
-                                                        Class5.smethod_47(sServerUIDList, strUID, Chr(0), False)
+                                                        Class5.AppendDelimited(sServerUIDList, strUID, Chr(0), False)
                                                     End If
                                                     ItemProcessed()
                                                 End If
@@ -466,7 +466,7 @@ Public Class CloudCalendarSync
                 If arrElements(iLoop).IndexOf(sLineBreak & "RECURRENCE-ID", StringComparison.CurrentCultureIgnoreCase) > 0 Then
                     Dim sOneItemContent As String = sHeader & sLineBreak & "BEGIN:VEVENT" & sLineBreak & arrElements(iLoop) & sLineBreak & sFooter
                     Dim sExcept As String = GetEventStartDate(strCalendarData, "RECURRENCE-ID", dtCalDate, sLineBreak)
-                    If sExcept <> "" And InStr(sExceptDates, sExcept) = 0 Then Class5.smethod_47(sExceptDates, sExcept, ",", False)
+                    If sExcept <> "" And InStr(sExceptDates, sExcept) = 0 Then Class5.AppendDelimited(sExceptDates, sExcept, ",", False)
                     ' A cancelled override still adds its date to the exceptions; it is just not
                     ' imported.
                     If sOneItemContent.IndexOf(sLineBreak & "STATUS:CANCELLED" & sLineBreak, StringComparison.CurrentCultureIgnoreCase) > -1 Then Continue For
@@ -522,7 +522,7 @@ Public Class CloudCalendarSync
 
             Dim arrExceptList() As String = Split(sExceptList, ",")
             For ii As Integer = 0 To arrExceptList.Length - 1
-                If InStr(sOriginalExceptList, arrExceptList(ii)) = 0 Then Class5.smethod_47(sOriginalExceptList, arrExceptList(ii), ",", False)
+                If InStr(sOriginalExceptList, arrExceptList(ii)) = 0 Then Class5.AppendDelimited(sOriginalExceptList, arrExceptList(ii), ",", False)
             Next
 
             sSQL = sSQL & "ExceptList='" & sOriginalExceptList & "'"
@@ -584,7 +584,7 @@ Public Class CloudCalendarSync
             For i As Integer = 0 To Exarray.Length - 1
                 Dim tmp As Date
                 If Date.TryParse(Exarray(i), tmp) Then
-                    Class5.smethod_47(ExDate, tmp.ToString("yyyyMMdd"), ",", False)
+                    Class5.AppendDelimited(ExDate, tmp.ToString("yyyyMMdd"), ",", False)
                 End If
             Next
             iStartPos = strCalendarData.IndexOf(sPrefix & "END:VEVENT", StringComparison.CurrentCultureIgnoreCase)
@@ -617,7 +617,7 @@ Public Class CloudCalendarSync
             ElseIf Not ServerEvent.Contains(displayname1) Then
                 oCalendatItem.CalendarKey = sCalendarKey
                 ServerEvent.Add(displayname1, oCalendatItem)
-                Class5.smethod_47(sServerUIDList, displayname1, Chr(0), False)
+                Class5.AppendDelimited(sServerUIDList, displayname1, Chr(0), False)
             End If
             ItemProcessed()
         Catch ex As System.Exception
@@ -1179,11 +1179,11 @@ Public Class CloudCalendarSync
                     Case -1
                         bBitSet = Class5.smethod_40(iDayOfWeekMask, 0)
                         iDayOfWeekMask = iDayOfWeekMask >> 1
-                        If bBitSet Then Class5.smethod_38(iDayOfWeekMask, 6)
+                        If bBitSet Then Class5.SetBit(iDayOfWeekMask, 6)
                     Case 1
                         bBitSet = Class5.smethod_40(iDayOfWeekMask, 6)
                         iDayOfWeekMask = iDayOfWeekMask << 1
-                        If bBitSet Then Class5.smethod_38(iDayOfWeekMask, 0)
+                        If bBitSet Then Class5.SetBit(iDayOfWeekMask, 0)
                 End Select
             End If
             ' UNTIL carries the date only, and only when PatternEndDate parses.
@@ -1484,7 +1484,7 @@ Public Class CloudCalendarSync
         Class5.dbappointment_0.Execute(sSQL, True)
         If arrValues(11).Substring(0, 1) = "'" Then
             ' New cloud UIDs are collected for ApplyCalendarStyles.
-            Class5.smethod_47(sNewUIDList, arrValues(11).Substring(1, arrValues(11).Length - 2), ",", False)
+            Class5.AppendDelimited(sNewUIDList, arrValues(11).Substring(1, arrValues(11).Length - 2), ",", False)
         End If
     End Sub
 
@@ -1524,7 +1524,7 @@ Public Class CloudCalendarSync
                     If oEvent.EventUid = arrUIDs(i) Then
                         ' Balances the iProcessedCount increment in DeleteServerEvent.
                         iExpectedCount = iExpectedCount + 1
-                        Class5.smethod_47(sDelete, arrUIDs(i), ",", False)
+                        Class5.AppendDelimited(sDelete, arrUIDs(i), ",", False)
                         Exit For
                     End If
                 Next
@@ -1624,7 +1624,7 @@ Public Class CloudCalendarSync
                         bDeleted = True
                     End If
                     If Not bDeleted Then
-                        Class5.smethod_47(sRestore, arrRow(0), ",", False)
+                        Class5.AppendDelimited(sRestore, arrRow(0), ",", False)
                     Else
                         hashLocalDeleted.Add(arrRow(1), arrRow(0))
                     End If
@@ -1675,7 +1675,7 @@ Public Class CloudCalendarSync
         ' All indexes come from one snapshot and are listed highest first, before any entry is
         ' removed.
         For i = iCount - 1 To 0 Step -1
-            If Not bFound(i) Then Class5.smethod_47(sIndexes, CStr(i), ",", False)
+            If Not bFound(i) Then Class5.AppendDelimited(sIndexes, CStr(i), ",", False)
         Next
         sRowIDs = ""
         If sIndexes <> "" Then
@@ -1688,7 +1688,7 @@ Public Class CloudCalendarSync
                 If sHash = arrRow(2) Then bMatch = True
                 If bMatch Then
                     hashLocalData.Remove(sValues)
-                    Class5.smethod_47(sRowIDs, arrRow(0), ",", False)
+                    Class5.AppendDelimited(sRowIDs, arrRow(0), ",", False)
                     hashLocalEvent.Remove(GetHashTalbeItem(hashLocalEvent, CInt(arrIndexes(i))))
                     hashUID.Remove("C_" & arrRow(0))
                 End If
@@ -1867,14 +1867,14 @@ Public Class CloudCalendarSync
             sValues = sValues & sSep & oEvent.Location
             sValues = sValues & sSep & oEvent.ReminderMinutes
             If oEvent.RecurrenceType > 0 Then
-                Class5.smethod_47(sValues, CStr(oEvent.RecurrenceType), sSep, False)
+                Class5.AppendDelimited(sValues, CStr(oEvent.RecurrenceType), sSep, False)
                 If oEvent.RecurrenceEndDate = Nothing Then
                     sValues = sValues & sSep
                 Else
-                    Class5.smethod_47(sValues, oEvent.RecurrenceEndDate.ToString("yyyy-MM-dd"), sSep, False)
+                    Class5.AppendDelimited(sValues, oEvent.RecurrenceEndDate.ToString("yyyy-MM-dd"), sSep, False)
                 End If
-                Class5.smethod_47(sValues, CStr(oEvent.RecurrenceInterval), sSep, False)
-                Class5.smethod_47(sValues, CStr(oEvent.DayOfWeekMask), sSep, False)
+                Class5.AppendDelimited(sValues, CStr(oEvent.RecurrenceInterval), sSep, False)
+                Class5.AppendDelimited(sValues, CStr(oEvent.DayOfWeekMask), sSep, False)
                 sValues = sValues & sSep & oEvent.ExceptionDates
             Else
                 ' A non-recurring event gives "0" and four empty fields, keeping the count at five
@@ -1943,7 +1943,7 @@ Public Class CloudCalendarSync
                         If ServerEvent.ContainsKey(arrUIDs(j)) Then
                             Dim oEvent As CalendarEventData = ServerEvent(arrUIDs(j))
                             If oEvent.CalendarKey = GetHashTalbeItem(ServerData, i) Then
-                                Class5.smethod_47(sList, "'" & arrUIDs(j) & "'", ",", False)
+                                Class5.AppendDelimited(sList, "'" & arrUIDs(j) & "'", ",", False)
                             End If
                         End If
                     Next

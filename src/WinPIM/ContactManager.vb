@@ -77,8 +77,8 @@ Friend Class ContactManager
 
         temp = Split(ids, ",")
         For i = 0 To UBound(temp)
-            Class5.smethod_113(temp(i), id)
-            Class5.smethod_47(where1, CStr(id), ",", False)
+            Class5.ParseItemId(temp(i), id)
+            Class5.AppendDelimited(where1, CStr(id), ",", False)
         Next i
 
         'first, dim update group
@@ -113,7 +113,7 @@ Friend Class ContactManager
         Dim fTmp As Integer
 
         For fTmp = 0 To 78
-            Class5.smethod_47(fields, Class5.dbcontact_0.FieldName(fTmp), ",", False)
+            Class5.AppendDelimited(fields, Class5.dbcontact_0.FieldName(fTmp), ",", False)
         Next
 
         items = Split(Class5.dbcontact_0.Query("select " & fields & " from main where ROWID in ('" & Replace(Replace(ids, "'", "''"), ",", "','") & "')"), vbNullChar)
@@ -344,11 +344,11 @@ Friend Class ContactManager
                 Case &H58, &H57
                     tmp = _fieldHelper.FieldString(Class5.ColumnOrder(i), values(1))
                 Case &H33, &H50, &H51
-                    d = Class5.smethod_63(values(columnMap(i)))
+                    d = Class5.ParseDate(values(columnMap(i)))
                     tmp = Class5.common_0.FriendlyDate(d)
                 Case &H49 '信息日期
                     tmp = ""
-                    d = Class5.smethod_63(values(columnMap(i)))
+                    d = Class5.ParseDate(values(columnMap(i)))
                     Class5.mailModule.GetFlagTags(values(UBound(values)), d, tmp, s)
                 Case &H28
                     tmp = _fieldHelper.FieldString(Class5.ColumnOrder(i), values(columnMap(i)))
@@ -408,11 +408,11 @@ Friend Class ContactManager
                             End If
                         Next j
                         If j <= UBound(tmp_field) Then
-                            Class5.smethod_47(indexList, CType(j, String), ",", False)
+                            Class5.AppendDelimited(indexList, CType(j, String), ",", False)
                         End If
                     Else 'not exists
                         fieldList = fieldList & tmp_str & ","
-                        Class5.smethod_47(indexList, CType(len_field, String), ",", False)
+                        Class5.AppendDelimited(indexList, CType(len_field, String), ",", False)
                         len_field = len_field + 1
                     End If
                 End If
@@ -760,7 +760,7 @@ Friend Class ContactManager
             For j = 1 To xl_DateView.Count
                 DateView = CType(xl_DateView.Item(j), ContactRecord)
                 If DateView.Id = CDbl(items(i)) Then 'ID match
-                    Class5.smethod_47(s1, items(i), ",", False)
+                    Class5.AppendDelimited(s1, items(i), ",", False)
                     Exit For
                 End If
             Next
@@ -815,15 +815,15 @@ Friend Class ContactManager
             .NickName = fields(1)
             .FullName = fields(2)
             .ContactType = fields(4)
-            .Birthday = Class5.smethod_63(fields(3))
+            .Birthday = Class5.ParseDate(fields(3))
             .Company = fields(5)
             .Remark = fields(6)
             .Address = fields(7)
             .Email = fields(8)
             .Website = fields(9)
             .Tag = fields(10)
-            .CreatedTime = Class5.smethod_63(fields(11))
-            .ModifiedTime = Class5.smethod_63(fields(12))
+            .CreatedTime = Class5.ParseDate(fields(11))
+            .ModifiedTime = Class5.ParseDate(fields(12))
         End With
     End Sub
     Public Function GetTaskIdsOnDate(ByVal value As Date) As String

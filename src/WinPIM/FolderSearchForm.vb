@@ -78,7 +78,7 @@ Public Class FolderSearchForm
         Dim oLL As ListViewItem = FolderListView.Items.Add(T(0))
         ' Bytes are shown as whole kilobytes, e.g. 5000 becomes "4 K".
         oLL.SubItems.Add(CStr(CLng(Val(T(1))) \ 1024) + " K")
-        oLL.SubItems.Add(Class5.smethod_63(T(2)).Date)
+        oLL.SubItems.Add(Class5.ParseDate(T(2)).Date)
         If e.ProgressPercentage = 1 Then
             oLL.SubItems.Add("")
         Else

@@ -349,7 +349,7 @@ SyncMessagesExit:
             End If
 
             If vEntry(5) <> IMAPS.CurrentFolder.Name Then
-                Class5.smethod_47(sUnReadList, "'" & vEntry(0) & "'", ",", False)
+                Class5.AppendDelimited(sUnReadList, "'" & vEntry(0) & "'", ",", False)
             End If
 
             If bModified Then
@@ -453,7 +453,7 @@ ModifyExists:
         Dim lPos As Integer
 
         For lPos = 0 To MyImap.Count - 1
-            Class5.smethod_47(IMAP_AddressList_To_String, MyImap.Item(lPos).ToString, ",", False)
+            Class5.AppendDelimited(IMAP_AddressList_To_String, MyImap.Item(lPos).ToString, ",", False)
         Next
     End Function
 

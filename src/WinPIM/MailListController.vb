@@ -46,10 +46,10 @@ Namespace WinPIM
             Dim tip As String = ""
             For Each field As EMailFields In New EMailFields() {EMailFields.From, EMailFields.mail_To, EMailFields.mail_CC, EMailFields.efReceivedDate, EMailFields.efSize}
                 Dim value As String = CStr(GetFieldByCol(field))
-                If value <> "" Then Class5.smethod_47(tip, Class5.dbmail_0.FieldDefineName(field) & ": " & value, vbCrLf, False)
+                If value <> "" Then Class5.AppendDelimited(tip, Class5.dbmail_0.FieldDefineName(field) & ": " & value, vbCrLf, False)
             Next
             If CStr(GetFieldByCol(EMailFields.Attachments)) <> "" Then
-                Class5.smethod_47(tip, Class5.common_0.GetAttachInfo(CStr(GetFieldByCol(EMailFields.Attachments))), vbCrLf & vbCrLf, False)
+                Class5.AppendDelimited(tip, Class5.common_0.GetAttachInfo(CStr(GetFieldByCol(EMailFields.Attachments))), vbCrLf & vbCrLf, False)
             End If
             If tip = "" Then tip = " "
             Return tip
@@ -103,7 +103,7 @@ Namespace WinPIM
             If rows = "" Then Exit Sub
             For Each row As String In Split(rows, vbNullChar)
                 Dim fields() As String = Split(row, Chr(1))
-                Dim taskDate As Date = Class5.smethod_63(fields(1))
+                Dim taskDate As Date = Class5.ParseDate(fields(1))
                 Dim tag As Integer = CInt(Val(fields(2)))
                 If taskDate = Nothing Then Continue For
                 If (tag And 2) = 0 Then
@@ -121,7 +121,7 @@ Namespace WinPIM
         Public Function GetTaskIdsForDate(ByVal onDate As Date) As String
             Dim ids As String = ""
             For Each entry As KeyValuePair(Of Date, Integer) In _calendarEntries
-                If entry.Key = onDate.Date Then Class5.smethod_47(ids, "M_" & CStr(entry.Value), ",", False)
+                If entry.Key = onDate.Date Then Class5.AppendDelimited(ids, "M_" & CStr(entry.Value), ",", False)
             Next
             Return ids
         End Function
@@ -266,16 +266,16 @@ Namespace WinPIM
             If unread Then item.Font = New Font(list.Font, FontStyle.Bold)
             For i As Integer = 0 To list.Columns.Count - 1
                 Dim field As Integer
-                Class5.smethod_113(list.Columns(i).Name, field)
+                Class5.ParseItemId(list.Columns(i).Name, field)
                 Dim text As String = DBDirectValue(fields, field)
                 Dim tip As String = ""
                 Select Case field
                     Case EMailFields.From
                         If _outboxShown Then text = fields(EMailFields.mail_To)
                     Case EMailFields.efReceivedDate, EMailFields.CreateTime, EMailFields.ModifyTime
-                        text = Class5.common_0.FriendlyDate(Class5.smethod_63(text))
+                        text = Class5.common_0.FriendlyDate(Class5.ParseDate(text))
                     Case EMailFields.TaskDate
-                        GetFlagTags(fields(EMailFields.Flag), Class5.smethod_63(text), text, tip)
+                        GetFlagTags(fields(EMailFields.Flag), Class5.ParseDate(text), text, tip)
                     Case EMailFields.Priority
                         text = IIf(Val(text) = 0 Or Val(text) = 3, "", Chr(1) & IIf(Val(text) < 3, "HIGH", "LOW"))
                     Case EMailFields.Attachments

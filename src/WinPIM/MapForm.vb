@@ -23,7 +23,7 @@ Public Class MapForm
             .Navigate("about:blank")
             .Document.Write("<center>" + ResourceStrings.GetString(60026) + "<br><img src='" + ToLocalFileUrl(Class5.string_29 + "icons\loading.gif").ToString() + "'></center>")
         End With
-        HashQuery = Class5.smethod_49(My.Forms.frmMain.lvListView)
+        HashQuery = Class5.GetSelectedIds(My.Forms.frmMain.lvListView)
         DirectQuery.OpenDB(Class5.string_2 & "map.wpx")
         DirectQuery.Execute("CREATE TABLE IF NOT EXISTS Map (Value TEXT, x TEXT, y TEXT)")
         bgGetData.WorkerSupportsCancellation = True
@@ -135,7 +135,7 @@ Public Class MapForm
                     strAddressMem = Replace(strAddressMem, """", " ")
                     strAddressMem = Replace(strAddressMem, "\n", " ").Trim
                     hshAddress.Add(strHashKey, strAddressMem + "\n" + strAddrAll)
-                    Class5.smethod_47(strAddress, strHashKey, ",", False)
+                    Class5.AppendDelimited(strAddress, strHashKey, ",", False)
                 End If
             End If
         Next

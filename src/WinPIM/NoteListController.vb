@@ -70,14 +70,14 @@ Namespace WinPIM
             Dim ids As String = Class5.dbnote_0.Query("select ROWID from main where length(DeletedTime)=0 and Type<>9 and (" & query & ")")
             If ids = "" Then Exit Sub
             My.Forms.frmMain.DisplayRecips(Replace(ids, vbNullChar, ","), CInt(Val(My.Forms.frmMain.tvInfo.SelectedNode.Tag)))
-            If selectedIndex >= 0 And selectedIndex < list.Items.Count Then Class5.smethod_95(list, selectedIndex)
+            If selectedIndex >= 0 And selectedIndex < list.Items.Count Then Class5.SelectListItem(list, selectedIndex)
         End Sub
 
         ''' <summary>The tags of a note (",a,b,") as the list shows them ("a, b").</summary>
         Public Function FormatTags(ByVal tags As String) As String
             Dim result As String = ""
             For Each tag As String In Split(tags & "", ",")
-                If tag <> "" Then Class5.smethod_47(result, tag, ", ", False)
+                If tag <> "" Then Class5.AppendDelimited(result, tag, ", ", False)
             Next
             Return result
         End Function
@@ -91,7 +91,7 @@ Namespace WinPIM
 
         ''' <summary>Moves folders picked in the list (a comma list of ids) to the recycle bin with the notes the caller deletes.</summary>
         Public Sub DeleteFolders(ByVal ids As String)
-            Class5.dbnote_0.Execute("update main set DeletedTime='" & Class5.smethod_90(Now, False) & "' where ROWID in ('" & Replace(Replace(ids, "'", "''"), ",", "','") & "')", True)
+            Class5.dbnote_0.Execute("update main set DeletedTime='" & Class5.FormatDbDate(Now, False) & "' where ROWID in ('" & Replace(Replace(ids, "'", "''"), ",", "','") & "')", True)
         End Sub
 
         ''' <summary>Links ghosts of the list ("C_id_folder", comma separated) into another folder: it joins their MapList.</summary>
@@ -113,11 +113,11 @@ Namespace WinPIM
         ''' <summary>Keeps the diary entries (notes with a Date) of the calendar days from startDate on.</summary>
         Public Sub LoadCalendarTasks(ByVal startDate As Date, ByVal days As Short)
             _calendarEntries.Clear()
-            Dim rows As String = Class5.dbnote_0.Query("select ROWID,Date from main where length(DeletedTime)=0 and Type<>9 and Date>='" & Class5.smethod_90(startDate, True) & "' and Date<'" & Class5.smethod_90(startDate.AddDays(days + 1), True) & "'")
+            Dim rows As String = Class5.dbnote_0.Query("select ROWID,Date from main where length(DeletedTime)=0 and Type<>9 and Date>='" & Class5.FormatDbDate(startDate, True) & "' and Date<'" & Class5.FormatDbDate(startDate.AddDays(days + 1), True) & "'")
             If rows = "" Then Exit Sub
             For Each row As String In Split(rows, vbNullChar)
                 Dim fields() As String = Split(row, Chr(1))
-                _calendarEntries.Add(New KeyValuePair(Of Date, Integer)(Class5.smethod_63(fields(1)).Date, CInt(fields(0))))
+                _calendarEntries.Add(New KeyValuePair(Of Date, Integer)(Class5.ParseDate(fields(1)).Date, CInt(fields(0))))
             Next
         End Sub
 
@@ -125,7 +125,7 @@ Namespace WinPIM
         Public Function GetTaskIdsForDate(ByVal onDate As Date) As String
             Dim ids As String = ""
             For Each entry As KeyValuePair(Of Date, Integer) In _calendarEntries
-                If entry.Key = onDate.Date Then Class5.smethod_47(ids, "D_" & CStr(entry.Value), ",", False)
+                If entry.Key = onDate.Date Then Class5.AppendDelimited(ids, "D_" & CStr(entry.Value), ",", False)
             Next
             Return ids
         End Function

@@ -233,9 +233,9 @@ Namespace WinPIM
 					iVal = CInt(Val(objOrg(iPointer + 11)))
 					If Val(objOrg(iPointer + 9)) = 2 Then
 						bRev = Class5.smethod_40(iVal, 0)
-						Class5.smethod_39(iVal, 0)
+						Class5.ClearBit(iVal, 0)
 						Class5.ShiftRight(iVal, 1)
-						If bRev Then Class5.smethod_38(iVal, 6)
+						If bRev Then Class5.SetBit(iVal, 6)
 					End If
 					.SetField(17, iVal)
 					If objOrg(iPointer + 9) <> 4 Then
@@ -300,9 +300,9 @@ Namespace WinPIM
 					iVal = CInt(Val(objOrg(iPointer + 8)))
 					If Val(objOrg(iPointer + 6)) = 2 Then
 						bRev = Class5.smethod_40(iVal, 0)
-						Class5.smethod_39(iVal, 0)
+						Class5.ClearBit(iVal, 0)
 						Class5.ShiftRight(iVal, 1)
-						If bRev Then Class5.smethod_38(iVal, 6)
+						If bRev Then Class5.SetBit(iVal, 6)
 					End If
 					.SetField(15, iVal)
 					If objOrg(iPointer + 6) <> 4 Then
@@ -568,21 +568,21 @@ Namespace WinPIM
 				If dTime = Nothing Then
 					strResult = strResult & strSplit
 				Else
-					strResult = strResult & strSplit & Class5.smethod_90(dTime, False)
+					strResult = strResult & strSplit & Class5.FormatDbDate(dTime, False)
 				End If
 				'DueDate
 				dTime = .GetField(2)
 				If dTime = Nothing Then
 					strResult = strResult & strSplit
 				Else
-					strResult = strResult & strSplit & Class5.smethod_90(dTime, False)
+					strResult = strResult & strSplit & Class5.FormatDbDate(dTime, False)
 				End If
 				'CompleteDate
 				dTime = .GetField(12)
 				If dTime = Nothing Then
 					strResult = strResult & strSplit
 				Else
-					strResult = strResult & strSplit & Class5.smethod_90(dTime, False)
+					strResult = strResult & strSplit & Class5.FormatDbDate(dTime, False)
 				End If
 				'Complete
 				strResult = strResult & strSplit & .GetField(11)
@@ -591,7 +591,7 @@ Namespace WinPIM
 				If Not (.GetField(7) >= 0) Then
 					strResult = strResult & strSplit
 				Else
-					strResult = strResult & strSplit & Class5.smethod_90(DateAdd(DateInterval.Day, -.GetField(7), .GetField(2)), False)
+					strResult = strResult & strSplit & Class5.FormatDbDate(DateAdd(DateInterval.Day, -.GetField(7), .GetField(2)), False)
 				End If
 
 				strResult = strResult & strSplit & .GetField(9)
@@ -607,7 +607,7 @@ Namespace WinPIM
 					'ReminderTime
 					dTime = .GetField(18)
 					If dTime <> Nothing Then
-						strResult = strResult & strSplit & Class5.smethod_90(dTime, False)
+						strResult = strResult & strSplit & Class5.FormatDbDate(dTime, False)
 					Else
 						strResult = strResult & strSplit
 					End If
@@ -618,9 +618,9 @@ Namespace WinPIM
 					iVal = .GetField(17)
 					If .GetField(15) = 2 Then
 						bRev = Class5.smethod_40(iVal, 6)
-						Class5.smethod_39(iVal, 6)
+						Class5.ClearBit(iVal, 6)
 						Class5.ShiftLeft(iVal, 1)
-						If bRev Then Class5.smethod_38(iVal, 0)
+						If bRev Then Class5.SetBit(iVal, 0)
 					ElseIf .GetField(15) = 3 Or .GetField(15) = 4 Then
 						Select Case iVal
 							Case 0, 1, 3
@@ -646,9 +646,9 @@ Namespace WinPIM
 					End If
 
 					If .GetField(1) <> #12:00:00 AM# Then
-						strResult = strResult & strSplit & Class5.smethod_90(.GetField(1), False)
+						strResult = strResult & strSplit & Class5.FormatDbDate(.GetField(1), False)
 					Else
-						strResult = strResult & strSplit & Class5.smethod_90(.GetField(25), False)
+						strResult = strResult & strSplit & Class5.FormatDbDate(.GetField(25), False)
 					End If
 				End If
 
@@ -722,7 +722,7 @@ Namespace WinPIM
 
 					dTime = .GetField(16)
 					If dTime <> Nothing Then
-						strResult = strResult & strSplit & Class5.smethod_90(dTime, False)
+						strResult = strResult & strSplit & Class5.FormatDbDate(dTime, False)
 					Else
 						strResult = strResult & strSplit
 					End If
@@ -730,9 +730,9 @@ Namespace WinPIM
 					iVal = .GetField(15)
 					If .GetField(13) = 2 Then
 						bRev = Class5.smethod_40(iVal, 6)
-						Class5.smethod_39(iVal, 6)
+						Class5.ClearBit(iVal, 6)
 						Class5.ShiftLeft(iVal, 1)
-						If bRev Then Class5.smethod_38(iVal, 0)
+						If bRev Then Class5.SetBit(iVal, 0)
 					ElseIf .GetField(13) = 3 Or .GetField(13) = 4 Then
 						Select Case iVal
 							Case 0, 1, 3
@@ -800,7 +800,7 @@ Namespace WinPIM
 				Next
 
 				If .GetField(51) <> #12:00:00 AM# Then
-					strResult = strResult & strSplit & Class5.smethod_90(.GetField(51), False)
+					strResult = strResult & strSplit & Class5.FormatDbDate(.GetField(51), False)
 				Else
 					strResult = strResult & strSplit & ""
 				End If
@@ -1651,7 +1651,7 @@ Namespace WinPIM
 		''' </summary>
 		Private Function getDateString(ByVal dTime As Date) As String
 			If dTime.Year >= 4500 Or dTime = Nothing Then Return ""
-			Return Class5.smethod_90(dTime, False)
+			Return Class5.FormatDbDate(dTime, False)
 		End Function
 
 		Private Function getAppointString(ByVal objItem As Object) As String
@@ -1796,7 +1796,7 @@ Namespace WinPIM
 				If Not (.Birthday <> #1/1/4501#) Then
 					sb.Append(strSplit & "")
 				Else
-					sb.Append(strSplit & Class5.smethod_90(.Birthday, False))
+					sb.Append(strSplit & Class5.FormatDbDate(.Birthday, False))
 				End If
 				' EntryID is always the last field, offset 42 for contacts, which is the value
 				' saved to OLSync.

@@ -46,7 +46,7 @@ Public Class SearchGroupForm
             ' Assumes the stored group holds at least one rule.
             RuleList.Items(0).Selected = True
         End If
-        Class5.smethod_43(RuleList)
+        Class5.FitColumns(RuleList)
     End Sub
 
     Private Sub cmdOK_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles OkButton.Click
@@ -56,7 +56,7 @@ Public Class SearchGroupForm
         Dim groupName As String
         Dim moduleName As String
 
-        If Class5.smethod_19() Then Exit Sub
+        If Class5.IsReadOnlyMode() Then Exit Sub
 
         If txtName.Text.Trim = "" Then
             MsgBox(ResourceStrings.GetString(20820), MsgBoxStyle.Exclamation)

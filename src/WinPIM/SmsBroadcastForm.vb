@@ -231,7 +231,7 @@ Public Class SmsBroadcastForm
                     ' Each entry is "number#@#message#@#time" and is stored in the Inbox as
                     ' unread.
                     tmparray = Split(p(j), "#@#")
-                    Class5.dbsms.Execute("insert into main (Parent,Number,Message,MessageTime,UnRead,MODIFYTIME,CREATETIME) values ('" & Class5.dbsms.GetMailFolderPointer(DBSMS.MailFolder.Inbox) & "','" & tmparray(0).Replace("'", "''") & "','" & tmparray(1).Replace("'", "''") & "','" & Class5.smethod_63(tmparray(2)).ToString("yyyy-MM-dd HH:mm:ss") & "','1','" & Now().ToString("yyyy-MM-dd HH:mm:ss") & "','" & Now().ToString("yyyy-MM-dd HH:mm:ss") & "')", True)
+                    Class5.dbsms.Execute("insert into main (Parent,Number,Message,MessageTime,UnRead,MODIFYTIME,CREATETIME) values ('" & Class5.dbsms.GetMailFolderPointer(DBSMS.MailFolder.Inbox) & "','" & tmparray(0).Replace("'", "''") & "','" & tmparray(1).Replace("'", "''") & "','" & Class5.ParseDate(tmparray(2)).ToString("yyyy-MM-dd HH:mm:ss") & "','1','" & Now().ToString("yyyy-MM-dd HH:mm:ss") & "','" & Now().ToString("yyyy-MM-dd HH:mm:ss") & "')", True)
                 Next
             End If
         Next
@@ -277,7 +277,7 @@ Public Class SmsBroadcastForm
                             temp.Text = n(0)
                         End If
                         temp.SubItems.Add(n(1))
-                        temp.SubItems(1).Tag = Class5.smethod_63(n(1))
+                        temp.SubItems(1).Tag = Class5.ParseDate(n(1))
                         temp.SubItems.Add(n(2))
                         temp.Tag = n(3)
                         ' Tag holds the ROWID. Name "C_" + ROWID is the key LVOrder_DBChange
@@ -292,7 +292,7 @@ Public Class SmsBroadcastForm
                     Next
                     MessageList.Items.AddRange(obj)
                 End If
-                Class5.smethod_43(MessageList)
+                Class5.FitColumns(MessageList)
             Case "outbox", "sent", "draft"
                 MessageList.Columns.Clear()
                 MessageList.Columns.Add("收信号码", 120)
@@ -342,7 +342,7 @@ Public Class SmsBroadcastForm
                     Next
                     MessageList.Items.AddRange(obj)
                 End If
-                Class5.smethod_43(MessageList)
+                Class5.FitColumns(MessageList)
             Case "template"
                 MessageList.Columns.Clear()
                 MessageList.Columns.Add("状态", 100)
@@ -372,7 +372,7 @@ Public Class SmsBroadcastForm
                     Next
                     MessageList.Items.AddRange(obj)
                 End If
-                Class5.smethod_43(MessageList)
+                Class5.FitColumns(MessageList)
         End Select
         InfoLabel.Text = MessageList.Items.Count & " 条记录。"
     End Sub
@@ -509,7 +509,7 @@ Public Class SmsBroadcastForm
                 temp.Text = p(0)
             End If
             temp.SubItems.Add(n(1))
-            temp.SubItems(1).Tag = Class5.smethod_63(n(1))
+            temp.SubItems(1).Tag = Class5.ParseDate(n(1))
             tmp = n(3)
             Select Case tmp
                 Case CStr(Class5.dbsms.GetMailFolderPointer(DBSMS.MailFolder.Inbox))
@@ -527,7 +527,7 @@ Public Class SmsBroadcastForm
             obj(i) = temp
         Next
         MessageList.Items.AddRange(obj)
-        Class5.smethod_43(MessageList)
+        Class5.FitColumns(MessageList)
     End Sub
 
     Private Sub txtSearch_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles SearchTextBox.KeyUp
@@ -560,7 +560,7 @@ Public Class SmsBroadcastForm
 
         ' Comma-joined tags become a quoted list, for example "3,7" becomes "'3','7'". The list
         ' items are not removed here; only LVOrder_DBChange removes them.
-        tmp = Class5.smethod_49(MessageList, "")
+        tmp = Class5.GetSelectedIds(MessageList, "")
         tmp = Replace(tmp, ",", "','")
         Class5.dbsms.Execute("update main set DeletedTime='" & Now.ToString("yyyy-MM-dd HH:mm:ss") & "' where ROWID in ('" & tmp & "')", False)
     End Sub

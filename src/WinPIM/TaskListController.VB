@@ -118,7 +118,7 @@ Namespace WinPIM
                 Next
 
                 Call My.Forms.frmMain.lvTask.Items.AddRange(Row_Item)
-                Call Class5.smethod_110(My.Forms.frmMain.lvTask, sortColumn)
+                Call Class5.SortListView(My.Forms.frmMain.lvTask, sortColumn)
             End If
             My.Forms.frmMain.lvTask.SortDirection = System.Windows.Forms.SortOrder.None
         End Sub
@@ -221,7 +221,7 @@ Namespace WinPIM
                 Dim collionname As Integer
                 Dim infof1 As String
                 For ict = 1 To My.Forms.frmMain.lvTask.Columns.Count - 1
-                    Class5.smethod_113(My.Forms.frmMain.lvTask.Columns(ict).Name, collionname)
+                    Class5.ParseItemId(My.Forms.frmMain.lvTask.Columns(ict).Name, collionname)
                     Dim infof As String = ""
 
                     Select Case collionname
@@ -580,7 +580,7 @@ Namespace WinPIM
             For I As Int16 = 0 To My.Forms.frmMain.lvTask.Columns.Count - 1
                 If Len(My.Forms.frmMain.lvTask.Columns.Item(I).Text) > 1 Then
                     Dim sss As Integer
-                    Class5.smethod_113(My.Forms.frmMain.lvTask.Columns.Item(I).Name, sss)
+                    Class5.ParseItemId(My.Forms.frmMain.lvTask.Columns.Item(I).Name, sss)
                     If sss <> SFD Then
                         My.Forms.frmMain.lvTask.Columns.Item(I).ImageKey = ""
                     Else
@@ -822,17 +822,17 @@ Namespace WinPIM
 
             If dataformat = Nothing Then
             Else
-                Class5.smethod_47(tip, ResourceStrings.GetString(21905) & ": " & CStr(dataformat), vbCrLf, False)
+                Class5.AppendDelimited(tip, ResourceStrings.GetString(21905) & ": " & CStr(dataformat), vbCrLf, False)
             End If
             dataformat = CDate(Ttf.GetFieldByCol(WinPIM15.DBTask.TaskFields.DueDate))
             If dataformat <> Nothing Then
-                Class5.smethod_47(tip, ResourceStrings.GetString(21906) & ": " & CStr(dataformat), vbCrLf, False)
+                Class5.AppendDelimited(tip, ResourceStrings.GetString(21906) & ": " & CStr(dataformat), vbCrLf, False)
             End If
 
             If Ttf.GetFieldByCol(WinPIM15.DBTask.TaskFields.Status) = 2 Then
                 dataformat = CDate(Ttf.GetFieldByCol(WinPIM15.DBTask.TaskFields.DateCompleted))
                 If dataformat <> Nothing Then
-                    Class5.smethod_47(tip, ResourceStrings.GetString(30207) & ": " & CStr(dataformat), vbCrLf, False)
+                    Class5.AppendDelimited(tip, ResourceStrings.GetString(30207) & ": " & CStr(dataformat), vbCrLf, False)
                 End If
             End If
 
@@ -843,7 +843,7 @@ Namespace WinPIM
                     Else
                         created = CDate(GetFieldByCol(WinPIM15.DBTask.TaskFields.CreateTime))
                         dataformat = created.Date
-                        Class5.smethod_47(tip, ResourceStrings.FormatString(30160, VB6.Format(dataformat, "long date"), "", ""), vbCrLf, False)
+                        Class5.AppendDelimited(tip, ResourceStrings.FormatString(30160, VB6.Format(dataformat, "long date"), "", ""), vbCrLf, False)
                     End If
                     interval = CShort(Val(Ttf.GetFieldByCol(WinPIM15.DBTask.TaskFields.RecurrenceInterval)))
                     If interval <> 0 Then
@@ -1139,7 +1139,7 @@ nextemail:
                 users = Split(swhere, ",")
                 For i = 1 To UBound(users) - 1
                     If users(i) <> "" Then
-                        Class5.smethod_47(names, users(i), ",", False)
+                        Class5.AppendDelimited(names, users(i), ",", False)
                     End If
                 Next
                 If names <> "" Then
@@ -1172,9 +1172,9 @@ nextemail:
             If CBool(Class5.smethod_86("Calendar", "ShowTasksInCalendar", CStr(1))) And Not Class5.HideTasks Then
                 Load_Tmp_Col()
                 Dim showDone As Boolean = CBool(Class5.smethod_86("Calendar", "ShowDoneTasksInCalendar", CStr(1)))
-                Dim fromDate As String = Class5.smethod_90(daat, False)
+                Dim fromDate As String = Class5.FormatDbDate(daat, False)
                 Dim toDate As String
-                toDate = Class5.smethod_90(daat.AddDays(days), False)
+                toDate = Class5.FormatDbDate(daat.AddDays(days), False)
                 Class5.GetChildFolders(0, excluded, True, Nothing)
                 Dim where As String
 
@@ -1359,7 +1359,7 @@ nextemail:
         Public Sub OpenFocusedItem(Optional ByVal ids As String = "")
             Dim records As String
             If ids = "" Then
-                records = Class5.smethod_49(My.Forms.frmMain.lvTask, "")
+                records = Class5.GetSelectedIds(My.Forms.frmMain.lvTask, "")
             Else
                 records = ids
             End If
@@ -1395,7 +1395,7 @@ nextemail:
         Private Function HasCategoriesColumn() As Boolean
             Dim fid As Integer
             For i As Integer = 1 To My.Forms.frmMain.lvTask.Columns.Count - 1
-                Class5.smethod_113(My.Forms.frmMain.lvTask.Columns(i).Name, fid)
+                Class5.ParseItemId(My.Forms.frmMain.lvTask.Columns(i).Name, fid)
                 If fid = SortField.Categories Then
                     Return True
                 End If
@@ -1562,7 +1562,7 @@ nextemail:
             Select Case field
                 Case WinPIM15.DBTask.TaskFields.StartDate, WinPIM15.DBTask.TaskFields.DueDate, WinPIM15.DBTask.TaskFields.DateCompleted,
                      WinPIM15.DBTask.TaskFields.RecurrenceEnd, WinPIM15.DBTask.TaskFields.CreateTime, 26, WinPIM15.DBTask.TaskFields.DeletedTime
-                    Return Class5.smethod_63(value)
+                    Return Class5.ParseDate(value)
                 Case WinPIM15.DBTask.TaskFields.Reminder, WinPIM15.DBTask.TaskFields.Status, WinPIM15.DBTask.TaskFields.Complete,
                      WinPIM15.DBTask.TaskFields.Importance, WinPIM15.DBTask.TaskFields.Style, 14, WinPIM15.DBTask.TaskFields.RecurrenceType,
                      WinPIM15.DBTask.TaskFields.RecurrenceInterval, WinPIM15.DBTask.TaskFields.RecurrenceDays, 19, WinPIM15.DBTask.TaskFields.Parent
@@ -1593,11 +1593,11 @@ nextemail:
                 .Kind = 0
                 .TaskId = id
                 .ParentId = parentId
-                .CompletedDate = Class5.smethod_63(fields(0))
-                .DueDate = Class5.smethod_63(fields(1))
-                .StartDate = Class5.smethod_63(fields(2))
-                .CreatedDate = Class5.smethod_63(fields(3))
-                .ModifiedDate = Class5.smethod_63(fields(4))
+                .CompletedDate = Class5.ParseDate(fields(0))
+                .DueDate = Class5.ParseDate(fields(1))
+                .StartDate = Class5.ParseDate(fields(2))
+                .CreatedDate = Class5.ParseDate(fields(3))
+                .ModifiedDate = Class5.ParseDate(fields(4))
                 .Priority = CShort(Val(fields(5)))
                 .Status = CShort(Val(fields(6)))
                 .Attachments = fields(7)
@@ -1704,14 +1704,14 @@ nextemail:
                     toDate = fromDate.AddDays(6)
             End Select
             If fromDate <> Nothing Then
-                Dim a As String = Class5.smethod_90(fromDate, True)
-                Dim b As String = Class5.smethod_90(toDate.AddDays(1), True)
+                Dim a As String = Class5.FormatDbDate(fromDate, True)
+                Dim b As String = Class5.FormatDbDate(toDate.AddDays(1), True)
                 where = where & " and ((Start>='" & a & "' and Start<'" & b & "') or (End>='" & a & "' and End<'" & b & "'))"
             End If
             Dim statusFilter As Integer = CInt(Val(Class5.smethod_86("Task", "TaskStatusFilter", "255")))
             Dim states As String = ""
             For i As Integer = 0 To 4
-                If Class5.smethod_40(statusFilter, i) And Not (hideDone And i = 2) Then Class5.smethod_47(states, CStr(i), ",", False)
+                If Class5.smethod_40(statusFilter, i) And Not (hideDone And i = 2) Then Class5.AppendDelimited(states, CStr(i), ",", False)
             Next
             where = where & " and Status in (" & IIf(states = "", "-1", states) & ")"
             LoadParentKeys()
@@ -1729,7 +1729,7 @@ nextemail:
                 AddItemToList(AddContactItem(CInt(id)))
             Next
             UpdateSortImages()
-            If focusedKey <> "" Then Class5.smethod_95(lv, focusedKey)
+            If focusedKey <> "" Then Class5.SelectListItem(lv, focusedKey)
         End Sub
 
         Public Enum SortField As Integer

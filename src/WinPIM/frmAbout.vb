@@ -48,7 +48,7 @@ Friend Class frmAbout
         ' is appended there and must exist first.
         If Not Class5.RegQueryString(gHKEY_LOCAL_MACHINE, sKEY, sVALUE, sBuf) Then
             ' Check if the MS Info file really exists.
-            If Class5.RegQueryString(gHKEY_LOCAL_MACHINE, sMSINFO2, sMSINFO, sBuf) AndAlso Class5.smethod_5(sBuf & "\MSINFO32.EXE") Then
+            If Class5.RegQueryString(gHKEY_LOCAL_MACHINE, sMSINFO2, sMSINFO, sBuf) AndAlso Class5.FileExists(sBuf & "\MSINFO32.EXE") Then
                 sBuf = sBuf & "\MSINFO32.EXE"
             Else
                 GoTo errLabel

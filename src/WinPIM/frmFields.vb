@@ -177,7 +177,7 @@ Friend Class frmFields
                 ' For mail, the chosen fields come from the columns lvMail currently shows, not
                 ' from a saved setting.
                 For li = 0 To My.Forms.frmMain.lvMail.Columns.Count - 1
-                    Class5.smethod_113((My.Forms.frmMain.lvMail.Columns(li).Name), intField)
+                    Class5.ParseItemId((My.Forms.frmMain.lvMail.Columns(li).Name), intField)
                     For li2 = 0 To lstSource.Items.Count - 1
                         If lstSource.Items(li2).Tag = intField Then
                             lstSource.Items(li2).Checked = True
@@ -187,8 +187,8 @@ Friend Class frmFields
                     Next
                 Next
         End Select
-        Class5.smethod_43(lstSource)
-        Class5.smethod_43(lstDesc)
+        Class5.FitColumns(lstSource)
+        Class5.FitColumns(lstDesc)
     End Sub
 	''' <summary>
 	''' The Tag holds the numeric field id, which is what gets saved. The text is only the display

@@ -44,8 +44,8 @@ CheckDuplicatesOnly:
         If TabStrip.SelectedIndex + 1 = 6 Then
             method_22()
         ElseIf TabStrip.SelectedIndex + 1 = 7 Then
-            ' A True result ends the handler here, before smethod_43 and method_28 run.
-            If smethod_19() = False Then
+            ' A True result ends the handler here, before FitColumns and method_28 run.
+            If IsReadOnlyMode() = False Then
                 method_21(30110, False)
                 method_21(30114, False)
                 method_21(30115, False)
@@ -160,7 +160,7 @@ CheckDuplicatesOnly:
             End Select
         End If
 
-        smethod_43(lvReport)
+        FitColumns(lvReport)
 
         method_28()
     End Sub
@@ -323,7 +323,7 @@ CheckDuplicatesOnly:
             GoTo EventExitSub
         End If
 
-        smethod_95(lvReport, 0)
+        SelectListItem(lvReport, 0)
         lvReport.Focus()
 
         cmdFindSubset.Enabled = True

@@ -223,7 +223,7 @@ Partial Friend Class frmFinder
             cTT.Tag = oItem.Name
             ' The contact branch and the mixed-tab branches look records up by iPointer after this
             ' call. The tabs for cases 2 to 4 pass oItem.Tag instead.
-            Class5.smethod_113(oItem.Name, iPointer)
+            Class5.ParseItemId(oItem.Name, iPointer)
         Else
             Exit Sub
         End If

@@ -132,7 +132,7 @@ Partial Friend Class frmFinder
         With txtGroup
             .Width = cmdGroup.Left - .Left - 10
         End With
-        Class5.smethod_43(lvReport)
+        Class5.FitColumns(lvReport)
     End Sub
 
     Private Sub method_34(ByVal ctl As Control)
@@ -198,7 +198,7 @@ Partial Friend Class frmFinder
                 Case 7
                     ' On page 7 the Tag holds the type code, so the record id is obtained through
                     ' smethod_52 from the item's Name.
-                    Class5.smethod_113(lvItem.Name, all)
+                    Class5.ParseItemId(lvItem.Name, all)
                     Select Case lvItem.Tag
                         Case 30110S
                             Call Class5.dbcontact_0.Show(all, False, "", "")
@@ -384,7 +384,7 @@ Partial Friend Class frmFinder
                 ' Pages 6 and up mix record types. The id is taken from the Name and the type from
                 ' the Tag.
                 If Not ((TabStrip.SelectedIndex + 1) < 6) Then
-                    Class5.smethod_113(item.Name, all)
+                    Class5.ParseItemId(item.Name, all)
                     Select Case CInt(item.Tag)
                         Case 30110
                             builders1.Append(all & ",")
@@ -399,7 +399,7 @@ Partial Friend Class frmFinder
                                 ' appointment's Except list through smethod_55.
                                 If item.Name Like "E*" Then
                                     Dim strExcept As String = Class5.dbappointment_0.Query("select Except from main where rowid=" & all)
-                                    Class5.smethod_47(strExcept, CStr(item.SubItems(1).Tag), ",")
+                                    Class5.AppendDelimited(strExcept, CStr(item.SubItems(1).Tag), ",")
                                     Class5.dbappointment_0.Execute("update main set Except='" & Replace(strExcept, "'", "''") & "' where rowid=" & all, False)
                                 Else
                                     builders2.Append(all & ",")

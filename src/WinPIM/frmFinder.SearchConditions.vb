@@ -63,7 +63,7 @@ Partial Friend Class frmFinder
 	Private Sub mnuCopy_Click(ByVal CategoryName As String)
 		Dim imported_ID As String
 
-    imported_ID = Class5.smethod_49(lvReport)
+    imported_ID = Class5.GetSelectedIds(lvReport)
     method_43(Class5.dbcontact_0, CategoryName, imported_ID)
 	End Sub
 

@@ -167,7 +167,7 @@ Partial Friend Class frmFinder
         Dim id As Integer
         sList = "," & sList & ","
         For i As Integer = lvReport.Items.Count - 1 To 0 Step -1
-            Class5.smethod_113(lvReport.Items(i).Name, id)
+            Class5.ParseItemId(lvReport.Items(i).Name, id)
             If InStr(sList, "," & id & ",") > 0 Then lvReport.Items.RemoveAt(i)
         Next
         method_52()
@@ -277,7 +277,7 @@ Partial Friend Class frmFinder
                 item.Tag = CStr(kind)
             Else
                 If kind = 10414 Then item.SubItems.Add(f(2))
-                item.SubItems.Add(WinPIM15.Common.FriendlyDate(Class5.smethod_63(f(3)))).Tag = f(3)
+                item.SubItems.Add(WinPIM15.Common.FriendlyDate(Class5.ParseDate(f(3)))).Tag = f(3)
                 item.Tag = f(0)
             End If
         Next

@@ -21,7 +21,7 @@ Partial Public Class frmFolderSync
         ' never confirmed. bytData starts at 0.
         For i = 0 To Me.lstItem.Items.Count - 1
             If lstItem.Items(i).Checked Then
-                Class5.smethod_38(bytData, CShort(i))
+                Class5.SetBit(bytData, CShort(i))
             End If
         Next
 

@@ -368,9 +368,9 @@ Partial Class frmMain
 
         Dim startDate As Date = CDate(Class5.dbappointment_0.GetBufferField(1))
         Dim endDate As Date = CDate(Class5.dbappointment_0.GetBufferField(2))
-        Dim dayCount As Integer = Class5.smethod_123(startDate.Date, endDate.Date)
+        Dim dayCount As Integer = Class5.CalendarCount(startDate.Date, endDate.Date)
 
-        ' When smethod_123 gives less than 1 for the start and end dates, no bar is spread.
+        ' When CalendarCount gives less than 1 for the start and end dates, no bar is spread.
         If (dayCount < 1) Then
             Return
         End If
@@ -528,7 +528,7 @@ Partial Class frmMain
         ' Week 1 is the week holding 1 January, with the week start taken from Class5.short_4. The
         ' second line also shows the day of the year.
         caption += (ControlChars.CrLf & ResourceStrings.FormatString(30209, CStr(DatePart(DateInterval.WeekOfYear, dateTime_6, CType(Class5.short_4, FirstDayOfWeek), FirstWeekOfYear.Jan1)), CStr(dateTime_6.DayOfYear), ""))
-        caption += Class5.smethod_112(dateTime_6, "  ", False)
+        caption += Class5.GetHolidayText(dateTime_6, "  ", False)
 
         Return caption
     End Function

@@ -216,7 +216,7 @@ Partial Friend Class frmMain
 	Private Function method_378() As Date
 		Dim ret_date As Date
 		Dim lpString As String = Class5.string_29 & "wpwlic.wp7"
-		If Class5.smethod_5(lpString) Then
+		If Class5.FileExists(lpString) Then
 			Dim inByteArray() As Byte
 			Try
 				inByteArray = File.ReadAllBytes(lpString)
@@ -271,7 +271,7 @@ Partial Friend Class frmMain
     End Sub
     Private Sub mFolderIMAP_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mFolderIMAP.Click
         Dim int_account As Integer
-        Class5.smethod_113(tvMail.SelectedNode.Name, int_account)
+        Class5.ParseItemId(tvMail.SelectedNode.Name, int_account)
         Class5.dbmail_0.IMAPFolders(int_account)
         method_26(CShort(int_account), "")
     End Sub
@@ -300,7 +300,7 @@ Partial Friend Class frmMain
         method_379(1)   '2007.11.25
     End Sub
     Private Sub Button_25_Activate(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button_25.Activate
-        If Class5.smethod_19() Then Exit Sub
+        If Class5.IsReadOnlyMode() Then Exit Sub
         ' Schemes cycle through 0 to 3 and wrap to 0.
         If (RibbonManager_0.Renderer.ColorScheme >= 3) Then
             RibbonManager_0.Renderer.ColorScheme = 0
@@ -445,24 +445,24 @@ Partial Friend Class frmMain
                         Class5.calendarModule.MoveAppointment(int_2, dateTime_2, dateTime_0, bool_13 And dateTime_2.TimeOfDay.TotalMinutes = 0)
                     End If
                 Case 5
-                    Class5.dbnote_0.Execute("update main set Date='" & Class5.smethod_90(dateTime_2, False) & "' where rowid=" & int_2, False)
+                    Class5.dbnote_0.Execute("update main set Date='" & Class5.FormatDbDate(dateTime_2, False) & "' where rowid=" & int_2, False)
                     method_203()
                 Case 3
                     Class5.mailModule.LoadChildren(int_2)
                     ' Flag bit 2 becomes TaskTag 2, otherwise 1. The contact case below follows
                     ' the same rule.
                     If (Class5.mailModule.GetFieldByCol(WinPIM15.DBMail.EMailFields.Flag) And 2) > 0 Then  '2010.08.05
-                        Class5.dbmail_0.Execute("update main set TaskDate='" & Class5.smethod_90(dateTime_2, False) & "',TaskTag=2 where ROWID=" & int_2, True)
+                        Class5.dbmail_0.Execute("update main set TaskDate='" & Class5.FormatDbDate(dateTime_2, False) & "',TaskTag=2 where ROWID=" & int_2, True)
                     Else
-                        Class5.dbmail_0.Execute("update main set TaskDate='" & Class5.smethod_90(dateTime_2, False) & "',TaskTag=1 where ROWID=" & int_2, True)
+                        Class5.dbmail_0.Execute("update main set TaskDate='" & Class5.FormatDbDate(dateTime_2, False) & "',TaskTag=1 where ROWID=" & int_2, True)
                     End If
                     method_203()
                 Case 4
                     Class5.contactModule.SelectTask(int_2)
                     If (Class5.contactModule.GetRecordField(WinPIM15.DBContact.ContactFields.FollowUpFlag) And 2) > 0 Then  '2010.08.05
-                        Class5.dbcontact_0.Execute("update main set TaskDate='" & Class5.smethod_90(dateTime_2, False) & "',TaskTag=2 where ROWID=" & int_2, True)
+                        Class5.dbcontact_0.Execute("update main set TaskDate='" & Class5.FormatDbDate(dateTime_2, False) & "',TaskTag=2 where ROWID=" & int_2, True)
                     Else
-                        Class5.dbcontact_0.Execute("update main set TaskDate='" & Class5.smethod_90(dateTime_2, False) & "',TaskTag=1 where ROWID=" & int_2, True)
+                        Class5.dbcontact_0.Execute("update main set TaskDate='" & Class5.FormatDbDate(dateTime_2, False) & "',TaskTag=1 where ROWID=" & int_2, True)
                     End If
                     method_203()
             End Select

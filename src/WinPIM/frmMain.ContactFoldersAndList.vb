@@ -202,7 +202,7 @@ Partial Friend Class frmMain
         ' The results of a search stay in the list.
         If nodex.Name = "search" Then Exit Sub
 
-        Class5.smethod_113(nodex.Name, folderId)
+        Class5.ParseItemId(nodex.Name, folderId)
         ' An id of 0 falls back to row 1, the folder of new contacts.
         If folderId = 0 Then folderId = 1
         ' New contacts go to the folder picked (CountTreeCount lists those of the folder shown).
@@ -238,7 +238,7 @@ Partial Friend Class frmMain
 
         UpdateTitle()
         nodex.EnsureVisible()
-        If lvListView.Items.Count > 0 AndAlso lvListView.FocusedItem Is Nothing Then Class5.smethod_95(lvListView, 0)
+        If lvListView.Items.Count > 0 AndAlso lvListView.FocusedItem Is Nothing Then Class5.SelectListItem(lvListView, 0)
         ' An empty folder empties the reading pane.
         BackSeachToComm()
     End Sub
@@ -257,7 +257,7 @@ Partial Friend Class frmMain
             Case Else
                 since = Today.AddDays(-7)
         End Select
-        Return "ModifyTime>='" & Class5.smethod_90(since, True) & "'"
+        Return "ModifyTime>='" & Class5.FormatDbDate(since, True) & "'"
     End Function
 
     ''' <summary>The contact list of the selected folder again.</summary>

@@ -21,8 +21,8 @@ Partial Friend Class frmMain
 			For i = 0 To Class5.gclass0_0.Items.Count - 1
 				' Only selected items with an empty Tag are collected.
 				If Class5.gclass0_0.Items(i).Tag = "" And Class5.gclass0_0.Items(i).Selected Then
-					Call Class5.smethod_113(Class5.gclass0_0.Items(i).Name, nRowID)
-					Call Class5.smethod_47(sList, CStr(nRowID), ",", False)
+					Call Class5.ParseItemId(Class5.gclass0_0.Items(i).Name, nRowID)
+					Call Class5.AppendDelimited(sList, CStr(nRowID), ",", False)
 				End If
 			Next
 		End If
@@ -208,7 +208,7 @@ Partial Friend Class frmMain
 		' arguments themselves are split by tabs.
 		sCMD = Replace(sCMD, " ", "&nbsp")
 		' If the executable is missing, nothing is sent and no message is shown.
-		If Class5.smethod_5(Class5.string_29 & "smsmsger15.exe") Then Call Shell(Class5.string_29 & "smsmsger15.exe " & sCMD, AppWinStyle.NormalFocus)
+		If Class5.FileExists(Class5.string_29 & "smsmsger15.exe") Then Call Shell(Class5.string_29 & "smsmsger15.exe " & sCMD, AppWinStyle.NormalFocus)
 		
 	End Sub
 	
@@ -227,7 +227,7 @@ Partial Friend Class frmMain
 			slist = lvListView
 		End If
 		
-		sReturn = Class5.smethod_49(slist)
+		sReturn = Class5.GetSelectedIds(slist)
 		If sReturn <> "" Then
 			' Each ROWID is quoted, e.g. "3,7" becomes "'3','7'".
 			sReturn = "'" & Replace(sReturn, ",", "','") & "'"

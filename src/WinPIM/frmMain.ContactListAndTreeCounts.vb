@@ -232,7 +232,7 @@ Partial Friend Class frmMain
         End If
 
         ' SET CONTACT FIELD
-        Class5.smethod_113(FocusedTreeNode.Name, InsertGroupID)
+        Class5.ParseItemId(FocusedTreeNode.Name, InsertGroupID)
         ' A focused node without an ID is stored as group 1, the same top level that maps to
         ' "C_0".
         If InsertGroupID = 0 Then
@@ -390,7 +390,7 @@ Partial Friend Class frmMain
 
             If e.Button = MouseButtons.Right Then
                 int_3 = 4
-                Class5.smethod_113(lvItem.Name, int_2)
+                Class5.ParseItemId(lvItem.Name, int_2)
                 ' Column positions mean nothing in LargeIcon view, so that view always gets the
                 ' contact menu.
                 If lvListView.View <> View.LargeIcon Then
@@ -432,7 +432,7 @@ Partial Friend Class frmMain
                 ' Only items with an empty Tag are opened.
                 If Not item01.Tag = "" Then Exit Sub
 
-                Class5.smethod_113(item01.Name, contactPointer)
+                Class5.ParseItemId(item01.Name, contactPointer)
                 If tvTreeView.SelectedNode.Parent IsNot Nothing Then
                     ' Drops the root's text and one separator character. If the two paths are
                     ' "Contacts\Work" and "Contacts", the result is "Work".
@@ -462,7 +462,7 @@ Partial Friend Class frmMain
         Dim ColumnIndex As Integer
         Dim found As Boolean
         For columns_index = 0 To listView.Columns.Count - 1
-            Class5.smethod_113(listView.Columns.Item(columns_index).Name, ColumnIndex)
+            Class5.ParseItemId(listView.Columns.Item(columns_index).Name, ColumnIndex)
             If ColumnIndex = fieldID Then
                 found = True
                 Exit For
@@ -497,11 +497,11 @@ Partial Friend Class frmMain
         ' The pointer comes from the tree when it has focus, from int_14 when the list lacks
         ' focus, and otherwise from the focused list item.
         If tvTreeView.Focused Then
-            Class5.smethod_113(tvTreeView.SelectedNode.Name, Pointer)
+            Class5.ParseItemId(tvTreeView.SelectedNode.Name, Pointer)
         ElseIf Not Class5.gclass0_0.Focused Then
             Pointer = int_14
         Else
-            Class5.smethod_113(Class5.gclass0_0.FocusedItem.Name, Pointer)
+            Class5.ParseItemId(Class5.gclass0_0.FocusedItem.Name, Pointer)
         End If
 
         searchCmd = ""
@@ -553,7 +553,7 @@ Partial Friend Class frmMain
             End If
 
             prefixText = " " & ResourceStrings.GetString(20403)
-            Class5.smethod_113(.SelectedNode.Name, nodeID)
+            Class5.ParseItemId(.SelectedNode.Name, nodeID)
 
             Class5.contactModule.TryExecute(nodeID, -1, StripCount(.SelectedNode.Text) & prefixText)
             If bool_14 = True Then
@@ -644,9 +644,9 @@ Partial Friend Class frmMain
             values = Split(aString(cnt), vbTab)
             If CDbl(values(1)) = cid Or flag Then
                 If values.Length <= 2 Then
-                    Class5.smethod_47(GetTreeCount, values(0), ",", False)
+                    Class5.AppendDelimited(GetTreeCount, values(0), ",", False)
                 ElseIf Val(values(2)) <> 9 Then
-                    Class5.smethod_47(GetTreeCount, values(0), ",", False)
+                    Class5.AppendDelimited(GetTreeCount, values(0), ",", False)
                 End If
             End If
         Next cnt
@@ -667,7 +667,7 @@ Partial Friend Class frmMain
             values = Split(aString(cnt), vbTab)
             If values.Length > 2 Then
                 If Val(values(2)) = 9 Then
-                    Class5.smethod_47(GetTreeCountIsRecylebin, values(0), ",", False)
+                    Class5.AppendDelimited(GetTreeCountIsRecylebin, values(0), ",", False)
                 End If
             End If
         Next cnt
@@ -760,7 +760,7 @@ Partial Friend Class frmMain
         If Class5.short_116 = 7 Then
             aPointer = int_14
         ElseIf Class5.gclass0_0.FocusedItem IsNot Nothing Then
-            Class5.smethod_113(Class5.gclass0_0.FocusedItem.Name, aPointer)
+            Class5.ParseItemId(Class5.gclass0_0.FocusedItem.Name, aPointer)
 
         End If
 

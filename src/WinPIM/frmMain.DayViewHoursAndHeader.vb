@@ -318,7 +318,7 @@ Partial Friend Class frmMain
                 ' The weekday part keeps at least the width of one letter, even when the header is
                 ' narrower than that.
                 dayWidth = CInt(Max(maxWidth - g.MeasureString(", " & dateText, CType(font_0, Font)).Width, g.MeasureString(Strings.Left(WeekdayName(1, False, FirstDayOfWeek.System), 1), CType(font_0, Font)).Width))
-                headerText = Class5.smethod_104(CShort(Weekday(theDate, CType(Class5.short_4, FirstDayOfWeek))), True, g, font_0, CShort(dayWidth)) & ", " & dateText
+                headerText = Class5.DayStr(CShort(Weekday(theDate, CType(Class5.short_4, FirstDayOfWeek))), True, g, font_0, CShort(dayWidth)) & ", " & dateText
             End If
         End If
         Return headerText

@@ -30,13 +30,13 @@ Partial Friend Class frmMain
             ' Walk backwards because RemoveAt shifts the indexes of every later item.
             For k = .Items.Count - 1 To 0 Step -1
                 If .Items.Item(k).Selected = True Then
-                    WinPIM.Class5.smethod_113(.Items.Item(k).Name, itemId)
+                    WinPIM.Class5.ParseItemId(.Items.Item(k).Name, itemId)
 
                     ' Ghost items are collected by name, not id, so each list holds only one kind.
                     If Not .Items.Item(k).ImageKey Like "GHOST*" Then
-                        smethod_47(ids, CStr(itemId), ",", False)
+                        AppendDelimited(ids, CStr(itemId), ",", False)
                     Else
-                        smethod_47(ghostNames, .Items.Item(k).Name, ",", False)
+                        AppendDelimited(ghostNames, .Items.Item(k).Name, ",", False)
                     End If
 
                     .Items.RemoveAt(k)
@@ -118,7 +118,7 @@ Partial Friend Class frmMain
             Dim fields() As String
             Dim rows() As String
 
-            ids = smethod_49(gclass0_0)
+            ids = GetSelectedIds(gclass0_0)
 
             If lvListView.Focused Then
                 contactModule.ImportContacts(ids, CInt(treeNode_0.Tag))
@@ -183,7 +183,7 @@ Partial Friend Class frmMain
     ''' </summary>
     Private Sub method_384(ByVal groupId As Integer)
 
-        If smethod_19() Then
+        If IsReadOnlyMode() Then
 
             Exit Sub
         End If
@@ -209,7 +209,7 @@ Partial Friend Class frmMain
         Dim ids As String
         Dim rows() As String
 
-        ids = smethod_49(gclass0_0)
+        ids = GetSelectedIds(gclass0_0)
 
         op = "update main set Maplist = case ROWID "
 
@@ -285,7 +285,7 @@ Partial Friend Class frmMain
 
 
     Private Sub MenuItem_50_Activate(ByVal sender As Object, ByVal e As EventArgs) Handles MenuItem_50.Activate
-        If smethod_19() Then
+        If IsReadOnlyMode() Then
             Exit Sub
         End If
 
@@ -305,7 +305,7 @@ Partial Friend Class frmMain
     End Sub
 
     Private Sub method_388(ByVal fileName As String, ByVal helpId As Integer)
-        If smethod_5(string_29 & fileName) Then
+        If FileExists(string_29 & fileName) Then
             Shell(string_29 & fileName, AppWinStyle.NormalFocus)
         Else
             ' int_22 is set just before a message box that has a help button.
@@ -315,7 +315,7 @@ Partial Friend Class frmMain
     End Sub
 
     Private Sub MenuItem_51_Activate(ByVal sender As Object, ByVal e As EventArgs) Handles MenuItem_51.Activate
-        If smethod_19() Then
+        If IsReadOnlyMode() Then
             Exit Sub
         End If
 
@@ -454,7 +454,7 @@ Partial Friend Class frmMain
     End Sub
 
     Private Sub MenuItem_52_Activate(ByVal sender As Object, ByVal e As EventArgs) Handles MenuItem_52.Activate
-        If smethod_19() Then
+        If IsReadOnlyMode() Then
             Exit Sub
         End If
 
@@ -570,7 +570,7 @@ Partial Friend Class frmMain
                 End If
 
             Case "free"
-                smethod_19()
+                IsReadOnlyMode()
 
             Case "end"
                 bool_20 = True

@@ -44,29 +44,29 @@ Partial Friend Class frmMain
                 ' int_16 starts at zero on every call, so the saved TaskStatusFilter depends only
                 ' on the current check state of the five status nodes, at positions 0 to 4.
                 If Not Me.IsViewCheckButton2(tvFilter.Nodes.Find("ShowTasks", True)(0)) Then
-                    WinPIM.Class5.smethod_39(int_16, 0)
+                    WinPIM.Class5.ClearBit(int_16, 0)
                 Else
-                    WinPIM.Class5.smethod_38(int_16, 0)
+                    WinPIM.Class5.SetBit(int_16, 0)
                 End If
                 If Me.IsViewCheckButton2(tvFilter.Nodes.Find("ShowInProgressTasks", True)(0)) Then
-                    WinPIM.Class5.smethod_38(int_16, 1)
+                    WinPIM.Class5.SetBit(int_16, 1)
                 Else
-                    WinPIM.Class5.smethod_39(int_16, 1)
+                    WinPIM.Class5.ClearBit(int_16, 1)
                 End If
                 If Me.IsViewCheckButton2(tvFilter.Nodes.Find("ShowDoneTasks", True)(0)) Then
-                    WinPIM.Class5.smethod_38(int_16, 2)
+                    WinPIM.Class5.SetBit(int_16, 2)
                 Else
-                    WinPIM.Class5.smethod_39(int_16, 2)
+                    WinPIM.Class5.ClearBit(int_16, 2)
                 End If
                 If Me.IsViewCheckButton2(tvFilter.Nodes.Find("ShowWaitingTasks", True)(0)) Then
-                    WinPIM.Class5.smethod_38(int_16, 3)
+                    WinPIM.Class5.SetBit(int_16, 3)
                 Else
-                    WinPIM.Class5.smethod_39(int_16, 3)
+                    WinPIM.Class5.ClearBit(int_16, 3)
                 End If
                 If Not Me.IsViewCheckButton2(tvFilter.Nodes.Find("ShowDeferredTasks", True)(0)) Then
-                    WinPIM.Class5.smethod_39(int_16, 4)
+                    WinPIM.Class5.ClearBit(int_16, 4)
                 Else
-                    WinPIM.Class5.smethod_38(int_16, 4)
+                    WinPIM.Class5.SetBit(int_16, 4)
                 End If
                 ' This setting is saved before method_201 runs, so the refreshed task list already
                 ' sees the new status filter.
@@ -355,7 +355,7 @@ Partial Friend Class frmMain
         End If
         If int_25 < 0 Then int_25 = 0
         gclass0_0.ListViewItemSorter = New ListViewItemComparer(columnClickEventArgs_0.Column, gclass0_0.SortDirection, gclass0_0)
-        WinPIM.Class5.smethod_110(gclass0_0, int_25)
+        WinPIM.Class5.SortListView(gclass0_0, int_25)
         If string_47 <> "" Then
             gclass0_0.Items.Item(string_47).EnsureVisible()
         End If
@@ -448,7 +448,7 @@ Partial Friend Class frmMain
             End If
         End If
 
-        WinPIM.Class5.smethod_113(Me.lvTask.Columns.Item(e.Column).Name, int_25)
+        WinPIM.Class5.ParseItemId(Me.lvTask.Columns.Item(e.Column).Name, int_25)
         ' Enum1_0 never receives 100; that value is replaced by 9.
         If int_25 = 100 Then int_25 = 9
         WinPIM.Class5.taskModule.SortKey = int_25
@@ -502,7 +502,7 @@ Partial Friend Class frmMain
 
         If Me.lvTask.Focused Then
 
-            If WinPIM.Class5.smethod_19 Then Exit Sub
+            If WinPIM.Class5.IsReadOnlyMode Then Exit Sub
             ' listViewItem_0 is the last row that method_218 accepted as a drop target. int_34
             ' falls back to 0 for a drop on empty space.
             If Not Me.listViewItem_0 Is Nothing Then
@@ -517,9 +517,9 @@ Partial Friend Class frmMain
             For int_28 = 0 To Me.lvTask.Items.Count - 1
                 If Me.lvTask.Items.Item(int_28).Selected Then
                     If Me.lvTask.Items.Item(int_28).Name Like "Task_*" Then
-                        WinPIM.Class5.smethod_47(string_51, Me.lvTask.Items.Item(int_28).Tag, ",", False)
+                        WinPIM.Class5.AppendDelimited(string_51, Me.lvTask.Items.Item(int_28).Tag, ",", False)
 
-                        WinPIM.Class5.smethod_47(string_50, CStr(CInt(int_28)), ",", False)
+                        WinPIM.Class5.AppendDelimited(string_50, CStr(CInt(int_28)), ",", False)
                     End If
                 End If
             Next
@@ -560,7 +560,7 @@ Partial Friend Class frmMain
         End If
         ' Rows dropped from the plan list become new tasks.
         If Me.lvPlan.Focused Then
-            Dim string_52 As String = WinPIM.Class5.smethod_49(Me.lvPlan)
+            Dim string_52 As String = WinPIM.Class5.GetSelectedIds(Me.lvPlan)
             Me.method_217(string_52)
         End If
     End Sub

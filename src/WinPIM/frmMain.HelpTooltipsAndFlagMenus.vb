@@ -62,10 +62,10 @@ Partial Friend Class frmMain
         ' The focused item wins over the first selected one. With neither, an empty string is
         ' passed.
         If lvListView.FocusedItem IsNot Nothing Then
-            Class5.smethod_113(lvListView.FocusedItem.Name, FocusID)
+            Class5.ParseItemId(lvListView.FocusedItem.Name, FocusID)
             Class5.dbcontact_0.ShowRelation(Class5.dbcontact_0.Query("select UID from main where rowid=" & FocusID))
         ElseIf lvListView.GetNativeMessageResult() > 0 Then
-            Class5.smethod_113(lvListView.SelectedItems(0).Name, lvIndex)
+            Class5.ParseItemId(lvListView.SelectedItems(0).Name, lvIndex)
             Class5.dbcontact_0.ShowRelation(Class5.dbcontact_0.Query("select UID from main where rowid=" & lvIndex))
         Else
             Class5.dbcontact_0.ShowRelation("")
@@ -158,7 +158,7 @@ Partial Friend Class frmMain
                             ' happens only when the pointer moves to another item, so the tip data
                             ' is not reloaded on every popup.
                             If cTT.Tag <> lvType & lvItem.Name Then
-                                Class5.smethod_113(lvItem.Name, lvIndex)
+                                Class5.ParseItemId(lvItem.Name, lvIndex)
                                 cTT.Tag = lvType & lvItem.Name
                                 Select Case lvType
                                     Case 1 'Calendar
@@ -596,7 +596,7 @@ Partial Friend Class frmMain
                     If Not lvPlan.Focused Then
                         method_363(lvTask, dt)
                     Else
-                        Dim strIndex As String = Class5.smethod_49(lvPlan)
+                        Dim strIndex As String = Class5.GetSelectedIds(lvPlan)
                         lvModuleFunction(strIndex, dt)
                     End If
             End Select

@@ -35,7 +35,7 @@ Partial Friend Class frmMain
             Dim sColumnsWidth As String = ""
             ' Widths must be read before Columns.Clear below, which leaves no columns to read.
             For i As Short = 0 To lvTask.Columns.Count - 1
-                Class5.smethod_47(sColumnsWidth, CStr(lvTask.Columns(i).Width), ",", False)
+                Class5.AppendDelimited(sColumnsWidth, CStr(lvTask.Columns(i).Width), ",", False)
             Next
             lvTask.Columns.Clear()
             Class5.smethod_87("Task", "ColumnsWidth", sColumnsWidth)
@@ -112,8 +112,8 @@ Partial Friend Class frmMain
         Dim sPrefix As String
 
         For i As Integer = 0 To lvInfo.Columns.Count - 1
-            Class5.smethod_47(sColumnsWidth, CStr(lvInfo.Columns(i).Width), ",", False)
-            Class5.smethod_47(sColumnsOrder, CStr(lvInfo.Columns(i).DisplayIndex), ",", False)
+            Class5.AppendDelimited(sColumnsWidth, CStr(lvInfo.Columns(i).Width), ",", False)
+            Class5.AppendDelimited(sColumnsOrder, CStr(lvInfo.Columns(i).DisplayIndex), ",", False)
         Next
         ' sPrefix stays Nothing for group and tag nodes, so they share the plain "ColumnsWidth"
         ' style keys, while diary nodes use "DiaryColumnsWidth" and the like.
@@ -285,7 +285,7 @@ Partial Friend Class frmMain
                 ' Column 1 gets two thirds of the width left after column 0, rounded to an
                 ' integer. For example, 410 - 100 = 310 gives 207.
                 lvTime.Columns(1).Width = (lvTime.Width - lvTime.Columns(0).Width) * 2 / 3
-                Class5.smethod_43(lvTime)
+                Class5.FitColumns(lvTime)
         End Select
 
     End Sub
@@ -360,7 +360,7 @@ Partial Friend Class frmMain
         If nCount <> 0 Then
             ' sFolderKey must name a child of the "folder" node, or tnFolder is Nothing.
             Dim tnFolder As TreeNode = tvMail.Nodes("folder").Nodes(sFolderKey)
-            Class5.smethod_47(sCounts, tnFolder.Name & vbTab & nCount, vbTab, False)
+            Class5.AppendDelimited(sCounts, tnFolder.Name & vbTab & nCount, vbTab, False)
             If colFolders.Contains(tnFolder.Name) Then
                 colFolders.Remove(tnFolder.Name)
             End If

@@ -333,7 +333,7 @@ Partial Friend Class frmMain
 
                 End If
             Else
-                Dim IDList As String = Class5.smethod_49(lvMail)
+                Dim IDList As String = Class5.GetSelectedIds(lvMail)
                 If IDList = "" Then Exit Sub
                 ' In the deleted folder, or with Class5.bool_21 set, the selection goes to
                 ' method_25 instead of being moved.

@@ -112,7 +112,7 @@ Partial Friend Class frmMain
             ShowNoItem("nomail.htm")
         Else
             If bool_4 Then
-                Class5.smethod_95(lvMail, 0)
+                Class5.SelectListItem(lvMail, 0)
                 UpdateMailButtons(CInt(lvMail.Items(0).Tag), False)
             End If
         End If
@@ -365,7 +365,7 @@ Partial Friend Class frmMain
                     Dim aString2 As String() = Split(lvInfo.Items.Item(ii).Tag, "_")
                     If IsDate(aString2(1)) Then
                         If CDate(aString2(1)) = dpNav.SelectionStart Then
-                            Class5.smethod_95(lvInfo, ii)
+                            Class5.SelectListItem(lvInfo, ii)
                             ShowSelectedInfo(lvInfo.Items.Item(ii), False)
                             Exit For
                         End If

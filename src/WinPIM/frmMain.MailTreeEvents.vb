@@ -188,9 +188,9 @@ Partial Friend Class frmMain
             Dim colId As Integer
             Dim lng_2, lng_3 As String
             For i = 0 To lvMail.Columns.Count - 1
-                Class5.smethod_113(lvMail.Columns(i).Name, colId)
-                Class5.smethod_47(lng_2, CStr(colId), ",", False)
-                Class5.smethod_47(lng_3, CStr(CInt(PixelsToTwipsX(lvMail.Columns(i).Width))), ",", False)
+                Class5.ParseItemId(lvMail.Columns(i).Name, colId)
+                Class5.AppendDelimited(lng_2, CStr(colId), ",", False)
+                Class5.AppendDelimited(lng_3, CStr(CInt(PixelsToTwipsX(lvMail.Columns(i).Width))), ",", False)
             Next
 
             Dim lng As Integer = lvMail.SortColumn
@@ -221,7 +221,7 @@ Partial Friend Class frmMain
         Do Until Class5.smethod_86("MailAccount" & CStr(i), "Mail", "") = ""
             If Class5.smethod_86("MailAccount" & CStr(i), "Deleted", "") = "" Then
                 If Class5.smethod_86("MailAccount" & CStr(i), "Type", CStr(0)) = int_25 Then
-                    Class5.smethod_47(lng_2, Class5.smethod_86("MailAccount" & CStr(i), "From", ""), ",", False)
+                    Class5.AppendDelimited(lng_2, Class5.smethod_86("MailAccount" & CStr(i), "From", ""), ",", False)
                 End If
             End If
             i = i + 1

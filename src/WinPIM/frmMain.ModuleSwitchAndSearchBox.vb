@@ -253,7 +253,7 @@ Partial Friend Class frmMain
                     ShowNoItem("nonote.htm")
                 End If
             Case 13
-                If lvMail.Items.Count And lvMail.FocusedItem Is Nothing Then Class5.smethod_95(lvMail, 0)
+                If lvMail.Items.Count And lvMail.FocusedItem Is Nothing Then Class5.SelectListItem(lvMail, 0)
                 If lvMail.Items.Count And Not lvMail.FocusedItem Is Nothing Then
                     UpdateMailButtons(CInt(lvMail.FocusedItem.Tag), True)
                 Else

@@ -185,7 +185,7 @@ Partial Friend Class frmMain
             cellRect.Y = int_4
             cellRect.Width = float_1 - 2
             cellRect.Height = struct1_0.Minor
-            g.DrawString(Class5.smethod_104(CShort(col + 1), bool_7, g, font_0, CShort(float_1)), font_0, solidBrush_0, cellRect, centerFormat)
+            g.DrawString(Class5.DayStr(CShort(col + 1), bool_7, g, font_0, CShort(float_1)), font_0, solidBrush_0, cellRect, centerFormat)
         Next
 
         If bool_7 = False And (Class5.string_6 = "chs" Or Class5.string_6 = "cht") Then
@@ -390,7 +390,7 @@ Partial Friend Class frmMain
     Private Sub method_266(ByVal itemKey As String)
         Dim list As ListView = IIf(Class5.short_116 = 9, lvPlan, lvTime)
         Dim itemId As Integer
-        Class5.smethod_113(itemKey, itemId)
+        Class5.ParseItemId(itemKey, itemId)
         If itemId = 0 Then Exit Sub
         Dim key, text, imageKey As String
         If itemKey Like "T_*" Then

@@ -182,10 +182,10 @@ Partial Friend Class frmMain
                             value = _sFields(8)
                         ElseIf histKey = 14 Then
                             value = _sFields(3)
-                            dTime = Class5.smethod_63(_sFields(3))
+                            dTime = Class5.ParseDate(_sFields(3))
                         ElseIf histKey = 13 Then
                             value = _sFields(4)
-                            dTime = Class5.smethod_63(_sFields(4))
+                            dTime = Class5.ParseDate(_sFields(4))
                         ElseIf histKey = 15 Then
                             value = _sFields(9)
                         ElseIf histKey = 16 Then
@@ -195,7 +195,7 @@ Partial Friend Class frmMain
                         ElseIf histKey = 18 Then
                             value = _sFields(12)
                         ElseIf histKey = 20 Then
-                            dTime = Class5.smethod_63(_sFields(14))
+                            dTime = Class5.ParseDate(_sFields(14))
                         End If
 
                         If (listItem.SubItems.Count <= i + 1) Then
@@ -236,7 +236,7 @@ Partial Friend Class frmMain
                         listItem.Tag = _sFields(0) & "_" & _sFields(14)
                         If (_sFields(14) = "") Then
                             listItem.Remove()
-                        ElseIf (Me.tvInfo.SelectedNode.Name <> Class5.smethod_63(_sFields(14)).ToString("S_yyyyMMdd").Substring(0, Me.tvInfo.SelectedNode.Name.Length)) Then
+                        ElseIf (Me.tvInfo.SelectedNode.Name <> Class5.ParseDate(_sFields(14)).ToString("S_yyyyMMdd").Substring(0, Me.tvInfo.SelectedNode.Name.Length)) Then
                             listItem.Remove()
                         End If
                     End If

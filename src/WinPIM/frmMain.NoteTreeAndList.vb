@@ -221,7 +221,7 @@ Partial Friend Class frmMain
             Dim tags As String = ""
             For Each tagNode As TreeNode In tvInfo.Nodes("T_").Nodes
                 If tagNode.Checked Or tagNode Is node Then
-                    Class5.smethod_47(tags, "Tag like '%," & Replace(tagNode.Name.Substring(2), "'", "''") & ",%'", " or ", False)
+                    Class5.AppendDelimited(tags, "Tag like '%," & Replace(tagNode.Name.Substring(2), "'", "''") & ",%'", " or ", False)
                 End If
             Next
             query = tags
@@ -284,7 +284,7 @@ Partial Friend Class frmMain
                 ' Only the ids matter; an entry may carry its folder after a tab.
                 Dim list As String = ""
                 For Each entry As String In Split(ids, ",")
-                    Class5.smethod_47(list, Split(entry, vbTab)(0), ",", False)
+                    Class5.AppendDelimited(list, Split(entry, vbTab)(0), ",", False)
                 Next
                 NoteNewItem(list)
                 method_205(False)

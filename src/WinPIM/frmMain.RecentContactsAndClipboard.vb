@@ -99,9 +99,9 @@ Partial Friend Class frmMain
         ' The flags are read again from the settings, so bits set through other items are kept.
         Dim flags As Integer = CInt(Class5.smethod_86("Contact", "Recent_Contacts", 255))
         If enabled Then
-            Class5.smethod_38(flags, index)
+            Class5.SetBit(flags, index)
         Else
-            Class5.smethod_39(flags, index)
+            Class5.ClearBit(flags, index)
         End If
         Class5.smethod_87("Contact", "Recent_Contacts", flags)
         RefreshContactList()
@@ -250,7 +250,7 @@ Partial Friend Class frmMain
         End If
 
         Dim itemId As Integer
-        Class5.smethod_113(item.Name, itemId)
+        Class5.ParseItemId(item.Name, itemId)
         ' The name prefix decides which editor opens. Other names are appointments.
         If item.Name Like "Task_*" Then
             Class5.taskModule.ShowTask(itemId, False)
@@ -351,7 +351,7 @@ Partial Friend Class frmMain
         Dim names As String = ""
         For i As Integer = 0 To listView.Items.Count - 1
             If listView.Items.Item(i).Selected Then
-                Class5.smethod_47(names, listView.Items.Item(i).Name, ",", False)
+                Class5.AppendDelimited(names, listView.Items.Item(i).Name, ",", False)
             End If
         Next
         Return names
@@ -410,11 +410,11 @@ Partial Friend Class frmMain
             ' Keys with two underscores are linked entries ("C_folder_id"); the others are items.
             For index = 1 To entry.collection_0.Count
                 key = entry.collection_0(index)
-                Class5.smethod_113(key, itemId)
+                Class5.ParseItemId(key, itemId)
                 If key.IndexOf("_") <> key.LastIndexOf("_") Then
-                    Class5.smethod_47(ghostKeys, key, ",", False)
+                    Class5.AppendDelimited(ghostKeys, key, ",", False)
                 Else
-                    Class5.smethod_47(itemIds, CStr(itemId), ",", False)
+                    Class5.AppendDelimited(itemIds, CStr(itemId), ",", False)
                 End If
             Next
             If entry.Mode = 2 Then  'Mode: 1=copy,2=cut
@@ -498,7 +498,7 @@ Partial Friend Class frmMain
     ''' </summary>
     Private Sub mnuDragAdd_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuDragAdd.Click
         Dim noteTag As String = treeNode_0.Name.Substring(2) & ","
-        Dim idList As String = Replace(Class5.smethod_49(lvInfo), ",", "','")
+        Dim idList As String = Replace(Class5.GetSelectedIds(lvInfo), ",", "','")
         ' Rows come back separated by vbNullChar, with fields separated by Chr(1).
         Dim rows() As String = Split(Class5.dbnote_0.Query("select ROWID,Tag from main where rowid in ('" & idList & "')"), vbNullChar)
         Dim updatedIds As String = ""
@@ -514,7 +514,7 @@ Partial Friend Class frmMain
                 fields(1) &= noteTag
                 fields(1) = Replace(fields(1), "'", "''")
                 sql &= " when '" & fields(0) & "' then '" & fields(1) & "'"
-                Class5.smethod_47(updatedIds, "'" & fields(0) & "'", ",", False)
+                Class5.AppendDelimited(updatedIds, "'" & fields(0) & "'", ",", False)
             End If
         Next
         ' A CASE with no ELSE yields NULL, so the WHERE clause lists exactly the changed rows.
@@ -526,7 +526,7 @@ Partial Friend Class frmMain
 
     Private Sub mnuDragDel_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuDragDel.Click
         Dim noteTag As String = "," & treeNode_0.Name.Substring(2) & ","
-        Dim idList As String = Replace(Class5.smethod_49(lvInfo), ",", "','")
+        Dim idList As String = Replace(Class5.GetSelectedIds(lvInfo), ",", "','")
         Dim rows() As String = Split(Class5.dbnote_0.Query("select ROWID,Tag from main where rowid in ('" & idList & "')"), vbNullChar)
         Dim updatedIds As String = ""
         Dim sql As String = "update main set Tag = case ROWID "
@@ -539,7 +539,7 @@ Partial Friend Class frmMain
                 If fields(1) = "," Then fields(1) = ""
                 fields(1) = Replace(fields(1), "'", "''")
                 sql = sql & " when '" & fields(0) & "' then '" & fields(1) & "'"
-                Class5.smethod_47(updatedIds, "'" & fields(0) & "'", ",", False)
+                Class5.AppendDelimited(updatedIds, "'" & fields(0) & "'", ",", False)
             End If
         Next
         If updatedIds = "" Then Exit Sub

@@ -256,7 +256,7 @@ m5:
             ' Tag.
             Dim dtArr() As String = Split(dt, vbNullChar)
             ' One UPDATE with a CASE on ROWID changes every row, limited to the list gathered
-            ' through Class5.smethod_47.
+            ' through Class5.AppendDelimited.
             Dim sql As String = "update main set Tag = case ROWID "
             Dim rowid As String
             Dim TagArr() As String
@@ -276,7 +276,7 @@ m5:
                 Next
                 sArr(1) = Replace(sArr(1), "'", "''")
                 sql = sql & " when '" & sArr(0) & "' then '" & sArr(1) & "'"
-                Class5.smethod_47(rowid, "'" & sArr(0) & "'", ",", False)
+                Class5.AppendDelimited(rowid, "'" & sArr(0) & "'", ",", False)
             Next
             sql = sql & " end where rowid in (" & rowid & ")"
 
@@ -291,7 +291,7 @@ m5:
         Else
             Dim idx As Integer
             ' The note's rowid comes from the node name through Class5.smethod_52.
-            Class5.smethod_113(tvInfo.SelectedNode.Name, idx)
+            Class5.ParseItemId(tvInfo.SelectedNode.Name, idx)
             Dim sql As String = "update main set Subject='" & Replace(tmp, "'", "''") & "' where rowid=" & idx
             Class5.dbnote_0.Execute(sql, True)
             UpdateTitle()

@@ -136,14 +136,14 @@ Partial Class frmMain
         Select Case Class5.short_116
             Case 11
                 With lvInfo
-                    Class5.smethod_95(lvInfo, sFocusedItem)
+                    Class5.SelectListItem(lvInfo, sFocusedItem)
                     ShowSelectedInfo(.FocusedItem, False)
                 End With
 
             ' Codes 6 and above, other than 11, do not move the selection.
             Case Is < 6
                 With lvListView
-                    Class5.smethod_95(lvListView, sFocusedItem)
+                    Class5.SelectListItem(lvListView, sFocusedItem)
                 End With
         End Select
     End Sub
@@ -282,7 +282,7 @@ Partial Class frmMain
                 Else
                     Ltmp = lvMail
                     tmp = 0
-                    Class5.smethod_95(Ltmp, tmp)
+                    Class5.SelectListItem(Ltmp, tmp)
 
                     UpdateMailButtons(lvMail.Items(0).Tag, False)
                 End If
@@ -351,7 +351,7 @@ Partial Class frmMain
                     .Columns(1).Width = (.Width - .Columns(0).Width) * 2 / 3
                 End With
                 Ltmp = lvTime
-                Class5.smethod_43(Ltmp)
+                Class5.FitColumns(Ltmp)
                 lvTime.Dock = DockStyle.Fill
                 lvTime.Visible = True
                 lvTime.BringToFront()
@@ -383,7 +383,7 @@ Partial Class frmMain
             ' Folder nodes are named "C_" plus a number. C_0 and C_1 cannot be deleted from here.
             If tvInfo.SelectedNode.Name Like "C_*" And tvInfo.SelectedNode.Name <> "C_0" And tvInfo.SelectedNode.Name <> "C_1" Then
                 sText = " " & ResourceStrings.GetString(20403)
-                Class5.smethod_113(tvInfo.SelectedNode.Name, iFolder)
+                Class5.ParseItemId(tvInfo.SelectedNode.Name, iFolder)
                 Class5.noteModule.Delete(iFolder, -1, StripCount(tvInfo.SelectedNode.Text) & sText)
                 Class5.common_0.PlaySound(WinPIM15.Common.YQSound.Delete, 1)
                 Exit Sub
@@ -469,7 +469,7 @@ Partial Class frmMain
                     ' Items are one flat comma list holding iFields values per record, and the
                     ' list item is named after the record's first index. Example: iFields = 3 and
                     ' a match at i = 7 give 7 \ 3 = 2, so item "name_6" is selected.
-                    Class5.smethod_95(lvInfo, tn.Name & "_" & (i \ iFields) * iFields)
+                    Class5.SelectListItem(lvInfo, tn.Name & "_" & (i \ iFields) * iFields)
                     .FocusedItem.EnsureVisible()
                 End With
                 ' These two fields are the resume point for the next find-next call.
@@ -496,7 +496,7 @@ Partial Class frmMain
         Dim tmp As Integer
 
         If Class5.short_116 = 11 Then
-            Class5.smethod_113(lvInfo.FocusedItem.Name, tmp)
+            Class5.ParseItemId(lvInfo.FocusedItem.Name, tmp)
             ' The search term is passed only while the search result node is selected.
             Class5.dbnote_0.Show(tmp, False, "", IIf(tvInfo.SelectedNode.Name = "search", Class5.string_32, ""))
         Else
@@ -668,7 +668,7 @@ Partial Class frmMain
         If Class5.short_116 <> 11 Then
             itmTmp = int_15
         Else
-            Class5.smethod_113(lvInfo.FocusedItem.Name, itmTmp)
+            Class5.ParseItemId(lvInfo.FocusedItem.Name, itmTmp)
         End If
 
         Class5.noteModule.LoadChildren(itmTmp)
@@ -678,7 +678,7 @@ Partial Class frmMain
     End Sub
 
     Private Sub SaveBindChanges(ByVal sender As Object, ByVal e As System.EventArgs)
-        If Class5.smethod_19() Then Exit Sub
+        If Class5.IsReadOnlyMode() Then Exit Sub
 
         ' The group is hidden first and shown again if saving fails, so the pending edits can
         ' still be saved or cancelled. In read-only mode the group is left as it is.

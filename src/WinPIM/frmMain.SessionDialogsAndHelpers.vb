@@ -12,7 +12,7 @@ Partial Friend Class frmMain
     ''' occurrence of the day shown (AppointmentView.MoveAppointment); subscribed ones stay.
     ''' </summary>
     Private Sub lvModuleFunction(ByVal ids As String, ByVal day As Date)
-        If ids = "" Or Class5.smethod_19() Then Exit Sub
+        If ids = "" Or Class5.IsReadOnlyMode() Then Exit Sub
         For Each id As String In Split(ids, ",")
             If Val(id) = 0 Then Continue For
             Class5.dbappointment_0.GetBuffer(CInt(id))
@@ -165,11 +165,11 @@ Partial Friend Class frmMain
         caption = ""
         For Each item As ListViewItem In list.SelectedItems
             If IsSubItem(item) Then
-                Class5.smethod_47(linked, item.Name, ",", False)
+                Class5.AppendDelimited(linked, item.Name, ",", False)
             Else
                 Dim id As Integer
-                Class5.smethod_113(item.Name, id)
-                Class5.smethod_47(ids, CStr(id), ",", False)
+                Class5.ParseItemId(item.Name, id)
+                Class5.AppendDelimited(ids, CStr(id), ",", False)
             End If
             If caption = "" Then
                 caption = item.Text
@@ -192,7 +192,7 @@ Partial Friend Class frmMain
         For Each item As ListViewItem In list.SelectedItems
             Dim parts() As String = Split(item.Name, "_")
             If parts.Length < 2 Then Continue For
-            Class5.smethod_47(ids, CStr(CInt(Val(parts(1)))), ",", True)
+            Class5.AppendDelimited(ids, CStr(CInt(Val(parts(1)))), ",", True)
             If caption = "" Then
                 caption = item.Text
             ElseIf Not caption.EndsWith(", ...") Then

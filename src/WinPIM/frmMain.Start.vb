@@ -217,7 +217,7 @@ Partial Friend Class frmMain
         ' A mismatch deletes the licence file, blanks the stored name and clears the licence
         ' state; a missing licence file decodes to "", so any non-empty registration fails.
         If Class5.string_0 <> Decrypt(GetRegisterKey()) Then
-            If Class5.smethod_5(Class5.string_29 & "wpwlic.wp7") Then
+            If Class5.FileExists(Class5.string_29 & "wpwlic.wp7") Then
                 Kill(Class5.string_29 & "wpwlic.wp7")
             End If
             Class5.smethod_2("WinPIM", "Register6", "Name75", "")

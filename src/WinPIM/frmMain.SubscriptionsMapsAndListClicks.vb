@@ -64,7 +64,7 @@ Partial Class frmMain
                     End If
 
                     If .lvListView.Focused Then
-                        Class5.contactModule.TryExecute(Class5.smethod_49(lvListView), -1, "")
+                        Class5.contactModule.TryExecute(Class5.GetSelectedIds(lvListView), -1, "")
                     End If
 
                 End With
@@ -74,14 +74,14 @@ Partial Class frmMain
                     Class5.mailModule.Delete(CStr(treeNode_1.Tag), 1, "")
                 End If
                 If lvMail.Focused Then
-                    Class5.mailModule.Delete(Class5.smethod_49(lvMail), -1, "")
+                    Class5.mailModule.Delete(Class5.GetSelectedIds(lvMail), -1, "")
                 End If
             Case 11
                 If tvInfo.Focused Then
                     Call Class5.noteModule.Delete(CStr(treeNode_1.Tag), 1, "")
                 End If
                 If lvInfo.Focused Then
-                    Call Class5.noteModule.Delete(Class5.smethod_49(lvInfo), -1, "")
+                    Call Class5.noteModule.Delete(Class5.GetSelectedIds(lvInfo), -1, "")
                 End If
             Case 9
                 Dim i As Integer
@@ -90,9 +90,9 @@ Partial Class frmMain
                 ' one delete call. Empty lists are not sent.
                 For i = lvTask.Items.Count - 1 To 0 Step -1
                     If lvTask.Items(i).Selected Then
-                        If lvTask.Items(i).Name Like "Task_*" Then Class5.smethod_47(sTask, CStr(lvTask.Items(i).Tag), ",", False)
-                        If lvTask.Items(i).Name Like "Contact_*" Then Class5.smethod_47(sContact, CStr(lvTask.Items(i).Tag), ",", False)
-                        If lvTask.Items(i).Name Like "Mail_*" Then Class5.smethod_47(sEmail, CStr(lvTask.Items(i).Tag), ",", False)
+                        If lvTask.Items(i).Name Like "Task_*" Then Class5.AppendDelimited(sTask, CStr(lvTask.Items(i).Tag), ",", False)
+                        If lvTask.Items(i).Name Like "Contact_*" Then Class5.AppendDelimited(sContact, CStr(lvTask.Items(i).Tag), ",", False)
+                        If lvTask.Items(i).Name Like "Mail_*" Then Class5.AppendDelimited(sEmail, CStr(lvTask.Items(i).Tag), ",", False)
                     End If
                 Next
                 If sTask = "" Then
@@ -152,7 +152,7 @@ Partial Class frmMain
 
         If Not Class5.common_0.InputBoxEx(ResourceStrings.GetString(50148), strText, ResourceStrings.GetString(50147), "") Then Return
 
-        If Class5.smethod_19() Then Return
+        If Class5.IsReadOnlyMode() Then Return
 
         Dim strSubscribe As String = Class5.smethod_86("Calendar", "Subscribe", "")
         ' Only a URL equal to one in the stored list (case aside) counts as already subscribed.
@@ -160,7 +160,7 @@ Partial Class frmMain
             If String.Compare(strOld, strText, True) = 0 Then Return
         Next
 
-        Call Class5.smethod_47(strSubscribe, strText, ",", False)
+        Call Class5.AppendDelimited(strSubscribe, strText, ",", False)
         Call Class5.smethod_87("Calendar", "Subscribe", strSubscribe)
 
         Dim strKey As String = GetCRC32(strText)
@@ -234,7 +234,7 @@ Partial Class frmMain
 
             ' Calendars whose stored time is one hour or less before now, as counted by DateDiff,
             ' are skipped.
-            If DateDiff(DateInterval.Hour, Class5.smethod_63(str_Arr(0)), Now) <= 1 Then Continue For
+            If DateDiff(DateInterval.Hour, Class5.ParseDate(str_Arr(0)), Now) <= 1 Then Continue For
 
             If Class5.calendarModule.SubscribeCalendar(strSplitSubscribe(i), strName, strFile) Then
                 ' Only the timestamp changes. Name, URL, style and file keep their stored values.
@@ -367,7 +367,7 @@ Partial Class frmMain
         Else
             Dim iItemID As Integer
             If lvInfo.FocusedItem Is Nothing Then Return
-            Class5.smethod_113(lvInfo.FocusedItem.Name, iItemID)
+            Class5.ParseItemId(lvInfo.FocusedItem.Name, iItemID)
             Class5.dbnote_0.Share(CStr(iItemID))
         End If
 
@@ -379,7 +379,7 @@ Partial Class frmMain
         Else
             Dim iItemID As Integer
             If lvMail.FocusedItem Is Nothing Then Return
-            Class5.smethod_113(lvMail.FocusedItem.Name, iItemID)
+            Class5.ParseItemId(lvMail.FocusedItem.Name, iItemID)
             Class5.dbmail_0.Share(CStr(iItemID))
         End If
 
@@ -519,7 +519,7 @@ Partial Class frmMain
 
                     ElseIf Item.Name Like "Mail_*" Then
 
-                        Class5.smethod_95(lvTask, Item.Index)
+                        Class5.SelectListItem(lvTask, Item.Index)
 
                         ' These values decide what the mail menu and a later status-bar drop act
                         ' on.
@@ -535,7 +535,7 @@ Partial Class frmMain
 
                     Else
 
-                        Class5.smethod_95(lvTask, Item.Index)
+                        Class5.SelectListItem(lvTask, Item.Index)
                         Class5.dbcontact_0.SetPointer(CStr(Item.Tag))
                         int_3 = 4
                         int_2 = CInt(Item.Tag)
@@ -553,7 +553,7 @@ Partial Class frmMain
 
                 If Item.Name Like "Mail_*" Or Item.Name Like "Contact_*" Then
 
-                    Class5.smethod_95(lvTask, Item.Index)
+                    Class5.SelectListItem(lvTask, Item.Index)
                     ItemTag.Show(lvTask, e.X, e.Y)
 
                 End If
@@ -627,7 +627,7 @@ Partial Class frmMain
                 Else
                     ' In the list the focused note goes as its file.
                     Dim iItemID As Integer
-                    Class5.smethod_113(lvInfo.FocusedItem.Name, iItemID)
+                    Class5.ParseItemId(lvInfo.FocusedItem.Name, iItemID)
                     Class5.dbmail_0.Forward(0, Class5.dbnote_0.NoteFile(False, iItemID, "", False), True)
                 End If
             End If

@@ -67,7 +67,7 @@ Partial Friend Class frmMain
                 aItem.Tag = i
                 AddHandler aItem.Activate, AddressOf ApplyRule
                 aMenu.Items.Add(aItem)
-                WinPIM.Class5.smethod_47(sMenuName, i, ",", False)
+                WinPIM.Class5.AppendDelimited(sMenuName, i, ",", False)
             End If
             i += 1
         Loop
@@ -111,7 +111,7 @@ Partial Friend Class frmMain
         Dim bChanged As Boolean = False
         For i = 0 To lvMail.Items.Count - 1
             If lvMail.Items(i).Selected Then
-                WinPIM.Class5.smethod_47(sSelected, lvMail.Items(i).Tag, ",", False)
+                WinPIM.Class5.AppendDelimited(sSelected, lvMail.Items(i).Tag, ",", False)
             End If
         Next
         If sSelected = "" Then Exit Sub
@@ -126,7 +126,7 @@ Partial Friend Class frmMain
             Dim UserString As String = WinPIM.Class5.dbmail_0.GetSenderInfo(aSenders(i), 1, ";")
             ' A sender is added only when it is not already a whole entry of the stored list.
             If InStr("," & MailList & ",", "," & UserString & ",") = 0 Then
-                WinPIM.Class5.smethod_47(MailList, UserString, ",", False)
+                WinPIM.Class5.AppendDelimited(MailList, UserString, ",", False)
                 bChanged = True
             End If
         Next
@@ -548,7 +548,7 @@ Partial Friend Class frmMain
         Dim iDBID As Integer
         ' In view 11 the UID comes from the focused item's Name; otherwise int_15 is used.
         If WinPIM.Class5.short_116 = 11 Then
-            WinPIM.Class5.smethod_113(lvInfo.FocusedItem.Name, iDBID)
+            WinPIM.Class5.ParseItemId(lvInfo.FocusedItem.Name, iDBID)
         Else
             iDBID = int_15
 

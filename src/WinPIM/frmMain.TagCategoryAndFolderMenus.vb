@@ -67,7 +67,7 @@ Partial Class frmMain
             ' Contact rows get no context menu.
             If Not lvPlan.FocusedItem.Name Like "Contact_*" Then
                 If lvPlan.Items.Count <> 0 Then
-                    Class5.smethod_113(lvPlan.FocusedItem.Name, i)
+                    Class5.ParseItemId(lvPlan.FocusedItem.Name, i)
                 End If
                 ' When short_116 is 7 the task menu is shown and the id goes to int_12. Otherwise
                 ' the calendar menu is used with int_9.
@@ -165,8 +165,8 @@ Partial Class frmMain
     Private Function CategoryColumnGet() As Integer
         For i As Integer = 0 To lvMail.Columns.Count - 1
             Dim newPOS As Integer
-            Class5.smethod_113(lvMail.Columns(i).Name, newPOS)
-            ' The category column is the one whose name maps to 20 through smethod_113. If no
+            Class5.ParseItemId(lvMail.Columns(i).Name, newPOS)
+            ' The category column is the one whose name maps to 20 through ParseItemId. If no
             ' column matches, the function ends without Return and yields 0.
             If newPOS = 20 Then Return i
         Next
@@ -177,7 +177,7 @@ Partial Class frmMain
         Dim i As Integer = CategoryColumnGet()
         Dim idsToUpdate As String
 
-        idsToUpdate = Class5.smethod_49(lvMail)
+        idsToUpdate = Class5.GetSelectedIds(lvMail)
         For k As Integer = 0 To lvMail.Items.Count - 1
             If lvMail.Items(k).Selected Then
                 ' A row can have fewer subitems than the category column index. In that case the
@@ -190,7 +190,7 @@ Partial Class frmMain
             End If
         Next
 
-        ' The list view rows are updated even when smethod_49 returns no ids. Only the database
+        ' The list view rows are updated even when GetSelectedIds returns no ids. Only the database
         ' write is skipped.
         If idsToUpdate = "" Then Exit Sub
 
@@ -316,10 +316,10 @@ Partial Class frmMain
     End Sub
 
     Private Sub FolderCreate_Note(ByVal sender As Object, ByVal e As EventArgs)
-        ' When bool_2 is set and a non-root node is selected, smethod_19 runs and no folder is
+        ' When bool_2 is set and a non-root node is selected, IsReadOnlyMode runs and no folder is
         ' created.
         If Class5.bool_2 = True AndAlso tvInfo.SelectedNode.Parent Is Nothing = False Then
-            Class5.smethod_19()
+            Class5.IsReadOnlyMode()
             Exit Sub
         End If
 
@@ -568,9 +568,9 @@ Partial Class frmMain
                         vals(1) = Replace(vals(1), "'", "''")
                         sql = sql + " when '" + vals(0) + "' then '" + vals(1) + "'"
 
-                        ' smethod_47 collects each ROWID into ids, which limits the WHERE clause
+                        ' AppendDelimited collects each ROWID into ids, which limits the WHERE clause
                         ' to the rows that have a CASE branch.
-                        Class5.smethod_47(ids, vals(0), ",", False)
+                        Class5.AppendDelimited(ids, vals(0), ",", False)
                     Next
                     sql = sql & " end where rowid in (" & ids & ")"
 

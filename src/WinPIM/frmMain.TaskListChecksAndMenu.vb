@@ -19,7 +19,7 @@ Partial Friend Class frmMain
 				item.SubItems.Item(column).Text = "" & ChrW(1) & "CHECK_1"
 				isChecked = True
 		End Select
-		Call smethod_95(lvTask, item.Index)
+		Call SelectListItem(lvTask, item.Index)
 		
 		' Mail and contact rows get their follow-up flag set for today. Task rows are marked done
 		' or not done in the task database.
@@ -46,7 +46,7 @@ Partial Friend Class frmMain
 		If int_3 = 4 Then
 			taskTag = IIf(clearTag, 0, mailModule.EncodeTag(tagIndex, tagOn))
 			Call dbcontact_0.Execute( _
-					"update main set TaskDate='" & smethod_90(taskDate, False) & "',TaskTag=" & taskTag _
+					"update main set TaskDate='" & FormatDbDate(taskDate, False) & "',TaskTag=" & taskTag _
 					& " where ROWID=" & int_2, True)
 			
 			If short_116 < 7 Then
@@ -58,7 +58,7 @@ Partial Friend Class frmMain
 			Call method_223(taskDate, tagIndex, tagOn, clearTag)
 		Else
 			Call dbmail_0.Execute( _
-					"update main set TaskDate='" & smethod_90(taskDate, False) & "',TaskTag=" & IIf(clearTag, 0, mailModule.EncodeTag(tagIndex, tagOn)) _
+					"update main set TaskDate='" & FormatDbDate(taskDate, False) & "',TaskTag=" & IIf(clearTag, 0, mailModule.EncodeTag(tagIndex, tagOn)) _
 					& " where ROWID=" & int_2, True)
 			
 			Call method_203()
@@ -70,7 +70,7 @@ Partial Friend Class frmMain
 			ByVal tagIndex As Short, _
 			ByVal tagOn As Boolean, _
 			Optional ByVal clearTag As Boolean = False)
-		If smethod_19 Then Exit Sub
+		If IsReadOnlyMode Then Exit Sub
 		
 		Dim rowId, taskTag As Integer
 		Dim isContact As Boolean
@@ -80,7 +80,7 @@ Partial Friend Class frmMain
 		If short_116 = 13 Then
 			rowId = lvMail.FocusedItem.Tag
 		ElseIf short_116 <= 6 Then 
-			Call Class5.smethod_113((lvListView.FocusedItem.Name), rowId)
+			Call Class5.ParseItemId((lvListView.FocusedItem.Name), rowId)
 			isContact = True
 		Else
 			rowId = lvTask.FocusedItem.Tag
@@ -91,12 +91,12 @@ Partial Friend Class frmMain
 		' Contacts refresh column 73 of the focused item and mails column 16.
 		If isContact Then
 			Call dbcontact_0.Execute( _
-					"update main set TaskDate='" & smethod_90(taskDate, True) & "',TaskTag=" & taskTag _
+					"update main set TaskDate='" & FormatDbDate(taskDate, True) & "',TaskTag=" & taskTag _
 					& " where rowid=" & rowId, True)
 			Call method_224(73, taskTag, taskDate)
 		Else
 			Call dbmail_0.Execute( _
-					"update main set TaskDate='" & smethod_90(taskDate, True) & "',TaskTag=" & taskTag _
+					"update main set TaskDate='" & FormatDbDate(taskDate, True) & "',TaskTag=" & taskTag _
 					& " where rowid=" & rowId, True)
 			Call method_224(16, taskTag, taskDate)
 		End If
@@ -119,7 +119,7 @@ Partial Friend Class frmMain
 		If gclass0_0 Is Nothing Then Exit Sub
 		
 		For columnIndex = 0 To gclass0_0.Columns.Count - 1
-			Call smethod_113(gclass0_0.Columns.Item(columnIndex).Name, columnTag)
+			Call ParseItemId(gclass0_0.Columns.Item(columnIndex).Name, columnTag)
 			If columnId = columnTag Then
 				Exit For
 			End If
@@ -182,7 +182,7 @@ Partial Friend Class frmMain
 		If short_116 = 7 Then
 			idList = int_12
 		Else
-			idList = smethod_49((lvTask))
+			idList = GetSelectedIds((lvTask))
 		End If
 		
 		If idList = "" Then Exit Sub
@@ -268,7 +268,7 @@ Partial Friend Class frmMain
 						subject = lvTask.Items(i).Text
 					End If
 					
-					Call smethod_47(ids, (lvTask.Items(i).Tag), ",", False)
+					Call AppendDelimited(ids, (lvTask.Items(i).Tag), ",", False)
 				End If
 			Next 
 			
@@ -394,7 +394,7 @@ Partial Friend Class frmMain
 		For i = 0 To (parts.Length - 1)
 			Dim fields As String() = Split(parts(i), vbTab)
 			' The result builds up in the function's own return variable.
-			Call smethod_47(method_232, (fields(0)), ",", False)
+			Call AppendDelimited(method_232, (fields(0)), ",", False)
 		Next 
 	End Function
 	
@@ -502,7 +502,7 @@ Partial Friend Class frmMain
 	Private Sub method_236()
 		Dim taskId, targetId As Integer
 		
-		If smethod_19 Then Exit Sub
+		If IsReadOnlyMode Then Exit Sub
 		If lvTask.FocusedItem Is Nothing Then Exit Sub
 		
 		taskId = lvTask.FocusedItem.Tag
@@ -523,7 +523,7 @@ Partial Friend Class frmMain
 		Dim targetId, index, level, focusedLevel, taskId As Integer
 		Dim found As Boolean
 		
-		If smethod_19 Then Exit Sub
+		If IsReadOnlyMode Then Exit Sub
 		If lvTask.FocusedItem Is Nothing Then Exit Sub
 		
 		If lvTask.FocusedItem.Name Like "Task_*" Then

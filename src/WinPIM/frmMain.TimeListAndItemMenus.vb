@@ -128,7 +128,7 @@ Partial Friend Class frmMain
                 Exit Sub
             End If
 
-            Class5.smethod_113(item.Name, appointmentId)
+            Class5.ParseItemId(item.Name, appointmentId)
 
             Class5.calendarModule.ShowAppointment(appointmentId, 0, Me.dateTime_0, False)
 
@@ -163,7 +163,7 @@ Handles lvTime.MouseDown
 
             Exit Sub
         End If
-        Class5.smethod_113(item.Name, itemId)
+        Class5.ParseItemId(item.Name, itemId)
 
         ' The name prefix decides which editor opens. Names without Task_, Mail_ or Contact_ are
         ' treated as appointments.
@@ -212,7 +212,7 @@ Handles lvTime.MouseDown
                     int_3 = 1
                 End If
 
-                Class5.smethod_113(lvTime.FocusedItem.Name, int_2)
+                Class5.ParseItemId(lvTime.FocusedItem.Name, int_2)
             Else
                 int_3 = 1
                 int_2 = 0
@@ -233,12 +233,12 @@ Handles lvTime.MouseDown
                         int_12 = int_2
                     End If
 
-                    Class5.smethod_95(lvTime, lvTime.FocusedItem.Index)
+                    Class5.SelectListItem(lvTime, lvTime.FocusedItem.Index)
                     TaskItemMenu.Show(lvTime, e.X, e.Y)
                 ElseIf int_3 = 4 Then
 
                     Class5.dbcontact_0.SetPointer(CStr(int_2))
-                    Class5.smethod_95(lvTime, lvTime.FocusedItem.Index)
+                    Class5.SelectListItem(lvTime, lvTime.FocusedItem.Index)
                     ContactItemMenu.Show(lvTime, e.X, e.Y)
 
                 ElseIf int_3 = 1 Then
@@ -303,7 +303,7 @@ Handles lvTime.MouseDown
 
             item = lvTime.FocusedItem
 
-            Class5.smethod_113(item.Name, appointmentId)
+            Class5.ParseItemId(item.Name, appointmentId)
         Else
             appointmentId = int_9
         End If
@@ -404,7 +404,7 @@ Handles lvTime.MouseDown
 
     Private Sub mnuTimeSend_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
    Handles mnuTimeSend.Click
-        If Class5.smethod_19() Then Exit Sub
+        If Class5.IsReadOnlyMode() Then Exit Sub
 
         Class5.dbappointment_0.SetPointer(CStr(int_9))
 
@@ -670,7 +670,7 @@ Handles lvTime.MouseDown
         End If
 
         Dim rowIds As String
-        rowIds = Class5.smethod_49(lvMail)
+        rowIds = Class5.GetSelectedIds(lvMail)
 
         If rowIds = "" Then
             Exit Sub

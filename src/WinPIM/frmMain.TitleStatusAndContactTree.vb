@@ -334,8 +334,8 @@ Partial Friend Class frmMain
 
     Private Sub CopyDefaultFile(ByVal fileName As String)
         ' An existing user copy is never overwritten. A missing default file is a no-op.
-        If Class5.smethod_5((Class5.string_2 & fileName)) = True Then Exit Sub
-        If Class5.smethod_5((Class5.string_29 & fileName)) = False Then Exit Sub
+        If Class5.FileExists((Class5.string_2 & fileName)) = True Then Exit Sub
+        If Class5.FileExists((Class5.string_29 & fileName)) = False Then Exit Sub
         My.Computer.FileSystem.CopyFile(Class5.string_29 & fileName, Class5.string_2 & fileName)
     End Sub
 
@@ -424,7 +424,7 @@ Partial Friend Class frmMain
         If item Is Nothing Then Exit Sub
 
         Dim itemId As Integer
-        Class5.smethod_113(item.Name, itemId)
+        Class5.ParseItemId(item.Name, itemId)
         If Button_47.Checked And item.ImageKey <> "FOLDER" Then
             ShowBindWindow(itemId, Button_31)
         End If
@@ -449,7 +449,7 @@ Partial Friend Class frmMain
             Exit Sub
         End If
         Dim folderId As Integer
-        Class5.smethod_113(e.Node.Name, folderId)
+        Class5.ParseItemId(e.Node.Name, folderId)
         ' Quotes are doubled to keep the SQL string literal intact.
         Class5.dbcontact_0.Execute("update main set FullName='" & Replace(newLabel, "'", "''") & "' where ROWID=" & folderId, True)
         UpdateTitle()
@@ -593,7 +593,7 @@ Partial Friend Class frmMain
         ' 1.
         If (lvListView.Columns.Count > 0 And InStr(selectedKey, "C_")) Then
             Dim folderId As Integer
-            Class5.smethod_113(selectedKey, folderId)
+            Class5.ParseItemId(selectedKey, folderId)
             If folderId = 0 Then folderId = 1
             Dim savedLayout As String = CType(lvListView.Tag, String)
             Dim currentLayout As String = GetListColumns()

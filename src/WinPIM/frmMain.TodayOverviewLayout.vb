@@ -297,14 +297,14 @@ Partial Friend Class frmMain
             ' Tasks without status 2 show when they start within TodayDays, or have no start date
             ' while Task\ShowNoDueTasks is on. Status 2 tasks show only when their DateCompleted is today.
             If AArray(5) <> 2 Then
-                DatStart = Class5.smethod_63(AArray(2))
+                DatStart = Class5.ParseDate(AArray(2))
                 If DatStart <> Nothing Then
                     CheckDat = DatStart <= Today.AddDays(intDays)
                 Else
                     CheckDat = CBool(Class5.smethod_86("Task", "ShowNoDueTasks", True))
                 End If
             Else
-                DatStart = Class5.smethod_63(AArray(4))
+                DatStart = Class5.ParseDate(AArray(4))
                 If DatStart <> Nothing Then
                     CheckDat = DatStart = Today
                 End If
@@ -369,7 +369,7 @@ Partial Friend Class frmMain
                 method_15(9)
             Case Else
                 strKey = sender.Tag
-                Class5.smethod_113(strKey, intIndex)
+                Class5.ParseItemId(strKey, intIndex)
                 ' Keys starting with "A" carry the date in characters 2 to 9 as year, month and
                 ' day.
                 If strKey Like "A*" Then

@@ -15,7 +15,7 @@ Partial Friend Class frmMain
 
         If e.Button = System.Windows.Forms.MouseButtons.Left Then
             Dim isContact As Boolean
-            Class5.smethod_113(CType(sender.tag, String), rowId)
+            Class5.ParseItemId(CType(sender.tag, String), rowId)
             isContact = (sender.tag Like "CT_*")
             Dim isMail As Boolean
             isMail = (sender.tag Like "M_*")
@@ -44,11 +44,11 @@ Partial Friend Class frmMain
                 ' Both branches rewrite TaskDate to today. Only the TaskTag value and the text
                 ' style differ between reopening and completing.
                 If Not CType(sender.checked, Boolean) Then
-                    Class5.dbcontact_0.Execute("update main set TaskDate='" & Class5.smethod_90(Today.Date, False) & "',TaskTag=" & Class5.mailModule.EncodeTag(0, False) & " where ROWID=" & rowId, True)
+                    Class5.dbcontact_0.Execute("update main set TaskDate='" & Class5.FormatDbDate(Today.Date, False) & "',TaskTag=" & Class5.mailModule.EncodeTag(0, False) & " where ROWID=" & rowId, True)
                     newFont = New System.Drawing.Font(picCal.Font, FontStyle.Regular)
                     sender.forecolor = System.Drawing.Color.Black
                 Else
-                    Class5.dbcontact_0.Execute("update main set TaskDate='" & Class5.smethod_90(Today.Date, False) & "',TaskTag=" & Class5.mailModule.EncodeTag(0, True) & " where ROWID=" & rowId, True)
+                    Class5.dbcontact_0.Execute("update main set TaskDate='" & Class5.FormatDbDate(Today.Date, False) & "',TaskTag=" & Class5.mailModule.EncodeTag(0, True) & " where ROWID=" & rowId, True)
                     newFont = New System.Drawing.Font(picCal.Font, FontStyle.Strikeout)
                     sender.forecolor = System.Drawing.Color.Gray
                 End If
@@ -57,11 +57,11 @@ Partial Friend Class frmMain
                 sender.font = newFont
             ElseIf isMail Then
                 If Not CType(sender.checked, Boolean) Then
-                    Class5.dbmail_0.Execute("update main set TaskDate='" & Class5.smethod_90(Today.Date, False) & "',TaskTag=" & Class5.mailModule.EncodeTag(0, False) & " where ROWID=" & rowId, True)
+                    Class5.dbmail_0.Execute("update main set TaskDate='" & Class5.FormatDbDate(Today.Date, False) & "',TaskTag=" & Class5.mailModule.EncodeTag(0, False) & " where ROWID=" & rowId, True)
                     newFont = New System.Drawing.Font(picCal.Font, FontStyle.Regular)
                     sender.forecolor = System.Drawing.Color.Black
                 Else
-                    Class5.dbmail_0.Execute("update main set TaskDate='" & Class5.smethod_90(Today.Date, False) & "',TaskTag=" & Class5.mailModule.EncodeTag(0, True) & " where ROWID=" & rowId, True)
+                    Class5.dbmail_0.Execute("update main set TaskDate='" & Class5.FormatDbDate(Today.Date, False) & "',TaskTag=" & Class5.mailModule.EncodeTag(0, True) & " where ROWID=" & rowId, True)
                     newFont = New System.Drawing.Font(picCal.Font, FontStyle.Strikeout)
                     sender.forecolor = System.Drawing.Color.Gray
                 End If
@@ -103,7 +103,7 @@ Partial Friend Class frmMain
         Else
             font_0 = Support.FontChangeStrikeout(font_0, True)
         End If
-        dueDate = Class5.smethod_63(CType(row(3), String))
+        dueDate = Class5.ParseDate(CType(row(3), String))
         ' The default Date value means no due date, so no date is appended and the item cannot be
         ' overdue.
         If dueDate <> #12:00:00 AM# Then
@@ -160,7 +160,7 @@ Partial Friend Class frmMain
         font_0 = picCal.Font
 
         Dim caption As String = Class5.smethod_64(CType(row(9), String), row(1))
-        Dim dueDate As Date = Class5.smethod_63(CType(row(3), String))
+        Dim dueDate As Date = Class5.ParseDate(CType(row(3), String))
         If dueDate <> #12:00:00 AM# Then
             caption = caption & " (" & dueDate.ToShortDateString & ")"
             If (dueDate < Today) And Not (row(5) = 2) Then

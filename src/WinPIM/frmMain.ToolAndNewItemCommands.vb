@@ -307,7 +307,7 @@ Partial Friend Class frmMain
     End Sub
 
     Private Sub MenuItem_68_Activate(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem_68.Activate
-        If smethod_19() Then Exit Sub
+        If IsReadOnlyMode() Then Exit Sub
         ' FocusedItem is Nothing when no task has focus. The Tag must convert to Integer.
         If Not lvTask.FocusedItem Is Nothing Then
             dbtask_0.NewWindow("", "", "", CInt(lvTask.FocusedItem.Tag), "", #12:00:00 PM#, False)
@@ -688,8 +688,8 @@ L0:
                         ' Only selected items named "Time_*" add their number to the
                         ' comma-separated list.
                         If lvTime.Items(i).Name Like "Time_*" Then
-                            smethod_113(lvTime.Items(i).Name, num)
-                            smethod_47(strIndex, CStr(num), ",", False)
+                            ParseItemId(lvTime.Items(i).Name, num)
+                            AppendDelimited(strIndex, CStr(num), ",", False)
                         End If
                     End If
                 Next
@@ -709,7 +709,7 @@ L0:
         Dim strLV As String
         Dim strInfo As String
         Dim temp As String()
-        strLV = smethod_49(listView_0)
+        strLV = GetSelectedIds(listView_0)
         ' Quotes are doubled and each comma becomes "','". For example, "5,8" gives ROWID in
         ' ('5','8').
         strInfo = dbtask_0.Query("select Body,Contacts,Categories,Subject from main where ROWID in ('" & Replace(Replace(strLV, "'", "''"), ",", "','") & "')")

@@ -42,7 +42,7 @@ Partial Friend Class frmMain
         Dim lenA As Short
         sFN = Class5.string_29 & "wpwlic.wp7"
         Dim sA As String
-        If Class5.smethod_5(sFN) Then
+        If Class5.FileExists(sFN) Then
             Dim aF() As Byte
             Try
                 aF = System.IO.File.ReadAllBytes(sFN)

@@ -20,7 +20,7 @@ Public Class frmMoveable
     End Sub
     Private Sub cmdGo_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdGo.Click
         Dim lngCopiedFiles As Integer
-        If Class5.smethod_19() Then Exit Sub
+        If Class5.IsReadOnlyMode() Then Exit Sub
         Dim TargetDrive As String
         Dim bolNotTransportable As Boolean = Not Class5.smethod_56(False, 3)
         If bolNotTransportable Then
@@ -41,7 +41,7 @@ Public Class frmMoveable
         TargetDrive = Me.cboDisc.Text.Substring(Me.cboDisc.Text.Length - 3, 2)
 
         TargetDrive = TargetDrive & "\WinPIM"
-        If Not Class5.smethod_5(TargetDrive) Then
+        If Not Class5.FileExists(TargetDrive) Then
             MkDir(TargetDrive)
         Else
             If MsgBox(ResourceStrings.GetString(50406), MsgBoxStyle.OkCancel) = MsgBoxResult.Cancel Then Exit Sub
@@ -65,7 +65,7 @@ Public Class frmMoveable
         ' The program goes to the WinPIM folder. The data folders below go to its Data
         ' subfolder, which matches LocalDataFolder in the INI file.
         strTargetDataFolder = TargetDrive & "Data"
-        If Not Class5.smethod_5(strTargetDataFolder) Then
+        If Not Class5.FileExists(strTargetDataFolder) Then
             MkDir(strTargetDataFolder)
         End If
         strTargetDataFolder = strTargetDataFolder & "\"

@@ -9,7 +9,7 @@ Partial Public Class frmNotEnable
         ' value is then False.
         If Class5.gEdition = 0 Then chkHide.Checked = False
         LoadList()
-        Class5.smethod_43(lvFunctions)
+        Class5.FitColumns(lvFunctions)
     End Sub
 
     Private Sub cmdClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdClose.Click

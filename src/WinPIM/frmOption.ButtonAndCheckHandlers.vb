@@ -193,7 +193,7 @@ Partial Friend Class frmOption
 				If Val(Class5.smethod_86("MailAccount" & i, "Type", "")) = 1 Then Call FrmMain.ShowaMail(i, "")
 			End If
 		Loop 
-		Class5.smethod_43(lvAccount)
+		Class5.FitColumns(lvAccount)
 		lvAccount.Columns(1).AutoResize(System.Windows.Forms.ColumnHeaderAutoResizeStyle.ColumnContent)
 	End Sub
 

@@ -115,7 +115,7 @@ Partial Friend Class frmOption
         Next Loop_Renamed
 
         'Make listview full row select for its listview type
-        Call Class5.smethod_43(lvField)
+        Call Class5.FitColumns(lvField)
 
         ' The order of these three entries has to match the type codes 0, 1 and 2 stored under
         ' "Fields\Type_n".

@@ -51,9 +51,9 @@ Partial Friend Class frmOption
         ' bit, so previously set days are removed.
         For i = 0 To 6
             If lvWeek.Items.Item(i).Checked Then
-                Class5.smethod_38(g_Workday, i)
+                Class5.SetBit(g_Workday, i)
             Else
-                Class5.smethod_39(g_Workday, i)
+                Class5.ClearBit(g_Workday, i)
             End If
         Next
         SaveSetting("Calendar", "WorkDay", g_Workday)

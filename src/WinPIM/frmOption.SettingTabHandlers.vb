@@ -42,10 +42,10 @@ errosr:
 
     End Function
     Private Sub cboLunar_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboLunar.SelectedIndexChanged
-        ' When the data may not be changed (smethod_19), any choice past the first is set back
+        ' When the data may not be changed (IsReadOnlyMode), any choice past the first is set back
         ' to index 0.
         If cboLunar.SelectedIndex > 0 Then
-            If Class5.smethod_19() = True Then cboLunar.SelectedIndex = 0
+            If Class5.IsReadOnlyMode() = True Then cboLunar.SelectedIndex = 0
         End If
     End Sub
 #End Region

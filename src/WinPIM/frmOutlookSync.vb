@@ -23,7 +23,7 @@ Friend Class frmOutlookSync
         Dim item As Integer
         For i = 0 To 3
             If lstItem.Items.Item(i).Checked Then
-                Call WinPIM.Class5.smethod_38(item, i)
+                Call WinPIM.Class5.SetBit(item, i)
             End If
         Next i
         WinPIM.Class5.smethod_87("SyncOutlook", "SyncItem", item)

@@ -30,7 +30,7 @@ Public Class frmPreDefine
         Next
         Dim str As String = Nothing
         For i = 1 To clcNew.Count
-            Class5.smethod_47(str, CStr(clcNew(i)), vbTab, False)
+            Class5.AppendDelimited(str, CStr(clcNew(i)), vbTab, False)
         Next
         Class5.smethod_87("Fields", "Items_" & int_0, str)
         Me.Close()

@@ -128,7 +128,7 @@ Partial Friend Class frmPrint
 					' UBound(ad) of 0 means nothing passed the filters.
 					ReDim Preserve ad(UBound(ad) + 1)
 					ReDim Preserve w(UBound(w) + 1)
-					Class5.smethod_113(lv.Items(i).Name, ab)
+					Class5.ParseItemId(lv.Items(i).Name, ab)
 					w(UBound(ad)) = ab
 					db.SetPointer(ab)
 					item = Nothing

@@ -73,14 +73,14 @@ Partial Friend Class frmPrint
 
                 arrField = "ROWID"
                 For i = 1 To 8
-                    Call smethod_47(arrField, dbcontact_0.FieldName(vardata(i)), ",", 0)
+                    Call AppendDelimited(arrField, dbcontact_0.FieldName(vardata(i)), ",", 0)
                 Next
 
                 Dim stridList As String
                 For i = 0 To list.Items.Count - 1
                     If Not (optSelection.Checked And Not list.Items.Item(i).Selected) Then
-                        Call Class5.smethod_113(list.Items.Item(i).Name, rowId)
-                        Call smethod_47(stridList, rowId, ",", 0)
+                        Call Class5.ParseItemId(list.Items.Item(i).Name, rowId)
+                        Call AppendDelimited(stridList, rowId, ",", 0)
                     End If
                 Next
                 ' Quotes every id: "3,7" becomes "3','7", which the query wraps as ('3','7').
@@ -118,7 +118,7 @@ Partial Friend Class frmPrint
                 If optList.Checked = False Then
                     If optPhone.Checked Then
                         Call method_6(list.Items.Item(i).Text)
-                        Call Class5.smethod_113(list.Items.Item(i).Name, rowId)
+                        Call Class5.ParseItemId(list.Items.Item(i).Name, rowId)
                         arrContact = colFieldsTmp.Item("C_" & rowId)
                         For j = 1 To UBound(vardata)
                             vardata3 = arrContact(j)
@@ -129,7 +129,7 @@ Partial Friend Class frmPrint
                             End If
                         Next
                     Else
-                        Call Class5.smethod_113(list.Items.Item(i).Name, contactId)
+                        Call Class5.ParseItemId(list.Items.Item(i).Name, contactId)
                         dbcontact_0.SetPointer(contactId)
                         ' A group record adds no fields, only the blank line appended after this
                         ' block.
@@ -271,9 +271,9 @@ Partial Friend Class frmPrint
             arrRow = Split(arrData(i), Chr(1))
             ReDim Preserve struct5_0(UBound(struct5_0) + 1)
             With Me.struct5_0(UBound(struct5_0))
-                .dateTime_1 = smethod_63(arrRow(1))
+                .dateTime_1 = ParseDate(arrRow(1))
                 If dateTime_1 < .dateTime_1 Then dateTime_1 = .dateTime_1
-                .dateTime_0 = smethod_63(arrRow(0))
+                .dateTime_0 = ParseDate(arrRow(0))
                 ' A start equal to Nothing (DateTime.MinValue) is ignored, so an undated child
                 ' cannot pull a start earlier.
                 If dateTime_0 > .dateTime_0 And CDate(.dateTime_0) <> Nothing Then dateTime_0 = .dateTime_0

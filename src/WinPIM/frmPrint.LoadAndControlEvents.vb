@@ -60,7 +60,7 @@ Partial Friend Class frmPrint
                 lstItems.Items(lstItems.Items.Count - 1).Checked = True
             Next itemIndex
         End If
-		WinPIM.Class5.smethod_43(lstItems)
+		WinPIM.Class5.FitColumns(lstItems)
 	End Sub
 
 	Private Sub method_21()
@@ -484,7 +484,7 @@ lab_preview:
         If WinPIM.Class5.bool_0 Then
             moduleFile = common_0.GetFileFromServer("PrintMod2.xml", 2, "")
         Else
-            If WinPIM.Class5.smethod_5(string_2 & "PrintMod2.xml") Then
+            If WinPIM.Class5.FileExists(string_2 & "PrintMod2.xml") Then
                 moduleFile = string_2 & "PrintMod2.xml"
             End If
 

@@ -23,7 +23,7 @@ Partial Friend Class frmPrint
         Dim xmlFormat As System.Xml.XmlNode = mXmlRoot.ChildNodes.Item(VB6.GetItemData(cboFormat, cboFormat.SelectedIndex))
         If xmlFormat IsNot Nothing Then
             For Each xmlItem As System.Xml.XmlNode In xmlFormat.ChildNodes
-                If xmlItem.Name <> "Format" Then Class5.smethod_47(strItems, xmlItem.Name, ",", False)
+                If xmlItem.Name <> "Format" Then Class5.AppendDelimited(strItems, xmlItem.Name, ",", False)
             Next
         End If
         Return strItems
@@ -111,7 +111,7 @@ Partial Friend Class frmPrint
                 ' Sub-tasks shown in the list come with their task, through method_10.
                 If (optSelection.Checked And Not lv.Items(i).Selected) Or Not lv.Items(i).Name Like "Task_*" Then Continue For
                 If Not Class5.bool_14 And Val(lv.Items(i).SubItems(1).Tag) <> 0 Then Continue For
-                Class5.smethod_113(lv.Items(i).Name, iId)
+                Class5.ParseItemId(lv.Items(i).Name, iId)
                 Class5.dbtask_0.SetPointer(iId)
                 ReDim Preserve struct5_0(UBound(struct5_0) + 1)
                 With struct5_0(UBound(struct5_0))
@@ -185,7 +185,7 @@ Partial Friend Class frmPrint
         If int_18 <> 0 Then
             strIds = CStr(int_18)
         ElseIf optSelection.Checked Then
-            strIds = Class5.smethod_49(lv)
+            strIds = Class5.GetSelectedIds(lv)
         Else
             strIds = Class5.smethod_51(lv)
         End If

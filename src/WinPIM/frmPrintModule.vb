@@ -70,7 +70,7 @@ Friend Class frmPrintModule
     Private Sub frmPrintModule_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Class5.common_0.ResourceLoadFormStrings(Me)
         Dim moduleFile As String = Class5.string_2 & "PrintMod2.xml"
-        If Not Class5.smethod_5(moduleFile) Then moduleFile = Class5.string_29 & "PrintMod2.xml"
+        If Not Class5.FileExists(moduleFile) Then moduleFile = Class5.string_29 & "PrintMod2.xml"
         xmlDoc.XmlResolver = Nothing
         Try
             xmlDoc.Load(moduleFile)

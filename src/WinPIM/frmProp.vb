@@ -265,9 +265,9 @@ Friend Class frmProp
             Call 添加字段(souList, desList, 0)
             chkCompany.CheckState = IIf(Val(Class5.dbcontact_0.GetField(DBContact.ContactFields.contacts_Company)) = 22, 1, 0)
 
-            Call Class5.smethod_43(souList)
-            Call Class5.smethod_43(desList)
-            Call Class5.smethod_43(lvOrder)
+            Call Class5.FitColumns(souList)
+            Call Class5.FitColumns(desList)
+            Call Class5.FitColumns(lvOrder)
         Else
             ' Removes the higher index first so that removing it does not shift the other one.
             tsTabStrip.TabPages.RemoveAt(2)
@@ -349,7 +349,7 @@ Friend Class frmProp
         ' rows, because LoadFieldOrder adds every default that is not already listed, so Items(3)
         ' always exists.
         For i = 0 To 3
-            Call Class5.smethod_47(sTemp, CStr(lvOrder.Items(i).Tag), ",", False)
+            Call Class5.AppendDelimited(sTemp, CStr(lvOrder.Items(i).Tag), ",", False)
         Next
         GetFieldOrder = sTemp
     End Function

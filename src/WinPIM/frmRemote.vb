@@ -56,7 +56,7 @@ Friend Class frmRemote
         For i = 0 To lvItems.Columns.Count - 1
             ' Widths are stored in twips and converted back to pixels on load. They are saved even
             ' when the close was just cancelled.
-            Class5.smethod_47(sColumns, CStr(Int(VB6.PixelsToTwipsX(lvItems.Columns(i).Width))), ",", False)
+            Class5.AppendDelimited(sColumns, CStr(Int(VB6.PixelsToTwipsX(lvItems.Columns(i).Width))), ",", False)
         Next i
         Class5.smethod_87("Setting", "RemoteList", sColumns)
 
@@ -152,7 +152,7 @@ next_account:
         End If
 
         lvItems.ListViewItemSorter = New WinPIM15.ListViewItemComparer(e.Column, lvItems.SortDirection, lvItems)
-        Class5.smethod_110(lvItems, CShort(lLastSelected))
+        Class5.SortListView(lvItems, CShort(lLastSelected))
 
         If backupkey <> "" Then
             lvItems.Items.Item(backupkey).EnsureVisible()

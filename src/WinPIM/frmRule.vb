@@ -54,7 +54,7 @@ Friend Class frmRule
 	Private Sub cmdCancel_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
 		Dim index As Integer
 		If iActiveIndex = 1 AndAlso Not lvRule.FocusedItem Is Nothing Then
-			Class5.smethod_113(lvRule.FocusedItem.Name, index)
+			Class5.ParseItemId(lvRule.FocusedItem.Name, index)
 			If Class5.smethod_86("Mail", "Rule" & index, "") = "" Then lvRule.Items.Remove(lvRule.FocusedItem)
 		End If
 		If iActiveIndex = 2 AndAlso oldSelectIndex < lvRule.Items.Count Then lvRule.FocusedItem = lvRule.Items(oldSelectIndex)
@@ -93,7 +93,7 @@ Friend Class frmRule
 		If MsgBox(ResourceStrings.GetString(21909), MsgBoxStyle.OkCancel) <> MsgBoxResult.Ok Then Exit Sub
 		
 		
-		Class5.smethod_113(lvRule.FocusedItem.Name, index)
+		Class5.ParseItemId(lvRule.FocusedItem.Name, index)
 		' Writes "//" instead of deleting the key, so Load_Rule still reads the rules numbered
 		' after this one.
 		Class5.smethod_87("Mail", "Rule" & index, "//")
@@ -171,7 +171,7 @@ Friend Class frmRule
 		End If
 		
 		
-		Class5.smethod_113(lvRule.FocusedItem.Name, index)
+		Class5.ParseItemId(lvRule.FocusedItem.Name, index)
 		
 		data = ""
 		For I = 0 To lvCondition.Items.Count - 1
@@ -235,7 +235,7 @@ Friend Class frmRule
 		
 		Call ViewRule(0)
 		
-		Call Class5.smethod_43(lvRule)
+		Call Class5.FitColumns(lvRule)
 		
 		Call Load_Rule()
 
@@ -594,7 +594,7 @@ Exit_Sub:
         If (iActiveIndex < 2) Then
             lvRule.FocusedItem = lvItem
 
-            Class5.smethod_113(lvItem.Name, get_i)
+            Class5.ParseItemId(lvItem.Name, get_i)
 
             ViewRule(CShort(get_i))
         Else

@@ -180,7 +180,7 @@ Partial Friend Class frmSendReceive
 			End If
 		Loop
 
-		Class5.smethod_43(lvAccounts)
+		Class5.FitColumns(lvAccounts)
 
 		' A run for the list of server mail reads that list's marks: key and mark of each row.
 		If SyncMode <> 0 Then
@@ -205,7 +205,7 @@ Partial Friend Class frmSendReceive
 				aAccounts(j).iAccount = CInt(lvAccounts.Items(j).Tag)
 			Else
 				aAccounts(j).sName = CStr(lvAccounts.Items(j).Tag)
-				Class5.smethod_113(lvAccounts.Items(j).Name, nAccount)
+				Class5.ParseItemId(lvAccounts.Items(j).Name, nAccount)
 				aAccounts(j).iAccount = nAccount
 			End If
 		Next j
@@ -266,7 +266,7 @@ Partial Friend Class frmSendReceive
 					oItem.SubItems(1).Text = Class5.dbmail_0.GetField(DBMail.EMailFields.From)
 					oItem.SubItems(2).Text = Class5.dbmail_0.GetField(DBMail.EMailFields.Subject)
 					oItem.SubItems(3).Tag = CDate(Class5.dbmail_0.GetField(DBMail.EMailFields.efReceivedDate))
-					oItem.SubItems(3).Text = Class5.smethod_90(oItem.SubItems(3).Tag, False)
+					oItem.SubItems(3).Text = Class5.FormatDbDate(oItem.SubItems(3).Tag, False)
 				End If
 			Case "4"
 				lblStatus.Text = e(1)
@@ -593,7 +593,7 @@ Partial Friend Class frmSendReceive
 							sAction = Replace(aRemoteItems(iFound).sAction, "&", "&&")
 							If sAction = ResourceStrings.GetString(33107) Then
 								aMessages(k).bSelected = False
-								Class5.smethod_47(sRemoved, sRemoveKey, ",", False)
+								Class5.AppendDelimited(sRemoved, sRemoveKey, ",", False)
 							End If
 						End If
 					Next
@@ -771,7 +771,7 @@ Partial Friend Class frmSendReceive
 					oItem.Text = ResourceStrings.GetString(33107)
 					oItem.ForeColor = ColorTranslator.FromOle(8421504)
 					oItem.ImageKey = "MAIL"
-					Class5.smethod_47(sUIDLList, aMessages(i).sUIDL, ",", False)
+					Class5.AppendDelimited(sUIDLList, aMessages(i).sUIDL, ",", False)
 				End If
 				oItem.SubItems.Add("")
 				oItem.SubItems.Add("")
@@ -799,7 +799,7 @@ Partial Friend Class frmSendReceive
 					oItem.SubItems(1).Text = aCols(1)
 					oItem.SubItems(2).Text = aCols(2)
 					oItem.SubItems(3).Text = aCols(3)
-					oItem.SubItems(3).Tag = Class5.smethod_63(aCols(3))
+					oItem.SubItems(3).Tag = Class5.ParseDate(aCols(3))
 				Next
 			End If
 		End If
@@ -1017,7 +1017,7 @@ Partial Friend Class frmSendReceive
 		For i As Short = 0 To UBound(aAddr)
 			Dim iStart As Short = InStr(aAddr(i), "<")
 			If iStart = 0 Then
-				Class5.smethod_47(sList, aAddr(i), ",", False)
+				Class5.AppendDelimited(sList, aAddr(i), ",", False)
 			Else
 				Dim iEnd As Short = InStr(aAddr(i), ">")
 				If iEnd > iStart Then
@@ -1025,7 +1025,7 @@ Partial Friend Class frmSendReceive
 					Dim sAddress As String = Trim(Mid(aAddr(i), iStart, iEnd - iStart + 1))
 					sName = Replace(sName, "(", " ")
 					sName = Replace(sName, ")", " ")
-					Class5.smethod_47(sList, sName & " " & sAddress, ",", False)
+					Class5.AppendDelimited(sList, sName & " " & sAddress, ",", False)
 				End If
 			End If
 		Next
@@ -1224,14 +1224,14 @@ Partial Friend Class frmSendReceive
 
             If (InStr(sFlags, "Answered")) Then
                 iInt = Class5.dbmail_0.GetField(DBMail.EMailFields.efFlags)
-                Class5.smethod_38(iInt, 0)
+                Class5.SetBit(iInt, 0)
                 Class5.dbmail_0.SetField(DBMail.EMailFields.efFlags, iInt)
             End If
 
             iInt = Val(Class5.dbmail_0.GetField(DBMail.EMailFields.efFolder2))
 
-            Class5.smethod_38(iInt, 3)
-            Class5.smethod_39(iInt, 2)
+            Class5.SetBit(iInt, 3)
+            Class5.ClearBit(iInt, 2)
             Class5.dbmail_0.SetField(DBMail.EMailFields.efFolder2, iInt)
         End If
 
@@ -1351,7 +1351,7 @@ lbl_ERROR:
 
     Private Sub frmSendReceive_Shown(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Shown
 
-		Class5.smethod_43(lvAccounts)
+		Class5.FitColumns(lvAccounts)
 
 
 	End Sub

@@ -131,7 +131,7 @@ Friend Class frmSpam
       Dim Str As String
 
         For n = 0 To listBox.Items.Count - 1
-            Class5.smethod_47(Str, GetItemString(listBox, n), ",", False)
+            Class5.AppendDelimited(Str, GetItemString(listBox, n), ",", False)
         Next n
         Class5.common_0.InfoDB.SetField(Field, "," & Str & ",")
 

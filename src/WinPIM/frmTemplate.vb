@@ -517,7 +517,7 @@ goon:
                 lvItems.Items(index).Checked = True
             Next index
 
-            Class5.smethod_43(lvItems)
+            Class5.FitColumns(lvItems)
 
             Return True
         End If
@@ -539,7 +539,7 @@ goon:
             lvItems.Items(index).Checked = True
         Next index
 
-        Class5.smethod_43(lvItems)
+        Class5.FitColumns(lvItems)
     End Sub
 
     Private Sub cmdBack_Click(sender As Object, e As EventArgs) Handles cmdBack.Click

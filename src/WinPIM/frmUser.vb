@@ -75,7 +75,7 @@ Partial Friend Class frmUser
         Dim rights As Integer
         Dim i As Short
         For i = 0 To 4
-            If lstAccess.Items(i).Checked Then Class5.smethod_38(rights, i)
+            If lstAccess.Items(i).Checked Then Class5.SetBit(rights, i)
         Next
         Return (cboLevel.SelectedIndex + 1) * 256 + rights
     End Function
@@ -339,7 +339,7 @@ Partial Friend Class frmUser
                 Class5.user_0.DeleteUser(lvUser.FocusedItem.Text)
                 ' Remove any user settings for this user
                 SettingPath = Class5.string_2 & "setting10_" & lvUser.FocusedItem.Text & ".INI"
-                If Class5.smethod_5(SettingPath) Then
+                If Class5.FileExists(SettingPath) Then
                     Class5.smethod_126(SettingPath)
                 End If
 

@@ -52,7 +52,7 @@ Partial Friend Class frmWizard
         method_20(sb, "</body>")
         method_20(sb, "</html>")
 
-        System.IO.File.WriteAllText(Class5.smethod_10(IO.Path.GetDirectoryName(txtFileName.Text)) & "header.htm", sb.ToString())
+        System.IO.File.WriteAllText(Class5.AddNetSlash(IO.Path.GetDirectoryName(txtFileName.Text)) & "header.htm", sb.ToString())
 
         '输出 footer.htm 文件。
         sb = New System.Text.StringBuilder
@@ -71,7 +71,7 @@ Partial Friend Class frmWizard
         method_20(sb, "</body>")
         method_20(sb, "</html>")
 
-        System.IO.File.WriteAllText(Class5.smethod_10(IO.Path.GetDirectoryName(txtFileName.Text)) & "footer.htm", sb.ToString())
+        System.IO.File.WriteAllText(Class5.AddNetSlash(IO.Path.GetDirectoryName(txtFileName.Text)) & "footer.htm", sb.ToString())
 
         ' This is the inclusive day count, e.g. 30 Jan to 2 Feb gives 3 + 1 = 4. It is held in a
         ' Short, so a range over 32767 days overflows. An end date before the start gives a value
@@ -111,7 +111,7 @@ Partial Friend Class frmWizard
     End Sub
 
     Private Sub method_22(ByVal dtMonth As Date, ByVal bHasPrev As Boolean, ByVal bHasNext As Boolean, ByRef strContacts As String)
-        Dim FilePath As String = Class5.smethod_10(IO.Path.GetDirectoryName(txtFileName.Text))
+        Dim FilePath As String = Class5.AddNetSlash(IO.Path.GetDirectoryName(txtFileName.Text))
         Dim strPath As String = FilePath & "m" & VB6.Format(dtMonth, "yyyymm") & ".htm"
         Dim strDate As String = "d" & VB6.Format(dtMonth, "yyyymm") & ".htm"
 
@@ -144,7 +144,7 @@ Partial Friend Class frmWizard
         Dim iRowHeight As Short = 15
         Using g As System.Drawing.Graphics = Me.CreateGraphics()
             For i = 1 To 6 + 1
-                method_20(sb, "     <td width=30 height=22><b>" & Class5.smethod_104(i, True, g, Me.Font, iRowHeight) & "</b></td>")
+                method_20(sb, "     <td width=30 height=22><b>" & Class5.DayStr(i, True, g, Me.Font, iRowHeight) & "</b></td>")
             Next i
         End Using
         method_20(sb, "  </tr>")
@@ -214,7 +214,7 @@ Partial Friend Class frmWizard
         System.IO.File.WriteAllText(strPath, sb.ToString())
 
         '工作日历明细。
-        strDate = Class5.smethod_10(IO.Path.GetDirectoryName(txtFileName.Text)) & strDate
+        strDate = Class5.AddNetSlash(IO.Path.GetDirectoryName(txtFileName.Text)) & strDate
 
         sb = New System.Text.StringBuilder
 
@@ -297,7 +297,7 @@ jContinue:
         objY = Split(strContacts, " ")
 
         '工作日历联系人。
-        Dim strPath As String = Class5.smethod_10(IO.Path.GetDirectoryName(txtFileName.Text)) & "contacts.htm"
+        Dim strPath As String = Class5.AddNetSlash(IO.Path.GetDirectoryName(txtFileName.Text)) & "contacts.htm"
 
         Dim sb As New System.Text.StringBuilder
 

@@ -104,7 +104,7 @@ Partial Friend Class frmWizard
                 Dim AppointmentROWID As String
 
                 If optAll.Checked = False Then
-                    AppointmentROWID = WinPIM.Class5.smethod_49(m)
+                    AppointmentROWID = WinPIM.Class5.GetSelectedIds(m)
                 Else
                     AppointmentROWID = WinPIM.Class5.smethod_51(m)
                 End If
@@ -201,7 +201,7 @@ Partial Friend Class frmWizard
                 Dim TaskUID As String
 
                 If optAll.Checked = False Then
-                    TaskUID = WinPIM.Class5.smethod_49(m)
+                    TaskUID = WinPIM.Class5.GetSelectedIds(m)
                 Else
                     TaskUID = WinPIM.Class5.smethod_51(m)
                 End If
@@ -281,9 +281,9 @@ Partial Friend Class frmWizard
                 ' columns and values stay aligned.
                 For nRecord = 0 To lsField.Items.Count - 1
 
-                    WinPIM.Class5.smethod_47(sFields_Value, lsField.Items(nRecord).Tag, ",", False)
+                    WinPIM.Class5.AppendDelimited(sFields_Value, lsField.Items(nRecord).Tag, ",", False)
 
-                    WinPIM.Class5.smethod_47(sLine, WinPIM.Class5.dbcontact_0.FieldDefineName(lsField.Items(nRecord).Tag), ",", False)
+                    WinPIM.Class5.AppendDelimited(sLine, WinPIM.Class5.dbcontact_0.FieldDefineName(lsField.Items(nRecord).Tag), ",", False)
 
                 Next nRecord
 

@@ -79,7 +79,7 @@ skip:
 
         For i_num = 1 To UBound(string_2)
 
-            Class5.smethod_47(strcriteria, "'" & int_tag(i_num) & "'", ",")
+            Class5.AppendDelimited(strcriteria, "'" & int_tag(i_num) & "'", ",")
         Next
         str_result = dbappointment_0.Query("select Start,End,Subject,Body,ReminderTimeBeforeStart," _
                                            & "Location,Categories,RecurrenceType,DayOfWeekMask,Interval,PatternEndDate,UID" _
@@ -106,7 +106,7 @@ skip:
         If Class5.bool_0 Then
             For aa = 0 To UBound(string_2)
                 Dim str_detail As String = common_0.GetFileContent(string_2(aa))
-                Class5.smethod_47(strfile1, str_detail, vbCrLf)
+                Class5.AppendDelimited(strfile1, str_detail, vbCrLf)
             Next
             dbappointment_0.ImportToServer(2, System.Text.Encoding.UTF8.GetBytes(strfile1))
         Else
@@ -262,7 +262,7 @@ skip:
 
             If (optSelect.Checked And obj_list.Items(i_num).Selected) Or optAll.Checked Then
                 If obj_list.Items(i_num).ImageKey = "FOLDER" Then Continue For
-                Call WinPIM.Class5.smethod_113(obj_list.Items(i_num).Name, int_len)
+                Call WinPIM.Class5.ParseItemId(obj_list.Items(i_num).Name, int_len)
                 clist.Append(int_len & ",")
             End If
 

@@ -55,7 +55,7 @@ Partial Friend Class frmWizard
         Dim strBase As String = Strings.Left(Class5.smethod_74(strName, "_"), Len(Class5.smethod_74(strName, "_")) - Len(strExt))
         Dim strFile As String = Class5.smethod_92(strFolder, strBase & strExt)
         Dim i As Integer
-        Do While Class5.smethod_5(strFile)
+        Do While Class5.FileExists(strFile)
             i = i + 1
             strFile = Class5.smethod_92(strFolder, strBase & " (" & i & ")" & strExt)
         Loop
@@ -106,7 +106,7 @@ Partial Friend Class frmWizard
                     End If
                     For Each strPair As String() In colCard
                         If strPair(0) = "Birthday" Then
-                            Class5.dbcontact_0.SetField(colField(strPair(0)), Class5.smethod_63(strPair(1)))
+                            Class5.dbcontact_0.SetField(colField(strPair(0)), Class5.ParseDate(strPair(1)))
                         Else
                             Class5.dbcontact_0.SetField(colField(strPair(0)), strPair(1))
                         End If
@@ -178,9 +178,9 @@ Partial Friend Class frmWizard
         Class5.dbnote_0.BeginTransaction("import")
         For Each strFile As String In ImportFiles()
             xmlInfo = Nothing
-            If Class5.smethod_5(Class5.smethod_10(Path.GetDirectoryName(strFile)) & "MiscInfo.xml") Then
+            If Class5.FileExists(Class5.AddNetSlash(Path.GetDirectoryName(strFile)) & "MiscInfo.xml") Then
                 xmlInfo = New System.Xml.XmlDocument
-                xmlInfo.Load(Class5.smethod_10(Path.GetDirectoryName(strFile)) & "MiscInfo.xml")
+                xmlInfo.Load(Class5.AddNetSlash(Path.GetDirectoryName(strFile)) & "MiscInfo.xml")
             End If
             strKey = Class5.GetFileName(strFile)
             strText = Class5.common_0.GetFileContent(strFile, False)
@@ -191,7 +191,7 @@ Partial Friend Class frmWizard
             End If
             Class5.dbnote_0.NewNote()
             Class5.dbnote_0.SetField(WinPIM15.DBNote.NoteFields.Subject, method_29("Title", strKey, Path.GetFileNameWithoutExtension(strFile), xmlInfo, ""))
-            dtDate = Class5.smethod_63(method_29("Date", strKey, "", xmlInfo, ""))
+            dtDate = Class5.ParseDate(method_29("Date", strKey, "", xmlInfo, ""))
             If dtDate <> Nothing Then Class5.dbnote_0.SetField(WinPIM15.DBNote.NoteFields.DateStart, dtDate)
             ' The Tag column of the notes (21) holds the Tag that ExportBook writes out.
             Class5.dbnote_0.SetField(WinPIM15.DBNote.NoteFields.Folder, method_29("Tag", strKey, "", xmlInfo, ""))
@@ -227,8 +227,8 @@ Partial Friend Class frmWizard
     ''' backup back into the data folder. The wizard then closes.
     ''' </summary>
     Private Sub PasswordSelect(ByVal bBackup As Boolean, ByVal strUsers As String)
-        Dim strData As String = Class5.smethod_10(Class5.string_2)
-        Dim strBackup As String = Class5.smethod_10(txtFolder.Text)
+        Dim strData As String = Class5.AddNetSlash(Class5.string_2)
+        Dim strBackup As String = Class5.AddNetSlash(txtFolder.Text)
         If bBackup And Class5.bool_0 Then
             ' A data folder on a server: its settings are fetched from the server.
             CopySettingsFromString("settings.xml", strBackup)
@@ -244,7 +244,7 @@ Partial Friend Class frmWizard
         CopySettingsFromServer(strFrom, strTo, "*")
         If Not bSubFolders Then Exit Sub
         For Each strFolder As String In Directory.GetDirectories(Replace(strFrom, "\", Path.DirectorySeparatorChar))
-            CopyFolder(Class5.smethod_10(strFolder), strTo & Class5.GetFileName(strFolder) & "\", True)
+            CopyFolder(Class5.AddNetSlash(strFolder), strTo & Class5.GetFileName(strFolder) & "\", True)
         Next
     End Sub
 

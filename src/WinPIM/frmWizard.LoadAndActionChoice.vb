@@ -448,7 +448,7 @@ Partial Friend Class frmWizard
 					lsField.Items(0).Checked = True
 
 				End If
-				smethod_43(lsField)
+				FitColumns(lsField)
 
 
 			End If

@@ -291,7 +291,7 @@ cmdBrowse_ClickError:
             Class5.smethod_4(sPath)
             ' The converter is offered only when contacts.wpf exists without contacts.wpx. In
             ' every other case the user is logged out and asked to log in again.
-            If Not (Not Class5.smethod_5(sPath & "contacts.wpx") And Class5.smethod_5(sPath & "contacts.wpf")) Then
+            If Not (Not Class5.FileExists(sPath & "contacts.wpx") And Class5.FileExists(sPath & "contacts.wpf")) Then
                 If MsgBox(ResourceStrings.GetString(21344), MsgBoxStyle.OkCancel Or MsgBoxStyle.Exclamation Or MsgBoxStyle.Question Or MsgBoxStyle.DefaultButton2) = MsgBoxResult.Ok Then
                     Dim MyUsersList As String = user_0.GetUsersList
                     user_0.Logout()
@@ -304,7 +304,7 @@ cmdBrowse_ClickError:
 
 
                 If (MsgBox(ResourceStrings.GetString(21356), MsgBoxStyle.YesNo) = MsgBoxResult.Yes) Then
-                    If Class5.smethod_5(string_29 & "convert7.exe") Then
+                    If Class5.FileExists(string_29 & "convert7.exe") Then
                         Call Shell(string_29 & "convert7.exe", AppWinStyle.NormalFocus)
                     End If
                     Me.Close()
@@ -446,7 +446,7 @@ cmdBrowse_ClickError:
 				'检查文件位置是否正确
 				If Not FolderExportOrNot() And Not short_2 = 0 And short_0 = 1 Then
 					' The overwrite and name checks apply only to single-file exports at step 1.
-					If Class5.smethod_5(txtFileName.Text) Then
+					If Class5.FileExists(txtFileName.Text) Then
 						If MsgBox(ResourceStrings.FormatString(21330, txtFileName.Text, "", ""), MsgBoxStyle.Exclamation Or MsgBoxStyle.YesNo) = MsgBoxResult.No Then Exit Sub
                     End If
                     If Class5.smethod_6(txtFileName.Text) = False Then
@@ -496,7 +496,7 @@ cmdBrowse_ClickError:
                                     Tempej = lsSourceField.Items.Add(string_1(i))
                                     Tempej.SubItems.Add("")
                                 Next
-                                Call Class5.smethod_43(lsSourceField)
+                                Call Class5.FitColumns(lsSourceField)
                                 With cboYS
                                     ' The combo is placed over the second column of the first row,
                                     ' so ReadCSV must have produced at least one field.
@@ -575,7 +575,7 @@ cmdBrowse_ClickError:
                 ' And binds tighter than Or: a row is taken when all rows are chosen, or when the
                 ' row is selected under optSelect.
                 If (optSelect.Checked = True And .Items(i).Selected = True) Or optAll.Checked = True Then
-                    Class5.smethod_113(.Items(i).Name, sTempID)
+                    Class5.ParseItemId(.Items(i).Name, sTempID)
                     ' Kind 9 uses ExportContactEx and kind 10 uses ExportContact.
                     If short_2 <> 9 Then
                         Class5.mailModule.SaveMessage(sTempID, sDost, "")
@@ -611,9 +611,9 @@ cmdBrowse_ClickError:
 
             For i = 0 To .Items.Count - 1
                 If (optSelect.Checked = True And .Items(i).Selected = True) Or optAll.Checked = True Then
-                    Class5.smethod_113(.Items(i).Name, sTempID)
+                    Class5.ParseItemId(.Items(i).Name, sTempID)
                     ' This builds a comma separated list of quoted row ids for the IN clause.
-                    Class5.smethod_47(TempStr, "'" & sTempID & "'", ",", False)
+                    Class5.AppendDelimited(TempStr, "'" & sTempID & "'", ",", False)
                 End If
             Next i
             TempStr = dbnote_0.Query("select ROWID,Date,Subject,MODIFYTIME,Tag from main where rowid in (" & TempStr & ")")
@@ -629,7 +629,7 @@ cmdBrowse_ClickError:
             For i = 0 To TempStringArr.Length - 1
                 TempStringArr2 = Split(TempStringArr(i), Chr(1))
                 DocTitle = ".mht"
-                TempDate = Class5.smethod_63(TempStringArr2(1))
+                TempDate = Class5.ParseDate(TempStringArr2(1))
                 ' A note without a date is named after its subject, or after its position in the
                 ' result when the subject is empty. A dated note is named after its date.
                 If TempDate = #0:00:00# Then

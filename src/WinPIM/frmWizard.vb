@@ -25,7 +25,7 @@ Partial Class frmWizard
                 ' strFields is a flat list of pairs, "fileColumn,fieldID". The list-view index is
                 ' used as the file column, so items must stay in file column order. For example,
                 ' column 0 mapped to field 5 and column 3 mapped to field 12 gives "0,5,3,12".
-                Class5.smethod_47(strFields, CStr(intCount) & "," & CStr(VB6.GetItemData(cboYS, CInt(lsSourceField.Items.Item(intCount).Tag))), ",", False)
+                Class5.AppendDelimited(strFields, CStr(intCount) & "," & CStr(VB6.GetItemData(cboYS, CInt(lsSourceField.Items.Item(intCount).Tag))), ",", False)
                 If VB6.GetItemData(cboYS, CInt(lsSourceField.Items.Item(intCount).Tag)) = WinPIM15.DBContact.ContactFields.Group Then
                     ' Only the last column mapped to Group is remembered. That column is skipped
                     ' in the field loop, because the group is set separately per row.
@@ -172,7 +172,7 @@ Partial Class frmWizard
                                             ' An empty birthday cell clears the field instead of
                                             ' attempting a date conversion.
                                             If Len(strValues(CInt(strHeader(bytColumn)))) > 0 Then
-                                                Class5.dbcontact_0.SetField(WinPIM15.DBContact.ContactFields.Birthday, Class5.smethod_63(strValues(CInt(strHeader(bytColumn)))))
+                                                Class5.dbcontact_0.SetField(WinPIM15.DBContact.ContactFields.Birthday, Class5.ParseDate(strValues(CInt(strHeader(bytColumn)))))
                                             Else
                                                 Class5.dbcontact_0.SetField(WinPIM15.DBContact.ContactFields.Birthday, Nothing)
                                             End If
@@ -206,7 +206,7 @@ Partial Class frmWizard
                                             ' A cell that does not parse as a date leaves the
                                             ' field at its default.
                                             If IsDate(strValues(CInt(strHeader(bytColumn)))) Then
-                                                Class5.dbtask_0.SetField(CType(CInt(strHeader(bytColumn + 1)), WinPIM15.DBTask.TaskFields), Class5.smethod_63(strValues(CInt(strHeader(bytColumn)))))
+                                                Class5.dbtask_0.SetField(CType(CInt(strHeader(bytColumn + 1)), WinPIM15.DBTask.TaskFields), Class5.ParseDate(strValues(CInt(strHeader(bytColumn)))))
                                             End If
                                         Case CStr(WinPIM15.DBTask.TaskFields.Priority)
                                             ' Any negative priority is stored as -1. Val reads the
@@ -226,7 +226,7 @@ Partial Class frmWizard
                                     Select Case strHeader(bytColumn + 1)
                                         Case CStr(WinPIM15.DBAppointment.AppointmentFields.StartDate), CStr(WinPIM15.DBAppointment.AppointmentFields.EndDate), CStr(WinPIM15.DBAppointment.AppointmentFields.ReminderDate)
                                             If IsDate(strValues(CInt(strHeader(bytColumn)))) Then
-                                                Class5.dbappointment_0.SetField(CType(CInt(strHeader(bytColumn + 1)), WinPIM15.DBAppointment.AppointmentFields), Class5.smethod_63(strValues(CInt(strHeader(bytColumn)))))
+                                                Class5.dbappointment_0.SetField(CType(CInt(strHeader(bytColumn + 1)), WinPIM15.DBAppointment.AppointmentFields), Class5.ParseDate(strValues(CInt(strHeader(bytColumn)))))
                                             End If
                                         Case CStr(WinPIM15.DBAppointment.AppointmentFields.Reminder)
                                             ' A negative reminder is ignored. Val("15min") is 15.
@@ -280,11 +280,11 @@ Partial Class frmWizard
                                             ' parent pass after the loop. The parent UID is also
                                             ' added once to strAppoint, which is reused as the SQL
                                             ' IN list.
-                                            Class5.smethod_47(strTask, CStr(intTaskID) & "," & strParentUID, ",", False)
+                                            Class5.AppendDelimited(strTask, CStr(intTaskID) & "," & strParentUID, ",", False)
                                             If InStr("," & strAppoint & ",", ",'" & Replace(strParentUID, "'", "''") & "',") = 0 Then
                                                 ' Single quotes are doubled for the SQL literal, so
                                                 ' O'Neil becomes 'O''Neil'.
-                                                Class5.smethod_47(strAppoint, "'" & Replace(strParentUID, "'", "''") & "'", ",", False)
+                                                Class5.AppendDelimited(strAppoint, "'" & Replace(strParentUID, "'", "''") & "'", ",", False)
                                             End If
                                         End If
                                     End If
@@ -378,7 +378,7 @@ Partial Class frmWizard
                                 For intCount = 0 To strKeys.Length - 1 Step 2
                                     If colUID.Contains(strKeys(intCount + 1)) = True Then
                                         strNote = strNote & " when '" & strKeys(intCount) & "' then '" & colUID.Item(strKeys(intCount + 1)) & "'"
-                                        Class5.smethod_47(strNoteFolder, strKeys(intCount), ",", False)
+                                        Class5.AppendDelimited(strNoteFolder, strKeys(intCount), ",", False)
                                     End If
                                 Next
                                 strNote = strNote & " end where rowid in (" & strNoteFolder & ")"
