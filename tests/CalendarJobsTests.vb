@@ -15,7 +15,7 @@ Public Class CalendarJobsTests
         Class5.calendarModule.SharedUsers = ""
         Class5.calendarModule.SubscribedCalendars = ""
         ' The start names the language before the login (method_46); the tab change and the layout wait for it.
-        If Class5.string_6 = "" Then Class5.string_6 = "enu"
+        If Class5.LanguageCode = "" Then Class5.LanguageCode = "enu"
         ProgramSession.Invoke(main, "method_15", view)
         Return main
     End Function

@@ -10,7 +10,7 @@ Public Class ContactJobsTests
     Private Shared Function Open(ByVal view As Short) As frmMain
         Dim main As frmMain = ProgramSession.Main()
         ' The language the start (method_46) sets; the tab change does nothing without one.
-        If Class5.string_6 = "" Then Class5.string_6 = "enu"
+        If Class5.LanguageCode = "" Then Class5.LanguageCode = "enu"
         ProgramSession.Invoke(main, "method_15", view)
         Return main
     End Function

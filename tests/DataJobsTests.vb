@@ -27,7 +27,7 @@ Public Class DataJobsTests
     ' The main window on the contacts module, the list filled from the root folder.
     Private Shared Function Contacts() As frmMain
         Dim main As frmMain = ProgramSession.Main()
-        If Class5.string_6 = "" Then Class5.string_6 = "enu"
+        If Class5.LanguageCode = "" Then Class5.LanguageCode = "enu"
         LogOn(main)
         ProgramSession.Invoke(main, "method_15", CShort(1))
         main.tvTreeView.SelectedNode = main.tvTreeView.Nodes("C_0")
@@ -67,7 +67,7 @@ Public Class DataJobsTests
         ' The box emptied ends the search.
         Class5.textBox_0.Text = ""
         ProgramSession.Invoke(main, "SearchText_CheckEmpty", Class5.textBox_0, EventArgs.Empty)
-        Assert.Equal("", Class5.string_32)
+        Assert.Equal("", Class5.SearchKey)
 
         ' In the calendar, the appointments found are listed with their times (lvTime).
         ProgramSession.Invoke(main, "method_15", CShort(7))
@@ -471,12 +471,12 @@ Public Class DataJobsTests
         ' text id, is the only way to name the file. The language file the build puts beside the
         ' program, taken into the test host's folder under a code of the test's own.
         Dim main As frmMain = Contacts()
-        Dim previous As String = Class5.string_6
+        Dim previous As String = Class5.LanguageCode
         Dim code As String = "t" & Guid.NewGuid().ToString("N")
         Dim folder As String = IO.Path.Combine(Application.StartupPath, "Language", code)
         IO.Directory.CreateDirectory(folder)
         IO.File.Copy(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Language", "enu", "Language.ini"), IO.Path.Combine(folder, "Language.ini"))
-        Class5.string_6 = code
+        Class5.LanguageCode = code
         Try
             For Each import As Short() In {New Short() {1, -1}, New Short() {7, -5}}
                 ProgramSession.Invoke(main, "method_15", import(0))
@@ -498,7 +498,7 @@ Public Class DataJobsTests
                 Assert.True(opened, "file dialog of " & import(1))
             Next
         Finally
-            Class5.string_6 = previous
+            Class5.LanguageCode = previous
             IO.Directory.Delete(folder, True)
             ProgramSession.Invoke(main, "method_15", CShort(1))
         End Try

@@ -17,7 +17,7 @@ Public Class MailJobsTests
     Private Shared Function Mail() As frmMain
         Dim main As frmMain = ProgramSession.Main()
         ' The language the start (method_46) sets; the tab change does nothing without one.
-        If Class5.string_6 = "" Then Class5.string_6 = "enu"
+        If Class5.LanguageCode = "" Then Class5.LanguageCode = "enu"
         ProgramSession.Invoke(main, "method_15", CShort(13))
         Return main
     End Function
@@ -475,7 +475,7 @@ Public Class MailJobsTests
         Assert.Equal(CStr(Class5.dbmail_0.GetModuleGroup()), Class5.dbmail_0.Query("select Parent from main where ROWID=" & templateId))
 
         ' In the contacts: a mail from the template to a contact, a mail to the contact, a mail to the selected contacts.
-        If Class5.string_6 = "" Then Class5.string_6 = "enu"
+        If Class5.LanguageCode = "" Then Class5.LanguageCode = "enu"
         ProgramSession.Invoke(main, "method_15", CShort(1))
         main.tvTreeView.SelectedNode = main.tvTreeView.Nodes("C_0")
         main.lvListView.Handle.ToInt32()
@@ -606,7 +606,7 @@ Public Class MailJobsTests
     <Fact>
     Public Sub Job18_MergeTemplateIsMadeInWordListedInTheMergeMenusToMakeADocumentFromAndOpenedToEdit()
         Dim main As frmMain = ProgramSession.Main()
-        If Class5.string_6 = "" Then Class5.string_6 = "enu"
+        If Class5.LanguageCode = "" Then Class5.LanguageCode = "enu"
         ProgramSession.Invoke(main, "method_15", CShort(1))
         ' The documents the Word stand-in was asked to make or open.
         Dim documents As IList = CType(Type.GetType("Word.Documents, Com").GetField("List", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).GetValue(Nothing), IList)
@@ -617,7 +617,7 @@ Public Class MailJobsTests
 
         ' A template saved from Word in the data folder: listed in the ribbon's merge menu and the contact menu, each making a document from it.
         Dim name As String = "Letter" & Guid.NewGuid().ToString("N").Substring(0, 6)
-        Dim file As String = Class5.string_2 & name & ".dot"
+        Dim file As String = Class5.DataFolder & name & ".dot"
         IO.File.WriteAllText(file, "Dear")
         ProgramSession.Invoke(main, "Popup_4_BeforePopup", main.Popup_4, Nothing)
         ProgramSession.Invoke(RibbonItem(main.MenuItem_12, name), "PerformActivate")

@@ -91,7 +91,7 @@ Public Class ProgramJobsTests
         Dim main As frmMain = Session()
         Dim other As String = "o" & Guid.NewGuid().ToString("N").Substring(0, 8)
         Class5.user_0.CreateUser(other, 5 * 256 + 31, "pw2", False, "")
-        If Class5.string_6 = "" Then Class5.string_6 = "enu"
+        If Class5.LanguageCode = "" Then Class5.LanguageCode = "enu"
         ProgramSession.Invoke(main, "method_15", CShort(1))
         Dim node As String = main.tvTreeView.SelectedNode.Name
         ' The reading pane on the card of a contact of this folder.
@@ -278,7 +278,7 @@ Public Class ProgramJobsTests
     <Fact>
     Public Sub RefreshShowsAContactAnotherCopyOfTheProgramAddedToTheDataFolder()
         Dim main As frmMain = Session()
-        If Class5.string_6 = "" Then Class5.string_6 = "enu"
+        If Class5.LanguageCode = "" Then Class5.LanguageCode = "enu"
         ProgramSession.Invoke(main, "method_15", CShort(1))
         main.tvTreeView.SelectedNode = main.tvTreeView.Nodes("C_0")
         main.lvListView.Handle.ToInt32()

@@ -24,7 +24,7 @@ Friend Module ProgramSession
             Dim files() As String = {"contacts.wpx", "calendar.wpx", "tasks.wpx", "note2_index.wpx", "mail_index.wpx", "sms.wpx"}
             Dim dbs() As WinPIM15.DBDirect = {Class5.dbcontact_0, Class5.dbappointment_0, Class5.dbtask_0, Class5.dbnote_0, Class5.dbmail_0, Class5.dbsms}
             For i As Integer = 0 To files.Length - 1
-                dbs(i).OpenDB(Class5.string_2 & files(i))
+                dbs(i).OpenDB(Class5.DataFolder & files(i))
             Next
             Return window
         End If

@@ -68,7 +68,7 @@ Public Class SyncJobsTests
         Dim second As Integer = AddContact(DBContact.ContactFields.Company, "Two Ltd", DBContact.ContactFields.e_MobilePhone, "13900000002", 43, "13900000002")
 
         ' The selected contacts of the list: each mobile number once, a contact without name by its company.
-        If Class5.string_6 = "" Then Class5.string_6 = "enu"
+        If Class5.LanguageCode = "" Then Class5.LanguageCode = "enu"
         ProgramSession.Invoke(main, "method_15", CShort(1))
         ProgramSession.Invoke(main, "MenuItem_31_Activate", main, EventArgs.Empty)
         Assert.NotEqual(IntPtr.Zero, main.lvListView.Handle)
@@ -129,7 +129,7 @@ Public Class SyncJobsTests
         Assert.Equal("Symantec WinFax", again.cboFax.Text)
         Assert.Equal("/usr/bin/browser", again.cboFile(2).Text)
         Assert.Equal(2, again.cboFirstDay.SelectedIndex)
-        Assert.Equal(3, CInt(Class5.short_4))
+        Assert.Equal(3, CInt(Class5.WeekStartDay))
         again.Dispose()
     End Sub
 
@@ -176,7 +176,7 @@ Public Class SyncJobsTests
     <Fact>
     Public Sub NoteIsSharedAndForwardedByAMailThatCarriesIt()
         Dim main As frmMain = Session()
-        If Class5.string_6 = "" Then Class5.string_6 = "enu"
+        If Class5.LanguageCode = "" Then Class5.LanguageCode = "enu"
         ProgramSession.Invoke(main, "method_15", CShort(11))
         Class5.dbnote_0.NewNote()
         Class5.dbnote_0.SetField(DBNote.NoteFields.Subject, "Shared note")

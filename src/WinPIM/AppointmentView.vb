@@ -88,7 +88,7 @@ Partial Friend Class AppointmentView
         Dim where As String
         BuildFilter(where)
         GetDaysInfo = Class5.dbappointment_0.RefreshDaysInfo(startDate, where)
-        If Class5.short_116 = 7 Or Class5.short_116 = 9 Then My.Forms.frmMain.method_184(Class5.dbappointment_0.BoldDates())
+        If Class5.CurrentView = 7 Or Class5.CurrentView = 9 Then My.Forms.frmMain.method_184(Class5.dbappointment_0.BoldDates())
     End Function
 
     Public Function GetDayList(ByVal SDate As DateTime, ByVal diffCat As String, Optional ByVal endDate As DateTime = Nothing) As String
@@ -336,7 +336,7 @@ Partial Friend Class AppointmentView
                 If RepeatVal = 0 Then RepeatVal = 1
                 ' DateNow is set to the start date so that the ChineseDate values read below refer
                 ' to that date.
-                Class5.lunar_0.DateNow = ssd
+                Class5.LunarCalendar.DateNow = ssd
                 If .GetBufferField(AppointmentFields.EndDate) <> #12:00:00 AM# Then TimeString = TimeString & vbCrLf & ResourceStrings.FormatString(30161, VB6.Format(.GetBufferField(AppointmentFields.EndDate), "long date"), "", "")
 
                 TimeString += vbCrLf & ResourceStrings.GetString(30162)
@@ -369,8 +369,8 @@ Partial Friend Class AppointmentView
                             Case 1
                                 strRepeat = ResourceStrings.FormatString(21211, ResourceStrings.FormatString(21228, ResourceStrings.OrdinalText(Class5.common_0.WeekDayNumberInMonth(ssd)), "", ""), WeekdayName(Weekday(ssd, FirstDayOfWeek.Sunday), False, FirstDayOfWeek.Sunday), "")
                             Case 2
-                                Class5.lunar_0.ChineseDateType = 0
-                                strRepeat = ResourceStrings.FormatString(21229, Right(CStr(Class5.lunar_0.ChineseDate), 2), "", "")
+                                Class5.LunarCalendar.ChineseDateType = 0
+                                strRepeat = ResourceStrings.FormatString(21229, Right(CStr(Class5.LunarCalendar.ChineseDate), 2), "", "")
                             Case 3
                                 strRepeat = ResourceStrings.FormatString(21211, ResourceStrings.GetString(20311), WeekdayName(Weekday(ssd, FirstDayOfWeek.Sunday), False, FirstDayOfWeek.Sunday), "")
                             Case 4
@@ -387,8 +387,8 @@ Partial Friend Class AppointmentView
                             Case 1
                                 strRepeat = ResourceStrings.FormatString(21213, MonthName(Month(ssd), False), ResourceStrings.FormatString(21228, ResourceStrings.OrdinalText(Class5.common_0.WeekDayNumberInMonth(ssd)), "", ""), WeekdayName(Weekday(ssd, FirstDayOfWeek.Sunday), False, FirstDayOfWeek.Sunday))
                             Case 2
-                                Class5.lunar_0.ChineseDateType = 0
-                                strRepeat = ResourceStrings.FormatString(21230, CStr(Class5.lunar_0.ChineseDate), "", "")
+                                Class5.LunarCalendar.ChineseDateType = 0
+                                strRepeat = ResourceStrings.FormatString(21230, CStr(Class5.LunarCalendar.ChineseDate), "", "")
                             Case 3
                                 strRepeat = ResourceStrings.FormatString(21213, MonthName(Month(ssd), False), ResourceStrings.GetString(20311), WeekdayName(Weekday(ssd, FirstDayOfWeek.Sunday), False, FirstDayOfWeek.Sunday))
                             Case 4

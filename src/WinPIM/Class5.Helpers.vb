@@ -134,10 +134,10 @@ Namespace WinPIM
             Return FormatDateTime(value, IIf(shortDate, DateFormat.ShortDate, DateFormat.LongDate))
         End Function
 
-        ''' <summary>The name of a week day (1 = the first day of the week, short_4) that fits a
+        ''' <summary>The name of a week day (1 = the first day of the week, WeekStartDay) that fits a
         ''' width: the full name, else the abbreviation when allowed, else its first letter.</summary>
         Public Function DayStr(ByVal weekdayNumber As Short, ByVal abbreviate As Boolean, ByVal g As Graphics, ByVal font As Font, ByVal width As Short) As String
-            Dim day As Integer = ((weekdayNumber - 1 + short_4 - 1) Mod 7) + 1
+            Dim day As Integer = ((weekdayNumber - 1 + WeekStartDay - 1) Mod 7) + 1
             Dim name As String = WeekdayName(day, False, FirstDayOfWeek.Sunday)
             If abbreviate AndAlso g.MeasureString(name, font).Width > width Then name = WeekdayName(day, True, FirstDayOfWeek.Sunday)
             If g.MeasureString(name, font).Width > width Then name = Left(name, 1)
@@ -147,11 +147,11 @@ Namespace WinPIM
         ''' <summary>The festival of a day shown with the lunar calendar (the solar term), after
         ''' separator; "" when there is none or the lunar calendar is off.</summary>
         Public Function GetHolidayText(ByVal value As Date, ByVal separator As String, ByVal withDate As Boolean) As String
-            If short_5 = 0 OrElse Not (string_6 = "chs" OrElse string_6 = "cht") Then Return ""
-            lunar_0.DateNow = value
-            Dim term As String = lunar_0.ChineseSolarTerm
+            If short_5 = 0 OrElse Not (LanguageCode = "chs" OrElse LanguageCode = "cht") Then Return ""
+            LunarCalendar.DateNow = value
+            Dim term As String = LunarCalendar.ChineseSolarTerm
             If term = "" Then Return ""
-            Return separator & IIf(withDate, lunar_0.ChineseDate & " ", "") & term
+            Return separator & IIf(withDate, LunarCalendar.ChineseDate & " ", "") & term
         End Function
 
         ''' <summary>Days from one date to another.</summary>
@@ -439,7 +439,7 @@ Namespace WinPIM
                 If row = "" Then Continue For
                 Dim entry As New Divelements.SandRibbon.MenuItem With {.Text = Split(row, Chr(1))(1), .Tag = CInt(Split(row, Chr(1))(0))}
                 AddHandler entry.Activate, Sub(sender As Object, e As EventArgs)
-                                               If short_116 < 7 Then TemplateMail_Click(sender, e) Else dbmail_0.NewWindow("", sender.Tag)
+                                               If CurrentView < 7 Then TemplateMail_Click(sender, e) Else dbmail_0.NewWindow("", sender.Tag)
                                            End Sub
                 menu.Items.Insert(menu.Items.Count - 1, entry)
             Next

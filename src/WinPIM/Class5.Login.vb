@@ -4,7 +4,7 @@ Option Explicit On
 Namespace WinPIM
     ' The login's globals (frmLogin).
     Partial Friend Module Class5
-        ' Started read-only: the login keeps the data folder of Class5.string_2, adds no user and
+        ' Started read-only: the login keeps the data folder of Class5.DataFolder, adds no user and
         ' lets nothing be changed (bool_3). Nothing in the program turns it on yet.
         Public G_ReadOnlyMode As Boolean
         ' The account entry ("account@...:port") the data folder of the login was looked up from;

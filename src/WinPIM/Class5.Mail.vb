@@ -65,8 +65,8 @@ Namespace WinPIM
         ''' makes a new Word document from it. The menu is enabled when there is one.</summary>
         Public Sub ModuleMenuEnable(ByVal menu As ToolStripMenuItem)
             menu.DropDownItems.Clear()
-            If FolderExists(string_2) Then
-                For Each file As String In IO.Directory.GetFiles(string_2, "*.dot")
+            If FolderExists(DataFolder) Then
+                For Each file As String In IO.Directory.GetFiles(DataFolder, "*.dot")
                     Dim item As New ToolStripMenuItem(IO.Path.GetFileNameWithoutExtension(file)) With {.Tag = file}
                     AddHandler item.Click, Sub(sender, e) TemplateWord(sender.Tag, False)
                     menu.DropDownItems.Add(item)

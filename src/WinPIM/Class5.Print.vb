@@ -5,11 +5,11 @@ Namespace WinPIM
     ' The contact list's columns for print and HTML export: which field each column shows, and
     ' the column shown at each place on screen.
     Partial Friend Module Class5
-        ''' <summary>Fills int_5: for each place on screen (DisplayIndex), the column shown there.</summary>
+        ''' <summary>Fills FieldOrder: for each place on screen (DisplayIndex), the column shown there.</summary>
         Public Sub smethod_96(ByVal list As ListView)
-            ReDim int_5(list.Columns.Count - 1)
+            ReDim FieldOrder(list.Columns.Count - 1)
             For i As Integer = 0 To list.Columns.Count - 1
-                int_5(list.Columns(i).DisplayIndex) = i
+                FieldOrder(list.Columns(i).DisplayIndex) = i
             Next
         End Sub
 

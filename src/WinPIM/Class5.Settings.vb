@@ -77,7 +77,7 @@ Namespace WinPIM
         End Property
 
         Private Function UserSettingsFile() As String
-            Return string_2 & "setting10_" & string_4 & ".INI"
+            Return DataFolder & "setting10_" & string_4 & ".INI"
         End Function
 
         Private Function PortableSettingsFile() As String

@@ -23,7 +23,7 @@ Namespace WinPIM
         ' Library helpers: language strings applied to forms, date and file helpers, the options
         ' table (InfoDB); the Chinese lunar calendar.
         Public common_0 As New WinPIM15.Common
-        Public lunar_0 As New WinPIM15.Lunar
+        Public LunarCalendar As New WinPIM15.Lunar
 
         ' The list controllers of the modules: calendar, tasks, mail, contacts, notes.
         Public calendarModule As New AppointmentView
@@ -50,23 +50,23 @@ Namespace WinPIM
         Public gclass0_0 As SortableListView
 
         ' Active module: below 7 contacts, 7 calendar, 9 tasks, 11 notes, 13 mail; -1 none.
-        Public short_116 As Short = -1
-        ' Print type taken from short_116 (4 calendar, 9 tasks, 12 notes, 13 mail, 0 contacts); it
+        Public CurrentView As Short = -1
+        ' Print type taken from CurrentView (4 calendar, 9 tasks, 12 notes, 13 mail, 0 contacts); it
         ' is also the key suffix of the print settings.
         Public short_118 As Short
         ' First day of the week (FirstDayOfWeek value) and the lunar date display (0 off).
-        Public short_4 As Short = FirstDayOfWeek.Sunday
+        Public WeekStartDay As Short = FirstDayOfWeek.Sunday
         Public short_5 As Short
         ' Field id printed and exported as the name: the name column of the contact list.
         Public short_23 As Short = WinPIM15.DBContact.ContactFields.FullName
         ' Field order of the contact print (ReDim by frmPrint).
-        Public int_5() As Integer
+        Public FieldOrder() As Integer
         ' Data folder and program folder, each with a trailing "\".
-        Public string_2 As String = ""
+        Public DataFolder As String = ""
         Public string_29 As String = Application.StartupPath & "\"
         ' Signed-in user, language folder code ("" until loaded), current search text.
         Public string_4 As String = ""
-        Public Property string_6 As String
+        Public Property LanguageCode As String
             Get
                 Return WinPIM15.Language.LanguageCode
             End Get
@@ -74,7 +74,7 @@ Namespace WinPIM
                 WinPIM15.Language.LanguageCode = value
             End Set
         End Property
-        Public string_32 As String = ""
+        Public SearchKey As String = ""
         ' Password of the signed-in user and whether that user is an administrator.
         Public gUserPassword As String = ""
         Public gIsAdmin As Boolean
@@ -84,7 +84,7 @@ Namespace WinPIM
         ' The current user may write: else edit commands are off and the title says so.
         Public bool_3 As Boolean
         ' The search/report window drives export and print instead of the main window.
-        Public bool_14 As Boolean
+        Public ReportMode As Boolean
         ' Set while the recycle bin menu's delete permanently runs the delete (CanOpenFolder).
         Public bSpecialMode As Boolean
         ' The wizard changed the data (import, new login): the main window reloads.
@@ -225,7 +225,7 @@ Namespace WinPIM
         ''' <summary>Clears the search of the active module: the mail search results and the
         ''' search text.</summary>
         Public Sub smethod_99()
-            string_32 = ""
+            SearchKey = ""
             bool_21 = False
             If textBox_0 IsNot Nothing AndAlso textBox_0.Focused = False Then
                 textBox_0.Tag = ""

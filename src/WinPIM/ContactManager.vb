@@ -451,9 +451,9 @@ Friend Class ContactManager
                     Case 1
                         ' The shared LunarCalendar must be set to the value before its Chinese
                         ' properties are read. Modes other than 0 and 1 return Nothing.
-                        Class5.lunar_0.DateNow = value
-                        Class5.lunar_0.ChineseDateType = WinPIM15.Lunar.TypesOfChineseDate.Normal
-                        FormatDateWithLunar = Class5.lunar_0.ChineseGanZhi & Class5.lunar_0.ChineseDate
+                        Class5.LunarCalendar.DateNow = value
+                        Class5.LunarCalendar.ChineseDateType = WinPIM15.Lunar.TypesOfChineseDate.Normal
+                        FormatDateWithLunar = Class5.LunarCalendar.ChineseGanZhi & Class5.LunarCalendar.ChineseDate
 
                 End Select
         End Select
@@ -467,19 +467,19 @@ Friend Class ContactManager
                 Select Case mode
                     Case 0
                         tmp = WeekdayName(Weekday(value)) & Class5.dbcontact_0.GetXZ(value, ", ", False)
-                        If Class5.string_6 = "chs" Or Class5.string_6 = "cht" Then
-                            Class5.lunar_0.DateNow = value
-                            Class5.lunar_0.ChineseDateType = WinPIM15.Lunar.TypesOfChineseDate.Normal
-                            tmp = tmp & ", " & Class5.lunar_0.ChineseGanZhi & Class5.lunar_0.ChineseDate & ", " & Class5.lunar_0.ChineseAnimal
+                        If Class5.LanguageCode = "chs" Or Class5.LanguageCode = "cht" Then
+                            Class5.LunarCalendar.DateNow = value
+                            Class5.LunarCalendar.ChineseDateType = WinPIM15.Lunar.TypesOfChineseDate.Normal
+                            tmp = tmp & ", " & Class5.LunarCalendar.ChineseGanZhi & Class5.LunarCalendar.ChineseDate & ", " & Class5.LunarCalendar.ChineseAnimal
                         End If
                     Case 1
-                        Class5.lunar_0.DateNow = value
-                        Class5.lunar_0.ChineseDateType = WinPIM15.Lunar.TypesOfChineseDate.Normal
+                        Class5.LunarCalendar.DateNow = value
+                        Class5.LunarCalendar.ChineseDateType = WinPIM15.Lunar.TypesOfChineseDate.Normal
                         tmp = VB6.Format(value, "long date")
                         If InStr(tmp, WeekdayName(Weekday(value))) = 0 Then
                             tmp = WeekdayName(Weekday(value)) & ", " & tmp
                         End If
-                        tmp = tmp & Class5.dbcontact_0.GetXZ(value, ", ", False) & ", " & Class5.lunar_0.ChineseAnimal
+                        tmp = tmp & Class5.dbcontact_0.GetXZ(value, ", ", False) & ", " & Class5.LunarCalendar.ChineseAnimal
                 End Select
 
                 ' Age in whole years is the year difference, less one while this year's
@@ -672,13 +672,13 @@ Friend Class ContactManager
 
         xl_DateView.Clear()
 
-        If (Class5.short_116 = &H7 Or Class5.short_116 = &H9) And Class5.IsFiltered = False Then 'task
-            If (CBool(Class5.smethod_86("Calendar", "ShowTasksInCalendar", 1)) Or Class5.short_116 = &H9) Then
+        If (Class5.CurrentView = &H7 Or Class5.CurrentView = &H9) And Class5.IsFiltered = False Then 'task
+            If (CBool(Class5.smethod_86("Calendar", "ShowTasksInCalendar", 1)) Or Class5.CurrentView = &H9) Then
 
                 ' The caller's showInDue is replaced here. It is true only in view &H7 with the
                 ' ShowInDue setting on, and then unfinished tasks are placed on their reminder
                 ' date d3.
-                showInDue = CBool(Class5.smethod_86("Calendar", "ShowInDue", 1)) And Class5.short_116 = &H7
+                showInDue = CBool(Class5.smethod_86("Calendar", "ShowInDue", 1)) And Class5.CurrentView = &H7
 
                 Dim mydate As Date
                 mydate = startDate.AddDays(days)
@@ -792,7 +792,7 @@ Friend Class ContactManager
                         If .Birthday < Today Then .Birthday = Today
                         If d3 < Today Then d3 = Today
                         .Date = .Birthday
-                        If CBool(Class5.smethod_86("Calendar", "ShowInDue", 1)) And Class5.short_116 = &H7 Then .Date = d3
+                        If CBool(Class5.smethod_86("Calendar", "ShowInDue", 1)) And Class5.CurrentView = &H7 Then .Date = d3
                     End If
                 End With
                 xl_DateView.Remove("C_" & item(0))

@@ -95,8 +95,8 @@ Namespace WinPIM
         ''' </summary>
         Public Sub LoadCalendarTasks(ByVal startDate As Date, ByVal days As Short, Optional ByVal showInDue As Boolean = False)
             _calendarEntries.Clear()
-            If Not ((Class5.short_116 = 7 Or Class5.short_116 = 9) And Not Class5.IsFiltered) Then Exit Sub
-            If Not (CBool(Class5.smethod_86("Calendar", "ShowTasksInCalendar", 1)) Or Class5.short_116 = 9) Then Exit Sub
+            If Not ((Class5.CurrentView = 7 Or Class5.CurrentView = 9) And Not Class5.IsFiltered) Then Exit Sub
+            If Not (CBool(Class5.smethod_86("Calendar", "ShowTasksInCalendar", 1)) Or Class5.CurrentView = 9) Then Exit Sub
             Dim lastDate As Date = startDate.AddDays(days)
             Dim showDone As Boolean = CBool(Class5.smethod_86("Calendar", "ShowDoneTasksInCalendar", 1))
             Dim rows As String = Class5.dbmail_0.Query("select ROWID,TaskDate,TaskTag from main where length(DeletedTime)=0 and Type<>9 and TaskTag>0")

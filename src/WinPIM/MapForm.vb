@@ -24,7 +24,7 @@ Public Class MapForm
             .Document.Write("<center>" + ResourceStrings.GetString(60026) + "<br><img src='" + ToLocalFileUrl(Class5.string_29 + "icons\loading.gif").ToString() + "'></center>")
         End With
         HashQuery = Class5.GetSelectedIds(My.Forms.frmMain.lvListView)
-        DirectQuery.OpenDB(Class5.string_2 & "map.wpx")
+        DirectQuery.OpenDB(Class5.DataFolder & "map.wpx")
         DirectQuery.Execute("CREATE TABLE IF NOT EXISTS Map (Value TEXT, x TEXT, y TEXT)")
         bgGetData.WorkerSupportsCancellation = True
         bgGetData.RunWorkerAsync()

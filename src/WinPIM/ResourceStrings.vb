@@ -1,7 +1,7 @@
 Namespace WinPIM
     ''' <summary>
     ''' The program's texts by numeric id. They come from the language file of the current
-    ''' language (Class5.string_6) beside the program, read by the library's look-up (WinPIM15.Language): Language\&lt;code&gt;\Language.ini, one
+    ''' language (Class5.LanguageCode) beside the program, read by the library's look-up (WinPIM15.Language): Language\&lt;code&gt;\Language.ini, one
     ''' "id=text" a line, where %1, %2 and %3 stand for the values FormatString fills in. An id that
     ''' no file supplies reads as its number, so captions then show their ids.
     ''' </summary>

@@ -19,7 +19,7 @@ Public Class SearchGroupForm
         LineLabel.Width = Me.Width - LineLabel.Left - 20
 
         ControlBinder.BindControls(txtGroup, cmdGroup, cboFields, cboType, cboLogic, txtFind, cboValue)
-        ControlBinder.LoadFieldList(Class5.short_116)
+        ControlBinder.LoadFieldList(Class5.CurrentView)
 
         If EditingRule <> "" Then
             Dim rules As String()
@@ -67,7 +67,7 @@ Public Class SearchGroupForm
             Exit Sub
         End If
 
-        Select Case Class5.short_116
+        Select Case Class5.CurrentView
             Case 11
                 moduleName = "Memo"
             Case 13

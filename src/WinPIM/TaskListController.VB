@@ -850,7 +850,7 @@ Namespace WinPIM
                     Else
                         interval = 1
                     End If
-                    Class5.lunar_0.DateNow = dataformat
+                    Class5.LunarCalendar.DateNow = dataformat
 
                     If Ttf.GetFieldByCol(WinPIM15.DBTask.TaskFields.RecurrenceEnd) <> New Date Then
                         tip = tip & vbCrLf & ResourceStrings.FormatString(30161, VB6.Format(Ttf.GetFieldByCol(WinPIM15.DBTask.TaskFields.RecurrenceEnd), "long date"), "", "")
@@ -877,8 +877,8 @@ Namespace WinPIM
                                 Case 1
                                     detail = ResourceStrings.FormatString(21211, ResourceStrings.FormatString(21228, ResourceStrings.OrdinalText(Class5.common_0.WeekDayNumberInMonth(dataformat)), "", ""), WeekdayName(Weekday(dataformat, FirstDayOfWeek.Sunday), False, FirstDayOfWeek.Sunday), "")
                                 Case 2
-                                    Class5.lunar_0.ChineseDateType = WinPIM15.Lunar.TypesOfChineseDate.FullChineseDate
-                                    detail = ResourceStrings.FormatString(21229, Right(CStr(Class5.lunar_0.ChineseDate), 2), "", "")
+                                    Class5.LunarCalendar.ChineseDateType = WinPIM15.Lunar.TypesOfChineseDate.FullChineseDate
+                                    detail = ResourceStrings.FormatString(21229, Right(CStr(Class5.LunarCalendar.ChineseDate), 2), "", "")
                                 Case 3
                                     detail = ResourceStrings.FormatString(21211, ResourceStrings.GetString(20311), WeekdayName(Weekday(dataformat, FirstDayOfWeek.Sunday), False, FirstDayOfWeek.Sunday), "")
                                 Case 4
@@ -893,8 +893,8 @@ Namespace WinPIM
                                 Case 1
                                     detail = ResourceStrings.FormatString(21213, MonthName(Month(dataformat), False), ResourceStrings.FormatString(21228, ResourceStrings.OrdinalText(Class5.common_0.WeekDayNumberInMonth(dataformat)), "", ""), WeekdayName(Weekday(dataformat, FirstDayOfWeek.Sunday), False, FirstDayOfWeek.Sunday))
                                 Case 2
-                                    Class5.lunar_0.ChineseDateType = WinPIM15.Lunar.TypesOfChineseDate.FullChineseDate
-                                    detail = ResourceStrings.FormatString(21230, CStr(Class5.lunar_0.ChineseDate), "", "")
+                                    Class5.LunarCalendar.ChineseDateType = WinPIM15.Lunar.TypesOfChineseDate.FullChineseDate
+                                    detail = ResourceStrings.FormatString(21230, CStr(Class5.LunarCalendar.ChineseDate), "", "")
                                 Case 3
                                     detail = ResourceStrings.FormatString(21213, MonthName(Month(dataformat), False), ResourceStrings.GetString(20311), WeekdayName(Weekday(dataformat, FirstDayOfWeek.Sunday), False, FirstDayOfWeek.Sunday))
                                 Case 4

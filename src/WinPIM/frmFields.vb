@@ -49,7 +49,7 @@ Friend Class frmFields
             strList = strList & lstDesc.Items(li_Item).Tag
         Next
         ' Saved widths are cleared because they belong to the old column set.
-        Select Case Class5.short_116
+        Select Case Class5.CurrentView
             Case 9
                 Class5.smethod_87("Task", "ListFields", strList)
                 Class5.smethod_87("Task", "ColumnsWidth", "")
@@ -102,7 +102,7 @@ Friend Class frmFields
         Dim li2 As Short
         Dim vFields As Object
         Dim strFields As String
-        Select Case Class5.short_116
+        Select Case Class5.CurrentView
             Case 9
                 AddToSourceList(ResourceStrings.GetString(21917), 11)
                 AddToSourceList(ResourceStrings.GetString(21243), 6)

@@ -516,7 +516,7 @@ EventExitSub:
     End Sub
 
     Private Sub frmFinder_Activated(ByVal eventSender As Object, ByVal eventArgs As System.EventArgs) Handles Me.Activated
-        bool_14 = True
+        ReportMode = True
     End Sub
 
 End Class

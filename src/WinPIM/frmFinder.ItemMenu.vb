@@ -117,7 +117,7 @@ Partial Friend Class frmFinder
 
     Private Sub mTemplateEdit_Click(sender As Object, e As EventArgs) Handles mTemplateEdit.Click
         OpenFileDialog_0.Filter = "*.dot|*.dot"
-        OpenFileDialog_0.InitialDirectory = Class5.string_2
+        OpenFileDialog_0.InitialDirectory = Class5.DataFolder
 
         ' Any result other than Cancel passes the chosen .dot file on.
         If OpenFileDialog_0.ShowDialog <> DialogResult.Cancel Then

@@ -148,7 +148,7 @@ Partial Friend Class frmFinder
         DBTask_0 = Nothing
         DBNote_0 = Nothing
         DBMail_0 = Nothing
-        bool_14 = False
+        ReportMode = False
     End Sub
 
     Private Sub lvReport_ColumnClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ColumnClickEventArgs) Handles lvReport.ColumnClick

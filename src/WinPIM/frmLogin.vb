@@ -173,7 +173,7 @@ Partial Friend Class frmLogin
     Public Sub FilterDb()
         Call Get_MailFolder()
         If Class5.G_ReadOnlyMode Then
-            strDataFolder = Class5.string_2
+            strDataFolder = Class5.DataFolder
         End If
         Retrieve_DataFolder(strDataFolder)
 
@@ -193,14 +193,14 @@ Partial Friend Class frmLogin
 
         cboUser.Items.Clear()
         If Class5.user_0 Is Nothing Then Class5.user_0 = New WinPIM15.DBDirect
-        Class5.user_0.DataFolder = Class5.string_2
+        Class5.user_0.DataFolder = Class5.DataFolder
         If Class5.user_0.DataFolder = "" Then
-            MsgBox(ResourceStrings.FormatString(20725, Class5.string_2, "", ""), MsgBoxStyle.Exclamation)
+            MsgBox(ResourceStrings.FormatString(20725, Class5.DataFolder, "", ""), MsgBoxStyle.Exclamation)
             Exit Sub
         End If
         ' The data folder as the users table took it, with its trailing "\".
-        Class5.string_2 = Class5.user_0.DataFolder
-        If Class5.G_strUserNameDB = "" Then strDataFolder = Class5.string_2
+        Class5.DataFolder = Class5.user_0.DataFolder
+        If Class5.G_strUserNameDB = "" Then strDataFolder = Class5.DataFolder
 
         ' The list is tab-separated triples; the third field is a flag, and users whose flag is
         ' true are left out.
@@ -249,14 +249,14 @@ Partial Friend Class frmLogin
         End If
 
         strDataFolder = strDB
-        Class5.string_2 = strDB
-        Class5.StringDecode(Class5.string_2)
+        Class5.DataFolder = strDB
+        Class5.StringDecode(Class5.DataFolder)
 
         ' A password typed for the previous location must not carry over.
         txtPassword.Text = ""
         ' Same rule as in Get_MailFolder: "host:6512" is a network database, "C:\Data" is a local
         ' folder.
-        Class5.bool_0 = ((InStr(Class5.string_2, ":") <> 0) And (InStr(Class5.string_2, ":\") = 0))
+        Class5.bool_0 = ((InStr(Class5.DataFolder, ":") <> 0) And (InStr(Class5.DataFolder, ":\") = 0))
 
         GetUser()
 
@@ -264,7 +264,7 @@ Partial Friend Class frmLogin
         ' network database.
         If cboUser.Items.Count <> 0 Then
             ShowRecent()
-        ElseIf Class5.user_0.DataFolder <> "" And (Class5.FolderExists(Class5.string_2) Or Class5.bool_0) Then
+        ElseIf Class5.user_0.DataFolder <> "" And (Class5.FolderExists(Class5.DataFolder) Or Class5.bool_0) Then
             'Add first user
             AddNewUser()
         End If
@@ -395,7 +395,7 @@ Partial Friend Class frmLogin
     ''' </summary>
     Private Sub cmdOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdOK.Click
         If Class5.user_0 Is Nothing OrElse Class5.user_0.DataFolder = "" Then
-            MsgBox(ResourceStrings.FormatString(20725, Class5.string_2, "", ""), MsgBoxStyle.Exclamation)
+            MsgBox(ResourceStrings.FormatString(20725, Class5.DataFolder, "", ""), MsgBoxStyle.Exclamation)
             Exit Sub
         End If
         If cboUser.Text = "" Then
@@ -424,17 +424,17 @@ Partial Friend Class frmLogin
         ' The data files of the folder; objects of an earlier login are opened again, so
         ' handlers bound to them stay.
         If Class5.dbcontact_0 Is Nothing Then Class5.dbcontact_0 = New WinPIM15.DBContact
-        Class5.dbcontact_0.OpenDB(Class5.string_2 & "contacts.wpx")
+        Class5.dbcontact_0.OpenDB(Class5.DataFolder & "contacts.wpx")
         If Class5.dbappointment_0 Is Nothing Then Class5.dbappointment_0 = New WinPIM15.DBAppointment
-        Class5.dbappointment_0.OpenDB(Class5.string_2 & "calendar.wpx")
+        Class5.dbappointment_0.OpenDB(Class5.DataFolder & "calendar.wpx")
         If Class5.dbtask_0 Is Nothing Then Class5.dbtask_0 = New WinPIM15.DBTask
-        Class5.dbtask_0.OpenDB(Class5.string_2 & "tasks.wpx")
+        Class5.dbtask_0.OpenDB(Class5.DataFolder & "tasks.wpx")
         If Class5.dbnote_0 Is Nothing Then Class5.dbnote_0 = New WinPIM15.DBNote
-        Class5.dbnote_0.OpenDB(Class5.string_2 & "note2_index.wpx")
+        Class5.dbnote_0.OpenDB(Class5.DataFolder & "note2_index.wpx")
         If Class5.dbmail_0 Is Nothing Then Class5.dbmail_0 = New WinPIM15.DBMail
-        Class5.dbmail_0.OpenDB(Class5.string_2 & "mail_index.wpx")
+        Class5.dbmail_0.OpenDB(Class5.DataFolder & "mail_index.wpx")
         If Class5.dbsms Is Nothing Then Class5.dbsms = New WinPIM15.DBSMS
-        Class5.dbsms.OpenDB(Class5.string_2 & "sms.wpx")
+        Class5.dbsms.OpenDB(Class5.DataFolder & "sms.wpx")
 
         ' The saved password goes under the key GetS256 reads; an unticked box clears it.
         Class5.smethod_2("WinPIM", "UserPWD", Replace(strDataFolder & vbTab & cboUser.Text & vbTab, vbTab, ""), IIf(chkSave.Checked, Class5.StringEncode(txtPassword.Text), ""))

@@ -33,17 +33,17 @@ Partial Friend Class frmMain
                 ' batch is busy (bool_19); that load shows them.
                 If thread_2 IsNot Nothing AndAlso thread_2.IsAlive Then Exit Sub
                 If bool_19 Then Exit Sub
-                If Class5.short_116 = 9 Then
+                If Class5.CurrentView = 9 Then
                     Class5.calendarModule.GetDaysInfo(Date.MinValue)
                     method_183(dpNav.SelectionStart)
-                ElseIf Class5.short_116 = 7 Then
+                ElseIf Class5.CurrentView = 7 Then
                     shown = IsAppointmentShown(ids)
                     Class5.calendarModule.GetDaysInfo(Date.MinValue)
                     If shown Then RedrawCalendar()
                 End If
 
             Case 2, 3, 4
-                If Class5.short_116 = 7 Then
+                If Class5.CurrentView = 7 Then
                     If action = 2 Then
                         ' The day list of a search keeps its own rows.
                         For Each id As String In Split(ids, ",")
@@ -53,7 +53,7 @@ Partial Friend Class frmMain
                     shown = IsAppointmentShown(ids)
                     If shown Or method_335(ids) Then Class5.calendarModule.GetDaysInfo(Date.MinValue)
                     If shown Then RedrawCalendar()
-                ElseIf Class5.short_116 = 9 Then
+                ElseIf Class5.CurrentView = 9 Then
                     shown = IsAppointmentShown(ids)
                     If shown Or method_335(ids) Then Class5.calendarModule.GetDaysInfo(dpNav.SelectionStart)
                     If shown Then method_183(dpNav.SelectionStart)
@@ -77,7 +77,7 @@ Partial Friend Class frmMain
         For Each id In Split(ids, ",")
             If id = "" Then Continue For
             If lvTime.Items.ContainsKey("Time_" & id) Or lvPlan.Items.ContainsKey("Time_" & id) Then Return True
-            If Class5.short_116 = 7 Then
+            If Class5.CurrentView = 7 Then
                 For i = 0 To UBound(string_4)
                     If InStr(string_4(i), vbTab & id & ",") > 0 Or InStr(string_4(i), vbTab & id & "  ,") > 0 Then Return True
                 Next
@@ -89,7 +89,7 @@ Partial Friend Class frmMain
                 Next
             End If
         Next
-        If Class5.short_116 <> 7 Then Return False
+        If Class5.CurrentView <> 7 Then Return False
 
         ' The days shown: the day, its week, or the six weeks of the month grid.
         Dim firstDay, lastDay As Date
@@ -118,7 +118,7 @@ Partial Friend Class frmMain
         If bool_10 Then
             CalendarPreview()
         ElseIf Not bool_13 Then
-            method_238(graphics_0, True, Class5.short_116 = 7, method_299(dateTime_0), True)
+            method_238(graphics_0, True, Class5.CurrentView = 7, method_299(dateTime_0), True)
         Else
             method_239(graphics_0, True, dateTime_0)
         End If

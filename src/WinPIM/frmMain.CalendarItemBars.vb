@@ -515,9 +515,9 @@ Partial Class frmMain
         Dim caption As String = Class5.smethod_108(dateTime_6, False)
 
         ' The lunar date is added only for chs or cht with short_5 non-zero.
-        If (Class5.string_6 = "chs") Or (Class5.string_6 = "cht") Then
+        If (Class5.LanguageCode = "chs") Or (Class5.LanguageCode = "cht") Then
             If (Class5.short_5 <> 0) Then
-                With Class5.lunar_0
+                With Class5.LunarCalendar
                     .DateNow = dateTime_6
                     .ChineseDateType = CType(0, WinPIM15.Lunar.TypesOfChineseDate)
                     caption = caption & "  " & ResourceStrings.GetString(20319) & .ChineseGanZhi & "(" & .ChineseAnimal & ")" & .ChineseDate
@@ -525,9 +525,9 @@ Partial Class frmMain
             End If
         End If
 
-        ' Week 1 is the week holding 1 January, with the week start taken from Class5.short_4. The
+        ' Week 1 is the week holding 1 January, with the week start taken from Class5.WeekStartDay. The
         ' second line also shows the day of the year.
-        caption += (ControlChars.CrLf & ResourceStrings.FormatString(30209, CStr(DatePart(DateInterval.WeekOfYear, dateTime_6, CType(Class5.short_4, FirstDayOfWeek), FirstWeekOfYear.Jan1)), CStr(dateTime_6.DayOfYear), ""))
+        caption += (ControlChars.CrLf & ResourceStrings.FormatString(30209, CStr(DatePart(DateInterval.WeekOfYear, dateTime_6, CType(Class5.WeekStartDay, FirstDayOfWeek), FirstWeekOfYear.Jan1)), CStr(dateTime_6.DayOfYear), ""))
         caption += Class5.GetHolidayText(dateTime_6, "  ", False)
 
         Return caption
@@ -547,9 +547,9 @@ Partial Class frmMain
         End If
 
         ' And binds tighter than Or, so the list is rebuilt when bool_9 is set without bool_13,
-        ' and always when short_116 is 9.
-        If bool_9 And Not bool_13 Or (Class5.short_116 = 9) Then
-            If (Class5.short_116 = 9) Then
+        ' and always when CurrentView is 9.
+        If bool_9 And Not bool_13 Or (Class5.CurrentView = 9) Then
+            If (Class5.CurrentView = 9) Then
                 lvPlan.Items.Clear()
 
             Else

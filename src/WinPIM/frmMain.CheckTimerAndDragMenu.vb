@@ -192,9 +192,9 @@ Partial Friend Class frmMain
 		ElseIf Not bool_8 Then
 			Return VB6.Format(dateTime_0, "yyyymm") = VB6.Format(Today, "yyyymm")
 		Else
-			' This steps back to the first day of the week set by Class5.short_4. If dateTime_0 is
+			' This steps back to the first day of the week set by Class5.WeekStartDay. If dateTime_0 is
 			' the 3rd weekday, it goes back 2 days and the range covers 7 days.
-			Dim date_0 As Date = dateTime_0.AddDays(-(Weekday(dateTime_0, Class5.short_4) - 1))
+			Dim date_0 As Date = dateTime_0.AddDays(-(Weekday(dateTime_0, Class5.WeekStartDay) - 1))
 			Return Today >= date_0 And Today <= date_0.AddDays(6)
 		End If
 	End Function
@@ -340,7 +340,7 @@ Partial Friend Class frmMain
             If Class5.gclass0_0.View <> View.Details Then e.Cancel = True
         End If
         If IsNumeric(mFields.Text) Then Class5.common_0.ResourceLoadMenuStrings(FieldsMenu)
-        If Class5.short_116 < 6 Then
+        If Class5.CurrentView < 6 Then
             ' And binds tighter than Or. The menu is cancelled in large-icon view, or when the
             ' list is visible with Recent or search selected.
             If lvListView.Visible And (tvTreeView.SelectedNode.Name = "Recent" Or tvTreeView.SelectedNode.Name = "search") Or lvListView.View = View.LargeIcon Then e.Cancel = True
@@ -367,7 +367,7 @@ Partial Friend Class frmMain
         End If
     End Sub
     Private Sub mFields_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mFields.Click
-        If Class5.short_116 <= 6 Then
+        If Class5.CurrentView <= 6 Then
             Dim treeNode_2 As TreeNode = tvTreeView.SelectedNode
             Dim int_23 As Integer, int_24 As Integer
             Class5.dbcontact_0.GetGroupInfo(treeNode_2.Tag, int_23, int_24, treeNode_2.Tag <> 1)
@@ -379,7 +379,7 @@ Partial Friend Class frmMain
             Dim frmFields_1 As New frmFields
             frmFields_1.ShowDialog()
             If frmFields_1.bool_0 Then
-                Select Case Class5.short_116
+                Select Case Class5.CurrentView
                     Case 13
                         Me.lvMail.Columns.Clear()
                         method_159(tvMail, New TreeViewEventArgs(tvMail.SelectedNode))
@@ -394,7 +394,7 @@ Partial Friend Class frmMain
     End Sub
     '2005.07.26
     Private Sub method_382(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles DragMenu.Opening
-        If Class5.short_116 = 7 Then
+        If Class5.CurrentView = 7 Then
             ' Only appointments (int_3 = 1) keep the time of the drop. Notes, mail and contacts
             ' are moved to the date alone.
             If int_3 <> 1 Then
@@ -417,9 +417,9 @@ Partial Friend Class frmMain
             mnuDragDel.Text = ResourceStrings.FormatString(11105, string_0_name, "", "")
             ' In module 11, dropping on a node named T_* offers add and delete instead of move,
             ' copy and map.
-            If Not (Class5.short_116 = 11 And treeNode_0.Name Like "T_*") Then
-                mnuDragMap.Visible = Class5.gclass0_0.Focused And Class5.short_116 <> 13 And (Class5.short_116 <> 7)
-                mnuDragCopy.Visible = Class5.gclass0_0.Focused And Class5.short_116 < 7
+            If Not (Class5.CurrentView = 11 And treeNode_0.Name Like "T_*") Then
+                mnuDragMap.Visible = Class5.gclass0_0.Focused And Class5.CurrentView <> 13 And (Class5.CurrentView <> 7)
+                mnuDragCopy.Visible = Class5.gclass0_0.Focused And Class5.CurrentView < 7
                 mnuDragMove.Visible = True
                 mnuDragAdd.Visible = False
                 mnuDragDel.Visible = False
@@ -434,7 +434,7 @@ Partial Friend Class frmMain
     End Sub
     Private Sub mnuDragMove_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuDragMove.Click
 
-        If Class5.short_116 = 7 Then
+        If Class5.CurrentView = 7 Then
             Select Case int_3
                 Case 1
                     Class5.dbappointment_0.GetBuffer(int_2)
@@ -476,12 +476,12 @@ Partial Friend Class frmMain
             Exit Sub
         End If
 
-        If Class5.short_116 = 11 Then  'smemo
+        If Class5.CurrentView = 11 Then  'smemo
             Class5.dbnote_0.Move(treeNode_1.Tag, treeNode_0.Tag)
             Exit Sub
         End If
 
-        If Class5.short_116 <> 13 Then
+        If Class5.CurrentView <> 13 Then
             Class5.dbcontact_0.Move(treeNode_1.Tag, CInt(treeNode_0.Tag))
         Else
             Class5.dbmail_0.Move(treeNode_1.Tag, CInt(treeNode_0.Tag))

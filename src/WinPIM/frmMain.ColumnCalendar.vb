@@ -77,7 +77,7 @@ Partial Friend Class frmMain
         ElseIf bool_8 Then
             dayCount = 7
             ' Weekday counts from 1 at the first day of the week, so this steps back to that day.
-            firstDay = theDate.AddDays(-Weekday(theDate, CType(Class5.short_4, FirstDayOfWeek)) + 1)
+            firstDay = theDate.AddDays(-Weekday(theDate, CType(Class5.WeekStartDay, FirstDayOfWeek)) + 1)
         Else
             dayCount = Class5.common_0.DaysInMonth(theDate, 0, 0)
             firstDay = Class5.common_0.DateInSameMonth(theDate, 1)
@@ -181,7 +181,7 @@ Partial Friend Class frmMain
                 centered.LineAlignment = StringAlignment.Center
                 centered.Alignment = StringAlignment.Center
                 font_0 = VB6.FontChangeBold(font_0, True)
-                g.DrawString(CStr(firstDay) & " - " & CStr(firstDay.AddDays(6)) & ", " & ResourceStrings.FormatString(20837, CStr(DatePart(DateInterval.WeekOfYear, theDate, CType(Class5.short_4, FirstDayOfWeek), FirstWeekOfYear.Jan1)), "", ""), font_0, solidBrush_0, box, centered)
+                g.DrawString(CStr(firstDay) & " - " & CStr(firstDay.AddDays(6)) & ", " & ResourceStrings.FormatString(20837, CStr(DatePart(DateInterval.WeekOfYear, theDate, CType(Class5.WeekStartDay, FirstDayOfWeek), FirstWeekOfYear.Jan1)), "", ""), font_0, solidBrush_0, box, centered)
                 font_0 = VB6.FontChangeBold(font_0, False)
             End If
             ' In print the captions and the all-day area come below the title line, and the
@@ -596,7 +596,7 @@ Partial Friend Class frmMain
             dayCount = 7
             ' Weekday is 1 on the first day of the week, so moving back Weekday - 1 days reaches
             ' the start of the week.
-            startDate = dateTime_0.AddDays(-Weekday(dateTime_0, CType(Class5.short_4, FirstDayOfWeek)) + 1)
+            startDate = dateTime_0.AddDays(-Weekday(dateTime_0, CType(Class5.WeekStartDay, FirstDayOfWeek)) + 1)
         End If
 
         ' Each day column is canvasWidth / dayCount pixels wide, and truncating the offset past
@@ -947,7 +947,7 @@ Partial Friend Class frmMain
             method_328(sender, e, False)
             Exit Sub
         End If
-        If Class5.short_116 <> 7 Then Exit Sub
+        If Class5.CurrentView <> 7 Then Exit Sub
 
         Dim itemType As Short
         If bool_15 Then

@@ -262,7 +262,7 @@ Partial Friend Class frmMain
 
     ''' <summary>The contact list of the selected folder again.</summary>
     Private Sub RefreshContactList()
-        If Class5.short_116 > 6 Or tvTreeView.SelectedNode Is Nothing Then Exit Sub
+        If Class5.CurrentView > 6 Or tvTreeView.SelectedNode Is Nothing Then Exit Sub
         method_56(tvTreeView, New TreeViewEventArgs(tvTreeView.SelectedNode))
     End Sub
 

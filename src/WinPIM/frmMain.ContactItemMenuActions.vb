@@ -15,7 +15,7 @@ Partial Friend Class frmMain
 		Dim nRowID As Integer
 		
 		' In mode 7 only the current row is used, not the list selection.
-		If Class5.short_116 = 7 Then
+		If Class5.CurrentView = 7 Then
 			sList = CStr(int_14)
 		Else
 			For i = 0 To Class5.gclass0_0.Items.Count - 1
@@ -101,11 +101,11 @@ Partial Friend Class frmMain
 		
 		If Len(Class5.dbcontact_0.GetField(WinPIM15.DBContact.ContactFields.e_EMail1Address)) Then Call ModuleMenuLoad(mMailModule)
 		' Clipboard and move commands are hidden in mode 7 and above.
-		mContactCut.Visible = (Class5.short_116 < 7)
-		mContactCopy.Visible = (Class5.short_116 < 7)
-		mContactMove.Visible = (Class5.short_116 < 7)
-		mContactShortcut.Visible = (Class5.short_116 < 7)
-		mContactClipSep.Visible = (Class5.short_116 < 7)
+		mContactCut.Visible = (Class5.CurrentView < 7)
+		mContactCopy.Visible = (Class5.CurrentView < 7)
+		mContactMove.Visible = (Class5.CurrentView < 7)
+		mContactShortcut.Visible = (Class5.CurrentView < 7)
+		mContactClipSep.Visible = (Class5.CurrentView < 7)
 		
 	End Sub
 	
@@ -221,7 +221,7 @@ Partial Friend Class frmMain
 		Dim asplit() As String
 		Dim i As Short
 		
-		If Class5.bool_14 Then
+		If Class5.ReportMode Then
 			slist = frmFinder.lvReport
 		Else
 			slist = lvListView
@@ -330,7 +330,7 @@ Partial Friend Class frmMain
 		Dim nUnread As Integer
 		Dim nTotal As Integer
 		
-		Select Case Class5.short_116
+		Select Case Class5.CurrentView
 			Case 11
 				' In mode 11 only nodes named "C_*" show group status; any other node shows the
 				' info box instead.
@@ -393,7 +393,7 @@ Partial Friend Class frmMain
 		
 		With frmFinder
 			.Show()
-			Select Case Class5.short_116
+			Select Case Class5.CurrentView
 				Case 7
 					.TabStrip.SelectedIndex = 1
 				Case 9

@@ -165,7 +165,7 @@ Partial Friend Class frmMain
 
     Private Sub Button_1_Activate(sender As Object, e As EventArgs) Handles Button_1.Activate
 
-        Select Case Class5.short_116
+        Select Case Class5.CurrentView
             Case 11
                 FolderCreate_Note(sender, e)
                 Return
@@ -248,7 +248,7 @@ Partial Friend Class frmMain
 
     Private Sub Button_46_Activate(sender As Object, e As EventArgs) Handles Button_46.Activate
 
-        If Class5.short_116 = 11 Then Exit Sub
+        If Class5.CurrentView = 11 Then Exit Sub
 
         lvListView.ClearGroup()
         If Not Class5.IsFullPermission Then
@@ -356,9 +356,9 @@ Partial Friend Class frmMain
             Exit Sub
         End If
 
-        If Class5.short_116 = 13 Then Exit Sub
+        If Class5.CurrentView = 13 Then Exit Sub
         ' In module 11 the controls appear only when the Memo CanEdit setting is not 0.
-        If Class5.short_116 = 11 And Class5.smethod_86("Memo", "CanEdit", 1) = 0 Then
+        If Class5.CurrentView = 11 And Class5.smethod_86("Memo", "CanEdit", 1) = 0 Then
         Else
             RibbonChunk_4.Visible = True
         End If
@@ -439,7 +439,7 @@ Partial Friend Class frmMain
                     nodeV = StripCount(tvTreeView.SelectedNode.FullPath).Substring(StripCount(tvTreeView.Nodes("C_0").Text).Length + 1)
                 End If
 
-                Class5.dbcontact_0.Show(contactPointer, False, nodeV, CStr(IIf(tvTreeView.SelectedNode.Name = "search", Class5.string_32, "")))
+                Class5.dbcontact_0.Show(contactPointer, False, nodeV, CStr(IIf(tvTreeView.SelectedNode.Name = "search", Class5.SearchKey, "")))
 
             End If
         End If
@@ -505,8 +505,8 @@ Partial Friend Class frmMain
         End If
 
         searchCmd = ""
-        If Class5.short_116 < 7 Then
-            If tvTreeView.SelectedNode.Name = "search" Then searchCmd = Class5.string_32
+        If Class5.CurrentView < 7 Then
+            If tvTreeView.SelectedNode.Name = "search" Then searchCmd = Class5.SearchKey
         End If
 
         Class5.dbcontact_0.Show(Pointer, False, "", searchCmd)
@@ -519,7 +519,7 @@ Partial Friend Class frmMain
 
         Dim pointerString As String
 
-        If Class5.short_116 = 7 Or Class5.short_116 = 9 Then
+        If Class5.CurrentView = 7 Or Class5.CurrentView = 9 Then
             If Class5.contactModule.TryExecute(int_2, -1, "") Then
                 ClearEditContact()
                 Exit Sub
@@ -568,7 +568,7 @@ Partial Friend Class frmMain
     ''' "id&lt;Tab&gt;folder[&lt;Tab&gt;state]".
     ''' </summary>
     Private Sub CountTreeCount(ByVal shortcutID As Int16, ByVal argument As String, ByVal husBeenCount As Int16)
-        If Class5.short_116 >= 7 Then Exit Sub
+        If Class5.CurrentView >= 7 Then Exit Sub
 
         Dim cnt() As String
         Dim newFiles As String
@@ -741,7 +741,7 @@ Partial Friend Class frmMain
     Private Sub mTemplateEdit_Click(sender As Object, e As EventArgs) Handles mTemplateEdit.Click
         Dim DotOpenFileDialog As OpenFileDialog = New OpenFileDialog
         DotOpenFileDialog.Filter = "*.dot|*.dot"
-        DotOpenFileDialog.InitialDirectory = Class5.string_2
+        DotOpenFileDialog.InitialDirectory = Class5.DataFolder
         DotOpenFileDialog.ShowDialog()
 
         Dim fileName As String = DotOpenFileDialog.FileName
@@ -757,7 +757,7 @@ Partial Friend Class frmMain
     Private Sub mCreateSameCompany_Click(sender As Object, e As EventArgs) Handles mCreateSameCompany.Click
         Dim aPointer As Integer
 
-        If Class5.short_116 = 7 Then
+        If Class5.CurrentView = 7 Then
             aPointer = int_14
         ElseIf Class5.gclass0_0.FocusedItem IsNot Nothing Then
             Class5.ParseItemId(Class5.gclass0_0.FocusedItem.Name, aPointer)

@@ -258,7 +258,7 @@ Partial Friend Class frmMain
                 Class5.common_0.DateInSameMonth(startDay, 1)
             Else
                 columns = 7
-                startDay.AddDays(-Weekday(startDay, CType(Class5.short_4, FirstDayOfWeek)) + 1)
+                startDay.AddDays(-Weekday(startDay, CType(Class5.WeekStartDay, FirstDayOfWeek)) + 1)
             End If
         Else
             columns = 1
@@ -307,18 +307,18 @@ Partial Friend Class frmMain
         Dim headerText As String
         Dim dayWidth As Integer
         ' When this setting equals 9, the full weekday name is always used and never shortened.
-        If Class5.short_116 = 9 Then
-            headerText = WeekdayName(Weekday(theDate, CType(Class5.short_4, FirstDayOfWeek)), False, CType(Class5.short_4, FirstDayOfWeek)) & ", " & dateText
+        If Class5.CurrentView = 9 Then
+            headerText = WeekdayName(Weekday(theDate, CType(Class5.WeekStartDay, FirstDayOfWeek)), False, CType(Class5.WeekStartDay, FirstDayOfWeek)) & ", " & dateText
         ElseIf Not (bool_8 Or bool_9) Then
             headerText = DateAndTime.Day(theDate)
         Else
-            headerText = WeekdayName(Weekday(theDate, CType(Class5.short_4, FirstDayOfWeek)), False, CType(Class5.short_4, FirstDayOfWeek)) & ", " & dateText
+            headerText = WeekdayName(Weekday(theDate, CType(Class5.WeekStartDay, FirstDayOfWeek)), False, CType(Class5.WeekStartDay, FirstDayOfWeek)) & ", " & dateText
             'Shorten the date length if necessary
             If maxWidth < g.MeasureString(headerText, CType(font_0, Font)).Width Then
                 ' The weekday part keeps at least the width of one letter, even when the header is
                 ' narrower than that.
                 dayWidth = CInt(Max(maxWidth - g.MeasureString(", " & dateText, CType(font_0, Font)).Width, g.MeasureString(Strings.Left(WeekdayName(1, False, FirstDayOfWeek.System), 1), CType(font_0, Font)).Width))
-                headerText = Class5.DayStr(CShort(Weekday(theDate, CType(Class5.short_4, FirstDayOfWeek))), True, g, font_0, CShort(dayWidth)) & ", " & dateText
+                headerText = Class5.DayStr(CShort(Weekday(theDate, CType(Class5.WeekStartDay, FirstDayOfWeek))), True, g, font_0, CShort(dayWidth)) & ", " & dateText
             End If
         End If
         Return headerText

@@ -16,7 +16,7 @@ Partial Friend Class frmMain
 #Region " Move "
     ''' <summary>
     ''' Moves the selected list items to targetGroup. Items whose ImageKey starts with GHOST go by
-    ''' name to a separate handler; all others go by numeric id to the store picked by short_116.
+    ''' name to a separate handler; all others go by numeric id to the store picked by CurrentView.
     ''' </summary>
     Private Sub method_383(ByVal targetGroup As Integer)
         Dim k As Integer
@@ -45,7 +45,7 @@ Partial Friend Class frmMain
             .EndUpdate()
         End With
 
-        If short_116 = 11 Then
+        If CurrentView = 11 Then
             If ids = "" Then
             Else
                 dbnote_0.Move(ids, targetGroup)
@@ -55,7 +55,7 @@ Partial Friend Class frmMain
             End If
             noteModule.SetMapListEntry(ghostNames, targetGroup)
 
-        ElseIf short_116 = 13 Then
+        ElseIf CurrentView = 13 Then
             If tvMail.SelectedNode.Name Like "folder_*" Then
                 short_1 = mailModule.GetAccountNumber(Nothing)
                 ' Skips the first 8 + digit-count characters of the node name. With short_1 = 12
@@ -105,7 +105,7 @@ Partial Friend Class frmMain
 #Region " Drag Handlers "
 
     Private Sub mnuDragCopy_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuDragCopy.Click
-        If short_116 = 7 Then
+        If CurrentView = 7 Then
             ' The third argument is True only when bool_13 is set and the drop time falls exactly
             ' on the hour.
             dbappointment_0.Copy(int_2, dateTime_2, bool_13 And (dateTime_2.TimeOfDay.Minutes = 0))
@@ -178,7 +178,7 @@ Partial Friend Class frmMain
     End Sub
 
     ''' <summary>
-    ''' Links the selected contacts, or notes when short_116 is 11, to groupId through MapList
+    ''' Links the selected contacts, or notes when CurrentView is 11, to groupId through MapList
     ''' without moving them. All rows change in one UPDATE ... CASE ROWID statement.
     ''' </summary>
     Private Sub method_384(ByVal groupId As Integer)
@@ -191,7 +191,7 @@ Partial Friend Class frmMain
         Dim obj As Object
 
 
-        If short_116 <> 11 Then
+        If CurrentView <> 11 Then
             obj = dbcontact_0
         Else
             obj = dbnote_0
@@ -364,19 +364,19 @@ Partial Friend Class frmMain
     Private Sub Popup_3_BeforePopup(ByVal sender As Object, ByVal e As Divelements.SandRibbon.BeforePopupEventArgs) Handles Popup_3.BeforePopup
         method_389(sender)
 
-        MenuItem_56.Visible = short_116 < 7
-        MenuItem_8.Visible = short_116 < 7
-        MenuItem_9.Visible = short_116 < 7
-        MenuItem_78.Visible = short_116 < 7
+        MenuItem_56.Visible = CurrentView < 7
+        MenuItem_8.Visible = CurrentView < 7
+        MenuItem_9.Visible = CurrentView < 7
+        MenuItem_78.Visible = CurrentView < 7
 
-        MenuItem_68.Visible = short_116 = 9
-        MenuItem_67.Visible = short_116 = 9
-        MenuItem_66.Visible = short_116 >= 7
+        MenuItem_68.Visible = CurrentView = 9
+        MenuItem_67.Visible = CurrentView = 9
+        MenuItem_66.Visible = CurrentView >= 7
 
-        MenuItem_4.Visible = short_116 <> 7
-        MenuItem_5.Visible = short_116 <> 9
-        MenuItem_6.Visible = short_116 <> 11
-        MenuItem_7.Visible = short_116 <> 13
+        MenuItem_4.Visible = CurrentView <> 7
+        MenuItem_5.Visible = CurrentView <> 9
+        MenuItem_6.Visible = CurrentView <> 11
+        MenuItem_7.Visible = CurrentView <> 13
     End Sub
 
     Private Sub Popup_15_BeforePopup(ByVal sender As Object, ByVal e As Divelements.SandRibbon.BeforePopupEventArgs) Handles Popup_15.BeforePopup
@@ -386,7 +386,7 @@ Partial Friend Class frmMain
         MenuItem_65.Checked = PanelPreview.Orientation = Orientation.Horizontal
 
         MenuItem_90.Checked = smethod_86("Mail", "ShowLinkedItems", "1")
-        MenuItem_90.Visible = short_116 = 13
+        MenuItem_90.Visible = CurrentView = 13
     End Sub
 
     Private Sub method_390(ByVal sender As System.Object, ByVal e As Divelements.SandRibbon.BeforePopupEventArgs)
@@ -440,7 +440,7 @@ Partial Friend Class frmMain
     End Sub
 
     Private Sub PanelCalendarInfo_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles PanelCalendarInfo.Resize
-        If string_6 = "" Or bool_6 Then
+        If LanguageCode = "" Or bool_6 Then
             Exit Sub
         End If
         lblToday.Left = PanelCalendarInfo.Width - lblToday.Width - 4
@@ -491,12 +491,12 @@ Partial Friend Class frmMain
     Private Sub txtMsg_TextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles txtMsg.TextChanged
         Dim flds() As String
         flds = Split(txtMsg.Text, Chr(9))
-        ' Writing our own id back raises this event again. That second call lands in the Class5.string_2
+        ' Writing our own id back raises this event again. That second call lands in the Class5.DataFolder
         ' case and does nothing, which stops the handler from recursing.
-        txtMsg.Text = Class5.string_2 & Chr(9) & Class5.string_4 & Chr(9) & bool_2
+        txtMsg.Text = Class5.DataFolder & Chr(9) & Class5.string_4 & Chr(9) & bool_2
         ' flds is read from the text captured before it was overwritten.
         Select Case flds(0)
-            Case Class5.string_2
+            Case Class5.DataFolder
                 'do nothing - my message
 
             Case "active"
@@ -528,11 +528,11 @@ Partial Friend Class frmMain
                         dbcontact_0.NewWindow(False, "", "", False, 1, "", "", False)
                     Case 2
 
-                        short_116 = 9
+                        CurrentView = 9
                         dateTime_0 = Today()
                         calendarModule.NewWindow(Today().Date, "", New Date, New Date, 0, "", "", "")
                     Case 3
-                        short_116 = 9
+                        CurrentView = 9
                         dateTime_0 = Today()
                         dbtask_0.NewWindow("", "", "", 0, "", #12:00:00 PM#, False)
                     Case 4

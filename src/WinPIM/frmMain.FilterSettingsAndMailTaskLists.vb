@@ -185,9 +185,9 @@ Partial Friend Class frmMain
                             treeNode_5 = treeNode_5.NextNode
                         Loop
                     End If
-                    ' When short_116 is 9, only the user list reaches taskModule. The second list in
+                    ' When CurrentView is 9, only the user list reaches taskModule. The second list in
                     ' str_10 is not used in that case.
-                    If WinPIM.Class5.short_116 <> 9 Then
+                    If WinPIM.Class5.CurrentView <> 9 Then
                         WinPIM.Class5.calendarModule.SharedUsers = str_8
                         WinPIM.Class5.calendarModule.SubscribedCalendars = str_10
                         Me.method_186(Me.graphics_0, Me.dateTime_0, True, True)
@@ -215,7 +215,7 @@ Partial Friend Class frmMain
                     End If
                     ' Only views 7, 9 and 13 take a category filter. In any other view the string
                     ' is built and then dropped.
-                    Select Case WinPIM.Class5.short_116
+                    Select Case WinPIM.Class5.CurrentView
                         Case 7
                             WinPIM.Class5.calendarModule.CategoryFilter = str_8
                             Me.method_186(Me.graphics_0, Me.dateTime_0, True, True)
@@ -274,7 +274,7 @@ Partial Friend Class frmMain
         ' No view is refreshed while RibbonChunk_4 is visible.
         If RibbonChunk_4.Visible = True Then Exit Sub
 
-        Select Case WinPIM.Class5.short_116
+        Select Case WinPIM.Class5.CurrentView
             Case 7
                 If Me.bool_10 Then
                     Me.CalendarPreview()
@@ -382,7 +382,7 @@ Partial Friend Class frmMain
         If listViewItem_1 IsNot Nothing Then
             ' The search string is passed only when the mail tree's "search" node is selected.
             ' Otherwise an empty string is passed.
-            WinPIM.Class5.dbmail_0.Show(listViewItem_1.Tag, False, IIf(Me.tvMail.SelectedNode IsNot Nothing AndAlso Me.tvMail.SelectedNode.Name = "search", WinPIM.Class5.string_32, ""))
+            WinPIM.Class5.dbmail_0.Show(listViewItem_1.Tag, False, IIf(Me.tvMail.SelectedNode IsNot Nothing AndAlso Me.tvMail.SelectedNode.Name = "search", WinPIM.Class5.SearchKey, ""))
         End If
     End Sub
     Private Sub method_213(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles lvMail.MouseMove

@@ -37,7 +37,7 @@ Partial Friend Class frmMain
         'Fill Selection Treeview 
         tvFilter.Nodes.Clear()
 
-        If WinPIM.Class5.short_116 = 13 Then
+        If WinPIM.Class5.CurrentView = 13 Then
             'Mailbox
             Node = tvFilter.Nodes.Add("MailAllAccounts", ResourceStrings.GetString(30920))
             Node.Tag = "CHECKBOX2"
@@ -96,7 +96,7 @@ Partial Friend Class frmMain
             If WinPIM.Class5.smethod_86("Mail", "ExpandFilter", 1) Then Node.Expand()
         End If
 
-        If WinPIM.Class5.short_116 = 9 Then
+        If WinPIM.Class5.CurrentView = 9 Then
             'Tasks
             Node = tvFilter.Nodes.Add("TasksRange", ResourceStrings.GetString(30904), "OPTION_1", "OPTION_1")
             ChildNode = Node.Nodes.Add("TasksRange_0", ResourceStrings.GetString(30900)) : ChildNode.Tag = "OPTION"
@@ -131,21 +131,21 @@ Partial Friend Class frmMain
         End If
 
         'Users
-        If WinPIM.Class5.short_116 <> 13 Then
+        If WinPIM.Class5.CurrentView <> 13 Then
             If WinPIM.Class5.bool_0 Then
                 ' Each query is "database" & Tab & "SQL", and queries are separated by vbCr.
                 ' Results are read back by position, so index 2 exists only when the calendar
                 ' query is added for 7.
                 tUsers = iUsersDB & vbTab & "select Name from [users] where Name<>'' and IsGroup='0'"
                 tUsers &= vbCr & iTasksDB & vbTab & "select Name from Categories where Name<>''"
-                If WinPIM.Class5.short_116 = 7 Then
+                If WinPIM.Class5.CurrentView = 7 Then
                     tUsers &= vbCr & iCalendarDB & vbTab & "select Name from Categories where Name<>''"
                 End If
 
                 strArr1 = WinPIM.Class5.common_0.QueryJoin(tUsers)
                 s1 = strArr1(0)
                 s3 = strArr1(1)
-                If WinPIM.Class5.short_116 = 7 Then
+                If WinPIM.Class5.CurrentView = 7 Then
                     s2 = strArr1(2)
                 End If
             End If
@@ -159,11 +159,11 @@ Partial Friend Class frmMain
             End If
             ' At least two users are needed. A single user gets no Users node here.
             If UBound(strArr) > 0 Then
-                Node = tvFilter.Nodes.Add("UsersAll", ResourceStrings.GetString(IIf(WinPIM.Class5.short_116 = 9, 30906S, 50150)), "CHECK_0", "CHECK_0")
+                Node = tvFilter.Nodes.Add("UsersAll", ResourceStrings.GetString(IIf(WinPIM.Class5.CurrentView = 9, 30906S, 50150)), "CHECK_0", "CHECK_0")
                 Node.Tag = "CHECKBOX2"
                 For j = 0 To UBound(strArr)
                     ChildNode = Node.Nodes.Add("User_" & strArr(j), strArr(j), "CHECK_0", "CHECK_0")
-                    If Not strArr(j) = WinPIM.Class5.string_4 And WinPIM.Class5.short_116 = 7 Then
+                    If Not strArr(j) = WinPIM.Class5.string_4 And WinPIM.Class5.CurrentView = 7 Then
                         ' A custom color is applied only when the stored value differs from the
                         ' default passed in.
                         If WinPIM.Class5.smethod_86("Calendar", "U_" & strArr(j), &H8000000F) <> &H8000000F Then ChildNode.BackColor = System.Drawing.ColorTranslator.FromOle(WinPIM.Class5.smethod_86("Calendar", "U_" & strArr(j), &H8000000F))
@@ -173,7 +173,7 @@ Partial Friend Class frmMain
                 Next
 
                 Dim tt As String
-                If WinPIM.Class5.short_116 = 9 Then
+                If WinPIM.Class5.CurrentView = 9 Then
                     tt = WinPIM.Class5.taskModule.UserFilter
                 Else
                     tt = WinPIM.Class5.calendarModule.SharedUsers
@@ -196,11 +196,11 @@ Partial Friend Class frmMain
                     method_174(Node, True, False)
                 End If
 
-                If WinPIM.Class5.smethod_86(IIf(WinPIM.Class5.short_116 = 9, "Task", "Calendar"), "ExpandUser", 1) Then Node.Expand()
+                If WinPIM.Class5.smethod_86(IIf(WinPIM.Class5.CurrentView = 9, "Task", "Calendar"), "ExpandUser", 1) Then Node.Expand()
             End If
         End If
 
-        If WinPIM.Class5.short_116 = 7 Then
+        If WinPIM.Class5.CurrentView = 7 Then
             Dim tt As String
             tt = WinPIM.Class5.smethod_86("Calendar", "Subscribe", "")
             ' With no subscriptions, the subscription block is skipped and building continues with
@@ -258,15 +258,15 @@ Partial Friend Class frmMain
                 If Not ChildNode Is Nothing Then method_174(ChildNode, True, False)
             Next
 L5:
-            If WinPIM.Class5.smethod_86(IIf(WinPIM.Class5.short_116 = 9, "Task", "Calendar"), "ExpandUser", 1) Then Node.Expand()
+            If WinPIM.Class5.smethod_86(IIf(WinPIM.Class5.CurrentView = 9, "Task", "Calendar"), "ExpandUser", 1) Then Node.Expand()
         End If
 L0:
-        If WinPIM.Class5.short_116 = 9 Or WinPIM.Class5.short_116 = 7 Then
+        If WinPIM.Class5.CurrentView = 9 Or WinPIM.Class5.CurrentView = 7 Then
             Node = tvFilter.Nodes.Add("CatAll", ResourceStrings.GetString(30907), "CHECK_0", "CHECK_0")
             Node.Tag = "CHECKBOX2"
             ChildNode = Node.Nodes.Add("Cat_", ResourceStrings.GetString(30703))
             ChildNode.Tag = "CHECKBOX"
-            Select Case WinPIM.Class5.short_116
+            Select Case WinPIM.Class5.CurrentView
                 Case 7 'Calendar
                     If s2 = "" Then
                         strArr = Split(WinPIM.Class5.dbappointment_0.Categories & "," & WinPIM.Class5.dbtask_0.Categories, ",")
@@ -306,7 +306,7 @@ L0:
                     End If
                 Next
 
-                If WinPIM.Class5.short_116 = 9 Then sCat = WinPIM.Class5.taskModule.CategoryFilter Else sCat = WinPIM.Class5.calendarModule.CategoryFilter
+                If WinPIM.Class5.CurrentView = 9 Then sCat = WinPIM.Class5.taskModule.CategoryFilter Else sCat = WinPIM.Class5.calendarModule.CategoryFilter
                 ' A blank filter means all categories. Setting u to 1 keeps the check at L6 from
                 ' clearing it again.
                 If sCat = "" Then u = 1 : method_174(Node, True, False) : GoTo L6
@@ -332,7 +332,7 @@ L6:
         End If
 
 
-        If WinPIM.Class5.short_116 = 7 Then
+        If WinPIM.Class5.CurrentView = 7 Then
             Node = tvFilter.Nodes.Add("ShowTasksInCalendar", ResourceStrings.GetString(30910))
             If bNoImg Then
                 Node.ImageKey = "CHECK_0"

@@ -138,7 +138,7 @@ Partial Friend Class frmMain
                             ElseIf lvItem.Name Like "Time_*" Then
                                 lvType = 1
                             Else
-                                Select Case Class5.short_116
+                                Select Case Class5.CurrentView
                                     Case 7
                                         lvType = 1
                                     Case 9
@@ -177,7 +177,7 @@ Partial Friend Class frmMain
                                         cTT.ToolTipTitle = ttHeader
                                     Case 5 'Info
                                         If Not tvInfo.SelectedNode.Name Like "Info*" Then
-                                            tips = Class5.dbnote_0.Tips(lvIndex, CBool(Class5.string_32 <> "") Or IsSubItem(lvItem) Or tvInfo.SelectedNode.Name = "C_0")
+                                            tips = Class5.dbnote_0.Tips(lvIndex, CBool(Class5.SearchKey <> "") Or IsSubItem(lvItem) Or tvInfo.SelectedNode.Name = "C_0")
                                             cTT.ToolTipTitle = Class5.dbnote_0.GetField(DBNote.NoteFields.Subject)
                                         Else
                                             e.Cancel = True
@@ -247,7 +247,7 @@ Partial Friend Class frmMain
     Private Sub PanelPreview_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles PanelPreview.Resize
         ' No layout happens before the program path is set or while the window is in the tray.
         If Class5.string_29 = "" Or g_bInTray Then Exit Sub
-        If Class5.short_116 <= 6 Then
+        If Class5.CurrentView <= 6 Then
             If MenuItem_71.Checked Then
                 ' lvNav sits at the right edge with its own width. Example: panel 800, lvNav 120
                 ' puts the list at width 680 and lvNav at x 680.
@@ -258,7 +258,7 @@ Partial Friend Class frmMain
             End If
         End If
 
-        If Class5.short_116 = 7 Then
+        If Class5.CurrentView = 7 Then
             If picCal.Visible Then
                 If bool_10 Then
                     CalendarPreview()
@@ -504,12 +504,12 @@ Partial Friend Class frmMain
         ' Weekday returns 1 for the configured first day, so this is the second day of the current
         ' week. Example: Sunday first and today Wednesday gives Weekday 4, so two days back,
         ' Monday.
-        method_223(Today.AddDays(-Weekday(Today, Class5.short_4) + 2), 4, False, False)
+        method_223(Today.AddDays(-Weekday(Today, Class5.WeekStartDay) + 2), 4, False, False)
     End Sub
 
     Private Sub mContactTagNextWeek_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mContactTagNextWeek.Click
         ' The same day one week later.
-        method_223(Today.AddDays(-Weekday(Today, Class5.short_4) + 2 + 7), 4, False, False)
+        method_223(Today.AddDays(-Weekday(Today, Class5.WeekStartDay) + 2 + 7), 4, False, False)
     End Sub
 
     Private Sub mContactTagNoDate_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mContactTagNoDate.Click
@@ -542,11 +542,11 @@ Partial Friend Class frmMain
     End Sub
 
     Private Sub mMailTagThisWeek_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mMailTagThisWeek.Click
-        method_223(Today.AddDays(-Weekday(Today, Class5.short_4) + 2), 4, False, False)
+        method_223(Today.AddDays(-Weekday(Today, Class5.WeekStartDay) + 2), 4, False, False)
     End Sub
 
     Private Sub mMailTagNextWeek_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mMailTagNextWeek.Click
-        method_223(Today.AddDays(-Weekday(Today, Class5.short_4) + 2 + 7), 4, False, False)
+        method_223(Today.AddDays(-Weekday(Today, Class5.WeekStartDay) + 2 + 7), 4, False, False)
     End Sub
 
     Private Sub mMailTagNoDate_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mMailTagNoDate.Click
@@ -579,7 +579,7 @@ Partial Friend Class frmMain
             ' A point outside the day cells yields the default date, which ends the drop.
             Dim dt As Date = CType(.HitTest(ptClientCoords.X, ptClientCoords.Y), MonthCalendar.HitTestInfo).Time
             If dt = Nothing Then Exit Sub
-            Select Case Class5.short_116
+            Select Case Class5.CurrentView
                 Case 7
                     ' A drop from another source opens a menu to pick the action. The date and the
                     ' menu state are stored first for that menu's handlers.
@@ -604,7 +604,7 @@ Partial Friend Class frmMain
     End Sub
 
     Private Sub dpNav_DragEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles dpNav.DragEnter
-        Select Case Class5.short_116
+        Select Case Class5.CurrentView
             Case 7
                 ' The effect shown depends on the view and on whether lvPlan is the drag source.
                 If lvPlan.Focused Then
@@ -641,7 +641,7 @@ Partial Friend Class frmMain
         bool_10 = False
         bool_8 = True
         ' The current view is reset so it no longer equals 7 when SwitchView(7) runs.
-        Class5.short_116 = -1
+        Class5.CurrentView = -1
         bool_13 = False
         method_15(7)
     End Sub

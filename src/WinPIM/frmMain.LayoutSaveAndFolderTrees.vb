@@ -131,7 +131,7 @@ Partial Friend Class frmMain
         ' Module index: up to 6 Contact, 7 Calendar, 9 Task, 11 Memo, 13 Mail. Task and Calendar
         ' save their splitters here and leave sPanelKey empty, so they return before the shared
         ' keys below. Any other index saves nothing.
-        Select Case Class5.short_116
+        Select Case Class5.CurrentView
             Case Is <= 6
                 sPanelKey = "Contact"
             Case 11
@@ -178,7 +178,7 @@ Partial Friend Class frmMain
     End Sub
 
     Private Sub CheckButtonStatus()
-        Select Case Class5.short_116
+        Select Case Class5.CurrentView
             Case Is <= 6
                 Button_0.Enabled = Class5.bool_3
             Case 9
@@ -246,13 +246,13 @@ Partial Friend Class frmMain
 
     Private Sub ResizeMainControl()
         On Error Resume Next
-        If Class5.string_6 = "" Or bool_6 Then Exit Sub
+        If Class5.LanguageCode = "" Or bool_6 Then Exit Sub
 
         Dim nLeft As Short = PanelClient.Left, nTop As Short = PanelClient.Top
         Dim nHeight As Short = PanelClient.Height, nWidth As Short = PanelClient.Width
         ' The navigator is kept to one month, so dpNav.Height is the height of a single month.
         If dpNav.CalendarDimensions.Height > 1 Then dpNav.CalendarDimensions = New Size(1, 1)
-        Select Case Class5.short_116
+        Select Case Class5.CurrentView
             Case 7, 9
                 PanelCalendar.SetBounds(0, 0, PanelClient.Panel1.Width, dpNav.Height)
                 PanelFilter.Dock = DockStyle.None
@@ -271,7 +271,7 @@ Partial Friend Class frmMain
                 PanelFilter.Dock = DockStyle.Fill
         End Select
 
-        Select Case Class5.short_116
+        Select Case Class5.CurrentView
             Case 0, 1, 2, 3, 4, 5, 6
                 lvListView.Refresh()
             Case 7
@@ -291,7 +291,7 @@ Partial Friend Class frmMain
     End Sub
 
     Private Sub RefreshListViewInfo()
-        Select Case Class5.short_116
+        Select Case Class5.CurrentView
             Case Is <= 6
                 If bool_0 Then
                     method_51()

@@ -28,7 +28,7 @@ Partial Friend Class frmMain
 
 
     Private Function method_268(ByVal dateTime_6 As DateTime) As String
-        With Class5.lunar_0
+        With Class5.LunarCalendar
             ' Mode 1 uses the symbol form of the lunar date, and every other mode the name form.
             If Class5.short_5 = 1 Then
                 .ChineseDateType = Lunar.TypesOfChineseDate.ChineseDateSymbol
@@ -56,7 +56,7 @@ Partial Friend Class frmMain
     Private Sub method_269()
         ' Mode 7 edits only record int_12. Otherwise every selected task is opened, using its Tag
         ' as the record id.
-        If Class5.short_116 = 7 Then
+        If Class5.CurrentView = 7 Then
             Class5.taskModule.ShowTask(int_12, False)
         Else
             Dim i As Short
@@ -121,7 +121,7 @@ Partial Friend Class frmMain
 
     Private Sub method_272() Handles DBMail_0.BindRecordeChange
         ' Record changes refresh the view only in mode 11.
-        If Class5.short_116 = 11 Then
+        If Class5.CurrentView = 11 Then
             Call ShowSaveChangeControl()
         End If
     End Sub
@@ -297,7 +297,7 @@ Partial Friend Class frmMain
 
     Private Sub method_280()
 
-        If Class5.short_116 = 13 Then
+        If Class5.CurrentView = 13 Then
             Class5.dbmail_0.CheckChange_MailNote()
 
             If tvMail.Focused And tvMail.SelectedNode.ImageKey = "FOLDER" Then
@@ -458,8 +458,8 @@ Partial Friend Class frmMain
             ' means an empty spot.
             Dim int_25 As Integer = method_288(Date.MinValue, short_7)
             If int_25 = 0 Then
-                ' An empty spot opens a new appointment only when short_116 is 7.
-                If (Class5.short_116 = 7) Then Class5.dbappointment_0.NewWindow(dateTime_0, "", Date.MinValue, Date.MinValue, "", "", "", False)
+                ' An empty spot opens a new appointment only when CurrentView is 7.
+                If (Class5.CurrentView = 7) Then Class5.dbappointment_0.NewWindow(dateTime_0, "", Date.MinValue, Date.MinValue, "", "", "", False)
                 Exit Sub
             End If
 
@@ -513,7 +513,7 @@ Partial Friend Class frmMain
         If Time_0 <> Date.MinValue Then
             If Not bool_8 Then Call method_262(Time_0, 0) Else method_293(Time_0)
 
-            If Class5.short_116 = 7 Then
+            If Class5.CurrentView = 7 Then
                 Dim rect0 As Rectangle
                 Dim Str_Tag As Object
                 method_286(Time_0, rect0)

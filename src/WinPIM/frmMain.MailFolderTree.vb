@@ -200,7 +200,7 @@ Partial Friend Class frmMain
     ''' the list, deleted or moved mail leaves it; the folder counts follow.
     ''' </summary>
     Private Sub method_270(ByVal action As Short, ByVal ids As String, ByVal flag As Short)
-        If Class5.short_116 <> 13 Or Not bool_4 Then Exit Sub
+        If Class5.CurrentView <> 13 Or Not bool_4 Then Exit Sub
         For Each entry As String In Split(ids, ",")
             Dim id As Integer = CInt(Val(Split(entry, vbTab)(0)))
             If id = 0 Then Continue For

@@ -146,7 +146,7 @@ Partial Friend Class frmMain
         Dim iPos As Integer = 1
         Dim aMidCharacter As String
         Dim aString3 As String
-        Dim aFilePath As String = Application.StartupPath & "\Language\" & Class5.string_6 & "\Preview\"
+        Dim aFilePath As String = Application.StartupPath & "\Language\" & Class5.LanguageCode & "\Preview\"
         Do
             ' The search is case-insensitive. The character after src= is taken as the closing
             ' delimiter.
@@ -180,14 +180,14 @@ Partial Friend Class frmMain
 
         Class5.dbmail_0.BindPanel.Tag = pageName
 
-        Select Case Class5.short_116
+        Select Case Class5.CurrentView
             Case 11
                 ExitBindView()
             Case 13
                 Class5.dbmail_0.CheckChange_MailNote()
         End Select
 
-        Dim aString1 As String = ConvertLanguageSwitchPath(Application.StartupPath & "\Language\" & Class5.string_6 & "\Preview\" & pageName)
+        Dim aString1 As String = ConvertLanguageSwitchPath(Application.StartupPath & "\Language\" & Class5.LanguageCode & "\Preview\" & pageName)
 
         Dim iPos As Integer = 1
         Dim aString2 As String
@@ -216,9 +216,9 @@ Partial Friend Class frmMain
                         Dim LanguageString As String
                         ' Only chs and cht have their own news blocks. Every other language uses
                         ' eng.
-                        Select Case Class5.string_6
+                        Select Case Class5.LanguageCode
                             Case "chs", "cht"
-                                LanguageString = Class5.string_6
+                                LanguageString = Class5.LanguageCode
                             Case Else
                                 LanguageString = "eng"
                         End Select
@@ -284,15 +284,15 @@ Partial Friend Class frmMain
 
     Private Sub Button_5_Activate(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button_5.Activate
         ' Values below 7 and exactly 11 use different handlers. Other values do nothing.
-        If Class5.short_116 < 7 Then
+        If Class5.CurrentView < 7 Then
             mSaveChange_Click(sender, e)
-        ElseIf Class5.short_116 = 11 Then
+        ElseIf Class5.CurrentView = 11 Then
             SaveBindChanges(sender, e)
         End If
     End Sub
 
     Private Sub Button_6_Activate(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button_6.Activate
-        Select Case Class5.short_116
+        Select Case Class5.CurrentView
             Case Is < 7
                 mCancelChange_Click(sender, e)
             Case 11
@@ -307,7 +307,7 @@ Partial Friend Class frmMain
     End Sub
 
     Private Sub NewPlanItem()
-        If Class5.short_116 = 11 Then
+        If Class5.CurrentView = 11 Then
             Class5.dbnote_0.NewWindow(0, dpNav.SelectionStart, "", "", False)
         Else
             Class5.calendarModule.NewWindow(dpNav.SelectionStart, "", Date.MinValue, Date.MinValue, 0, "", "", "")
@@ -336,7 +336,7 @@ Partial Friend Class frmMain
 
         End If
 
-        Select Case Class5.short_116
+        Select Case Class5.CurrentView
             Case 7
                 If bool_10 Then
                     Exit Sub
@@ -441,7 +441,7 @@ Partial Friend Class frmMain
             If bool_8 Then
                 ' Start of the week holding dateTime_0. Weekday returns 1 for the first day, so a
                 ' Wednesday with Monday first (Weekday 3) moves back 2 days to Monday.
-                Dim aDate As Date = dateTime_0.AddDays(0 - Weekday(dateTime_0, IIf(bool_13, Class5.short_4, FirstDayOfWeek.Monday)) + 1)
+                Dim aDate As Date = dateTime_0.AddDays(0 - Weekday(dateTime_0, IIf(bool_13, Class5.WeekStartDay, FirstDayOfWeek.Monday)) + 1)
                 ' Dates inside the shown week only update the view. Dates outside it redraw from
                 ' toDate.
                 If toDate >= aDate And toDate <= aDate.AddDays(6) Then

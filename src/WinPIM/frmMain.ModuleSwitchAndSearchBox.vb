@@ -21,9 +21,9 @@ Partial Friend Class frmMain
         ' The search box is made before the first module shows.
         If comboBox_0 Is Nothing Then InitRibbonSearch()
         ' View 0 is never saved on leaving.
-        If Class5.short_116 > 0 Then SavePanelSize()
+        If Class5.CurrentView > 0 Then SavePanelSize()
         ' bool_6 forces a full rebuild even when the view is unchanged.
-        If Class5.short_116 = view And Not bool_6 Then Exit Sub
+        If Class5.CurrentView = view And Not bool_6 Then Exit Sub
         ' Index 0 is contacts, 3 is calendar, 7 is tasks, 4 is notes and 5 is mail. Unlisted views
         ' leave every flag False and tabName empty.
         Dim flags(7) As Boolean
@@ -66,7 +66,7 @@ Partial Friend Class frmMain
             If Not ribbonTab_0.Chunks.Contains(RibbonChunk_14) Then ribbonTab_0.Chunks.Add(RibbonChunk_14)
         End If
 
-        ' When the target tab is not the one shown, only the tab is switched. short_116 keeps its
+        ' When the target tab is not the one shown, only the tab is switched. CurrentView keeps its
         ' old value and the tab change (method_111) comes back here.
         If tab.Name <> tabName Then
             ribbonTab_0 = RibMain.Tabs(tabIndex)
@@ -88,7 +88,7 @@ Partial Friend Class frmMain
         Button_39.Shortcut = IIf(flags(4), CType(131150, Integer), Keys.None)
         Button_40.Shortcut = IIf(flags(5), CType(131150, Integer), Keys.None)
 
-        Class5.short_116 = view
+        Class5.CurrentView = view
         tvTreeView.Visible = False : tvInfo.Visible = False
         ' From here on, any failing statement is skipped and the method carries on with the next one.
         On Error Resume Next
@@ -102,7 +102,7 @@ Partial Friend Class frmMain
         If PanelClient.Focused Then PanelClient.Panel1.Focus()
         ' The tag stays "ADJUST" while splitters are repositioned and is cleared again further down.
         PanelClient.Tag = "ADJUST"
-        Select Case Class5.short_116
+        Select Case Class5.CurrentView
             Case Is <= 6
                 Class5.treeView_0 = tvTreeView
                 Class5.gclass0_0 = lvListView
@@ -138,11 +138,11 @@ Partial Friend Class frmMain
         tvInfo.Visible = flags(4)
         RefreshListViewInfo()
         If Not PanelClient.Panel1Collapsed Then
-            If Class5.short_116 = 7 And bool_10 Then
+            If Class5.CurrentView = 7 And bool_10 Then
                 PanelClient.Panel1Collapsed = True
             End If
         Else
-            If Not (Class5.short_116 = 7 And bool_10) Then PanelClient.Panel1Collapsed = False
+            If Not (Class5.CurrentView = 7 And bool_10) Then PanelClient.Panel1Collapsed = False
         End If
         If Not PanelClient.Visible Then PanelClient.Visible = True
         ResizeMainControl()
@@ -168,7 +168,7 @@ Partial Friend Class frmMain
                 PanelPreview.Panel2Collapsed = False
             End If
             PanelPreview_Resize(Nothing, Nothing)
-        ElseIf Class5.short_116 = 7 Then
+        ElseIf Class5.CurrentView = 7 Then
             PanelPreview.Orientation = Orientation.Horizontal
             PanelPreview.IsSplitterFixed = True
             If bool_10 Then
@@ -183,8 +183,8 @@ Partial Friend Class frmMain
 
         PanelClient.Tag = ""
         ' Views 4 to 6 show only the tree, not the list.
-        lvListView.Visible = flags(0) And Class5.short_116 < 4
-        lvNav.Visible = flags(0) And MenuItem_71.Checked And Class5.short_116 < 4
+        lvListView.Visible = flags(0) And Class5.CurrentView < 4
+        lvNav.Visible = flags(0) And MenuItem_71.Checked And Class5.CurrentView < 4
         tvTreeView.Visible = flags(0) Or flags(1)
         If Not Class5.dbcontact_0.BindPanel Is Nothing Then
             If flags(0) Then InitContactPanel()
@@ -221,9 +221,9 @@ Partial Friend Class frmMain
             End If
         End If
         Class5.dbmail_0.BindPanel.Tag = ""
-        Select Case Class5.short_116
+        Select Case Class5.CurrentView
             Case 0 To 3
-                Select Case Class5.short_116
+                Select Case Class5.CurrentView
                     Case 1
                         lvListView.View = System.Windows.Forms.View.Details
                     Case Else
@@ -262,7 +262,7 @@ Partial Friend Class frmMain
         End Select
         CheckButtonStatus()
         UpdateTitle()
-        Select Case Class5.short_116
+        Select Case Class5.CurrentView
             Case 7
                 SetPPPSplitterDistance(PanelFilter, Class5.smethod_86("Calendar", "LeftSplitter", PanelFilter.Height / 2))
             Case 9

@@ -85,7 +85,7 @@ Partial Friend Class frmMain
         If skipLoad = False Then
             ' bool_8 is kept only while the calendar module is open. With skipLoad it is left as
             ' it was.
-            If Class5.short_116 <> 7 Then
+            If Class5.CurrentView <> 7 Then
                 bool_8 = False
             End If
         End If
@@ -188,7 +188,7 @@ Partial Friend Class frmMain
             g.DrawString(Class5.DayStr(CShort(col + 1), bool_7, g, font_0, CShort(float_1)), font_0, solidBrush_0, cellRect, centerFormat)
         Next
 
-        If bool_7 = False And (Class5.string_6 = "chs" Or Class5.string_6 = "cht") Then
+        If bool_7 = False And (Class5.LanguageCode = "chs" Or Class5.LanguageCode = "cht") Then
             If Class5.short_5 <> 0 Then showLunar = True
         End If
 
@@ -197,7 +197,7 @@ Partial Friend Class frmMain
         On Error Resume Next
         ' A value from 1 to 7 giving the month's first day within a week that starts at short_4.
         ' E.g. a month starting on Wednesday with Monday first gives 3.
-        firstWeekday = CShort(Weekday(DateSerial(yearValue, monthValue, 1), CType(Class5.short_4, FirstDayOfWeek)))
+        firstWeekday = CShort(Weekday(DateSerial(yearValue, monthValue, 1), CType(Class5.WeekStartDay, FirstDayOfWeek)))
 
         daysInMonth = Class5.common_0.DaysInMonth(dateTime_0, 0, 0)
 
@@ -250,7 +250,7 @@ Partial Friend Class frmMain
                 End If
 
                 ' Outside the calendar module the days with appointments are bold.
-                If Class5.short_116 <> 7 Then
+                If Class5.CurrentView <> 7 Then
                     font_0 = Microsoft.VisualBasic.Compatibility.VB6.FontChangeBold(font_0, Class5.calendarModule.GetDayList(firstDay.AddDays(cellNumber - 1), taskFilter) <> "")
                 End If
 
@@ -335,7 +335,7 @@ Partial Friend Class frmMain
 
                 ' With FirstWeekOfYear.Jan1, the week containing 1 January is week 1. Each row
                 ' shows the week of its first cell.
-                g.DrawString(ResourceStrings.FormatString(30247, CStr(DatePart(DateInterval.WeekOfYear, firstDay.AddDays(row * 7), CType(Class5.short_4, FirstDayOfWeek), FirstWeekOfYear.Jan1)), "", ""), font_0, solidBrush_0, cellRect, centerFormat)
+                g.DrawString(ResourceStrings.FormatString(30247, CStr(DatePart(DateInterval.WeekOfYear, firstDay.AddDays(row * 7), CType(Class5.WeekStartDay, FirstDayOfWeek), FirstWeekOfYear.Jan1)), "", ""), font_0, solidBrush_0, cellRect, centerFormat)
             Next
 
             ' Undoes the rotation so later drawing on g is not turned.
@@ -388,7 +388,7 @@ Partial Friend Class frmMain
     ''' day list (lvTime), or beside the task list (lvPlan) in the task module.
     ''' </summary>
     Private Sub method_266(ByVal itemKey As String)
-        Dim list As ListView = IIf(Class5.short_116 = 9, lvPlan, lvTime)
+        Dim list As ListView = IIf(Class5.CurrentView = 9, lvPlan, lvTime)
         Dim itemId As Integer
         Class5.ParseItemId(itemKey, itemId)
         If itemId = 0 Then Exit Sub

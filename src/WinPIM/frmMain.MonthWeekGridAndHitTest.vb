@@ -22,7 +22,7 @@ Partial Friend Class frmMain
 		Dim slot As Single
 		Dim cellRect As Rectangle
 		Dim itemKey As String
-		If Class5.short_116 = 7 Then
+		If Class5.CurrentView = 7 Then
 			Dim cellDate As Date
 			' For Date, Date.MinValue equals Nothing, so a caller passing it gets dateTime_0.
 			If dateValue = Nothing Then
@@ -186,7 +186,7 @@ Partial Friend Class frmMain
 			End If
 		Else
 			row = CShort(Int((y - int_4 - struct1_0.Minor) / float_0) + 1)
-			firstDayCol = CShort(Weekday(Class5.common_0.DateInSameMonth(dateTime_1, 1), CType(Class5.short_4, FirstDayOfWeek)))
+			firstDayCol = CShort(Weekday(Class5.common_0.DateInSameMonth(dateTime_1, 1), CType(Class5.WeekStartDay, FirstDayOfWeek)))
 			dayOffset = CShort((row - 1) * 7 + col - firstDayCol)
 			' With wholeCell, leading and trailing cells outside the month are also returned.
 			' Otherwise the header strip and those cells give Nothing.
@@ -334,17 +334,17 @@ L0:
 		textRect.Width = cellRect.Width - 2
 		textRect.Height = struct1_0.Minor
 		g.DrawString(CStr(DateAndTime.Day(dayDate)), font_0, solidBrush_0, textRect, numberFormat)
-		If Not bool_7 And (Class5.string_6 = "chs" Or Class5.string_6 = "cht") Then
+		If Not bool_7 And (Class5.LanguageCode = "chs" Or Class5.LanguageCode = "cht") Then
 			' short_5 = 0 hides the lunar date, 1 shows the short form, and any other value shows
 			' the long form.
 			If Class5.short_5 <> 0 Then
-				Class5.lunar_0.DateNow = dayDate
+				Class5.LunarCalendar.DateNow = dayDate
 				If Class5.short_5 <> 1 Then
-					Class5.lunar_0.ChineseDateType = WinPIM15.Lunar.TypesOfChineseDate.LongDate
+					Class5.LunarCalendar.ChineseDateType = WinPIM15.Lunar.TypesOfChineseDate.LongDate
 				Else
-					Class5.lunar_0.ChineseDateType = WinPIM15.Lunar.TypesOfChineseDate.ShortDate
+					Class5.LunarCalendar.ChineseDateType = WinPIM15.Lunar.TypesOfChineseDate.ShortDate
 				End If
-				g.DrawString(CStr(Class5.lunar_0.ChineseDate), font_0, solidBrush_0, textRect, lunarFormat)
+				g.DrawString(CStr(Class5.LunarCalendar.ChineseDate), font_0, solidBrush_0, textRect, lunarFormat)
 			End If
 		End If
 		If Today = dayDate AndAlso markToday Then
@@ -363,7 +363,7 @@ L0:
 				dateTime_1 = newDate
 			End If
 		ElseIf bool_8 Then
-			Dim weekStart As Date = newDate.AddDays(-Weekday(newDate, CType(IIf(bool_13, Class5.short_4, FirstDayOfWeek.Monday), FirstDayOfWeek)) + 1)
+			Dim weekStart As Date = newDate.AddDays(-Weekday(newDate, CType(IIf(bool_13, Class5.WeekStartDay, FirstDayOfWeek.Monday), FirstDayOfWeek)) + 1)
 			If weekStart < firstDay Then
 				dateTime_1 = weekStart
 			End If
@@ -389,8 +389,8 @@ L0:
 			Dim button As Short = CShort(e.Button \ 1048576)
 			bool_14 = False
 			bool_15 = False
-			' Active only when Class5.short_116 = 7, the same condition method_288 checks.
-			If button = 2 AndAlso Class5.short_116 = 7 Then
+			' Active only when Class5.CurrentView = 7, the same condition method_288 checks.
+			If button = 2 AndAlso Class5.CurrentView = 7 Then
 				itemId = method_288(Date.MinValue, itemType)
 				int_3 = itemType
 				int_2 = itemId
@@ -454,7 +454,7 @@ L0:
 		Dim weekStart As Date
 		Dim result As Boolean
 		If bool_8 Then
-			weekStart = dateTime_0.AddDays(-Weekday(dateTime_0, CType(IIf(bool_13, Class5.short_4, FirstDayOfWeek.Monday), FirstDayOfWeek)) + 1)
+			weekStart = dateTime_0.AddDays(-Weekday(dateTime_0, CType(IIf(bool_13, Class5.WeekStartDay, FirstDayOfWeek.Monday), FirstDayOfWeek)) + 1)
 			If checkDate >= weekStart Then
 				' FromOADate(6) is six days after the OLE base date, so this compares the day
 				' difference with 6. A time of day that pushes the difference past 6 fails.

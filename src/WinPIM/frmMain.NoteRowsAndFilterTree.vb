@@ -281,10 +281,10 @@ Partial Friend Class frmMain
     End Sub
 
     Private Sub PanelFilter_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles PanelFilter.Resize
-        ' Sizing is skipped while string_6 is empty or bool_6 is set.
-        If Class5.string_6 = "" Or bool_6 Then Exit Sub
+        ' Sizing is skipped while LanguageCode is empty or bool_6 is set.
+        If Class5.LanguageCode = "" Or bool_6 Then Exit Sub
 
-        Select Case Class5.short_116
+        Select Case Class5.CurrentView
             Case 7, 9
 
                 ' In views 7 and 9, the first column takes the whole width and the second is
@@ -333,18 +333,18 @@ Partial Friend Class frmMain
 
         ElseIf s = "UsersAll" Then
 
-            Class5.smethod_87(IIf(Class5.short_116 = 9, "Task", "Calendar"), "ExpandUser", expanded)
+            Class5.smethod_87(IIf(Class5.CurrentView = 9, "Task", "Calendar"), "ExpandUser", expanded)
 
         ElseIf s = "CatAll" Then
 
 
-            If Class5.short_116 = 7 Then
+            If Class5.CurrentView = 7 Then
                 r = "Calendar"
 
-            ElseIf Class5.short_116 = 9 Then
+            ElseIf Class5.CurrentView = 9 Then
                 r = "Task"
 
-            ElseIf Class5.short_116 = 13 Then
+            ElseIf Class5.CurrentView = 13 Then
                 r = "Mail"
 
             End If

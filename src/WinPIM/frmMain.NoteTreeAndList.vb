@@ -257,7 +257,7 @@ Partial Friend Class frmMain
 
     Private Sub LoadInfoFiles()
         On Error Resume Next
-        Dim infoFiles() As String = IO.Directory.GetFiles(Class5.string_2, "info_*.xml")
+        Dim infoFiles() As String = IO.Directory.GetFiles(Class5.DataFolder, "info_*.xml")
         For Each infoFile As String In infoFiles
             Dim items As String = Class5.dbnote_0.GetInfo("WinPIMInfo", "Items", infoFile)
             If items = "" Then Continue For
@@ -277,7 +277,7 @@ Partial Friend Class frmMain
     ''' others show again; the tree counts follow.
     ''' </summary>
     Private Sub method_188(ByVal action As Short, ByVal ids As String, ByVal flag As Short)
-        If Class5.short_116 <> 11 Or Not bool_3 Then Exit Sub
+        If Class5.CurrentView <> 11 Or Not bool_3 Then Exit Sub
         If tvInfo.SelectedNode Is Nothing Then Exit Sub
         Select Case action
             Case 2

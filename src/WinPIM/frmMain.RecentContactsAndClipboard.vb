@@ -14,7 +14,7 @@ Partial Friend Class frmMain
         bool_10 = False
         bool_8 = False
         ' The current view is reset so it no longer equals 7 when method_15(7) runs.
-        Class5.short_116 = -1
+        Class5.CurrentView = -1
         bool_13 = True
         method_15(7)
     End Sub
@@ -241,7 +241,7 @@ Partial Friend Class frmMain
         ' Empty space starts a new item: a task beside the calendar, an appointment beside the
         ' task list.
         If item Is Nothing Then
-            If Class5.short_116 = 7 Then
+            If Class5.CurrentView = 7 Then
                 Button_38_Activate(Nothing, Nothing)
             Else
                 Class5.dbappointment_0.NewWindow(dateTime_0, "", Date.MinValue, Date.MinValue, "", "", "", False)
@@ -315,7 +315,7 @@ Partial Friend Class frmMain
     Private Sub mContactProp_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mContactProp.Click, mNoteProp.Click
         ' The properties of the folder shown, of contacts or of notes, with its counts
         ' (UpdateGroupStatus); mail folders have none.
-        If Class5.short_116 = 11 Or Class5.short_116 <= 6 Then UpdateGroupStatus()
+        If Class5.CurrentView = 11 Or Class5.CurrentView <= 6 Then UpdateGroupStatus()
     End Sub
 
 #End Region
@@ -360,7 +360,7 @@ Partial Friend Class frmMain
     Private Sub mFolderCut_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mFolderCut.Click
         ' Only folder nodes ("C_" names) can be cut, except the roots C_0 and C_1.
         If Not Class5.treeView_0.SelectedNode.Name Like "C_*" Or Class5.treeView_0.SelectedNode.Name = "C_1" Or Class5.treeView_0.SelectedNode.Name = "C_0" Then Exit Sub
-        Select Case Class5.short_116
+        Select Case Class5.CurrentView
             Case 11
                 StoreClipboard(4, 2, True, tvInfo.SelectedNode.Tag)
                 tvInfo.Refresh()
@@ -379,7 +379,7 @@ Partial Friend Class frmMain
     Private Sub mFolderPaste_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mFolderPaste.Click, mContactPaste.Click, mNotePaste.Click
         If Not Class5.treeView_0.SelectedNode.Name Like "C_*" Then Exit Sub
         Dim source As Integer
-        Select Case Class5.short_116
+        Select Case Class5.CurrentView
             Case 11
                 If Not FolderMove_DropAllowed(4, tvInfo.SelectedNode.Tag) Then Exit Sub
                 source = 4
@@ -443,7 +443,7 @@ Partial Friend Class frmMain
     End Sub
 
     Private Sub mContactCut_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mContactCut.Click
-        If Class5.short_116 < 7 Then
+        If Class5.CurrentView < 7 Then
             StoreClipboard(1, 2, False, GetSelectedNames(lvListView))
             lvListView.Refresh()
             tvTreeView.Refresh()
@@ -451,7 +451,7 @@ Partial Friend Class frmMain
     End Sub
 
     Private Sub mContactCopy_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mContactCopy.Click
-        If Class5.short_116 < 7 Then
+        If Class5.CurrentView < 7 Then
             StoreClipboard(1, 1, False, GetSelectedNames(lvListView))
             lvListView.Refresh()
             tvTreeView.Refresh()
@@ -459,7 +459,7 @@ Partial Friend Class frmMain
     End Sub
 
     Private Sub mNoteCut_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mNoteCut.Click
-        If Class5.short_116 = 11 Then
+        If Class5.CurrentView = 11 Then
             StoreClipboard(4, 2, False, GetSelectedNames(lvInfo))
             lvInfo.Refresh()
             tvInfo.Refresh()
@@ -469,8 +469,8 @@ Partial Friend Class frmMain
     Private Sub mContactMove_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mContactMove.Click, mNoteMove.Click
         Dim folderName, title As String
         Dim folderId As Integer
-        Dim tree As TreeView = IIf(Class5.short_116 = 11, tvInfo, tvTreeView)
-        title = ResourceStrings.GetString(IIf(Class5.short_116 = 11, 30089, 30214))
+        Dim tree As TreeView = IIf(Class5.CurrentView = 11, tvInfo, tvTreeView)
+        title = ResourceStrings.GetString(IIf(Class5.CurrentView = 11, 30089, 30214))
         ' The dialog opens on the current folder. Val turns a non-numeric Tag into 0.
         folderId = Val(tree.SelectedNode.Tag)
         If Class5.common_0.BrowseFolder(title, folderName, folderId) Then
@@ -483,8 +483,8 @@ Partial Friend Class frmMain
     Private Sub mContactShortcut_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mContactShortcut.Click, mNoteShortcut.Click
         Dim folderName, title As String
         Dim folderId As Integer
-        Dim tree As TreeView = IIf(Class5.short_116 = 11, tvInfo, tvTreeView)
-        title = ResourceStrings.GetString(IIf(Class5.short_116 = 11, 30089, 30214))
+        Dim tree As TreeView = IIf(Class5.CurrentView = 11, tvInfo, tvTreeView)
+        title = ResourceStrings.GetString(IIf(Class5.CurrentView = 11, 30089, 30214))
         folderId = Val(tree.SelectedNode.Tag)
         If Class5.common_0.BrowseFolder(title, folderName, folderId) Then
             If folderId = Val(tree.SelectedNode.Tag) Then Exit Sub

@@ -23,8 +23,8 @@ Partial Friend Class frmMain
     End Sub
 
     Private Sub method_107(ByVal sender As Object, ByVal e As System.EventArgs) Handles RibMain.ClientSizeChanged
-        ' Nothing is done while bool_6 is set or Class5.string_6 is empty.
-        If bool_6 Or Class5.string_6 = "" Then Exit Sub
+        ' Nothing is done while bool_6 is set or Class5.LanguageCode is empty.
+        If bool_6 Or Class5.LanguageCode = "" Then Exit Sub
         ' method_109 sets this Tag around its tab switch, so a size change during the switch
         ' re-minimizes the ribbon instead of running the branch below.
         If RibMain.Tag = "Minimized" Then
@@ -36,9 +36,9 @@ Partial Friend Class frmMain
             If RibMain.Minimized Then
                 button_51.Image = My.Resources.RibbonDown
             Else
-                ' While expanded, the selected tab is kept in line with short_116: 7, 9, 11 and 13
+                ' While expanded, the selected tab is kept in line with CurrentView: 7, 9, 11 and 13
                 ' pick calendar, task, note and mail, and anything else picks contacts.
-                Select Case Class5.short_116
+                Select Case Class5.CurrentView
                     Case 7
                         If RibMain.SelectedTab.Name <> "TabCalendar" Then RibMain.SelectedTab = TabCalendar
                     Case 9
@@ -121,19 +121,19 @@ m2:
                 ribbonTab_0 = Nothing
             End If
             If tabPos >= 0 Then
-                ' Clicking the tab that matches the current short_116 does nothing: tab 0 matches
+                ' Clicking the tab that matches the current CurrentView does nothing: tab 0 matches
                 ' 6 or less, and tabs 1 to 4 match 7, 9, 11 and 13.
                 Select Case tabPos
                     Case 0
-                        If Class5.short_116 <= 6 Then GoTo m3
+                        If Class5.CurrentView <= 6 Then GoTo m3
                     Case 1
-                        If Class5.short_116 = 7 Then GoTo m3
+                        If Class5.CurrentView = 7 Then GoTo m3
                     Case 2
-                        If Class5.short_116 = 9 Then GoTo m3
+                        If Class5.CurrentView = 9 Then GoTo m3
                     Case 3
-                        If Class5.short_116 = 11 Then GoTo m3
+                        If Class5.CurrentView = 11 Then GoTo m3
                     Case 4
-                        If Class5.short_116 = 13 Then GoTo m4
+                        If Class5.CurrentView = 13 Then GoTo m4
                 End Select
                 ' The Tag is set only while the tab changes, so that method_107 keeps the ribbon
                 ' minimized through the resize this causes.
@@ -211,7 +211,7 @@ m5:
     End Function
 
     Private Sub method_111(ByVal sender As Object, ByVal e As System.EventArgs) Handles RibMain.SelectedTabChanged
-        If bool_6 Or Class5.string_6 = "" Then Exit Sub
+        If bool_6 Or Class5.LanguageCode = "" Then Exit Sub
         Dim tabselect As Divelements.SandRibbon.RibbonTab
         If RibMain.SelectedTab Is Nothing Then
             tabselect = ribbonTab_0
@@ -219,9 +219,9 @@ m5:
             tabselect = RibMain.SelectedTab
         End If
         If tabselect Is Nothing Then Exit Sub
-        ' This runs before method_15 for the new tab, so it sees short_116 as it was on entry.
+        ' This runs before method_15 for the new tab, so it sees CurrentView as it was on entry.
         If RibbonChunk_4.Visible Then
-            Select Case Class5.short_116
+            Select Case Class5.CurrentView
                 Case 11
                     ExitBindView()
                 Case Else
@@ -467,7 +467,7 @@ m2:
             End If
             ' The part of the Tag before the first underscore identifies the note.
             Dim strArr() As String = Split(listitem.Tag, "_")
-            Class5.dbnote_0.Show(strArr(0), False, folder, IIf(tvInfo.SelectedNode.Name = "search", Class5.string_32, ""))
+            Class5.dbnote_0.Show(strArr(0), False, folder, IIf(tvInfo.SelectedNode.Name = "search", Class5.SearchKey, ""))
         End If
     End Sub
 

@@ -10,7 +10,7 @@ Partial Class frmMain
     Private Sub Button_42_Activate(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button_42.Activate
         ' Module codes: 9 is tasks, 11 notes, 13 mail. Every other code, including calendar (7),
         ' uses the contact delete.
-        Select Case Class5.short_116
+        Select Case Class5.CurrentView
             Case 9
                 mnuTaskDel_Click(sender, e)
             Case 11
@@ -30,7 +30,7 @@ Partial Class frmMain
         Dim sSection As String
         ' This mapping must match the one in SaveSearchHistory, or history is read from a
         ' different section than it is saved to.
-        Select Case Class5.short_116
+        Select Case Class5.CurrentView
             Case 7
                 sSection = "Calendar"
             Case 9
@@ -75,7 +75,7 @@ Partial Class frmMain
         Dim aryIndexes() As String
 
         Dim sSection As String
-        Select Case Class5.short_116
+        Select Case Class5.CurrentView
             Case 7
                 sSection = "Calendar"
             Case 9
@@ -112,7 +112,7 @@ Partial Class frmMain
 
     Private Function SeekPYOver(ByVal iWithTopItem As Short) As Boolean
         Dim sID As String
-        sID = cPinYin_0.SeekPYOver(Trim(Class5.textBox_0.Text), iWithTopItem, Class5.short_116 <> 11, Class5.gclass0_0)
+        sID = cPinYin_0.SeekPYOver(Trim(Class5.textBox_0.Text), iWithTopItem, Class5.CurrentView <> 11, Class5.gclass0_0)
 
         ' When nothing matches, the function returns False.
         If sID = "" Then Exit Function
@@ -123,7 +123,7 @@ Partial Class frmMain
 
     Private Sub SeekListViewByPY()
         Dim sID As String
-        sID = cPinYin_0.SeekListviewByPY(Class5.textBox_0.Text, Class5.short_116 <> 11, Class5.gclass0_0)
+        sID = cPinYin_0.SeekListviewByPY(Class5.textBox_0.Text, Class5.CurrentView <> 11, Class5.gclass0_0)
 
         If sID = "" Then Exit Sub
         SeekListviewByPY2(sID)
@@ -133,7 +133,7 @@ Partial Class frmMain
 
     Private Sub SeekListviewByPY2(ByVal sFocusedItem As String)
 
-        Select Case Class5.short_116
+        Select Case Class5.CurrentView
             Case 11
                 With lvInfo
                     Class5.SelectListItem(lvInfo, sFocusedItem)
@@ -189,13 +189,13 @@ Partial Class frmMain
         End If
 
         If sPKValue = "" Then Exit Sub
-        Class5.string_32 = sPKValue
+        Class5.SearchKey = sPKValue
 
-        Select Case Class5.short_116
+        Select Case Class5.CurrentView
             Case Is <= 6
                 lvListView.Items.Clear()
 
-                sCondt = Class5.common_0.InAllFields(30110, Class5.string_32, "")
+                sCondt = Class5.common_0.InAllFields(30110, Class5.SearchKey, "")
 
                 If tvTreeView.Nodes.ContainsKey("search") Then
                     searchNode = tvTreeView.Nodes("search")
@@ -267,15 +267,15 @@ Partial Class frmMain
                     sIds = Class5.dbmail_0.Query("select ROWID from main where Parent in (" & sAddErrFlag & ")")
                     ' Body search returns ROWIDs separated by Chr(0). Each separator becomes "','"
                     ' to build a quoted IN list, for example "3", Chr(0), "7" giving ('3','7').
-                    sIds = Class5.dbmail_0.QueryBody("select ROWID from main where ROWID in ('" & Replace(sIds, Chr(0), "','") & "') and BodyText like '%" & Replace(Class5.string_32, "'", "''") & "%'")
+                    sIds = Class5.dbmail_0.QueryBody("select ROWID from main where ROWID in ('" & Replace(sIds, Chr(0), "','") & "') and BodyText like '%" & Replace(Class5.SearchKey, "'", "''") & "%'")
                     sCondt = sCondt & " and Parent in (" & sAddErrFlag & ")"
                 Else
-                    sIds = Class5.dbmail_0.QueryBody("select ROWID from main where BodyText like '%" & Replace(Class5.string_32, "'", "''") & "%'")
+                    sIds = Class5.dbmail_0.QueryBody("select ROWID from main where BodyText like '%" & Replace(Class5.SearchKey, "'", "''") & "%'")
 
                 End If
 
                 ' A mail matches if its body contains the text or the header condition matches.
-                Class5.mailModule.ShowData(sCondt & " and (ROWID in ('" & Replace(sIds, Chr(0), "','") & "') or (" & Class5.common_0.InAllFields(10414, Class5.string_32, "") & "))")
+                Class5.mailModule.ShowData(sCondt & " and (ROWID in ('" & Replace(sIds, Chr(0), "','") & "') or (" & Class5.common_0.InAllFields(10414, Class5.SearchKey, "") & "))")
 
                 If lvMail.Items.Count = 0 Then
                     ShowNoItem("nomail.htm")
@@ -319,9 +319,9 @@ Partial Class frmMain
                         Class5.GetCategoryIds(tmp, oldParent, sNoteParents)
                         Class5.dbnote_0 = tmp
                     End If
-                    method_127(Class5.common_0.InAllFields(30117, Class5.string_32, "") & " and Parent in (" & sNoteParents & ")", 0, True)
+                    method_127(Class5.common_0.InAllFields(30117, Class5.SearchKey, "") & " and Parent in (" & sNoteParents & ")", 0, True)
                 Else
-                    method_127(Class5.common_0.InAllFields(30117, Class5.string_32, ""), 0, True)
+                    method_127(Class5.common_0.InAllFields(30117, Class5.SearchKey, ""), 0, True)
                 End If
 
                 If lvInfo.Items.Count = 0 Then
@@ -332,7 +332,7 @@ Partial Class frmMain
                 End If
 
             Case 9
-                Dim sTaskCondt As String = Class5.common_0.InAllFields(30115, Class5.string_32, "")
+                Dim sTaskCondt As String = Class5.common_0.InAllFields(30115, Class5.SearchKey, "")
                 Class5.GetChildFolders(0, sTaskIds, False, Nothing)
                 If sTaskIds <> "" Then
                     sTaskCondt = sTaskCondt & " and Parent in (" & sTaskIds & ")"
@@ -356,14 +356,14 @@ Partial Class frmMain
                 lvTime.Visible = True
                 lvTime.BringToFront()
 
-                Class5.calendarModule.LoadAppointments(Class5.common_0.InAllFields(30114, Class5.string_32, ""))
+                Class5.calendarModule.LoadAppointments(Class5.common_0.InAllFields(30114, Class5.SearchKey, ""))
         End Select
 
         Class5.gclass0_0.BackColor = System.Drawing.ColorTranslator.FromOle(&HFFFFFF)
         Class5.gclass0_0.BackgroundImage = My.Resources.search
         ' Every module saves to history only after its search has run. The early exits above skip
         ' this.
-        SaveSearchHistory(Class5.string_32)
+        SaveSearchHistory(Class5.SearchKey)
 
         If Class5.gclass0_0 IsNot Nothing Then
             SetStatusText(ResourceStrings.FormatString(30131, Class5.gclass0_0.Items.Count, Class5.gclass0_0.GetNativeMessageResult(), ""))
@@ -481,7 +481,7 @@ Partial Class frmMain
     End Function
 
     Private Sub mNoteDel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mNoteDel.Click
-        If Class5.short_116 = 11 Then
+        If Class5.CurrentView = 11 Then
             DeleteNote(sender, e)
         Else
             ' Outside the notes module the note is taken from int_15, and it is removed from view
@@ -495,10 +495,10 @@ Partial Class frmMain
     Private Sub mNoteOpen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mNoteOpen.Click
         Dim tmp As Integer
 
-        If Class5.short_116 = 11 Then
+        If Class5.CurrentView = 11 Then
             Class5.ParseItemId(lvInfo.FocusedItem.Name, tmp)
             ' The search term is passed only while the search result node is selected.
-            Class5.dbnote_0.Show(tmp, False, "", IIf(tvInfo.SelectedNode.Name = "search", Class5.string_32, ""))
+            Class5.dbnote_0.Show(tmp, False, "", IIf(tvInfo.SelectedNode.Name = "search", Class5.SearchKey, ""))
         Else
             Class5.dbnote_0.Show(int_15, False, "", "")
         End If
@@ -531,7 +531,7 @@ Partial Class frmMain
 
     Private Sub Button_47_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button_47.CheckedChanged
 
-        Select Case Class5.short_116
+        Select Case Class5.CurrentView
             Case 11
                 ExitBindView()
                 ' In notes, the preview panel is toggled only while a "C_" folder is selected.
@@ -603,7 +603,7 @@ Partial Class frmMain
             Button_2.Checked = False
         End If
         If Button_4.Checked = False And Button_3.Checked = False And Button_2.Checked = False And Button_31.Checked = False Then Button_31.Checked = True
-        Class5.dbcontact_0.ShowInBindWindow(ID, button_53, IIf(tvTreeView.SelectedNode.Name = "search", Class5.string_32, ""))
+        Class5.dbcontact_0.ShowInBindWindow(ID, button_53, IIf(tvTreeView.SelectedNode.Name = "search", Class5.SearchKey, ""))
         RibbonChunk_4.Visible = False
     End Sub
 
@@ -621,7 +621,7 @@ Partial Class frmMain
             End If
         End If
 
-        Dim s As String = Class5.dbmail_0.ShowInBindWindow(ID, sShowBody, Class5.string_32, currTreeNode)
+        Dim s As String = Class5.dbmail_0.ShowInBindWindow(ID, sShowBody, Class5.SearchKey, currTreeNode)
 
         RibbonChunk_4.Visible = False
         ' An empty result means nothing was shown. A numeric non-zero result starts the mark-read
@@ -660,12 +660,12 @@ Partial Class frmMain
         End If
 
         ' Cut, move and shortcut only apply in the notes module.
-        mNoteCut.Visible = Class5.short_116 = 11
-        mNoteMove.Visible = Class5.short_116 = 11
-        mNoteShortcut.Visible = Class5.short_116 = 11
-        mNoteClipSep.Visible = Class5.short_116 = 11
+        mNoteCut.Visible = Class5.CurrentView = 11
+        mNoteMove.Visible = Class5.CurrentView = 11
+        mNoteShortcut.Visible = Class5.CurrentView = 11
+        mNoteClipSep.Visible = Class5.CurrentView = 11
 
-        If Class5.short_116 <> 11 Then
+        If Class5.CurrentView <> 11 Then
             itmTmp = int_15
         Else
             Class5.ParseItemId(lvInfo.FocusedItem.Name, itmTmp)

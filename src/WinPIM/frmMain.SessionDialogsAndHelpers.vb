@@ -89,11 +89,11 @@ Partial Friend Class frmMain
         Else
             dialog.lblInclude.Text = ""
         End If
-        If showColumns And Class5.short_116 <> 11 Then dialog.tsTabStrip.SelectedIndex = 2
+        If showColumns And Class5.CurrentView <> 11 Then dialog.tsTabStrip.SelectedIndex = 2
         dialog.ShowDialog(Me)
         Dim changed As Boolean = dialog.changed
         dialog.Dispose()
-        If Class5.short_116 = 11 Then
+        If Class5.CurrentView = 11 Then
             method_205(True)
         Else
             method_51()
@@ -203,7 +203,7 @@ Partial Friend Class frmMain
 
     ''' <summary>A contact deleted from the calendar or the task list leaves it: the calendar is drawn again, the task list read again.</summary>
     Private Sub ClearEditContact()
-        If Class5.short_116 = 7 Then
+        If Class5.CurrentView = 7 Then
             RedrawCalendar()
         Else
             method_203()

@@ -18,8 +18,8 @@ Partial Friend Class frmMain
         If Command() <> "" AndAlso ForwardToRunningInstance() Then Return False
 
         ' The language folder of the system language (chs, cht, enu ...), else enu.
-        Class5.string_6 = LCase(Globalization.CultureInfo.CurrentUICulture.ThreeLetterWindowsLanguageName)
-        If Not Class5.FolderExists(Class5.string_29 & "Language\" & Class5.string_6) Then Class5.string_6 = "enu"
+        Class5.LanguageCode = LCase(Globalization.CultureInfo.CurrentUICulture.ThreeLetterWindowsLanguageName)
+        If Not Class5.FolderExists(Class5.string_29 & "Language\" & Class5.LanguageCode) Then Class5.LanguageCode = "enu"
         LoadRegisteredName()
 
         Dim splash As New frmFlash
@@ -116,7 +116,7 @@ Partial Friend Class frmMain
                     e.Cancel = True
                     Exit Sub
                 Case MsgBoxResult.Yes
-                    Select Case Class5.short_116
+                    Select Case Class5.CurrentView
                         Case 11
                             SaveBindChanges(Nothing, Nothing)
                         Case Else

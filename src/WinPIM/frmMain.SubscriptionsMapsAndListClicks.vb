@@ -25,7 +25,7 @@ Partial Class frmMain
         bool_10 = False
         bool_8 = True
 
-        Class5.short_116 = -1
+        Class5.CurrentView = -1
 
         bool_13 = True
         Call method_15(7)
@@ -51,7 +51,7 @@ Partial Class frmMain
     ''' </summary>
     Private Sub method_421(ByVal sender As Object, ByVal e As DragEventArgs) Handles sbStatusBar.DragDrop
 
-        Select Case Class5.short_116
+        Select Case Class5.CurrentView
 
             ' Views below 7 show contacts. This case is tested before Case 7, so view 7 itself
             ' falls through to the later case.
@@ -352,7 +352,7 @@ Partial Class frmMain
     End Sub
     Private Sub Button_33_Activate(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button_33.Activate
 
-        Select Case Class5.short_116
+        Select Case Class5.CurrentView
             Case 11
                 method_426(sender, e)
             Case 13
@@ -610,14 +610,14 @@ Partial Class frmMain
 
     Private Sub Button_37_Activate(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button_37.Activate
 
-        If Class5.short_116 = 11 Then
+        If Class5.CurrentView = 11 Then
             method_435(sender, e)
         End If
 
     End Sub
     Private Sub method_435(ByVal sender As Object, ByVal e As System.EventArgs)
 
-        If Class5.short_116 = 11 Then
+        If Class5.CurrentView = 11 Then
 
             If lvInfo.FocusedItem Is Nothing Then Exit Sub
 

@@ -399,7 +399,7 @@ Partial Friend Class frmMain
         ' A cancelled run returns early and leaves Label_2 as it was.
         If e.Cancelled Then Exit Sub
         Label_2.Visible = False
-        If WinPIM.Class5.short_116 = 13 Then Exit Sub
+        If WinPIM.Class5.CurrentView = 13 Then Exit Sub
         method_203()
     End Sub
 
@@ -411,7 +411,7 @@ Partial Friend Class frmMain
 
     Private Sub mnuTaskContacts_DropDownOpening(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuTaskContacts.DropDownOpening
         Dim iContectUID As Integer
-        If WinPIM.Class5.short_116 = 9 Then
+        If WinPIM.Class5.CurrentView = 9 Then
             ' In view 9 the focused task is used; otherwise int_12 is used. Field 8 holds the
             ' comma-separated contact UID list.
             If lvTask.FocusedItem Is Nothing Then
@@ -547,7 +547,7 @@ Partial Friend Class frmMain
     Private Sub mNoteContacts_DropDownOpening(ByVal sender As Object, ByVal e As System.EventArgs) Handles mNoteContacts.DropDownOpening
         Dim iDBID As Integer
         ' In view 11 the UID comes from the focused item's Name; otherwise int_15 is used.
-        If WinPIM.Class5.short_116 = 11 Then
+        If WinPIM.Class5.CurrentView = 11 Then
             WinPIM.Class5.ParseItemId(lvInfo.FocusedItem.Name, iDBID)
         Else
             iDBID = int_15

@@ -14,8 +14,8 @@ Partial Class frmMain
     Dim bool_0 As Boolean
 
     Private Sub lvPlan_DragEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles lvPlan.DragEnter
-        ' When short_116 is 7, any dragged data is accepted as a copy.
-        If Class5.short_116 = 7 Then
+        ' When CurrentView is 7, any dragged data is accepted as a copy.
+        If Class5.CurrentView = 7 Then
             e.Effect = DragDropEffects.Copy
         Else
             ' This format name must match the one DoDragDrop_Calendar puts in the DataObject, or
@@ -69,9 +69,9 @@ Partial Class frmMain
                 If lvPlan.Items.Count <> 0 Then
                     Class5.ParseItemId(lvPlan.FocusedItem.Name, i)
                 End If
-                ' When short_116 is 7 the task menu is shown and the id goes to int_12. Otherwise
+                ' When CurrentView is 7 the task menu is shown and the id goes to int_12. Otherwise
                 ' the calendar menu is used with int_9.
-                If Class5.short_116 <> 7 Then
+                If Class5.CurrentView <> 7 Then
                     int_9 = i
                     CalendarItemMenu.Show(lvPlan, e.X, e.Y)
                 Else
@@ -102,12 +102,12 @@ Partial Class frmMain
         ' Weekday counts from short_4 as the first day, so Today - Weekday + 2 is the second day
         ' of the current week. With Sunday first and Today a Wednesday (weekday 4), this gives
         ' Monday, two days back.
-        method_223(Today.AddDays(-Weekday(Today, Class5.short_4) + 2), 4, False, False)
+        method_223(Today.AddDays(-Weekday(Today, Class5.WeekStartDay) + 2), 4, False, False)
     End Sub
 
     Private Sub mTagNextWeek_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mTagNextWeek.Click
         ' The same start day as above, plus 7 days.
-        method_223(Today.AddDays(-Weekday(Today, Class5.short_4) + 2 + 7), 4, False, False)
+        method_223(Today.AddDays(-Weekday(Today, Class5.WeekStartDay) + 2 + 7), 4, False, False)
     End Sub
 
     Private Sub mTagNoDate_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mTagNoDate.Click
@@ -247,7 +247,7 @@ Partial Class frmMain
     End Sub
 
     Private Sub mMailPrint_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mMailPrint.Click
-        If Class5.short_116 = 13 Then
+        If Class5.CurrentView = 13 Then
             method_352()
         Else
             method_439(13, int_13)
@@ -255,7 +255,7 @@ Partial Class frmMain
     End Sub
 
     Private Sub mNotePrint_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mNotePrint.Click
-        If Class5.short_116 = 11 Then
+        If Class5.CurrentView = 11 Then
             method_352()
         Else
             method_439(12, int_15)
@@ -433,11 +433,11 @@ Partial Class frmMain
 
         ' These defaults are set before the Select. The mail case then overrides mFolderEmpty and
         ' mFolderIMAP for the selected node.
-        mFolderProp.Visible = Class5.short_116 <> 13
-        mFolderEmpty.Visible = Class5.short_116 = 13
-        mFolderIMAP.Visible = Class5.short_116 = 13
+        mFolderProp.Visible = Class5.CurrentView <> 13
+        mFolderEmpty.Visible = Class5.CurrentView = 13
+        mFolderIMAP.Visible = Class5.CurrentView = 13
 
-        Select Case Class5.short_116
+        Select Case Class5.CurrentView
 
             Case 13
 
@@ -524,7 +524,7 @@ Partial Class frmMain
     Private Sub mFolderDelete_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mFolderDelete.Click
         Dim ids As String
 
-        Select Case Class5.short_116
+        Select Case Class5.CurrentView
             Case Is < 7
                 mContactDel_Click(sender, e)
 
@@ -608,7 +608,7 @@ Partial Class frmMain
     End Sub
 
     Private Sub mFolderRename_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mFolderRename.Click
-        Select Case Class5.short_116
+        Select Case Class5.CurrentView
             Case Is < 7
                 ' Renaming is delegated to the tree of the active view.
                 tvTreeView.StartNodeEdit()

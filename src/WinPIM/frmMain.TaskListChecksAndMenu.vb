@@ -49,12 +49,12 @@ Partial Friend Class frmMain
 					"update main set TaskDate='" & FormatDbDate(taskDate, False) & "',TaskTag=" & taskTag _
 					& " where ROWID=" & int_2, True)
 			
-			If short_116 < 7 Then
+			If CurrentView < 7 Then
 				Call method_224(73, taskTag, taskDate)
 			Else
 				Call method_203()
 			End If
-		ElseIf short_116 = 13 Then 
+		ElseIf CurrentView = 13 Then 
 			Call method_223(taskDate, tagIndex, tagOn, clearTag)
 		Else
 			Call dbmail_0.Execute( _
@@ -77,9 +77,9 @@ Partial Friend Class frmMain
 		
 		' Each view keeps the row id differently. The focused item of the matching list must exist
 		' here.
-		If short_116 = 13 Then
+		If CurrentView = 13 Then
 			rowId = lvMail.FocusedItem.Tag
-		ElseIf short_116 <= 6 Then 
+		ElseIf CurrentView <= 6 Then 
 			Call Class5.ParseItemId((lvListView.FocusedItem.Name), rowId)
 			isContact = True
 		Else
@@ -179,7 +179,7 @@ Partial Friend Class frmMain
 	Private Sub method_226()
 		Dim idList As String
 		
-		If short_116 = 7 Then
+		If CurrentView = 7 Then
 			idList = int_12
 		Else
 			idList = GetSelectedIds((lvTask))
@@ -203,7 +203,7 @@ Partial Friend Class frmMain
 			
 			' In the task list with the done-task filter off, a task just marked done leaves the
 			' list.
-			If short_116 = 9 Then
+			If CurrentView = 9 Then
 				If tvFilter.Nodes.Find("ShowDoneTasks", True)(0).ImageKey = "CHECK_0" Then
 					If Not taskModule.HasChildren(0) Then
 						Call taskModule.ChildDelete(ids(i))
@@ -255,7 +255,7 @@ Partial Friend Class frmMain
 	Private Sub method_229()
 		Dim subject, ids As String
 		
-		If short_116 = 7 Then
+		If CurrentView = 7 Then
 			Call taskModule.RecordExists(int_12, -1, "")
 		ElseIf lvTask.GetNativeMessageResult > 0 Then 
 			Dim i As Short
@@ -283,7 +283,7 @@ Partial Friend Class frmMain
 	
 	Private Sub method_230()
 		On Error Resume Next
-		If short_116 = 7 And bool_10 Then
+		If CurrentView = 7 And bool_10 Then
 			Call CalendarPreview()
 			Exit Sub
 		End If
@@ -299,7 +299,7 @@ Partial Friend Class frmMain
 			ByVal taskIds As String, _
 			ByVal flags As Short)
 		' Change events matter only in plan view (7) and the task list (9).
-		If Not (short_116 = 7) And Not (short_116 = 9) Then
+		If Not (CurrentView = 7) And Not (CurrentView = 9) Then
 			Exit Sub
 		End If
 		
@@ -326,7 +326,7 @@ Partial Friend Class frmMain
 					Call taskModule.InsertTaskItem((taskIds), parentIndex + 1 + taskModule.CountChildren(parentIndex), False)
 				End If
 				
-				If short_116 = 7 Then
+				If CurrentView = 7 Then
 					item = lvPlan.Items.Add("Task_" & taskIds, smethod_64((Class5.dbtask_0.GetField(DBTask.TaskFields.Subject)), (Class5.dbtask_0.GetField(DBTask.TaskFields.Description))), "TASK")
 					item.Tag = (taskIds)
 					
@@ -339,7 +339,7 @@ Partial Friend Class frmMain
 				taskIds = method_232((taskIds))
 				Call taskModule.OpenFocusedItem((taskIds))
 				
-				If short_116 = 7 Then
+				If CurrentView = 7 Then
 					If lvPlan.Items.ContainsKey("Task_" & taskIds) Then
 						If InStr(taskIds, ",") = 0 And Class5.dbtask_0.GetPointer <> (taskIds) Then
 							Call Class5.dbtask_0.SetPointer((taskIds))
@@ -353,7 +353,7 @@ Partial Friend Class frmMain
 				End If
 		End Select
 		
-		If short_116 = 7 Then
+		If CurrentView = 7 Then
 			If bool_10 Then
 				Call CalendarPreview()
 			ElseIf CBool(smethod_86("Calendar", "ShowTasksInCalendar", 1)) Then 
@@ -452,7 +452,7 @@ Partial Friend Class frmMain
 		Dim isTaskList As Boolean
 		Dim taskId As Integer
 		
-		isTaskList = (short_116 = 9)
+		isTaskList = (CurrentView = 9)
 		If isTaskList Then
 			' A task id counts only when the focused row is also selected. Otherwise it stays 0
 			' and the menu offers refresh and add.

@@ -111,16 +111,16 @@ Partial Friend Class frmMain
 #End Region
 
     Private Sub method_341()
-        ' With bool_13 or short_116 9 and no search text, the id from the last right-click is
+        ' With bool_13 or CurrentView 9 and no search text, the id from the last right-click is
         ' edited.
-        If (bool_13 Or Class5.short_116 = 9) And Class5.string_32 = "" Then
+        If (bool_13 Or Class5.CurrentView = 9) And Class5.SearchKey = "" Then
             Class5.calendarModule.ShowAppointment(int_9, 0, Me.dateTime_0, False)
             Exit Sub
         End If
         Dim appointmentId As Integer
-        ' This reads as bool_9 Or string_32 <> "", and in that case the focused lvTime item is
+        ' This reads as bool_9 Or SearchKey <> "", and in that case the focused lvTime item is
         ' edited.
-        If Not ((Not bool_9) And Class5.string_32 = "") Then
+        If Not ((Not bool_9) And Class5.SearchKey = "") Then
             Dim item As System.Windows.Forms.ListViewItem
             item = lvTime.FocusedItem
 
@@ -292,9 +292,9 @@ Handles lvTime.MouseDown
         Dim item As System.Windows.Forms.ListViewItem
         Dim appointmentId As Integer
 
-        ' The id comes from int_9 unless bool_9 is set and neither bool_13 nor short_116 9
+        ' The id comes from int_9 unless bool_9 is set and neither bool_13 nor CurrentView 9
         ' applies. In that case the focused lvTime item is used.
-        If bool_13 Or Class5.short_116 = 9 Then
+        If bool_13 Or Class5.CurrentView = 9 Then
             appointmentId = int_9
         ElseIf bool_9 Then
             If lvTime.Items.Count <= 0 Or lvTime.FocusedItem Is Nothing Then
@@ -467,9 +467,9 @@ Handles lvTime.MouseDown
         End If
 
         Dim showSendAgain As Boolean
-        ' Send again shows only when short_116 is 13 and the selected folder node uses the
+        ' Send again shows only when CurrentView is 13 and the selected folder node uses the
         ' MAIL_SENT image.
-        showSendAgain = (Class5.short_116 = 13)
+        showSendAgain = (Class5.CurrentView = 13)
 
         If tvMail.SelectedNode Is Nothing Then
             showSendAgain = False
@@ -485,11 +485,11 @@ Handles lvTime.MouseDown
 #Region " one menu handle (SelectedMailDate) - Open "
 
     Private Sub mMailOpen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mMailOpen.Click
-        ' When short_116 is 13, the mail id is the Tag of the focused lvMail item. Otherwise it is
+        ' When CurrentView is 13, the mail id is the Tag of the focused lvMail item. Otherwise it is
         ' int_13 from the last right-click on lvTime. A search node also passes the search text
-        ' string_32.
-        If Class5.short_116 = 13 Then
-            Class5.dbmail_0.Show(CInt(lvMail.FocusedItem.Tag), False, CType(IIf(tvMail.SelectedNode IsNot Nothing AndAlso tvMail.SelectedNode.Name = "search", Class5.string_32, ""), String))
+        ' SearchKey.
+        If Class5.CurrentView = 13 Then
+            Class5.dbmail_0.Show(CInt(lvMail.FocusedItem.Tag), False, CType(IIf(tvMail.SelectedNode IsNot Nothing AndAlso tvMail.SelectedNode.Name = "search", Class5.SearchKey, ""), String))
         Else
             Class5.dbmail_0.Show(int_13, False, "")
         End If
@@ -500,7 +500,7 @@ Handles lvTime.MouseDown
 #Region " one menu handle (SelectedMailDate) - Reply "
 
     Private Sub mMailReply_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mMailReply.Click
-        If Class5.short_116 = 13 Then
+        If Class5.CurrentView = 13 Then
             Class5.dbmail_0.Reply(CInt(lvMail.FocusedItem.Tag), False, Class5.dbmail_0.BindDocument.Url.AbsolutePath)
 
         Else
@@ -513,7 +513,7 @@ Handles lvTime.MouseDown
 #Region " one menu handle (SelectedMailDate) - ReplyAll "
 
     Private Sub mMailReplyAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mMailReplyAll.Click
-        If Class5.short_116 = 13 Then
+        If Class5.CurrentView = 13 Then
 
             Class5.dbmail_0.Reply(CInt(lvMail.FocusedItem.Tag), True, Class5.dbmail_0.BindDocument.Url.AbsolutePath)
         Else
@@ -526,7 +526,7 @@ Handles lvTime.MouseDown
 #Region " one menu handle (SelectedMailDate) - Forward "
 
     Private Sub mMailForward_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mMailForward.Click
-        If Class5.short_116 = 13 Then
+        If Class5.CurrentView = 13 Then
             Class5.dbmail_0.Forward(CInt(lvMail.FocusedItem.Tag), Class5.dbmail_0.BindDocument.Url.AbsolutePath, True)
         Else
             Class5.dbmail_0.Forward(int_13, "", True)
@@ -542,7 +542,7 @@ Handles lvTime.MouseDown
         Dim attachments As String
         folder = Class5.smethod_67()
 
-        If Class5.short_116 = 13 Then
+        If Class5.CurrentView = 13 Then
             Dim index As Integer
 
             For index = 0 To lvMail.Items.Count - 1
@@ -565,7 +565,7 @@ Handles lvTime.MouseDown
             attachments = Class5.mailModule.SaveMessage(int_13, folder, "")
 
         End If
-        ' When short_116 is not 13, only the single mail int_13 is attached.
+        ' When CurrentView is not 13, only the single mail int_13 is attached.
         Class5.dbmail_0.NewWindow("attach=" & attachments, 0, False)
     End Sub
 
@@ -699,7 +699,7 @@ Handles lvTime.MouseDown
         bool_9 = False
         bool_10 = True
         bool_8 = False
-        Class5.short_116 = -1
+        Class5.CurrentView = -1
 
         Me.method_15(7)
     End Sub

@@ -121,7 +121,7 @@ Partial Friend Class frmMain
             title = ResourceStrings.GetString(20106) & " - "
         End If
         title = title & Class5.string_4 & IIf(Class5.bool_3, "", "(" & ResourceStrings.GetString(21119) & ")")
-        Select Case Class5.short_116
+        Select Case Class5.CurrentView
             Case 7
                 title = title & " - " & ResourceStrings.GetString(30111)
             Case 9
@@ -169,7 +169,7 @@ Partial Friend Class frmMain
         bool_2 = False
         bool_3 = False
         bool_4 = False
-        Class5.short_116 = -1
+        Class5.CurrentView = -1
 
         ' The start module: GetStartupViewMode also sets StartupView and may write the Calendar
         ' settings. Contacts open in the list view mode last used.
@@ -334,9 +334,9 @@ Partial Friend Class frmMain
 
     Private Sub CopyDefaultFile(ByVal fileName As String)
         ' An existing user copy is never overwritten. A missing default file is a no-op.
-        If Class5.FileExists((Class5.string_2 & fileName)) = True Then Exit Sub
+        If Class5.FileExists((Class5.DataFolder & fileName)) = True Then Exit Sub
         If Class5.FileExists((Class5.string_29 & fileName)) = False Then Exit Sub
-        My.Computer.FileSystem.CopyFile(Class5.string_29 & fileName, Class5.string_2 & fileName)
+        My.Computer.FileSystem.CopyFile(Class5.string_29 & fileName, Class5.DataFolder & fileName)
     End Sub
 
     Private Function ForwardToRunningInstance() As Boolean
@@ -381,7 +381,7 @@ Partial Friend Class frmMain
         ' A non-empty Tag suppresses re-layout while the splitter moves.
         If PanelClient.Tag = "" Then
             ResizeMainControl()
-            If Class5.short_116 = 7 Then
+            If Class5.CurrentView = 7 Then
                 RedrawCalendar()
             End If
         End If

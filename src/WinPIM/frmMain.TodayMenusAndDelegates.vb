@@ -44,10 +44,10 @@ Partial Friend Class frmMain
     Private Sub mMailProp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mMailProp.Click
         Dim frmNewMail As New frmMailProp
         ' The preview view with the preview button checked reads the body from the bound file.
-        If Class5.short_116 = 13 And Button_47.Checked = True Then
+        If Class5.CurrentView = 13 And Button_47.Checked = True Then
             frmNewMail.mstrInfo = Class5.common_0.GetFileContent(Class5.dbmail_0.BindFile, False)
         Else
-            If Class5.short_116 <> 13 Then
+            If Class5.CurrentView <> 13 Then
                 Class5.common_0.detectTextEncoding(Class5.dbmail_0.GetBody(m_iAttIndex), frmNewMail.mstrInfo, 10000)
             Else
                 ' Needs a focused list item whose Tag holds the mail index.

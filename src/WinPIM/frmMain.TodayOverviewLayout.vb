@@ -103,7 +103,7 @@ Partial Friend Class frmMain
         bool_10 = False
         bool_9 = False
         bool_8 = True
-        Class5.short_116 = -1
+        Class5.CurrentView = -1
         ' The new week view is chosen while the WeekDefault setting is 0, which is also its
         ' default.
         bool_13 = GetSetting("Calendar", "WeekDefault", 0) = 0
@@ -114,7 +114,7 @@ Partial Friend Class frmMain
         bool_10 = False
         bool_9 = False
         bool_8 = False
-        Class5.short_116 = -1
+        Class5.CurrentView = -1
         bool_13 = False
         method_15(7)
     End Sub

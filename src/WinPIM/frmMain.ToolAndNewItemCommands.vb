@@ -83,9 +83,9 @@ Partial Friend Class frmMain
                 End If
 
 
-                ' The diary calendar layout is redone only when Class5.short_116 is 11. The tree
+                ' The diary calendar layout is redone only when Class5.CurrentView is 11. The tree
                 ' fills the panel only while the calendar is hidden.
-                If Class5.short_116 = 11 Then
+                If Class5.CurrentView = 11 Then
                     PanelCalendar.Visible = CBool(smethod_86("Memo", "ShowDiaryCalendar", CStr(0)))
                     If CBool(smethod_86("Memo", "ShowDiaryCalendar", CStr(0))) Then
                         tvInfo.Dock = DockStyle.None
@@ -118,14 +118,14 @@ Partial Friend Class frmMain
     End Sub
 
     ''' <summary>
-    ''' Maps Class5.short_4 (1 = Sunday, 2 = Monday, ...) onto the WinForms Day enum, where Monday
+    ''' Maps Class5.WeekStartDay (1 = Sunday, 2 = Monday, ...) onto the WinForms Day enum, where Monday
     ''' is 0. For example, 2 gives Monday (0) and 7 gives Saturday (5).
     ''' </summary>
     Private Sub method_351()
-        If Class5.short_4 = 1 Then
+        If Class5.WeekStartDay = 1 Then
             dpNav.FirstDayOfWeek = Day.Sunday
         Else
-            dpNav.FirstDayOfWeek = Class5.short_4 - 2
+            dpNav.FirstDayOfWeek = Class5.WeekStartDay - 2
         End If
 
         dpNav.ShowWeekNumbers = CBool(smethod_86("Calendar", "ShowWeekNumbers", CStr(1)))
@@ -147,11 +147,11 @@ Partial Friend Class frmMain
 
 
     ''' <summary>
-    ''' Sets Class5.short_118 from the current Class5.short_116: 7 gives 4, 9 gives 9, 11 gives 12
+    ''' Sets Class5.short_118 from the current Class5.CurrentView: 7 gives 4, 9 gives 9, 11 gives 12
     ''' and 13 gives 13. Any other value resets it to 0.
     ''' </summary>
     Private Sub method_353()
-        Select Case Class5.short_116
+        Select Case Class5.CurrentView
             Case 7
                 Class5.short_118 = 4
             Case 9
@@ -221,7 +221,7 @@ Partial Friend Class frmMain
     End Sub
 
     ''' <summary>
-    ''' Moves the calendar to a date. When Class5.short_116 is not 7 (and bool_10 is off), both
+    ''' Moves the calendar to a date. When Class5.CurrentView is not 7 (and bool_10 is off), both
     ''' the stored date and the selection go to the passed date.
     ''' </summary>
     Private Sub method_355(ByVal dateTime_6 As Date)
@@ -229,13 +229,13 @@ Partial Friend Class frmMain
             dpNav.SelectionStart = dateTime_6
 
         Else
-            If Class5.short_116 <> 7 Then
+            If Class5.CurrentView <> 7 Then
                 dateTime_0 = dateTime_6
                 dpNav.SelectionStart = dateTime_6
             Else
                 If method_299(dateTime_6) = False Then
                     dateTime_0 = dateTime_6
-                    Call method_238(graphics_0, True, Class5.short_116 = 7, False, False)
+                    Call method_238(graphics_0, True, Class5.CurrentView = 7, False, False)
                 Else
                     If bool_13 = False Then
                         method_262(dateTime_6, 0)
@@ -678,8 +678,8 @@ L0:
         Dim strIndex As String
         Dim num As Integer
 
-        ' When Class5.short_116 is 9, tasks dropped on the plan become appointments on dateTime_0.
-        If Class5.short_116 = 9 Then
+        ' When Class5.CurrentView is 9, tasks dropped on the plan become appointments on dateTime_0.
+        If Class5.CurrentView = 9 Then
             method_363(lvTask, dateTime_0)
         Else
             If lvTime.Focused = True Then

@@ -28,7 +28,7 @@ Partial Friend Class frmMain
     Private i As Boolean
 
     Private Sub frmMain_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated
-        Class5.bool_14 = False
+        Class5.ReportMode = False
         If frmPrint.bool_1 Then frmPrint.Focus()
     End Sub
 
@@ -169,7 +169,7 @@ Partial Friend Class frmMain
         Class5.textBox_0.Tag = Class5.textBox_0.Text
         If e.Control Then
             With e
-                Select Case Class5.short_116
+                Select Case Class5.CurrentView
                     Case Is < 7, 11
                         ' Ctrl+Up/Down does nothing when the tree is empty, the box holds only
                         ' blanks, or bool_5 is off.
@@ -193,7 +193,7 @@ Partial Friend Class frmMain
                 End Select
             End With
         ElseIf e.KeyCode = Keys.Enter Then
-            Select Case Class5.short_116
+            Select Case Class5.CurrentView
                 Case 11
                     ' Nodes named C_, S_, T_ or "search" run the normal search. Any other node
                     ' searches the memo tree.
@@ -255,7 +255,7 @@ Partial Friend Class frmMain
                     DoSearch(True, True)
             End Select
         Else
-            Select Case Class5.short_116
+            Select Case Class5.CurrentView
                 Case Is < 7, 11
                     ' The list is refreshed only when the text changed since the last refresh.
                     ' Keys that do not change the text cause no extra work.
@@ -278,7 +278,7 @@ Partial Friend Class frmMain
         ' An underlined item is the entry that calls Class5.smethod_87 for the current view. Modes
         ' other than 7, 9, 11 and 13 use "Contact".
         If comboBox_0.SelectedItem.Font.Underline Then
-            Select Case Class5.short_116
+            Select Case Class5.CurrentView
                 Case 7
                     categoryName = "Calendar"
                 Case 9

@@ -54,9 +54,9 @@ Public Class frmMoveable
         ' folders must be passed again below with False, or the bar will not reach its end.
         FileSysDialog(Class5.string_29, True, True, lngTotalFiles)
         ' Data folders are skipped in portable mode or when the user may not take the data.
-        If Not (Class5.IsPortableMode Or bolNotTransportable) Then FileSysDialog(Class5.string_2, False, True, lngTotalFiles)
-        If Not (Class5.IsPortableMode Or bolNotTransportable) Then FileSysDialog(Class5.string_2 & "attach", False, True, lngTotalFiles)
-        If Not (Class5.IsPortableMode Or bolNotTransportable) Then FileSysDialog(Class5.string_2 & "photo", False, True, lngTotalFiles)
+        If Not (Class5.IsPortableMode Or bolNotTransportable) Then FileSysDialog(Class5.DataFolder, False, True, lngTotalFiles)
+        If Not (Class5.IsPortableMode Or bolNotTransportable) Then FileSysDialog(Class5.DataFolder & "attach", False, True, lngTotalFiles)
+        If Not (Class5.IsPortableMode Or bolNotTransportable) Then FileSysDialog(Class5.DataFolder & "photo", False, True, lngTotalFiles)
 
         pb.Visible = True
         pb.Maximum = lngTotalFiles
@@ -70,9 +70,9 @@ Public Class frmMoveable
         End If
         strTargetDataFolder = strTargetDataFolder & "\"
 
-        If Not (Class5.IsPortableMode Or bolNotTransportable) Then FileSysDialog(Class5.string_2, False, False, lngCopiedFiles)
-        If Not (Class5.IsPortableMode Or bolNotTransportable) Then FileSysDialog(Class5.string_2 & "attach", False, False, lngCopiedFiles)
-        If Not (Class5.IsPortableMode Or bolNotTransportable) Then FileSysDialog(Class5.string_2 & "photo", False, False, lngCopiedFiles)
+        If Not (Class5.IsPortableMode Or bolNotTransportable) Then FileSysDialog(Class5.DataFolder, False, False, lngCopiedFiles)
+        If Not (Class5.IsPortableMode Or bolNotTransportable) Then FileSysDialog(Class5.DataFolder & "attach", False, False, lngCopiedFiles)
+        If Not (Class5.IsPortableMode Or bolNotTransportable) Then FileSysDialog(Class5.DataFolder & "photo", False, False, lngCopiedFiles)
 
         'Save INI file
         Class5.common_0.SaveSettingEx(TargetDrive & "winpim.ini", "Setting", "UseINI", CStr(1))

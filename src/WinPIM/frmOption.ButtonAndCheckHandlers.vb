@@ -137,14 +137,14 @@ Partial Friend Class frmOption
 	Private Sub cmdFolder_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdFolder.Click
 		Dim strTemp As String
 		Dim strPath As String
-		strPath = Class5.smethod_86("Setting", "BackupFolder", Class5.string_2 & "backup")
+		strPath = Class5.smethod_86("Setting", "BackupFolder", Class5.DataFolder & "backup")
 		FolderBrowserDialog_0.SelectedPath = strPath
 		If FolderBrowserDialog_0.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
 			strTemp = FolderBrowserDialog_0.SelectedPath
 			' Nothing is written if the folder did not change. Picking the default folder stores
 			' an empty value, so reads fall back to the default path.
 			If strTemp <> strPath Then
-				If strTemp <> Class5.string_2 & "backup" Then
+				If strTemp <> Class5.DataFolder & "backup" Then
 					Class5.smethod_87("Setting", "BackupFolder", strTemp)
 				Else
 					Class5.smethod_87("Setting", "BackupFolder", "")
@@ -271,9 +271,9 @@ Partial Friend Class frmOption
 
 	Private Sub showBackup()
 		Dim strBackup As String
-		strBackup = Class5.smethod_86("Setting", "BackupFolder", Class5.string_2 & "backup")
+		strBackup = Class5.smethod_86("Setting", "BackupFolder", Class5.DataFolder & "backup")
 		' The default folder is shown in short form as "\backup", with no tooltip.
-		If strBackup = Class5.string_2 & "backup" Then
+		If strBackup = Class5.DataFolder & "backup" Then
 			txtBackup.Text = "\backup"
 		Else
 			txtBackup.Text = strBackup

@@ -34,7 +34,7 @@ Partial Friend Class frmOption
         cmdFax.Height = cboFax.Height
         cmdFolder.Height = txtBackup.Height
         ' The lunar frame only applies to the chs and cht languages.
-        If (Class5.string_6 <> "chs") And (Class5.string_6 <> "cht") Then
+        If (Class5.LanguageCode <> "chs") And (Class5.LanguageCode <> "cht") Then
             fraLunar.Visible = False
         End If
         ' From here on, any statement that throws is skipped and loading carries on, so a bad or
@@ -190,7 +190,7 @@ Partial Friend Class frmOption
             .Items.Add(ResourceStrings.GetString(21665))
             .SelectedIndex = Class5.short_5
         End With
-        ' Item n of lvWeek is checked against day index n - 1 in g_Workday. short_4 is 1-based,
+        ' Item n of lvWeek is checked against day index n - 1 in g_Workday. WeekStartDay is 1-based,
         ' hence the - 1 below.
         For Loop_Renamed = 1 To 7
             cboFirstDay.Items.Add(WeekdayName(Loop_Renamed))
@@ -198,7 +198,7 @@ Partial Friend Class frmOption
             lvWeek.Items.Item(lvWeek.Items.Count - 1).Checked = Class5.smethod_40(Class5.g_Workday, Loop_Renamed - 1)
         Next
         lvWeek.Columns(0).Width = lvWeek.Width - 5
-        cboFirstDay.SelectedIndex = Class5.short_4 - 1
+        cboFirstDay.SelectedIndex = Class5.WeekStartDay - 1
         intStart = Class5.smethod_86("Calendar", "StartHour", "9")
         Call FillHours(cboStart, intStart)
         intEnd = Class5.smethod_86("Calendar", "EndHour", "17")
@@ -278,7 +278,7 @@ Partial Friend Class frmOption
         ' The stored mode picks which option button is checked, with 1 as the default.
         optRun(Class5.smethod_86("Notice", "NoticeMode", CStr(1))).Checked = True
 
-        If Class5.string_6 = "chs" Or Class5.string_6 = "cht" Then
+        If Class5.LanguageCode = "chs" Or Class5.LanguageCode = "cht" Then
             lnkSendMsg.Visible = True
         End If
 
@@ -383,7 +383,7 @@ Partial Friend Class frmOption
         chkDefaultUser.Text = ResourceStrings.FormatString(22639, Class5.string_4, "", "")
         '----Receive for User default setting checked
         If chkDefaultMail.CheckState Then
-            If LCase(Class5.smethod_1("WinPIM", "Setting", "MailFolder", "")) = LCase(Class5.string_2) Then
+            If LCase(Class5.smethod_1("WinPIM", "Setting", "MailFolder", "")) = LCase(Class5.DataFolder) Then
                 If LCase(Class5.smethod_1("WinPIM", "Setting", "MailUser", "")) = LCase(Class5.string_4) Then
                     chkDefaultUser.CheckState = System.Windows.Forms.CheckState.Checked
                 End If
@@ -453,7 +453,7 @@ Partial Friend Class frmOption
 
         ' Only these four values switch tabs (1 to 4). Any other value leaves the tab selection
         ' unchanged.
-        Select Case Class5.short_116
+        Select Case Class5.CurrentView
             Case 7
                 tsTabStrip.SelectedIndex = 1
             Case 9

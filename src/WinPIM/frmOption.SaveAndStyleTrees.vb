@@ -45,8 +45,8 @@ Partial Friend Class frmOption
         SaveSetting("Calendar", "Tips", chkCalTips.CheckState)
         ' Day 1 is the first list entry. With nothing selected, SelectedIndex is -1 and 0 is
         ' stored.
-        Class5.short_4 = cboFirstDay.SelectedIndex + 1
-        SaveSetting("Calendar", "FirstDay", Class5.short_4)
+        Class5.WeekStartDay = cboFirstDay.SelectedIndex + 1
+        SaveSetting("Calendar", "FirstDay", Class5.WeekStartDay)
         ' Bit i of g_Workday mirrors the check box of row i of lvWeek. Unchecked rows clear their
         ' bit, so previously set days are removed.
         For i = 0 To 6
@@ -218,12 +218,12 @@ Partial Friend Class frmOption
         ' CheckState values are combined with a bitwise And. Checked (1) And Indeterminate (2)
         ' gives 0, which counts as false.
         If chkDefaultUser.CheckState And chkDefaultMail.CheckState Then
-            SaveSetting("WinPIM", "Setting", "MailFolder", Class5.string_2)
+            SaveSetting("WinPIM", "Setting", "MailFolder", Class5.DataFolder)
             SaveSetting("WinPIM", "Setting", "MailUser", Class5.string_4)
         Else
             ' The shared default is cleared only when it names this mail folder and user, compared
             ' case-insensitively. A default set by another user is left alone.
-            If LCase(GetSetting("WinPIM", "Setting", "MailFolder", "")) = LCase(Class5.string_2) Then
+            If LCase(GetSetting("WinPIM", "Setting", "MailFolder", "")) = LCase(Class5.DataFolder) Then
                 If LCase(GetSetting("WinPIM", "Setting", "MailUser", "")) = LCase(Class5.string_4) Then
                     SaveSetting("WinPIM", "Setting", "MailFolder", "")
                     SaveSetting("WinPIM", "Setting", "MailUser", "")

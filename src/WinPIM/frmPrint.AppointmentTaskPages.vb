@@ -42,7 +42,7 @@ Partial Friend Class frmPrint
 		Dim lvSource As System.Windows.Forms.ListView
 		If Class5.short_118 = 9 Then
 			colCount = 3
-			If Class5.bool_14 Then
+			If Class5.ReportMode Then
 				lvSource = My.Forms.frmFinder.lvReport
 			Else
 				lvSource = My.Forms.frmMain.lvTask
@@ -53,12 +53,12 @@ Partial Friend Class frmPrint
 			fieldContact = 8
 			isTask = True
 		Else
-			If Class5.bool_14 Then
+			If Class5.ReportMode Then
 				colCount = 3
 				lvSource = My.Forms.frmFinder.lvReport
 			Else
 				colCount = 2
-				If Class5.short_116 = 7 Then
+				If Class5.CurrentView = 7 Then
 					lvSource = My.Forms.frmMain.lvTime
 				Else
 					lvSource = My.Forms.frmMain.lvPlan
@@ -89,7 +89,7 @@ Partial Friend Class frmPrint
 				int_15(2) = int_15(1) + dateWidth
 				int_15(3) = int_15(2) + dateWidth
 			End If
-		ElseIf Class5.bool_14 Then
+		ElseIf Class5.ReportMode Then
 			int_15(2) = int_6 + dateWidth
 			int_15(3) = int_15(2) + timeWidth
 		Else
@@ -137,7 +137,7 @@ Partial Friend Class frmPrint
 					If Class5.short_118 = 9 Then
 						text = Class5.smethod_66(CDate(Class5.dbtask_0.GetField(CType(1, WinPIM15.DBTask.TaskFields)))) & vbTab & Class5.smethod_66(CDate(Class5.dbtask_0.GetField(CType(2, WinPIM15.DBTask.TaskFields))))
 						item.color_0 = Class5.taskModule.GetItemColor(CShort(Class5.dbtask_0.GetField(CType(13, WinPIM15.DBTask.TaskFields))), CShort(Class5.dbtask_0.GetField(CType(9, WinPIM15.DBTask.TaskFields))), CShort(Class5.dbtask_0.GetField(CType(11, WinPIM15.DBTask.TaskFields))), CStr(Class5.dbtask_0.GetField(CType(26, WinPIM15.DBTask.TaskFields))))
-					ElseIf Class5.bool_14 Then
+					ElseIf Class5.ReportMode Then
 						text = Class5.smethod_66(CDate(Class5.dbappointment_0.GetField(CType(1, WinPIM15.DBAppointment.AppointmentFields)))) & vbTab & Class5.dbappointment_0.DisplayTime(CDate(Class5.dbappointment_0.GetField(CType(1, WinPIM15.DBAppointment.AppointmentFields))), CDate(Class5.dbappointment_0.GetField(CType(2, WinPIM15.DBAppointment.AppointmentFields))), "", False)
 					Else
 						text = Class5.dbappointment_0.DisplayTime(CDate(Class5.dbappointment_0.GetField(CType(1, WinPIM15.DBAppointment.AppointmentFields))), CDate(Class5.dbappointment_0.GetField(CType(2, WinPIM15.DBAppointment.AppointmentFields))), "", False)
@@ -189,7 +189,7 @@ Partial Friend Class frmPrint
 						text = ""
 					End If
 					indent = 0
-					If layout = 0 And Class5.short_118 = 9 And col = 3 And Not Class5.bool_14 Then
+					If layout = 0 And Class5.short_118 = 9 And col = 3 And Not Class5.ReportMode Then
 						' The outline level is read from the task list's Tag. Each level shifts
 						' the text by the width of "AAA" and narrows it by the same amount.
 						indent = CInt(My.Forms.frmMain.lvTask.Items("Task_" & CStr(w(i))).SubItems(1).Tag)
@@ -328,7 +328,7 @@ Partial Friend Class frmPrint
 		Dim headerPos As Point
 		Dim str As String
 		Dim col As Short
-		If Class5.bool_14 Then
+		If Class5.ReportMode Then
 			str = My.Forms.frmMain.method_264(Today.Date)
 		Else
 			str = My.Forms.frmMain.method_264(My.Forms.frmMain.dateTime_0)
@@ -363,7 +363,7 @@ Partial Friend Class frmPrint
 			headerPos.X = int_15(col) + IIf(showGrid, 2, 0)
 			If Class5.short_118 <> 9 Then
 				If col <> colCount Then
-					If Class5.bool_14 Then
+					If Class5.ReportMode Then
 						Select Case col
 							Case 1
 								str = ResourceStrings.GetString(20300)

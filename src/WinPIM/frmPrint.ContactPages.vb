@@ -16,7 +16,7 @@ Partial Friend Class frmPrint
 #Region "打印联系人"
     Private Sub method_5(ByRef e As System.Drawing.Printing.PrintPageEventArgs, ByRef pageNo As Int16)
         Dim list As ListView
-        If bool_14 Then
+        If ReportMode Then
             list = frmFinder.lvReport
         Else
             list = frmMain.lvListView
@@ -34,30 +34,30 @@ Partial Friend Class frmPrint
         If optList.Checked = False Then
             If optPhone.Checked = False Then
                 ReDim vardata(65)
-                ReDim Class5.int_5(65)
+                ReDim Class5.FieldOrder(65)
                 For i = 0 To 37
                     vardata(i) = i
-                    Class5.int_5(i) = i
+                    Class5.FieldOrder(i) = i
                 Next
                 ' The detail layout skips some field numbers. For example, field 39 goes to slot
                 ' 38, 43 to 40, and 55 to 46. Fields 38, 41, 42 and 49 to 54 are never shown.
                 For i = 39 To 40
                     vardata(i - 1) = i
-                    Class5.int_5(i - 1) = i - 1
+                    Class5.FieldOrder(i - 1) = i - 1
                 Next
                 For i = 43 To 48
                     vardata(i - 3) = i
-                    Class5.int_5(i - 3) = i - 3
+                    Class5.FieldOrder(i - 3) = i - 3
                 Next
                 For i = 55 To 72
                     vardata(i - 9) = i
-                    Class5.int_5(i - 9) = i - 9
+                    Class5.FieldOrder(i - 9) = i - 9
                 Next
                 vardata(65) = WinPIM15.DBContact.ContactFields.gl_datetimeSetRemindTime
-                Class5.int_5(65) = 65
+                Class5.FieldOrder(65) = 65
             Else
                 ReDim vardata(8)
-                ReDim Class5.int_5(8)
+                ReDim Class5.FieldOrder(8)
                 vardata(0) = short_23
                 vardata(1) = 28S
                 vardata(2) = 29S
@@ -68,7 +68,7 @@ Partial Friend Class frmPrint
                 vardata(7) = 5S
                 vardata(8) = 4S
                 For i = 0 To 8
-                    Class5.int_5(i) = i
+                    Class5.FieldOrder(i) = i
                 Next
 
                 arrField = "ROWID"
@@ -125,7 +125,7 @@ Partial Friend Class frmPrint
                             ' CheckState acts as a Boolean here, so both Checked and Indeterminate
                             ' print empty fields.
                             If vardata3 <> "" Or chkEmpty.CheckState Then
-                                strText = strText & dbcontact_0.FieldDefineName(vardata(Class5.int_5(j))) & ": " & vardata3 & vbCrLf
+                                strText = strText & dbcontact_0.FieldDefineName(vardata(Class5.FieldOrder(j))) & ": " & vardata3 & vbCrLf
                             End If
                         Next
                     Else
@@ -139,10 +139,10 @@ Partial Friend Class frmPrint
                                 ' The remind-time slot does not print as a field. It adds
                                 ' contactModule.GetContactDates() text between blank lines, and only when
                                 ' that text is not empty.
-                                If vardata(Class5.int_5(j - 1)) <> WinPIM15.DBContact.ContactFields.gl_datetimeSetRemindTime Then
+                                If vardata(Class5.FieldOrder(j - 1)) <> WinPIM15.DBContact.ContactFields.gl_datetimeSetRemindTime Then
                                     ' Slot 0 is never printed as a field line.
-                                    If (Class5.int_5(j - 1) <> 0) And (dbcontact_0.FieldString(vardata(Class5.int_5(j - 1)), "") <> "" Or chkEmpty.CheckState) Then
-                                        strText = strText & dbcontact_0.FieldDefineName(vardata(Class5.int_5(j - 1))) & ": " & dbcontact_0.FieldString(vardata(Class5.int_5(j - 1)), "") & vbCrLf
+                                    If (Class5.FieldOrder(j - 1) <> 0) And (dbcontact_0.FieldString(vardata(Class5.FieldOrder(j - 1)), "") <> "" Or chkEmpty.CheckState) Then
+                                        strText = strText & dbcontact_0.FieldDefineName(vardata(Class5.FieldOrder(j - 1))) & ": " & dbcontact_0.FieldString(vardata(Class5.FieldOrder(j - 1)), "") & vbCrLf
                                     End If
                                 Else
                                     vardata3 = contactModule.GetContactDates()
@@ -163,10 +163,10 @@ Partial Friend Class frmPrint
                     Call method_6(list.Items.Item(i).Text)
                     For j = 0 To list.Columns.Count - 1
                         ' Slot 0 and field 73 are never printed in list mode.
-                        If Class5.int_5(j) > 0 And vardata(Class5.int_5(j)) <> CType(73, WinPIM15.DBContact.ContactFields) Then
+                        If Class5.FieldOrder(j) > 0 And vardata(Class5.FieldOrder(j)) <> CType(73, WinPIM15.DBContact.ContactFields) Then
                             vardata3 = arrContact(j)
                             If vardata3 <> "" Or chkEmpty.CheckState Then
-                                strText = strText & dbcontact_0.FieldDefineName(vardata(Class5.int_5(j))) & ": " & vardata3 & vbCrLf
+                                strText = strText & dbcontact_0.FieldDefineName(vardata(Class5.FieldOrder(j))) & ": " & vardata3 & vbCrLf
                             End If
                         End If
                     Next

@@ -36,10 +36,10 @@ Namespace WinPIM
             ' image does not abort the page.
             On Error Resume Next
 
-            If Class5.bool_14 Then
+            If Class5.ReportMode Then
                 ppItem = My.Forms.frmFinder.lvReport
             Else
-                Select Case Class5.short_116
+                Select Case Class5.CurrentView
                     Case 9
                         ppItem = My.Forms.frmMain.lvTask
                     Case Else
@@ -307,9 +307,9 @@ L1:
                     My.Forms.frmMain.bool_8 = True
 
                     objectItem = DateAdd(DateInterval.WeekOfYear, -1, cboStart.DateValue)
-                    ' Aligns to the first day of the week, using Class5.short_4 as week start when
+                    ' Aligns to the first day of the week, using Class5.WeekStartDay as week start when
                     ' bool_13 is set and Monday otherwise.
-                    objectItem = objectItem.AddDays(-Weekday(objectItem, CInt(IIf(My.Forms.frmMain.bool_13, Class5.short_4, FirstDayOfWeek.Monday))) + 1)
+                    objectItem = objectItem.AddDays(-Weekday(objectItem, CInt(IIf(My.Forms.frmMain.bool_13, Class5.WeekStartDay, FirstDayOfWeek.Monday))) + 1)
 
                     Do
                         objectItem = DateAdd(DateInterval.WeekOfYear, 1, objectItem)
@@ -322,7 +322,7 @@ L1:
                     End If
 
                     objectItem = DateAdd(DateInterval.WeekOfYear, -1, cboStart.DateValue)
-                    objectItem = objectItem.AddDays(-Weekday(objectItem, CInt(IIf(My.Forms.frmMain.bool_13, Class5.short_4, FirstDayOfWeek.Monday))) + 1)
+                    objectItem = objectItem.AddDays(-Weekday(objectItem, CInt(IIf(My.Forms.frmMain.bool_13, Class5.WeekStartDay, FirstDayOfWeek.Monday))) + 1)
 
                     pageCount = short_2
 

@@ -346,26 +346,26 @@ lab_preview:
                 tsTabStrip.TabPages.Item(0).Text = ResourceStrings.GetString(30113)
                 lblRecentBook.Text = ResourceStrings.GetString(30113)
                 With Me.lstStyle
-                    ' And binds tighter than Or, so this reads (Not bool_14) Or (bool_14 And
-                    ' short_118 = 8). Without bool_14 all four styles are added; with it only the
+                    ' And binds tighter than Or, so this reads (Not ReportMode) Or (ReportMode And
+                    ' short_118 = 8). Without ReportMode all four styles are added; with it only the
                     ' entries matching the current layout are added.
-                    If Not bool_14 Or bool_14 And short_118 = 8 Then
+                    If Not ReportMode Or ReportMode And short_118 = 8 Then
                         .Items.Add(ResourceStrings.GetString(30114))
                     End If
-                    If Not bool_14 Or bool_14 And (short_118 = 9 Or short_118 = 11) Then
+                    If Not ReportMode Or ReportMode And (short_118 = 9 Or short_118 = 11) Then
                         .Items.Add(ResourceStrings.GetString(30115))
                     End If
-                    If Not bool_14 Or bool_14 And short_118 = 10 Then
+                    If Not ReportMode Or ReportMode And short_118 = 10 Then
                         .Items.Add(ResourceStrings.GetString(20844))
                     End If
-                    If Not bool_14 Or bool_14 And (short_118 = 9 Or short_118 = 11) Then
+                    If Not ReportMode Or ReportMode And (short_118 = 9 Or short_118 = 11) Then
                         .Items.Add(ResourceStrings.GetString(20858))
                     End If
-                    If bool_14 Then
+                    If ReportMode Then
                         .SelectedIndex = 0
                     Else
                         ' Layout 11 maps to index 3, which is the same as short_118 - 8. With
-                        ' bool_14 there are only one or two entries, so index 0 is used, and
+                        ' ReportMode there are only one or two entries, so index 0 is used, and
                         ' method_32 then turns a non-8 layout into 9 or 11.
                         If short_118 = 11 Then
                             .SelectedIndex = 3
@@ -420,7 +420,7 @@ lab_preview:
 
             Case Else
                 tsTabStrip.TabPages.Item(0).Text = ResourceStrings.GetString(30110)
-                If bool_14 Then
+                If ReportMode Then
                     lblRecentBook.Text = ""
                 Else
                     lblRecentBook.Text = ResourceStrings.GetString(20826) & " " & Class5.smethod_100(frmMain.tvTreeView.SelectedNode.Text)
@@ -484,8 +484,8 @@ lab_preview:
         If WinPIM.Class5.bool_0 Then
             moduleFile = common_0.GetFileFromServer("PrintMod2.xml", 2, "")
         Else
-            If WinPIM.Class5.FileExists(string_2 & "PrintMod2.xml") Then
-                moduleFile = string_2 & "PrintMod2.xml"
+            If WinPIM.Class5.FileExists(DataFolder & "PrintMod2.xml") Then
+                moduleFile = DataFolder & "PrintMod2.xml"
             End If
 
         End If
@@ -582,17 +582,17 @@ lab_preview:
                     End Select
 
                 Case 8, 9, 10, 11
-                    If bool_14 Then
+                    If ReportMode Then
                         If short_118 <> 8 Then
                             short_118 = IIf(lstStyle.SelectedIndex <> 0, 11S, 9S)
                         End If
                     Else
-                        ' Without bool_14 the style index maps straight to layouts 8 to 11.
+                        ' Without ReportMode the style index maps straight to layouts 8 to 11.
                         short_118 = lstStyle.SelectedIndex + 8
                     End If
 
                 Case Is < 4
-                    If bool_14 Then
+                    If ReportMode Then
                         short_118 = lstStyle.SelectedIndex
                     Else
                         short_118 = lstStyle.SelectedIndex
@@ -639,9 +639,9 @@ lab_preview:
     Private Sub lstStyle_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles lstStyle.SelectedIndexChanged
 
         method_32()
-        ' Empty and index options are shown only for layout 6 when short_116 is 7 and bool_14 is
+        ' Empty and index options are shown only for layout 6 when CurrentView is 7 and ReportMode is
         ' off.
-        If short_116 = 7 And Not bool_14 Then
+        If CurrentView = 7 And Not ReportMode Then
             chkEmpty.Visible = (short_118 = 6)
             chkIndex.Visible = (short_118 = 6)
         End If

@@ -103,14 +103,14 @@ Partial Friend Class frmPrint
         Dim lv As ListView
         Dim i, iId As Integer
         If pageNo = 1 Then
-            If Class5.bool_14 Then lv = frmFinder.lvReport Else lv = frmMain.lvTask
+            If Class5.ReportMode Then lv = frmFinder.lvReport Else lv = frmMain.lvTask
             ReDim struct5_0(0)
             dateTime_0 = Date.MaxValue
             dateTime_1 = Nothing
             For i = 0 To lv.Items.Count - 1
                 ' Sub-tasks shown in the list come with their task, through method_10.
                 If (optSelection.Checked And Not lv.Items(i).Selected) Or Not lv.Items(i).Name Like "Task_*" Then Continue For
-                If Not Class5.bool_14 And Val(lv.Items(i).SubItems(1).Tag) <> 0 Then Continue For
+                If Not Class5.ReportMode And Val(lv.Items(i).SubItems(1).Tag) <> 0 Then Continue For
                 Class5.ParseItemId(lv.Items(i).Name, iId)
                 Class5.dbtask_0.SetPointer(iId)
                 ReDim Preserve struct5_0(UBound(struct5_0) + 1)

@@ -112,11 +112,11 @@ Partial Class frmPrint
 
 
     ''' <summary>
-    ''' bool_14 takes precedence over short_118. A set flag always picks the search window's report
+    ''' ReportMode takes precedence over short_118. A set flag always picks the search window's report
     ''' list.
     ''' </summary>
     Private Function method_2() As SortableListView
-        If bool_14 Then
+        If ReportMode Then
             Return frmFinder.lvReport
         ElseIf short_118 = 12 Then
             Return frmMain.lvInfo

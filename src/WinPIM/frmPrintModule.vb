@@ -69,7 +69,7 @@ Friend Class frmPrintModule
 
     Private Sub frmPrintModule_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Class5.common_0.ResourceLoadFormStrings(Me)
-        Dim moduleFile As String = Class5.string_2 & "PrintMod2.xml"
+        Dim moduleFile As String = Class5.DataFolder & "PrintMod2.xml"
         If Not Class5.FileExists(moduleFile) Then moduleFile = Class5.string_29 & "PrintMod2.xml"
         xmlDoc.XmlResolver = Nothing
         Try
@@ -124,7 +124,7 @@ Friend Class frmPrintModule
         For Each node As XmlNode In items
             xmlFormat.AppendChild(node)
         Next
-        xmlDoc.Save(Class5.string_2 & "PrintMod2.xml")
+        xmlDoc.Save(Class5.DataFolder & "PrintMod2.xml")
         Me.DialogResult = System.Windows.Forms.DialogResult.OK
     End Sub
 End Class

@@ -74,7 +74,7 @@ Friend Class frmProp
             Exit Sub
         End If
         ' Module 11 means a note. Load uses the same test, so both sides must branch alike.
-        If Class5.short_116 <> 11 Then
+        If Class5.CurrentView <> 11 Then
             With Class5.dbcontact_0
                 .SetPointer(CStr(Mark))
                 .SetField(DBContact.ContactFields.contacts_Comments, txtBZ.Text)
@@ -216,7 +216,7 @@ Friend Class frmProp
             .Items.Add(ResourceStrings.GetString(10927))
         End With
 
-        If Class5.short_116 <> 11 Then
+        If Class5.CurrentView <> 11 Then
             Dim i As Short
             Dim j As Short
 

@@ -54,7 +54,7 @@ Friend Class frmRegist
     End Sub
     Private Sub frmRegist_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
         WinPIM15.Common.ResourceLoadFormStrings(Me)
-        If WinPIM.Class5.string_6 = "chs" Then
+        If WinPIM.Class5.LanguageCode = "chs" Then
             lblOrder.Visible = True
         End If
     End Sub

@@ -388,7 +388,7 @@ Partial Friend Class frmSendReceive
 			For Each oNode As TreeNode In cNodes
 				Class5.mailModule.RefreshFolderNode(oNode)
 			Next
-			If Class5.short_116 = 13 AndAlso Not .SelectedNode Is Nothing Then
+			If Class5.CurrentView = 13 AndAlso Not .SelectedNode Is Nothing Then
 				Dim oSelected As TreeNode = .SelectedNode
 				.SelectedNode = Nothing
 				.SelectedNode = oSelected

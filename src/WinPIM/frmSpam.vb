@@ -166,8 +166,8 @@ Friend Class frmSpam
 
         ' The database is closed before its file is deleted and rebuilt with an index on Token.
         BayesDB.CloseDB()
-        Class5.smethod_126(Class5.string_2 & "Bayes.dat")
-        BayesDB.CreateDB(Class5.string_2 & "Bayes.dat", SQL)
+        Class5.smethod_126(Class5.DataFolder & "Bayes.dat")
+        BayesDB.CreateDB(Class5.DataFolder & "Bayes.dat", SQL)
         BayesDB.Execute("create index IF NOT EXISTS idxT1 on Main(Token)", (False))
 
         BayesDB.CreateUser("Bayes", 1287, "", False, "")

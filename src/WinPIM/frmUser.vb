@@ -216,7 +216,7 @@ Partial Friend Class frmUser
                         End If
                         ' This blanks the UserPWD profile entry keyed by the data path plus the
                         ' new name.
-                        Class5.smethod_2("WinPIM", "UserPWD", Class5.string_2 & txtName.Text, "")
+                        Class5.smethod_2("WinPIM", "UserPWD", Class5.DataFolder & txtName.Text, "")
 					End If
                     ' The comparison ignores case, so a case-only rename leaves the list text and
                     ' the session name untouched.
@@ -226,7 +226,7 @@ Partial Friend Class frmUser
                             If Class5.IsMainRunning(0) <> 0 Then
                                 ' The main window receives the data path and the new user name as
                                 ' one tab-separated string.
-                                My.Forms.frmMain.txtMsg.Text = Class5.string_2 & Chr(9) & Class5.string_4
+                                My.Forms.frmMain.txtMsg.Text = Class5.DataFolder & Chr(9) & Class5.string_4
                             End If
                         End If
                         Me.lvUser.FocusedItem.Text = txtName.Text
@@ -338,7 +338,7 @@ Partial Friend Class frmUser
             If tvGroup.SelectedNode.Name = "All" Then
                 Class5.user_0.DeleteUser(lvUser.FocusedItem.Text)
                 ' Remove any user settings for this user
-                SettingPath = Class5.string_2 & "setting10_" & lvUser.FocusedItem.Text & ".INI"
+                SettingPath = Class5.DataFolder & "setting10_" & lvUser.FocusedItem.Text & ".INI"
                 If Class5.FileExists(SettingPath) Then
                     Class5.smethod_126(SettingPath)
                 End If

@@ -150,7 +150,7 @@ Partial Friend Class frmWizard
         method_20(sb, "  </tr>")
 
         ' Day d of the month goes to slot d - 1 + iStart, where iStart (1 to 7) is the weekday of
-        ' the 1st counted from Class5.short_4. The cell at row i, column k reads slot i * 7 + k.
+        ' the 1st counted from Class5.WeekStartDay. The cell at row i, column k reads slot i * 7 + k.
         ' So if the 1st is the third weekday, it lands in row 0, column 3. The largest slot used
         ' is 30 + 7 = 37, which fits this array.
         Dim astr(37) As Short
@@ -158,7 +158,7 @@ Partial Friend Class frmWizard
         Dim iDays As Short = Class5.common_0.DaysInMonth(dtMonth, 0, 0)
         Dim astrContent(iDays) As String
         Dim dtFirstDay As Date = Class5.common_0.DateInSameMonth(dtMonth, 1)
-        Dim iStart As Short = Weekday(dtFirstDay, Class5.short_4)
+        Dim iStart As Short = Weekday(dtFirstDay, Class5.WeekStartDay)
         Dim strData As String
         Class5.calendarModule.CreateDirIfNotExist(strPath)
         For i = 0 To iDays - 1

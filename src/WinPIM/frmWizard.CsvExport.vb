@@ -21,7 +21,7 @@ Partial Friend Class frmWizard
         Dim bAppointment As Boolean
         Dim bTask As Boolean
 
-        If Class5.bool_14 = False Then
+        If Class5.ReportMode = False Then
             ' Element 9 reads from the task list; every other element reads from the main list.
             If int_0 = 9 Then
                 m = frmMain.lvTask
@@ -37,7 +37,7 @@ Partial Friend Class frmWizard
 
         If bool_0 = True Then
 
-            If Class5.bool_14 = True Then
+            If Class5.ReportMode = True Then
                 ' The finder's tab decides the export: the second tab gives appointments, the
                 ' third gives tasks, and any other tab exports nothing.
                 Select Case frmFinder.TabStrip.SelectedIndex + 1

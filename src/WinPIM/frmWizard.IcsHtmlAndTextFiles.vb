@@ -20,7 +20,7 @@ Partial Friend Class frmWizard
         Dim str_result As String
         Dim int_aa As Int32
 
-        If bool_14 = False Then
+        If ReportMode = False Then
 
             Dim starttime, endtime As Date
             If int_0 = 9 Or (int_0 = 7 And frmMain.bool_9) Then
@@ -37,7 +37,7 @@ Partial Friend Class frmWizard
                         endtime = common_0.DateInSameMonth(dbappointment_0.DrawMonth, -1)
                     End If
                 Else
-                    starttime = frmMain.dateTime_0.AddDays(-Weekday(frmMain.dateTime_0, IIf(frmMain.bool_13, short_4, FirstDayOfWeek.Monday)) + 1)
+                    starttime = frmMain.dateTime_0.AddDays(-Weekday(frmMain.dateTime_0, IIf(frmMain.bool_13, WeekStartDay, FirstDayOfWeek.Monday)) + 1)
                     endtime = starttime.AddDays(6)
 
                 End If
@@ -151,7 +151,7 @@ skip:
         Dim i_col, aa As Integer
         Dim clist As New System.Text.StringBuilder()
         Dim obj_list As System.Windows.Forms.ListView
-        If bool_14 = False Then
+        If ReportMode = False Then
             obj_list = frmMain.lvListView
         Else
             obj_list = frmFinder.lvReport
@@ -201,7 +201,7 @@ skip:
                     For i_col = 0 To obj_list.Columns.Count - 1
                         j_field = i_field(i_col)
                         Dim j_html As String = System.Net.WebUtility.HtmlEncode(j_field)
-                        Select Case int_arrange(int_5(i_col))
+                        Select Case int_arrange(FieldOrder(i_col))
                             Case 7, 8
                                 If Len(j_field) <= 0 Then
                                     Call method_20(clist, "")
@@ -250,7 +250,7 @@ skip:
 
 
         Dim obj_list As System.Windows.Forms.ListView
-        If bool_14 = False Then
+        If ReportMode = False Then
             obj_list = frmMain.lvListView
         Else
             obj_list = frmFinder.lvReport

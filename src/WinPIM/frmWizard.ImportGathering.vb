@@ -227,7 +227,7 @@ Partial Friend Class frmWizard
     ''' backup back into the data folder. The wizard then closes.
     ''' </summary>
     Private Sub PasswordSelect(ByVal bBackup As Boolean, ByVal strUsers As String)
-        Dim strData As String = Class5.AddNetSlash(Class5.string_2)
+        Dim strData As String = Class5.AddNetSlash(Class5.DataFolder)
         Dim strBackup As String = Class5.AddNetSlash(txtFolder.Text)
         If bBackup And Class5.bool_0 Then
             ' A data folder on a server: its settings are fetched from the server.

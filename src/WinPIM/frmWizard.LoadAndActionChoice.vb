@@ -23,7 +23,7 @@ Partial Friend Class frmWizard
 		Dim X As Integer
 		Dim i As Integer
 
-		If Class5.bool_14 Then
+		If Class5.ReportMode Then
 			lv = frmFinder.lvReport
 		Else
 			lv = frmMain.lvListView
@@ -219,8 +219,8 @@ Partial Friend Class frmWizard
 			cmdNext.Text = ResourceStrings.GetString(20000)
 			cmdNext.Enabled = True
 		Else
-			If Class5.bool_14 = False Then
-				int_0 = short_116
+			If Class5.ReportMode = False Then
+				int_0 = CurrentView
 			Else
 				Select Case frmFinder.TabStrip.SelectedIndex
 					Case 0
@@ -248,7 +248,7 @@ Partial Friend Class frmWizard
 							.Items.Add(ResourceStrings.FormatString(30145, ResourceStrings.GetString(21361), "", ""))
 							SetItemData(lstAction, .Items.Count - 1, 3)
 						End If
-						If Not Class5.bool_14 Then
+						If Not Class5.ReportMode Then
 							.Items.Add(ResourceStrings.FormatString(30150, ResourceStrings.GetString(21359), "", ""))
 							SetItemData(lstAction, .Items.Count - 1, -2)
 							.Items.Add(ResourceStrings.FormatString(30150, ResourceStrings.GetString(21360), "", ""))
@@ -263,12 +263,12 @@ Partial Friend Class frmWizard
 							SetItemData(lstAction, .Items.Count - 1, 6)
 							.Items.Add(ResourceStrings.FormatString(30145, ResourceStrings.GetString(21361), "", ""))
 							SetItemData(lstAction, .Items.Count - 1, 3)
-							If Class5.bool_14 Then
+							If Class5.ReportMode Then
 								.Items.Add(ResourceStrings.FormatString(30145, ResourceStrings.GetString(21359), "", ""))
 								SetItemData(lstAction, .Items.Count - 1, 2)
 							End If
 						End If
-						If Not Class5.bool_14 Then
+						If Not Class5.ReportMode Then
 
 							.Items.Add(ResourceStrings.FormatString(30150, ResourceStrings.GetString(21359), "", ""))
 							SetItemData(lstAction, .Items.Count - 1, -2)
@@ -283,7 +283,7 @@ Partial Friend Class frmWizard
 							.Items.Add(ResourceStrings.FormatString(30145, ResourceStrings.GetString(21359), "", ""))
 							SetItemData(lstAction, .Items.Count - 1, 2)
 						End If
-						If Not Class5.bool_14 Then
+						If Not Class5.ReportMode Then
 							.Items.Add(ResourceStrings.FormatString(30150, ResourceStrings.GetString(21359), "", ""))
 							SetItemData(lstAction, .Items.Count - 1, -2)
 						End If
@@ -294,7 +294,7 @@ Partial Friend Class frmWizard
 
 							SetItemData(lstAction, .Items.Count - 1, 4)
 						End If
-						If Not Class5.bool_14 Then
+						If Not Class5.ReportMode Then
 							.Items.Add(ResourceStrings.FormatString(30150, ResourceStrings.GetString(21364), "", ""))
 							SetItemData(lstAction, .Items.Count - 1, -4)
 							.Items.Add(ResourceStrings.FormatString(30150, ResourceStrings.GetString(21359), "", ""))
@@ -308,7 +308,7 @@ Partial Friend Class frmWizard
 							.Items.Add(ResourceStrings.FormatString(30145, ResourceStrings.GetString(21366), "", ""))
 							SetItemData(lstAction, .Items.Count - 1, 10)
 						End If
-						If Not Class5.bool_14 Then
+						If Not Class5.ReportMode Then
 							.Items.Add(ResourceStrings.FormatString(30150, ResourceStrings.GetString(21365), "", ""))
 							SetItemData(lstAction, .Items.Count - 1, -9)
 							.Items.Add(ResourceStrings.FormatString(30150, ResourceStrings.GetString(21366), "", ""))
@@ -353,7 +353,7 @@ Partial Friend Class frmWizard
 		If short_1 = 9 Or short_1 = 10 Then FillAccount()
 
 		' Multi stays False when the wizard is started from the finder.
-		If Class5.bool_14 = False Then Multi = int_0 >= 7 And Not short_116 = 11
+		If Class5.ReportMode = False Then Multi = int_0 >= 7 And Not CurrentView = 11
 		chkOne.Visible = False
 		Select Case short_2
 			Case 5
@@ -400,7 +400,7 @@ Partial Friend Class frmWizard
 				Case 5
 					cmdView.Visible = False
 					lblView.Visible = False
-					If Not Class5.bool_14 Then cmdNext.Text = ResourceStrings.GetString(21329)
+					If Not Class5.ReportMode Then cmdNext.Text = ResourceStrings.GetString(21329)
 				Case 6
 					cmdView.Visible = False
 					lblView.Visible = False
@@ -434,7 +434,7 @@ Partial Friend Class frmWizard
 					.Visible = True
 				End With
 			Else
-				If short_116 = 11 Then
+				If CurrentView = 11 Then
 					cboYS.Items.Add(New Microsoft.VisualBasic.Compatibility.VB6.ListBoxItem(ResourceStrings.GetString(21342), CShort(2)))
 					cboYS.Items.Add(New Microsoft.VisualBasic.Compatibility.VB6.ListBoxItem(ResourceStrings.GetString(33028), CShort(21)))
 				Else
@@ -509,7 +509,7 @@ Partial Friend Class frmWizard
 			' path, and the handler below then disables Next.
 			If short_1 > 0 Then
 				cmdNext.Enabled = (FileLen(string_0) > 0)
-			ElseIf Class5.bool_14 = False Then
+			ElseIf Class5.ReportMode = False Then
 				If short_2 <> 1 And int_0 <> 13 Then
 					cmdNext.Enabled = (Len(string_0) > 0)
 				Else
@@ -532,7 +532,7 @@ Error1:
 	Private Sub txtFolder_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtFolder.TextChanged
 		Dim folderPath As String = txtFolder.Text
 		smethod_4(folderPath)
-		cmdNext.Enabled = (folderPath <> Class5.string_2)
+		cmdNext.Enabled = (folderPath <> Class5.DataFolder)
 	End Sub
 End Class
 End Namespace

@@ -395,7 +395,7 @@ cmdBrowse_ClickError:
                 Else
                     ShowfraPage(5)
                     pbProgressBar.Value = 1
-                    If bool_14 Then
+                    If ReportMode Then
                         TotalCount = frmFinder.lvReport.Items.Count
                     Else
                         ' TotalCount stays 0 here when int_0 > 1, which gives a maximum of 1.
@@ -427,8 +427,8 @@ cmdBrowse_ClickError:
                             End If
                         Case 4
                             ' In finder mode the book export is skipped while tab 1 is selected.
-                            If Not bool_14 Then ExportBook()
-                            If bool_14 Then
+                            If Not ReportMode Then ExportBook()
+                            If ReportMode Then
                                 If frmFinder.TabStrip.SelectedIndex <> 1 Then ExportBook()
                             End If
                         Case 5, 6
@@ -519,7 +519,7 @@ cmdBrowse_ClickError:
                         ' taken from the selected tree node, which must exist when not in finder
                         ' mode.
                         If short_2 <> 2 Then
-                            If Not bool_14 Then
+                            If Not ReportMode Then
                                 nodes = frmMain.tvTreeView.SelectedNode
                                 txtTitle.Text = nodes.Text
                                 txtBookName.Text = nodes.Text
@@ -557,7 +557,7 @@ cmdBrowse_ClickError:
 
     Private Sub ExportContact()
         Dim DataView As System.Windows.Forms.ListView
-        If bool_14 Then
+        If ReportMode Then
             DataView = frmFinder.lvReport
         Else
             DataView = frmMain.lvMail
@@ -592,7 +592,7 @@ cmdBrowse_ClickError:
     End Sub
     Private Sub ExportBook()
         Dim DataView As System.Windows.Forms.ListView
-        If bool_14 Then
+        If ReportMode Then
             DataView = frmFinder.lvReport
         Else
             DataView = frmMain.lvInfo
