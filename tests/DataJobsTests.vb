@@ -260,7 +260,7 @@ Public Class DataJobsTests
     ' The print dialog as the File menu's print opens it for the module shown (method_352 without
     ' its ShowDialog), printing through a controller that draws the pages into bitmaps; the pages.
     Private Shared Function Print(ByVal main As frmMain, ByVal style As Integer, Optional ByVal copies As Integer = 1, Optional ByRef dialog As frmPrint = Nothing) As Drawing.Printing.PreviewPageInfo()
-        ProgramSession.Invoke(main, "method_353")
+        ProgramSession.Invoke(main, "MapViewState")
         dialog = My.Forms.frmPrint
         dialog.Show()
         ' With no printer the dialog would stop at a message: the CUPS queue of .ci/print-server.

@@ -51,11 +51,11 @@ Partial Friend Class frmMain
                         Next
                     End If
                     shown = IsAppointmentShown(ids)
-                    If shown Or method_335(ids) Then Class5.calendarModule.GetDaysInfo(Date.MinValue)
+                    If shown Or ContainsEntryInMonth(ids) Then Class5.calendarModule.GetDaysInfo(Date.MinValue)
                     If shown Then RedrawCalendar()
                 ElseIf Class5.CurrentView = 9 Then
                     shown = IsAppointmentShown(ids)
-                    If shown Or method_335(ids) Then Class5.calendarModule.GetDaysInfo(dpNav.SelectionStart)
+                    If shown Or ContainsEntryInMonth(ids) Then Class5.calendarModule.GetDaysInfo(dpNav.SelectionStart)
                     If shown Then method_183(dpNav.SelectionStart)
                 End If
 
@@ -118,7 +118,7 @@ Partial Friend Class frmMain
         If bool_10 Then
             CalendarPreview()
         ElseIf Not bool_13 Then
-            method_238(graphics_0, True, Class5.CurrentView = 7, method_299(dateTime_0), True)
+            method_238(graphics_0, True, Class5.CurrentView = 7, IsDateVisible(dateTime_0), True)
         Else
             method_239(graphics_0, True, dateTime_0)
         End If

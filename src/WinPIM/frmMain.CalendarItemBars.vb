@@ -497,7 +497,7 @@ Partial Class frmMain
     ''' <summary>
     ''' Non-numeric keys give False.
     ''' </summary>
-    Private Function method_261(ByVal itemKey As String) As Boolean
+    Private Function IsSelectableItem(ByVal itemKey As String) As Boolean
 
         If IsNumeric(itemKey) Then
             Return Class5.calendarModule.IsMultiDayAppointment() And Not (bool_8)
@@ -505,13 +505,13 @@ Partial Class frmMain
 
     End Function
 
-    Private Sub method_263(ByVal day As Date)
+    Private Sub SetCalendarSelection(ByVal day As Date)
 
         dpNav.SelectionStart = day
 
     End Sub
 
-    Public Function method_264(ByRef dateTime_6 As Date) As String
+    Public Function BuildDayTooltip(ByRef dateTime_6 As Date) As String
         Dim caption As String = Class5.smethod_108(dateTime_6, False)
 
         ' The lunar date is added only for chs or cht with short_5 non-zero.
@@ -533,7 +533,7 @@ Partial Class frmMain
         Return caption
     End Function
 
-    Private Sub method_265()
+    Private Sub RefreshViews()
         ' Any error in the refresh is skipped, and execution continues with the next statement.
         On Error Resume Next
 

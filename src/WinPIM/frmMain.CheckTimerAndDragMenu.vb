@@ -242,7 +242,7 @@ Partial Friend Class frmMain
         End If
     End Sub
     Private Sub Popup_12_BeforePopup(ByVal sender As Object, ByVal e As Divelements.SandRibbon.BeforePopupEventArgs) Handles Popup_12.BeforePopup
-        method_389(sender)
+        RebuildRibbonPopup(sender)
         Class5.smethod_80(Popup_12)
     End Sub
 
@@ -276,11 +276,11 @@ Partial Friend Class frmMain
         method_26(CShort(int_account), "")
     End Sub
     Private Sub bMonthNext_Click(ByVal sender As Object, ByVal e As EventArgs) Handles bMonthNext.Click
-        ' method_379 negates its argument, so -1 moves forward: +1 day, +7 days or +1 month,
+        ' GoPrev negates its argument, so -1 moves forward: +1 day, +7 days or +1 month,
         ' depending on the view.
-        method_379(-1)
+        GoPrev(-1)
     End Sub
-    Private Sub method_379(ByVal int_25 As Integer)
+    Private Sub GoPrev(ByVal int_25 As Integer)
         If bool_9 Then '2007.02.07
             dateTime_0 = dateTime_0.AddDays(-1 * int_25) '2007.02.07
             If Not bool_13 Then
@@ -297,7 +297,7 @@ Partial Friend Class frmMain
         End If
     End Sub
     Private Sub bMonthPre_Click(ByVal sender As Object, ByVal e As EventArgs) Handles bMonthPre.Click
-        method_379(1)   '2007.11.25
+        GoPrev(1)   '2007.11.25
     End Sub
     Private Sub Button_25_Activate(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button_25.Activate
         If Class5.IsReadOnlyMode() Then Exit Sub
@@ -310,9 +310,9 @@ Partial Friend Class frmMain
         Class5.smethod_87("Setting", "ColorScheme", RibbonManager_0.Renderer.ColorScheme)
         ' Brushes and pens keep the colour they were created with, so they must be rebuilt after
         ' every scheme change.
-        method_380()
+        ChangeColorScheme()
     End Sub
-    Private Sub method_380()
+    Private Sub ChangeColorScheme()
         If Not solidBrush_0 Is Nothing Then solidBrush_0.Dispose()
         If Not solidBrush_1 Is Nothing Then solidBrush_1.Dispose()
         If Not solidBrush_2 Is Nothing Then solidBrush_2.Dispose()

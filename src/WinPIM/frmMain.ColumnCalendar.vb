@@ -56,10 +56,10 @@ Partial Friend Class frmMain
         Dim dayCount As Integer
         Dim firstDay As Date
 
-        If pen_0 Is Nothing Then method_380()
+        If pen_0 Is Nothing Then ChangeColorScheme()
         If g Is Nothing Then g = picCal.CreateGraphics()
         If font_0 Is Nothing Then font_0 = picCal.Font
-        If short_5 <= short_4 Then method_350()
+        If short_5 <= short_4 Then LoadWorkHours()
 
         int_10 = CInt(g.MeasureString("A", font_0).Height)
         struct1_0.Major = Math.Max(int_10 + 4, 20)
@@ -84,7 +84,7 @@ Partial Friend Class frmMain
         End If
         ' The first day shown is the month text of the status line.
         dateTime_1 = firstDay
-        method_295(theDate)
+        UpdateFirstVisibleDate(theDate)
 
         columnFirstDay = firstDay
         columnDays = dayCount
@@ -114,7 +114,7 @@ Partial Friend Class frmMain
             bitmap_allDay = New Bitmap(Math.Max(picBarHeader.Width, 1), Math.Max(picBarHeader.Height, 1))
             graphics_allDay = Graphics.FromImage(bitmap_allDay)
 
-            method_241()
+            AdjustHeaderSplit()
 
             ' Rows per hour follow the time scale: 4 for 15 minutes, 2 for 30, else 1. With Major
             ' 20 and hours 0 to 23 at 30 minutes, the height is 20 * 24 * 2 = 960.
@@ -265,7 +265,7 @@ Partial Friend Class frmMain
         picTitle.Image = bitmap_title
         picBarHeader.Image = bitmap_allDay
 
-        method_263(theDate)
+        SetCalendarSelection(theDate)
 
         If dayCount = 1 Then
             Me.Text = CStr(Class5.string_4 & IIf(Class5.bool_3, "", "(" & ResourceStrings.GetString(21119) & ")") & " - " & VB6.Format(firstDay, "long date"))
@@ -279,7 +279,7 @@ Partial Friend Class frmMain
                 lblMonth.Text = VB6.Format(firstDay, "long date") & " - " & VB6.Format(firstDay.AddDays(dayCount - 1), "long date")
             End If
         End If
-        lblToday.Text = method_264(theDate)
+        lblToday.Text = BuildDayTooltip(theDate)
     End Sub
 
     ''' <summary>
@@ -448,8 +448,8 @@ Partial Friend Class frmMain
 
     ''' <summary>
     ''' The timed appointments of each day on the hour grid: from their start to their end hour
-    ''' (method_246), at least one bar high; appointments that overlap share the column side by
-    ''' side (method_245). Each is recorded for the hit test.
+    ''' (HourOffset), at least one bar high; appointments that overlap share the column side by
+    ''' side (RangesOverlap). Each is recorded for the hit test.
     ''' </summary>
     Private Sub DrawTimedItems(ByRef g As Graphics, ByVal firstDay As Date, ByVal dayCount As Integer, ByVal grid As Rectangle, ByVal onScreen As Boolean)
         On Error Resume Next
@@ -496,7 +496,7 @@ Partial Friend Class frmMain
                     For b = 0 To a - 1
                         If lanes(b) = lane Then
                             Dim s1 As DateRange = spans(a), s2 As DateRange = spans(b)
-                            If method_245(s1, s2) Or method_245(s2, s1) Then free = False : Exit For
+                            If RangesOverlap(s1, s2) Or RangesOverlap(s2, s1) Then free = False : Exit For
                         End If
                     Next
                     If free Then Exit Do
@@ -507,14 +507,14 @@ Partial Friend Class frmMain
             Next
 
             For a = 0 To ids.Count - 1
-                Dim startHours As Single = method_246(spans(a).StartDate)
+                Dim startHours As Single = HourOffset(spans(a).StartDate)
                 Dim endHours As Single
                 If spans(a).EndDate.Date > spans(a).StartDate.Date Then
                     endHours = hourCount
                 ElseIf Hour(spans(a).EndDate) < short_4 Then
                     endHours = 0
                 Else
-                    endHours = Math.Min(method_246(spans(a).EndDate), hourCount)
+                    endHours = Math.Min(HourOffset(spans(a).EndDate), hourCount)
                 End If
                 Dim boxLeft As Integer = grid.X + CInt(day * dayWidth + lanes(a) * (dayWidth / laneCount)) + 2
                 Dim boxTop As Integer = grid.Y + CInt(startHours * hourHeight)
@@ -555,8 +555,8 @@ Partial Friend Class frmMain
         If onScreen Then
             picTitle.Image = bitmap_title
             picTitle.Refresh()
-            method_263(day)
-            lblToday.Text = method_264(day)
+            SetCalendarSelection(day)
+            lblToday.Text = BuildDayTooltip(day)
         End If
     End Sub
 
@@ -761,7 +761,7 @@ Partial Friend Class frmMain
 
         GetTimeAtPoint(e.X, e.Y, clickDate, clickTime, True)
         dateTime_0 = clickDate
-        method_263(clickDate)
+        SetCalendarSelection(clickDate)
         method_249(graphics_2, dateTime_0, True)
 
         If itemId <> 0 Then

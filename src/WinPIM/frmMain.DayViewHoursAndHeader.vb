@@ -89,28 +89,28 @@ Partial Friend Class frmMain
     End Sub
 
     'Intersection of two spans
-    Private Function method_245(ByRef span1 As DateRange, ByRef span2 As DateRange) As Boolean
+    Private Function RangesOverlap(ByRef span1 As DateRange, ByRef span2 As DateRange) As Boolean
         ' The comparisons are strict, so spans that only touch, with one ending exactly where the
         ' other starts, do not intersect.
         If span1.StartDate > span2.StartDate And span1.StartDate < span2.EndDate Then
-            method_245 = True
+            RangesOverlap = True
         ElseIf span1.EndDate > span2.StartDate And span1.EndDate < span2.EndDate Then
-            method_245 = True
+            RangesOverlap = True
         ElseIf span1.StartDate <= span2.StartDate And span1.EndDate >= span2.EndDate Then
             ' This also catches identical spans and spans that enclose span2. If no branch
             ' matches, the result stays False.
-            method_245 = True
+            RangesOverlap = True
         End If
     End Function
 
-    Private Function method_246(ByVal moment As DateTime) As Single
+    Private Function HourOffset(ByVal moment As DateTime) As Single
         ' Hours before the display start all map to 0. For example, with short_4 = 8, 10:30 gives
         ' 2.5.
         If Hour(moment) >= short_4 Then
             Dim shifted As DateTime = DateAdd(DateInterval.Hour, -short_4, moment)
-            method_246 = Hour(shifted) + Minute(shifted) / 60
+            HourOffset = Hour(shifted) + Minute(shifted) / 60
         Else
-            method_246 = 0
+            HourOffset = 0
         End If
     End Function
 

@@ -69,16 +69,16 @@ Partial Friend Class frmMain
                 ' rows are deleted below, right after the thread starts.
                 uids = dbmail_0.Query("select UID from main where ROWID in ('" & Replace(ids, ",", "','") & "')")
 
-                ' string_1 and string_2 are set before the thread starts, because method_360 runs
+                ' string_1 and string_2 are set before the thread starts, because RunImapCopy runs
                 ' on that thread.
                 string_1 = uids
                 string_2 = smethod_98(treeNode_0.Name)
 
-                With New Thread(AddressOf method_360)
+                With New Thread(AddressOf RunImapCopy)
                     .Start()
                 End With
 
-                ' The local rows are deleted right after method_360 is started, without waiting
+                ' The local rows are deleted right after RunImapCopy is started, without waiting
                 ' for it to finish.
                 dbmail_0.Execute("delete from [Main] where ROWID in ('" & Replace(ids, ",", "','") & "')", False)
             Else
@@ -304,7 +304,7 @@ Partial Friend Class frmMain
         End With
     End Sub
 
-    Private Sub method_388(ByVal fileName As String, ByVal helpId As Integer)
+    Private Sub LaunchOrReport(ByVal fileName As String, ByVal helpId As Integer)
         If FileExists(string_29 & fileName) Then
             Shell(string_29 & fileName, AppWinStyle.NormalFocus)
         Else
@@ -334,7 +334,7 @@ Partial Friend Class frmMain
     End Sub
 
     Private Sub Popup_2_BeforePopup(ByVal sender As Object, ByVal e As Divelements.SandRibbon.BeforePopupEventArgs) Handles Popup_2.BeforePopup
-        method_389(sender)
+        RebuildRibbonPopup(sender)
     End Sub
 
     ''' <summary>
@@ -342,7 +342,7 @@ Partial Friend Class frmMain
     ''' numeric. A heading's text is a resource id passed to smethod_2. Other items load through
     ''' common_0.
     ''' </summary>
-    Private Sub method_389(ByVal popup As Object)
+    Private Sub RebuildRibbonPopup(ByVal popup As Object)
         Dim i As Integer
         With popup
 
@@ -362,7 +362,7 @@ Partial Friend Class frmMain
     End Sub
 
     Private Sub Popup_3_BeforePopup(ByVal sender As Object, ByVal e As Divelements.SandRibbon.BeforePopupEventArgs) Handles Popup_3.BeforePopup
-        method_389(sender)
+        RebuildRibbonPopup(sender)
 
         MenuItem_56.Visible = CurrentView < 7
         MenuItem_8.Visible = CurrentView < 7
@@ -380,7 +380,7 @@ Partial Friend Class frmMain
     End Sub
 
     Private Sub Popup_15_BeforePopup(ByVal sender As Object, ByVal e As Divelements.SandRibbon.BeforePopupEventArgs) Handles Popup_15.BeforePopup
-        method_389(sender)
+        RebuildRibbonPopup(sender)
 
         MenuItem_64.Checked = PanelPreview.Orientation = Orientation.Vertical
         MenuItem_65.Checked = PanelPreview.Orientation = Orientation.Horizontal
@@ -389,48 +389,48 @@ Partial Friend Class frmMain
         MenuItem_90.Visible = CurrentView = 13
     End Sub
 
-    Private Sub method_390(ByVal sender As System.Object, ByVal e As Divelements.SandRibbon.BeforePopupEventArgs)
-        method_389(sender)
+    Private Sub OnFilePopupOpening(ByVal sender As System.Object, ByVal e As Divelements.SandRibbon.BeforePopupEventArgs)
+        RebuildRibbonPopup(sender)
     End Sub
 
-    Private Sub method_391(ByVal sender As System.Object, ByVal e As Divelements.SandRibbon.BeforePopupEventArgs)
-        method_389(sender)
+    Private Sub OnEditPopupOpening(ByVal sender As System.Object, ByVal e As Divelements.SandRibbon.BeforePopupEventArgs)
+        RebuildRibbonPopup(sender)
     End Sub
 
 
 #Region "Hidden"
-    Private Sub method_392(ByVal sender As System.Object, ByVal e As Divelements.SandRibbon.BeforePopupEventArgs)
-        method_389(sender)
+    Private Sub OnViewPopupOpening(ByVal sender As System.Object, ByVal e As Divelements.SandRibbon.BeforePopupEventArgs)
+        RebuildRibbonPopup(sender)
     End Sub
 
-    Private Sub method_393(ByVal sender As System.Object, ByVal e As Divelements.SandRibbon.BeforePopupEventArgs)
-        method_389(sender)
+    Private Sub OnToolsPopupOpening(ByVal sender As System.Object, ByVal e As Divelements.SandRibbon.BeforePopupEventArgs)
+        RebuildRibbonPopup(sender)
     End Sub
 
-    Private Sub method_394(ByVal sender As System.Object, ByVal e As Divelements.SandRibbon.BeforePopupEventArgs)
-        method_389(sender)
+    Private Sub OnMapPopupOpening(ByVal sender As System.Object, ByVal e As Divelements.SandRibbon.BeforePopupEventArgs)
+        RebuildRibbonPopup(sender)
     End Sub
 
     Private Sub Popup_14_BeforePopup(ByVal sender As Object, ByVal e As Divelements.SandRibbon.BeforePopupEventArgs) Handles Popup_14.BeforePopup
-        method_389(sender)
+        RebuildRibbonPopup(sender)
     End Sub
 
-    Private Sub method_395(ByVal sender As System.Object, ByVal e As Divelements.SandRibbon.BeforePopupEventArgs)
-        method_389(sender)
+    Private Sub OnFolderPopupOpening(ByVal sender As System.Object, ByVal e As Divelements.SandRibbon.BeforePopupEventArgs)
+        RebuildRibbonPopup(sender)
     End Sub
 
-    Private Sub method_396(ByVal sender As System.Object, ByVal e As Divelements.SandRibbon.BeforePopupEventArgs)
-        method_389(sender)
+    Private Sub OnSyncPopupOpening(ByVal sender As System.Object, ByVal e As Divelements.SandRibbon.BeforePopupEventArgs)
+        RebuildRibbonPopup(sender)
     End Sub
 
 #End Region
 
     Private Sub Popup_0_BeforePopup(ByVal sender As Object, ByVal e As Divelements.SandRibbon.BeforePopupEventArgs) Handles Popup_0.BeforePopup
-        method_389(sender)
+        RebuildRibbonPopup(sender)
     End Sub
 
-    Private Sub method_397(ByVal sender As System.Object, ByVal e As Divelements.SandRibbon.BeforePopupEventArgs)
-        method_389(sender)
+    Private Sub OnAccountPopupOpening(ByVal sender As System.Object, ByVal e As Divelements.SandRibbon.BeforePopupEventArgs)
+        RebuildRibbonPopup(sender)
     End Sub
 
     Private Sub PanelCalendar_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles PanelCalendar.Resize
@@ -471,14 +471,14 @@ Partial Friend Class frmMain
         End With
     End Sub
 
-    Private Sub method_398(ByVal message As String, ByVal percent As Integer) Handles GClass2_0.SyncProgress
+    Private Sub ReportWorkerProgress(ByVal message As String, ByVal percent As Integer) Handles GClass2_0.SyncProgress
         ' Progress of 0 or less is never reported, and its message is dropped as well.
         If percent > 0 Then
             BackgroundWorker_1.ReportProgress(percent, message)
         End If
     End Sub
 
-    Private Sub method_399(ByVal signal As Short, ByVal source As Short, ByVal values As String()) Handles Class10_0.Progress
+    Private Sub InvokeWorkerCallback(ByVal signal As Short, ByVal source As Short, ByVal values As String()) Handles Class10_0.Progress
         ' Invoke runs delegate0_0 on the form's thread and blocks until it returns. The source
         ' argument is not passed on.
         Invoke(delegate0_0, signal, values)

@@ -190,7 +190,7 @@ Partial Friend Class frmMain
                     If WinPIM.Class5.CurrentView <> 9 Then
                         WinPIM.Class5.calendarModule.SharedUsers = str_8
                         WinPIM.Class5.calendarModule.SubscribedCalendars = str_10
-                        Me.method_186(Me.graphics_0, Me.dateTime_0, True, True)
+                        Me.PaintMonthView(Me.graphics_0, Me.dateTime_0, True, True)
                     Else
 
                         WinPIM.Class5.taskModule.UserFilter = str_8
@@ -218,7 +218,7 @@ Partial Friend Class frmMain
                     Select Case WinPIM.Class5.CurrentView
                         Case 7
                             WinPIM.Class5.calendarModule.CategoryFilter = str_8
-                            Me.method_186(Me.graphics_0, Me.dateTime_0, True, True)
+                            Me.PaintMonthView(Me.graphics_0, Me.dateTime_0, True, True)
                         Case 9
                             WinPIM.Class5.taskModule.CategoryFilter = str_8
                             Me.method_201(True)

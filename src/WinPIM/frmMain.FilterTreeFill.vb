@@ -41,7 +41,7 @@ Partial Friend Class frmMain
             'Mailbox
             Node = tvFilter.Nodes.Add("MailAllAccounts", ResourceStrings.GetString(30920))
             Node.Tag = "CHECKBOX2"
-            s1 = method_169(0)
+            s1 = GetAccountIdsByType(0)
             j = 1
 
             Do Until WinPIM.Class5.smethod_86("MailAccount" & j, "Mail", "") = ""

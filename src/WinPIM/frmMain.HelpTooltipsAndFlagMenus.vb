@@ -32,7 +32,7 @@ Partial Friend Class frmMain
 
     Private Sub Popup_6_BeforePopup(ByVal sender As Object, ByVal e As Divelements.SandRibbon.BeforePopupEventArgs) Handles Popup_6.BeforePopup
         ' A still-numeric caption is taken as the sign that the ribbon strings are not loaded yet.
-        If IsNumeric(MenuItem_32.Text) Then method_389(sender)
+        If IsNumeric(MenuItem_32.Text) Then RebuildRibbonPopup(sender)
 
         ' Demo builds offer the evaluation entry, with text depending on whether the trial has run
         ' out. Full builds hide the check, register and evaluation entries.
@@ -50,7 +50,7 @@ Partial Friend Class frmMain
     End Sub
 
     Private Sub Popup_7_BeforePopup(ByVal sender As Object, ByVal e As Divelements.SandRibbon.BeforePopupEventArgs) Handles Popup_7.BeforePopup
-        If IsNumeric(MenuItem_59.Text) Then method_389(sender)
+        If IsNumeric(MenuItem_59.Text) Then RebuildRibbonPopup(sender)
         ' The backup items are usable only when backup is available.
         MenuItem_59.Enabled = Not Class5.bool_0
         MenuItem_41.Enabled = Not Class5.bool_0

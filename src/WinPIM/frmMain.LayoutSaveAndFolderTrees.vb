@@ -61,7 +61,7 @@ Partial Friend Class frmMain
             bool_3 = False
         End If
         If bool_4 Then
-            method_167(CInt(tvMail.SelectedNode.Tag))
+            SaveMailCcBcc(CInt(tvMail.SelectedNode.Tag))
             Class5.smethod_87("Mail", "CatFilter", Class5.mailModule.CategoryFilter)
             bool_4 = False
             thread_0.Abort()
@@ -277,10 +277,10 @@ Partial Friend Class frmMain
             Case 7
                 ' lblToday is filled only while it holds fewer than 5 characters.
                 If lblToday.Text.Length < 5 Then
-                    lblToday.Text = method_264(Today.Date)
+                    lblToday.Text = BuildDayTooltip(Today.Date)
                 End If
                 PanelCalendarInfo.SetBounds(0, 0, PanelPreview.Width, lblToday.Height + 8)
-                method_241()
+                AdjustHeaderSplit()
                 bool_7 = False
                 ' Column 1 gets two thirds of the width left after column 0, rounded to an
                 ' integer. For example, 410 - 100 = 310 gives 207.
@@ -348,7 +348,7 @@ Partial Friend Class frmMain
                 tvFilter.Dock = DockStyle.Fill
                 FillTree()
                 lvPlan.Columns(0).Text = ResourceStrings.GetString(30113)
-                method_350()
+                LoadWorkHours()
         End Select
     End Sub
 

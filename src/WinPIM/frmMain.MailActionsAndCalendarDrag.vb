@@ -27,7 +27,7 @@ Partial Friend Class frmMain
     Private WithEvents Class10_0 As ImapMailSync
 
 
-    Private Function method_268(ByVal dateTime_6 As DateTime) As String
+    Private Function GetLunarLabel(ByVal dateTime_6 As DateTime) As String
         With Class5.LunarCalendar
             ' Mode 1 uses the symbol form of the lunar date, and every other mode the name form.
             If Class5.short_5 = 1 Then
@@ -40,20 +40,20 @@ Partial Friend Class frmMain
             ' A date with no solar term, or mode 2, shows the lunar date. Otherwise the solar term
             ' is shown.
             If (.ChineseSolarTerm = "") Or (Class5.short_5 = 2) Then
-                method_268 = .ChineseDate
+                GetLunarLabel = .ChineseDate
             Else
-                method_268 = .ChineseSolarTerm
+                GetLunarLabel = .ChineseSolarTerm
             End If
         End With
     End Function
 
     Private Sub mnuTaskIndent_Click(sender As Object, e As System.EventArgs) Handles mnuTaskIndent.Click
-        method_237()
+        MoveFocusedTaskUp()
     End Sub
     Private Sub mnuTaskEdit_Click(sender As Object, e As System.EventArgs) Handles mnuTaskEdit.Click
-        method_269()
+        DeleteSelectedTasks()
     End Sub
-    Private Sub method_269()
+    Private Sub DeleteSelectedTasks()
         ' Mode 7 edits only record int_12. Otherwise every selected task is opened, using its Tag
         ' as the record id.
         If Class5.CurrentView = 7 Then
@@ -73,7 +73,7 @@ Partial Friend Class frmMain
     End Sub
 
     Private Sub mnuTaskDel_Click(sender As Object, e As System.EventArgs) Handles mnuTaskDel.Click
-        method_228(sender, e)
+        OnRefreshTreeClick(sender, e)
     End Sub
 
     Private Sub method_271(Optional ByVal string_5 As String = "", Optional ByVal int_25 As Integer = 1)
@@ -136,7 +136,7 @@ Partial Friend Class frmMain
         End If
     End Sub
 
-    Private Sub method_274()
+    Private Sub ShowFocusedMail()
 
         ' An empty list shows the "nomail.htm" page instead of a message.
         If ((lvMail.Items.Count = 0)) Then
@@ -203,7 +203,7 @@ Partial Friend Class frmMain
         method_276("*", True, False, False)
     End Sub
 
-    Private Sub method_277(ByVal string_5 As String())
+    Private Sub StartHeaderLoad(ByVal string_5 As String())
         Class10_0 = New ImapMailSync()
         ' The "header" transaction covers all writes made by SyncMessages.
         Class5.dbmail_0.BeginTransaction("header")
@@ -287,7 +287,7 @@ Partial Friend Class frmMain
     End Sub
 
     '根据当前的快速工具条决定是删除邮件还是便笺
-    Private Sub method_279(sender As Object, e As System.EventArgs)
+    Private Sub OnFocusedAction(sender As Object, e As System.EventArgs)
         If tvMail.Focused Then
             mMailDel_Click(sender, e)
         Else
@@ -366,13 +366,13 @@ Partial Friend Class frmMain
                         If (string_2 = "") Or ("/" & string_2) = Strings.Right(tvMail.SelectedNode.Name, Len(string_2) + 1) Then
                             ' The worker methods take no arguments, so short_1, string_0 and
                             ' string_1 are filled in above before either thread starts.
-                            Dim Th_MailMove As New System.Threading.Thread(AddressOf method_359)
+                            Dim Th_MailMove As New System.Threading.Thread(AddressOf RunImapMove)
                             Th_MailMove.Start()
 
                             Class5.dbmail_0.Move(IDList, Class5.dbmail_0.GetMailFolderPointer(DBMail.MailFolder.Deleted))
 
                         Else
-                            Dim Th_Delete As New System.Threading.Thread(AddressOf method_360)
+                            Dim Th_Delete As New System.Threading.Thread(AddressOf RunImapCopy)
                             Th_Delete.Start()
                             Class5.dbmail_0.Execute("delete from [Main] where ROWID in ('" & IDList & "')", False)
 
@@ -447,7 +447,7 @@ Partial Friend Class frmMain
     End Sub
 
 
-    Private Sub method_284(sender As Object, e As System.Windows.Forms.MouseEventArgs)
+    Private Sub OnCalendarDoubleClick(sender As Object, e As System.Windows.Forms.MouseEventArgs)
         If bool_10 Then
             Exit Sub
         End If
@@ -486,7 +486,7 @@ Partial Friend Class frmMain
         ' Double-clicks end here. Only the left button acts on them.
         If e.Clicks = 2 Then
             If e.Button = MouseButtons.Left Then
-                method_284(sender, e)
+                OnCalendarDoubleClick(sender, e)
             End If
             Exit Sub
         End If
@@ -552,8 +552,8 @@ Partial Friend Class frmMain
     Private Sub method_286(ByVal dateTime_6 As Date, ByRef rectangle_0 As Rectangle)
 
         If bool_8 Then
-            rectangle_0 = method_287(dateTime_6)
-            ' Week layout: the rectangle from method_287 loses one row height here, and the shared
+            rectangle_0 = GetWeekdayCellBounds(dateTime_6)
+            ' Week layout: the rectangle from GetWeekdayCellBounds loses one row height here, and the shared
             ' step below adds it back to Y.
             rectangle_0.Height -= (struct1_0.Minor)
         Else
@@ -573,7 +573,7 @@ Partial Friend Class frmMain
     End Sub
 
 
-    Private Function method_287(ByVal dateTime_6 As Date) As System.Drawing.Rectangle
+    Private Function GetWeekdayCellBounds(ByVal dateTime_6 As Date) As System.Drawing.Rectangle
 
         '上下留4像素边缘来拖放便于创建NEW
 

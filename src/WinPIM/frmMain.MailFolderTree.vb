@@ -212,7 +212,7 @@ Partial Friend Class frmMain
             End Select
         Next
         method_204()
-        If action <> 3 Then method_274()
+        If action <> 3 Then ShowFocusedMail()
     End Sub
 
 #End Region

@@ -123,7 +123,7 @@ Partial Friend Class frmMain
             sendValue(1) = Class5.mailModule.GetAccountNumber(Nothing)
             ' Val yields 0 when the Tag is not numeric.
             sendValue(2) = Val(tvMail.SelectedNode.Tag)
-            thread_0 = New Thread(AddressOf method_277)
+            thread_0 = New Thread(AddressOf StartHeaderLoad)
             thread_0.Start(sendValue)
         End If
         SetStatusText(ResourceStrings.FormatString(30131, lvMail.Items.Count, lvMail.GetNativeMessageResult(), ""))
@@ -303,7 +303,7 @@ Partial Friend Class frmMain
     Private Sub dpNav_DateChanged(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DateRangeEventArgs) Handles dpNav.DateChanged
         ' Passing Nothing as sender skips the double-click check in DateSelected.
         DateSelected(Nothing, e)
-        lblToday.Text = method_264(dpNav.SelectionStart)
+        lblToday.Text = BuildDayTooltip(dpNav.SelectionStart)
     End Sub
 
     Private Sub NewPlanItem()
@@ -452,11 +452,11 @@ Partial Friend Class frmMain
                         method_249(graphics_2, toDate, True)
                     End If
                 Else
-                    method_186(graphics_0, toDate, True, True)
+                    PaintMonthView(graphics_0, toDate, True, True)
                 End If
             Else
                 If Year(dateTime_1) <> Year(toDate) Or Month(dateTime_1) <> Month(toDate) Then
-                    method_186(graphics_0, toDate, True, True)
+                    PaintMonthView(graphics_0, toDate, True, True)
                 Else
                     If bool_13 = True Then
                         dateTime_0 = toDate
@@ -479,12 +479,12 @@ Partial Friend Class frmMain
 
     End Sub
 
-    Public Sub method_186(ByRef graphics As System.Drawing.Graphics, ByRef toDate As System.DateTime, Optional ByRef drawFirst As Boolean = True, Optional ByRef drawSecond As Boolean = True)
+    Public Sub PaintMonthView(ByRef graphics As System.Drawing.Graphics, ByRef toDate As System.DateTime, Optional ByRef drawFirst As Boolean = True, Optional ByRef drawSecond As Boolean = True)
         dateTime_0 = toDate
         method_238(graphics, drawFirst, drawSecond, False, False)
     End Sub
 
-    Public Sub method_187(ByRef graphics As System.Drawing.Graphics, ByVal toDate As System.DateTime)
+    Public Sub PaintDateQuietly(ByRef graphics As System.Drawing.Graphics, ByVal toDate As System.DateTime)
         ' bool_9 is forced to True only for this call, then restored.
         Dim aBoolean As Boolean = bool_9
         bool_9 = True

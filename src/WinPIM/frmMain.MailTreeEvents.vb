@@ -62,7 +62,7 @@ Partial Friend Class frmMain
         Else
             ' Save the layout under the previous folder's id before int_0 is replaced below, or
             ' the old folder's columns would be written to the new folder.
-            Me.method_167(int_0)
+            Me.SaveMailCcBcc(int_0)
 
             Me.method_168()
 
@@ -81,7 +81,7 @@ Partial Friend Class frmMain
         Button_1.Enabled = False
     End Sub
 
-    Private Sub method_164(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles tvMail.DragOver
+    Private Sub OnFolderDragOver(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles tvMail.DragOver
         Dim pt As New Point(e.X, e.Y)
         pt = Class5.treeView_0.PointToClient(pt)
         Dim node As TreeNode = CType(sender, TreeView).GetNodeAt(pt)
@@ -140,7 +140,7 @@ Partial Friend Class frmMain
         End If
     End Sub
 
-    Private Sub method_162(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles tvMail.DragEnter
+    Private Sub OnMailDragEnter(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles tvMail.DragEnter
         If e.Data.GetDataPresent("System.Windows.Forms.ListViewItem()") Then
             e.Effect = DragDropEffects.Move
         Else
@@ -158,7 +158,7 @@ Partial Friend Class frmMain
     ''' 1999. With no underscore or any other length, nothing is returned and the caller gets the
     ''' default Date value.
     ''' </summary>
-    Private Sub method_161(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles tvMail.DragDrop
+    Private Sub ShowMailDropMenu(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles tvMail.DragDrop
         Dim pt As New Point(e.X, e.Y)
         pt = tvMail.PointToClient(pt)
         ' treeNode_0 is only set while DragOver accepts a target, so the menu opens only for a
@@ -169,20 +169,20 @@ Partial Friend Class frmMain
     End Sub
 
 
-    Private Sub method_165(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ItemDragEventArgs) Handles tvMail.ItemDrag
+    Private Sub OnItemDrag(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ItemDragEventArgs) Handles tvMail.ItemDrag
         ' Only nodes with an underscore in their name can be dragged.
         If InStr(e.Item.name, "_") = 0 Then Exit Sub
         treeNode_1 = CType(e.Item, TreeNode)
         sender.DoDragDrop(New DataObject("System.Windows.Forms.TreeNode", treeNode_1), DragDropEffects.Move)
     End Sub
 
-    Private Sub method_166(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles tvMail.MouseUp
+    Private Sub TvMailMouseUp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles tvMail.MouseUp
         If e.Button = Windows.Forms.MouseButtons.Right Then
             FolderMenu.Show(tvMail, e.X, e.Y)
         End If
     End Sub
 
-    Sub method_167(ByVal int_25 As Integer)
+    Sub SaveMailCcBcc(ByVal int_25 As Integer)
         If (lvMail.Columns.Count And int_25 > 0) Then
             Dim i As Short
             Dim colId As Integer
@@ -213,7 +213,7 @@ Partial Friend Class frmMain
         End If
     End Sub
 
-    Private Function method_169(ByVal int_25 As Integer) As String
+    Private Function GetAccountIdsByType(ByVal int_25 As Integer) As String
         Dim i As Integer = 1
         Dim lng_2 As String
         ' Accounts are read from 1 upward and the loop stops at the first one with no Mail value,

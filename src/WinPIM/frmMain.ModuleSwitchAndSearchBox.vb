@@ -67,14 +67,14 @@ Partial Friend Class frmMain
         End If
 
         ' When the target tab is not the one shown, only the tab is switched. CurrentView keeps its
-        ' old value and the tab change (method_111) comes back here.
+        ' old value and the tab change (HandleTabSelectionChanged) comes back here.
         If tab.Name <> tabName Then
             ribbonTab_0 = RibMain.Tabs(tabIndex)
             RibMain.SelectedTab = RibMain.Tabs(tabIndex)
             RibMain.Tag = ""
             Exit Sub
         End If
-        method_106() : RibMain.Tag = ""
+        LocalizeRibbonChunks() : RibMain.Tag = ""
         Button_0.Visible = flags(0) : Button_41.Visible = flags(3)
         Button_38.Visible = flags(7) : Button_39.Visible = flags(4)
         Button_40.Visible = flags(5)

@@ -63,7 +63,7 @@ Implements IMessageFilter
 
                     Class5.dbappointment_0.GetBuffer(vcats(0))
                     If method_260(dAt, vcats(0)) Then
-                        If Not method_261(vcats(0)) Then
+                        If Not IsSelectableItem(vcats(0)) Then
                             method_256(g, CStr(vcats(0)), rect.Left, rect.Top, float_1 - 4, rect.Bottom - rect.Top, True, InCurrentDay(CStr(vcats(0))), InStillDay(CStr(vcats(0))))
                             string_4(icats) = ",0" & vbTab & vcats(0) & ","
                         Else
@@ -113,7 +113,7 @@ Implements IMessageFilter
                             If (rect.Bottom - iTop) < struct1_0.Major Then
                                 If Not collection_0.Contains("DOWN") Then collection_0.Add(ImageList1.Images("DOWN"), "DOWN")
                                 g.DrawImage(collection_0("DOWN"), rect.Right - 16 + 1, rect.Bottom - 8 + 1)
-                                If method_261(CStr(vcats(i))) Then
+                                If IsSelectableItem(CStr(vcats(i))) Then
                                     ' Only the date parts count, so a holiday starting and ending
                                     ' on the same day gives 0 and no further arrows are drawn.
                                     iDays = CInt(DateDiff(DateInterval.Day, CDate(Class5.dbappointment_0.GetBufferField(DBAppointment.AppointmentFields.StartDate)).Date, CDate(Class5.dbappointment_0.GetBufferField(DBAppointment.AppointmentFields.EndDate)).Date))
@@ -124,7 +124,7 @@ Implements IMessageFilter
                                 End If
                                 Exit For
                             End If
-                            If Not method_261(vcats(i)) Then
+                            If Not IsSelectableItem(vcats(i)) Then
                                 method_256(g, CStr(vcats(i)), rect.Left + 1, iTop, float_1 - 4, struct1_0.Major, False, InCurrentDay(CStr(vcats(i))), InStillDay(CStr(vcats(i))))
                             Else
                                 method_259(g, CStr(vcats(i)), dAt)

@@ -265,7 +265,7 @@ Partial Friend Class frmMain
                 g.DrawString(CStr(DateAndTime.Day(firstDay.AddDays(cellNumber - 1))), font_0, dayBrush, cellRect, rightFormat)
 
                 If showLunar Then
-                    lunarText = method_268(firstDay.AddDays(cellNumber - 1))
+                    lunarText = GetLunarLabel(firstDay.AddDays(cellNumber - 1))
                     isHoliday = False
 
                     If Class5.short_5 = 1 Then
@@ -367,10 +367,10 @@ Partial Friend Class frmMain
     ''' </summary>
     Private Sub method_262(ByVal day As Date, ByVal mode As Short)
         dateTime_0 = day
-        method_263(day)
-        lblToday.Text = method_264(day)
+        SetCalendarSelection(day)
+        lblToday.Text = BuildDayTooltip(day)
         If bool_9 Then
-            method_265()
+            RefreshViews()
             Exit Sub
         End If
         If bitmap_0 Is Nothing Or bool_8 Then Exit Sub
@@ -420,11 +420,11 @@ Partial Friend Class frmMain
     End Sub
 
     ''' <summary>
-    ''' The items of one day in its week cell (method_287), one row each below the day-number band,
+    ''' The items of one day in its week cell (GetWeekdayCellBounds), one row each below the day-number band,
     ''' as the hit test (method_288) reads them back from string_4.
     ''' </summary>
     Private Sub method_252(ByRef g As Graphics, ByVal day As Date, ByVal wrapText As Boolean)
-        Dim cellRect As Rectangle = method_287(day)
+        Dim cellRect As Rectangle = GetWeekdayCellBounds(day)
         Dim items As String = Class5.calendarModule.GetCombinedDayList(day, dateTime_1)
         If items = "" Then Exit Sub
         Dim dayCol, weekRow As Short

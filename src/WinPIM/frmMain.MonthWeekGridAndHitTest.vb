@@ -52,7 +52,7 @@ Partial Friend Class frmMain
 				' title. The title's measured height is at least struct1_0.Major and at most the
 				' cell height minus 1.
 				If UBound(parts) = 0 And InStr(1, string_4(cellIndex), ",0" & vbTab) > 0 Then
-					itemKey = method_289(string_4(cellIndex), 0)
+					itemKey = ExtractTagValue(string_4(cellIndex), 0)
 					If itemKey Like "M_*" Then
 						Class5.mailModule.LoadChildren(CInt(Mid(itemKey, 3)))
 						itemTitle = CStr(Class5.mailModule.GetFieldByCol(WinPIM15.DBMail.EMailFields.Subject))
@@ -115,7 +115,7 @@ Partial Friend Class frmMain
 		' task, 3 mail, 4 contact or 5 note. On a miss it returns 0 and itemType keeps its
 		' incoming value.
 		If itemIndex > 0 Then
-			itemKey = method_289(string_4(cellIndex), CShort(itemIndex - 1))
+			itemKey = ExtractTagValue(string_4(cellIndex), CShort(itemIndex - 1))
 			If itemKey = "" Then
 				itemIndex = 0
 			Else
@@ -147,7 +147,7 @@ Partial Friend Class frmMain
 	''' Cell strings hold entries shaped ",n&lt;tab&gt;key,". This returns the key of entry itemNo,
 	''' or "" when no such entry exists.
 	''' </summary>
-	Private Function method_289(ByVal cellText As String, ByVal itemNo As Short) As String
+	Private Function ExtractTagValue(ByVal cellText As String, ByVal itemNo As Short) As String
 		Dim startPos As Short = CShort(InStr(1, cellText, "," & CStr(itemNo) & vbTab))
 		Dim endPos As Short
 		Dim result As String
@@ -204,7 +204,7 @@ L0:
 	Public Sub method_292(ByRef g As Graphics, ByRef onScreen As Boolean, Optional ByVal drawItems As Boolean = True)
 		Dim frameRect As Rectangle
 		Dim titleRect As RectangleF
-		method_295(dateTime_0)
+		UpdateFirstVisibleDate(dateTime_0)
 		If bool_13 Then
 			method_239(g, onScreen, dateTime_0)
 			Exit Sub
@@ -288,7 +288,7 @@ L0:
 		' Cleared so that no entry from the previous week can be hit.
 		Array.Clear(string_4, 0, string_4.Length)
 		For dayNo = 0 To 6
-			method_294(g, weekStart.AddDays(dayNo), False, onScreen)
+			DrawDayCell(g, weekStart.AddDays(dayNo), False, onScreen)
 			If drawItems Then
 				method_252(g, weekStart.AddDays(dayNo), False)
 			End If
@@ -307,16 +307,16 @@ L0:
 	Private Sub method_293(ByVal newDate As Date)
 		' The old day is redrawn unselected before the new one is drawn selected. This way,
 		' picking the same day still ends selected.
-		method_294(graphics_0, dateTime_0, False, True)
-		method_294(graphics_0, newDate, True, True)
+		DrawDayCell(graphics_0, dateTime_0, False, True)
+		DrawDayCell(graphics_0, newDate, True, True)
 		dateTime_0 = newDate
 		picCal.Image = bitmap_0
-		lblToday.Text = method_264(newDate)
+		lblToday.Text = BuildDayTooltip(newDate)
 	End Sub
 
-	Private Sub method_294(ByRef g As Graphics, ByVal dayDate As Date, ByVal selected As Boolean, ByVal markToday As Boolean)
+	Private Sub DrawDayCell(ByRef g As Graphics, ByVal dayDate As Date, ByVal selected As Boolean, ByVal markToday As Boolean)
 		Dim outerRect, textRect As Rectangle
-		Dim cellRect As Rectangle = method_287(dayDate)
+		Dim cellRect As Rectangle = GetWeekdayCellBounds(dayDate)
 		outerRect.X = cellRect.X - 1
 		outerRect.Width = cellRect.Width + 1
 		outerRect.Y = cellRect.Y - 1
@@ -351,11 +351,11 @@ L0:
 			g.DrawRectangle(Pens.Red, cellRect.X, cellRect.Y, cellRect.Width, cellRect.Height)
 		End If
 		If selected Then
-			method_263(dayDate)
+			SetCalendarSelection(dayDate)
 		End If
 	End Sub
 
-	Private Sub method_295(ByVal newDate As Date)
+	Private Sub UpdateFirstVisibleDate(ByVal newDate As Date)
 		Dim firstDay As Date = Class5.dbappointment_0.CalendarFirstDay(dateTime_1)
 		If bool_9 Then
 			' Any date other than firstDay moves dateTime_1.
@@ -377,7 +377,7 @@ L0:
 		End If
 	End Sub
 
-	Private Sub method_296(ByVal sender As Object, ByVal e As MouseEventArgs) Handles picCal.MouseUp
+	Private Sub HandleMouseClick(ByVal sender As Object, ByVal e As MouseEventArgs) Handles picCal.MouseUp
 		Dim itemType As Short
 		If bool_10 Then
 			Exit Sub
@@ -420,7 +420,7 @@ L0:
 		End If
 	End Sub
 
-	Private Sub method_297(ByVal sender As Object, ByVal e As MouseEventArgs) Handles picCal.MouseWheel
+	Private Sub HandleMouseWheel(ByVal sender As Object, ByVal e As MouseEventArgs) Handles picCal.MouseWheel
 		If bool_13 Or bool_10 Then
 			' A Delta of 0 counts as upward here, but as a week forward in the other branch.
 			If e.Delta >= 0 Then
@@ -437,7 +437,7 @@ L0:
 		Else
 			Dim newDate As Date = DateAdd(DateInterval.Day, CDbl(IIf(e.Delta > 0, -7, 7)), dateTime_0)
 			If Not bool_8 Then
-				If Not method_299(newDate) Then
+				If Not IsDateVisible(newDate) Then
 					dateTime_0 = newDate
 					method_298()
 				Else
@@ -450,7 +450,7 @@ L0:
 		End If
 	End Sub
 
-	Private Function method_299(ByVal checkDate As Date) As Boolean
+	Private Function IsDateVisible(ByVal checkDate As Date) As Boolean
 		Dim weekStart As Date
 		Dim result As Boolean
 		If bool_8 Then

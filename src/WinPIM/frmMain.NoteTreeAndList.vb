@@ -228,7 +228,7 @@ Partial Friend Class frmMain
         End If
 
         If query <> "" Then
-            method_127(query, 0, True)
+            LoadItemsByQuery(query, 0, True)
         Else
             ' Other nodes list their child nodes; a double-click opens one (method_132).
             ExitBindView()

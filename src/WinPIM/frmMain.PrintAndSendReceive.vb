@@ -16,7 +16,7 @@ Partial Friend Class frmMain
     Private Sub method_352()
         ' Errors from any step are ignored, so Dispose still runs when the dialog fails.
         On Error Resume Next
-        method_353()
+        MapViewState()
         My.Forms.frmPrint.ShowDialog()
         My.Forms.frmPrint.Dispose()
     End Sub

@@ -6,7 +6,7 @@ Partial Friend Class frmMain
     ''' Chunks of the selected tab, or of ribbonTab_0 when none is selected, get their strings
     ''' loaded. Only chunks whose text is still numeric are touched.
     ''' </summary>
-    Private Sub method_106()
+    Private Sub LocalizeRibbonChunks()
         Dim ctl As Object
         Dim tabActive As Divelements.SandRibbon.RibbonTab
         If RibMain.SelectedTab Is Nothing Then
@@ -22,10 +22,10 @@ Partial Friend Class frmMain
         Next
     End Sub
 
-    Private Sub method_107(ByVal sender As Object, ByVal e As System.EventArgs) Handles RibMain.ClientSizeChanged
+    Private Sub OnRibbonResized(ByVal sender As Object, ByVal e As System.EventArgs) Handles RibMain.ClientSizeChanged
         ' Nothing is done while bool_6 is set or Class5.LanguageCode is empty.
         If bool_6 Or Class5.LanguageCode = "" Then Exit Sub
-        ' method_109 sets this Tag around its tab switch, so a size change during the switch
+        ' HandleMinimizedRibbonClick sets this Tag around its tab switch, so a size change during the switch
         ' re-minimizes the ribbon instead of running the branch below.
         If RibMain.Tag = "Minimized" Then
             If RibMain.Minimized = False Then
@@ -68,15 +68,15 @@ Partial Friend Class frmMain
                 End If
             End If
             ' Keyed by left edge, so each position is stored once. collection_1 is a 1-based
-            ' Collection, and its first entry is the rectangle that method_109 repaints and
-            ' method_110 scans from.
+            ' Collection, and its first entry is the rectangle that HandleMinimizedRibbonClick repaints and
+            ' CountBitmapColumns scans from.
             If Not collection_1.Contains("W_" & e.InvalidRect.Left) Then
                 collection_1.Add(e.InvalidRect, "W_" & e.InvalidRect.Left)
             End If
         End If
     End Sub
 
-    Private Sub method_109(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles RibMain.MouseDown
+    Private Sub HandleMinimizedRibbonClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles RibMain.MouseDown
         Dim rec As System.Drawing.Rectangle
         Dim index As Integer
         Dim index2 As Integer
@@ -107,16 +107,16 @@ m1:
                     End If
                 Next
             Else
-                tabPos = method_110(rec.X - 1)
+                tabPos = CountBitmapColumns(rec.X - 1)
             End If
 m2:
             ' With no tab hit, strings are loaded for all five tabs by pointing ribbonTab_0 at
-            ' each in turn, because method_106 reads it when no tab is selected. It is cleared
+            ' each in turn, because LocalizeRibbonChunks reads it when no tab is selected. It is cleared
             ' afterwards.
             If tabPos = -1 Then
                 For index = 0 To 4
                     ribbonTab_0 = RibMain.Tabs(index)
-                    method_106()
+                    LocalizeRibbonChunks()
                 Next
                 ribbonTab_0 = Nothing
             End If
@@ -135,7 +135,7 @@ m2:
                     Case 4
                         If Class5.CurrentView = 13 Then GoTo m4
                 End Select
-                ' The Tag is set only while the tab changes, so that method_107 keeps the ribbon
+                ' The Tag is set only while the tab changes, so that OnRibbonResized keeps the ribbon
                 ' minimized through the resize this causes.
                 RibMain.Tag = "Minimized"
                 ribbonTab_0 = RibMain.Tabs(tabPos)
@@ -155,7 +155,7 @@ m5:
     ''' pixels exactly equal to the renderer's ribbon text colour. The count is the zero-based index
     ''' of the tab that starts at limitX.
     ''' </summary>
-    Private Function method_110(ByVal limitX As Integer) As Integer
+    Private Function CountBitmapColumns(ByVal limitX As Integer) As Integer
         Dim var, eleft, eleft2 As Object
 
         RibMain.CreateGraphics().Dispose()
@@ -210,7 +210,7 @@ m5:
         Return lef
     End Function
 
-    Private Sub method_111(ByVal sender As Object, ByVal e As System.EventArgs) Handles RibMain.SelectedTabChanged
+    Private Sub HandleTabSelectionChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles RibMain.SelectedTabChanged
         If bool_6 Or Class5.LanguageCode = "" Then Exit Sub
         Dim tabselect As Divelements.SandRibbon.RibbonTab
         If RibMain.SelectedTab Is Nothing Then
@@ -242,7 +242,7 @@ m5:
         End Select
     End Sub
 
-    Private Sub method_114(ByVal sender As Object, ByVal e As System.Windows.Forms.NodeLabelEditEventArgs) Handles tvInfo.AfterLabelEdit
+    Private Sub CommitNodeLabelEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.NodeLabelEditEventArgs) Handles tvInfo.AfterLabelEdit
         ' Re-enabled even when a blank label leaves the data unchanged.
         Button_1.Enabled = True
         Dim tmp As String = Trim(e.Label)
@@ -302,7 +302,7 @@ m5:
         Button_1.Enabled = False
     End Sub
 
-    Private Sub method_117()
+    Private Sub ClearTagChecks()
         If tvInfo.Nodes.ContainsKey("T_") Then
             For Each tni As TreeNode In tvInfo.Nodes("T_").Nodes
                 tni.Checked = False
@@ -310,7 +310,7 @@ m5:
         End If
     End Sub
 
-    Private Sub method_118(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewCancelEventArgs) Handles tvInfo.BeforeSelect
+    Private Sub HandleTreeSelectionChanging(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewCancelEventArgs) Handles tvInfo.BeforeSelect
         If Not tvInfo.SelectedNode Is Nothing Then
             ' SaveMemoColumns runs only when the selection leaves a C_, S_ or T_ group for a node
             ' outside it.
@@ -318,7 +318,7 @@ m5:
         End If
     End Sub
 
-    Private Sub method_119(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles tvInfo.DragDrop
+    Private Sub HandleTreeDragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles tvInfo.DragDrop
         Dim p As Point = New Point(e.X, e.Y)
         p = tvInfo.PointToClient(p)
         ' The menu appears only when treeNode_0 is set.
@@ -326,7 +326,7 @@ m5:
         DragMenu.Show(tvInfo, p)
     End Sub
 
-    Private Sub method_120(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles tvInfo.DragEnter
+    Private Sub HandleTreeDragEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles tvInfo.DragEnter
         If e.Data.GetDataPresent("System.Windows.Forms.ListViewItem") Then
             e.Effect = DragDropEffects.Move
         Else
@@ -342,7 +342,7 @@ m5:
         UpdateDropTarget(sender, e)
     End Sub
 
-    Private Sub method_123(ByVal sender As Object, ByVal e As System.Windows.Forms.ItemDragEventArgs) Handles tvInfo.ItemDrag
+    Private Sub HandleTreeItemDrag(ByVal sender As Object, ByVal e As System.Windows.Forms.ItemDragEventArgs) Handles tvInfo.ItemDrag
         treeNode_1 = CType(e.Item, TreeNode)
         ' C_0 is the root cut from folder paths and C_1 is the fallback folder for new notes, so
         ' neither can be dragged.
@@ -368,7 +368,7 @@ m5:
             ' A plain click checks only this tag. Ctrl+click toggles it, but unchecking the last
             ' checked tag is undone, so one always stays checked.
             If (ModifierKeys And Keys.Control) = 0 Then
-                method_117()
+                ClearTagChecks()
                 tn.Checked = True
             Else
                 tn.Checked = Not tn.Checked
@@ -380,12 +380,12 @@ m5:
                 End If
             End If
         Else
-            method_117()
+            ClearTagChecks()
         End If
 m2:
     End Sub
 
-    Private Sub method_126(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles tvInfo.MouseUp
+    Private Sub HandleTreeRightClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles tvInfo.MouseUp
         If e.Button = MouseButtons.Right Then
             Dim tn As TreeNode = tvInfo.HitTest(e.Location).Node
             If tn Is Nothing Then Exit Sub
@@ -401,7 +401,7 @@ m2:
         End If
     End Sub
 
-    Private Sub method_127(ByVal query As String, Optional ByRef selectedIndex As Integer = 0, Optional ByVal resetColumns As Boolean = True)
+    Private Sub LoadItemsByQuery(ByVal query As String, Optional ByRef selectedIndex As Integer = 0, Optional ByVal resetColumns As Boolean = True)
         ExitBindView()
         If Class5.dbmail_0.BindPanel IsNot Nothing Then Class5.dbmail_0.BindPanel.Tag = ""
         ' Columns are rebuilt on request or when none exist, and an empty result shows nonote.htm.
@@ -412,7 +412,7 @@ m2:
         End If
     End Sub
 
-    Private Sub method_128(ByVal sender As Object, ByVal e As System.Windows.Forms.ColumnClickEventArgs) Handles lvInfo.ColumnClick
+    Private Sub SortInfoByColumn(ByVal sender As Object, ByVal e As System.Windows.Forms.ColumnClickEventArgs) Handles lvInfo.ColumnClick
         method_208(lvInfo, e, lvInfo.SortColumn)
     End Sub
 

@@ -319,9 +319,9 @@ Partial Class frmMain
                         Class5.GetCategoryIds(tmp, oldParent, sNoteParents)
                         Class5.dbnote_0 = tmp
                     End If
-                    method_127(Class5.common_0.InAllFields(30117, Class5.SearchKey, "") & " and Parent in (" & sNoteParents & ")", 0, True)
+                    LoadItemsByQuery(Class5.common_0.InAllFields(30117, Class5.SearchKey, "") & " and Parent in (" & sNoteParents & ")", 0, True)
                 Else
-                    method_127(Class5.common_0.InAllFields(30117, Class5.SearchKey, ""), 0, True)
+                    LoadItemsByQuery(Class5.common_0.InAllFields(30117, Class5.SearchKey, ""), 0, True)
                 End If
 
                 If lvInfo.Items.Count = 0 Then

@@ -68,7 +68,7 @@ Partial Friend Class frmMain
         RibMain.ToolBarPosition = Val(Class5.smethod_1("WinPIM", "Setting", "RibbonToolBarPosition", RibMain.ToolBarPosition))
         ' The skin the user picked (Button_25).
         RibbonManager_0.Renderer.ColorScheme = Val(Class5.smethod_86("Setting", "ColorScheme", RibbonManager_0.Renderer.ColorScheme))
-        method_380()
+        ChangeColorScheme()
 
         ResetViews()
         UpdateTitle()

@@ -110,7 +110,7 @@ Partial Class frmMain
                 Call method_203()
                 Exit Select
             ' int_3 and int_2 are set by the item menus, e.g. 3 for mail and 4 for contact in
-            ' method_432. Any other code deletes an appointment.
+            ' TaskListMouseUp. Any other code deletes an appointment.
             Case 7
                 Select Case int_3
                     Case 2
@@ -278,7 +278,7 @@ Partial Class frmMain
         Dim strStyle As String = ResourceStrings.GetString(40041) & vbTab & ResourceStrings.GetString(21252) & vbTab & ResourceStrings.GetString(21253)
         Dim i As Integer
         ' Three fixed styles come first, then nine named ones (NT_3 to NT_11), twelve in all. Each
-        ' item's Tag is its position, 0 to 11, which method_425 stores as the style.
+        ' item's Tag is its position, 0 to 11, which CalendarItemClick stores as the style.
         For i = 3 To 11
             strStyle = strStyle & vbTab & Class5.smethod_86("Calendar", "NT_" & i, ResourceStrings.GetString(21254) & " " & (i - 2))
         Next
@@ -288,7 +288,7 @@ Partial Class frmMain
         For i = 0 To UBound(str)
             With mICalStyle.DropDownItems.Add(str(i))
                 .Tag = i
-                AddHandler .Click, AddressOf method_425
+                AddHandler .Click, AddressOf CalendarItemClick
             End With
         Next
 
@@ -297,7 +297,7 @@ Partial Class frmMain
     ''' Sets the display style of the calendar whose node is in iCalMenu.Tag. The ini key is the
     ''' node name without its first four characters.
     ''' </summary>
-    Private Sub method_425(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub CalendarItemClick(ByVal sender As Object, ByVal e As System.EventArgs)
 
         Dim strIniFile As String = Class5.smethod_86("Calendar", Mid(iCalMenu.Tag.Name, 5), "")
         Dim strSplit() As String = Split(strIniFile, vbTab)
@@ -354,13 +354,13 @@ Partial Class frmMain
 
         Select Case Class5.CurrentView
             Case 11
-                method_426(sender, e)
+                ShareInfoItem(sender, e)
             Case 13
-                method_427(sender, e)
+                ShareMailItem(sender, e)
         End Select
 
     End Sub
-    Private Sub method_426(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ShareInfoItem(ByVal sender As Object, ByVal e As System.EventArgs)
 
         If Button_47.Checked Then
             Class5.dbnote_0.Share(Class5.dbmail_0.BindFile)
@@ -372,7 +372,7 @@ Partial Class frmMain
         End If
 
     End Sub
-    Private Sub method_427(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ShareMailItem(ByVal sender As Object, ByVal e As System.EventArgs)
 
         If Button_47.Checked Then
             Class5.dbmail_0.Share(Class5.dbmail_0.BindFile)
@@ -387,7 +387,7 @@ Partial Class frmMain
 
     Private Sub Popup_10_BeforePopup(ByVal sender As Object, ByVal e As Divelements.SandRibbon.BeforePopupEventArgs) Handles Popup_10.BeforePopup
 
-        method_389(sender)
+        RebuildRibbonPopup(sender)
 
         MenuItem_51.Visible = Class5.gIsAdmin Or Class5.bool_12
 
@@ -431,7 +431,7 @@ Partial Class frmMain
 
     End Sub
 
-    Private Sub method_428(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles lvListView.MouseUp
+    Private Sub ListRightClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles lvListView.MouseUp
 
         ' A right click on empty list space shows the contact menu. On an item, nothing happens
         ' here.
@@ -444,25 +444,25 @@ Partial Class frmMain
 
     End Sub
 
-    Private Sub method_429() Handles lvListView.SelectAllRequested
+    Private Sub RefreshContactCount() Handles lvListView.SelectAllRequested
 
         SetStatusText(ResourceStrings.FormatString(30131, lvListView.Items.Count, lvListView.GetNativeMessageResult(), ""))
 
     End Sub
 
-    Private Sub method_430() Handles lvInfo.SelectAllRequested
+    Private Sub RefreshInfoCount() Handles lvInfo.SelectAllRequested
 
         SetStatusText(ResourceStrings.FormatString(30131, lvInfo.Items.Count, lvInfo.GetNativeMessageResult(), ""))
 
     End Sub
 
-    Private Sub method_431() Handles lvMail.SelectAllRequested
+    Private Sub RefreshMailCount() Handles lvMail.SelectAllRequested
 
         SetStatusText(ResourceStrings.FormatString(30131, lvMail.Items.Count, lvMail.GetNativeMessageResult(), ""))
 
     End Sub
 
-    Private Sub method_432(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles lvTask.MouseUp
+    Private Sub TaskListMouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles lvTask.MouseUp
 
         ' The x offset of column 0 is the total width of the columns displayed before it, since
         ' columns can be reordered.
@@ -566,13 +566,13 @@ Partial Class frmMain
 
     End Sub
 
-    Private Sub method_433() Handles lvTask.SelectAllRequested
+    Private Sub RefreshTaskCount() Handles lvTask.SelectAllRequested
 
         SetStatusText(ResourceStrings.FormatString(30131, lvTask.Items.Count, lvTask.GetNativeMessageResult(), ""))
 
     End Sub
 
-    Private Sub method_434() Handles lvTime.SelectAllRequested
+    Private Sub RefreshTimeCount() Handles lvTime.SelectAllRequested
 
         SetStatusText(ResourceStrings.FormatString(30131, lvTime.Items.Count, lvTime.GetNativeMessageResult(), ""))
 
@@ -611,11 +611,11 @@ Partial Class frmMain
     Private Sub Button_37_Activate(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button_37.Activate
 
         If Class5.CurrentView = 11 Then
-            method_435(sender, e)
+            ForwardNote(sender, e)
         End If
 
     End Sub
-    Private Sub method_435(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ForwardNote(ByVal sender As Object, ByVal e As System.EventArgs)
 
         If Class5.CurrentView = 11 Then
 

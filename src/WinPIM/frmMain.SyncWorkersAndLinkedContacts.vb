@@ -406,7 +406,7 @@ Partial Friend Class frmMain
 #End Region
 
     Private Sub mNoteSend_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mNoteSend.Click
-        method_435(sender, e)
+        ForwardNote(sender, e)
     End Sub
 
     Private Sub mnuTaskContacts_DropDownOpening(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuTaskContacts.DropDownOpening

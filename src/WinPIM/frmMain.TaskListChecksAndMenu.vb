@@ -248,7 +248,7 @@ Partial Friend Class frmMain
 		End If
 	End Function
 	
-	Private Sub method_228(ByVal sender As Object, ByVal e As System.EventArgs)
+	Private Sub OnRefreshTreeClick(ByVal sender As Object, ByVal e As System.EventArgs)
 		Call method_229()
 	End Sub
 	
@@ -427,7 +427,7 @@ Partial Friend Class frmMain
 						Call dbmail_0.Show(item.Tag, False, "")
 					End If
 				Else
-					Call method_269()
+					Call DeleteSelectedTasks()
 				End If
 			Else
 				Call Button_38_Activate(Nothing, Nothing)
@@ -496,10 +496,10 @@ Partial Friend Class frmMain
 	
 	
 	Private Sub mnuTaskOutdent_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuTaskOutdent.Click
-		Call method_236()
+		Call MoveFocusedTaskDown()
 	End Sub
 	
-	Private Sub method_236()
+	Private Sub MoveFocusedTaskDown()
 		Dim taskId, targetId As Integer
 		
 		If IsReadOnlyMode Then Exit Sub
@@ -519,7 +519,7 @@ Partial Friend Class frmMain
 			.Item("Task_" & taskId).Focused = True
 		End With
 	End Sub
-	Private Sub method_237()
+	Private Sub MoveFocusedTaskUp()
 		Dim targetId, index, level, focusedLevel, taskId As Integer
 		Dim found As Boolean
 		
@@ -563,7 +563,7 @@ Partial Friend Class frmMain
 		End If
 	End Sub
 	
-	Private Sub method_241()
+	Private Sub AdjustHeaderSplit()
 		If Not (bool_13) And Not (bool_10) Then
 			PanelPreview.SplitterDistance = PanelCalendarInfo.Height
 		ElseIf struct1_0.Build + PanelCalendarInfo.Height >= PanelPreview.Height / 2 Then 

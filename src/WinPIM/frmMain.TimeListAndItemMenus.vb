@@ -26,7 +26,7 @@ Partial Friend Class frmMain
     ''' Returns True as soon as any id in the comma list is found in the appointment list for the
     ''' month bounds built from the dpNav selection, and False otherwise.
     ''' </summary>
-    Private Function method_335(ByVal idList As String) As Boolean
+    Private Function ContainsEntryInMonth(ByVal idList As String) As Boolean
         Dim ids As Object
         Dim monthLast, monthFirst As Date
 
@@ -39,7 +39,7 @@ Partial Friend Class frmMain
             ' Both sides are wrapped in commas so id 12 does not match 112 or 123. This relies on
             ' GetAllList putting a comma before and after every id.
             If InStr(allList, "," & ids(index) & ",") <> 0 Then
-                method_335 = True
+                ContainsEntryInMonth = True
                 Exit For
             End If
         Next
@@ -110,7 +110,7 @@ Partial Friend Class frmMain
 
 #End Region
 
-    Private Sub method_341()
+    Private Sub OpenSelectedTimeItem()
         ' With bool_13 or CurrentView 9 and no search text, the id from the last right-click is
         ' edited.
         If (bool_13 Or Class5.CurrentView = 9) And Class5.SearchKey = "" Then
@@ -177,7 +177,7 @@ Handles lvTime.MouseDown
             Class5.dbcontact_0.Show(itemId, False, "", "")
             Exit Sub
         Else
-            Me.method_341()
+            Me.OpenSelectedTimeItem()
         End If
     End Sub
 
@@ -276,7 +276,7 @@ Handles lvTime.MouseDown
 
     Private Sub mnuTimeEdit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
     Handles mnuTimeEdit.Click
-        Me.method_341()
+        Me.OpenSelectedTimeItem()
     End Sub
 
 #End Region
@@ -285,10 +285,10 @@ Handles lvTime.MouseDown
 
     Private Sub mnuTimeDel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
     Handles mnuTimeDel.Click
-        Me.method_345()
+        Me.DeleteSelectedItem()
     End Sub
 
-    Private Sub method_345()
+    Private Sub DeleteSelectedItem()
         Dim item As System.Windows.Forms.ListViewItem
         Dim appointmentId As Integer
 
@@ -333,14 +333,14 @@ Handles lvTime.MouseDown
             Case MsgBoxResult.Yes
                 Class5.calendarModule.SearchAppointments(CStr(appointmentId), 0, "")
             Case MsgBoxResult.No
-                Class5.dbappointment_0.Delete(appointmentId, Me.method_346, False)
+                Class5.dbappointment_0.Delete(appointmentId, Me.GetOccurrenceDate, False)
 
                 Class5.common_0.PlaySound(Common.YQSound.Delete, 1)
         End Select
     End Sub
 
-    Private Function method_346() As Date
-        method_346 = Me.dateTime_0
+    Private Function GetOccurrenceDate() As Date
+        GetOccurrenceDate = Me.dateTime_0
 
         ' Unless method_6 is true, the selected date itself is returned.
         If Not Class5.calendarModule.IsMultiDayAppointment Then
@@ -355,7 +355,7 @@ Handles lvTime.MouseDown
         ' minus dayOffset is an earlier day.
         cellIndex = (weekOfMonth - 1) * 7 + dayOfWeek
 
-        firstRow = Me.method_347(Me.string_4(cellIndex), Class5.dbappointment_0.GetPointer)
+        firstRow = Me.FindDayIndex(Me.string_4(cellIndex), Class5.dbappointment_0.GetPointer)
 
         ' Walks back at most the appointment's length in days. It stops at the first earlier cell
         ' that does not list the appointment, and moves the result back each time an earlier cell
@@ -363,14 +363,14 @@ Handles lvTime.MouseDown
         dayCount = DateDiff(DateInterval.Day, CDate(Class5.dbappointment_0.GetBufferField(DBAppointment.AppointmentFields.DateStart)), CDate(Class5.dbappointment_0.GetBufferField(DBAppointment.AppointmentFields.DateEnd)))
 
         For dayOffset = 1 To dayCount
-            currentRow = Me.method_347(Me.string_4(cellIndex - dayOffset), Class5.dbappointment_0.GetPointer)
+            currentRow = Me.FindDayIndex(Me.string_4(cellIndex - dayOffset), Class5.dbappointment_0.GetPointer)
 
             If currentRow = 0 Then
                 Exit For
             End If
 
             If firstRow = currentRow Then
-                method_346 = Me.dateTime_0.AddDays(-dayOffset)
+                GetOccurrenceDate = Me.dateTime_0.AddDays(-dayOffset)
             End If
         Next
     End Function
@@ -379,7 +379,7 @@ Handles lvTime.MouseDown
     ''' Returns 0 when the appointment is not in the cell. Otherwise it returns the stored row plus
     ''' one, so a stored row 0 is still told apart from not found.
     ''' </summary>
-    Private Function method_347(ByVal cellText As String, ByVal appointmentId As Integer) As Short
+    Private Function FindDayIndex(ByVal cellText As String, ByVal appointmentId As Integer) As Short
         Dim position As Short
         ' Requiring a tab before and a comma after the id keeps id 12 from matching 112 or 123.
         position = InStr(cellText, vbTab & appointmentId & ",")
@@ -394,7 +394,7 @@ Handles lvTime.MouseDown
 
             row = Mid(cellText, commaPosition + 1, position - commaPosition - 1)
 
-            method_347 = row + 1
+            FindDayIndex = row + 1
         End If
     End Function
 
@@ -574,10 +574,10 @@ Handles lvTime.MouseDown
 #Region " one menu handle (SelectedMailDate) - Mark as Read "
 
     Private Sub mMailRead_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mMailRead.Click
-        method_348(False)
+        MarkSelectedMails(False)
     End Sub
 
-    Private Sub method_348(ByVal unread As Boolean)
+    Private Sub MarkSelectedMails(ByVal unread As Boolean)
 
         Dim rowIds As String
         Dim index As Integer
@@ -620,9 +620,9 @@ Handles lvTime.MouseDown
                 ' Query returns the UIDs separated by Chr(0), and they are rejoined with commas.
                 ids = Replace(ids, Chr(0), ",")
 
-                ' method_358 is started without an argument, so its inputs go through string_0,
+                ' RunImapFlagUpdate is started without an argument, so its inputs go through string_0,
                 ' short_1, string_1 and int_1, which must all be set before thr.Start().
-                Dim thr As New System.Threading.Thread(AddressOf method_358)
+                Dim thr As New System.Threading.Thread(AddressOf RunImapFlagUpdate)
 
                 Me.string_0 = Class5.mailModule.GetFolderName()
                 Me.short_1 = Class5.mailModule.GetAccountNumber(Nothing)
@@ -644,7 +644,7 @@ Handles lvTime.MouseDown
 #Region " one menu handle (SelectedMailDate) - Mark as UnRead "
 
     Private Sub mMailUnRead_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mMailUnRead.Click
-        method_348(True)
+        MarkSelectedMails(True)
     End Sub
 
 #End Region
@@ -660,10 +660,10 @@ Handles lvTime.MouseDown
 #Region " one menu handle (SelectedMailDate) - Move To \ Spam "
 
     Private Sub mMailSpam_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mMailSpam.Click
-        method_349()
+        MoveSelectedMails()
     End Sub
 
-    Private Sub method_349()
+    Private Sub MoveSelectedMails()
         ' Moving to spam is skipped when the selected folder is already the spam folder.
         If CDbl(tvMail.SelectedNode.Tag) = Class5.dbmail_0.GetMailFolderPointer(DBMail.MailFolder.spam) Then
             Exit Sub
@@ -704,7 +704,7 @@ Handles lvTime.MouseDown
         Me.method_15(7)
     End Sub
 
-    Private Sub method_350()
+    Private Sub LoadWorkHours()
 
         ' Work hours 6 to 18 give short_4 6 and short_5 17, so short_5 is the last hour shown.
         ' Without work time the whole day, 0 to 23, is used.

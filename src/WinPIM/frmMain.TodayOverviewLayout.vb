@@ -50,7 +50,7 @@ Partial Friend Class frmMain
             End Select
 
             '判断是否直接移动到另一天
-            If Not method_299(DatGoDate) Then
+            If Not IsDateVisible(DatGoDate) Then
                 '不直接跳到该日期
                 dateTime_0 = DatGoDate
                 method_298()
@@ -224,7 +224,7 @@ Partial Friend Class frmMain
         picCal.Image = bitmap_0
         If oldBitmap IsNot Nothing Then oldBitmap.Dispose()
         dateTime_0 = Today
-        lblToday.Text = method_264(Today.Date)
+        lblToday.Text = BuildDayTooltip(Today.Date)
 
         If picCal.Height > PanelClient.Panel2.Height Then
             ' The picture is narrowed to leave room for the scroll bar.
@@ -331,7 +331,7 @@ Partial Friend Class frmMain
     Private Sub SubAddControls(ByVal ctlCheck As System.Windows.Forms.CheckBox)
         picCal.Controls.Add(ctlCheck)
         ' Checkboxes use MouseClick, while labels use Click.
-        AddHandler ctlCheck.MouseClick, AddressOf method_312
+        AddHandler ctlCheck.MouseClick, AddressOf OnCheckItemMouseClick
         AddHandler ctlCheck.MouseEnter, AddressOf Cont_MouseEnter
         AddHandler ctlCheck.MouseLeave, AddressOf Cont_MouseLeave
     End Sub

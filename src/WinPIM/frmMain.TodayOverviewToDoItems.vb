@@ -9,7 +9,7 @@ Partial Friend Class frmMain
     Dim int_11 As Integer
 
 #Region "Calendar"
-    Private Sub method_312(ByVal sender As Object, ByVal e As MouseEventArgs)
+    Private Sub OnCheckItemMouseClick(ByVal sender As Object, ByVal e As MouseEventArgs)
         Dim rowId As Integer
         Dim queryResult As String
 

@@ -29,7 +29,7 @@ Partial Friend Class frmMain
         If open = True Then
 
             '1. ListView
-            Call method_350()
+            Call LoadWorkHours()
 
             lvListView.GridLines = CBool(smethod_86("ListView", "GridLines", CStr(0)))
 
@@ -47,7 +47,7 @@ Partial Friend Class frmMain
             ' Any nonzero stored value turns the calendar tips on.
             bool_12 = CShort(smethod_86("Calendar", "Tips", CStr(1))) <> 0
 
-            Call method_351()
+            Call ApplyCalendarSettings()
 
             If CBool(smethod_86("Task", "ToolTips", CStr(1))) = False Then
                 cTT.SetToolTip(lvTask, "")
@@ -121,7 +121,7 @@ Partial Friend Class frmMain
     ''' Maps Class5.WeekStartDay (1 = Sunday, 2 = Monday, ...) onto the WinForms Day enum, where Monday
     ''' is 0. For example, 2 gives Monday (0) and 7 gives Saturday (5).
     ''' </summary>
-    Private Sub method_351()
+    Private Sub ApplyCalendarSettings()
         If Class5.WeekStartDay = 1 Then
             dpNav.FirstDayOfWeek = Day.Sunday
         Else
@@ -150,7 +150,7 @@ Partial Friend Class frmMain
     ''' Sets Class5.short_118 from the current Class5.CurrentView: 7 gives 4, 9 gives 9, 11 gives 12
     ''' and 13 gives 13. Any other value resets it to 0.
     ''' </summary>
-    Private Sub method_353()
+    Private Sub MapViewState()
         Select Case Class5.CurrentView
             Case 7
                 Class5.short_118 = 4
@@ -233,7 +233,7 @@ Partial Friend Class frmMain
                 dateTime_0 = dateTime_6
                 dpNav.SelectionStart = dateTime_6
             Else
-                If method_299(dateTime_6) = False Then
+                If IsDateVisible(dateTime_6) = False Then
                     dateTime_0 = dateTime_6
                     Call method_238(graphics_0, True, Class5.CurrentView = 7, False, False)
                 Else
@@ -344,11 +344,11 @@ Partial Friend Class frmMain
 
     Private Sub Button_24_Activate(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_24.Activate
 
-        Call method_356()
+        Call MarkTasksComplete()
 
     End Sub
 
-    Private Sub method_356()
+    Private Sub MarkTasksComplete()
         Dim i As Integer
 
         ' Count is read again on every pass, so the bound follows the list if it changes inside
@@ -363,20 +363,20 @@ Partial Friend Class frmMain
 
     Private Sub Button_19_Activate(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_19.Activate
 
-        Call method_236()
+        Call MoveFocusedTaskDown()
 
     End Sub
 
     Private Sub Button_20_Activate(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_20.Activate
 
-        Call method_237()
+        Call MoveFocusedTaskUp()
 
     End Sub
 
 
     Private Sub Button_43_Activate(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_43.Activate
 
-        Call method_349()
+        Call MoveSelectedMails()
 
     End Sub
 
@@ -387,7 +387,7 @@ Partial Friend Class frmMain
 
     End Sub
 
-    Private Sub method_357(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub OnPickDateItemClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
         RibbonChunk_6_ShowFurtherOptions(sender, e)
     End Sub
 
@@ -458,7 +458,7 @@ Partial Friend Class frmMain
 
     Private Sub Popup_4_BeforePopup(ByVal sender As System.Object, ByVal e As Divelements.SandRibbon.BeforePopupEventArgs) Handles Popup_4.BeforePopup
 
-        Call method_389(sender)
+        Call RebuildRibbonPopup(sender)
         Call smethod_78(MenuItem_12)
 
     End Sub
@@ -598,7 +598,7 @@ Partial Friend Class frmMain
                 short_1 = mailModule.GetAccountNumber(Nothing)
                 string_1 = CStr(dbmail_0.GetField(DBMail.EMailFields.LibraryName))
                 int_1 = 0 'False
-                Dim mythr As New Threading.Thread(AddressOf method_358)
+                Dim mythr As New Threading.Thread(AddressOf RunImapFlagUpdate)
                 mythr.Start()
             End If
         End If
@@ -612,17 +612,17 @@ L0:
     ''' Runs on its own thread with a new ImapMailSync and sets the Rebex IMAP Seen flag, using the
     ''' values stored by TimerMail_Tick.
     ''' </summary>
-    Private Sub method_358()
+    Private Sub RunImapFlagUpdate()
         Dim x As New ImapMailSync
         x.SetMessageFlags(string_0, string_1, int_1, Rebex.Net.ImapMessageFlags.Seen, short_1)
     End Sub
 
-    Private Sub method_359()
+    Private Sub RunImapMove()
         Dim x As New ImapMailSync
         x.MoveMessages(string_1, string_0, short_1)
     End Sub
 
-    Private Sub method_360()
+    Private Sub RunImapCopy()
         Dim x As New ImapMailSync
         x.CopyMessages(string_1, string_0, string_2, short_1)
     End Sub
@@ -632,7 +632,7 @@ L0:
         Dim i As Integer
         Dim menu_temp As Divelements.SandRibbon.MenuItem
 
-        method_389(sender)
+        RebuildRibbonPopup(sender)
 
         menuX = Popup_1.Items(0)
         ' Removes from the end so the indexes not yet visited stay valid. The first two entries

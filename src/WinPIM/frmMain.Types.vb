@@ -24,7 +24,7 @@ Partial Friend Class frmMain
         Dim Rows As Integer
     End Structure
 
-    ''' <summary>A span of time, compared by method_245.</summary>
+    ''' <summary>A span of time, compared by RangesOverlap.</summary>
     Private Structure DateRange
         Dim StartDate As Date
         Dim EndDate As Date

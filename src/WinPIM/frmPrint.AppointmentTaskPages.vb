@@ -329,9 +329,9 @@ Partial Friend Class frmPrint
 		Dim str As String
 		Dim col As Short
 		If Class5.ReportMode Then
-			str = My.Forms.frmMain.method_264(Today.Date)
+			str = My.Forms.frmMain.BuildDayTooltip(Today.Date)
 		Else
-			str = My.Forms.frmMain.method_264(My.Forms.frmMain.dateTime_0)
+			str = My.Forms.frmMain.BuildDayTooltip(My.Forms.frmMain.dateTime_0)
 		End If
 		If isTask Then
 			e.Graphics.DrawImage(My.Resources.Task32, int_6, int_4)

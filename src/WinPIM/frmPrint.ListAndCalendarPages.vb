@@ -294,7 +294,7 @@ L1:
                                     short_1 = (i - 1) * short_0 * int_3 + (j - 1) * short_0 + k
 
                                     If CInt(short_1) <= itemCount Then
-                                        My.Forms.frmMain.method_186(printArgs.Graphics, DateAdd(DateInterval.Month, CDbl(short_1), objectItem), False, (chkPage.CheckState <> CheckState.Unchecked))
+                                        My.Forms.frmMain.PaintMonthView(printArgs.Graphics, DateAdd(DateInterval.Month, CDbl(short_1), objectItem), False, (chkPage.CheckState <> CheckState.Unchecked))
                                     End If
                                 Next
                             Next
@@ -355,7 +355,7 @@ L1:
 
                     For i = 1 To pageCount
                         If i = pageNumber Then
-                            My.Forms.frmMain.method_187(printArgs.Graphics, objectItem.AddDays(i - 1))
+                            My.Forms.frmMain.PaintDateQuietly(printArgs.Graphics, objectItem.AddDays(i - 1))
                             Exit For
                         End If
                     Next
