@@ -434,6 +434,29 @@ Public Class DataJobsTests
     End Sub
 
     <Fact>
+    Public Sub ContactListPageLinksASecureWebAddressAsItIs()
+        ' The contact list with a web page column, written as a web page by the wizard.
+        Dim main As frmMain = Contacts()
+        ProgramSession.Invoke(main, "Button_0_Activate", main.Button_0, EventArgs.Empty)
+        Dim w As ItemWindow = Application.OpenForms.OfType(Of ItemWindow)().Last()
+        w.Box(DBContact.ContactFields.FullName).Text = "Sia Link"
+        w.Box(DBContact.ContactFields.WebPage).Text = "https://sia.example"
+        w.Save()
+        w.Close()
+        Dim columns() As Object = Class5.ColumnOrder
+        Class5.ColumnOrder = New Object() {"10"}
+        Try
+            ProgramSession.Invoke(main, "RefreshContactList")
+            Dim file As String = IO.Path.Combine(ProgramSession.Folder, "list.htm")
+            Wizard(3, file).Close()
+            Assert.Contains("<a href=""https://sia.example"">", IO.File.ReadAllText(file))
+        Finally
+            Class5.ColumnOrder = columns
+            ProgramSession.Invoke(main, "RefreshContactList")
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub CalendarSiteOfAnEndDateBeforeTheStartIsWritten()
         ' The dates chosen on the wizard's date page, the end two days before the start.
         Dim main As frmMain = Contacts()

@@ -220,7 +220,7 @@ Partial Friend Class ExportForm
                                 End If
                             Case "10", "35"
                                 If Len(atext) > 0 Then
-                                    If InStr(1, atext, "http://", CompareMethod.Text) <> 1 Then
+                                    If InStr(1, atext, "http://", CompareMethod.Text) <> 1 And InStr(1, atext, "https://", CompareMethod.Text) <> 1 Then
                                         AppendLine(ahtml, "    <td><a href=""" & "http://" & System.Net.WebUtility.HtmlEncode(atext) & """>" & System.Net.WebUtility.HtmlEncode(atext) & "</a></td>")
                                     Else
                                         AppendLine(ahtml, "    <td><a href=""" & System.Net.WebUtility.HtmlEncode(atext) & """>" & System.Net.WebUtility.HtmlEncode(atext) & "</a></td>")

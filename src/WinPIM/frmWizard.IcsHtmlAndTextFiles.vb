@@ -212,7 +212,7 @@ skip:
                                 End If
                             Case 10, 35
                                 If Len(j_field) > 0 Then
-                                    If InStr(1, j_field, "http://", CompareMethod.Text) = 1 Then
+                                    If InStr(1, j_field, "http://", CompareMethod.Text) = 1 Or InStr(1, j_field, "https://", CompareMethod.Text) = 1 Then
                                         Call method_20(clist, "    <td><a href=""" & j_html & """>" & j_html & "</a></td>")
                                     Else
                                         Call method_20(clist, "    <td><a href=""http://" & j_html & """>" & j_html & "</a></td>")
