@@ -311,6 +311,16 @@ Public Class DataJobsTests
             Assert.True(Inked(pages(0)) > 0, "contacts " & style)
             If style = 0 Then Assert.Equal(1, dialog.rtxtTmp.Lines.Count(Function(text) Trim(text) = "P"))
         Next
+        ' A Monday's short weekday is the Monday's under a culture whose week starts on Monday.
+        Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            Using days As New frmPrint
+                Assert.Equal("M", ProgramSession.Invoke(days, "method_9", New Date(2027, 3, 8)))
+            End Using
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
 
         ' The calendar module prints its month, in two copies.
         ProgramSession.Invoke(main, "method_15", CShort(7))
