@@ -164,6 +164,39 @@ Public Class SyncJobsTests
         Assert.Equal("1 Main St, Springfield, IL, 62701, USA", Uri.UnescapeDataString(Split(url, "query=")(1)))
     End Sub
 
+    ' A field of the map of the selected contacts (MapForm), whose background lookup writes their
+    ' points into the page's data script.
+    Private Shared Function MapField(ByVal map As MapForm, ByVal name As String) As Object
+        Return GetType(MapForm).GetField(name, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(map)
+    End Function
+
+    <Fact>
+    Public Sub MapOfTheSelectedContactsWritesTheirPointsAsNumbersAndLeavesAClosedWindowAlone()
+        Session()
+        Dim city As String = "Springfield " & Guid.NewGuid().ToString("N")
+        Dim id As Integer = AddContact(DBContact.ContactFields.FullName, "Map Lo", DBContact.ContactFields.Home_City, city)
+        Dim map As New MapForm
+        GetType(MapForm).GetField("HashQuery", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).SetValue(map, CStr(id))
+        Dim cache As DBDirect = MapField(map, "DirectQuery")
+        cache.OpenDB(Path.Combine(Path.GetTempPath(), "map" & Guid.NewGuid().ToString("N") & ".wpx"))
+        cache.Execute("CREATE TABLE IF NOT EXISTS Map (Value TEXT, x TEXT, y TEXT)")
+        ' The geocoder once answered a longitude and no number for the latitude.
+        cache.Execute("insert into Map (Value,x,y) values ('" & ProgramSession.Invoke(map, "GetCRC32", city, True) & "','116.404','none')")
+        ProgramSession.Invoke(map, "bgGetData_DoWork", map, New System.ComponentModel.DoWorkEventArgs(Nothing))
+        Dim script As String = File.ReadAllText(MapField(map, "FileData"))
+        Dim point As Newtonsoft.Json.Linq.JToken = Newtonsoft.Json.Linq.JObject.Parse(script.Substring(script.IndexOf("{")))("data")(0)
+        Assert.Equal(116.404, CDbl(point(0)))
+        Assert.Equal(Newtonsoft.Json.Linq.JTokenType.Float, point(1).Type)
+
+        ' Closed while the lookup runs: the close cancels it, and its end leaves the closed window alone.
+        Dim worker As System.ComponentModel.BackgroundWorker = ProgramSession.Invoke(map, "get_bgGetData")
+        worker.WorkerSupportsCancellation = True
+        worker.CancelAsync()
+        cache.CloseDB()
+        map.Dispose()
+        ProgramSession.Invoke(map, "bgGetData_RunWorkerCompleted", worker, New System.ComponentModel.RunWorkerCompletedEventArgs(Nothing, Nothing, False))
+    End Sub
+
     <Fact>
     Public Sub WebSiteOpensInTheBrowserAndTheNewsComeFromTheNewsService()
         Dim main As frmMain = Session()

@@ -186,7 +186,7 @@ Public Class MapForm
                 Dim Content() As String
 
                 Content = Split(ResArray(i), Chr(1))
-                CoordHash.Add(Content(1) + "," + Content(2), Content(0))
+                CoordHash.Add(Newtonsoft.Json.JsonConvert.ToString(Val(Content(1))) + "," + Newtonsoft.Json.JsonConvert.ToString(Val(Content(2))), Content(0))
             Next
         End If
 
@@ -195,6 +195,7 @@ Public Class MapForm
         Dim wc As New Net.WebClient
         Dim points As New Text.StringBuilder
         For i = 0 To arrHashKey.Count - 1
+            If bgGetData.CancellationPending Then Return
             If (Not CoordHash.Contains(arrHashKey(i))) Then
                 Dim find = InStr(arrHashAddress(i), "\n")
                 Dim city = arrHashAddress(i).ToString.Substring(find + 1)
@@ -210,7 +211,7 @@ Public Class MapForm
                         If points.Length <> 0 Then
                             points.Append(",")
                         End If
-                        points.Append("[" + ob("result")("location")("lng").ToString + "," + ob("result")("location")("lat").ToString + "," & ToJsString(arrHashAddress(i)) & "]")
+                        points.Append("[" + Newtonsoft.Json.JsonConvert.ToString(Val(ob("result")("location")("lng").ToString)) + "," + Newtonsoft.Json.JsonConvert.ToString(Val(ob("result")("location")("lat").ToString)) + "," & ToJsString(arrHashAddress(i)) & "]")
                         DataCount += 1
                     End If
                 Catch
@@ -240,6 +241,7 @@ Public Class MapForm
     End Function
 
     Private Sub bgGetData_RunWorkerCompleted(sender As Object, e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles bgGetData.RunWorkerCompleted
+        If bgGetData.CancellationPending Then Return
         MapBrowser.Navigate(FileMap)
         InfoLabel.Text = ResourceStrings.FormatString(60022, DataCount, "", "")
     End Sub
