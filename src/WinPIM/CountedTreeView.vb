@@ -112,16 +112,12 @@ Public Class CountedTreeView
             Exit Sub
         End If
 
-        If SelectedNode Is Nothing Then
-            Exit Sub
-        End If
-
         On Error Resume Next
 
         Dim X As Integer
         Dim SB As SolidBrush
 
-        If SelectedNode.Name = e.Node.Name Or e.Node.Checked = True Then
+        If (SelectedNode IsNot Nothing AndAlso SelectedNode.Name = e.Node.Name) Or e.Node.Checked = True Then
             If e.Node.Name Like "T_*" And e.Node.Name.Length > 2 Then
                 If e.Node.Checked Then
                     SB = New SolidBrush(My.Forms.frmMain.RibbonManager_0.Renderer.ColorTable.RibbonChunkTextArea2)
