@@ -334,4 +334,47 @@ Public Class CalendarJobsTests
         Assert.True(listed(older))
         main.tvTreeView.SelectedNode = main.tvTreeView.Nodes("C_0")
     End Sub
+    <Fact>
+    Public Sub NoteTreeIsDrawnWithNoNodeSelectedAndANotebookNoNoteCarriesIsDeleted()
+        Dim main As frmMain = OpenModule(11)
+        ' The tree draws its nodes itself (and no background): filled, with no node selected, its
+        ' nodes' texts are drawn all the same. (The window is not shown: it counts as shown, as Mono
+        ' draws only the nodes of a tree shown.)
+        Dim shownFlag As FieldInfo = GetType(Control).GetField("is_visible", BindingFlags.Instance Or BindingFlags.NonPublic)
+        shownFlag.SetValue(main, True)
+        Try
+            main.tvInfo.SelectedNode = Nothing
+            Using picture As New Drawing.Bitmap(main.tvInfo.Width, main.tvInfo.Height)
+                main.tvInfo.DrawToBitmap(picture, New Drawing.Rectangle(Drawing.Point.Empty, picture.Size))
+                Dim node As Drawing.Rectangle = main.tvInfo.Nodes("C_0").Bounds
+                Dim dark As Integer = 0
+                For x As Integer = node.Left To node.Right - 1
+                    For y As Integer = node.Top To node.Bottom - 1
+                        If picture.GetPixel(x, y).GetBrightness() < 0.5 Then dark += 1
+                    Next
+                Next
+                Assert.NotEqual(0, dark)
+            End Using
+        Finally
+            shownFlag.SetValue(main, False)
+        End Try
+
+        ' A notebook whose last note another copy of the program took out of it: its delete asks,
+        ' then takes its node away; renamed, it goes away too.
+        main.tvInfo.SelectedNode = main.tvInfo.Nodes("C_0").Nodes("C_1")
+        Dim id As Integer = SaveNew(main, "Button_39_Activate", DBNote.NoteFields.Subject, "Lent")
+        Dim emptied = Function(notebook As String) As TreeNode
+                          Class5.dbnote_0.Execute("update main set Tag='," & notebook & ",' where ROWID=" & id, True)
+                          ProgramSession.Invoke(main, "method_205", False)
+                          Class5.dbnote_0.Execute("update main set Tag='' where ROWID=" & id, True)
+                          main.tvInfo.SelectedNode = main.tvInfo.Nodes("T_").Nodes("T_" & notebook)
+                          Return main.tvInfo.SelectedNode
+                      End Function
+        emptied("lent")
+        ProgramSession.Answer(Sub() ProgramSession.Invoke(main, "mFolderDelete_Click", Nothing, EventArgs.Empty),
+                              Sub(box) box.DialogResult = DialogResult.OK)
+        Assert.False(main.tvInfo.Nodes("T_").Nodes.ContainsKey("T_lent"))
+        ProgramSession.Invoke(main, "CommitNodeLabelEdit", main.tvInfo, New NodeLabelEditEventArgs(emptied("kept"), "held"))
+        Assert.False(main.tvInfo.Nodes("T_").Nodes.ContainsKey("T_kept"))
+    End Sub
 End Class

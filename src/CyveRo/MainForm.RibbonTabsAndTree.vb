@@ -303,8 +303,9 @@ Partial Friend Class MainForm
                 strSQL = "update main set Tag = case ROWID "
                 For fg As Integer = 0 To strSplitReturn.Length - 1
                     Dim strSplitReturn2() = Split(strSplitReturn(fg), Chr(1))
-                    strSplitReturn2(1) = Replace(strSplitReturn2(1), strCategorySearch, ",", 1, -1)
                     strTmp = Split(tmpUserInput, ",")
+                    If strSplitReturn2.Length < 2 Then Continue For
+                    strSplitReturn2(1) = Replace(strSplitReturn2(1), strCategorySearch, ",", 1, -1)
                     For fg1 As Int16 = 0 To strTmp.Length - 1
                         If InStr(strSplitReturn2(1), "," & strTmp(fg1) & ",", vbTextCompare) Then Continue For
                         strSplitReturn2(1) = strSplitReturn2(1) & strTmp(fg1) & ","

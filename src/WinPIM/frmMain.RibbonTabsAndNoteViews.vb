@@ -268,8 +268,9 @@ m5:
             ' then ",home,job,".
             For ii = 0 To dtArr.Length - 1
                 Dim sArr() As String = Split(dtArr(ii), ChrW(1))
-                sArr(1) = Replace(sArr(1), strTag, ",")
                 TagArr = Split(tmp, ",")
+                If sArr.Length < 2 Then Continue For
+                sArr(1) = Replace(sArr(1), strTag, ",")
                 For i = 0 To TagArr.Length - 1
                     If InStr(sArr(1), "," & TagArr(i) & ",", CompareMethod.Text) <> 0 Then Continue For
                     sArr(1) = sArr(1) & TagArr(i) & ","

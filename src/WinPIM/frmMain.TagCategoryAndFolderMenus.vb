@@ -558,6 +558,7 @@ Partial Class frmMain
                     For i = 0 To lists.Length - 1
                         Dim vals As String()
                         vals = Split(lists(i), Chr(1))
+                        If vals.Length < 2 Then Continue For
                         ' Replacing ",<id>," with a single comma keeps the neighbours delimited,
                         ' so ",5,12,9," becomes ",5,9,". A tag list that held only this notebook
                         ' is left as "," and is cleared to an empty string.
