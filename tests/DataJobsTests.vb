@@ -257,6 +257,37 @@ Public Class DataJobsTests
         ProgramSession.Invoke(main, "method_15", CShort(1))
     End Sub
 
+    <Fact>
+    Public Sub QuickSearchOfAFolderFindsItsContactsAndNotesEachTime()
+        Dim main As frmMain = Contacts()
+        AddContact(main, "Olive Stone", "")
+        ' A folder picked, a word typed, and the search box's "this folder" item (menuItem_94,
+        ' DoSearch(False, False)), twice: the second time, the tree's search node is there from the first.
+        For Each time As Integer In {1, 2}
+            main.tvTreeView.SelectedNode = main.tvTreeView.Nodes("C_0").Nodes("C_1")
+            Class5.textBox_0.Text = "olive"
+            ProgramSession.Invoke(main, "DoSearch", False, False)
+            Assert.Equal({"Olive Stone"}, Rows(main.lvListView))
+        Next
+        ProgramSession.Invoke(main, "method_15", CShort(11))
+        Dim folder As TreeNode = main.tvInfo.Nodes("C_0").Nodes("C_1")
+        main.tvInfo.SelectedNode = folder
+        ProgramSession.Invoke(main, "Button_39_Activate", Nothing, EventArgs.Empty)
+        Dim w As ItemWindow = Application.OpenForms.OfType(Of ItemWindow)().Last()
+        w.Value(DBNote.NoteFields.Subject) = "Olive oil"
+        w.Save()
+        w.Close()
+        For Each time As Integer In {1, 2}
+            main.tvInfo.SelectedNode = folder
+            Class5.textBox_0.Text = "olive"
+            ProgramSession.Invoke(main, "DoSearch", False, False)
+            Assert.Equal({"Olive oil"}, Rows(main.lvInfo))
+        Next
+        Class5.textBox_0.Text = ""
+        ProgramSession.Invoke(main, "SearchText_CheckEmpty", Class5.textBox_0, EventArgs.Empty)
+        ProgramSession.Invoke(main, "method_15", CShort(1))
+    End Sub
+
     ' The print dialog as the File menu's print opens it for the module shown (method_352 without
     ' its ShowDialog), printing through a controller that draws the pages into bitmaps; the pages.
     Private Shared Function Print(ByVal main As frmMain, ByVal style As Integer, Optional ByVal copies As Integer = 1, Optional ByRef dialog As frmPrint = Nothing) As Drawing.Printing.PreviewPageInfo()

@@ -320,6 +320,11 @@ Partial Friend Class MainForm
             Case Is <= 6
                 Call ResetListView()
                 sWhere = AppState.MhtBuilder.InAllFields(30110, AppState.SearchKey, "")
+                If IsNumeric(tvTreeView.SelectedNode.Tag) Then
+                    iPage = tvTreeView.SelectedNode.Tag
+                Else
+                    iPage = 1
+                End If
                 Me.tvTreeView.SelectedNode = Me.tvTreeView.Nodes("search")
                 If bSaveView Then
                     AppState.ListFlow.DrawList_Team(lvListView, sWhere, 1, True)
@@ -353,6 +358,11 @@ Partial Friend Class MainForm
                 End If
                 AppState.TaskList.FillList(sWhere)
             Case 11
+                If IsNumeric(tvInfo.SelectedNode.Tag) Then
+                    iPage = tvInfo.SelectedNode.Tag
+                Else
+                    iPage = 1
+                End If
                 Me.tvInfo.SelectedNode = Me.tvInfo.Nodes("search")
                 Me.lvInfo.ClearItems()
                 If bSaveView Then

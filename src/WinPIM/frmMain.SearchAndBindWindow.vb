@@ -197,23 +197,21 @@ Partial Class frmMain
 
                 sCondt = Class5.common_0.InAllFields(30110, Class5.SearchKey, "")
 
+                oldParent = 0
+                ' The parent is read from the node selected before the search node takes the
+                ' selection. A tag of 0 or one that is not a number searches the whole tree
+                ' from 1. A tag of 1 limits the search to parent 1.
+                Integer.TryParse(tvTreeView.SelectedNode.Tag, oldParent)
+                If oldParent = 0 Then
+                    bTreeNode = True
+                    oldParent = 1
+                ElseIf oldParent = 1 Then
+                    bTreeNode = False
+                End If
+
                 If tvTreeView.Nodes.ContainsKey("search") Then
                     searchNode = tvTreeView.Nodes("search")
                 Else
-                    ' When the search node already exists, this branch is skipped and oldParent
-                    ' stays 0.
-                    oldParent = 0
-                    ' The parent is read from the node selected before the search node takes the
-                    ' selection. A tag of 0 or one that is not a number searches the whole tree
-                    ' from 1. A tag of 1 limits the search to parent 1.
-                    Integer.TryParse(tvTreeView.SelectedNode.Tag, oldParent)
-                    If oldParent = 0 Then
-                        bTreeNode = True
-                        oldParent = 1
-                    ElseIf oldParent = 1 Then
-                        bTreeNode = False
-                    End If
-
                     searchNode = tvTreeView.Nodes.Add("search", ResourceStrings.GetString(10483), "ZSearch", "ZSearch")
                     searchNode.Tag = ""
                 End If
@@ -288,18 +286,18 @@ Partial Class frmMain
                 End If
 
             Case 11 'note
+                If IsNumeric(tvInfo.SelectedNode.Tag) Then
+                    oldParent = CInt(tvInfo.SelectedNode.Tag)
+                End If
+
+                If oldParent = 0 Then
+                    bTreeNode = True
+                    oldParent = 1
+                ElseIf oldParent = 1 Then
+                    bTreeNode = False
+                End If
+
                 If tvInfo.Nodes.ContainsKey("search") = False Then
-                    If IsNumeric(tvInfo.SelectedNode.Tag) Then
-                        oldParent = CInt(tvInfo.SelectedNode.Tag)
-                    End If
-
-                    If oldParent = 0 Then
-                        bTreeNode = True
-                        oldParent = 1
-                    ElseIf oldParent = 1 Then
-                        bTreeNode = False
-                    End If
-
                     searchNode = tvInfo.Nodes.Add("search", ResourceStrings.GetString(10483), "ZSearch", "ZSearch")
                     ' Unlike the contact search node, this one keeps the parent the search started
                     ' from.
