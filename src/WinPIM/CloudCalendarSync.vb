@@ -1847,7 +1847,7 @@ Public Class CloudCalendarSync
     End Function
 
     ''' <summary>
-    ''' Fields: Subject, Start, End, Location, ReminderMinutes, five recurrence fields, Body, and
+    ''' Fields: Subject, Start, End, Body, ReminderMinutes, five recurrence fields, Location, and
     ''' the UID when bWithUID. Timed events use "yyyy-MM-dd HH:mm"; all-day events use the date
     ''' only. Returns "" for an unknown UID.
     ''' </summary>
@@ -1864,7 +1864,7 @@ Public Class CloudCalendarSync
                 sValues = sValues & sSep & oEvent.Start.ToString("yyyy-MM-dd")
                 sValues = sValues & sSep & oEvent.End.ToString("yyyy-MM-dd")
             End If
-            sValues = sValues & sSep & oEvent.Location
+            sValues = sValues & sSep & oEvent.Body
             sValues = sValues & sSep & oEvent.ReminderMinutes
             If oEvent.RecurrenceType > 0 Then
                 Class5.AppendDelimited(sValues, CStr(oEvent.RecurrenceType), sSep, False)
@@ -1873,15 +1873,15 @@ Public Class CloudCalendarSync
                 Else
                     Class5.AppendDelimited(sValues, oEvent.RecurrenceEndDate.ToString("yyyy-MM-dd"), sSep, False)
                 End If
-                Class5.AppendDelimited(sValues, CStr(oEvent.RecurrenceInterval), sSep, False)
                 Class5.AppendDelimited(sValues, CStr(oEvent.DayOfWeekMask), sSep, False)
+                Class5.AppendDelimited(sValues, CStr(oEvent.RecurrenceInterval), sSep, False)
                 sValues = sValues & sSep & oEvent.ExceptionDates
             Else
                 ' A non-recurring event gives "0" and four empty fields, keeping the count at five
                 ' recurrence fields.
                 sValues = sValues & sSep & "0" & New String(CChar(sSep), 4)
             End If
-            sValues = sValues & sSep & oEvent.Body
+            sValues = sValues & sSep & oEvent.Location
             If bWithUID Then
                 sValues = sValues & sSep & oEvent.EventUid
             End If
