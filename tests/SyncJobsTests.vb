@@ -562,6 +562,14 @@ Public Class SyncJobsTests
         Assert.Equal("1", Count(Class5.dbcontact_0, "FullName", "Card There " & name))
         Assert.Contains("Event here " & name, DavRequest("GET", Dav & "calendar/"))
         Assert.Contains("Card Here " & name, DavRequest("GET", Dav & "contacts/"))
+        ' A recurring event with a place and a note, and a card with a grouped mail and a home address, come with each field in its place.
+        DavRequest("PUT", Dav & "calendar/" & name & "r.ics", "BEGIN:VCALENDAR" & vbCrLf & "VERSION:2.0" & vbCrLf & "PRODID:-//test//EN" & vbCrLf & "BEGIN:VEVENT" & vbCrLf & "UID:" & name & "r" & vbCrLf & "DTSTAMP:20261215T080000Z" & vbCrLf &
+            "DTSTART:20261221T090000Z" & vbCrLf & "DTEND:20261221T100000Z" & vbCrLf & "RRULE:FREQ=WEEKLY;INTERVAL=2;BYDAY=MO" & vbCrLf & "SUMMARY:Weekly " & name & vbCrLf & "LOCATION:Room 4" & vbCrLf & "DESCRIPTION:Agenda" & vbCrLf & "END:VEVENT" & vbCrLf & "END:VCALENDAR" & vbCrLf, "text/calendar")
+        DavRequest("PUT", Dav & "contacts/" & name & "p.vcf", "BEGIN:VCARD" & vbCrLf & "VERSION:3.0" & vbCrLf & "UID:" & name & "p" & vbCrLf & "FN:Grouped " & name & vbCrLf & "N:" & name & ";Grouped;;;" & vbCrLf &
+            "item1.EMAIL;TYPE=INTERNET:grouped@dav.example" & vbCrLf & "ADR;TYPE=home:;;1 Main St;Town;;12345;Land" & vbCrLf & "END:VCARD" & vbCrLf, "text/vcard")
+        RunSync(main, "cloud")
+        Assert.Equal("Room 4|Agenda|2|1", Class5.dbappointment_0.Query("select Location||'|'||Body||'|'||Interval||'|'||DayOfWeekMask from main where Subject='Weekly " & name & "'"))
+        Assert.Equal("grouped@dav.example|1 Main St", Class5.dbcontact_0.Query("select EmailAddress||'|'||HomeAddress from main where FullName='Grouped " & name & "'"))
     End Sub
 
     <Fact>

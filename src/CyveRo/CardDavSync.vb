@@ -375,6 +375,7 @@ Public Class CardDavSync
             request.Method = method
             If accept <> "" Then request.Accept = accept
             If contentType <> "" Then request.ContentType = contentType
+            If etag <> "" Then request.Headers.Add("If-Match", etag)
             Dim response As HttpWebResponse
             If method.ToLower = "post" Or method.ToLower = "put" Then
                 Dim encoder As New UTF8Encoding, bodyBytes() As Byte, requestStream As Stream
@@ -548,7 +549,7 @@ CheckBase64:
                     Dim leadChar As String
                     leadChar = lines(lineIndex + 1).Substring(0, 1)
                     Select Case leadChar
-                        Case 32, 9, 13
+                        Case " ", vbTab, vbCr
                         Case Else
                             Exit Do
                     End Select
@@ -611,6 +612,7 @@ CheckBase64:
                 Case "TEL"
                     fields(FieldIndexFor(keyParts, fields)) = value
                 Case "ADR"
+                    key = UCase(key)
                     parts = Split(value, ";")
                     If InStr(key, "WORK") = 0 And InStr(key, ";") <> 0 Then
                     Else
@@ -692,6 +694,7 @@ CheckBase64:
         Next
         Return Nothing
 CardComplete:
+        Dim remoteUid As String = fields(86)
         fields(86) = HostPart(addressBookUrl) & cardUrl
         Dim record As New CardRecord
         record.ETag = etag
@@ -699,6 +702,7 @@ CardComplete:
         record.Extension = photoType
         record.Url = photoUrl
         record.ExtraLines = extraLines
+        record.Uid = remoteUid
 
         cardRecords.Add(record, fields(86))
         fields(40) = Val(fields(40))
@@ -724,7 +728,7 @@ CardComplete:
     Private Function FieldIndexFor(ByVal keyParts() As String, ByVal fields() As String) As Short
         Dim keyText As String, customIndex As Integer
         keyText = UCase(Join(keyParts, ";"))
-        Select Case keyParts(0)
+        Select Case UCase(Mid(keyParts(0), InStrRev(keyParts(0), ".") + 1))
             Case "TEL"
                 If InStr(keyText, "HOME") = 0 Then
                     If InStr(keyText, "WORK") <> 0 Then
@@ -855,13 +859,11 @@ CardComplete:
                     cardText = Left(cardText, endPosition - 1) & record.ExtraLines & vbCrLf & "END:VCARD"
                 End If
                 etag = record.ETag
+                ' The card is replaced in place (If-Match), so it keeps the UID the server knows it by.
+                If record.Uid <> "" Then cardText = Replace(cardText, vbCrLf & "UID:" & ExtractUid(cardText) & vbCrLf, vbCrLf & "UID:" & record.Uid & vbCrLf)
             End If
-            Dim deleted As Boolean
-            deleted = True
-            If Not (isNew) Then deleted = SendRequest(cardUrl, "DELETE")
             Dim uploaded As Boolean
-            If deleted Then _
-                uploaded = SendRequest(cardUrl, "PUT", cardText, "text/vcard", "text/vcard; charset=utf-8", etag)
+            uploaded = SendRequest(cardUrl, "PUT", cardText, "text/vcard", "text/vcard; charset=utf-8", etag)
             If uploaded Then
                 If Not (isNew) Then
                     updatedRemote = updatedRemote + 1
@@ -1376,6 +1378,7 @@ CollectDeleted:
         Dim Url As String
         Dim ETag As String
         Dim ExtraLines As String
+        Dim Uid As String
     End Structure
 
     Public Delegate Sub ProgressHandler(ByVal sInfo As String, ByVal iProgress As Integer)
