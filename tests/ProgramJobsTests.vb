@@ -71,6 +71,47 @@ Public Class ProgramJobsTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub EmptyGroupOfTheUserDialogHasNoAccountToChangeOrRemove()
+        Session()
+        Dim group As String = "g" & Guid.NewGuid().ToString("N").Substring(0, 8)
+        Class5.user_0.CreateUser(group, 5 * 256 + 31, "", True, "")
+        Try
+            Dim dialog As frmUser = UserDialog()
+            dialog.tvGroup.SelectedNode = dialog.tvGroup.Nodes("U_" & group)
+            Assert.Equal(0, dialog.lvUser.Items.Count)
+            dialog.optChange.Checked = True
+            UserDialogNext(dialog)
+            Assert.False(dialog.cmdBack.Enabled)
+            ProgramSession.Invoke(dialog, "cmdRemove_Click", dialog.cmdRemove, EventArgs.Empty)
+            dialog.Dispose()
+        Finally
+            Class5.user_0.DeleteUser(group)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub UpgradeGivesTheConverterTheDataFolderWhenBothPathsHoldSpaces()
+        Session()
+        Dim app As String = Class5.string_29
+        Dim spaced As String = Path.Combine(Path.GetTempPath(), "pim app " & Guid.NewGuid().ToString("N")) & "/"
+        Directory.CreateDirectory(spaced)
+        ' A converter that keeps the arguments it gets, one a line.
+        File.WriteAllText(spaced & "convert7.exe", "#!/bin/sh" & vbLf & "printf '%s\n' ""$@"" > '" & spaced & "args'" & vbLf)
+        Process.Start("chmod", "+x """ & spaced & "convert7.exe""").WaitForExit()
+        Try
+            Class5.string_29 = spaced
+            Class5.user_0.DataFolder = spaced & "old data/"
+            Dim dialog As New frmUser
+            ProgramSession.Invoke(dialog, "hlblUpgrade_Click", dialog.hlblUpgrade, EventArgs.Empty)
+            dialog.Dispose()
+            Assert.Equal({spaced & "old data/"}, File.ReadAllLines(spaced & "args"))
+        Finally
+            Class5.string_29 = app
+            Class5.user_0.DataFolder = ProgramSession.Folder
+        End Try
+    End Sub
+
     ' What log off does around its login dialog (method_354): the modules saved, a login through
     ' the dialog's own OK, the main window set up again.
     Private Shared Sub LogOffAndOn(ByVal main As frmMain, ByVal folder As String, ByVal user As String, ByVal password As String)

@@ -244,6 +244,9 @@ Partial Friend Class frmUser
             If bNew = False AndAlso (optGroup.Checked Or optNew.Checked) And Class5.IsUserLimitReached() Then
                 Exit Sub
             End If
+            ' Change works on the focused account; with none (e.g. an empty group shown) the
+            ' dialog stays on page 0.
+            If optChange.Checked AndAlso lvUser.FocusedItem Is Nothing Then Exit Sub
             If optGroup.Checked Then
                 If Class5.gEdition = 1 Then
                     HelpID = 438
@@ -326,6 +329,7 @@ Partial Friend Class frmUser
     End Sub
 
     Private Sub cmdRemove_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdRemove.Click
+        If lvUser.FocusedItem Is Nothing Then Exit Sub
         ' The signed-in user cannot be removed while the first node, index 0, is selected. This
         ' matches the rule in lvUser_MouseUp.
         If lvUser.FocusedItem.Text = Class5.string_4 And tvGroup.SelectedNode.Index = 0 Then Exit Sub
@@ -364,7 +368,9 @@ Partial Friend Class frmUser
         Dim Pcount As Object
         ' Shell5 waits for the converter to exit, so the user list is read only after the
         ' conversion finishes.
-        Shell5(Class5.string_29 & "convert7.exe " & Class5.user_0.DataFolder)
+        ' Both paths are quoted, as they may hold spaces; the folder's closing "\" is doubled so
+        ' it does not escape the closing quote.
+        Shell5("""" & Class5.string_29 & "convert7.exe"" """ & System.Text.RegularExpressions.Regex.Replace(Class5.user_0.DataFolder, "\\+$", "$0$0") & """")
         AllUsers = Class5.user_0.GetUsersList()
         If AllUsers = "" Then
             Exit Sub
