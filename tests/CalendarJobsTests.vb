@@ -70,6 +70,17 @@ Public Class CalendarJobsTests
         LastWindow().Value(DBAppointment.AppointmentFields.Subject) = "Dentist again"
         LastWindow().Save()
         LastWindow().Close()
+        ' Copied onto two o'clock of another day in the hour grid, it starts at that hour.
+        Field(main, "int_2") = id
+        Field(main, "dateTime_2") = day.AddDays(3).AddHours(14)
+        ProgramSession.Invoke(main, "mnuDragCopy_Click", Nothing, EventArgs.Empty)
+        Assert.Equal("14:00", Class5.dbappointment_0.Query("select substr(Start,12,5) from main where ROWID=(select max(ROWID) from main)"))
+        ' The older week layout (two columns of three days) has no week number column: its left edge is its Monday.
+        ProgramSession.Invoke(main, "MenuItem_48_Activate", Nothing, EventArgs.Empty)
+        Field(main, "dateTime_0") = day
+        Field(main, "float_1") = 200.0F
+        Field(main, "float_0") = 100.0F
+        Assert.Equal(New Date(2027, 3, 8), ProgramSession.Invoke(main, "method_290", 5.0F, 5.0F, False))
         ProgramSession.Invoke(main, "Button_15_Activate", Nothing, EventArgs.Empty)
         Assert.Equal(Format(day, "long date"), main.lblMonth.Text)
 

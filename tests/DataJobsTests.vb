@@ -660,6 +660,9 @@ Public Class DataJobsTests
         ProgramSession.Invoke(dialog, "Contacts_fields_Import", doc.SelectSingleNode("//Contacts_Fields"))
         ProgramSession.Invoke(dialog, "Calendar_style_Import", doc.SelectSingleNode("//Calendar_Style"))
         ProgramSession.Invoke(dialog, "Task_Style_Import", doc.SelectSingleNode("//Task_Style"))
+        ' An XML file that is no template lists nothing, and Next shows its message.
+        IO.File.WriteAllText(file, "<Other/>")
+        Assert.False(CBool(ProgramSession.Invoke(dialog, "TreeInitAllPackages")))
         dialog.Close()
         Assert.Equal("Tpl meeting", CStr(Class5.smethod_86("Calendar", "NT_3", "")))
         Assert.Equal("Tpl urgent", CStr(Class5.smethod_86("Task", "NT_4", "")))

@@ -31,9 +31,9 @@ Partial Friend Class MainForm
         '/////////////////////////////////////////////////
         '获取某一点对应的日期。
         '/////////////////////////////////////////////////
-        If AppState.GetINI("Calendar", "ShowWeekNumbers", 1) Then
-            ' The week-number column takes Minor + 10 pixels on the left, so column arithmetic
-            ' starts after it.
+        If Not IsWeekView AndAlso AppState.GetINI("Calendar", "ShowWeekNumbers", 1) Then
+            ' The month grid's week-number column takes Minor + 10 pixels on the left, so column
+            ' arithmetic starts after it. The week view has none.
             dblMinRowHeight = _layout.Minor + 10
         End If
 

@@ -13,9 +13,9 @@ Partial Friend Class MainForm
         If AppState.IsProgressRunning() Then Exit Sub
 
         If AppState.CurrentView = 7 Then
-            ' An event counts as all-day only if AllDayEvents is set and the minute part of the
-            ' time is 0. Both 10:00 and midnight qualify, but 10:30 does not.
-            AppState.CalendarView.Copy(_copySourceId, _copyDate, AllDayEvents And _copyDate.TimeOfDay.Minutes = 0)
+            ' An event counts as all-day only if AllDayEvents is set and the time is midnight;
+            ' 10:00 and 10:30 do not qualify.
+            AppState.CalendarView.Copy(_copySourceId, _copyDate, AllDayEvents And _copyDate.TimeOfDay.TotalMinutes = 0)
             Exit Sub
         End If
 

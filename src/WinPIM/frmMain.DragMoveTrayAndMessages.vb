@@ -106,9 +106,9 @@ Partial Friend Class frmMain
 
     Private Sub mnuDragCopy_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuDragCopy.Click
         If CurrentView = 7 Then
-            ' The third argument is True only when bool_13 is set and the drop time falls exactly
-            ' on the hour.
-            dbappointment_0.Copy(int_2, dateTime_2, bool_13 And (dateTime_2.TimeOfDay.Minutes = 0))
+            ' The third argument is True only when bool_13 is set and the drop time is midnight
+            ' (the all-day box), as for a move.
+            dbappointment_0.Copy(int_2, dateTime_2, bool_13 And (dateTime_2.TimeOfDay.TotalMinutes = 0))
         Else
 
             Dim i As Integer

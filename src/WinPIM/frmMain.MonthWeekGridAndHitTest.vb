@@ -164,8 +164,9 @@ Partial Friend Class frmMain
 		' On a runtime error the function returns whatever was assigned so far, or Nothing if
 		' nothing was.
 		On Error GoTo L0
-		' Week numbers take a left column of struct1_0.Minor + 10. The setting defaults to "1".
-		If CBool(Class5.smethod_86("Calendar", "ShowWeekNumbers", CStr(1))) Then
+		' Week numbers take a left column of struct1_0.Minor + 10 in the month grid; the week
+		' layout has none. The setting defaults to "1".
+		If Not bool_8 AndAlso CBool(Class5.smethod_86("Calendar", "ShowWeekNumbers", CStr(1))) Then
 			weekNumberWidth = struct1_0.Minor + 10
 		End If
 		Dim dayOffset As Short

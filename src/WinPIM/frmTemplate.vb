@@ -481,6 +481,7 @@ goon:
         Catch ex As XmlException
             Return False
         End Try
+        If xmldoc.SelectSingleNode("WinPIM_Template") Is Nothing Then Return False
         xmllist = xmldoc.SelectSingleNode("WinPIM_Template").ChildNodes
 
         ' Each item is keyed by its section's element name, and Import looks the checkbox up by
