@@ -387,5 +387,26 @@ Public Class CalendarJobsTests
         Assert.False(main.tvInfo.Nodes("T_").Nodes.ContainsKey("T_lent"))
         ProgramSession.Invoke(main, "CommitNodeLabelEdit", main.tvInfo, New NodeLabelEditEventArgs(emptied("kept"), "held"))
         Assert.False(main.tvInfo.Nodes("T_").Nodes.ContainsKey("T_kept"))
+
+        ' A notebook whose name holds " (" and that holds a note: renamed, the editor shows its name
+        ' without the count, and the new name keeps the count.
+        Dim notebookId As Integer
+        With Class5.dbnote_0
+            .NewNote()
+            .SetField(DBNote.NoteFields.Subject, "Home (old)")
+            .SetField(DBNote.NoteFields.CodePage, 9)
+            .SetField(DBNote.NoteFields.Group, 1)
+            notebookId = .AddNote("", False)
+        End With
+        Class5.dbnote_0.Execute("update main set Parent=" & notebookId & " where ROWID=" & id, True)
+        ProgramSession.Invoke(main, "method_205", False)
+        Dim renamed As TreeNode = main.tvInfo.Nodes("C_0").Nodes("C_" & notebookId)
+        Assert.Equal("Home (old) (1)", renamed.Text)
+        main.tvInfo.SelectedNode = renamed
+        ProgramSession.Invoke(main, "mFolderRename_Click", Nothing, EventArgs.Empty)
+        Assert.Equal("Home (old)", renamed.Text)
+        ProgramSession.Invoke(main.tvInfo, "OnAfterLabelEdit", New NodeLabelEditEventArgs(renamed, "Home (new)"))
+        Assert.Equal("Home (new) (1)", renamed.Text)
+        Assert.Equal("Home (new)", Class5.dbnote_0.Query("select Subject from main where ROWID=" & notebookId))
     End Sub
 End Class

@@ -62,7 +62,8 @@ Public Class CountedTreeView
 
     Private Sub tvRemoveCount(ByVal tvNode As TreeNode)
         Dim t As String = tvNode.Text
-        Dim p As Int16 = t.IndexOf(" (")
+        ' The last " (" is the count's, so a name may itself contain " (".
+        Dim p As Int16 = t.LastIndexOf(" (")
         ' Reset first so a node without a count never reuses the last node's count.
         Count = 0
         If p > 0 Then
