@@ -130,6 +130,11 @@ Public Class SyncJobsTests
         Assert.Equal("/usr/bin/browser", again.cboFile(2).Text)
         Assert.Equal(2, again.cboFirstDay.SelectedIndex)
         Assert.Equal(3, CInt(Class5.WeekStartDay))
+        ' With the font size box emptied, the font button opens the font dialog all the same.
+        again.txtFontSize(1).Text = ""
+        ProgramSession.Answer(Sub() ProgramSession.Invoke(again, "cmdFont_Click", again.cmdFont(1), EventArgs.Empty),
+                              Sub(box) box.DialogResult = DialogResult.Cancel)
+        Assert.True(Val(again.txtFontSize(1).Text) > 0)
         again.Dispose()
     End Sub
 

@@ -121,7 +121,8 @@ Partial Friend Class OptionsForm
     End Sub
     Private Sub OnChooseFontClick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdFont.Click
         Dim Index As Short = cmdFont.GetIndex(eventSender)
-        FontPicker.Font = New System.Drawing.Font(txtFontName.Item(Index).Text, Val(txtFontSize.Item(Index).Text))
+        ' An empty or non-numeric size text (Val gives 0) keeps the picker's own size.
+        FontPicker.Font = New System.Drawing.Font(txtFontName.Item(Index).Text, CSng(IIf(Val(txtFontSize.Item(Index).Text) > 0, Val(txtFontSize.Item(Index).Text), FontPicker.Font.Size)))
         FontPicker.ShowEffects = False
         If FontPicker.ShowDialog() Then
             txtFontName.Item(Index).Text = FontPicker.Font.Name

@@ -156,8 +156,8 @@ Partial Friend Class frmOption
 
 	Private Sub cmdFont_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdFont.Click
 		Dim Index As Short = cmdFont.GetIndex(sender)
-		' Val gives 0 for a non-numeric size text.
-		FontDialog_0.Font = New System.Drawing.Font(txtFontName(Index).Text, CSng(Val(txtFontSize(Index).Text)))
+		' Val gives 0 for an empty or non-numeric size text; the dialog then keeps its own size.
+		FontDialog_0.Font = New System.Drawing.Font(txtFontName(Index).Text, CSng(IIf(Val(txtFontSize(Index).Text) > 0, Val(txtFontSize(Index).Text), FontDialog_0.Font.Size)))
 		FontDialog_0.ShowEffects = False
 		If FontDialog_0.ShowDialog() <> System.Windows.Forms.DialogResult.None Then
 			txtFontName(Index).Text = FontDialog_0.Font.Name
