@@ -113,6 +113,10 @@ Public Class ContactJobsTests
         Assert.Same(main.tvTreeView.Nodes("C_0"), folder.Parent)
         ProgramSession.Invoke(main, "tvTreeView_AfterLabelEdit", main.tvTreeView, New NodeLabelEditEventArgs(folder, "Friends"))
         Assert.Equal("Friends" & ChrW(1) & "9", Class5.dbcontact_0.Query("select FullName,Type from main where ROWID=" & folderId))
+        ' A contact added to a folder whose name holds " (" counts up the count at its end.
+        Dim named As New TreeNode("Home (old) (3)")
+        ProgramSession.Invoke(main, "TreeNodeText", named, CShort(1))
+        Assert.Equal("Home (old) (4)", named.Text)
         ' A folder in it.
         ProgramSession.Invoke(main, "Button_1_Activate", main.Button_1, EventArgs.Empty)
         Assert.Same(folder, main.tvTreeView.SelectedNode.Parent)

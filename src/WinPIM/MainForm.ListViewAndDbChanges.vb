@@ -334,7 +334,7 @@ Partial Friend Class MainForm
         ' Node text has the form "Name (n)". For example, "Friends (4)" with a delta of -1 becomes
         ' "Friends (3)". "Friends (1)" with -1 becomes "Friends", because a zero count drops the
         ' suffix.
-        Dim xPos As Short = CShort(InStr(pNode.Text, " ("))
+        Dim xPos As Short = CShort(InStrRev(pNode.Text, " ("))
         Dim xText As String
         Dim xCount As Integer
         If xPos <> 0 Then

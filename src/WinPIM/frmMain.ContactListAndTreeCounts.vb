@@ -682,7 +682,7 @@ Partial Friend Class frmMain
         Dim intLeftStrPosition As Int16
         Dim textName As String
         Dim nodeCount As Integer
-        intLeftStrPosition = InStr(node01.Text, " (")
+        intLeftStrPosition = InStrRev(node01.Text, " (")
         If intLeftStrPosition = 0 Then
             nodeCount = 0
             textName = node01.Text
