@@ -577,6 +577,67 @@ Public Class SyncJobsTests
         Assert.Equal("grouped@dav.example|1 Main St", Class5.dbcontact_0.Query("select EmailAddress||'|'||HomeAddress from main where FullName='Grouped " & name & "'"))
     End Sub
 
+    ' An appointment added here, with its fields by number of the calendar file's layout.
+    Private Shared Sub AddAppointment(ByVal subject As String, ByVal start As Date, ByVal ParamArray fields() As Object)
+        Class5.dbappointment_0.NewAppointment()
+        Class5.dbappointment_0.SetField(DBAppointment.AppointmentFields.Subject, subject)
+        Class5.dbappointment_0.SetField(DBAppointment.AppointmentFields.StartDate, start)
+        Class5.dbappointment_0.SetField(DBAppointment.AppointmentFields.EndDate, start.AddHours(1))
+        For i As Integer = 0 To fields.Length - 1 Step 2
+            Class5.dbappointment_0.SetField(fields(i), fields(i + 1))
+        Next
+        Class5.dbappointment_0.AddAppointment()
+    End Sub
+
+    ' The event of the server's calendar with this summary, as the server keeps it.
+    Private Shared Function OnDav(ByVal summary As String) As String
+        Return Split(DavRequest("GET", Dav & "calendar/"), "BEGIN:VEVENT").Single(Function(e) e.Contains("SUMMARY:" & summary & vbCrLf))
+    End Function
+
+    <Fact>
+    Public Sub CloudSyncSendsOurRepeatingEventOnItsWeekdayAndKeepsAnEventTheServerRefused()
+        Dim main As frmMain = Session()
+        Dim name As String = "Dav" & Guid.NewGuid().ToString("N").Substring(0, 8)
+        DavAccounts()
+        ' Monthly on the third Monday (recurrence type 3, interval 1, day mask 1: the nth weekday).
+        AddAppointment("Monthly " & name, #12/21/2026 9:00:00 AM#, DBAppointment.AppointmentFields.RecurrenceType, 3, 14, 1, 15, 1)
+        ' A note whose lines end in a line feed alone, which the server refuses as the event's text.
+        AddAppointment("Refused " & name, #12/22/2026 9:00:00 AM#, DBAppointment.AppointmentFields.Notes, "First line" & vbLf & "second line")
+        RunSync(main, "cloud")
+        Assert.Contains("BYDAY=MO;BYSETPOS=3", OnDav("Monthly " & name))
+        ' The refused event stays here, unlinked, for the next sync to send again.
+        RunSync(main, "cloud")
+        Assert.Equal("1", Count(Class5.dbappointment_0, "Subject", "Refused " & name))
+    End Sub
+
+    ' A weekly event of the server with occurrences moved on another device (RECURRENCE-ID).
+    Private Shared Function Series(ByVal uid As String, ByVal ParamArray moved() As String) As String
+        Dim ics As String = "BEGIN:VCALENDAR" & vbCrLf & "VERSION:2.0" & vbCrLf & "PRODID:-//test//EN" & vbCrLf & "BEGIN:VEVENT" & vbCrLf & "UID:" & uid & vbCrLf & "DTSTAMP:20261215T080000Z" & vbCrLf &
+            "DTSTART:20261221T090000Z" & vbCrLf & "DTEND:20261221T100000Z" & vbCrLf & "RRULE:FREQ=WEEKLY;BYDAY=MO" & vbCrLf & "SUMMARY:Series " & uid & vbCrLf & "END:VEVENT" & vbCrLf
+        For Each recurrence As String In moved
+            ics &= "BEGIN:VEVENT" & vbCrLf & "UID:" & uid & vbCrLf & "DTSTAMP:20261215T080000Z" & vbCrLf & "RECURRENCE-ID" & recurrence & vbCrLf & "DTSTART:20270201T090000Z" & vbCrLf &
+                "DTEND:20270201T100000Z" & vbCrLf & "SUMMARY:Moved " & uid & vbCrLf & "END:VEVENT" & vbCrLf
+        Next
+        Return ics & "END:VCALENDAR" & vbCrLf
+    End Function
+
+    <Fact>
+    Public Sub CloudSyncTakesEachMovedOccurrenceOfAServerSeries()
+        Dim main As frmMain = Session()
+        Dim name As String = "Dav" & Guid.NewGuid().ToString("N").Substring(0, 8)
+        DavAccounts()
+        ' Two occurrences moved: both dates leave the series here.
+        DavRequest("PUT", Dav & "calendar/" & name & ".ics", Series(name, ":20261228T090000Z", ":20270104T090000Z"), "text/calendar")
+        RunSync(main, "cloud")
+        Assert.Equal("2026-12-28,2027-01-04", Class5.dbappointment_0.Query("select ExceptList from main where Subject='Series " & name & "' and ifnull(DeletedTime,'')=''"))
+        ' A series synced before gets an occurrence moved whose date carries its time zone: the series stays.
+        DavRequest("PUT", Dav & "calendar/" & name & "z.ics", Series(name & "z"), "text/calendar")
+        RunSync(main, "cloud")
+        DavRequest("PUT", Dav & "calendar/" & name & "z.ics", Series(name & "z", ";TZID=Europe/Berlin:20261228T100000"), "text/calendar")
+        RunSync(main, "cloud")
+        Assert.Equal("2", Class5.dbappointment_0.Query("select RecurrenceType from main where Subject='Series " & name & "z' and ifnull(DeletedTime,'')=''"))
+    End Sub
+
     <Fact>
     Public Sub CloudSyncTakesTheServerChangeAndDeletionOfItemsSyncedBefore()
         Dim main As frmMain = Session()

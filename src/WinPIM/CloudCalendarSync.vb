@@ -465,7 +465,7 @@ Public Class CloudCalendarSync
             For iLoop As Integer = 1 To arrElements.Length - 1
                 If arrElements(iLoop).IndexOf(sLineBreak & "RECURRENCE-ID", StringComparison.CurrentCultureIgnoreCase) > 0 Then
                     Dim sOneItemContent As String = sHeader & sLineBreak & "BEGIN:VEVENT" & sLineBreak & arrElements(iLoop) & sLineBreak & sFooter
-                    Dim sExcept As String = GetEventStartDate(strCalendarData, "RECURRENCE-ID", dtCalDate, sLineBreak)
+                    Dim sExcept As String = GetEventStartDate(arrElements(iLoop), "RECURRENCE-ID", dtCalDate, sLineBreak)
                     If sExcept <> "" And InStr(sExceptDates, sExcept) = 0 Then Class5.AppendDelimited(sExceptDates, sExcept, ",", False)
                     ' A cancelled override still adds its date to the exceptions; it is just not
                     ' imported.
@@ -528,7 +528,7 @@ Public Class CloudCalendarSync
             sSQL = sSQL & "ExceptList='" & sOriginalExceptList & "'"
         End If
 
-        sSQL = sSQL & " where ROWID=" & sROWID
+        sSQL = sSQL.TrimEnd(","c) & " where ROWID=" & sROWID
         Class5.dbappointment_0.Execute(sSQL, True)
     End Sub
 
@@ -600,8 +600,8 @@ Public Class CloudCalendarSync
     End Sub
 
     ''' <summary>
-    ''' The href is server-relative, so the origin is prefixed. A 404 ends without counting the
-    ''' item, so CompleteSync will not run for this account.
+    ''' The href is server-relative, so the origin is prefixed. An error ends without counting the
+    ''' item, and is reported unless it is a 404, so CompleteSync will not run for this account.
     ''' </summary>
     Public Sub FetchSingleEvent(ByVal sHREF As String, ByVal sCalendarKey As String)
         Try
@@ -622,7 +622,7 @@ Public Class CloudCalendarSync
             ItemProcessed()
         Catch ex As System.Exception
             If ex.Message.IndexOf("404") < 0 Then
-                FetchSingleEvent(sHREF, sCalendarKey)
+                ReportProgress(ex.Message, -1)
             End If
         End Try
     End Sub
@@ -706,8 +706,8 @@ Public Class CloudCalendarSync
 
 
     ''' <summary>
-    ''' A body is sent only for POST and PUT. Returns the response text for 200 or 201 and "" for
-    ''' anything else, including exceptions.
+    ''' A body is sent only for POST and PUT. Returns the response text for 200 or 201, "" for
+    ''' any other success status and Nothing on an exception (a refused status or a network error).
     ''' </summary>
     Private Function GetWebRequestContent(ByVal ServerURL As String, ByVal WebMethod As String, Optional ByVal post As String = "", Optional ByVal accept As String = "", Optional ByVal contenttype As String = "") As String
         Try
@@ -747,7 +747,7 @@ Public Class CloudCalendarSync
             End Using
 
         Catch ex As Exception
-            Return ""
+            Return Nothing
         End Try
     End Function
 
@@ -842,7 +842,7 @@ Public Class CloudCalendarSync
                         If GetXmlElementByXPath(propElement, "getctag") Is Nothing Then
                             If ProviderKind = 1 Then
                                 hrefElement = GetXmlElementByXPath(xChild, "href")
-                                If Not hrefElement Is Nothing And GetXmlElementByXPath(propElement, "getetag").InnerText <> "" Then
+                                If Not hrefElement Is Nothing AndAlso Not GetXmlElementByXPath(propElement, "getetag") Is Nothing AndAlso GetXmlElementByXPath(propElement, "getetag").InnerText <> "" Then
                                     CreateCalendarDetail(propElement, hrefElement, str_oldict_ctag_name)
                                 End If
                             End If
@@ -1077,8 +1077,8 @@ Public Class CloudCalendarSync
     ''' <summary>
     ''' New event: UID from current ticks in hex, stored in the calendar whose ColorIndex equals the
     ''' row's Style (field 14). With no match it goes to sCalHomePath. Existing event: uploaded only
-    ''' if its UID was seen on the server in this run, to its stored href. The PUT result is not
-    ''' checked before counting and relinking.
+    ''' if its UID was seen on the server in this run, to its stored href. A failed PUT is neither
+    ''' counted nor linked, so the row is sent again by the next sync.
     ''' </summary>
     Private Sub CreateContactDetail(ByVal strCalDavTemp As String, ByVal StrArray() As String, ByVal iStartPos As Integer)
         Try
@@ -1110,7 +1110,7 @@ Public Class CloudCalendarSync
             If hrefStr = "" Then Return
             PendingIcsBody = GetMyContactData(strCalDavTemp, StrArray, iStartPos)
 
-            GetWebRequestContent(hrefStr, "PUT", PendingIcsBody, "text/calendar", "text/calendar; charset=utf-8")
+            If GetWebRequestContent(hrefStr, "PUT", PendingIcsBody, "text/calendar", "text/calendar; charset=utf-8") Is Nothing Then Return
             If Not isADD Then
                 iServer_Modified = iServer_Modified + 1
             Else
@@ -1176,11 +1176,11 @@ Public Class CloudCalendarSync
             If iType = 1 Then
                 Dim bBitSet As Boolean
                 Select Case DateDiff(DateInterval.Day, dtStartDate, doTimeStart.Date)
-                    Case -1
+                    Case 1
                         bBitSet = Class5.smethod_40(iDayOfWeekMask, 0)
                         iDayOfWeekMask = iDayOfWeekMask >> 1
                         If bBitSet Then Class5.SetBit(iDayOfWeekMask, 6)
-                    Case 1
+                    Case -1
                         bBitSet = Class5.smethod_40(iDayOfWeekMask, 6)
                         iDayOfWeekMask = iDayOfWeekMask << 1
                         If bBitSet Then Class5.SetBit(iDayOfWeekMask, 0)
@@ -1207,9 +1207,9 @@ Public Class CloudCalendarSync
                     ' anything else the day of month.
                     Select Case iDayOfWeekMask
                         Case 1
-                            strByX = "BYDAY=" & GetWeekDays(Weekday(dtStartDate, FirstDayOfWeek.Sunday) - 1) & ";BYSETPOS=" & FindWeek(dtStartDate)
+                            strByX = "BYDAY=" & GetWeekDays(Weekday(dtStartDate, FirstDayOfWeek.Monday) - 1) & ";BYSETPOS=" & FindWeek(dtStartDate)
                         Case 3
-                            strByX = "BYDAY=" & GetWeekDays(Weekday(dtStartDate, FirstDayOfWeek.Sunday) - 1) & ";BYSETPOS=-1"
+                            strByX = "BYDAY=" & GetWeekDays(Weekday(dtStartDate, FirstDayOfWeek.Monday) - 1) & ";BYSETPOS=-1"
                         Case Else
                             strByX = "BYMONTHDAY=" & dtStartDate.Day
                     End Select
@@ -1218,7 +1218,7 @@ Public Class CloudCalendarSync
                     If iDayOfWeekMask <> 1 Then
                         strByX = "BYMONTHDAY=" & dtStartDate.Day & ";BYMONTH=" & Month(dtStartDate)
                     Else
-                        strByX = "BYDAY=" & GetWeekDays(Weekday(dtStartDate, FirstDayOfWeek.Sunday) - 1) & ";BYMONTH=" & Month(dtStartDate) & ";BYSETPOS=" & FindWeek(dtStartDate)
+                        strByX = "BYDAY=" & GetWeekDays(Weekday(dtStartDate, FirstDayOfWeek.Monday) - 1) & ";BYMONTH=" & Month(dtStartDate) & ";BYSETPOS=" & FindWeek(dtStartDate)
                     End If
             End Select
             If iType = 0 Then
@@ -1260,7 +1260,7 @@ Public Class CloudCalendarSync
             sOneCandidate = sOneCandidate & vbCrLf & "BEGIN:VALARM"
             Dim iReminder As Integer
             iReminder = CInt(StrArray(iStartPos + 4))
-            sOneCandidate = sOneCandidate & vbCrLf & "TRIGGER:PT" & iReminder & "M"
+            sOneCandidate = sOneCandidate & vbCrLf & "TRIGGER:-PT" & iReminder & "M"
             sOneCandidate = sOneCandidate & vbCrLf & "ACTION:DISPLAY"
             sOneCandidate = sOneCandidate & vbCrLf & "DESCRIPTION:Reminder"
             sOneCandidate = sOneCandidate & vbCrLf & "END:VALARM"
@@ -1561,7 +1561,7 @@ Public Class CloudCalendarSync
             Return
         End If
         Try
-            ' GetWebRequestContent returns "" on failure instead of throwing, so the code below
+            ' GetWebRequestContent returns Nothing on failure instead of throwing, so the code below
             ' runs whatever the server answered.
             GetWebRequestContent(sURL, "DELETE", "", "", "")
             If Not bIsHref Then
