@@ -550,6 +550,8 @@ Public Class SyncJobsTests
         Dim name As String = "Dav" & Guid.NewGuid().ToString("N").Substring(0, 8)
         DavAccounts()
         PutOnDav(name, "Event there " & name, "Card There " & name)
+        ' A card with a company alone, as a contact with no name goes up from here.
+        DavRequest("PUT", Dav & "contacts/" & name & "c.vcf", "BEGIN:VCARD" & vbCrLf & "VERSION:3.0" & vbCrLf & "UID:" & name & "c" & vbCrLf & "FN:" & vbCrLf & "N:;;;;" & vbCrLf & "ORG:Firm " & name & vbCrLf & "END:VCARD" & vbCrLf, "text/vcard")
         AddContact(DBContact.ContactFields.FullName, "Card Here " & name)
         Class5.dbappointment_0.NewAppointment()
         Class5.dbappointment_0.SetField(DBAppointment.AppointmentFields.Subject, "Event here " & name)

@@ -567,7 +567,7 @@ CheckBase64:
             propertyName = UCase(nameParts(UBound(nameParts)))
             Select Case propertyName
                 Case "FN"
-                    If fields(39) = "" Or value.IndexOf(" ") < 0 Then
+                    If fields(39) = "" Or InStr(value, " ") = 0 Then
                         fields(39) = value
                     End If
                 Case "N"
