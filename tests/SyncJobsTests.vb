@@ -553,11 +553,7 @@ Public Class SyncJobsTests
         ' A card with a company alone, as a contact with no name goes up from here.
         DavRequest("PUT", Dav & "contacts/" & name & "c.vcf", "BEGIN:VCARD" & vbCrLf & "VERSION:3.0" & vbCrLf & "UID:" & name & "c" & vbCrLf & "FN:" & vbCrLf & "N:;;;;" & vbCrLf & "ORG:Firm " & name & vbCrLf & "END:VCARD" & vbCrLf, "text/vcard")
         AddContact(DBContact.ContactFields.FullName, "Card Here " & name)
-        Class5.dbappointment_0.NewAppointment()
-        Class5.dbappointment_0.SetField(DBAppointment.AppointmentFields.Subject, "Event here " & name)
-        Class5.dbappointment_0.SetField(DBAppointment.AppointmentFields.StartDate, #12/21/2026 9:00:00 AM#)
-        Class5.dbappointment_0.SetField(DBAppointment.AppointmentFields.EndDate, #12/21/2026 10:00:00 AM#)
-        Class5.dbappointment_0.AddAppointment()
+        AddAppointment("Event here " & name, #12/21/2026 9:00:00 AM#)
         Dim dialog As New frmCloudSync
         ProgramSession.Invoke(dialog, "frmCloudSync_Load", dialog, EventArgs.Empty)
         ProgramSession.Invoke(dialog, "cmdStart_Click", dialog.cmdStart, EventArgs.Empty)
